@@ -1,0 +1,52 @@
+Partial Class FrmExams
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents dgvExtraSup As DataGridView
+    Friend WithEvents cmdDeleteSup As Button
+    Friend WithEvents cmdAddSup As Button
+    Friend WithEvents cmdSaveSups As Button
+    Friend WithEvents cmdDeleteAllSups As Button
+    Friend WithEvents cmdDeleteSups As Button
+    Friend WithEvents cmdAddCustomSubject As Button
+    Friend WithEvents txtCustomSubject As TextBox
+    Friend WithEvents dgvTotalSup As DataGridView
+    Friend WithEvents TabPage8 As TabPage
+    Friend WithEvents TabControl3 As TabControl
+    Friend WithEvents TabPage9 As TabPage
+    Friend WithEvents TabPage10 As TabPage
+    Friend WithEvents tvStudents As TreeView
+    Friend WithEvents lblStudentsSelected As Label
+    Friend WithEvents cmdPrintStudentProgram As Button
+    Friend WithEvents TabPage11 As TabPage
+    Friend WithEvents rbDates As RadioButton
+    Friend WithEvents rbRooms As RadioButton
+    Friend WithEvents cmdPrintRoomDate As Button
+    Friend WithEvents tvRooms As TreeView
+    Friend WithEvents lblRoomsDatesSelected As Label
+    Friend WithEvents cmdPrintRoomDateSup As Button
+    Friend WithEvents cmdPrintTeacherProgram As Button
+    Friend WithEvents tvTeachers As TreeView
+    Friend WithEvents lblTeachersSelected As Label
+    Friend WithEvents chkOnlyHaveData As CheckBox
+    Friend WithEvents rbTeachersSpe As RadioButton
+    Friend WithEvents rbTeachersAlpha As RadioButton
+    Friend WithEvents TabControl4 As TabControl
+    Friend WithEvents TabPage12 As TabPage
+    Friend WithEvents TabPage13 As TabPage
+    Friend WithEvents dgvTeacherSup As DataGridView
+    Friend WithEvents TabPage14 As TabPage
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents chkDailyReportAll As CheckBox
+    Friend WithEvents dgvStudentParametersContextMenu As ContextMenuStrip
+    Friend WithEvents cmdAuto As Button
+    Friend WithEvents mnuExams As MenuStrip
+    Friend WithEvents mnuExams_Settings As ToolStripMenuItem
+    Friend WithEvents mnuExams_Settings_StndsPRoom As ToolStripMenuItem
+    Friend WithEvents mnuExams_Settings_EditRooms As ToolStripMenuItem
+    Friend WithEvents chkPrintWithTeaching As CheckBox
+    Friend WithEvents TabPage15 As TabPage
+    Friend WithEvents dgvNoOfStudentsPerSubject As DataGridView
+    Friend WithEvents rbByTmhma As RadioButton
+    Friend WithEvents rbAlphabetic As RadioButton
+    Friend WithEvents rbByClass As RadioButton
+End Class

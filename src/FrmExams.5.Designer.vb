@@ -1,0 +1,53 @@
+Partial Class FrmExams
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmdSMS_Preview As System.Windows.Forms.Button
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents dtpPrintStudentProgramFrom As System.Windows.Forms.DateTimePicker
+    Friend WithEvents chkDoNotPrintRoomName As System.Windows.Forms.CheckBox
+    Friend WithEvents cbExportSups As System.Windows.Forms.ComboBox
+    Friend WithEvents chkShowAllAvailableorNot As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage25 As System.Windows.Forms.TabPage
+    Friend WithEvents dgvTeacherAvailability As System.Windows.Forms.DataGridView
+    Friend WithEvents cmdSaveAvailableTeachers As System.Windows.Forms.Button
+    Friend WithEvents chkDoNotPrintRoomNameStudents As System.Windows.Forms.CheckBox
+    Friend WithEvents btAutoSup As System.Windows.Forms.Button
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents ProgressBar2 As System.Windows.Forms.ProgressBar
+    Friend WithEvents dtpPrintStudentProgramTo As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents dtpPrintTeacherProgramTo As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents dgvTeacherAvailabilityContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents chkRemoveEmpty As System.Windows.Forms.CheckBox
+    Friend WithEvents dtpStartCountDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents btnAutoDiefkolinsis As System.Windows.Forms.Button
+    Friend WithEvents btnResetFacilities As System.Windows.Forms.Button
+    Friend WithEvents btnPrintDiefkolinseisRoomCatalog As System.Windows.Forms.Button
+    Friend WithEvents btnPrintMikraDialeimmataRoomCatalog As System.Windows.Forms.Button
+    Friend WithEvents cmdLoadAvailableTeachersFromTimeTable As Button
+    Friend WithEvents TabPage21 As TabPage
+    Friend WithEvents Label20 As Label
+    Friend WithEvents btnAbscentDelete As Button
+    Friend WithEvents dgvAbscentAll As DataGridView
+    Friend WithEvents txtAbscentSearchTerm As System.Windows.Forms.TextBox
+    Friend WithEvents dtAbscentDate As DateTimePicker
+    Friend WithEvents dgvAbsenceStudentsPerDate As System.Windows.Forms.DataGridView
+    Friend WithEvents Label21 As Label
+    Friend WithEvents cbAbscent_ShowAll As CheckBox
+    Friend WithEvents cbPrintWhat As ComboBox
+    Friend WithEvents cbPrintWhat_Time As ComboBox
+    Friend WithEvents cmdPrintSelectedChoice As Button
+    Friend WithEvents Label22 As Label
+    Friend WithEvents btnAbsentStudentsAddBSeira As Button
+    Friend WithEvents chkDoNotPrintAbsenceNo As CheckBox
+    Friend WithEvents mnuExams_BackUp As ToolStripMenuItem
+    Friend WithEvents mnuExams_BackUp_BackUpExams As ToolStripMenuItem
+    Friend WithEvents mnuExams_BackUp_RestoreExams As ToolStripMenuItem
+    Friend WithEvents ProgressBar3 As ProgressBar
+    Friend WithEvents btnResetTeacherAvailability As Button
+    Friend WithEvents chkDoNotPrintExamsSubject As CheckBox
+    Friend WithEvents dgvOtherChecks_ExtraInfo As DataGridView
+    Friend WithEvents SplitContainer1 As SplitContainer
+End Class

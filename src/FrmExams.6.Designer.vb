@@ -1,0 +1,4 @@
+Partial Class FrmExams
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class FrmExcusePermit
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,62 @@
+Partial Class Frmoffense
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtOtherStudents As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents txtOffenceAdditionalInfo As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtOffenceName As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents chkNoSugestion As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSug1 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSug2 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSug3 As System.Windows.Forms.CheckBox
+    Friend WithEvents dgvStudents As System.Windows.Forms.DataGridView
+    Friend WithEvents cmdEnableEditing As System.Windows.Forms.Button
+    Friend WithEvents chkSug4 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSug5 As System.Windows.Forms.CheckBox
+    Friend WithEvents txtOtherSugestion As System.Windows.Forms.TextBox
+    Friend WithEvents cmdTempSave As System.Windows.Forms.Button
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+    Friend WithEvents cmdSave As System.Windows.Forms.Button
+    Friend WithEvents llblOtherStudents As System.Windows.Forms.LinkLabel
+    Friend WithEvents lblDate As System.Windows.Forms.Label
+    Friend WithEvents cmdPunish As System.Windows.Forms.Button
+    Friend WithEvents cmdDelete As System.Windows.Forms.Button
+    Friend WithEvents gbSugestions As System.Windows.Forms.GroupBox
+    Friend WithEvents chkNotInc As System.Windows.Forms.CheckBox
+    Friend WithEvents txtOffenceDetails As System.Windows.Forms.TextBox
+    Friend WithEvents cmdPrint As System.Windows.Forms.Button
+    Friend WithEvents pnlPunishment As System.Windows.Forms.Panel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents cmdPun_Save As System.Windows.Forms.Button
+    Friend WithEvents cmdPun_TempSave As System.Windows.Forms.Button
+    Friend WithEvents cbPun_Students As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtPun_Comments As System.Windows.Forms.TextBox
+    Friend WithEvents txtPun_Other As System.Windows.Forms.TextBox
+    Friend WithEvents cbPun_SusPar As System.Windows.Forms.ComboBox
+    Friend WithEvents cbPun_PerDay As System.Windows.Forms.ComboBox
+    Friend WithEvents cbPun_No As System.Windows.Forms.ComboBox
+    Friend WithEvents dtOfDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents cbOfLocation As System.Windows.Forms.ComboBox
+    Friend WithEvents dtOfTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents chklbPunishment As System.Windows.Forms.CheckedListBox
+    Friend WithEvents dtPun_ContactTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtPun_ContactDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents cbPun_ContactMeans As System.Windows.Forms.ComboBox
+    Friend WithEvents chkContactParents As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdPun_EnableEditing As System.Windows.Forms.Button
+    Friend WithEvents lblPun_TeacherBD As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents lblTeacher As System.Windows.Forms.Label
+    Friend WithEvents cmdPun_PunishmentHistory As System.Windows.Forms.Button
+
+End Class

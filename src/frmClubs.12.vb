@@ -1,0 +1,3 @@
+Partial Public Class frmClubs
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmRegistration_RegisterStudent
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmSMSsettings
+    Inherits System.Windows.Forms.Form
+
+End Class
