@@ -1,6 +1,27 @@
 Partial Module AlterDatabase
 
     ''' <summary>
+    ''' Brings the connected database to the program's schema: runs Database\Schema.sql from the
+    ''' program's folder one batch at a time (batches end at a GO line; each table and the Settings
+    ''' row are created only where missing), then rebuilds the web menu.
+    ''' </summary>
+    Public Sub caa()
+        Dim SchemaFile As String = IO.Path.Combine(Application.StartupPath, "Database", "Schema.sql")
+        Dim sql As String = ""
+        For Each line As String In IO.File.ReadAllLines(SchemaFile)
+            If line.Trim.ToUpper = "GO" Then
+                If sql.Trim <> "" Then RunSqlAccessR(sql, -10, 0)
+                sql = ""
+            Else
+                sql &= line & vbLf
+            End If
+        Next
+        If sql.Trim <> "" Then RunSqlAccessR(sql, -10, 0)
+
+        CreateMenuForWeb()
+    End Sub
+
+    ''' <summary>
     ''' Builds every web menu entry in memory first, then empties both menu tables, resets their
     ''' identities and inserts each entry followed by one mapping row per privilege listed for it.
     ''' </summary>

@@ -207,7 +207,7 @@ endProcess:
                 MsgBox("Παρουσιάστηκε πρόβλημα με την αυτόματη ενημέρωση." & Chr(13) & "Παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος" & Chr(13) & ex.Message, MsgBoxStyle.Critical)
                 Dim currentIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
                 Dim securityPrincipal As New System.Security.Principal.WindowsPrincipal(currentIdentity)
-                Dim is_Admin As Boolean = securityPrincipal.IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+                Dim is_Admin As Boolean = securityPrincipal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator)
                 If My.Computer.Keyboard.ShiftKeyDown And My.Computer.Keyboard.CtrlKeyDown And My.Computer.Keyboard.AltKeyDown Then
                     MessageBox.Show("Ο έλεγχος για ενημερώσεις δεν είναι δυνατός παρακαλώ διορθώστε τα στοιχεία.", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, MessageBoxOptions.ServiceNotification, False)
                     frmSelectDatabase.ShowDialog()

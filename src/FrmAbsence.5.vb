@@ -172,6 +172,51 @@ Partial Public Class FrmAbsence
         Next
     End Sub
 
+    ''' <summary>
+    ''' Joined by LockAbsence while the day is unlocked. Saves the edited mark column of the row
+    ''' (delay, excuse permit, uniform, disturb, activity) into its Absence record and into the
+    ''' cached Absence_. The row is found by its AbsenceID, or by date, period and student when it
+    ''' has none, as in DataGridView1_CellContentClick.
+    ''' </summary>
+    Private Sub DataGridView1_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs)
+        Dim AbsenceColumns As New Dictionary(Of String, String) From {{"Καθυστέρηση", "Delay"}, {"Άδ. Εξ.", "ExcusePermit"}, {"Στολή", "Uniform"}, {"Ενόχληση", "Disturb"}, {"Δραστ.", "GoneToActivity"}}
+        If e.RowIndex < 0 OrElse Not AbsenceColumns.ContainsKey(sender.Columns(e.ColumnIndex).Name) Then Exit Sub
+        Dim Col As String = AbsenceColumns(sender.Columns(e.ColumnIndex).Name)
+        Dim Row As DataGridViewRow = sender.Rows(e.RowIndex)
+        Dim CellValue As Object = Row.Cells(e.ColumnIndex).Value
+        ' An empty delay is stored as 0, as new absences are; the flags are stored as bits.
+        Dim Value As Object
+        If Col = "Delay" Then
+            Value = CInt(Val(If(IsDBNull(CellValue) OrElse IsNothing(CellValue), "", CellValue.ToString)))
+        Else
+            Value = Not (IsDBNull(CellValue) OrElse IsNothing(CellValue)) AndAlso CBool(CellValue)
+        End If
+        Dim AbsenceID As Integer = If(IsDBNull(Row.Cells("AbsenceID").Value), 0, Row.Cells("AbsenceID").Value)
+        Dim StudentID As Integer = Row.Cells("StudentID").Value
+        Dim Per As Integer = CInt(Strings.Right(sender.Name, 1))
+        Dim AbDate As String = Me.DateTimePicker1.Value.ToString("yyyy/MM/dd")
+        Dim tSql As String = "UPDATE Absence SET [" & Col & "] = @Value WHERE " & If(AbsenceID <> 0, "AbsenceID = @AbsenceID", "AbDate = @AbDate AND Period = @Period AND StudentID = @StudentID")
+        Try
+            Using Conn As New System.Data.SqlClient.SqlConnection("Data Source=" & MyModule.DataSource & ";Initial Catalog=" & MyModule.InitialCatalog & ";User ID=" & MyModule.UserID & ";Password=" & MyModule.Password & ";")
+                Using Cmd As New System.Data.SqlClient.SqlCommand(tSql, Conn)
+                    Cmd.Parameters.AddWithValue("@Value", Value)
+                    Cmd.Parameters.AddWithValue("@AbsenceID", AbsenceID)
+                    Cmd.Parameters.AddWithValue("@AbDate", Me.DateTimePicker1.Value.Date)
+                    Cmd.Parameters.AddWithValue("@Period", Per)
+                    Cmd.Parameters.AddWithValue("@StudentID", StudentID)
+                    Conn.Open()
+                    Cmd.ExecuteNonQuery()
+                End Using
+            End Using
+        Catch ex As Exception
+            MsgBox(Err.Description, MsgBoxStyle.Critical, "Error: " & Err.Number)
+            Exit Sub
+        End Try
+        For Each rw As DataRow In mdCopyTablesToPublicVar.Absence_.Select(If(AbsenceID <> 0, "AbsenceID = " & AbsenceID, "AbDate='" & AbDate & "' AND Period=" & Per & " AND StudentID=" & StudentID))
+            rw(Col) = Value
+        Next
+    End Sub
+
     Private Sub FrmAbsence_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Moving focus raises Leave on a period text box still being edited, so its taught
         ' material is saved before the form closes.

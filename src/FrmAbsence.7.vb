@@ -168,7 +168,7 @@ Partial Public Class FrmAbsence
 
         Dim NewRow As DataRow
 
-        For sql = 0 To AbsRec.Count - 1
+        For sql As Integer = 0 To AbsRec.Count - 1
 
             NewRow = datatabel.NewRow
             NewRow("AbsenceID") = AbsRec(sql).AbsenceID

@@ -371,20 +371,16 @@ Partial Public Class FrmAbsence
 
                 '11.4
                 Dim list11 = From Students In Students_ _
-                             Where Students.Field(Of Int32)("Class") = Mid(ItemComboBox1.Text, 1, 1) _
-                                 And Students.Field(Of Int32)("LikeClass") = Mid(ItemComboBox1.Text, 3, 1) _
-                                 And Students.Field(Of Int32)("NewClass") = 1 Or Students.Field(Of Int32)("LikeClass") _
+                             Where Students("Class").ToString = distinct.FirstOrDefault _
                              Select AM = Students("AM"),
                                     LastName = Students("LastName"),
                                     FirstName = Students("FirstName"),
                                     [Class] = Students("Class")
-                ' The roster combines students of the class chosen in ItemComboBox1, matched
-                ' on its 1st and 3rd characters, with students whose Choice1 has the same
-                ' characters in those positions.
+                ' The roster combines the students of the period's class (its one TmSynd) with
+                ' the students whose choice is that TmSynd.
                 Dim list12 = From Students In Students_ Join StudentChoice In StudentChoices_ _
                              On Students("StudentID") Equals StudentChoice("StudentID") _
-                             Where Mid(StudentChoice("Choice1"), 1, 1) = Mid(ItemComboBox1.Text, 1, 1) _
-                                 And Mid(StudentChoice("Choice1"), 3, 1) = Mid(ItemComboBox1.Text, 3, 1) _
+                             Where StudentChoice("Choice").ToString = distinct.FirstOrDefault _
                              Select AM = Students("AM"),
                                     LastName = Students("LastName"),
                                     FirstName = Students("FirstName"),

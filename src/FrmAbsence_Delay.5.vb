@@ -29,7 +29,7 @@ Partial Public Class FrmAbsence_Delay
                 From Absence In Absence_.AsEnumerable
                 Join Students In Students_.AsEnumerable
                     On Absence("StudentID") Equals Students("StudentID")
-                Where Absence("Delay") = True And Absence("LessonDate") >= dtpFrom.Value.Date And Absence("LessonDate") <= dtpTo.Value.Date And Students("StudentID") = CurrentStudentID
+                Where Absence("Delay") > 0 And Absence("AbDate") >= dtpFrom.Value.Date And Absence("AbDate") <= dtpTo.Value.Date And Students("StudentID") = CurrentStudentID
                 Group By Subject = Absence("Subject")
                 Into Group
                 From g In Group
@@ -48,7 +48,7 @@ Partial Public Class FrmAbsence_Delay
                     From Absence In Absence_.AsEnumerable
                     Join Students In Students_.AsEnumerable
                     On Absence("StudentID") Equals Students("StudentID")
-                    Where Absence("LessonDate") >= dtpFrom.Value.Date And Absence("LessonDate") <= dtpTo.Value.Date And Students("StudentID") = CurrentStudentID
+                    Where Absence("AbDate") >= dtpFrom.Value.Date And Absence("AbDate") <= dtpTo.Value.Date And Students("StudentID") = CurrentStudentID
                     Group By Subject = Absence("Subject")
                     Into Group
                     From g In Group
@@ -74,7 +74,7 @@ Partial Public Class FrmAbsence_Delay
                 From Absence In Absence_Delay_.AsEnumerable
                 Join Students In Students_.AsEnumerable
                     On Absence("StudentID") Equals Students("StudentID")
-                Where Absence("Delay") = False And Absence("LessonDate") >= dtpFrom.Value.Date And Absence("LessonDate") <= dtpTo.Value.Date And Students("StudentID") = CurrentStudentID
+                Where Absence("Delay") = False And Absence("AbDate") >= dtpFrom.Value.Date And Absence("AbDate") <= dtpTo.Value.Date And Students("StudentID") = CurrentStudentID
                 Group By Subject = Absence("Subject")
                 Into Group
                 From g In Group

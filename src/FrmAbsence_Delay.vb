@@ -12,6 +12,11 @@ Partial Public Class FrmAbsence_Delay
     Dim SelectedSubjectRow As Integer = -1
     Dim PunishDependingOnMinutesCount As Boolean = True
     Dim Absence_Delay_Punishments_ As DataTable
+    ''' <summary>
+    ''' The date range LoaddgvSubjects counts. The form shows no date range, so it spans every date.
+    ''' </summary>
+    Dim dtpFrom As New DateTimePicker With {.Value = DateTimePicker.MinimumDateTime}
+    Dim dtpTo As New DateTimePicker With {.Value = DateTimePicker.MaximumDateTime}
 
     ''' <summary>
     ''' Every control field below stays Nothing until InitializeComponent has run.

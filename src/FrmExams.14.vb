@@ -65,7 +65,7 @@ Partial Public Class FrmExams
             drStudentParameters("Όνομα") = Student.FirstName
             drStudentParameters("Τμήμα") = Student.Class
             If Not IsNothing(Lessons) Then
-                For Each Val In Lessons
+                For Each Val As String In Lessons
                     Dim aSubject As String = Val
                     ' Subject and support columns come in 13 numbered pairs, and i counts from 1.
                     drStudentParameters(Lesson & i) = aSubject

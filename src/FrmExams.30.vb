@@ -1,12 +1,6 @@
 Partial Public Class FrmExams
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' TimeTable2Use is a table name joined unquoted into the room subquery, so it must already be
-    ''' a valid table reference.
-    ''' </summary>
-    Dim TimeTable2Use$
-
     Sub PrintDocumentTeacherSup_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim Left As Single = e.MarginBounds.Left
 

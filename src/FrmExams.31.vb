@@ -157,7 +157,7 @@ WHERE ExamDate='" & ExamDate.ToString("yyy/MM/dd") & "' AND tblExams_Subjects.St
                             Case "Μόνο Αίθουσα"
                                 RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom")
                             Case "Μόνο Τύπος Επιτήρησης"
-                                RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select GetKeyOrValue(ExtraSup, rom.Item("Comment"))
+                                RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select CObj(GetKeyOrValue(ExtraSup, rom.Item("Comment")))
                             Case Else
                                 RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom") & " (" & GetKeyOrValue(ExtraSup, rom.Item("Comment")) & ")"
                         End Select

@@ -3,14 +3,6 @@ Imports System.Drawing.Printing
 Partial Public Class FrmExams
     Inherits System.Windows.Forms.Form
 
-    Dim PageNo As Integer,
-        LastRec As Integer,
-        LastRec2 As Integer,
-        LastRec3 As Integer,
-        LastRec4 As Integer,
-        AA2_Count As Integer,
-        LastRoomRec As Integer
-
 
     '############################################### Καρτέλα Υποβολή Προτιμήσεων #################################################
     Private Sub LoaddgvNoOfStudentsPerSubject_Students()

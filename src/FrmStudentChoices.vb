@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports System.Data.SqlClient
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FrmStudentChoices
@@ -208,21 +208,21 @@ Partial Public Class FrmStudentChoices
     ''' connection, or 0 if there is none.
     ''' </summary>
     Private Function RunSqlStudentChoices(ByVal strSql As String, Optional ByRef LastRecID As Integer = 0, Optional ByVal CommandTimeout As Integer = 0) As Object
-        Dim ConnStr As OleDbConnection = Nothing
-        Dim dbCmd As OleDbCommand
-        Dim dbAdaptor As OleDbDataAdapter
+        Dim ConnStr As SqlConnection = Nothing
+        Dim dbCmd As SqlCommand
+        Dim dbAdaptor As SqlDataAdapter
         Dim dbData As New DataTable
         Try
-            ConnStr = New OleDbConnection("Provider=SQLOLEDB;Data Source=" & DataSource & _
+            ConnStr = New SqlConnection("Data Source=" & DataSource & _
                                             ";Initial Catalog=" & InitialCatalog & _
                                             ";User ID=" & UserID & _
                                             ";Password=" & Password & ";")
             ConnStr.Open()
-            dbCmd = New OleDbCommand(strSql, ConnStr)
+            dbCmd = New SqlCommand(strSql, ConnStr)
             dbCmd.CommandType = CommandType.Text
             ' A timeout of 0 or less leaves the command's default timeout in place.
             If CommandTimeout > 0 Then dbCmd.CommandTimeout = CommandTimeout
-            dbAdaptor = New OleDbDataAdapter(dbCmd)
+            dbAdaptor = New SqlDataAdapter(dbCmd)
             dbAdaptor.Fill(dbData)
             ' @@IDENTITY is scoped to the session, so it must be read on the same open connection
             ' that ran the statement.

@@ -31,7 +31,7 @@ Partial Public Class FrmSubstitutes
                         Dim dayname As String = GetDayNameByDate(DateTimePicker1.Value)
                         ' Reads the co-teaching group's timetable for the selected weekday so it
                         ' can be recorded as absent from its own lessons.
-                        Dim TimeTable2 = From TimeTable In TimeTable_ Where TimeTable.Item("Teacher") = dgvCoChanges.Item("Τμήμα/Συνδιδασκαλία", CoChangeRowIndex).Value AndAlso TimeTable.Item("Day") = dayname Select Day = TimeTable.Item("Day"), Period = TimeTable.Item("Period"), TmSynd = TimeTable.Item("TmSynd"), Room = TimeTable.Item("Room")
+                        Dim TimeTable2 = From TimeTable In TimeTable_ Where TimeTable.Item("Teacher") = dgvCoChanges.Item("Τμήμα/Συνδιδασκαλία", CoChangeRowIndex).Value AndAlso TimeTable.Item("Day") = dayname Select Day = TimeTable.Item("Day"), Period_ = TimeTable.Item("Period"), TmSynd = TimeTable.Item("TmSynd"), Room = TimeTable.Item("Room")
                         dt = New DataTable
                         dt.Columns.Add("Day", Type.GetType("System.String"))
                         dt.Columns.Add("Period", Type.GetType("System.Int32"))
@@ -40,7 +40,7 @@ Partial Public Class FrmSubstitutes
                         For Each row In TimeTable2
                             Dim lDr As DataRow = dt.NewRow()
                             lDr("Day") = row.Day
-                            lDr("Period") = row.Period
+                            lDr("Period") = row.Period_
                             lDr("TmSynd") = row.TmSynd
                             lDr("Room") = row.Room
                             dt.Rows.Add(lDr)

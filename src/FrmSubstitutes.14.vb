@@ -252,7 +252,7 @@ Partial Public Class FrmSubstitutes
                                     ' name is taken from the first teacher the class query yields.
                                     Dim TeacherFirst As Object = (From TimeTable In TimeTable_
                                                               Where TimeTable!Department = Subdepartment
-                                                              Select TimeTable!TeacherName).Distinct(0)
+                                                              Select TimeTable!TeacherName).Distinct()(0)
                                     Dim ShortName As String = Microsoft.VisualBasic.Left(TeacherFirst, InStr(TeacherFirst, " ") + 1) & "."
                                     mnuCell.Items.Add("==================================")
                                     mnuCell.Items.Add("Όλοι οι Καθηγητές του τμήματος")

@@ -47,6 +47,8 @@ Partial Public Class FrmSubstitutes
         Dim choicesTable As DataTable
         Dim X As String
 
+        ' The StudentIDs of the students of a class, in Students_ order.
+        Dim StudentClassPair_ = Function(ClassName As Object) (From Students In Students_ Where Students.Item("Class") = ClassName Select Students.Item("StudentID")).ToList
         ' The grid column index is used as the period number.
         Dim choicesCount = (From StudentChoices In StudentChoices_
                             Where StudentChoices.Item("StudentID") = StudentClassPair_(dgvAbscent.Item(ColumnIndex - 1, RowIndex + 1).Value).Item(0) _

@@ -324,6 +324,8 @@ Partial Public Class FrmSubstitutes
         ' mepoiatmhmataexoyn row for the same TmSynd at period s. Example: absent lesson at 3, X
         ' has the class at 5 and a row at 3, Z has a row at 5 and the class at 6. This gives Νέα 1
         ' = 3, Παλιά 1 = 5, Νέα 2 = 5, Παλιά 2 = 6.
+        ' The second substitute of a chain may not be the absent teacher himself.
+        Dim AnazhthshAllagwnSeSiniadikasies = Function(Absent As DataRow, Second As DataRow) CBool(Absent.Item("FullName") <> Second.Item("TeacherName"))
         Dim MeProgramma_poioiexoynmathimathn7meaytatatmhmata2_2 = From poioiexoynmathimameaytatatmhmata In poioiexoyn
             Join kenaaytonpoyexoyn In kenaaytonpoyexoyn_ On poioiexoynmathimameaytatatmhmata.Item("TeacherName") Equals
                 kenaaytonpoyexoyn.Item("TeacherName")
@@ -383,6 +385,7 @@ Partial Public Class FrmSubstitutes
         Next
 
 
+        Dim ReturnBooleanEqual = Function(a As Object, b As Object) CBool(a = b)
         Dim AnaGinetaiMonhAllagh1 = From AnGinetaiMonhAllagh In dataTable1
                                     Select AnGinetaiMonhAllagh
 

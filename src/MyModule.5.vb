@@ -132,12 +132,12 @@ Partial Module MyModule
 
     Public Function RunSqlOnRemoteServer(strSql As String, DS As String, IC As String, UID As String, PSW As String, Optional ByRef LastRecID As Integer = 0)
         Dim dataTable As New DataTable
-        Dim oleDbConnection1 As OleDbConnection = Nothing
+        Dim oleDbConnection1 As SqlConnection = Nothing
         Try
-            oleDbConnection1 = New OleDbConnection("Provider=SQLOLEDB;Data Source=" & DS & ";Initial Catalog=" & IC & ";User ID=" & UID & ";Password=" & PSW & ";")
+            oleDbConnection1 = New SqlConnection("Data Source=" & DS & ";Initial Catalog=" & IC & ";User ID=" & UID & ";Password=" & PSW & ";")
             oleDbConnection1.Open()
-            Dim oleDbCommand1 As New OleDbCommand(strSql, oleDbConnection1) With {.CommandType = CommandType.Text}
-            Dim oleDbDataAdapter1 As New OleDbDataAdapter(oleDbCommand1)
+            Dim oleDbCommand1 As New SqlCommand(strSql, oleDbConnection1) With {.CommandType = CommandType.Text}
+            Dim oleDbDataAdapter1 As New SqlDataAdapter(oleDbCommand1)
             oleDbDataAdapter1.Fill(dataTable)
             oleDbCommand1.CommandText = "SELECT @@IDENTITY AS TEMPVALUE"
             LastRecID = If(IsDBNull(oleDbCommand1.ExecuteScalar), 0, oleDbCommand1.ExecuteScalar)

@@ -67,6 +67,17 @@ Partial Module MyModule
         Return dt
     End Function
 
+    ''' <summary>
+    ''' Days before a declared test's DateFrom and after its DateTo that FrmExcusePermit still
+    ''' counts as the test's days. No setting holds them, so the window is the test's own dates.
+    ''' </summary>
+    Public Function Days_Plan_Before_Obj() As Integer
+        Return 0
+    End Function
+    Public Function Days_Plan_After_Obj() As Integer
+        Return 0
+    End Function
+
 
 #Region "WareHouse"
     Public Function ThisIsCurrentYear()

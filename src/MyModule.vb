@@ -18,6 +18,8 @@ Partial Module MyModule
     Public DS_Public As String
     Public IP_Public As String
     Public PublicIP As String
+    ' The classes that frmSelectAbsentStudents.MathitesSeStirixi looks students up in. Nothing fills it, so it stays empty.
+    Public Class_send As New List(Of String)
     Public UserPassword As String
     ''' <summary>
     ''' The outer keys run from 2 to 6. Each inner table starts with key 0, which becomes the string
@@ -294,22 +296,30 @@ Partial Module MyModule
 
 
     ''' <summary>
+    ''' Callers that want no rows back pass noDataTable as RunSqlAccessR's CommandTimeout. It is 0,
+    ''' which leaves the default timeout in place.
+    ''' </summary>
+    Public Enum TblType
+        noDataTable = 0
+    End Enum
+
+    ''' <summary>
     ''' Runs strSql on a new connection and returns the filled DataTable. If the query fails and the
     ''' process is not ended, the table is returned empty or partly filled.
     ''' </summary>
     Public Function RunSqlAccessR(ByVal strSql As String, Optional ByRef LastRecID As Integer = -10, Optional CommandTimeout As Int32 = 0)
-        Dim dest As OleDbConnection = Nothing
+        Dim dest As SqlClient.SqlConnection = Nothing
         Dim dt As New DataTable
         Try
             ' The connection string is built from the module fields DataSource, InitialCatalog,
             ' UserID and Password, so these must be set before the first query.
-            dest = New System.Data.OleDb.OleDbConnection("Provider=SQLOLEDB;Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
+            dest = New System.Data.SqlClient.SqlConnection("Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
             dest.Open()
-            Dim cmd As New OleDbCommand(strSql, dest)
+            Dim cmd As New SqlClient.SqlCommand(strSql, dest)
             cmd.CommandType = CommandType.Text
             ' A timeout of zero or less leaves the provider default of 30 seconds in place.
             If CommandTimeout > 0 Then cmd.CommandTimeout = CommandTimeout
-            Dim da As New OleDbDataAdapter(cmd)
+            Dim da As New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dt)
             ' The value -10 means "no identity wanted". A caller that needs the new key must pass
             ' a variable holding any other value. The @@IDENTITY query has to run on this same
@@ -346,15 +356,15 @@ Partial Module MyModule
     ''' only ever set to True, so the caller must set it to False before the call.
     ''' </summary>
     Public Function RunSqlAccessR_SuppressErrors(ByVal strSql As String, ByRef HasError As Boolean, Optional ByRef LastRecID As Integer = -10, Optional CommandTimeout As Int32 = 0)
-        Dim dest As OleDbConnection = Nothing
+        Dim dest As SqlClient.SqlConnection = Nothing
         Dim dt As New DataTable
         Try
-            dest = New System.Data.OleDb.OleDbConnection("Provider=SQLOLEDB;Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
+            dest = New System.Data.SqlClient.SqlConnection("Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
             dest.Open()
-            Dim cmd As New OleDbCommand(strSql, dest)
+            Dim cmd As New SqlClient.SqlCommand(strSql, dest)
             cmd.CommandType = CommandType.Text
             If CommandTimeout > 0 Then cmd.CommandTimeout = CommandTimeout
-            Dim da As New OleDbDataAdapter(cmd)
+            Dim da As New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dt)
             If Not LastRecID = -10 Then
                 cmd.CommandText = "SELECT @@IDENTITY AS TEMPVALUE"
@@ -371,16 +381,16 @@ Partial Module MyModule
 
     '  Λειτουργει μονο για τον ΔΙΑΧΕΙΡΙΣΤΗ
     Public Function RunSqlAccessRestore(ByVal strSql As String, Optional ByRef LastRecID As Integer = 0)
-        Dim dest As OleDbConnection = Nothing
+        Dim dest As SqlClient.SqlConnection = Nothing
         Dim dt As New DataTable
         Try
             ' Connects to master rather than InitialCatalog, because a restore cannot replace a
             ' database while this session is using it.
-            dest = New System.Data.OleDb.OleDbConnection("Provider=SQLOLEDB;Data Source=" & DataSource & ";Initial Catalog=master;User ID=" & UserID & ";Password=" & Password & ";")
+            dest = New System.Data.SqlClient.SqlConnection("Data Source=" & DataSource & ";Initial Catalog=master;User ID=" & UserID & ";Password=" & Password & ";")
             dest.Open()
-            Dim cmd As New OleDbCommand(strSql, dest)
+            Dim cmd As New SqlClient.SqlCommand(strSql, dest)
             cmd.CommandType = CommandType.Text
-            Dim da As New OleDbDataAdapter(cmd)
+            Dim da As New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dt)
             ' Unlike the other two helpers, this one always reads @@IDENTITY. LastRecID defaults
             ' to 0 here, not -10.

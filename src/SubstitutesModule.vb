@@ -4,7 +4,7 @@ Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 Module SubstitutesModule
     Function RunSqlAccess(ByVal strSql As String)
-        Dim MyTable As Excel.DataTable = Nothing
+        Dim MyTable As System.Data.DataTable = RunSqlAccessR(strSql)
 
         Return MyTable
     End Function

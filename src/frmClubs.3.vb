@@ -259,7 +259,7 @@ Partial Public Class frmClubs
 
         n = 0
         ' Each pass removes the rows of the classes it places, so the loop ends only when every
-        ' remaining class, the first row included, passes the LenClass = 2 test below.
+        ' remaining class, the first row included, passes the Len = 2 test below.
         Do Until ClassesTable.Rows.Count = 0
 
             If n = 0 Then
@@ -275,7 +275,7 @@ Partial Public Class frmClubs
             'Add them
             Dim dtClasses As DataTable = ClassesTable.Copy
             Dim qClasses = (From classes In dtClasses
-                           Where LenClass(classes("Class")) = 2 AndAlso Strings.Left(classes("Class"), 1) = [Class]
+                           Where Len(classes("Class")) = 2 AndAlso Strings.Left(classes("Class"), 1) = [Class]
                            Select classes("Class"))
 
             Dim cn As Integer = 0

@@ -5,6 +5,19 @@ Imports System.Drawing.Printing
 Partial Public Class frmDeclareTest
     Inherits System.Windows.Forms.Form
 
+    ' The date columns of tblDeclareTest read in the two passes below: the test date, then the
+    ' return date.
+    Private Const StartDateInColumnInQuery As String = "tstTestDate"
+    Private Const EndDateInColumnInQuery As String = "tstRetDate"
+
+    ''' <summary>
+    ''' True when the test row's date in DateColumn is LDateAsString ("yyyy/MM/dd"). A row
+    ''' without that date, or a call without a date, gives False.
+    ''' </summary>
+    Private Function Check_If_Student_In_Declare_Test_Row(tblDeclareTest As DataRow, Optional LDateAsString As String = Nothing, Optional DateColumn As String = StartDateInColumnInQuery) As Boolean
+        Return LDateAsString IsNot Nothing AndAlso Not IsDBNull(tblDeclareTest(DateColumn)) AndAlso tblDeclareTest(DateColumn) = LDateAsString
+    End Function
+
     ''' <summary>
     ''' Colours every date row for the class selected in dgvClassesITeach. Green means free, orange
     ''' means its pupils have another test on that start date, olive means on that end date, purple

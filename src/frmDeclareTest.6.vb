@@ -23,6 +23,10 @@ Partial Public Class frmDeclareTest
         Dim WarnedTestsString As String
         Dim WarnedTestsHash As Integer
         Dim ActivityAnswer, TestAnswer As Windows.Forms.DialogResult
+        ' Activities of single students (ActAMType 1) have no subject, class or group: "". Only
+        ' students with choices or a class are counted.
+        Dim AvailableLesson As String = ""
+        Dim blnStudentChoicesInAreaChart As Boolean = True
 
         ' CurrentRow of all three grids is read further down, so none of them may be empty.
         If dgvStudents.RowCount = 0 Or dgvClassesITeach.RowCount = 0 Or dgvAllOrAvailableDates.RowCount = 0 Then

@@ -41,12 +41,12 @@ Partial Public Class frmDeclareTest
                 End If
 
                 Dim StudentsID As List(Of Object) = (From Students In Students_
-                                                     Where AllTmSynd.Contains(Students("Tmima" & tblTimetableinUse("MetrhthsId")(Then_.DayInLocalDayTypeIdx)))
+                                                     Where AllTmSynd.Contains(Students("Class"))
                                                      Select Students("StudentID")).ToList
 
                 Dim DistinctClassesOfAllTestsTmSynd_ As List(Of Object) = (From Student In Students_
                                                                            Join tblDeclareTest In tblDeclareTest_ On Student("Class") Equals tblDeclareTest("tstTmSynd")
-                                                                           Where AllTmSynd.Contains("Tmima" & tblTimetableinUse("MetrhthsId")(Then_.DayInLocalDayTypeIdx))
+                                                                           Where AllTmSynd.Contains(Student("Class"))
                                                                            Select Student("Class")).Distinct.ToList
 
                 If Not DistinctClassesOfAllTestsTmSynd_.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then

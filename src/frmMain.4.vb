@@ -36,8 +36,8 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub LookUpDatabase()
 
-        Dim OleDBCommand As OleDb.OleDbCommand
-        Dim OleDBDataAdapter As OleDb.OleDbDataAdapter
+        Dim OleDBCommand As SqlClient.SqlCommand
+        Dim OleDBDataAdapter As SqlClient.SqlDataAdapter
         Dim SQL As String
         Dim fl As Boolean = False
         Dim sld As Boolean = False
@@ -55,17 +55,17 @@ Partial Public Class frmMain
             ' Only the DatabaseLogin account runs the stored procedure. Any other login reads the
             ' Settings table directly.
             If Not UserID = "DatabaseLogin" Then SQL = "SELECT * FROM Settings"
-            Dim OleDBConnection As OleDb.OleDbConnection = Nothing
+            Dim OleDBConnection As SqlClient.SqlConnection = Nothing
             Dim ds As New DataTable
             Try
                 ' An empty DataSource throws into the fallback path below instead of trying a
                 ' connection.
                 If Not DataSource = "" Then
-                    OleDBConnection = New OleDb.OleDbConnection("Provider=SQLOLEDB;Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
+                    OleDBConnection = New SqlClient.SqlConnection("Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
                     OleDBConnection.Open()
-                    OleDBCommand = New OleDb.OleDbCommand(SQL, OleDBConnection)
+                    OleDBCommand = New SqlClient.SqlCommand(SQL, OleDBConnection)
                     OleDBCommand.CommandType = CommandType.Text
-                    OleDBDataAdapter = New OleDb.OleDbDataAdapter(OleDBCommand)
+                    OleDBDataAdapter = New SqlClient.SqlDataAdapter(OleDBCommand)
                     OleDBDataAdapter.Fill(ds)
                     OleDBConnection.Close()
                     CType(My.Application.SplashScreen, frmSplash).UpdateStatusLabel("Επιτυχία επικοινωνίας με τη βάση δεδομένων...")
@@ -98,11 +98,11 @@ Partial Public Class frmMain
                     If InStr(DataSource, "\") > 0 Then sds = Strings.Left(DataSource, InStr(DataSource, "\") - 1)
                     If sds.Contains(",") Then sds = Strings.Left(DataSource, InStr(DataSource, ",") - 1)
 
-                    OleDBConnection = New OleDb.OleDbConnection("Provider=SQLOLEDB;Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
+                    OleDBConnection = New SqlClient.SqlConnection("Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
                     OleDBConnection.Open()
-                    OleDBCommand = New OleDb.OleDbCommand(SQL, OleDBConnection)
+                    OleDBCommand = New SqlClient.SqlCommand(SQL, OleDBConnection)
                     OleDBCommand.CommandType = CommandType.Text
-                    OleDBDataAdapter = New OleDb.OleDbDataAdapter(OleDBCommand)
+                    OleDBDataAdapter = New SqlClient.SqlDataAdapter(OleDBCommand)
                     OleDBDataAdapter.Fill(ds)
                     OleDBConnection.Close()
                     CType(My.Application.SplashScreen, frmSplash).UpdateStatusLabel("Επιτυχία επικοινωνίας με τη βάση δεδομένων...")

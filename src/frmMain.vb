@@ -18,6 +18,12 @@ Partial Public Class frmMain
     ''' are 32-bit millisecond counters that wrap after about 49.7 days, so the subtraction must be
     ''' done unsigned to stay correct across a wrap.
     ''' </summary>
+    <StructLayout(LayoutKind.Sequential)>
+    Public Structure LASTINPUTINFO
+        Public cbSize As Integer
+        Public dwTime As Integer
+    End Structure
+
     <DllImport("user32.dll")> _
     Public Shared Function GetLastInputInfo(ByRef plii As LASTINPUTINFO) As Boolean
     End Function 'GetLastInputInfo

@@ -8,6 +8,23 @@ Partial Public Class frmOffence_Assign
         If dgvWeek.Enabled Then
 
             Dim StudentAM As Integer
+            ' The filters of the queries below. A record whose AM is longer than AM_Length belongs
+            ' to the student whose AM is its last AM_Length digits. Absences count only in the shown
+            ' week, dtpFrom to dtpTo.
+            Dim IsStudentCheck = Function(StudentChoices As DataRow, Students As DataRow, AM As Object) CBool(Students("AM") = AM)
+            Dim IsStudentCheck2 = Function(Students As DataRow, AM As Object) CBool(Strings.Right(Students("AM"), AM_Length) = AM)
+            Dim IsStudentCheck3 = Function(Students As DataRow, AM As Object) CBool(Strings.Right(Students("AM"), AM_Length) = Strings.Right(AM, AM_Length))
+            Dim IsStudentCheck4 = IsStudentCheck
+            Dim IsStudentCheck5 = Function(Students As DataRow, AM As Object) Students("AM").ToString.Length > AM_Length AndAlso IsStudentCheck3(Students, AM)
+            Dim IsHourCheck = Function(Students As DataRow, TimeTable As DataRow, AM As Object) CBool(Students("AM") = AM)
+            Dim IsHourCheck2 = IsHourCheck
+            Dim IsTimeTableCheck = Function(TimeTable As DataRow, Choices As List(Of Object), Classes As List(Of Object)) Choices.Contains(TimeTable("TmSynd")) OrElse Classes.Contains(TimeTable("TmSynd"))
+            Dim IsTimeTableCheck2 = IsTimeTableCheck
+            Dim IsInWeek = Function(Absence As DataRow) CDate(Absence("AbDate")).Date >= dtpFrom.Value.Date AndAlso CDate(Absence("AbDate")).Date <= dtpTo.Value.Date
+            Dim IsAbsenceCheck = Function(Absence As DataRow, Choices As List(Of Object), Classes As List(Of Object)) IsInWeek(Absence) AndAlso IsTimeTableCheck(Absence, Choices, Classes)
+            Dim IsAbsenceCheck2 = Function(Absence As DataRow, ClassName As Object) IsInWeek(Absence) AndAlso CBool(Absence("TmSynd") = ClassName)
+            Dim IsAbsenceCheck3 = Function(Absence As DataRow, Students As DataRow, AMs As List(Of Object)) AMs.Contains(Students("AM"))
+            Dim IsTestCheck = Function(Test As DataRow, DayName As String, PeriodIndex As Integer) CBool(GetDayNameByDate(CDate(Test("tstTestDate"))) = DayName AndAlso Test("tstPeriod") = PeriodIndex + 1)
 
             ' The old columns and binding are cleared before the week is rebuilt from scratch.
             dgvWeek.Columns.Clear()

@@ -349,6 +349,8 @@ Partial Public Class frmPrintClassAbsenceSheet
             ReDim TableOfTotalStudents(NoOfPer)
             ReDim TableOfMeanEntrance(NoOfPer)
 
+            ' The school year's start, as FrmSubstitutes reads it; the roster below compares it with YearStudyID.
+            Dim SchoolYearStart As Date = SemestersDic("A_Start")
             For ntots = 1 To NoOfPer
                 ' Distinct sections absent in this period. Collapsing needs at most one.
                 Dim numbers As Integer = (From row In StudentsAbsence
@@ -375,14 +377,15 @@ Partial Public Class frmPrintClassAbsenceSheet
                 MoreAbsentsTableRows = StudentsAbsence.Select(sqlMoreAbsentsTable)
                 TableOfTotalStudents(ntots) = MoreAbsentsTableRows.Count()
 
-                ' Roster of Class2Print. It is the same for every period.
+                ' Roster of the printed entry, TeacherToPrint, which the absences above are
+                ' matched to as a TmSynd. It is the same for every period.
                 Dim entraceStudentaQuery = From Students In mdCopyTablesToPublicVar.Students_
-                                           Where Students("ClassSymb").ToString = Class2Print
+                                           Where Students("ClassSymb").ToString = TeacherToPrint
                                            Select AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"), [Class] = Students("Class")
                 Dim entraceStudentaOsoiImeras = From Students In mdCopyTablesToPublicVar.Students_
                                                 Join StudentChoice In mdCopyTablesToPublicVar.StudentChoices_
                                                 On Students("StudentID") Equals StudentChoice("StudentID")
-                                                Where StudentChoice("TmhmaClass").ToString = Class2Print _
+                                                Where StudentChoice("TmhmaClass").ToString = TeacherToPrint _
                                                     And StudentChoice("YearStudyID") = SchoolYearStart _
                                                     And StudentChoice("ThesiTmhmaID") Is Nothing _
                                                     And StudentChoice("KatastasiID").ToString = CStr(1)

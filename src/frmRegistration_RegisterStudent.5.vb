@@ -36,7 +36,7 @@ Partial Public Class frmRegistration_RegisterStudent
         txtFirstName.AutoCompleteSource = AutoCompleteSource.CustomSource
         ' ToString turns a DBNull value into an empty string, so a null name becomes a blank
         ' suggestion rather than an error.
-        txtFirstName.AutoCompleteCustomSource.AddRange((From row As DataRow In FirstName.Rows Select row("FirstName").ToString).ToArray)
+        txtFirstName.AutoCompleteCustomSource.AddRange((From row As DataRow In FirstName.Rows Select Text = row("FirstName").ToString).ToArray)
 
         ' The column is renamed FatherName so it matches the second query and Merge appends into
         ' one column. The same applies to MotherName below.
@@ -47,7 +47,7 @@ Partial Public Class frmRegistration_RegisterStudent
         txtFatherName.AutoCompleteCustomSource.Clear()
         txtFatherName.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtFatherName.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtFatherName.AutoCompleteCustomSource.AddRange((From row As DataRow In FatherName.Rows Select row("FatherName").ToString).ToArray)
+        txtFatherName.AutoCompleteCustomSource.AddRange((From row As DataRow In FatherName.Rows Select Text = row("FatherName").ToString).ToArray)
 
 
         SQL = "SELECT Distinct FirstName AS MotherName FROM tblRegistration_Students WHERE Sex ='Θ'"
@@ -57,7 +57,7 @@ Partial Public Class frmRegistration_RegisterStudent
         txtMotherName.AutoCompleteCustomSource.Clear()
         txtMotherName.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtMotherName.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtMotherName.AutoCompleteCustomSource.AddRange((From row As DataRow In MotherName.Rows Select row("MotherName").ToString).ToArray)
+        txtMotherName.AutoCompleteCustomSource.AddRange((From row As DataRow In MotherName.Rows Select Text = row("MotherName").ToString).ToArray)
 
 
         SQL = "SELECT Distinct BirthPlace FROM tblRegistration_Students"
@@ -65,7 +65,7 @@ Partial Public Class frmRegistration_RegisterStudent
         txtBirthPlace.AutoCompleteCustomSource.Clear()
         txtBirthPlace.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtBirthPlace.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtBirthPlace.AutoCompleteCustomSource.AddRange((From row As DataRow In BirthPlace.Rows Select row("BirthPlace").ToString).ToArray)
+        txtBirthPlace.AutoCompleteCustomSource.AddRange((From row As DataRow In BirthPlace.Rows Select Text = row("BirthPlace").ToString).ToArray)
 
 
         SQL = "SELECT Distinct ReligiousStatus FROM tblRegistration_Students WHERE Sex Like '%" & cmbSex.Text.Replace("'", "''") & "%'"
@@ -73,49 +73,49 @@ Partial Public Class frmRegistration_RegisterStudent
         txtReligion.AutoCompleteCustomSource.Clear()
         txtReligion.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtReligion.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtReligion.AutoCompleteCustomSource.AddRange((From row As DataRow In ReligiousStatus.Rows Select row("ReligiousStatus").ToString).ToArray)
+        txtReligion.AutoCompleteCustomSource.AddRange((From row As DataRow In ReligiousStatus.Rows Select Text = row("ReligiousStatus").ToString).ToArray)
 
         SQL = "SELECT Distinct RefFrom FROM tblRegistration_Students"
         Dim RefFrom As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtRefFrom.AutoCompleteCustomSource.Clear()
         txtRefFrom.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtRefFrom.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtRefFrom.AutoCompleteCustomSource.AddRange((From row As DataRow In RefFrom.Rows Select row("RefFrom").ToString).ToArray)
+        txtRefFrom.AutoCompleteCustomSource.AddRange((From row As DataRow In RefFrom.Rows Select Text = row("RefFrom").ToString).ToArray)
 
         SQL = "SELECT Distinct Citizenship FROM tblRegistration_Students WHERE Sex Like '%" & cmbSex.Text.Replace("'", "''") & "%'"
         Dim Citizenship As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtCitizenship.AutoCompleteCustomSource.Clear()
         txtCitizenship.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtCitizenship.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtCitizenship.AutoCompleteCustomSource.AddRange((From row As DataRow In Citizenship.Rows Select row("Citizenship").ToString).ToArray)
+        txtCitizenship.AutoCompleteCustomSource.AddRange((From row As DataRow In Citizenship.Rows Select Text = row("Citizenship").ToString).ToArray)
 
         SQL = "SELECT Distinct Nationality FROM tblRegistration_Students WHERE Sex Like '%" & cmbSex.Text.Replace("'", "''") & "%'"
         Dim Nationality As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtNationality.AutoCompleteCustomSource.Clear()
         txtNationality.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtNationality.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtNationality.AutoCompleteCustomSource.AddRange((From row As DataRow In Nationality.Rows Select row("Nationality").ToString).ToArray)
+        txtNationality.AutoCompleteCustomSource.AddRange((From row As DataRow In Nationality.Rows Select Text = row("Nationality").ToString).ToArray)
 
         SQL = "SELECT Distinct F_Profession FROM tblRegistration_Students"
         Dim F_Profession As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtF_Profession.AutoCompleteCustomSource.Clear()
         txtF_Profession.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtF_Profession.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtF_Profession.AutoCompleteCustomSource.AddRange((From row As DataRow In F_Profession.Rows Select row("F_Profession").ToString).ToArray)
+        txtF_Profession.AutoCompleteCustomSource.AddRange((From row As DataRow In F_Profession.Rows Select Text = row("F_Profession").ToString).ToArray)
 
         SQL = "SELECT Distinct F_Origin FROM tblRegistration_Students"
         Dim F_Origin As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtF_Origin.AutoCompleteCustomSource.Clear()
         txtF_Origin.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtF_Origin.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtF_Origin.AutoCompleteCustomSource.AddRange((From row As DataRow In F_Origin.Rows Select row("F_Origin").ToString).ToArray)
+        txtF_Origin.AutoCompleteCustomSource.AddRange((From row As DataRow In F_Origin.Rows Select Text = row("F_Origin").ToString).ToArray)
 
         SQL = "SELECT Distinct F_Origin_Town FROM tblRegistration_Students"
         Dim F_Origin_Town As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtF_Origin_Town.AutoCompleteCustomSource.Clear()
         txtF_Origin_Town.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtF_Origin_Town.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtF_Origin_Town.AutoCompleteCustomSource.AddRange((From row As DataRow In F_Origin_Town.Rows Select row("F_Origin_Town").ToString).ToArray)
+        txtF_Origin_Town.AutoCompleteCustomSource.AddRange((From row As DataRow In F_Origin_Town.Rows Select Text = row("F_Origin_Town").ToString).ToArray)
 
 
         SQL = "SELECT Distinct M_Profession FROM tblRegistration_Students"
@@ -123,37 +123,37 @@ Partial Public Class frmRegistration_RegisterStudent
         txtM_Profession.AutoCompleteCustomSource.Clear()
         txtM_Profession.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtM_Profession.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtM_Profession.AutoCompleteCustomSource.AddRange((From row As DataRow In M_Profession.Rows Select row("M_Profession").ToString).ToArray)
+        txtM_Profession.AutoCompleteCustomSource.AddRange((From row As DataRow In M_Profession.Rows Select Text = row("M_Profession").ToString).ToArray)
 
         SQL = "SELECT Distinct M_Origin FROM tblRegistration_Students"
         Dim M_Origin As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtM_Origin.AutoCompleteCustomSource.Clear()
         txtM_Origin.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtM_Origin.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtM_Origin.AutoCompleteCustomSource.AddRange((From row As DataRow In M_Origin.Rows Select row("M_Origin").ToString).ToArray)
+        txtM_Origin.AutoCompleteCustomSource.AddRange((From row As DataRow In M_Origin.Rows Select Text = row("M_Origin").ToString).ToArray)
 
         SQL = "SELECT Distinct M_Origin_Town FROM tblRegistration_Students"
         Dim M_Origin_Town As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtM_Origin_Town.AutoCompleteCustomSource.Clear()
         txtM_Origin_Town.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtM_Origin_Town.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtM_Origin_Town.AutoCompleteCustomSource.AddRange((From row As DataRow In M_Origin_Town.Rows Select row("M_Origin_Town").ToString).ToArray)
+        txtM_Origin_Town.AutoCompleteCustomSource.AddRange((From row As DataRow In M_Origin_Town.Rows Select Text = row("M_Origin_Town").ToString).ToArray)
 
         SQL = "SELECT Distinct SchoolOfOrigin FROM tblRegistration_Registration"
         Dim SchoolOfOrigin As DataTable = RunSqlAccessR(SQL, -10, 0)
         txtSchoolOfOrigin.AutoCompleteCustomSource.Clear()
         txtSchoolOfOrigin.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtSchoolOfOrigin.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtSchoolOfOrigin.AutoCompleteCustomSource.AddRange((From row As DataRow In SchoolOfOrigin.Rows Select row("SchoolOfOrigin").ToString).ToArray)
+        txtSchoolOfOrigin.AutoCompleteCustomSource.AddRange((From row As DataRow In SchoolOfOrigin.Rows Select Text = row("SchoolOfOrigin").ToString).ToArray)
         ' All three school boxes reuse the single SchoolOfOrigin result.
         txtSchoolOfOrigin2.AutoCompleteCustomSource.Clear()
         txtSchoolOfOrigin2.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtSchoolOfOrigin2.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtSchoolOfOrigin2.AutoCompleteCustomSource.AddRange((From row As DataRow In SchoolOfOrigin.Rows Select row("SchoolOfOrigin").ToString).ToArray)
+        txtSchoolOfOrigin2.AutoCompleteCustomSource.AddRange((From row As DataRow In SchoolOfOrigin.Rows Select Text = row("SchoolOfOrigin").ToString).ToArray)
         txtSchoolOfOrigin3.AutoCompleteCustomSource.Clear()
         txtSchoolOfOrigin3.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtSchoolOfOrigin3.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtSchoolOfOrigin3.AutoCompleteCustomSource.AddRange((From row As DataRow In SchoolOfOrigin.Rows Select row("SchoolOfOrigin").ToString).ToArray)
+        txtSchoolOfOrigin3.AutoCompleteCustomSource.AddRange((From row As DataRow In SchoolOfOrigin.Rows Select Text = row("SchoolOfOrigin").ToString).ToArray)
 
         ' Drops the last space-separated word of the address. For example, "Main Street 12" has
         ' length 14, and its reverse has the first space at position 3, so LEFT keeps 11
@@ -164,7 +164,7 @@ Partial Public Class frmRegistration_RegisterStudent
         txtHomeAddress.AutoCompleteCustomSource.Clear()
         txtHomeAddress.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtHomeAddress.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtHomeAddress.AutoCompleteCustomSource.AddRange((From row As DataRow In HomeAddress.Rows Select row("HomeAddress").ToString).ToArray)
+        txtHomeAddress.AutoCompleteCustomSource.AddRange((From row As DataRow In HomeAddress.Rows Select Text = row("HomeAddress").ToString).ToArray)
 
         ' UNION removes duplicates across both tables. The SELECT '' adds a blank entry, which
         ' ORDER BY sorts first, so the list can show no value.
@@ -230,7 +230,7 @@ Partial Public Class frmRegistration_RegisterStudent
         txtFatherRefugee_From.AutoCompleteCustomSource.Clear()
         txtFatherRefugee_From.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtFatherRefugee_From.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtFatherRefugee_From.AutoCompleteCustomSource.AddRange((From row As DataRow In FatherRefugee_From.Rows Select row("RefFrom").ToString).ToArray)
+        txtFatherRefugee_From.AutoCompleteCustomSource.AddRange((From row As DataRow In FatherRefugee_From.Rows Select Text = row("RefFrom").ToString).ToArray)
 
     End Sub
 End Class

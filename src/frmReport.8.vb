@@ -155,6 +155,13 @@ Partial Public Class frmReport
         Return tooltipMessage
     End Function
 
+    ''' <summary>
+    ''' True when the activity's ActDate, one date or several joined by ";", includes Date2Check.
+    ''' </summary>
+    Private Function ShowDate(ByVal ActDate As Object, ByVal Date2Check As String) As Boolean
+        Return Split(ActDate.ToString, ";").Contains(Date2Check)
+    End Function
+
     Private Sub dgvTotals_CellToolTipTextNeeded(ByVal sender As Object, ByVal e As DataGridViewCellToolTipTextNeededEventArgs) Handles dgvTotals.CellToolTipTextNeeded
         ' The grid raises this event on each hover, so the activity query runs again every time.
         e.ToolTipText = SetdgvTotalsToolTip()

@@ -85,6 +85,11 @@ Partial Public Class frmSelectAbsentStudents
         End Function
     End Class
 
+    Friend Class iw(Of TSt, TTt)
+        Public st As TSt
+        Public tt As TTt
+    End Class
+
     Friend NotInheritable Class ScheduleFilter
         Public ClassName As String
         Public DayName As String

@@ -31,7 +31,7 @@ Partial Public Class frmStudentProfile
 ''' Runs whenever the bound source changes. The grid shows only when it has rows, and the message
 ''' label takes its place when it is empty.
 ''' </summary>
-Private Sub dgvAbsence5x_DataSourceChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+Private Sub dgvAbsence5x_DataSourceChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgvAbsence5x.DataSourceChanged
     Me.dgvAbsence5x.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
     If Me.dgvAbsence5x.RowCount > 0 Then
         Me.lblNo5xMessage.Visible = False
@@ -366,7 +366,7 @@ End Sub
 ''' Header cells (RowIndex -1) are drawn rotated so that long subject names fit in the narrow
 ''' 73-pixel columns. Data cells keep the default painting.
 ''' </summary>
-Private Sub dgvOverview_CellPainting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs)
+Private Sub dgvOverview_CellPainting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles dgvOverview.CellPainting
     If e.RowIndex = -1 Then
         ' Width and height are swapped because the text is laid out in the rotated space, where
         ' the cell's height is the available line length.

@@ -118,7 +118,7 @@ Partial Public Class frmStudentProfile
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub llblNextStudent_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub llblNextStudent_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblNextStudent.LinkClicked
         ' Classmates are the students sharing the current student's Class, in the same name order
         ' as the previous-student link.
         Dim sqlCmd = "SELECT [StudentID], [AM], [LastName], [FirstName] " & _
@@ -140,7 +140,7 @@ Partial Public Class frmStudentProfile
         Next
     End Sub
 
-    Private Sub llblPrevStudent_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+    Private Sub llblPrevStudent_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llblPrevStudent.LinkClicked
         Dim sqlCmd = "SELECT [StudentID], [AM], [LastName], [FirstName] " &
                       "FROM Students " &
                       "WHERE [Class] IN (SELECT [Class] FROM Students WHERE StudentID=" & Val(StudentID) & ") Order By LastName, FirstName"
@@ -170,7 +170,7 @@ Partial Public Class frmStudentProfile
         End If
     End Sub
 
-    Private Sub pbStudentImage_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pbStudentImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbStudentImage.Click
         ' Any width under 200 counts as the small size.
         If pbStudentImage.Width < 200 Then
             pbStudentImage.Width = 480
@@ -189,7 +189,7 @@ Partial Public Class frmStudentProfile
     ''' The photo is hidden rather than moved whenever the right edge of Label17 passes the photo's
     ''' left edge.
     ''' </summary>
-    Private Sub frmStudentProfile_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmStudentProfile_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         'Μετακίνηση του αντικειμένου pbStudentImage ώστε να μην επικαλύπτει με το Label17
         If Label17.Left + Label17.Width > pbStudentImage.Left Then
             pbStudentImage.Visible = False

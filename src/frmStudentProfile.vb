@@ -21,7 +21,14 @@ Partial Public Class frmStudentProfile
     Friend WithEvents pbStudentImage As System.Windows.Forms.PictureBox
     Friend WithEvents rtbContactDetails As System.Windows.Forms.RichTextBox
 
-    Private Sub frmStudentProfile_Load(sender As Object, e As EventArgs)
+    ' Set by the caller (frmMain) from the menu item's Tag before ShowDialog.
+    Public StudentID As String
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub frmStudentProfile_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         LoadStudent()
 

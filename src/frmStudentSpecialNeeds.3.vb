@@ -7,8 +7,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class frmStudentSpecialNeeds
     Inherits System.Windows.Forms.Form
 
-    Dim LastRec_Teacher As Integer
-
     Private Function isBDSpecialNeeds() As Boolean
 
         Dim result As Boolean = False

@@ -417,7 +417,7 @@ Public Class frmSubstitutes_Reason
                     FullWithoutReasons -= s_r_reason
                 End If
             Next
-            Dim A_t = Aggregate a_t In AbscentTeachersDT Where a_t("FullName") = t_r("FullName") Into Count
+            Dim A_t = Aggregate at_r In AbscentTeachersDT Where at_r("FullName") = t_r("FullName") Into Count
             FullWithoutReasons += A_t
             dgv_Details_NewRow("Χωρίς Αιτιολογία") = FullWithoutReasons
 

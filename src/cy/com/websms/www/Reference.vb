@@ -602,4 +602,50 @@ Namespace cy.com.websms.www
         End Property
     End Class
     
+    '''<remarks/>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.websms.com.cy/webservices/websms.xsd")>  _
+    Public Enum dataCoding
+        GSM
+    End Enum
+    
+    '''<remarks/>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://www.websms.com.cy/webservices/websms.xsd")>  _
+    Public Enum messageStatusCoding
+        PENDING
+        DELIVERED
+        FAILED
+    End Enum
+    
+    Public Delegate Sub AuthenticateCompletedEventHandler(ByVal sender As Object, ByVal e As AuthenticateCompletedEventArgs)
+    
+    Public Delegate Sub isSessionValidCompletedEventHandler(ByVal sender As Object, ByVal e As isSessionValidCompletedEventArgs)
+    
+    Public Delegate Sub getCreditsCompletedEventHandler(ByVal sender As Object, ByVal e As getCreditsCompletedEventArgs)
+    
+    Public Delegate Sub sendSMCompletedEventHandler(ByVal sender As Object, ByVal e As sendSMCompletedEventArgs)
+    
+    Public Delegate Sub getBatchStatusCompletedEventHandler(ByVal sender As Object, ByVal e As getBatchStatusCompletedEventArgs)
+    
+    Public Class sendSMCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+    End Class
+    
+    Public Class getBatchStatusCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+    End Class
+    
 End Namespace

@@ -1,0 +1,40 @@
+#!/bin/bash
+# Prepares this machine for Melvirel: installs what is missing, writes the registry values that
+# start-up reads into Mono's store, starts CUPS with the cups-pdf printer as the default, builds
+# the program and the stand-ins, and starts the SQL Server stand-in on 127.0.0.1.
+# Sourced by scripts/test.sh and scripts/start.sh; sets MELVIREL_SQL_PORT and MELVIREL_SQL_DATA.
+set -e
+ROOT="$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)"
+export MONO_IOMAP=all
+export MELVIREL_SQL_PORT="${MELVIREL_SQL_PORT:-14330}"
+export MELVIREL_SQL_DATA="${MELVIREL_SQL_DATA:-$ROOT/.run/sqldata}"
+export MELVIREL_SQL_LOGIN=sa MELVIREL_SQL_PASSWORD=StandIn-Pass1
+
+PKGS="mono-complete xvfb xauth fonts-dejavu-core cups printer-driver-cups-pdf"
+MISSING=""
+for p in $PKGS; do dpkg -s "$p" >/dev/null 2>&1 || MISSING="$MISSING $p"; done
+if [ -n "$MISSING" ]; then
+    apt-get update
+    DEBIAN_FRONTEND=noninteractive apt-get install -y $MISSING
+fi
+
+# A Greek Windows' locale values, as frmMain.3.vb reads them.
+csharp -e 'var k=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\CodePage"); k.SetValue("ACP","1253"); k.SetValue("OEMCP","737"); k.SetValue("MACCP","10006"); var l=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\Language"); l.SetValue("Default","0408"); l.SetValue("InstallLanguage","0408");'
+
+# Printing ends as a PDF in ~/PDF through cups-pdf.
+if ! lpstat -r >/dev/null 2>&1; then (cupsd || /usr/sbin/cupsd) >/dev/null 2>&1 || true; sleep 1; fi
+if ! lpstat -p PDF >/dev/null 2>&1; then
+    lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null || lpadmin -p PDF -v cups-pdf:/ -E
+fi
+lpoptions -d PDF >/dev/null 2>&1 || true
+
+cd "$ROOT"
+dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -o .run/sqlserver -v q -nologo
+dotnet build tests/Melvirel.Tests.vbproj -v q -nologo
+
+mkdir -p "$MELVIREL_SQL_DATA"
+if ! (exec 3<>/dev/tcp/127.0.0.1/$MELVIREL_SQL_PORT) 2>/dev/null; then
+    nohup dotnet .run/sqlserver/SqlServer.dll --port "$MELVIREL_SQL_PORT" --data "$MELVIREL_SQL_DATA" \
+        --login "$MELVIREL_SQL_LOGIN" --password "$MELVIREL_SQL_PASSWORD" > .run/sqlserver.log 2>&1 &
+    for i in $(seq 1 50); do (exec 3<>/dev/tcp/127.0.0.1/$MELVIREL_SQL_PORT) 2>/dev/null && break; sleep 0.2; done
+fi
