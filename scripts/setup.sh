@@ -22,7 +22,7 @@ fi
 csharp -e 'var k=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\CodePage"); k.SetValue("ACP","1253"); k.SetValue("OEMCP","737"); k.SetValue("MACCP","10006"); var l=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\Language"); l.SetValue("Default","0408"); l.SetValue("InstallLanguage","0408");'
 
 # Printing ends as a PDF in ~/PDF through cups-pdf.
-if ! lpstat -r >/dev/null 2>&1; then (cupsd || /usr/sbin/cupsd) >/dev/null 2>&1 || true; sleep 1; fi
+if ! lpstat -r 2>/dev/null | grep -q "is running"; then cupsd || /usr/sbin/cupsd; sleep 1; fi
 if ! lpstat -p PDF >/dev/null 2>&1; then
     lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null || lpadmin -p PDF -v cups-pdf:/ -E
 fi

@@ -6,7 +6,7 @@ Partial Module AlterDatabase
     ''' row are created only where missing), then rebuilds the web menu.
     ''' </summary>
     Public Sub caa()
-        Dim SchemaFile As String = IO.Path.Combine(Application.StartupPath, "Database", "Schema.sql")
+        Dim SchemaFile As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "Database", "Schema.sql")
         Dim sql As String = ""
         For Each line As String In IO.File.ReadAllLines(SchemaFile)
             If line.Trim.ToUpper = "GO" Then
