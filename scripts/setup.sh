@@ -9,6 +9,8 @@ export MONO_IOMAP=all
 export MELVIREL_SQL_PORT="${MELVIREL_SQL_PORT:-14330}"
 export MELVIREL_SQL_DATA="${MELVIREL_SQL_DATA:-$ROOT/.run/sqldata}"
 export MELVIREL_SQL_LOGIN=sa MELVIREL_SQL_PASSWORD=StandIn-Pass1
+# Windows programs that the program starts (net.exe) have stand-ins in stubs/Windows.
+export PATH="$ROOT/stubs/Windows:$PATH"
 
 PKGS="mono-complete xvfb xauth fonts-dejavu-core cups printer-driver-cups-pdf"
 MISSING=""

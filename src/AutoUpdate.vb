@@ -4,15 +4,15 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 Public Class AutoUpdate
-    Private AutoUpdatePath As String = "https://updates.example/autoupdate/AutoUpdate.exe"
-    Private AutoUpdateUpdatePath As String = "https://updates.example/autoupdate/AutoUpdate.dat"
-    Private AbsencePath As String = "https://updates.example/absence/Absence.exe"
-    Private AbsenceUpdatePath As String = "https://updates.example/absence/Update.dat"
+    Private AutoUpdatePath As String = My.Settings.UpdateUrl & "autoupdate/AutoUpdate.exe"
+    Private AutoUpdateUpdatePath As String = My.Settings.UpdateUrl & "autoupdate/AutoUpdate.dat"
+    Private AbsencePath As String = My.Settings.UpdateUrl & "absence/Absence.exe"
+    Private AbsenceUpdatePath As String = My.Settings.UpdateUrl & "absence/Update.dat"
 
-    Private t_AutoUpdatePath() As String = {"https://mirror.example/files/AutoUpdate.exe?raw=1", "https://updates.example/autoupdate/AutoUpdate.exe"}
-    Private t_AutoUpdateUpdatePath() As String = {"https://mirror.example/files/AutoUpdate.dat?dl=0", "https://updates.example/autoupdate/AutoUpdate.dat"}
-    Private t_AbsencePath() As String = {"https://mirror.example/files/Absence.exe?dl=1", "https://updates.example/absence/Absence.exe"}
-    Private t_AbsenceUpdatePath() As String = {"https://mirror.example/files/Update.dat?", "https://updates.example/absence/Update.dat"}
+    Private t_AutoUpdatePath() As String = {My.Settings.UpdateMirrorUrl & "AutoUpdate.exe?raw=1", My.Settings.UpdateUrl & "autoupdate/AutoUpdate.exe"}
+    Private t_AutoUpdateUpdatePath() As String = {My.Settings.UpdateMirrorUrl & "AutoUpdate.dat?dl=0", My.Settings.UpdateUrl & "autoupdate/AutoUpdate.dat"}
+    Private t_AbsencePath() As String = {My.Settings.UpdateMirrorUrl & "Absence.exe?dl=1", My.Settings.UpdateUrl & "absence/Absence.exe"}
+    Private t_AbsenceUpdatePath() As String = {My.Settings.UpdateMirrorUrl & "Update.dat?", My.Settings.UpdateUrl & "absence/Update.dat"}
 
     Private Function validPathSelected() As Boolean
         Dim sr As StreamReader = Nothing
@@ -109,7 +109,7 @@ Public Class AutoUpdate
         Dim local_AbsencePath = "Melvirel.exe"
 
         Dim dbName As String = Assembly.GetEntryAssembly.GetName.Name
-        Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "YOUR_DECRYPTION_KEY")
+        Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
         Dim searchfolder As String = DatabasePath & dbName & "\"
         CommandLine = Replace(Command(), RestartCommand, "")
         'Remove Command for restart if exists
@@ -263,7 +263,7 @@ endProcess:
         Dim local_AbsencePath = "Melvirel.exe"
 
         Dim dbName As String = Assembly.GetEntryAssembly.GetName.Name
-        Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "YOUR_DECRYPTION_KEY")
+        Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
         Dim searchfolder As String = DatabasePath & dbName & "\"
         Try
             Dim wclient As WebClient = New WebClient()
@@ -288,7 +288,7 @@ endProcess:
         End Try
     End Sub
     Public Sub FetchFromRemoteServerToLocal()
-        Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "YOUR_DECRYPTION_KEY")
+        Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
         Dim wclient As WebClient = New WebClient()
         Dim searchfolder_Absence As String = AbsencePath
         Dim searchfolder_AbsenceProperties As String = AbsenceUpdatePath
@@ -302,7 +302,7 @@ endProcess:
                 Dim strAbsencetmp() As String = Split(strAbsence, "|")
 
                 Dim dbName As String = Assembly.GetEntryAssembly.GetName.Name
-                Dim LocalDatabasePath As String = Decrypt(My.Settings.DatabasePath, "YOUR_DECRYPTION_KEY")
+                Dim LocalDatabasePath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
                 Dim LocalDirectoryPath As String = LocalDatabasePath & dbName & "\"
 
                 Dim Local_AbsencePath = "Melvirel.exe"
@@ -422,7 +422,7 @@ endProcess:
     Public Function CheckForInternetConnection() As Boolean
         Try
             Using client = New WebClient()
-                Using stream = client.OpenRead("http://www.google.com")
+                Using stream = client.OpenRead(My.Settings.InternetCheckUrl)
                     Return True
                 End Using
             End Using

@@ -342,8 +342,8 @@ Public Class FrmLogin
             Dim varLocalSettings = From Settings In Settings_
                                    Select Settings("RemoteDataSource")
             If Not IsDBNull(varLocalSettings(0)) Then
-                If varLocalSettings(0) <> "" And varLocalSettings(0) <> Decrypt(My.Settings.RemoteDataSource, "SETTINGS_ENCRYPTION_KEY") Then
-                    My.Settings.RemoteDataSource = Encrypt(varLocalSettings(0), "SETTINGS_ENCRYPTION_KEY")
+                If varLocalSettings(0) <> "" And varLocalSettings(0) <> Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER") Then
+                    My.Settings.RemoteDataSource = Encrypt(varLocalSettings(0), "ENCRYPTION_KEY_PLACEHOLDER")
                     My.Settings.Save()
                 End If
             End If
@@ -781,19 +781,19 @@ Public Class FrmLogin
                 InitialCatalog = dbn.Rows(0)("InitialCatalog")
                 UserID = dbn.Rows(0)("UserID")
                 Password = dbn.Rows(0)("Password")
-                My.Settings.DataSource = Encrypt(DataSource, "SETTINGS_ENCRYPTION_KEY")
-                My.Settings.InitialCatalog = Encrypt(InitialCatalog, "SETTINGS_ENCRYPTION_KEY")
-                My.Settings.UserID = Encrypt(UserID, "SETTINGS_ENCRYPTION_KEY")
-                My.Settings.Password = Encrypt(Password, "SETTINGS_ENCRYPTION_KEY")
-                My.Settings.RemoteDataSource = Encrypt(dbn.Rows(0)("RemoteDataSource"), "SETTINGS_ENCRYPTION_KEY")
+                My.Settings.DataSource = Encrypt(DataSource, "ENCRYPTION_KEY_PLACEHOLDER")
+                My.Settings.InitialCatalog = Encrypt(InitialCatalog, "ENCRYPTION_KEY_PLACEHOLDER")
+                My.Settings.UserID = Encrypt(UserID, "ENCRYPTION_KEY_PLACEHOLDER")
+                My.Settings.Password = Encrypt(Password, "ENCRYPTION_KEY_PLACEHOLDER")
+                My.Settings.RemoteDataSource = Encrypt(dbn.Rows(0)("RemoteDataSource"), "ENCRYPTION_KEY_PLACEHOLDER")
 
                 Dim DatabasePath As String = dbn.Rows(0)("DatabasePath")
                 Dim ServerPassword As String = dbn.Rows(0)("ServerPassword")
                 Dim ServerUserName As String = dbn.Rows(0)("ServerUserName")
 
-                My.Settings.ServerUserName = Encrypt(ServerUserName, "SETTINGS_ENCRYPTION_KEY")
-                My.Settings.DatabasePath = Encrypt(DatabasePath, "SETTINGS_ENCRYPTION_KEY")
-                My.Settings.ServerPassword = Encrypt(ServerPassword, "SETTINGS_ENCRYPTION_KEY")
+                My.Settings.ServerUserName = Encrypt(ServerUserName, "ENCRYPTION_KEY_PLACEHOLDER")
+                My.Settings.DatabasePath = Encrypt(DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
+                My.Settings.ServerPassword = Encrypt(ServerPassword, "ENCRYPTION_KEY_PLACEHOLDER")
                 My.Settings.local = False
                 My.Settings.Save()
                 System.Windows.Forms.MessageBox.Show("Η εφαρμογή θα επανεκκινήσει για να εφαρμοστούν οι αλλαγές.", "Επανεκκίνηση", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, MessageBoxOptions.ServiceNotification, False)
@@ -835,19 +835,19 @@ Public Class FrmLogin
                     InitialCatalog = dbn.Rows(0)("InitialCatalog")
                     UserID = dbn.Rows(0)("UserID")
                     Password = dbn.Rows(0)("Password")
-                    My.Settings.DataSource = Encrypt(DataSource, "SETTINGS_ENCRYPTION_KEY")
-                    My.Settings.InitialCatalog = Encrypt(InitialCatalog, "SETTINGS_ENCRYPTION_KEY")
-                    My.Settings.UserID = Encrypt(UserID, "SETTINGS_ENCRYPTION_KEY")
-                    My.Settings.Password = Encrypt(Password, "SETTINGS_ENCRYPTION_KEY")
-                    My.Settings.RemoteDataSource = Encrypt(dbn.Rows(0)("RemoteDataSource"), "SETTINGS_ENCRYPTION_KEY")
+                    My.Settings.DataSource = Encrypt(DataSource, "ENCRYPTION_KEY_PLACEHOLDER")
+                    My.Settings.InitialCatalog = Encrypt(InitialCatalog, "ENCRYPTION_KEY_PLACEHOLDER")
+                    My.Settings.UserID = Encrypt(UserID, "ENCRYPTION_KEY_PLACEHOLDER")
+                    My.Settings.Password = Encrypt(Password, "ENCRYPTION_KEY_PLACEHOLDER")
+                    My.Settings.RemoteDataSource = Encrypt(dbn.Rows(0)("RemoteDataSource"), "ENCRYPTION_KEY_PLACEHOLDER")
 
                     Dim DatabasePath As String = dbn.Rows(0)("DatabasePath")
                     Dim ServerPassword As String = dbn.Rows(0)("ServerPassword")
                     Dim ServerUserName As String = dbn.Rows(0)("ServerUserName")
 
-                    My.Settings.ServerUserName = Encrypt(ServerUserName, "SETTINGS_ENCRYPTION_KEY")
-                    My.Settings.DatabasePath = Encrypt(DatabasePath, "SETTINGS_ENCRYPTION_KEY")
-                    My.Settings.ServerPassword = Encrypt(ServerPassword, "SETTINGS_ENCRYPTION_KEY")
+                    My.Settings.ServerUserName = Encrypt(ServerUserName, "ENCRYPTION_KEY_PLACEHOLDER")
+                    My.Settings.DatabasePath = Encrypt(DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
+                    My.Settings.ServerPassword = Encrypt(ServerPassword, "ENCRYPTION_KEY_PLACEHOLDER")
                     My.Settings.local = False
                     My.Settings.Save()
                     System.Windows.Forms.MessageBox.Show("Η εφαρμογή θα επανεκκινήσει για να εφαρμοστούν οι αλλαγές.", "Επανεκκίνηση", MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1, MessageBoxOptions.ServiceNotification, False)

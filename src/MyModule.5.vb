@@ -31,7 +31,7 @@ Partial Module MyModule
             Try
                 Dim objWebClient As New WebClient()
                 objWebClient.Headers.Add("user-agent", "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.2; .NET CLR1.0.3705;)")
-                Dim ipPageAddress As String = "http://checkip.dyndns.org/"
+                Dim ipPageAddress As String = My.Settings.PublicIPUrl
                 '--the next two lines adds on substantial time to the data
                 '--download time even though they are supposed to limit it
                 Dim proxy As IWebProxy = WebRequest.GetSystemWebProxy()
@@ -73,7 +73,7 @@ Partial Module MyModule
             PublicIP = "ERROR"
             Try
                 Using wClient As New WebClient
-                    Dim strData As String = System.Text.Encoding.UTF7.GetString(wClient.DownloadData("http://tools.feron.it/php/ip.php"))
+                    Dim strData As String = System.Text.Encoding.UTF7.GetString(wClient.DownloadData(My.Settings.PublicIPUrl2))
                     ' Keeps the text after the first occurrence of the marker. InStr is 1-based.
                     strData = Right(strData, strData.Length - "ï»¿".Length - InStr(strData, "ï»¿") + 1)
                     PublicIP = strData
@@ -96,7 +96,7 @@ Partial Module MyModule
                 psi.UseShellExecute = False
                 psi.CreateNoWindow = True
                 Dim proc = Process.Start(psi)
-                proc.StandardInput.WriteLine("nslookup myip.opendns.com. resolver1.opendns.com")
+                proc.StandardInput.WriteLine("nslookup myip.opendns.com. " & My.Settings.PublicIPResolver)
                 proc.StandardInput.WriteLine("exit")
 
                 Dim strData As String = proc.StandardOutput.ReadToEnd()
@@ -241,7 +241,7 @@ Partial Module MyModule
                 BackUpFolder = BackUpFolder & "\" & CurrDate.ToString("yyyy-MM-dd")
                 Dim client1 As New WebClient
 
-                Dim strBas As String = Decrypt(My.Settings.DatabasePath, "YOUR_DECRYPTION_KEY")
+                Dim strBas As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
                 Dim strDestinationFolder As String = BackUpFolder & "\" & strDatabaseFileName
 
                 'Έλεγχος για το αν ο SQL SERVER έχει δικαιώματα εκτέλεσης στο Backup Folder

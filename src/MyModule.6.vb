@@ -29,6 +29,8 @@ Partial Module MyModule
         UID_Public = Decrypt("bzuMFc1CZeGh+fqwpicmCCfOVI1jLu2g", "8zGpmNhPB46qUwUEA9hAXvJl32BawPOr")
         PSW_Public = Decrypt("/ySPtoLQubsNkmFgmTwPEDtND9vPhFit", "eFTn/1XA+1TvLOp2rMV12PJl32BawPOr")
         DS_Public = Decrypt("IG7nXSEjIo+477Ahz0AA3/IUpwKb7zawBqg5YqdKwBE=", "0kK6e32gxh0QbL6YpCq8m9NyeSZB3Gyl21KDfoOwfkM=")
+        ' A DS_Public setting, when given, replaces the built-in central server.
+        If My.Settings.DS_Public <> "" Then DS_Public = My.Settings.DS_Public
         IP_Public = Decrypt("X3cKRm3UASzrruYsh7TjMw==", "0kK6e32gxh3XhtCOgWrwvg==")
         Dim K As String = Encrypt("203.0.113.10,1433\SQLEXPRESS", "ENCRYPTION_KEY_PLACEHOLDER")
         Dim x As String = Encrypt("203.0.113.10,1433\SQLEXPRESS", K)

@@ -249,7 +249,7 @@ Partial Module MyModule
             {3, "ΜΟΝΟ Διευθυντής"}
         }
     ''''''''''''''''''''''''''''''''''
-    Public DS_Local As String = "192.168.1.253\SQLEXPRESS"
+    Public DS_Local As String = My.Settings.DS_Local
     ''' <summary>
     ''' The default of 4 matches the four digits of AM_Kanenas below. If this changes, AM_Kanenas
     ''' must be recomputed through Get_AM_Kanenas.

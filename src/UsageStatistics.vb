@@ -155,7 +155,7 @@ Module UsageStatistics
 
             If PreviousNames.Contains(SchoolName1) Then
                 If My.Settings.local Then
-                    Dim RDS As String = Decrypt(My.Settings.RemoteDataSource, "YOUR_ENCRYPTION_KEY")
+                    Dim RDS As String = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER")
                     ' RemoteDataSource is expected to start with "ip,". Without a comma, Mid gets
                     ' length -1 and throws, ending the call.
                     Dim oldIP As String = Mid(RDS, 1, InStr(RDS, ",") - 1)

@@ -85,13 +85,13 @@ Partial Public Class frmMain
                         ' If no remote server is stored, DataSource keeps its failed value and the
                         ' retry goes to the same server again.
                         If Not My.Settings.RemoteDataSource = "" Then
-                            DataSource = Decrypt(My.Settings.RemoteDataSource, "<ENCRYPTION_KEY>")
+                            DataSource = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER")
                         End If
                     Else
                         My.Settings.local = True
                         CType(My.Application.SplashScreen, frmSplash).UpdateStatusLabel("Προσπάθεια επικοινωνίας με τον τοπικό Server...")
                         My.Settings.Save()
-                        DataSource = Decrypt(My.Settings.DataSource, "<ENCRYPTION_KEY>")
+                        DataSource = Decrypt(My.Settings.DataSource, "ENCRYPTION_KEY_PLACEHOLDER")
                     End If
                     'Shorten the server name
                     Dim sds As String = DataSource
@@ -196,17 +196,17 @@ Partial Public Class frmMain
                                 ' Every value is stored encrypted with the same key. The fallback
                                 ' above reads DataSource and RemoteDataSource back through
                                 ' Decrypt.
-                                My.Settings.DataSource = Encrypt(DataSource, "<ENCRYPTION_KEY>")
-                                My.Settings.InitialCatalog = Encrypt(InitialCatalog, "<ENCRYPTION_KEY>")
-                                My.Settings.UserID = Encrypt(UserID, "<ENCRYPTION_KEY>")
-                                My.Settings.Password = Encrypt(Password, "<ENCRYPTION_KEY>")
-                                My.Settings.RemoteDataSource = Encrypt(ds.Rows(0)("RemoteDataSource"), "<ENCRYPTION_KEY>")
+                                My.Settings.DataSource = Encrypt(DataSource, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.InitialCatalog = Encrypt(InitialCatalog, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.UserID = Encrypt(UserID, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.Password = Encrypt(Password, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.RemoteDataSource = Encrypt(ds.Rows(0)("RemoteDataSource"), "ENCRYPTION_KEY_PLACEHOLDER")
                                 Dim strDatabasePath As String = ds.Rows(0)("DatabasePath")
                                 Dim strServerPassword As String = ds.Rows(0)("ServerPassword")
                                 Dim strServerUserName As String = ds.Rows(0)("ServerUserName")
-                                My.Settings.ServerUserName = Encrypt(strServerUserName, "<ENCRYPTION_KEY>")
-                                My.Settings.DatabasePath = Encrypt(strDatabasePath, "<ENCRYPTION_KEY>")
-                                My.Settings.ServerPassword = Encrypt(strServerPassword, "<ENCRYPTION_KEY>")
+                                My.Settings.ServerUserName = Encrypt(strServerUserName, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.DatabasePath = Encrypt(strDatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.ServerPassword = Encrypt(strServerPassword, "ENCRYPTION_KEY_PLACEHOLDER")
                                 My.Settings.Save()
                                 CType(My.Application.SplashScreen, frmSplash).UpdateStatusLabel("Προσπάθεια επικοινωνίας με τον τοπικό Server...")
                                 ' This retries with the new settings from the top of the loop,

@@ -226,7 +226,7 @@ Partial Public Class frmMain
         Dim dsp As String = ""
         If My.Settings.local = False Then
             If My.Settings.RemoteDataSource <> "" Then
-                dsp = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION-KEY-PLACEHOLDER")
+                dsp = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER")
                 If dsp <> "" Then
                     Dim oldip As String = Strings.Left(dsp, InStr(dsp, ",") - 1)
                     Dim newip As String = GetPublicIP()
@@ -240,13 +240,13 @@ Partial Public Class frmMain
                                 "FROM tblSchoolSettings WHERE SchoolPublicIP='" & Replace(newip, "'", "''") & "' AND RemoteDataSource='" & Replace(dsp, "'", "''") & "'"
                             Dim dtt As DataTable = RunSqlOnRemoteServer(sql, dsU, icU, uidU, pswU, 0)
                             If dtt.Rows.Count > 0 Then
-                                My.Settings.RemoteDataSource = Encrypt(dtt.Rows(0).Item("RemoteDataSource"), "ENCRYPTION-KEY-PLACEHOLDER")
+                                My.Settings.RemoteDataSource = Encrypt(dtt.Rows(0).Item("RemoteDataSource"), "ENCRYPTION_KEY_PLACEHOLDER")
                                 Dim dbPath As String = dtt.Rows(0).Item("DatabasePath")
                                 Dim pwd As String = dtt.Rows(0).Item("ServerPassword")
                                 Dim usr As String = dtt.Rows(0).Item("ServerUserName")
-                                My.Settings.ServerUserName = Encrypt(usr, "ENCRYPTION-KEY-PLACEHOLDER")
-                                My.Settings.DatabasePath = Encrypt(dbPath, "ENCRYPTION-KEY-PLACEHOLDER")
-                                My.Settings.ServerPassword = Encrypt(pwd, "ENCRYPTION-KEY-PLACEHOLDER")
+                                My.Settings.ServerUserName = Encrypt(usr, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.DatabasePath = Encrypt(dbPath, "ENCRYPTION_KEY_PLACEHOLDER")
+                                My.Settings.ServerPassword = Encrypt(pwd, "ENCRYPTION_KEY_PLACEHOLDER")
                                 My.Settings.Save()
                             End If
                         End If

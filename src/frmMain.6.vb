@@ -31,7 +31,7 @@ Partial Public Class frmMain
                     Call ConnectToRemoteServer()
                     t = 1
                     Dim wc As New System.Net.WebClient
-                    Dim sPath As String = Decrypt(My.Settings.DatabasePath, "YOUR_SETTINGS_KEY")
+                    Dim sPath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
                     Dim DestFileName As String = SaveFileBackup.FileName
                     Dim SqlCommand As String
                     Dim ServiceAccount As Object
@@ -201,7 +201,7 @@ Error: " & t & vbNewLine & ex.Message & "
             If RestoreBackUp.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Call ConnectToRemoteServer()
                 Dim wc As New System.Net.WebClient
-                Dim sPath As String = Decrypt(My.Settings.DatabasePath, "YOUR_SETTINGS_KEY")
+                Dim sPath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
                 Dim DestFileName As String = RestoreBackUp.FileName
                 Dim SqlCommand As String
                 Dim ServiceAccount As Object
@@ -211,7 +211,7 @@ Error: " & t & vbNewLine & ex.Message & "
                 Dim FinalPath As String
                 Dim BackUpDirectory As System.IO.DirectoryInfo
                 Dim SafeCatalog As String
-                DataSource = Decrypt(My.Settings.DataSource, "YOUR_SETTINGS_KEY")
+                DataSource = Decrypt(My.Settings.DataSource, "ENCRYPTION_KEY_PLACEHOLDER")
                 ' DataSource must have the form server\instance. The part after the first
                 ' backslash names the instance, and the service name is built from it. For
                 ' example, "PC01\SQLEXPRESS" looks up "SQL Server (SQLEXPRESS)". This handler has

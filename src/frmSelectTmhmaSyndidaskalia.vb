@@ -480,19 +480,23 @@ Public Class frmSelectTmhmaSyndidaskalia
 
     ''' <summary>
     ''' Returns the MAC of the first IP-enabled adapter with colons removed, for example
-    ''' 00:1A:2B:3C:4D:5E becomes 001A2B3C4D5E. It returns "" if no adapter is IP-enabled.
+    ''' 00:1A:2B:3C:4D:5E becomes 001A2B3C4D5E. It returns "" if no adapter is IP-enabled or WMI is missing.
     ''' </summary>
     Friend Function GetMACAddress() As String
-        Dim mc As ManagementClass = New ManagementClass("Win32_NetworkAdapterConfiguration")
-        Dim moc As ManagementObjectCollection = mc.GetInstances()
         Dim MACAddress As String = String.Empty
-        For Each mo As ManagementObject In moc
-            If (MACAddress.Equals(String.Empty)) Then
-                If CBool(mo("IPEnabled")) Then MACAddress = mo("MacAddress").ToString()
-                mo.Dispose()
-            End If
-            MACAddress = MACAddress.Replace(":", String.Empty)
-        Next
+        Try
+            Dim mc As ManagementClass = New ManagementClass("Win32_NetworkAdapterConfiguration")
+            Dim moc As ManagementObjectCollection = mc.GetInstances()
+            For Each mo As ManagementObject In moc
+                If (MACAddress.Equals(String.Empty)) Then
+                    If CBool(mo("IPEnabled")) Then MACAddress = mo("MacAddress").ToString()
+                    mo.Dispose()
+                End If
+                MACAddress = MACAddress.Replace(":", String.Empty)
+            Next
+        Catch ex As Exception
+            'do Nothing (no WMI, e.g. under Mono: no MAC address, no prediction)
+        End Try
         Return MACAddress
     End Function
 

@@ -121,7 +121,7 @@ Public Class frmSettings
 
         'Show Database Path
         If Not My.Settings.DatabasePath = "" Then
-            llblDatabasePath.Text = Decrypt(My.Settings.DatabasePath, "<encryption-key>")
+            llblDatabasePath.Text = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
         End If
 
         'Show if Datasource is local or remote
@@ -428,7 +428,7 @@ Public Class frmSettings
                     If PublicIP = IP_Public Then
                         DS = DS_Local
                     End If
-                    Dim Sq_ As String = Decrypt(My.Settings.RemoteDataSource, "<encryption-key>")
+                    Dim Sq_ As String = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER")
                     If Sq_ <> "" Then
                         PublicIP = Strings.Left(Sq_, InStr(Sq_, ",") - 1)
                     End If
@@ -653,7 +653,7 @@ Public Class frmSettings
         Dim ThisSQL As String
         Dim dT As DateTime = GetDateTimeFromSQLServer()
         Dim ivalue As Integer = 0
-        ThisSQL = "UPDATE Sync SET Field1 = '" & Encrypt(dT.ToString("yyyy/MM/dd"), "<encryption-key>") & "', Field2 = '" & Encrypt(CStr(ivalue), "<encryption-key>") & "';"
+        ThisSQL = "UPDATE Sync SET Field1 = '" & Encrypt(dT.ToString("yyyy/MM/dd"), "YOUR_ENCRYPTION_KEY") & "', Field2 = '" & Encrypt(CStr(ivalue), "YOUR_ENCRYPTION_KEY") & "';"
         Dim dt2 As DataTable = RunSqlAccessR(ThisSQL, -10, 0)
 
         'reset value of determineCurrentYear

@@ -8,13 +8,19 @@ Imports Xunit
 ''' Puts the program behind its expiry check as frmMain's Load would: MyModule points at a fresh
 ''' catalog on the SQL Server stand-in, the program prepares it (AlterDatabase.caa and
 ''' CreateStoredProcedures) and the in-memory tables are filled as frmMain's workers fill them.
-''' Message boxes the program shows are answered and recorded by Dialogs.
+''' Message boxes the program shows are answered and recorded by Watch. No test reaches a server
+''' or URL but 127.0.0.1: Prepare points the program's central server and web addresses at port 1
+''' there, where nothing listens.
 ''' </summary>
 Public Module TestHost
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Answers As New Queue(Of DialogResult)
-    Private Prepared As Boolean
-    Private WithEvents Watcher As Timer
+    Private Catalog As String
+    ' A System.Threading timer, not a Forms one: a Forms timer ticks only on the thread that started
+    ' it, while xunit runs the tests (and the program its workers) on other threads.
+    Private Watcher As System.Threading.Timer
+    Private ReadOnly Answered As New HashSet(Of Form)
+    Private Const Nowhere As String = "http://127.0.0.1:1/"
 
     Public ReadOnly Property Server As String
         Get
@@ -36,36 +42,64 @@ Public Module TestHost
         End Using
     End Function
 
-    ''' <summary>Creates the test catalog once per run and lets the program prepare it.</summary>
+    ''' <summary>
+    ''' Creates the test catalog once per run and lets the program prepare it. Each call points
+    ''' MyModule at it again with the stand-in's administrator login (a test may have switched it).
+    ''' </summary>
     Public Sub Prepare()
-        Messages.Clear()
-        Answers.Clear()
-        If Watcher Is Nothing Then
-            Watcher = New Timer With {.Interval = 50}
-            Watcher.Start()
-        End If
-        If Prepared Then Return
-        Dim catalog = "MelvirelTest" & DateTime.Now.ToString("HHmmssfff")
+        SyncLock Messages
+            Messages.Clear()
+            Answers.Clear()
+        End SyncLock
+        If Watcher Is Nothing Then Watcher = New System.Threading.Timer(AddressOf Watch, Nothing, 50, 50)
+        With Melvirel.My.MySettings.Default
+            .DS_Public = "127.0.0.1\SQLEXPRESS,1"
+            .DS_Local = "127.0.0.1\SQLEXPRESS,1"
+            .UpdateUrl = Nowhere
+            .UpdateMirrorUrl = Nowhere
+            .InternetCheckUrl = Nowhere
+            .PublicIPResolver = "127.0.0.1"
+            .PublicIPUrl = Nowhere
+            .PublicIPUrl2 = Nowhere
+            Melvirel.MyModule.GetMyServerCredentials()
+            Melvirel.MyModule.DS_Local = .DS_Local
+        End With
         Melvirel.MyModule.DataSource = Server
         Melvirel.MyModule.UserID = If(Environment.GetEnvironmentVariable("MELVIREL_SQL_LOGIN"), "sa")
         Melvirel.MyModule.Password = If(Environment.GetEnvironmentVariable("MELVIREL_SQL_PASSWORD"), "StandIn-Pass1")
+        If Catalog IsNot Nothing Then
+            Melvirel.MyModule.InitialCatalog = Catalog
+            Return
+        End If
+        Dim name = "MelvirelTest" & DateTime.Now.ToString("HHmmssfff")
         Melvirel.MyModule.InitialCatalog = "master"
-        Sql("CREATE DATABASE [" & catalog & "]")
-        Melvirel.MyModule.InitialCatalog = catalog
+        Sql("CREATE DATABASE [" & name & "]")
+        Melvirel.MyModule.InitialCatalog = name
         Melvirel.AlterDatabase.caa()
         Melvirel.CreateStoredProcedures.DropStoredProcedure()
         Melvirel.CreateStoredProcedures.CreateStoredProcedure()
-        Prepared = True
+        Catalog = name
     End Sub
 
-    ''' <summary>Answers each message box the program opens, with the next queued answer or OK.</summary>
-    Private Sub Watcher_Tick(sender As Object, e As EventArgs) Handles Watcher.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                Dim field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                Messages.Add(f.Text & ": " & If(field IsNot Nothing, CStr(field.GetValue(f)), ""))
-                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
-            End If
-        Next
+    ''' <summary>Answers each message box the program opens, on any thread, with the next queued answer or OK.</summary>
+    Private Sub Watch(state As Object)
+        If Not Threading.Monitor.TryEnter(Answered) Then Return
+        Try
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso Answered.Add(f) Then
+                    Dim field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    Dim answer As DialogResult
+                    SyncLock Messages
+                        Messages.Add(f.Text & ": " & If(field IsNot Nothing, CStr(field.GetValue(f)), ""))
+                        answer = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
+                    End SyncLock
+                    f.BeginInvoke(Sub() f.DialogResult = answer)
+                End If
+            Next
+        Catch ex As InvalidOperationException
+            ' The list of open forms changed while it was read; the next tick reads it again.
+        Finally
+            Threading.Monitor.Exit(Answered)
+        End Try
     End Sub
 End Module

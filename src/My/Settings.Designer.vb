@@ -211,6 +211,102 @@ Namespace My
             End Set
         End Property
         
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property DS_Public() As String
+            Get
+                Return CType(Me("DS_Public"),String)
+            End Get
+            Set
+                Me("DS_Public") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("192.168.1.253\SQLEXPRESS")>  _
+        Public Property DS_Local() As String
+            Get
+                Return CType(Me("DS_Local"),String)
+            End Get
+            Set
+                Me("DS_Local") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example/")>  _
+        Public Property UpdateUrl() As String
+            Get
+                Return CType(Me("UpdateUrl"),String)
+            End Get
+            Set
+                Me("UpdateUrl") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://mirror.example/files/")>  _
+        Public Property UpdateMirrorUrl() As String
+            Get
+                Return CType(Me("UpdateMirrorUrl"),String)
+            End Get
+            Set
+                Me("UpdateMirrorUrl") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.google.com")>  _
+        Public Property InternetCheckUrl() As String
+            Get
+                Return CType(Me("InternetCheckUrl"),String)
+            End Get
+            Set
+                Me("InternetCheckUrl") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("resolver1.opendns.com")>  _
+        Public Property PublicIPResolver() As String
+            Get
+                Return CType(Me("PublicIPResolver"),String)
+            End Get
+            Set
+                Me("PublicIPResolver") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://checkip.dyndns.org/")>  _
+        Public Property PublicIPUrl() As String
+            Get
+                Return CType(Me("PublicIPUrl"),String)
+            End Get
+            Set
+                Me("PublicIPUrl") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://tools.feron.it/php/ip.php")>  _
+        Public Property PublicIPUrl2() As String
+            Get
+                Return CType(Me("PublicIPUrl2"),String)
+            End Get
+            Set
+                Me("PublicIPUrl2") = value
+            End Set
+        End Property
+        
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
@@ -218,6 +314,51 @@ Namespace My
         Public ReadOnly Property Melvirel_cy_com_websms_www_WebsmsService() As String
             Get
                 Return CType(Me("Melvirel_cy_com_websms_www_WebsmsService"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://www.cyta.com.cy/cytamobilevodafone/dev/websmsapi/sendsms.aspx")>  _
+        Public ReadOnly Property SmsCytaUrl() As String
+            Get
+                Return CType(Me("SmsCytaUrl"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.microsms.net/sendapixmlsms.asp")>  _
+        Public ReadOnly Property SmsMicroSmsUrl() As String
+            Get
+                Return CType(Me("SmsMicroSmsUrl"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://203.0.113.10:9501/api")>  _
+        Public ReadOnly Property SmsEasySmsUrl() As String
+            Get
+                Return CType(Me("SmsEasySmsUrl"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://sms.sendmesms.eu/sendapixmlsms.asp")>  _
+        Public ReadOnly Property SmsSendMeSmsUrl() As String
+            Get
+                Return CType(Me("SmsSendMeSmsUrl"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://www.goldentelemedia.com/themmapps/services/sendsms.aspx")>  _
+        Public ReadOnly Property SmsGtDigitalUrl() As String
+            Get
+                Return CType(Me("SmsGtDigitalUrl"),String)
             End Get
         End Property
     End Class
