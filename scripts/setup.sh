@@ -21,7 +21,8 @@ if [ -n "$MISSING" ]; then
 fi
 
 # A Greek Windows' locale values, as frmMain.3.vb reads them.
-csharp -e 'var k=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\CodePage"); k.SetValue("ACP","1253"); k.SetValue("OEMCP","737"); k.SetValue("MACCP","10006"); var l=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\Language"); l.SetValue("Default","0408"); l.SetValue("InstallLanguage","0408");'
+csharp -e 'var k=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\CodePage"); k.SetValue("ACP","1253"); k.SetValue("OEMCP","737"); k.SetValue("MACCP","10006"); var l=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\Language"); l.SetValue("Default","0408"); l.SetValue("InstallLanguage","0408");' || true
+test -f /etc/mono/registry/LocalMachine/system/currentcontrolset/control/nls/language/values.xml
 
 # Printing ends as a PDF in ~/PDF through cups-pdf.
 if ! lpstat -r 2>/dev/null | grep -q "is running"; then cupsd || /usr/sbin/cupsd; sleep 1; fi

@@ -175,10 +175,11 @@ Public Class FrmAddRoom
 
     Private Sub DgvRooms_KeyPress(sender As Object, e As KeyPressEventArgs) Handles dgvRooms.KeyPress
         ' '.' removes the selected row without confirmation. The deletion reaches the database
-        ' only on Save.
+        ' only on Save. Rows are deleted from the bound table (Mono's grid, asked to remove a bound
+        ' row, removes only its own row).
         If dgvRooms.CurrentRow.Selected Then
             If e.KeyChar = "."c Then
-                dgvRooms.Rows.Remove(dgvRooms.CurrentRow)
+                CType(dgvRooms.CurrentRow.DataBoundItem, DataRowView).Delete()
             End If
         End If
     End Sub
@@ -196,7 +197,7 @@ Public Class FrmAddRoom
         retOK = MsgBox("Πρόκειται να διαγράψετε μια αίθουσα." & vbNewLine & "Σίγουρα θέλετε να προχωρήσετε με τη διαγραφή;", MsgBoxStyle.Critical + MsgBoxStyle.YesNo, "Διαγραφή")
 
         If retOK = MsgBoxResult.Yes Then
-            dgvRooms.Rows.Remove(dgvRooms.CurrentRow)
+            CType(dgvRooms.CurrentRow.DataBoundItem, DataRowView).Delete()
         Else
             MsgBox("Η διαγραφή ακυρώθηκε.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Διαγραφή")
         End If
@@ -209,7 +210,7 @@ Public Class FrmAddRoom
         If retOK = MsgBoxResult.Yes Then
             ' Stopping at one row leaves the new-row placeholder, which cannot be removed.
             Do While dgvRooms.RowCount > 1
-                dgvRooms.Rows.RemoveAt(0)
+                CType(dgvRooms.Rows(0).DataBoundItem, DataRowView).Delete()
             Loop
         Else
             MsgBox("Η διαγραφή ακυρώθηκε.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Διαγραφή όλων")

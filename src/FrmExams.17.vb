@@ -187,7 +187,7 @@ Partial Public Class FrmExams
                 Dim sumGr = table1.Compute("SUM([Γρ.])", "")
 
                 supNew.Rows.Add()
-                supNew.Rows(0)("Γρ.") = sumGr
+                supNew.Rows(0)("Γρ.") = If(IsDBNull(sumGr), 0, sumGr)
 
 
                 'create new columns and total all supervisions

@@ -33,6 +33,8 @@ Partial Public Class FrmExams
                     RemoveHandler dgvTotals.SelectionChanged, AddressOf Me.dgvTotals_SelectionChanged
                     dgvTotals.Rows.Remove(grow)
                     AddHandler dgvTotals.SelectionChanged, AddressOf Me.dgvTotals_SelectionChanged
+                    ' A teacher is listed once, and the rows may not change under the loop.
+                    Exit For
                 End If
             Next
         Next
@@ -41,7 +43,7 @@ Partial Public Class FrmExams
     ''' <summary>
     ''' Colours dgvTotals for the selected session. Teachers supervising the first sitting
     ''' (ExamDate/StartTime) are coloured Orange. Teachers supervising the second sitting
-    ''' (ExamDateII/StartTimeII) are coloured OrangeRed.
+    ''' (ExamDateII/StartTimeII, columns that only older databases hold) are coloured OrangeRed.
     ''' </summary>
     Private Sub setColourToUsedTeachers()
         If IsNothing(dgvRoomsPerDateTime.CurrentRow) Then Exit Sub
@@ -61,10 +63,10 @@ Partial Public Class FrmExams
         ' Comment.
         Dim q1 = (From es In dtStud
                   Join ett In dtTT On es!ExamsSubject Equals ett!ExamsSubject
-                  Where es!ExamDate = currentDate And es!StartTime = startTime
+                  Where ett!ExamDate = currentDate And CDate(ett!StartTime).ToString("HH:mm") = startTime.ToString("HH:mm")
                   Select es!Supervisor, Comment = "Επιτήρηση").ToList
         Dim q2 = (From er In dtER
-            Where er!ExamDate = currentDate And er!StartTime = startTime
+            Where er!ExamDate = currentDate And CDate(er!StartTime).ToString("HH:mm") = startTime.ToString("HH:mm")
             Select er!Supervisor, Comment = Convert.ToString(er!Comment)).ToList
         Dim qUnion1 = q1.Union(q2).ToList
         Dim dtQUnion1 As New DataTable
@@ -87,10 +89,10 @@ Partial Public Class FrmExams
 
         Dim q3 = (From es In dtStud
                   Join ett In dtTT On es!ExamsSubject Equals ett!ExamsSubject
-                  Where es!ExamDateII = currentDate And es!StartTimeII = startTime
+                  Where dtStud.Columns.Contains("ExamDateII") AndAlso (es!ExamDateII = currentDate And es!StartTimeII = startTime)
                   Select es!Supervisor, Comment = "Επιτήρηση").ToList
         Dim q4 = (From er In dtER
-                  Where er!ExamDateII = currentDate And er!StartTimeII = startTime
+                  Where dtER.Columns.Contains("ExamDateII") AndAlso (er!ExamDateII = currentDate And er!StartTimeII = startTime)
                   Select er!Supervisor, Comment = Convert.ToString(er!Comment)).ToList
         Dim qUnion2 = q3.Union(q4).ToList
         Dim dtQUnion2 As New DataTable

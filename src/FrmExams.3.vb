@@ -194,7 +194,8 @@ SELECT TimeTableID, Subject + ' (' + LEFT(Class,1) + ')' AS C
 
             ' TabPage8 and TabPage21 always stay. Handlers are detached before each page is
             ' removed so that the removed pages no longer raise them.
-            For Each tp As TabPage In TabControl1.TabPages
+            ' A copy is walked, because the pages are removed inside the loop.
+            For Each tp As TabPage In TabControl1.TabPages.Cast(Of TabPage).ToList()
                 Dim ButtonsList As New List(Of String) From {"TabPage8", "TabPage21"} 'Δες checkedList10_Itemcheck αναφορικά με το αν κρύβονται tab
                 If Not ButtonsList.Contains(tp.Name) Then
                     RemoveHandler tp.VisibleChanged, AddressOf TabPage2_VisibleChanged
@@ -459,7 +460,7 @@ SELECT TimeTableID, Subject + ' (' + LEFT(Class,1) + ')' AS C
         For Each row As DataGridViewRow In dgvSubjects.Rows
             ' EditedFormattedValue is read so that a checkbox clicked but not yet committed is
             ' already counted.
-            If row.Cells("Εξετάσεις").EditedFormattedValue Then
+            If Not IsDBNull(row.Cells("Εξετάσεις").EditedFormattedValue) AndAlso row.Cells("Εξετάσεις").EditedFormattedValue Then
                 ' Each checked subject gets its own column name (Μάθημα1, Μάθημα2, ...). This way
                 ' successive merges add a new column rather than overwrite the previous subject.
                 sqlExpression = "SELECT distinct Subject AS Μάθημα" & i & ", StudentID
@@ -477,6 +478,8 @@ SELECT TimeTableID, Subject + ' (' + LEFT(Class,1) + ')' AS C
                       WHERE Subject IN ('" & Replace(Convert.ToString(row.Cells("Μάθημα").Value), "'", "''") & "')
                       group by StudentID, Subject"
                 tblData.Merge(RunSqlAccessR(sqlExpression, -10, 0))
+                ' Mono's grid adds no column for one merged into its bound table, so it is bound anew.
+                dgvStudents.DataSource = Nothing
                 dgvStudents.DataSource = tblData
                 i += 1
             End If

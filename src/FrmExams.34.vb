@@ -62,16 +62,16 @@ Partial Public Class FrmExams
 
                 Dim omp1 = (From sq In dtAllSubjects Where sq!ExamsSubject = gas(counter) Select sq!ExamsSubjectOMP).ToList()
                 Dim tmimata1 = (From tt In mdCopyTablesToPublicVar.TimeTable_ Where tt!Subject = gas(counter) Select tt!TmSynd).Distinct.ToList()
-                Dim mathites1 = (From st In mdCopyTablesToPublicVar.Students_ Where tmimata1.Contains(st!TmSynd) Select st!StudentID).Union( _
-                                (From sc In mdCopyTablesToPublicVar.StudentChoices_ Where omp1.Contains(sc!ExamsSubjectOMP) Select sc!StudentID)).ToList()
+                Dim mathites1 = (From st In mdCopyTablesToPublicVar.Students_ Where tmimata1.Contains(st!Class) Select st!StudentID).Union( _
+                                (From sc In mdCopyTablesToPublicVar.StudentChoices_ Where tmimata1.Contains(sc!Choice) Select sc!StudentID)).ToList()
                 Dim am1 = (From st In mdCopyTablesToPublicVar.Students_ Where mathites1.Contains(st!StudentID) Select st!AM).Distinct.ToList()
 
                 For counte = counter + 1 To pinta
 
                     Dim omp2 = (From sq In dtAllSubjects Where sq!ExamsSubject = gas(counte) Select sq!ExamsSubjectOMP).ToList()
                     Dim tmimata2 = (From tt In mdCopyTablesToPublicVar.TimeTable_ Where tt!Subject = gas(counte) Select tt!TmSynd).Distinct.ToList()
-                    Dim mathites2 = (From st In mdCopyTablesToPublicVar.Students_ Where tmimata2.Contains(st!TmSynd) Select st!StudentID).Union( _
-                                    (From sc In mdCopyTablesToPublicVar.StudentChoices_ Where omp2.Contains(sc!ExamsSubjectOMP) Select sc!StudentID)).ToList()
+                    Dim mathites2 = (From st In mdCopyTablesToPublicVar.Students_ Where tmimata2.Contains(st!Class) Select st!StudentID).Union( _
+                                    (From sc In mdCopyTablesToPublicVar.StudentChoices_ Where tmimata2.Contains(sc!Choice) Select sc!StudentID)).ToList()
                     Dim ypo_stud = (From st In mdCopyTablesToPublicVar.Students_ Where mathites2.Contains(st!StudentID) AndAlso am1.Contains(st!AM) Select st!AM).Distinct.ToList()
 
                     ipt(counter, counte) = ypo_stud.Count
@@ -232,7 +232,8 @@ Partial Public Class FrmExams
         Cursor = Cursors.WaitCursor
         With FrmGeneralSettings
 
-            For Each xx As TabPage In .TabControl1.TabPages
+            ' A copy is walked, because the pages are removed inside the loop.
+            For Each xx As TabPage In .TabControl1.TabPages.Cast(Of TabPage).ToList()
                 If xx.Name = "TabPage14" = False Then .TabControl1.TabPages.Remove(xx)
             Next
 

@@ -85,7 +85,7 @@ Partial Public Class FrmExams
             ' time is chosen, the day must also have an exam at that time.
             Do While dCurrent <= dEnd
                 Dim l As List(Of DataRow)
-                l = (From sql In DT Where sql.Field(Of Date)("ExamDate") = dCurrent Select sql).ToList
+                l = (From sql In DT Where CDate(sql.Item("ExamDate")) = dCurrent Select sql).ToList
                 ' Index 0 of the time list means all start times.
                 If cbPrintWhat_Time.SelectedIndex <> 0 Then
                     l = (From ee In l Where ee("StartTime").ToString.Contains(cbPrintWhat_Time.Text) Select ee).ToList

@@ -27,11 +27,11 @@ Partial Public Class FrmExams
         tmp_period = -10
         t6 = RunSqlAccessR(str3, tmp_period, 0)
 
-        ' Only students whose subject is timetabled on dte and whose ΩΡΑ equals tm are kept.
+        ' Only students whose subject is timetabled on dte at the time of day of tm are kept.
         Dim v2 = From es In t5
                 Join ett In t6
                 On es("ExamsSubject") Equals ett("ExamsSubject")
-                Where ett("ExamDate") = dte And CType(es("ΩΡΑ"), DateTime) = tm
+                Where ett("ExamDate") = dte And CType(ett("StartTime"), DateTime).ToString("HH:mm") = tm.ToString("HH:mm")
 
         ' R sorts rooms with a numeric name by their number and puts all others last. For example,
         ' Val("12") gives 12, while "Lab" gives 0, which becomes 10000.
@@ -42,7 +42,7 @@ Partial Public Class FrmExams
 
 
         Dim w = From c In t4.AsEnumerable
-                Where c("tblExams_ExtraRooms.Day") = dte
+                Where c("ExamDate") = dte
 
         ' Extra rooms keep their own ID and comment. cnt = 1 does not last, because the room's
         ' count is recomputed below.
@@ -75,13 +75,13 @@ Partial Public Class FrmExams
             ' This is never empty because Rm was taken from u, so FirstOrDefault below always
             ' returns an entry.
             Dim roomEntries = (From q3 In u
-                               Where q3.Αίθουσα = Rm.Αίθουσα
+                               Where q3.Αίθουσα = Rm.Αίθουσα AndAlso q3.tblExams_ExtraRoomsID = Rm.tblExams_ExtraRoomsID
                                Select q3).ToList
 
             Dim v3 = From es In t5
                     Join ett In t6
                     On es("ExamsSubject") Equals ett("ExamsSubject")
-                    Where ett("ExamDate") = dte And CType(es("ΩΡΑ"), DateTime) = tm
+                    Where ett("ExamDate") = dte And CType(ett("StartTime"), DateTime).ToString("HH:mm") = tm.ToString("HH:mm")
 
             ' Distinct on (AM, room, subject) counts a student listed twice for the same subject
             ' and room only once.
@@ -103,7 +103,7 @@ Partial Public Class FrmExams
                     Dim v23 = From es In t5
                           Join ett In t6
                           On es("ExamsSubject") Equals ett("ExamsSubject")
-                          Where ett("ExamDate") = dte And CType(es("ΩΡΑ"), DateTime) = tm
+                          Where ett("ExamDate") = dte And CType(ett("StartTime"), DateTime).ToString("HH:mm") = tm.ToString("HH:mm")
 
                     q12 = (From a In v23
                            Select AM = a.es("AM"), ExamRoom = a.es("ExamRoom"), ExamsSubject = a.es("ExamsSubject")).Distinct.ToList
@@ -111,7 +111,7 @@ Partial Public Class FrmExams
 
                 Dim students2 As New List(Of String)
                 Dim q20 = From q11 In q12
-                          Where q11.ExamsSubject = cc.Μάθημα
+                          Where q11.ExamsSubject = cc.Μάθημα AndAlso q11.ExamRoom = cc.Αίθουσα
                           Select AM = q11.AM.ToString
 
                 students2 = q20.ToList

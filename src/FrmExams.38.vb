@@ -204,7 +204,7 @@ Partial Public Class FrmExams
         Next
         ' Clearing first removes dates that are no longer in the timetable. With no rows, no dates
         ' are bolded.
-        MCDailyReport.BoldedDates = Nothing
+        MCDailyReport.BoldedDates = New DateTime() {}
         If Not IsNothing(ActualDCDates) Then MCDailyReport.BoldedDates = ActualDCDates
 
     End Sub
@@ -252,7 +252,7 @@ Partial Public Class FrmExams
         ' The query is distinct on start time and date together, so a time used on several
         ' selected days would repeat without this Distinct.
         Dim dynamicList = (From sql In dt
-                           Where gdu.Contains(CDate(sql.Field(Of Date)("ExamDate")).ToString("yyyy/MM/dd"))
+                           Where gdu.Contains(CDate(sql.Item("ExamDate")).ToString("yyyy/MM/dd"))
                            Select sql.Item("StartTime")).Distinct().ToList()
 
         cbPrintWhat_Time.Items.Clear()

@@ -1,7 +1,7 @@
 Partial Public Class FrmExams
     Inherits System.Windows.Forms.Form
 
-    Private Sub TabPage19_VisibleChanged(sender As Object, e As EventArgs) Handles TabPage19.VisibleChanged
+    Private Sub TabPage19_VisibleChanged(sender As Object, e As EventArgs) Handles TabPage19.VisibleChanged, TabPage20.VisibleChanged
         If TabPage19.Visible Then
             Me.Cursor = Cursors.WaitCursor
 

@@ -240,8 +240,10 @@ Partial Public Class FrmExams
 
         If Not IsNothing(ToDeleteListofSubjects) Then
             For Each subject As String In ToDeleteListofSubjects
-                For Each selectedrow As DataGridViewRow In dgvOfficialExamsSubjects.Rows
-                    If selectedrow.Cells("Μάθημα").Value = subject Then dgvOfficialExamsSubjects.Rows.Remove(selectedrow)
+                For Each selectedrow As DataGridViewRow In dgvOfficialExamsSubjects.Rows.Cast(Of DataGridViewRow).ToList()
+                    ' The row is deleted from the bound table, as removing a bound grid row does; Mono's
+                    ' grid removes only its own row.
+                    If selectedrow.Cells("Μάθημα").Value = subject Then CType(selectedrow.DataBoundItem, DataRowView).Delete()
                 Next
             Next
         End If

@@ -278,6 +278,8 @@ Partial Public Class FrmExams
             End If
         End If
 
+        ' Mono's grid shows no column added to its bound table, so the table is bound anew.
+        dgvExamTimeTable.DataSource = Nothing
         dgvExamTimeTable.DataSource = dtExamTimeTable
         dgvExamTimeTable.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         ' Header-click sorting is turned off so rows stay in the order they were filled.

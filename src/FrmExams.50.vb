@@ -171,24 +171,24 @@ Partial Public Class FrmExams
         Dim dtTimeTable As DataTable = RunSqlAccessR(sqlTimeTable, -10, 0)
 
         ' Like with wildcards on both sides is a substring match, so an empty name matches every
-        ' TmSynd.
+        ' teacher.
         Dim qte = (From tt2u In dtTT1
                    Join ett In dtTimeTable
                        On tt2u("Subject") Equals ett("ExamsSubject")
-                   Where tt2u("TmSynd") Like "*" & Teach1 & "*"
+                   Where tt2u("TeacherName") Like "*" & Teach1 & "*"
                    Select tt2u("TmSynd")).ToList
         '<TmSynd>
 
-        'when student does not have exam choices
+        'when student does not have exam choices (the exam choices columns are those of older databases)
         Dim qss = (From st In Students_
-                   Where (Not IsDBNull(st("ExamsSubjects")) AndAlso st("ExamsSubjects").ToString.Trim = "")
+                   Where Not Students_.Columns.Contains("ExamsSubjects") OrElse (Not IsDBNull(st("ExamsSubjects")) AndAlso st("ExamsSubjects").ToString.Trim = "")
                    Select st("AM")).ToList
 
         'when student does have exam choices
         Dim qsc = (From st In Students_
                    Join sc In StudentChoices_
                        On st("StudentID") Equals sc("StudentID")
-                   Where ((Not IsDBNull(st("ExamsSubjects")) AndAlso st("ExamsSubjects").ToString.Trim <> "") AndAlso st("ExamsSubjects").ToString.Trim = sc("Subject").ToString.Trim)
+                   Where Students_.Columns.Contains("ExamsSubjects") AndAlso ((Not IsDBNull(st("ExamsSubjects")) AndAlso st("ExamsSubjects").ToString.Trim <> "") AndAlso st("ExamsSubjects").ToString.Trim = sc("Subject").ToString.Trim)
                    Select st("AM")).ToList
 
 

@@ -115,6 +115,9 @@ Partial Public Class FrmExams
         While dgvTeacherAvailability.Columns.Count > 0
             dgvTeacherAvailability.Columns.RemoveAt(0)
         End While
+        ' Sized again at the end. Mono's grid sizes each added column over rows that do not yet
+        ' hold its cell, and fails while all-cells sizing is on.
+        dgvTeacherAvailability.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
 
         Dim sql As String = "SELECT DISTINCT TeacherName FROM " & TimeTable2Use & " ORDER BY TeacherName"
         Dim teacherNames As DataTable = RunSqlAccessR(sql, -10, 0)

@@ -97,10 +97,10 @@ Partial Public Class FrmExams
                                         If column.HeaderText <> "Ονοματεπώνυμο" Then
 
                                             ' Columns are matched to the day by the first three
-                                            ' letters of the header against the de-accented,
-                                            ' upper-cased day name. Example: "Δευτέρα" matches a
-                                            ' header starting "ΔΕΥ".
-                                            Dim day2Check = Strings.Left(column.HeaderText, 3).ToUpper
+                                            ' de-accented, upper-cased letters of the header and
+                                            ' of the day name. Example: "Τρίτη" matches a header
+                                            ' starting "Τρί".
+                                            Dim day2Check = frmSelectTeacher.RemoveDiacritics(Strings.Left(column.HeaderText, 3)).ToString.ToUpper
                                             Dim day2Compare = frmSelectTeacher.RemoveDiacritics(dayToFind).ToString.ToUpper
                                             day2Compare = Strings.Left(day2Compare, 3)
                                             If day2Check = day2Compare Then
@@ -164,7 +164,7 @@ Partial Public Class FrmExams
                                     If row.Cells("Ονοματεπώνυμο").Value = teacherName Then
                                         For Each column As DataGridViewColumn In dgvTeacherAvailability.Columns
                                             If column.HeaderText <> "Ονοματεπώνυμο" Then
-                                                Dim day2Check As String = Strings.Left(column.HeaderText, 3).ToUpper
+                                                Dim day2Check As String = frmSelectTeacher.RemoveDiacritics(Strings.Left(column.HeaderText, 3)).ToString.ToUpper
                                                 Dim day2Compare As String = frmSelectTeacher.RemoveDiacritics(dayToFind).ToString.ToUpper
                                                 day2Compare = Strings.Left(day2Compare, 3)
                                                 If day2Check = day2Compare Then

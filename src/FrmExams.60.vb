@@ -120,8 +120,8 @@ Partial Public Class FrmExams
             ' subject sharing those codes.
             Dim list_pmp_languages = (From sql In tblUsers_ Where languages.Any(Function(lang) sql("userEidikotita").ToString.Contains(lang)) Select sql("userPMP")).ToList
             Dim list_teachers_languages = (From sql In Teachers_ Where list_pmp_languages.Contains(sql("PMP")) Select sql("FullName")).ToList
-            Dim list_subjects_languages = (From sql In dt_TimeTable Where list_teachers_languages.Contains(sql("Teacher")) Select sql("Subject")).Distinct.ToList
-            Dim list_codes_languages = (From so In tblExams_SubjectOfficialName_ Where list_subjects_languages.Contains(so("Subject")) Select so("SubjectCode")).ToList
+            Dim list_subjects_languages = (From sql In dt_TimeTable Where list_teachers_languages.Contains(sql("TeacherName")) Select sql("Subject")).Distinct.ToList
+            Dim list_codes_languages = (From so In tblExams_SubjectOfficialName_ Where list_subjects_languages.Contains(so("ExamsSubject")) Select so("SubjectCode")).ToList
             Dim list_exams_languages = (From so In tblExams_SubjectOfficialName_ Where list_codes_languages.Contains(so("SubjectCode")) Select so("ExamsSubject")).Distinct.ToList
             Dim rooms_languages = (From sql In dt_tblExams_Students Where list_exams_languages.Contains(sql("ExamsSubject")) Select ExamRoom = sql("ExamRoom"), ExamsSubject = sql("ExamsSubject")).Distinct.ToList
             If rooms_languages.Count > 0 Then
@@ -156,7 +156,7 @@ Partial Public Class FrmExams
             End If
 
             Dim subjects_informatics As String() = {"Εφ.Πληροφορικής κατ (Β)", "Εφ.Πληροφορικής κατ (Γ)", "Εμπορ-Marketing κατ (Β)"}
-            Dim list_codes_informatics = (From so In tblExams_SubjectOfficialName_ Where subjects_informatics.Contains(so("Subject")) Select so("SubjectCode")).ToList
+            Dim list_codes_informatics = (From so In tblExams_SubjectOfficialName_ Where subjects_informatics.Contains(so("ExamsSubject")) Select so("SubjectCode")).ToList
             Dim list_exams_informatics = (From so In tblExams_SubjectOfficialName_ Where list_codes_informatics.Contains(so("SubjectCode")) Select so("ExamsSubject")).Distinct.ToList
             Dim rooms_informatics = (From sql In dt_tblExams_Students Where list_exams_informatics.Contains(sql("ExamsSubject")) Select ExamRoom = sql("ExamRoom"), ExamsSubject = sql("ExamsSubject")).Distinct.ToList
             If rooms_informatics.Count > 0 Then

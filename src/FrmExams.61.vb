@@ -38,13 +38,14 @@ Partial Public Class FrmExams
             Dim rowFilter As String = ""
 
             ' The term is OR-ed across every column, so a row is kept when any column contains it.
-            ' For example, with two columns and the term "ab", the filter reads "[ΑΜ] LIKE '%ab%'
-            ' OR [Επώνυμο] LIKE '%ab%'".
+            ' For example, with two columns and the term "ab", the filter reads "CONVERT([ΑΜ],
+            ' 'System.String') LIKE '%ab%' OR CONVERT([Επώνυμο], 'System.String') LIKE '%ab%'".
             For Each column As DataColumn In originalData.Columns
                 If rowFilter <> "" Then rowFilter &= " OR "
 
-                ' Wrap column names in square brackets
-                rowFilter &= $"[{column.ColumnName}] LIKE '%{CleanSerchTerm}%'"
+                ' Wrap column names in square brackets; a column that is not text (the AM) is
+                ' compared as text, since LIKE takes only text.
+                rowFilter &= $"CONVERT([{column.ColumnName}], 'System.String') LIKE '%{CleanSerchTerm}%'"
             Next
 
             ' Create a new DataView based on the original DataTable
@@ -426,7 +427,7 @@ Partial Public Class FrmExams
                         ftt = SubjectNameList(a101)
                         SubjectCode = SubjectCodeList(a101)
                         ' Only the first matching record for this student and subject is deleted.
-                        Dim ftu = dtAbscent.AsEnumerable().Where(Function(sql) sql("ΑΜ") = fts And sql("ExamsSubject") = ftt).Select(Function(sql) sql).ToList()
+                        Dim ftu = dtAbscent.AsEnumerable().Where(Function(sql) sql("AM") = fts And sql("ExamsSubject") = ftt).Select(Function(sql) sql).ToList()
                         If ftu.Count > 0 Then
                             fcc = ftu.FirstOrDefault()("tblExams_AbscentStudentsID")
                             DeleteSelectedAbscentStudent(fcc)
@@ -509,7 +510,7 @@ Partial Public Class FrmExams
             For a101 As Integer = 0 To SubjectNameList.Count - 1
                 stExamsSubject = SubjectNameList(a101)
                 stSCode = SubjectCodeList(a101)
-                Dim ftu = dtAbscentS.AsEnumerable().Where(Function(sql) sql("ΑΜ") = stAM And sql("ExamsSubject") = stExamsSubject).Select(Function(sql) sql).ToList()
+                Dim ftu = dtAbscentS.AsEnumerable().Where(Function(sql) sql("AM") = stAM And sql("ExamsSubject") = stExamsSubject).Select(Function(sql) sql).ToList()
                 If ftu.Count > 0 Then
                     For Each row As DataGridViewRow In dgvAbsenceStudentsPerDate.Rows
                         ' Check if the combination of ΑΜ and ExamsSubject matches

@@ -156,7 +156,7 @@ Partial Public Class FrmExams
 
                     PrintPageTitle_PrintPage(e, SelectedLessonSubject, DailyWanted, SelectedLessonStartTime, selectedEndTime, "ΑΠΟΥΣΙΕΣ ΜΑΘΗΤΩΝ", LeftMargin, TopMargin)
 
-                    Dim myAbsentStudent As List(Of DataRow) = (From sql In allAbsentStudents Where sql.Item("ID") = SelectedLessonSubject Select sql).ToList
+                    Dim myAbsentStudent As List(Of DataRow) = (From sql In allAbsentStudents Where sql.Item("ExamsSubject") = SelectedLessonSubject Select sql).ToList
 
                     ' Each page holds 20 rows.
                     Dim multiplyBy As Integer = 20
@@ -168,8 +168,8 @@ Partial Public Class FrmExams
                     Do While myAbsentStudent.Count / pagelimit > 1
                         pagelimit += multiplyBy
                     Loop
-                    Dim allstudents As Integer = (From sql In allStudent Where sql.Item("ID") = SelectedLessonSubject Select sql).Count
-                    Dim AbsentsInTable As Integer = (From sql In allAbsentStudents Where sql.Item("ID") = SelectedLessonSubject Select sql).Count()
+                    Dim allstudents As Integer = (From sql In allStudent Where sql.Item("ExamsSubject") = SelectedLessonSubject Select sql).Count
+                    Dim AbsentsInTable As Integer = (From sql In allAbsentStudents Where sql.Item("ExamsSubject") = SelectedLessonSubject Select sql).Count()
                     Dim Plithos As Integer = 0
                     ' An empty list still prints one row with no student, flagged as first.
                     ' Plithos = 1 then makes the padding start at row 1.

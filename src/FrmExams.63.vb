@@ -145,7 +145,7 @@ Partial Public Class FrmExams
                 PrintPageTitle_PrintPage(e, Subject, PrintDate, PrintStartTime, PrintEndTime, thisPageTitle, x, y)
 
                 Dim NewStudents = From sql In tblExams_AbscentStudents_
-                                     Where sql("Subject_Bathmos") = Subject
+                                     Where sql("ExamsSubject") = Subject
                                      Select sql
 
                 Dim NewsList = NewStudents.ToList
@@ -165,7 +165,7 @@ Partial Public Class FrmExams
                 Dim TheseStudentsCount = TheseStudents.Count
 
                 Dim WritingOnNote = From sql In tblExams_AbscentStudents_
-                                    Where sql("Subject_Bathmos") = Subject
+                                    Where sql("ExamsSubject") = Subject
                                     Select sql
                 Dim WritingOnNoteCount = WritingOnNote.Count
 

@@ -37,8 +37,8 @@ Partial Public Class FrmExams
             Dim ClassChoices As List(Of Object) = qChoices.ToList
             Dim ChoicesThisRow() As String = Split(RowForThisGroup.Item("Μάθημα"), " | ")
 
-            Dim qTeachers As List(Of Object) = (From tt In FilteredTeachers Where tt.Item("Μάθημα") Like RowForThisGroup.Item("Μάθημα") Select tt.Item("TeacherName")).Distinct.ToList
-            Dim qTmSynEKProel1 As List(Of Object) = (From tt In FilteredTeachers Where tt.Item("Μάθημα") = "Ευέλικτη Προαιρετική 1 Επιλογή" Select tt.Item("TmSynd")).Distinct.ToList
+            Dim qTeachers As List(Of Object) = (From tt In FilteredTeachers Where tt.Item("Subject") Like RowForThisGroup.Item("Μάθημα") Select tt.Item("TeacherName")).Distinct.ToList
+            Dim qTmSynEKProel1 As List(Of Object) = (From tt In FilteredTeachers Where tt.Item("Subject") = "Ευέλικτη Προαιρετική 1 Επιλογή" Select tt.Item("TmSynd")).Distinct.ToList
             ' This counts distinct StudentIDs with this AM whose choices include one starting with
             ' "ΙΝΑ: ". The count is 0 when there is none, and it becomes CountPerClass.
             Dim qImaNote As List(Of Object) = (From st In Students_

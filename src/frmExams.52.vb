@@ -56,7 +56,7 @@ ORDER BY TeacherName, ExamDate, StartTime"
         Dim projection = From es In tblstds
                          Join et In tbltime
             On es!ExamsSubject Equals et!ExamsSubject
-                         Where es!ExamDate >= dateStart1
+                         Where et!ExamDate >= dateStart1
         Dim projection2 = From a In projection
                           Group By ExamDate = a.et!ExamDate, StartTime = a.et!StartTime, ExamRoom = a.es!ExamRoom Into Group
                           From g In Group
@@ -168,14 +168,14 @@ ORDER BY TeacherName, ExamDate, StartTime"
                     Dim sub2pass As String = row2!ExamsSubject
                     Dim tblExams_SubjectOfficialName = (From so As DataRow
                                                         In tblExams_SubjectOfficialName_
-                                                        Where so!cname = sub2pass
+                                                        Where so!ExamsSubject = sub2pass
                                                         Select so!SubjectCode).ToList()
                     Dim tblExams_SubjectOfficialName_langsLst As List(Of Object)
                     If tblExams_SubjectOfficialName.Count > 0 Then
                         tblExams_SubjectOfficialName_langsLst = (From so As DataRow
                   In tblExams_SubjectOfficialName_ Where
         langs.Contains(so!SubjectCode) _
-                                                                 AndAlso so!cname = sub2pass
+                                                                 AndAlso so!ExamsSubject = sub2pass
                             Select so!ExamsSubject).Distinct.ToList
                         If tblExams_SubjectOfficialName_langsLst.Count = 1 Then sub2pass = tblExams_SubjectOfficialName_langsLst.Item(0)
                     End If

@@ -156,6 +156,7 @@ Partial Public Class FrmExams
         If full_null_row = True Then
             DtTimeTableRows.Rows.RemoveAt(DtTimeTableRows.Rows.Count - 1)
         End If
+        dgvExamTimeTable.DataSource = Nothing
         dgvExamTimeTable.DataSource = DtTimeTableRows
         LoadExamSubjects()
         CalculateTimeTableTotals()

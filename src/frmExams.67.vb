@@ -145,7 +145,8 @@ Partial Public Class FrmExams
                         Dim rowsSo = (From so In tblExams_SubjectOfficialName_
                                                             Where so.Field(Of String)("ExamsSubject") = ExamsSubject_added
                                                             Select so).Count > 0
-                        If rowsSo = 0 Then
+                        ' The B series name row copies the subject's own; with none there is nothing to copy.
+                        If rowsSo = 0 AndAlso sql_rows_Official.Count > 0 Then
                             strSql = "INSERT INTO tblExams_SubjectOfficialName (SchoolType, ExamsSubject, SubjectCode, SubjectOfficial, ExamType) VALUES (" & SchoolType & ",'" & Replace(ExamsSubject_added, "'", "''") & "','" & Replace(SubjectCode, "'", "''") & "','" & Replace(SubjectOfficial, "'", "''") & "'," & ExamType_ToInsert & ")"
                             Call RunSqlAccessR(strSql, -10, 0)
                         End If

@@ -523,7 +523,13 @@ CREATE TABLE [dbo].[Activities] (
     [IncludeInDDK] int NULL DEFAULT 0,
     [DDKGrade] int NULL DEFAULT 0,
     [ActivityLocked] int NULL DEFAULT 0,
-    [AbsenceSetByClassTeacher] int NULL DEFAULT 0
+    [AbsenceSetByClassTeacher] int NULL DEFAULT 0,
+    [ActSubject] nvarchar(255) NOT NULL DEFAULT '',
+    [ActWithClass] nvarchar(255) NOT NULL DEFAULT '',
+    [ActWithSynd] nvarchar(255) NOT NULL DEFAULT '',
+    [ActAMType] int NOT NULL DEFAULT 0,
+    [ActDate1] nvarchar(50) NOT NULL DEFAULT '',
+    [ActPeriod1] int NOT NULL DEFAULT 0
 )
 GO
 IF OBJECT_ID(N'dbo.Activities_ActAM') IS NULL
@@ -550,7 +556,7 @@ IF OBJECT_ID(N'dbo.Activities_ddk_Approve') IS NULL
 CREATE TABLE [dbo].[Activities_ddk_Approve] (
     [Activities_ddk_ApproveID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [ActivityID] int NULL,
-    [Approved] int NULL DEFAULT 0,
+    [Approved] bit NULL DEFAULT 0,
     [ApprovalTeacher] nvarchar(255) NULL,
     [ApprovalComments] nvarchar(max) NULL,
     [ApprovedDateDate] datetime NULL
@@ -633,7 +639,7 @@ CREATE TABLE [dbo].[tblExams_Subjects] (
     [tblExams_SubjectsID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [ExamsSubject] nvarchar(255) NULL,
     [ExamsSubjectOMP] nvarchar(255) NULL,
-    [Separate] bit NULL DEFAULT 0,
+    [Separate] int NULL DEFAULT 0,
     [StartTime] nvarchar(50) NULL,
     [EndTime] nvarchar(50) NULL
 )
@@ -841,7 +847,7 @@ CREATE TABLE [dbo].[tblRegistration_OtherInfo] (
     [OtherProblems] nvarchar(max) NULL,
     [StudentNativeLanguage] nvarchar(255) NULL,
     [CustomFieldCode] int NULL,
-    [CustomFieldAns] nvarchar(max) NULL,
+    [CustomFieldAns] bit NULL,
     [Psycho] nvarchar(255) NULL,
     [Help_SocialServices] nvarchar(255) NULL,
     [LeaveAfter6] nvarchar(255) NULL,
@@ -1041,16 +1047,16 @@ IF OBJECT_ID(N'dbo.tblCOVID_KrousmaEpafi') IS NULL
 CREATE TABLE [dbo].[tblCOVID_KrousmaEpafi] (
     [tblCOVID_KrousmaEpafiID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [StudentAM] int NULL,
-    [ZeroDate] datetime NULL,
-    [LearnDate] datetime NULL,
-    [Contacts_FirstReturnDate] datetime NULL,
-    [Contacts_SecondReturnDate] datetime NULL,
-    [Illness_FirstReturnDate] datetime NULL,
-    [Illness_ReturnDate] datetime NULL,
-    [Final_ReturnDate] datetime NULL,
+    [ZeroDate] date NULL,
+    [LearnDate] date NULL,
+    [Contacts_FirstReturnDate] date NULL,
+    [Contacts_SecondReturnDate] date NULL,
+    [Illness_FirstReturnDate] date NULL,
+    [Illness_ReturnDate] date NULL,
+    [Final_ReturnDate] date NULL,
     [Comments] nvarchar(max) NULL,
-    [Option_Test2Stay] int NULL DEFAULT 0,
-    [IsFully_Vaccinated] int NULL DEFAULT 0,
+    [Option_Test2Stay] bit NULL DEFAULT 0,
+    [IsFully_Vaccinated] bit NULL DEFAULT 0,
     [ownerTeacher] nvarchar(255) NULL,
     [ActivityID] int NULL,
     [ActivityDate] datetime NULL

@@ -978,7 +978,9 @@ Friend Class Translator
                 If r.IsCompound AndAlso rs = r.Sql Then rs = "SELECT * FROM (" & r.Sql & ")"
                 Dim sql = Member(l) & op & rs
                 If b.OrderByClause IsNot Nothing OrElse b.OffsetClause IsNot Nothing Then
-                    sql &= CompoundOrder(b, res)
+                    ' SQLite cannot match an ORDER BY term with COLLATE to the columns of a compound whose
+                    ' members group ("no such column"), so the compound is ordered as a subquery.
+                    sql = "SELECT * FROM (" & sql & ")" & CompoundOrder(b, res)
                 End If
                 res.Sql = sql
                 res.IsCompound = True

@@ -610,7 +610,7 @@ Friend Module TValues
             Case "bigint" : Return ToLong(v, t)
             Case "smallint" : Return CShort(ToLong(v, t))
             Case "tinyint" : Return CByte(ToLong(v, t))
-            Case "bit" : Return ToLong(v, t) <> 0
+            Case "bit" : Return If(TypeOf v Is Long, CLng(v), CLng(ConvertValue(v, TType.Unknown, t, Nothing, "mdy"))) <> 0
             Case "float" : Return ToDouble(v, t)
             Case "real" : Return CSng(ToDouble(v, t))
             Case "decimal", "numeric", "money", "smallmoney"

@@ -1,0 +1,161 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>TabPage8 Εκτυπώσεις: official subject names (tab 24) and the printed programmes and lists (tabs 9, 11, 10, 14), read back from the PDF that cups-pdf writes.</summary>
+Public Class ExamPrintTests
+    Inherits ExamFixture
+    Implements IDisposable
+
+    ''' <summary>Leaves the catalog and the settings as the exam test found them.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Restore()
+    End Sub
+
+
+    Private Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text = text Then Return n
+            Dim c = FindNode(n.Nodes, text)
+            If c IsNot Nothing Then Return c
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Tab 9: a ticked student's exam programme is printed with the student's subjects and dates.</summary>
+    <Fact>
+    Public Sub PrintsStudentProgramme()
+        Seed()
+        SeedSeating()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage9)
+            f.dtpPrintStudentProgramFrom.Value = New Date(2026, 5, 1)
+            Dim node = FindNode(f.tvStudents.Nodes, "8101 Αντωνίου Άρης")
+            Assert.NotNull(node)
+            node.Checked = True
+            Pump()
+            Assert.Equal("Έχετε επιλέξει 1 μαθητές/τριες.", f.lblStudentsSelected.Text)
+            Printed(Sub() f.cmdPrintStudentProgram.PerformClick(), School)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Tab 24: the default official names and codes come from the built-in maps and are saved; a deleted row is deleted.</summary>
+    <Fact>
+    Public Sub SavesOfficialSubjectNames()
+        Seed()
+        SeedSeating()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage24)
+            Assert.Equal({Maths, Greek}, f.dgvOfficialExamsSubjects.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("Μάθημα").Value)))
+            f.btnLoadDefaults.PerformClick()
+            f.btnSaveOfficialSubjects.PerformClick()
+            Dim rows = Sql("SELECT ExamsSubject, SchoolType, SubjectCode, SubjectOfficial, ExamType FROM tblExams_SubjectOfficialName ORDER BY ExamsSubject").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) CStr(v)))).ToList()
+            Assert.Equal({Maths & "|3|Γ037|ΜΑΘΗΜΑΤΙΚΑ ΚΑΤΕΥΘΥΝΣΗΣ|8", Greek & "|-1|||-1"}, rows)
+            Dim mathsRow = f.dgvOfficialExamsSubjects.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Μάθημα").Value) = Maths)
+            f.dgvOfficialExamsSubjects.CurrentCell = mathsRow.Cells("Μάθημα")
+            f.btnDeleteDgvOfficialExamsSubjectRow.PerformClick()
+            f.btnSaveOfficialSubjects.PerformClick()
+            Assert.Equal({Greek}, Sql("SELECT ExamsSubject FROM tblExams_SubjectOfficialName").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Tab 11: the ticked room and session lists print, plain, with supervisors, and with the teaching teachers; the two room catalogues print too.</summary>
+    <Fact>
+    Public Sub PrintsRoomListsAndCatalogues()
+        Seed()
+        SeedSeating()
+        Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-101'", Teachers(2))
+        Sql("UPDATE tblExams_Students SET facilities=2 WHERE AM=8103")
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category, diefkolynseis) VALUES (8103, N'ΚΟ', N'1, 2')")
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage11)
+            Dim root = f.tvRooms.Nodes(0)
+            root.Checked = True
+            Pump()
+            Assert.StartsWith("Έχετε επιλέξει 5", f.lblRoomsDatesSelected.Text)
+            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), School)
+            Printed(Sub() f.cmdPrintRoomDateSup.PerformClick(), School)
+            f.chkPrintWithTeaching.Checked = True
+            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), School)
+            f.rbDates.Checked = True
+            Pump()
+            f.tvRooms.Nodes(0).Checked = True
+            Pump()
+            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), School)
+            Printed(Sub() f.btnPrintDiefkolinseisRoomCatalog.PerformClick(), School)
+            Printed(Sub() f.btnPrintMikraDialeimmataRoomCatalog.PerformClick(), School)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Tab 10: the ticked teachers' supervision programme prints, from the tree by name and by specialty.</summary>
+    <Fact>
+    Public Sub PrintsTeacherProgramme()
+        Seed()
+        SeedSeating()
+        Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-101'", Teachers(2))
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage10)
+            f.dtpPrintTeacherProgramFrom.Value = New Date(2026, 5, 1)
+            Dim node = FindNode(f.tvTeachers.Nodes, Teachers(2))
+            Assert.NotNull(node)
+            node.Checked = True
+            Pump()
+            Printed(Sub() f.cmdPrintTeacherProgram.PerformClick(), School)
+            f.chkOnlyHaveData.Checked = True
+            f.rbTeachersSpe.Checked = True
+            Pump()
+            node = FindNode(f.tvTeachers.Nodes, Teachers(2))
+            Assert.NotNull(node)
+            node.Checked = True
+            Pump()
+            Printed(Sub() f.cmdPrintTeacherProgram.PerformClick(), School)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Tab 14: each of the eleven reports prints for the selected exam days.</summary>
+    <Fact>
+    Public Sub PrintsEveryReport()
+        Seed()
+        SeedSeating()
+        Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-101'", Teachers(2))
+        Sql("UPDATE tblExams_Students SET facilities=2 WHERE AM=8103")
+        Sql("INSERT INTO tblExams_AbscentStudents (AM, ExamsSubject, AbsenceReason, AbsenceComments) VALUES (8104, @p0, N'Ασθένεια', N'')", Greek)
+        Sql("INSERT INTO tblExams_SubjectOfficialName (ExamsSubject, SubjectOfficial, SubjectCode, SchoolType, ExamType) VALUES (@p0, N'ΝΕΑ ΕΛΛΗΝΙΚΑ', N'Γ001', 3, 8)", Greek)
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage14)
+            f.MCDailyReport.SelectionRange = New SelectionRange(New Date(2026, 6, 1), New Date(2026, 6, 2))
+            Pump()
+            Assert.Equal({"Όλες οι ώρες", "08:00"}, f.cbPrintWhat_Time.Items.Cast(Of Object).Select(Function(o) CStr(o)))
+            f.dgvExetazomena.CurrentCell = f.dgvExetazomena(0, 0)
+            For i = 0 To f.cbPrintWhat.Items.Count - 1
+                f.cbPrintWhat.SelectedIndex = i
+                Pump()
+                Dim report = CStr(f.cbPrintWhat.Items(i))
+                Try
+                    Printed(Sub() f.cmdPrintSelectedChoice.PerformClick(), School)
+                Catch ex As Exception
+                    Throw New Exception("Report " & i & " (" & report & "): " & ex.Message, ex)
+                End Try
+            Next
+        Finally
+            f.Close()
+        End Try
+    End Sub
+End Class
