@@ -129,6 +129,7 @@ Partial Public Class FrmAbsence
 
             LoadAll()
 
+            Dim LaterAbsencesDeleted As Boolean = False
             For Each vegetarianis As DataGridViewRow In sender.Rows
                 If vegetarianis.Index <> -1 Then
                     vegetarianis.Cells("Καθυστέρηση").Value = If(dSelectedAbsents.ContainsKey(vegetarianis.Cells("AM").Value), dSelectedAbsents(vegetarianis.Cells("AM").Value), "")
@@ -165,7 +166,8 @@ Partial Public Class FrmAbsence
                                         Absence_.Rows.Remove(itt)
                                     Next
                                 Next
-                                LoadAll()
+                                ' The grids are reloaded after the loop, which still reads this grid's rows.
+                                LaterAbsencesDeleted = True
                             End If
                         End If
                     End If
@@ -216,6 +218,7 @@ Partial Public Class FrmAbsence
                     End If
                 End If
             Next
+            If LaterAbsencesDeleted Then LoadAll()
             dialog.Dispose()
         End If
         Cursor = Cursors.Default

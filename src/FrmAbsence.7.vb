@@ -147,9 +147,9 @@ Partial Public Class FrmAbsence
         Me.Cursor = Cursors.WaitCursor
 
         Dim SelectedDte As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
-        ' ToArray takes a snapshot of the absence rows, so only the picked day's records are
-        ' copied into the typed table below.
-        Dim AbsRec = (From Absence In Absence_.AsEnumerable.ToArray Where Absence("AbDate") = SelectedDte Select AbsenceID = Absence("AbsenceID"), StudentID = Absence("StudentID"), AbDate = Absence("AbDate"), TmSynd = Absence("TmSynd"), Subject = Absence("Subject"), Period = Absence("Period"), Teacher = Absence("Teacher"), Delay = Absence("Delay"), ExcusePermit = Absence("ExcusePermit"), Uniform = Absence("Uniform"), Disturb = Absence("Disturb"), GoneToActivity = Absence("GoneToActivity")).ToList
+        ' ToArray takes a snapshot of the absence rows, so only the picked day's records of the
+        ' logged-in teacher are copied into the typed table below.
+        Dim AbsRec = (From Absence In Absence_.AsEnumerable.ToArray Where Absence("AbDate") = SelectedDte And Absence("Teacher") = TeacherName Select AbsenceID = Absence("AbsenceID"), StudentID = Absence("StudentID"), AbDate = Absence("AbDate"), TmSynd = Absence("TmSynd"), Subject = Absence("Subject"), Period = Absence("Period"), Teacher = Absence("Teacher"), Delay = Absence("Delay"), ExcusePermit = Absence("ExcusePermit"), Uniform = Absence("Uniform"), Disturb = Absence("Disturb"), GoneToActivity = Absence("GoneToActivity")).ToList
 
         Dim datatabel As New DataTable
         datatabel.Columns.Add("AbsenceID", Type.GetType("System.Int32"))

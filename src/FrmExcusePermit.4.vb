@@ -39,7 +39,7 @@ Partial Public Class FrmExcusePermit
         If IsNothing(arrStud_Sel) = False Then
             For Each ggk As String In arrStud_Sel
                 ' An AM missing from Students_ yields ID 0.
-                Dim ID_Dar As Integer = (From st In mdCopyTablesToPublicVar.Students_ Where st.Field(Of String)("AM") = ggk
+                Dim ID_Dar As Integer = (From st In mdCopyTablesToPublicVar.Students_ Where st("AM").ToString = ggk
                                                          Select st("StudentID")).FirstOrDefault
 
                 If IsNothing(arrID_Sel) = True Then

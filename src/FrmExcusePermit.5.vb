@@ -46,7 +46,7 @@ Partial Public Class FrmExcusePermit
 
             For Each per As Integer In tstTmSynd
                 Dim dtr = (From tblDeclareTest In tblDeclareTest_.AsEnumerable _
-                           Where tblDeclareTest("tstTmSynd") = per _
+                           Where tblDeclareTest("tstPeriod") = per _
                            Select tblDeclareTest("tstTmSynd")).ToList
                 Dim tstStudentID = (From Students In Students_.AsEnumerable _
                                     Where Students("Class") IsNot DBNull.Value _
@@ -59,12 +59,12 @@ Partial Public Class FrmExcusePermit
                                     On Student("Class") Equals tblDeclareTest("tstTmSynd") _
                                     Where Student("Class") IsNot DBNull.Value _
                                     And Student("Class") IsNot "" _
-                                    And ExcuseDay >= CDate(tblDeclareTest("DateFrom")).AddDays(-MyModule.Days_Plan_Before_Obj()) _
-                                    And ExcuseDay <= CDate(tblDeclareTest("DateTo")).AddDays(MyModule.Days_Plan_After_Obj()) _
+                                    And ExcuseDay >= CDate(tblDeclareTest("tstTestDate")).AddDays(-MyModule.Days_Plan_Before_Obj()) _
+                                    And ExcuseDay <= CDate(tblDeclareTest("tstTestDate")).AddDays(MyModule.Days_Plan_After_Obj()) _
                                     Select Student("Class")).Distinct.ToList
-                ' If the class has no declared test in the window from DateFrom minus the
-                ' days-before setting to DateTo plus the days-after setting, every student of the
-                ' class is used instead. For example, DateFrom on the 10th with 2 days before
+                ' If the class has no declared test in the window from the test date minus the
+                ' days-before setting to the test date plus the days-after setting, every student
+                ' of the class is used instead. For example, a test on the 10th with 2 days before
                 ' opens the window on the 8th.
                 If Not ClassDeclareTest.Contains(stClass) Then
                     tstStudentID = (From Students In Students_.AsEnumerable _
@@ -106,7 +106,7 @@ Partial Public Class FrmExcusePermit
                     End If
                 Next
                 Dim td = From Activity In Activities_.AsEnumerable _
-                    Where CDate(Activity("ActDate")) = CDate(ExcuseDay) _
+                    Where Split(Activity("ActDate").ToString, ";").Contains(ExcuseDay) _
                     Select Split(Activity("ActAM"), ",")
 
                 Dim found As Boolean = False

@@ -9,9 +9,9 @@ Partial Public Class FrmExcusePermit
     Public Sub GetDetails(ByVal AM As String, ByVal stClass As String, ByVal FirstName As String, ByVal LastName As String)
 
         ' ElementAtOrDefault returns Nothing when no student has this AM, and that becomes
-        ' StudentID 0. The test lookup then matches only rows whose StudentID is 0.
+        ' StudentID 0, which has no choices.
         Dim StudentID As Integer = (From st As DataRow In Students_ Where st("AM") = AM Select st("StudentID")).ElementAtOrDefault(0)
-        Dim StudentChoices As List(Of Object) = (From sc As DataRow In StudentChoices_ Where sc("AM") = AM Select sc("Choice")).ToList
+        Dim StudentChoices As List(Of Object) = (From sc As DataRow In StudentChoices_ Where sc("StudentID") = StudentID Select sc("Choice")).ToList
         Dim stPeriod() As Integer = Nothing
 
         ' These defaults apply only when the leave-time picker does not exist. The leave day then
@@ -51,8 +51,10 @@ Partial Public Class FrmExcusePermit
             End If
         Next
 
-        ' This query is deferred. Count and the For Each below each re-read tblDeclareTest_.
-        Dim TestRows = (From dt As DataRow In tblDeclareTest_ Where dt("StudentID") = StudentID
+        ' This query is deferred. Count and the For Each below each re-read tblDeclareTest_. A
+        ' test is the student's when it is set for the student's class or one of the choices, on
+        ' the leave day, in one of the periods away.
+        Dim TestRows = (From dt As DataRow In tblDeclareTest_ Where (dt("tstTmSynd").ToString = stClass Or StudentChoices.Contains(dt("tstTmSynd"))) AndAlso Not IsDBNull(dt("tstTestDate")) AndAlso CDate(dt("tstTestDate")).ToString("yyyy/MM/dd") = dtLeaveDay AndAlso stPeriod IsNot Nothing AndAlso stPeriod.Contains(dt("tstPeriod"))
                         Select tstSubject = dt("tstSubject"), tstPeriod = dt("tstPeriod"), tstTeacher = dt("tstTeacher"))
         Dim sSQL As String
 
@@ -199,7 +201,7 @@ Partial Public Class FrmExcusePermit
                 rtbContactDetails_In_Out.AppendText(ControlChars.Tab)
 
                 rtbContactDetails_In_Out.AppendText("Κινητό Τηλέφωνο: ")
-                If dtEssentialContactInfo.Rows(0).Item("F_MobPhone") <> "" Then
+                If dtEssentialContactInfo.Rows(0).Item("F_MobPhone").ToString <> "" Then
                     rtbContactDetails_In_Out.AppendText(dtEssentialContactInfo.Rows(0).Item("F_MobPhone"))
                     ' DefaultTel 2 or 5 marks the father's mobile for SMS. Value 5 is shared with
                     ' the mother's check, so it marks both parents.
@@ -287,7 +289,7 @@ Partial Public Class FrmExcusePermit
                 rtbContactDetails_In_Out.AppendText(ControlChars.Tab)
 
                 rtbContactDetails_In_Out.AppendText("Κινητό Τηλέφωνο: ")
-                If dtEssentialContactInfo.Rows(0).Item("M_MobPhone") <> "" Then
+                If dtEssentialContactInfo.Rows(0).Item("M_MobPhone").ToString <> "" Then
                     rtbContactDetails_In_Out.AppendText(dtEssentialContactInfo.Rows(0).Item("M_MobPhone"))
                     ' DefaultTel 3 or 5 marks the mother's mobile for SMS.
                     If dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 3 Or dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 5 Then rtbContactDetails_In_Out.AppendText(" (SMS)")
@@ -354,7 +356,7 @@ Partial Public Class FrmExcusePermit
 
         ' Every OtherInfo row with a non-empty ContactPerson becomes one emergency contact. This
         ' query is also deferred and runs again for Count and for the loop.
-        Dim qSettings = From ot As DataRow In dtOtherInfo Where ot("ContactPerson") <> ""
+        Dim qSettings = From ot As DataRow In dtOtherInfo Where ot("ContactPerson").ToString <> ""
                                  Select ContactPerson = ot("ContactPerson"), ContactNumber = ot("ContactNumber"), ContactRelationship = ot("ContactRelationship")
 
         ' The emergency heading is written only when at least one contact exists. Without one, the

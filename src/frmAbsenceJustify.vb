@@ -558,7 +558,7 @@ Public Class frmAbsenceJustify
     ''' columns are set ReadOnly.
     ''' </summary>
     Private Sub DgvWeek_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgvWeek.EditingControlShowing
-        Dim cb As System.Windows.Forms.ComboBox = e.Control
+        Dim cb As System.Windows.Forms.ComboBox = TryCast(e.Control, System.Windows.Forms.ComboBox)
         If Not IsNothing(cb) Then
             RemoveHandler cb.SelectedIndexChanged, AddressOf Cb_selectedIndexChanged
             AddHandler cb.SelectedIndexChanged, AddressOf Cb_selectedIndexChanged

@@ -10,8 +10,8 @@ Partial Public Class FrmAbsence_Delay
 
             ' StudentChoices_ is copied on first use only.
             If IsNothing(StudentChoices_) Then CopyTableStudentChoices_()
-            Dim Classes As List(Of Object) = (From s In Students_.AsEnumerable Where s.Item("ID") = CSID Select s.Item("Class")).Distinct.ToList
-            Dim Xoreuomenomathima As List(Of Object) = (From sc In StudentChoices_.AsEnumerable Where sc.Item("Subject") = sID Select sc.Item("Choice")).Distinct.ToList
+            Dim Classes As List(Of Object) = (From s In Students_.AsEnumerable Where s.Item("StudentID") = CSID Select s.Item("Class")).Distinct.ToList
+            Dim Xoreuomenomathima As List(Of Object) = (From sc In TimeTable_.AsEnumerable Where sc.Item("Subject") = sID Select sc.Item("TmSynd")).Distinct.ToList
             ' The student's classes plus the groups tied to this subject. Absences are offered
             ' from any of them.
             Dim Classes_Xoreuomenomathima As List(Of Object) = Classes.Union(Xoreuomenomathima).ToList

@@ -230,7 +230,7 @@ Partial Public Class frmReport
                 Dim studentChoice = (From StudentChoices In mdCopyTablesToPublicVar.StudentChoices_.AsEnumerable
                                      Join Students In mdCopyTablesToPublicVar.Students_.AsEnumerable
                                      On StudentChoices("StudentID") Equals Students("StudentID")
-                                     Where (StudentChoices.Item("AM") = rowf.AM)
+                                     Where (Students.Item("AM") = rowf.AM)
                                      Select StudentChoices("Choice")).ToList
 
                 Dim allPeriods = (From StudentChoices In mdCopyTablesToPublicVar.StudentChoices_.AsEnumerable

@@ -41,15 +41,14 @@ Partial Public Class frmSelectAbsentStudents
                                   Select Absence("studentID")).ToList
             ' The join gives one row per matching choice, so Distinct collapses duplicates of the
             ' same student. The descending 2/1 key puts real students first and the AM_Kanenas row
-            ' last. Απών compares only the last AM_Length characters of AM with studentID; for
-            ' example, with AM_Length 4, AM 51234 is looked up as 1234.
+            ' last. Απών ticks the students whose StudentID has an absence in this period.
             Dim AllStudents = (From Students In Students_
                                Group Join StudentChoices In StudentChoices_
                                On Students("StudentID") Equals StudentChoices("StudentID") Into Group
                                From g In Group.DefaultIfEmpty(newReason)
                                Where g("Choice") = lnk_lblTmhmaSyndidaskalia.Text Or Students("Class") = lnk_lblTmhmaSyndidaskalia.Text Or Students("AM") = MyModule.AM_Kanenas
                                Order By IIf(Students("AM") = MyModule.AM_Kanenas, 1, 2) Descending, Students("LastName"), Students("FirstName")
-                               Select Απών = AbsentStudents.Contains(Strings.Right(Students("AM"), AM_Length)), ΑΜ = Students("AM"), Επίθετο = Students("LastName"), Όνομα = Students("FirstName"), Τμήμα = Students("Class")
+                               Select Απών = AbsentStudents.Contains(Students("StudentID")), ΑΜ = Students("AM"), Επίθετο = Students("LastName"), Όνομα = Students("FirstName"), Τμήμα = Students("Class")
                                Distinct).ToList
 
             tbl.Columns.Add("Απών", Type.GetType("System.Boolean"))

@@ -17,7 +17,7 @@ Partial Public Class frmSelectAbsentStudents
                            Where MyModule.Class_send.Contains(st.Item("Class"))
                            Select st.Item("StudentID")).Union(
                           From sc In StudentChoices_
-                          Where MyModule.Class_send.Contains(sc.Item("Class"))
+                          Where MyModule.Class_send.Contains(sc.Item("Choice"))
                           Select sc.Item("StudentID")).ToList
 
         'Create a List of Student's AM

@@ -35,8 +35,8 @@ Partial Public Class frmStudentAbsenceDetails
     End Sub
 
     Private Sub GrayAbsenceNotRegistered()
-        ' The label text must hold a whole number, or this conversion throws.
-        Dim AM As Integer = lblAM.Text
+        ' The student's ID (lblID), which the queries below compare with StudentID.
+        Dim AM As Integer = lblID.Text
 
         Dim CountPeriods As Integer
 
@@ -59,7 +59,7 @@ Partial Public Class frmStudentAbsenceDetails
             ' not stop it matching the grid row.
             Dim DateInGrid As String = CDate(r.Cells("Ημ/νία").Value).ToString("yyyy/MM/dd")
 
-            Dim Aa = From Absence In Absence_ Where CDate(Absence.Item("AbDate")).ToString("yyyy/MM/dd") = DateInGrid And Absence.Item("Student") = AM
+            Dim Aa = From Absence In Absence_ Where CDate(Absence.Item("AbDate")).ToString("yyyy/MM/dd") = DateInGrid And Absence.Item("StudentID") = AM
 
             Dim AbsenceGroups = From Absence In Aa Group By Absence.Item("AbDate").DayOfWeek, Teacher = Absence.Item("Teacher"), Period = Absence.Item("Period") Into Group, Count()
             Dim Absence2 = From a In AbsenceGroups, g In a.Group Select CountOfAbsenceID = a.Group.Count, Day = g.Item("AbDate"), Teacher = g.Item("Teacher"), Period = g.Item("Period")

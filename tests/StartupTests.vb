@@ -66,6 +66,8 @@ Public Class StartupTests
     ''' </summary>
     Private Shared Function LogIn(userName As String, password As String) As Melvirel.FrmLogin
         Melvirel.My.MyProject.Forms.frmMain = Nothing
+        ' The user list is shown on the school's own server (local).
+        Melvirel.My.MySettings.Default.local = True
         Melvirel.My.MyProject.Application.SplashScreen = New Melvirel.frmSplash
         Dim frm As New Melvirel.FrmLogin
         frm.Show()

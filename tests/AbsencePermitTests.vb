@@ -1,0 +1,183 @@
+Imports Xunit
+Imports Melvirel
+Imports Melvirel.mdCopyTablesToPublicVar
+
+Namespace Absences
+
+    ''' <summary>
+    ''' Excuse permits, a student's short leave from class, the teachers' visiting hours, and the rule
+    ''' that finds the running period.
+    ''' </summary>
+    Public Class AbsencePermitTests
+
+        ''' <summary>
+        ''' A teacher logs a student's short leave (the student picked in frmSelectStudent, a reason);
+        ''' the archive and the investigation of leaves count it.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentSmallLeave_LogsALeaveAndTheInvestigationCountsIt()
+            Const Teacher As String = "Αποχωρήσεις Πρώτος"
+            Login(Teacher)
+            Sql("DELETE FROM tblSmallLeave_Students WHERE LeaveID IN (SELECT tblSmallLeave_LeaveID FROM tblSmallLeave_Leave WHERE slTeacherName=@p0)", Teacher)
+            Sql("DELETE FROM tblSmallLeave_Leave WHERE slTeacherName=@p0", Teacher)
+            Sql("DELETE FROM tblSmallLeave_Students WHERE slAM=8301")
+            AddStudent(8301, "Γαβριήλ", "Γιάννα", "Τ99")
+            Sql("DELETE FROM tblExtraDuties WHERE dtClass=N'Τ99'")
+            Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (N'Υπεύθυνος Τ99', 3, N'Τ99', 1)")
+            LoadTables()
+
+            Using dlg As New WhenShown(Of frmStudentSmallLeave)(
+                Sub(d)
+                    Using pick As New WhenShown(Of frmSelectStudent)(
+                        Sub(s)
+                            s.txtOffenders.Text = "8301 Γαβριήλ Γιάννα"
+                            s.cmdOK.PerformClick()
+                        End Sub)
+                        d.btnSelectStudents.PerformClick()
+                    End Using
+                    Assert.Equal({"8301"}, Column(d.dgvStudents, "ΑΜ"))
+                    d.dgvleaveReason.CurrentCell = RowOf(d.dgvleaveReason, "Λόγος", "Τουαλέτα").Cells("Λόγος")
+                    d.btnSave.PerformClick()
+                    Assert.Equal(1, d.dgvLeaveArchive.Rows.Count)
+                    Assert.Equal("Τουαλέτα", CStr(d.dgvLeaveArchive.Rows(0).Cells("Λόγος Αποχώρησης").Value))
+                    Using inv As New WhenShown(Of frmStudentSmallLeave_Investigate)(
+                        Sub(i)
+                            Dim row = RowOf(i.dgvStudentWithLeaves, "ΑΜ", 8301)
+                            Assert.Equal(1, CInt(row.Cells("Πλήθος").Value))
+                            Assert.Equal("Τ99", row.Cells("Τμήμα").Value)
+                            i.Close()
+                        End Sub)
+                        Handle(d, "mnuMain_Investigate_Investigate_Click", d.mnuMain_Investigate_Investigate, EventArgs.Empty)
+                    End Using
+                    d.Close()
+                End Sub)
+                MainMenu("btnStudentSmallLeave_Click")
+            End Using
+            Dim leave = Sql("SELECT l.slReason, r.slReason AS ReasonText, s.slAM, s.slReturnDateTime, l.slLeaveDateTime FROM tblSmallLeave_Leave l JOIN tblSmallLeave_Students s ON s.LeaveID = l.tblSmallLeave_LeaveID JOIN tblSmallLeave_Reasons r ON r.tblSmallLeave_ReasonsID = l.slReason WHERE l.slTeacherName=@p0", Teacher).Rows.Cast(Of DataRow).Single()
+            Assert.Equal("Τουαλέτα", leave("ReasonText"))
+            Assert.Equal(8301, CInt(leave("slAM")))
+            Assert.Equal(5, CInt((CDate(leave("slReturnDateTime")) - CDate(leave("slLeaveDateTime"))).TotalMinutes))
+        End Sub
+
+        ''' <summary>The administrator ticks a teacher's visiting periods per day; they are saved and shown again.</summary>
+        <Fact>
+        Public Sub FrmTeacherVisitHours_SavesATeachersVisitingPeriods()
+            Const Teacher As String = "Επισκέψεις Πρώτος"
+            Login(Teacher)
+            Sql("DELETE FROM Teachers WHERE FullName=@p0", Teacher)
+            Sql("DELETE FROM Teachers_Visits WHERE vTeacherName=@p0", Teacher)
+            Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'EP1', @p0)", Teacher)
+            Sql("INSERT INTO Teachers_Visits (vTeacherName, vDayName, vPeriod) VALUES (@p0, N'Τρίτη', 5)", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of FrmTeacherVisitHours)(
+                Sub(d)
+                    d.dgvTeachers.CurrentCell = RowOf(d.dgvTeachers, "Καθηγητής", Teacher).Cells(0)
+                    Assert.True(CBool(d.dgvTuesday.Rows(0).Cells("per25").Value))
+                    Assert.False(CBool(d.dgvMonday.Rows(0).Cells("per13").Value))
+                    d.dgvMonday.Rows(0).Cells("per13").Value = True
+                    d.dgvTuesday.Rows(0).Cells("per25").Value = False
+                    d.cmdSave.PerformClick()
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Admin_TeachersVisits_Click")
+            End Using
+            Dim visits = Sql("SELECT vDayName, vPeriod FROM Teachers_Visits WHERE vTeacherName=@p0", Teacher).Rows.Cast(Of DataRow).Select(Function(r) r("vDayName") & " " & r("vPeriod")).ToArray()
+            Assert.Equal({"Δευτέρα 3"}, visits)
+        End Sub
+
+        ''' <summary>
+        ''' GetCurrentPeriod: the period whose hours hold the time, the next period during a break, and 0
+        ''' before the first and after the last period (Settings.per7).
+        ''' </summary>
+        <Fact>
+        Public Sub GetCurrentPeriod_FindsThePeriodOfATime()
+            Login("Ωρολόγιο Πρώτος")
+            Dim day = MyModule.GetDateTimeFromSQLServer().Date
+            Using WithSetting("days8", "")
+                Assert.Equal(1, MyModule.GetCurrentPeriod(day.AddHours(7).AddMinutes(45)))
+                Assert.Equal(2, MyModule.GetCurrentPeriod(day.AddHours(8).AddMinutes(20)))
+                ' 09:00-09:15 is the break after the second period: it counts as the third.
+                Assert.Equal(3, MyModule.GetCurrentPeriod(day.AddHours(9).AddMinutes(5)))
+                Assert.Equal(7, MyModule.GetCurrentPeriod(day.AddHours(13)))
+                Assert.Equal(0, MyModule.GetCurrentPeriod(day.AddHours(7)))
+                Assert.Equal(0, MyModule.GetCurrentPeriod(day.AddHours(14)))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A permit to leave school: the student is ticked in the class tree, given a reason and the
+        ''' hours, saved (tblExcusePermit), then found again through «Άνοιγμα» (frmExcusePermit_Open).
+        ''' </summary>
+        <Fact>
+        Public Sub FrmExcusePermit_IssuesAPermitAndOpensItAgain()
+            Const Teacher As String = "Άδειες Πρώτος"
+            Login(Teacher)
+            Dim id = AddStudent(8311, "Δελή", "Δέσποινα", "Τ9Α")
+            AddStudent(8312, "Ευθυμίου", "Έλλη", "Τ9Α")
+            Sql("DELETE FROM tblExcusePermit WHERE AM=N'8311'")
+            Sql("DELETE FROM tblRegistration_Students WHERE AM=8311")
+            Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, FatherName, FatherLastName, F_MobPhone, M_MobPhone, StMobNo, HomeAddress) VALUES (8311, N'Δελή', N'Δέσποινα', N'Δημήτρης', N'Δελής', N'99831101', N'', N'', N'Οδός Αθηνάς 1')")
+            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            ' A test of the class in a period of the leave and a two-day activity of a classmate: the
+            ' permit marks them, and must not stumble on them.
+            Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Τ9Α'")
+            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Α', N'Χημεία', @p0, 5, N'Χημικός')", today)
+            Sql("DELETE FROM Activities WHERE ActAM=N'8312'")
+            Sql("INSERT INTO Activities (ActDate, ActPeriod, ActAM) VALUES (@p0, N'1;2;3;4;5;6;7', N'8312')", today.ToString("yyyy/MM/dd") & ";" & today.AddDays(1).ToString("yyyy/MM/dd"))
+            LoadTables()
+            Try
+                Using dlg As New WhenShown(Of FrmExcusePermit)(
+                    Sub(d)
+                        Dim node = AllNodes(d.tvStudents.Nodes).First(Function(n) n.Text = "8311 Δελή Δέσποινα" AndAlso n.Parent.Text = "Τ9Α")
+                        node.Checked = True
+                        Assert.Equal({"8311"}, Column(d.dgvStudents, "AM"))
+                        Assert.Contains("Δημήτρης", d.rtbContactDetails.Text)
+                        Assert.Contains("99831101", d.rtbContactDetails.Text)
+                        d.txtReason.Text = "Ιατρικό ραντεβού"
+                        d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
+                        d.dtpReturnDateTime.Value = today.AddHours(12)
+                        d.tsbSave.PerformClick()
+                        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η Αποθήκευση ολοκληρώθηκε με επιτυχία."))
+
+                        ' A new permit empties the form; «Άνοιγμα» brings the saved one back.
+                        d.tsbNew.PerformClick()
+                        Assert.Equal(0, d.dgvStudents.Rows.Count)
+                        Using open As New WhenShown(Of frmExcusePermit_Open)(
+                            Sub(o)
+                                o.txtSearch.Text = "8311"
+                                Dim row = RowOf(o.dgvPermits, "AM", "8311")
+                                Assert.Equal("Ιατρικό ραντεβού", row.Cells("Λόγος").Value)
+                                o.dgvPermits.CurrentCell = row.Cells("AM")
+                                Handle(o, "dgvPermits_CellDoubleClick", o.dgvPermits, New DataGridViewCellEventArgs(0, row.Index))
+                            End Sub)
+                            d.tsbOpen.PerformClick()
+                        End Using
+                        Assert.Equal({"8311"}, Column(d.dgvStudents, "AM"))
+                        Assert.Equal("Ιατρικό ραντεβού", d.txtReason.Text)
+                        Assert.Equal(today.AddHours(12), d.dtpReturnDateTime.Value)
+                        d.Close()
+                    End Sub)
+                    MainMenu("CmdExcusePermit_Click")
+                End Using
+                Dim permit = Sql("SELECT StudentID, Reason, LeaveDateTime, ReturnDateTime, TeacherName, GroupID, tblExcusePermitID FROM tblExcusePermit WHERE AM=N'8311'").Rows.Cast(Of DataRow).Single()
+                Assert.Equal(id, CInt(permit("StudentID")))
+                Assert.Equal(today.AddHours(10), CDate(permit("LeaveDateTime")))
+                Assert.Equal(today.AddHours(12), CDate(permit("ReturnDateTime")))
+                Assert.Equal(Teacher, permit("TeacherName"))
+                Assert.Equal(permit("tblExcusePermitID"), permit("GroupID"))
+            Finally
+                Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Τ9Α'")
+                Sql("DELETE FROM Activities WHERE ActAM=N'8312'")
+            End Try
+        End Sub
+
+        Private Shared Iterator Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+            For Each n As TreeNode In nodes
+                Yield n
+                For Each c In AllNodes(n.Nodes)
+                    Yield c
+                Next
+            Next
+        End Function
+    End Class
+End Namespace
