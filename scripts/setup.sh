@@ -33,6 +33,7 @@ lpoptions -d PDF >/dev/null 2>&1 || true
 
 cd "$ROOT"
 dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -o .run/sqlserver -v q -nologo
+dotnet build stubs/WebSms/WebSms.vbproj -c Release -o .run/websms -v q -nologo
 dotnet build tests/Melvirel.Tests.vbproj -v q -nologo
 
 mkdir -p "$MELVIREL_SQL_DATA"

@@ -75,7 +75,7 @@ Partial Public Class FrmActivities
 
         ' Classes with a student whose StudentID is in Absent and whose tstWarned is True are
         ' dropped from the printed class list.
-        Dim SelTmSyndiasmoi = (From Students In Students_ Where Absent.Contains(Students.Item("StudentID")) And Students.Item("tstWarned") = True Select Students.Item("Class")).Distinct
+        Dim SelTmSyndiasmoi = (From Students In Students_ Where Absent.Contains(Students.Item("StudentID")) AndAlso Students.Item("tstWarned") = True Select Students.Item("Class")).Distinct
         For Each row In SelTmSyndiasmoi
             Select Case True
                 Case Syndiasmoi.Contains(row)

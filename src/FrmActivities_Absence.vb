@@ -70,11 +70,11 @@ Public Class FrmActivities_Absence
         Dim sortedResult =
                 (From r In dt
                  Order By
-                    IIf(r.Field(Of Long)("ΑΜ") Like AM_Kanenas, 1, 0),
+                    IIf(CLng(r("ΑΜ")) Like AM_Kanenas, 1, 0),
                     r.Field(Of String)("Τμήμα"),
                     r.Field(Of String)("Επίθετο"),
                     r.Field(Of String)("Όνομα"),
-                    r.Field(Of Long)("ΑΜ"))
+                    CLng(r("ΑΜ")))
         Return sortedResult.CopyToDataTable
     End Function
     Private Sub CmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click

@@ -644,7 +644,7 @@ Public Class FrmAddActivity
                         ElseIf Params(2) = "WeekDays" Then
                             Dim c As Int32 = 0
                             Dim dt As Date = dtStart
-                            While (EndTimes <> 0 And c <= EndTimes) Or (EndDate <> Nothing And dt <= EndDate)
+                            While (EndTimes <> 0 And c <= EndTimes - 1) Or (EndDate <> Nothing And dt <= EndDate)
                                 If dt.DayOfWeek <> DayOfWeek.Saturday And dt.DayOfWeek <> DayOfWeek.Sunday Then
                                     ReDim Preserve Dates(c)
                                     Dates(c) = dt
@@ -660,7 +660,7 @@ Public Class FrmAddActivity
 
                         Dim Params2 As String() = Split(Params(3), ",")
 
-                        While (EndTimes <> 0 And c <= EndTimes) Or (EndDate <> Nothing And dt <= EndDate)
+                        While (EndTimes <> 0 And c <= EndTimes - 1) Or (EndDate <> Nothing And dt <= EndDate)
                             If Params2.Contains(GetDayNameByDate(dt)) Then
                                 ReDim Preserve Dates(c)
                                 Dates(c) = dt
@@ -680,7 +680,7 @@ Public Class FrmAddActivity
                         If Params(2) = "Day" Then
                             Dim c As Int32 = 0
                             Dim dt As Date = dtStart
-                            While (EndTimes <> 0 And c <= EndTimes) Or (EndDate <> Nothing And dt <= EndDate)
+                            While (EndTimes <> 0 And c <= EndTimes - 1) Or (EndDate <> Nothing And dt <= EndDate)
                                 If dt.Day = Split(Params(3), ",")(0) Then
                                     ReDim Preserve Dates(c)
                                     Dates(c) = dt

@@ -220,7 +220,7 @@ Partial Public Class Frmoffense
 
                     'fill a list with all classes of students of the specific offence
                     Dim ClassString As List(Of Object) = (From Students In Students_
-                                                         Where StudentArr.Contains(Students.Item("ID"))
+                                                         Where StudentArr.Contains(Students.Item("StudentID"))
                                                          Select Students("Class")).Distinct.ToList
 
                     'check if teacher is duty teacher, step-5 filter 1

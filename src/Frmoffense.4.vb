@@ -3,7 +3,7 @@ Partial Public Class Frmoffense
 
     Public Sub LoaddgvStudentsData(AMs() As String)
         Dim ExtraDuty_TeacherNames As List(Of Object) = (From Students In Students_
-                                                                Where AMs.Contains(Students.Field(Of String)("AM"))
+                                                                Where AMs.Contains(CStr(Students("AM")))
                                                                 Select Students("Class")).Distinct.ToList
 
         Dim tblExtraDutiesData As String = "SELECT * FROM tblExtraDuties WHERE dtApproved=1;"
@@ -17,7 +17,7 @@ Partial Public Class Frmoffense
         Dim StudentDuties = From Students In Students_
                         Join Duty In listOfDuties
                         On Students("Class") Equals Duty.dtClass
-                        Where AMs.Contains(Students.Field(Of String)("AM"))
+                        Where AMs.Contains(CStr(Students("AM")))
                         Order By Students("Class"), Students("LastName"), Students("FirstName")
                         Select StudentID = Students("StudentID"), [Class] = Students("Class"), AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"), Duty.dtTeacherName, Duty.dtType
 

@@ -437,7 +437,7 @@ Module SendSMS
         ' Rows(0) assumes a tblSMS row named Cyta. Without one, this throws before anything is
         ' sent.
         Dim AuthToken As String = dt_SMSProviders.Rows(0)("smsUserName")
-        Dim smsSecretKey As String = Decrypt(dt_SMSProviders.Rows(0)("smsSecretKey"), "DECRYPTION_KEY_PLACEHOLDER")
+        Dim smsSecretKey As String = Decrypt(dt_SMSProviders.Rows(0)("smsSecretKey"), "ENCRYPTION_KEY_PLACEHOLDER")
         'cyta param for send sms
         Dim BatchNumberSMS As Integer = 499
         ' The batch count is whole batches of 499 plus one. 10 phones give 1 batch, and 1000
@@ -488,7 +488,7 @@ Module SendSMS
             ' same loop that writes them.
             Dim byteArray As Byte() = Encoding.UTF8.GetBytes(strXML)
             'prepare post web request.
-            Dim request As System.Net.WebRequest = System.Net.WebRequest.Create("https://www.cyta.com.cy/cytamobilevodafone/dev/websmsapi/sendsms.aspx")
+            Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(My.Settings.SmsCytaUrl)
             request.Method = "POST"
             request.ContentType = "application/xml; charset=utf-8"
             Using stream As System.IO.Stream = request.GetRequestStream()
@@ -669,7 +669,7 @@ Module SendSMS
         dt_SMSProviders = RunSqlAccessR(SQL, -10, 0)
 
         Dim Username As String = dt_SMSProviders.Rows(0)("smsUserName")
-        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
         Dim smsSender As String = dt_SMSProviders.Rows(0)("smsSender")
 
         Dim strRecipients As String = Nothing
@@ -697,7 +697,7 @@ Module SendSMS
 
         Dim byteArray As Byte() = Encoding.UTF8.GetBytes(strXML)
         'prepare post web request.
-        Dim request As System.Net.WebRequest = System.Net.WebRequest.Create("https://api.microsms.net/sendapixmlsms.asp")
+        Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(My.Settings.SmsMicroSmsUrl)
         request.Method = "POST"
         request.ContentType = "application/xml; charset=utf-8"
         Using stream As System.IO.Stream = request.GetRequestStream()
@@ -837,7 +837,7 @@ Module SendSMS
         dt_SMSProviders = RunSqlAccessR(SQL, -10, 0)
 
         Dim Username As String = dt_SMSProviders.Rows(0)("smsUserName")
-        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
         Dim smsSender As String = dt_SMSProviders.Rows(0)("smsSender")
 
         Dim BatchNumberSMS As Integer = 200
@@ -877,7 +877,7 @@ Module SendSMS
             Next
             Text = SecureText
             Text = frmSendSMSRemoveDiacritics(Text)
-            Dim myUri As New Uri("http://203.0.113.10:9501/api?action=sendmessage" _
+            Dim myUri As New Uri(My.Settings.SmsEasySmsUrl & "?action=sendmessage" _
                                  & "&username=" & Username _
                                  & "&password=" & Password _
                                  & "&recipient=" & strRecipients _
@@ -1003,7 +1003,7 @@ Module SendSMS
         dt_SMSProviders = RunSqlAccessR(SQL, -10, 0)
 
         Dim Username As String = dt_SMSProviders.Rows(0)("smsUserName")
-        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
         Dim smsSender As String = dt_SMSProviders.Rows(0)("smsSender")
 
         Dim BatchNumberSMS As Integer = 200
@@ -1118,7 +1118,7 @@ Module SendSMS
         dt_SMSProviders = RunSqlAccessR(SQL, -10, 0)
 
         Dim Username As String = dt_SMSProviders.Rows(0)("smsUserName")
-        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
         Dim smsSender As String = dt_SMSProviders.Rows(0)("smsSender")
 
         Dim strRecipients As String = Nothing
@@ -1143,7 +1143,7 @@ Module SendSMS
 
         Dim byteArray As Byte() = Encoding.UTF8.GetBytes(strXML)
         'prepare post web request.
-        Dim request As System.Net.WebRequest = System.Net.WebRequest.Create("http://sms.sendmesms.eu/sendapixmlsms.asp")
+        Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(My.Settings.SmsSendMeSmsUrl)
         request.Method = "POST"
         request.ContentType = "application/xml; charset=utf-8"
         Using stream As System.IO.Stream = request.GetRequestStream()
@@ -1366,7 +1366,7 @@ Module SendSMS
         dt_SMSProviders = RunSqlAccessR(SQL, -10, 0)
 
         Dim Username As String = dt_SMSProviders.Rows(0)("smsUserName")
-        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
         Dim smsSender As String = dt_SMSProviders.Rows(0)("smsSender")
 
         Dim BatchNumberSMS As Integer = 499
@@ -1412,7 +1412,7 @@ Module SendSMS
             ' <count> must equal the number of <m> entries written in the same loop.
             Dim byteArray As Byte() = Encoding.UTF8.GetBytes(strXML)
             'prepare post web request.
-            Dim request As System.Net.WebRequest = System.Net.WebRequest.Create("https://www.goldentelemedia.com/themmapps/services/sendsms.aspx")
+            Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(My.Settings.SmsGtDigitalUrl)
             request.Method = "POST"
             request.ContentType = "application/xml; charset=utf-8"
             Using stream As System.IO.Stream = request.GetRequestStream()
@@ -1596,7 +1596,7 @@ Module SendSMS
         dt_SMSProviders = RunSqlAccessR(SQL, -10, 0)
 
         Dim Username As String = dt_SMSProviders.Rows(0)("smsUserName")
-        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+        Dim Password As String = Decrypt(dt_SMSProviders.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
         Dim smsSender As String = dt_SMSProviders.Rows(0)("smsSender")
 
         Dim BatchNumberSMS As Integer = 499

@@ -81,7 +81,7 @@ Partial Public Class frmClubs_CreateNew
                 RunSqlAccessR(sqlSt, NewTB, 0)
 
                 ' When NewTB is 0, the row with ID 0 is deleted and the whole save runs again.
-                If NewTB = 0 Then
+                If NewTB = 0 And tblClubsID = -1 Then
                     sqlSt = "DELETE FROM tblClubs WHERE tblClubsID=" & NewTB
                     RunSqlAccessR(sqlSt, -10, 0)
                     cmdSave_Click(Nothing, Nothing)

@@ -55,7 +55,7 @@ Partial Public Class frmDeclareTest
             ' today's weekday, or on a day matching none of the next six, gets 7 and sorts last.
             ' Distinct drops repeated day/subject/period/room rows.
             Dim ResultTimeTable = (From TimeTable In TimeTable_
-                                    Where TimeTable("Class") = class_ AndAlso
+                                    Where TimeTable("TmSynd") = class_ AndAlso
                                     TimeTable("Subject") = subject_
                                     Order By IIf(TimeTable("Day") = GetDayNameByDate(GetDateTimeFromSQLServer.AddDays(1)), 1,
                                     IIf(TimeTable("Day") = GetDayNameByDate(GetDateTimeFromSQLServer.AddDays(2)), 2,

@@ -33,7 +33,7 @@ Partial Public Class frmDeclareTest
             Dim LErgasiaNumber As String = dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value
             ' Pupils are matched by the last AM_Length characters of AM, the same key compared
             ' with the test and activity pupils below.
-            Dim LStudentsOfErgasia As List(Of String) = (From Students In Students_ Group Join StudentChoices In StudentChoices_ On Students!StudentID Equals StudentChoices!StudentID Into Group From StudentChoices In Group.DefaultIfEmpty Where StudentChoices!ErgasiaName = LErgasiaNumber Order By Students!LastName, Students!FirstName Select Strings.Right(Students("AM"), AM_Length)).Distinct.ToList
+            Dim LStudentsOfErgasia As List(Of String) = (From Students In Students_ Group Join StudentChoices In StudentChoices_ On Students!StudentID Equals StudentChoices!StudentID Into Group From StudentChoices In Group.DefaultIfEmpty Where Students!Class = LErgasiaNumber OrElse (StudentChoices IsNot Nothing AndAlso StudentChoices!Choice = LErgasiaNumber) Order By Students!LastName, Students!FirstName Select Strings.Right(Students("AM"), AM_Length)).Distinct.ToList
             For Each DgvRow As DataGridViewRow In dgvAllOrAvailableDates.Rows
                 ' Dates are compared as "yyyy/MM/dd" strings, so only the day counts and the time
                 ' of day is ignored.
@@ -65,7 +65,7 @@ Partial Public Class frmDeclareTest
                         If LStudentsInClassesOfStudentInTest.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) = False Then
                             LStudentIDsInTest = (From Students In Students_ Where LStudentsInClassesOfStudentInTest.Contains(Students!Class) Select Students("StudentID")).ToList
                         End If
-                        Dim LStudentIDsInErgasiesInTest As List(Of Object) = (From StudentChoices In StudentChoices_ Where LStudents_For_Day_In_Declare_Test.Contains(StudentChoices!ErgasiaName) Select StudentChoices("StudentID")).ToList
+                        Dim LStudentIDsInErgasiesInTest As List(Of Object) = (From StudentChoices In StudentChoices_ Where LStudents_For_Day_In_Declare_Test.Contains(StudentChoices!Choice) Select StudentChoices("StudentID")).ToList
                         Dim thisClassContainsStudentsInTest As Boolean = (From Students In Students_ Where (LStudentIDsInTest.Contains(Students!StudentID) Or LStudentIDsInErgasiesInTest.Contains(Students!StudentID)) And LStudentsOfErgasia.Contains(Strings.Right(Students("AM"), AM_Length)) Select Students("AM")).Count > 0
                         If i = 1 Then
                             If thisClassContainsStudentsInTest = True Then
@@ -101,7 +101,7 @@ Partial Public Class frmDeclareTest
 
                 Next
 
-                Dim LActivitiesAMs = From Activity In Activities_ Where CDate(Activity!ActDate).ToString("yyyy/MM/dd") = LDateAsString Select Split(Activity("ActAM"), ",")
+                Dim LActivitiesAMs = From Activity In Activities_ Where Split(Activity!ActDate, ";").Contains(LDateAsString) Select Split(Activity("ActAM"), ",")
                 For Each LAMs As String() In LActivitiesAMs
                     ' Each comma-separated AM is converted to Integer, so a non-numeric entry
                     ' throws.

@@ -33,11 +33,11 @@ Partial Public Class frmDeclareTest
             ' matters because pass 2 never overwrites red.
             For intRepeat As Integer = 1 To 2
                 Dim AllTmSynd As List(Of Object)
-                AllTmSynd = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstdate") = strDeclDate And tblDeclareTest("tstTmSynd") = DeclClass And tblDeclareTest("tstPeriod") = DeclPeriod Select tblDeclareTest("tstTmSynd")).ToList
+                AllTmSynd = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstTestDate") = strDeclDate And tblDeclareTest("tstTmSynd") = DeclClass And tblDeclareTest("tstPeriod") = DeclPeriod Select tblDeclareTest("tstTmSynd")).ToList
                 If intRepeat = 1 Then
-                    AllTmSynd = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstdate") = strDeclDate And tblDeclareTest("tstTmSynd") = DeclClass And tblDeclareTest("tstPeriod") = DeclPeriod Select tblDeclareTest("tstTmSynd")).ToList
+                    AllTmSynd = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstTestDate") = strDeclDate And tblDeclareTest("tstTmSynd") = DeclClass And tblDeclareTest("tstPeriod") = DeclPeriod Select tblDeclareTest("tstTmSynd")).ToList
                 Else
-                    AllTmSynd = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstdate") = strDeclDate And tblDeclareTest("tstTmSynd") <> DeclClass And tblDeclareTest("tstPeriod") = DeclPeriod Select tblDeclareTest("tstTmSynd")).ToList
+                    AllTmSynd = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstTestDate") = strDeclDate And tblDeclareTest("tstTmSynd") <> DeclClass And tblDeclareTest("tstPeriod") = DeclPeriod Select tblDeclareTest("tstTmSynd")).ToList
                 End If
 
                 Dim StudentsID As List(Of Object) = (From Students In Students_
@@ -62,9 +62,9 @@ Partial Public Class frmDeclareTest
                                                                     Order By Students("LastName"), Students("FirstName")
                                                                     Select Strings.Right(Students("AM"), MyModule.AM_Length)).Distinct.ToList
 
-                Dim AMChosenDates As List(Of Object) = (From StudentChoices In StudentChoices_ Where StudentChoices("StudentID") = dgvAllOrAvailableDates.CurrentRow.Cells("StudentID").Value Select StudentChoices("StudentID")).ToList
+                Dim AMChosenDates As List(Of Object) = (From StudentChoices In StudentChoices_ Where StudentsID.Contains(StudentChoices("StudentID")) Select StudentChoices("StudentID")).ToList
                 Dim rowDate As EnumerableRowCollection(Of String) = From Students In Students_
-                                                                    Where Students("StudentID") = dgvAllOrAvailableDates.CurrentRow.Cells("StudentID").Value
+                                                                    Where StudentsID.Contains(Students("StudentID"))
                                                                     Select Strings.Right(Students("AM"), MyModule.AM_Length)
 
                 Dim dataTable_ As DataTable = New DataTable
@@ -111,10 +111,10 @@ Partial Public Class frmDeclareTest
                 dgvStudents_SelectionChanged(dgvStudents, Nothing)
             Next
 
-            ' Appending a comma to both sides matches an ActDetl equal to the date or starting
+            ' Appending a comma to both sides matches an ActDate equal to the date or starting
             ' with "date," but not a longer token sharing the prefix. ActAM is a comma-separated
             ' list of AMs.
-            Dim dgvRowChoices_ = From Activity In Activities_ Where (Activity("ActDetl") & ",").StartsWith(strDeclDate & ",") Select Split(Activity("ActAM"), ",")
+            Dim dgvRowChoices_ = From Activity In Activities_ Where (Activity("ActDate") & ",").StartsWith(strDeclDate & ",") Select Split(Activity("ActAM"), ",")
             Dim stoded As Boolean = False
             For Each dgvRowChoice In dgvRowChoices_
                 For Each strChoice In dgvRowChoice

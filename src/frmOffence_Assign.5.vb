@@ -287,9 +287,9 @@ Partial Public Class frmOffence_Assign
                         ' Split on spaces, index 2 is the date.
                         Dim CurrentDatecol As Date = dgvWeek(i, 0).OwningColumn.Name.Split(" ")(2)
                         For j As Integer = 0 To dgvWeek.RowCount - 1
-                            ' Grid row j holds lesson period j+1, which matches the Order field.
+                            ' Grid row j holds lesson period j+1, which matches the Period field.
                             Dim OraN As Integer = j + 1
-                            Dim query = From sql In dtad Where sql("AbDate") = CurrentDatecol And sql("Order") = OraN Select sql
+                            Dim query = From sql In dtad Where sql("AbDate") = CurrentDatecol And sql("Period") = OraN Select sql
                             Dim dr As IEnumerable(Of DataRow) = query
 
                             If dr.Count > 0 Then

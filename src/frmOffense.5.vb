@@ -34,7 +34,7 @@ Partial Public Class Frmoffense
                     Dim classes = (From Students In Students_ Where studentIds.Contains(Students.Item("StudentID")) Select Students.Item("Class")).Distinct().ToList()
                     strSQL = "SELECT * FROM tblExtraDuties WHERE dtApproved=1;"
                     tblExtraDuties_ = RunSqlAccessR(strSQL)
-                    Dim im = From ExtraDuty In tblExtraDuties_ Where classes.Contains(ExtraDuty.Field(Of String)("dtTeacherName")) Select dtClass = ExtraDuty.Item("dtClass"), dtTeacherName = ExtraDuty.Item("dtTeacherName"), dtType = ExtraDuty.Item("dtType")
+                    Dim im = From ExtraDuty In tblExtraDuties_ Where classes.Contains(ExtraDuty.Field(Of String)("dtClass")) Select dtClass = ExtraDuty.Item("dtClass"), dtTeacherName = ExtraDuty.Item("dtTeacherName"), dtType = ExtraDuty.Item("dtType")
                     Dim UniqueDuty = (From Students In Students_ Join Duty In im On Students.Item("Class") Equals Duty.dtClass Where studentIds.Contains(Students.Item("StudentID")) Order By Students.Item("Class"), Students.Item("LastName"), Students.Item("FirstName") Select Duty.dtTeacherName, Duty.dtType).Distinct
 
                     'Check Settings for teacher verification if needed

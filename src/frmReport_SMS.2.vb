@@ -167,7 +167,7 @@ Partial Public Class frmReport_SMS
                 '----------------------------------------------------------------------------
                 Dim PrClassPeriods = (From ab In Absence_
                                       Where Not IsNothing(PrPeriods) AndAlso PrPeriods.Contains(CInt(ab("Period"))) AndAlso
-                                      If(AbDate <> "", CDate(ab("Date")) = CDate(AbDate), True)
+                                      If(AbDate <> "", CDate(ab("AbDate")) = CDate(AbDate), True)
                                       Order By ab("Period"), ab("TmSynd")
                                       Select Period = ab("Period"), TmSynd = ab("TmSynd") Distinct).ToList
 
@@ -185,7 +185,7 @@ Partial Public Class frmReport_SMS
 
                 Dim PrAbsents = (From ab In Absence_
                                  Where Not IsNothing(PrPeriods) AndAlso PrPeriods.Contains(CInt(ab("Period"))) AndAlso
-                                 If(AbDate <> "", CDate(ab("Date")) = CDate(AbDate), True)
+                                 If(AbDate <> "", CDate(ab("AbDate")) = CDate(AbDate), True)
                                  Order By ab("Period"), ab("TmSynd")
                                  Select Period = ab("Period"), StudentID = ab("StudentID"), TmSynd = ab("TmSynd") Distinct).ToList
 
@@ -228,7 +228,7 @@ Partial Public Class frmReport_SMS
 
                 Dim PrPeriodClasses = (From ab In Absence_
                                        Where PrPeriods.Contains(CInt(ab("Period"))) AndAlso
-                                       If(AbDate <> "", CDate(ab("Date")) = CDate(AbDate), True)
+                                       If(AbDate <> "", CDate(ab("AbDate")) = CDate(AbDate), True)
                                        Order By ab("Period"), ab("TmSynd")
                                        Select Period = ab("Period"), TmSynd = ab("TmSynd") Distinct).ToList
 
@@ -242,7 +242,7 @@ Partial Public Class frmReport_SMS
 
                 Dim PrPeriodAbsents = (From ab In Absence_
                                        Where PrPeriods.Contains(CInt(ab("Period"))) AndAlso
-                                       If(AbDate <> "", CDate(ab("Date")) = CDate(AbDate), True)
+                                       If(AbDate <> "", CDate(ab("AbDate")) = CDate(AbDate), True)
                                        Order By ab("Period"), ab("TmSynd")
                                        Select Period = ab("Period"), StudentID = ab("StudentID"), TmSynd = ab("TmSynd") Distinct).ToList
 

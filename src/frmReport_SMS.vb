@@ -38,7 +38,7 @@ Partial Public Class frmReport_SMS
             GetAbOrPrPeriods(txtAbForPeriod.Text, Prperiod_arr, error_perArr)
             ' A non-Nothing error array means the period text did not parse. The error label is
             ' shown and nothing is queried.
-            If Not IsNothing(error_perArr) Then
+            If Not IsNothing(error_perArr) OrElse IsNothing(Prperiod_arr) Then
                 lblErrorAb.Visible = True
                 Return
             Else

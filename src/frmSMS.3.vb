@@ -114,7 +114,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
@@ -158,7 +158,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             'Query https://panel.adex.ws/api?action=getcredit&
             Dim account As String = ""
@@ -202,7 +202,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
@@ -278,7 +278,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
@@ -322,7 +322,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
@@ -366,7 +366,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
@@ -407,7 +407,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim Username As String = xuser
             Dim Password As String = xpass
@@ -436,7 +436,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
@@ -480,7 +480,7 @@ Partial Public Class frmSMS
         somethingWentWrongMessage = "Δεν μπορεί να ανακτηθεί"
         If dt.Rows.Count > 0 Then
             Dim xuser As String = dt.Rows(0).Item("smsUserName")
-            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "YOUR_ENCRYPTION_KEY")
+            Dim xpass As String = Decrypt(dt.Rows(0).Item("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 

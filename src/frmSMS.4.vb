@@ -21,7 +21,7 @@ Partial Public Class frmSMS
         'ΔΙΑΒΑΖΩ ΤΟ ΠΡΩΤΟ ΡΕΚΟΡ ΤΟΥ ΠΙΝΑΚΑ ΚΑΙ ΕΞΑΓΩ ΤΑ ΣΤΟΙΧΕΙΑ ΣΥΝΔΕΣΗΣ.
         If (DT.Rows.Count > 0) Then
             Dim strUserName As String = CStr(DT.Rows(0).Item("smsUserName"))
-            Dim strPassword As String = Decrypt(CStr(DT.Rows(0).Item("smsPassword")), "DECRYPTION_KEY_PLACEHOLDER")
+            Dim strPassword As String = Decrypt(CStr(DT.Rows(0).Item("smsPassword")), "ENCRYPTION_KEY_PLACEHOLDER")
 
             ' Στέλνω τα στοιχεία στο site σε δυαδική μορφή.
             Dim Encoding = System.Text.Encoding.UTF8

@@ -171,7 +171,7 @@ Partial Public Class frmSMS
                     lblCharsLeft.Text = 612 - (txtSMS.TextLength + substringCharactersCounter - (txtSMSSubStrings.Length - 1))
                 ElseIf cbSMSPROVIDER.Text = SMS_Providers(4) Then
                     ' WebSMS
-                    lblCharsLeft.Text = 612 - (txtSMS.TextLength + substringCharactersCounter - (txtSMSSubStrings.Length - 1))
+                    lblCharsLeft.Text = 459 - (txtSMS.TextLength + substringCharactersCounter - (txtSMSSubStrings.Length - 1))
                 ElseIf cbSMSPROVIDER.Text = SMS_Providers(5) Then
                     ' sendmesms
                     lblCharsLeft.Text = 436 - (txtSMS.TextLength + substringCharactersCounter - (txtSMSSubStrings.Length - 1))

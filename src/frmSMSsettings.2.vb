@@ -31,7 +31,7 @@ Partial Public Class frmSMSsettings
                     txtCytaUserName.Text = db.Rows(0)("smsUserName")
                     txtCytaUserName.Enabled = False
                     ' The secret key is stored encrypted and is decrypted only for display.
-                    txtCytaSecretKey.Text = Decrypt(db.Rows(0)("smsSecretKey"), "DECRYPTION_KEY_PLACEHOLDER")
+                    txtCytaSecretKey.Text = Decrypt(db.Rows(0)("smsSecretKey"), "ENCRYPTION_KEY_PLACEHOLDER")
                     txtCytaSecretKey.Enabled = False
                     chkCytaSetAsDefault.Checked = db.Rows(0)("smsProviderDefault")
                     chkCytaSetAsDefault.Enabled = False
@@ -41,7 +41,7 @@ Partial Public Class frmSMSsettings
                     ' edit and delete, and this handler writes it only when a row exists.
                     lblCytaProviderID.Text = db.Rows(0)("smsProviderID")
                     txtCytaSitePassword.Enabled = False
-                    txtCytaSitePassword.Text = Decrypt(db.Rows(0)("sitePassword"), "DECRYPTION_KEY_PLACEHOLDER")
+                    txtCytaSitePassword.Text = Decrypt(db.Rows(0)("sitePassword"), "ENCRYPTION_KEY_PLACEHOLDER")
                     txtCytaSiteUserName.Enabled = False
                     txtCytaSiteUserName.Text = db.Rows(0)("siteUserName")
                     ' This disables the whole gbCytaSettings box, including any controls placed
@@ -73,7 +73,7 @@ Partial Public Class frmSMSsettings
                     txtMicroSatUserName.Enabled = False
                     ' Only smsPassword is decrypted. The user name and sender are stored as plain
                     ' text.
-                    txtMicroSatPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+                    txtMicroSatPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
                     txtMicroSatPassword.Enabled = False
                     chkMicrosatSetAsDefault.Checked = db.Rows(0)("smsProviderDefault")
                     chkMicrosatSetAsDefault.Enabled = False
@@ -108,7 +108,7 @@ Partial Public Class frmSMSsettings
                 If db.Rows.Count > 0 Then
                     txteasymsmcyEmail.Text = db.Rows(0)("smsUserName")
                     txteasymsmcyEmail.Enabled = False
-                    txteasymsmcyPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+                    txteasymsmcyPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
                     txteasymsmcyPassword.Enabled = False
                     chkeasysmscySetAsDefault.Checked = db.Rows(0)("smsProviderDefault")
                     chkeasysmscySetAsDefault.Enabled = False
@@ -137,7 +137,7 @@ Partial Public Class frmSMSsettings
                 If db.Rows.Count > 0 Then
                     txtgtdigitalEmail.Text = db.Rows(0)("smsUserName")
                     txtgtdigitalEmail.Enabled = False
-                    txtgtdigitalPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+                    txtgtdigitalPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
                     txtgtdigitalPassword.Enabled = False
                     chkgtdigitalSetAsDefault.Checked = db.Rows(0)("smsProviderDefault")
                     chkgtdigitalSetAsDefault.Enabled = False
@@ -166,7 +166,7 @@ Partial Public Class frmSMSsettings
                 If db.Rows.Count > 0 Then
                     txtWebSMSEmail.Text = db.Rows(0)("smsUserName")
                     txtWebSMSEmail.Enabled = False
-                    txtWebSMSPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+                    txtWebSMSPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
                     txtWebSMSPassword.Enabled = False
                     chkWebSMSSetAsDefault.Checked = db.Rows(0)("smsProviderDefault")
                     chkWebSMSSetAsDefault.Enabled = False
@@ -195,7 +195,7 @@ Partial Public Class frmSMSsettings
                 If db.Rows.Count > 0 Then
                     txtsendmesmsUserName.Text = db.Rows(0)("smsUserName")
                     txtsendmesmsUserName.Enabled = False
-                    txtsendmesmsPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "DECRYPTION_KEY_PLACEHOLDER")
+                    txtsendmesmsPassword.Text = Decrypt(db.Rows(0)("smsPassword"), "ENCRYPTION_KEY_PLACEHOLDER")
                     txtsendmesmsPassword.Enabled = False
                     chksendmesmsSetAsDefault.Checked = db.Rows(0)("smsProviderDefault")
                     chksendmesmsSetAsDefault.Enabled = False

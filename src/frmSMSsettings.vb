@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Partial Public Class frmSMSsettings
     Inherits System.Windows.Forms.Form
 
-    Private Sub frmSMSsettings_Load(sender As Object, e As EventArgs)
+    Private Sub frmSMSsettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' load settings
         Me.Cursor = Cursors.WaitCursor
         ' clear previous values

@@ -713,7 +713,7 @@ GO
 IF OBJECT_ID(N'dbo.tblRegistration_Students') IS NULL
 CREATE TABLE [dbo].[tblRegistration_Students] (
     [tblRegistration_StudentsID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [AM] int NULL,
+    [AM] nvarchar(50) NULL,
     [ID] nvarchar(255) NULL,
     [Sex] nvarchar(255) NULL,
     [LastName] nvarchar(255) NULL,

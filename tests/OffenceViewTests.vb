@@ -1,0 +1,153 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>The lists of offences (frmViewEditOffences) and of a pupil's punishments (FrmViewStudentPunishments).</summary>
+Public Class OffenceViewTests
+
+    Private Shared Function Ids(dgv As DataGridView) As List(Of Integer)
+        Return dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("OffenceID").Value)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub ViewEditOffences_ListsMyOffences_AndSearches()
+        OffenceFixture.Seed()
+        Dim draft = OffenceFixture.FileOffence("Ζωγραφιές στο θρανίο", temp:=True)
+        Dim sent = OffenceFixture.FileOffence("Φασαρία στο διάδρομο", temp:=False)
+
+        Dim f As New Global.Melvirel.frmViewEditOffences(-1)
+        f.Show()
+        FormDriver.Pump()
+        ' A teacher without duties sees only the first tab, with both of his reports.
+        Assert.Equal(1, f.TabOff.TabPages.Count)
+        Assert.Contains(draft, Ids(f.dgvMyOffences))
+        Assert.Contains(sent, Ids(f.dgvMyOffences))
+        Dim draftRow = f.dgvMyOffences.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("OffenceID").Value) = draft)
+        Assert.Equal(Color.White, draftRow.DefaultCellStyle.BackColor)
+
+        f.txtSearch.Text = "θρανίο"
+        FormDriver.Pump()
+        Assert.Equal({draft}, Ids(f.dgvMyOffences).ToArray())
+        f.txtSearch.Text = "Βασιλείου"
+        FormDriver.Pump()
+        Assert.Equal({draft, sent}.OrderBy(Function(i) i), Ids(f.dgvMyOffences).OrderBy(Function(i) i))
+        f.txtSearch.Text = ""
+        f.txtSearchAM.Text = "6101"
+        FormDriver.Pump()
+        Assert.Equal({draft, sent}.OrderBy(Function(i) i), Ids(f.dgvMyOffences).OrderBy(Function(i) i))
+        f.txtSearchAM.Text = "6109"
+        FormDriver.Pump()
+        Assert.Empty(Ids(f.dgvMyOffences))
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>The assistant head sees the submitted report of his class (not the draft), filters it by his name and opens it.</summary>
+    <Fact>
+    Public Sub ViewEditOffences_AssistantHeadSeesAndOpensHisClasssReport()
+        OffenceFixture.Seed()
+        Dim draft = OffenceFixture.FileOffence("Πρόχειρη καταγγελία", temp:=True)
+        Dim sent = OffenceFixture.FileOffence("Ύβρεις προς καθηγητή", temp:=False)
+        OffenceFixture.LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
+
+        Dim f As New Global.Melvirel.frmViewEditOffences(-1)
+        f.Show()
+        FormDriver.Pump()
+        Assert.Equal(2, f.TabOff.TabPages.Count)
+        Assert.Contains(sent, Ids(f.dgvOtherOffences))
+        Assert.DoesNotContain(draft, Ids(f.dgvOtherOffences))
+        Assert.Equal(OffenceFixture.BD, f.cbTeacherBD.Text)
+        Assert.Contains(OffenceFixture.ClassName, f.cbClassBD.Items.Cast(Of Object).Select(Function(o) CStr(o)))
+        f.cbClassBD.SelectedItem = OffenceFixture.ClassName
+        FormDriver.Pump()
+        Assert.Contains(sent, Ids(f.dgvOtherOffences))
+
+        f.TabOff.SelectedTab = f.MyClassOff
+        FormDriver.Pump()
+        Dim row = f.dgvOtherOffences.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("OffenceID").Value) = sent)
+        Assert.Equal(0, CInt(row.Cells("Διαβάστηκε").Value))
+        f.dgvOtherOffences.CurrentCell = row.Cells("Παράπτωμα")
+        Dim opened As String = Nothing
+        FormDriver.OnDialog(Of Global.Melvirel.Frmoffense)(
+            Sub(o)
+                opened = o.txtOffenceName.Text
+                o.Close()
+            End Sub)
+        FormDriver.Raise(f.dgvOtherOffences, "OnCellDoubleClick", New DataGridViewCellEventArgs(row.Cells("Παράπτωμα").ColumnIndex, row.Index))
+        FormDriver.Pump()
+        Assert.Equal("Ύβρεις προς καθηγητή", opened)
+        ' Opening it marked it as read by the assistant head; the reloaded list shows it.
+        row = f.dgvOtherOffences.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("OffenceID").Value) = sent)
+        Assert.Equal(1, CInt(row.Cells("Διαβάστηκε").Value))
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
+
+    <Fact>
+    Public Sub ViewEditOffences_PrintsTheSelectedOffences()
+        OffenceFixture.Seed()
+        Dim sent = OffenceFixture.FileOffence("Ζημιά στον προβολέα", temp:=False)
+        Dim f As New Global.Melvirel.frmViewEditOffences(-1)
+        f.Show()
+        FormDriver.Pump()
+        Dim row = f.dgvMyOffences.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("OffenceID").Value) = sent)
+        f.dgvMyOffences.ClearSelection()
+        row.Selected = True
+        Dim since = DateTime.Now
+        FormDriver.PrintDialogOK()
+        f.btnPrint.PerformClick()
+        FormDriver.Pump()
+        Assert.NotNull(FormDriver.WaitForPdf(since, "Περιγραφή του συμβάντος: Ζημιά στον προβολέα."))
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>The assistant head browses his class, finds the pupil's punishment, opens the report from it and prints the pupil's behaviour sheet.</summary>
+    <Fact>
+    Public Sub StudentPunishments_ListsThePupilsPunishments()
+        OffenceFixture.Seed()
+        Dim id = OffenceFixture.FileOffence("Σκασιαρχείο", temp:=False)
+        OffenceFixture.Punish(id, 1, 1)
+
+        Dim f As New Global.Melvirel.FrmViewStudentPunishments(0, False)
+        f.Show()
+        FormDriver.Pump()
+        Dim cls = f.dgvClasses.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Τμήμα").Value) = OffenceFixture.ClassName)
+        Assert.Equal(Color.Red, cls.Cells(0).Style.BackColor)
+        f.dgvClasses.CurrentCell = cls.Cells(0)
+        FormDriver.Pump()
+        Assert.Equal(2, f.dgvStudents.Rows.Count)
+        Dim pupil = f.dgvStudents.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("AM").Value) = 6102)
+        f.dgvStudents.CurrentCell = pupil.Cells("AM")
+        FormDriver.Pump()
+        Assert.Equal("6102 Βασιλείου Άννα", f.lblStudentsName.Text)
+        Dim pun = Assert.Single(f.dgvPunishments.Rows.Cast(Of DataGridViewRow))
+        Assert.Equal("Σκασιαρχείο", pun.Cells("Παράπτωμα").Value)
+        Assert.Equal("2 μέρες αποβολή", pun.Cells("Ποινή").Value)
+        Assert.Equal(OffenceFixture.BD, pun.Cells("Καθηγητής που επέβαλε ποινή").Value)
+
+        Dim opened As String = Nothing
+        FormDriver.OnDialog(Of Global.Melvirel.Frmoffense)(
+            Sub(o)
+                opened = o.txtOffenceName.Text
+                o.Close()
+            End Sub)
+        f.dgvPunishments.CurrentCell = pun.Cells("Παράπτωμα")
+        FormDriver.Raise(f.dgvPunishments, "OnCellDoubleClick", New DataGridViewCellEventArgs(pun.Cells("Παράπτωμα").ColumnIndex, pun.Index))
+        FormDriver.Pump()
+        Assert.Equal("Σκασιαρχείο", opened)
+
+        Dim since = DateTime.Now
+        FormDriver.PrintDialogOK()
+        f.cmdPrintDSM.PerformClick()
+        FormDriver.Pump()
+        ' Mono's printing keeps only the school's name of this sheet (see SubmittedOffence_IsPrinted).
+        Assert.NotNull(FormDriver.WaitForPdf(since, "Σχολείο"))
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
+End Class

@@ -1,0 +1,475 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' One WebSMS stand-in (stubs/WebSms, built by scripts/setup.sh into .run/websms) on a free port
+''' of 127.0.0.1 for one test, with its own account, credits and log file. The program's setting
+''' Melvirel_cy_com_websms_www_WebsmsService points at it while it runs.
+''' </summary>
+Public NotInheritable Class WebSmsStandIn
+    Implements IDisposable
+    Public Const User As String = "lykeio-test"
+    Public Const Password As String = "Sms-Pass1"
+    Public ReadOnly Port As Integer
+    Public ReadOnly LogPath As String
+    Private ReadOnly Proc As Process
+
+    Public Sub New(credits As Integer)
+        ' The repository holds the test binaries (tests/bin/…) or is the folder the tests run in.
+        Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While dir IsNot Nothing AndAlso Not File.Exists(Path.Combine(dir.FullName, "stubs", "WebSms", "WebSms.vbproj"))
+            dir = dir.Parent
+        End While
+        Dim root = If(dir Is Nothing, Environment.CurrentDirectory, dir.FullName)
+        Dim dll = Path.Combine(root, ".run", "websms", "WebSms.dll")
+        If Not File.Exists(dll) Then Throw New FileNotFoundException("The WebSMS stand-in is not built: run scripts/setup.sh (or scripts/test.sh).", dll)
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Port = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        LogPath = Path.Combine(Path.GetTempPath(), "websms-" & Guid.NewGuid().ToString("N") & ".log")
+        Proc = Process.Start(New ProcessStartInfo("dotnet", $"""{dll}"" --port {Port} --user {User} --password {Password} --credits {credits} --log ""{LogPath}""") With {.UseShellExecute = False})
+        For i = 1 To 100
+            Try
+                Using c As New TcpClient("127.0.0.1", Port)
+                End Using
+                Exit For
+            Catch ex As SocketException
+                Thread.Sleep(100)
+            End Try
+        Next
+        Global.Melvirel.My.MySettings.Default("Melvirel_cy_com_websms_www_WebsmsService") = $"http://127.0.0.1:{Port}/webservices/soap.php"
+    End Sub
+
+    ''' <summary>The stand-in's log: one line per message, its fields split (time, batch, sender, recipient, segments, text).</summary>
+    Public Function Sent() As List(Of String())
+        If Not File.Exists(LogPath) Then Return New List(Of String())
+        Return File.ReadAllLines(LogPath).Select(Function(l) l.Split(ControlChars.Tab)).ToList()
+    End Function
+
+    ''' <summary>The account's credits, asked of the stand-in through the program's own proxy.</summary>
+    Public Function Credits() As Single
+        ' Late bound: the proxy's base class lives in System.Web.Services, which this project does not reference.
+        Dim ws As Object = GetType(Global.Melvirel.frmSMS).Assembly.CreateInstance("Melvirel.cy.com.websms.www.WebsmsService")
+        Dim session As String = Nothing, message As String = Nothing
+        ws.Authenticate(User, Password, session, message)
+        Return CSng(ws.getCredits(session))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Proc.HasExited Then Proc.Kill()
+        Proc.WaitForExit()
+        File.Delete(LogPath)
+    End Sub
+End Class
+
+''' <summary>
+''' The SMS jobs on the WebSMS stand-in: provider settings, frmSMS (send and credits), frmSentSMS,
+''' the unattended absence SMS of frmReport_SMS run by frmMain's BwAutoSMS, and a wrong password.
+''' </summary>
+Public Class SmsTests
+    Private Const AM As Integer = 7301
+    Private Const StudentNode As String = "7301 Σμυρνάκη Ελένη"
+    Private Const FatherPhone As String = "99730102"
+    Private Const TeacherPMP As String = "SMS7301"
+    Private Const TeacherFullName As String = "Μαυρίδης Σωτήρης"
+    Private Const PermanentPhone As String = "99730109"
+    Private Const Sender As String = "LYKEIOTEST"
+
+    ''' <summary>An administrator, a teacher and a student with a father's mobile, a contact tree, and the in-memory tables.</summary>
+    Private Shared Sub Seed()
+        Prepare()
+        Sql("DELETE FROM tblSMS")
+        Sql("DELETE FROM tblSMSGroups")
+        Sql("DELETE FROM tblUsers WHERE userPMP=@p0", TeacherPMP)
+        Sql("DELETE FROM Teachers WHERE PMP=@p0", TeacherPMP)
+        Sql("DELETE FROM Absence WHERE StudentID IN (SELECT StudentID FROM Students WHERE AM=@p0)", AM)
+        Sql("DELETE FROM Students WHERE AM=@p0", AM)
+        Sql("DELETE FROM tblRegistration_Students WHERE AM=@p0", AM)
+        Global.Melvirel.My.MySettings.Default.xGUID = "sms-test-admin"
+        Sql("INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved, TeMobile) VALUES (N'smsadmin', N'Σωτήρης', N'Μαυρίδης', @p0, N'ΦΥΣ', N'x', @p1, 0, 1, N'99730101')", TeacherPMP, "sms-test-admin")
+        Sql("INSERT INTO Teachers (PMP, FullName) VALUES (@p0, @p1)", TeacherPMP, TeacherFullName)
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (@p0, N'Σμυρνάκη', N'Ελένη', N'Β3')", AM)
+        Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, StMobNo, F_MobPhone, M_MobPhone, DefaultTel) VALUES (@p0, N'Σμυρνάκη', N'Ελένη', N'99730101', @p1, N'99730103', 2)", AM, FatherPhone)
+        ' The contact tree as frmEditSMSGroups saves it: a class with its student, then the permanent
+        ' recipients (second, so frmSMS does not tick them on opening).
+        Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'1.', N'Μαθητές', N'')")
+        Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'1.1.', N'Β3', N'')")
+        Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'1.1.1.', @p0, N'')", StudentNode)
+        Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'2.', N'Μόνιμοι Παραλήπτες', N'')")
+        Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'2.1.', N'Διευθυντής', @p0)", PermanentPhone)
+        Global.Melvirel.MyModule.TeacherName = TeacherFullName
+        Global.Melvirel.mdCopyTablesToPublicVar.CopytblUsersTable_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentTelephones_()
+    End Sub
+
+    ''' <summary>Saves the WebSMS account through frmSMSsettings: Add, pick WebSMS, fill it in, Save.</summary>
+    Private Shared Sub SaveProvider(password As String)
+        Dim f As New Global.Melvirel.frmSMSsettings
+        f.Show()
+        Application.DoEvents()
+        f.cmdAddProvider.PerformClick()
+        f.cbSMSPROVIDER.SelectedItem = "WebSMS"
+        f.txtWebSMSEmail.Text = WebSmsStandIn.User
+        f.txtWebSMSPassword.Text = password
+        f.txtWebSMSOriginator.Text = Sender
+        f.txtWebSMScostpersms.Text = "0,05"
+        f.chkWebSMSSetAsDefault.Checked = True
+        f.chkWebSMSActive.Checked = True
+        f.cmdSave.PerformClick()
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>Today's first-period absence of the student, and Absence_ holding only this test's absences.</summary>
+    Private Shared Function AbsentToday() As DateTime
+        Dim now = Global.Melvirel.MyModule.GetDateTimeFromSQLServer()
+        Sql("INSERT INTO Absence (StudentID, AbDate, TmSynd, Subject, Period, Teacher, ExcusePermit) SELECT StudentID, @p1, N'Β3', N'Φυσική', 1, @p2, 0 FROM Students WHERE AM=@p0", AM, now.ToString("yyyy/MM/dd"), TeacherFullName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentChoices_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableAbsence_()
+        ' Only this test's absences, so students of other tests get no SMS.
+        Dim mine = Global.Melvirel.mdCopyTablesToPublicVar.Students_.Rows.Cast(Of DataRow).Where(Function(r) CInt(r("AM")) = AM).Select(Function(r) r("StudentID")).ToList()
+        Global.Melvirel.mdCopyTablesToPublicVar.Absence_.Rows.Cast(Of DataRow).Where(Function(r) Not mine.Contains(r("StudentID"))).ToList().ForEach(Sub(r) r.Delete())
+        Global.Melvirel.mdCopyTablesToPublicVar.Absence_.AcceptChanges()
+        Return now
+    End Function
+
+    Private Shared Function LastMessageId() As Integer
+        Dim dt = Sql("SELECT ISNULL(MAX(MessageID), 0) AS m FROM tblMessage")
+        Return CInt(dt.Rows(0)("m"))
+    End Function
+
+    Private Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text = text Then Return n
+            Dim found = FindNode(n.Nodes, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub ProviderSettings_SaveAndShowTheWebSmsAccount()
+        Seed()
+        SaveProvider(WebSmsStandIn.Password)
+        Dim row = Sql("SELECT smsProviderName, smsUserName, smsPassword, smsSender, smsProviderDefault, smsProviderEnabled, cost FROM tblSMS").Rows.Cast(Of DataRow).Single()
+        Assert.Equal("WebSMS", row("smsProviderName"))
+        Assert.Equal(WebSmsStandIn.User, row("smsUserName"))
+        Assert.NotEqual(WebSmsStandIn.Password, row("smsPassword"))
+        Assert.True(CBool(row("smsProviderDefault")) AndAlso CBool(row("smsProviderEnabled")))
+        Assert.Equal(0.05, CDbl(row("cost")), 3)
+        Assert.Contains(Messages, Function(m) m.Contains("Οι αλλαγές αποθηκεύτηκαν με επιτυχία"))
+
+        ' Opened again, the form's Load lists the provider and shows the saved password decrypted.
+        Dim f As New Global.Melvirel.frmSMSsettings
+        f.Show()
+        Application.DoEvents()
+        Assert.Equal("WebSMS", f.cbSMSPROVIDER.Text)
+        Assert.Equal(WebSmsStandIn.Password, f.txtWebSMSPassword.Text)
+        Assert.Equal(Sender, f.txtWebSMSOriginator.Text)
+        Assert.True(f.cmdEditProvider.Enabled)
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub FrmSMS_SendsThroughWebSms_ArchivesAndShowsTheStandInsCredits()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Dim before = LastMessageId()
+            Dim text = "Αύριο, Παρασκευή, δεν θα γίνουν μαθήματα λόγω εκλογών."
+
+            Dim f As New Global.Melvirel.frmSMS
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal("WebSMS", f.cbSMSPROVIDER.Text)
+            Assert.Equal("25", f.lblWebSMSCredits.Text)
+
+            FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
+            f.txtSMS.Text = text
+            f.cmdSend.PerformClick()
+            Application.DoEvents()
+
+            Dim sent = ws.Sent()
+            Dim line = Assert.Single(sent)
+            Assert.Equal(Sender, line(2))
+            Assert.Equal(FatherPhone, line(3))
+            Assert.Equal("1", line(4))
+            Assert.Equal(text, line(5))
+            Assert.Contains(Messages, Function(m) m.Contains("Το μήνυμα στάληκε με επιτυχία."))
+            ' The label is refreshed from the stand-in after the send: one segment to one recipient.
+            Assert.Equal(24.0F, ws.Credits())
+            Assert.Equal("24", f.lblWebSMSCredits.Text)
+            f.Close()
+            f.Dispose()
+
+            Dim msg = Sql("SELECT MessageID, MessageText, msgSender, UrlOrPostSent, SMS_Provider, IsSMS FROM tblMessage WHERE MessageID > @p0", before).Rows.Cast(Of DataRow).Single()
+            Assert.Equal(text, msg("MessageText"))
+            Assert.Equal(TeacherFullName, msg("msgSender"))
+            Assert.Equal("WebSMS", msg("SMS_Provider"))
+            Assert.Equal(line(1), msg("UrlOrPostSent"))
+            Dim rcp = Sql("SELECT Recepient, RecepientPhone, RecepientRelation FROM tblMessageRecepient WHERE MessageID=@p0", msg("MessageID")).Rows.Cast(Of DataRow).Single()
+            Assert.Equal(FatherPhone, rcp("RecepientPhone"))
+            Assert.Equal("Πατέρας", rcp("RecepientRelation"))
+
+            ' frmSentSMS lists it under today's date, with its text and recipient.
+            Dim s As New Global.Melvirel.frmSentSMS
+            s.Show()
+            Application.DoEvents()
+            Dim senderRow = s.dgvSender.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("MessageID").Value) = CInt(msg("MessageID")))
+            s.dgvSender.CurrentCell = senderRow.Cells("Κείμενο")
+            Application.DoEvents()
+            Assert.Equal(text, s.txtMsgText.Text)
+            Assert.Equal(FatherPhone, s.dgvRecepients.Rows(0).Cells("Τηλέφωνο").Value)
+            s.Close()
+            s.Dispose()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FrmSMS_WrongAccountPassword_ShowsTheErrorAndSendsNothing()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider("not-the-password")
+            Dim before = LastMessageId()
+
+            Dim f As New Global.Melvirel.frmSMS
+            f.Show()
+            Application.DoEvents()
+            Assert.Contains(Messages, Function(m) m.Contains("Message from WebSMS: Authentication failed: wrong username or password"))
+            Assert.Equal("Δεν μπορεί να ανακτηθεί", f.lblWebSMSCredits.Text)
+
+            Messages.Clear()
+            FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
+            f.txtSMS.Text = "Δοκιμαστικό μήνυμα"
+            f.cmdSend.PerformClick()
+            Application.DoEvents()
+            f.Close()
+            f.Dispose()
+
+            Assert.Contains(Messages, Function(m) m.StartsWith("Αποτυχημένη Αποστολή: Σφάλμα: Authentication failed: wrong username or password") AndAlso m.Contains("Το μήνυμα δεν έχει σταλεί."))
+            Assert.Empty(ws.Sent())
+            Assert.Equal(25.0F, ws.Credits())
+            Assert.Equal(before, LastMessageId())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FrmSMS_CountsCharactersAndTicksStudentsByAM()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Dim f As New Global.Melvirel.frmSMS
+            f.Show()
+            Application.DoEvents()
+            ' The list of AMs ticks the student, and the counters follow.
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.lblEnableSentSMSBYAM, {EventArgs.Empty})
+            Assert.True(f.txtAMs.Enabled)
+            f.txtAMs.Text = AM.ToString()
+            Assert.True(FindNode(f.tvContacts.Nodes, StudentNode).Checked)
+            Assert.Equal("1", f.lblSingleRecepients.Text)
+            ' 170 characters, one of them counted twice (€), take two parts of 153 at 0.05 each.
+            f.txtSMS.Text = New String("α"c, 169) & "€"
+            Assert.Equal("171", f.lblChars.Text)
+            Assert.Equal(CStr(459 - 171), f.lblCharsLeft.Text)
+            Assert.Equal("2", f.lblSMSperMessage.Text)
+            Assert.Equal("2", f.lblTotalSMS.Text)
+            Assert.Equal(0.1, CDbl(f.lblCost.Text), 6)
+            ' Past the WebSMS limit of 459 the text is cut back to it.
+            f.txtSMS.Text = New String("β"c, 470)
+            Assert.Equal(459, f.txtSMS.Text.Length)
+            Assert.Contains(Messages, Function(m) m.Contains("Έχετε φτάσει στο μέγιστο αριθμό χαρακτήρων"))
+            f.Close()
+            f.Dispose()
+            Assert.Empty(ws.Sent())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FrmSentSMS_DeletesTheMessagesOfTheSelectedDate()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Global.Melvirel.SendSMS.SendSMSWebSMS({FatherPhone}, "Μήνυμα προς διαγραφή", 0, True)
+            Assert.Single(ws.Sent())
+            Assert.NotEqual(0, Sql("SELECT * FROM tblMessage WHERE MessageText=N'Μήνυμα προς διαγραφή'").Rows.Count)
+            Dim s As New Global.Melvirel.frmSentSMS
+            s.Show()
+            Application.DoEvents()
+            Assert.True(s.cmdDeleteSelected.Visible)
+            Answers.Enqueue(DialogResult.Yes)
+            s.cmdDeleteSelected.PerformClick()
+            s.Close()
+            s.Dispose()
+            Assert.Equal(0, Sql("SELECT * FROM tblMessage WHERE MessageText=N'Μήνυμα προς διαγραφή'").Rows.Count)
+            Assert.Equal(0, Sql("SELECT * FROM tblMessageRecepient WHERE MessageID NOT IN (SELECT MessageID FROM tblMessage)").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FrmEditSMSGroups_SavesTheTreeWithEachLeafsPhone()
+        Seed()
+        Dim f As New Global.Melvirel.frmEditSMSGroups
+        f.Show()
+        Application.DoEvents()
+        f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Διευθυντής")
+        f.cmdDelete.PerformClick()
+        f.cmdSaveChanges.PerformClick()
+        f.Close()
+        f.Dispose()
+        Assert.Contains(Messages, Function(m) m.Contains("Οι ομάδες αποθηκεύτηκαν με επιτυχία"))
+        Dim rows = Sql("SELECT SMSGroupID, ItemNumber, ItemText, Arguments FROM tblSMSGroups ORDER BY SMSGroupID").Rows.Cast(Of DataRow).ToList()
+        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|", "0.0.0.|" & StudentNode & "|" & FatherPhone, "1.|Μόνιμοι Παραλήπτες|"},
+                     rows.Select(Function(r) $"{r("ItemNumber")}|{r("ItemText")}|{r("Arguments")}").ToArray())
+        Assert.Equal(1, CInt(rows(0)("SMSGroupID")))
+    End Sub
+
+    <Fact>
+    Public Sub FrmEditPhoneNumbers_EditsAPhoneAndRemovesAStudentFromTheLists()
+        Seed()
+        Dim f As New Global.Melvirel.frmEditPhoneNumbers
+        f.Show()
+        Application.DoEvents()
+        f.txtSearch.Text = AM.ToString()
+        Dim row = f.dgvPhones.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Μαθητής/Καθηγητής").Value).Contains("Σμυρνάκη"))
+        f.dgvPhones.CurrentCell = row.Cells("Τηλέφωνο Πατέρα")
+        row.Cells("Τηλέφωνο Πατέρα").Value = "99730111"
+        Dim reg = Sql("SELECT F_MobPhone, DefaultTel FROM tblRegistration_Students WHERE AM=@p0", AM).Rows(0)
+        Assert.Equal("99730111", reg("F_MobPhone"))
+        Assert.Equal("99730111", Global.Melvirel.mdCopyTablesToPublicVar.tblStudentTelephones_.Rows.Cast(Of DataRow).Single(Function(r) CInt(r("AM")) = AM)("FatherPhone"))
+        ' A teacher's preferred phone cannot be set on a student.
+        row.Cells("Προεπιλεγμένο Τηλέφωνο").Value = 4
+        Assert.Contains(Messages, Function(m) m.Contains("Δεν μπορείτε να δηλώσετε Προεπιλεγμένο Τηλέφωνο το τηλέφωνο 4 σε μαθητή"))
+        Assert.Equal(2, CInt(Sql("SELECT DefaultTel FROM tblRegistration_Students WHERE AM=@p0", AM).Rows(0)("DefaultTel")))
+        ' Delete takes the student off the SMS lists (DefaultTel 0) and off the grid.
+        f.cmdDelete.PerformClick()
+        Assert.Equal(0, CInt(Sql("SELECT DefaultTel FROM tblRegistration_Students WHERE AM=@p0", AM).Rows(0)("DefaultTel")))
+        Assert.DoesNotContain(f.dgvPhones.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("Μαθητής/Καθηγητής").Value).Contains("Σμυρνάκη"))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub FrmDailyAbsenceReport_SendsTheTeacherAnSmsForPeriodsWithoutAbsences()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+            Dim dayName As String = Global.Melvirel.MyModule.GetDayNameByDate(today)
+            Sql("DELETE FROM TimeTable WHERE TeacherName=@p0", TeacherFullName)
+            Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, @p1, 2, N'Φυσική', N'Β3', N'Ε12')", TeacherFullName, dayName)
+            Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, @p1, 5, N'Χημεία', N'Β3', N'Ε12')", TeacherFullName, dayName)
+            Try
+                Dim f As New Global.Melvirel.frmDailyAbsenceReport
+                f.Show()
+                Application.DoEvents()
+                Answers.Enqueue(DialogResult.Yes)
+                f.cmdSMS.PerformClick()
+                f.Close()
+                f.Dispose()
+                Dim mine = ws.Sent().Where(Function(l) l(3) = "99730101").ToList()
+                Dim line = Assert.Single(mine)
+                Assert.Equal($"Τη(ν) {dayName}, {today:dd/MM} φαίνεται να μην έχετε καταχωρήσει απουσίες για τίς περιόδους: 2, 5", line(5))
+                Assert.Contains(Messages, Function(m) m.Contains("Τέλος Αποστολής μηνύματος."))
+                Assert.Equal(1, Sql("SELECT * FROM tblMessage WHERE UrlOrPostSent=@p0 AND MessageText=@p1", line(1), line(5)).Rows.Count)
+            Finally
+                Sql("DELETE FROM TimeTable WHERE TeacherName=@p0", TeacherFullName)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FrmReport_SMS_ListsTodaysAbsentsAndSendsTheDaysAbsenceSms()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Dim now = AbsentToday()
+            ' The UI thread's culture is Greek, as frmMain's Load sets it.
+            Dim culture = Thread.CurrentThread.CurrentCulture
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("el-GR")
+            Try
+                Dim f As New Global.Melvirel.frmReport_SMS With {.Date2Display = now}
+                f.Show()
+                Application.DoEvents()
+                ' Absent in the first period.
+                f.txtAbForPeriod.Text = "1"
+                Dim dt = CType(f.dgvTotals.DataSource, DataTable)
+                Assert.Equal({AM.ToString()}, dt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("AM"))).ToArray())
+                Assert.Equal("1", f.lblTotStudents.Text)
+                ' The day's absence SMS, as frmMain's BwAutoSMS sends it (the form's own button is hidden).
+                f.SendSMSDayAbsence(now)
+                f.Close()
+                f.Dispose()
+            Finally
+                Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Dim sent = ws.Sent()
+            Assert.Equal({FatherPhone, PermanentPhone}, sent.Select(Function(l) l(3)).OrderBy(Function(p) p).ToArray())
+            Assert.Single(sent.Select(Function(l) l(1)).Distinct())
+            Assert.StartsWith("Το παιδί σας τη(ν) " & now.ToString("dddd, dd/MM", New CultureInfo("el-GR")) & " απουσίασε", sent(0)(5))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoAbsenceSms_SendsOncePerDayAsTblAutoSmsSays()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Sql("DELETE FROM tblAutoSMS")
+            Dim before = LastMessageId()
+            Dim now = AbsentToday()
+            ' The first-period absence SMS is due from two minutes ago, as FrmGeneralSettings would set it.
+            Sql("UPDATE Settings SET AutoSMS_Absence1=1, AutoSMS_Absence1_time=@p0, AutoSMS_Delay1=0, AutoSMS_AbsenceDay=0", now.AddMinutes(-2))
+            Try
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+                ' The worker thread runs in the culture of a Greek Windows, as the program expects.
+                CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("el-GR")
+
+                Dim main As New Global.Melvirel.frmMain
+                For run = 1 To 2
+                    main.BwAutoSMS.RunWorkerAsync()
+                    While main.BwAutoSMS.IsBusy
+                        Application.DoEvents()
+                        Thread.Sleep(20)
+                    End While
+                Next
+                main.Dispose()
+
+                Dim day = Global.Melvirel.MyModule.GetDayNameByDate(now)
+                If day = "Σάββατο" OrElse day = "Κυριακή" OrElse day = "Saturday" OrElse day = "Sunday" Then
+                    ' No automatic SMS at weekends.
+                    Assert.Empty(ws.Sent())
+                    Assert.Equal(0, Sql("SELECT * FROM tblAutoSMS").Rows.Count)
+                    Return
+                End If
+                Dim sent = ws.Sent()
+                Assert.Equal(2, sent.Count)
+                Assert.Single(sent.Select(Function(l) l(1)).Distinct())
+                Assert.Equal({FatherPhone, PermanentPhone}, sent.Select(Function(l) l(3)).OrderBy(Function(p) p).ToArray())
+                Assert.StartsWith("Το παιδί σας τη(ν) ", sent(0)(5))
+                Assert.EndsWith("απουσίασε από την τάξη την 1η περίοδο.", sent(0)(5))
+                Dim claim = Sql("SELECT Succesful, SMSID, DateSent FROM tblAutoSMS").Rows.Cast(Of DataRow).Single()
+                Assert.Equal(1, CInt(claim("SMSID")))
+                Assert.Equal(1, CInt(claim("Succesful")))
+                Assert.Equal(now.Date, CDate(claim("DateSent")).Date)
+                Dim archived = Sql("SELECT UrlOrPostSent, SMS_Provider FROM tblMessage WHERE MessageID > @p0", before).Rows.Cast(Of DataRow).Single()
+                Assert.Equal(sent(0)(1), archived("UrlOrPostSent"))
+                Assert.Equal("WebSMS", archived("SMS_Provider"))
+                Assert.Equal(2, Sql("SELECT * FROM tblMessageRecepient r JOIN tblMessage m ON m.MessageID = r.MessageID WHERE m.MessageID > @p0", before).Rows.Count)
+            Finally
+                CultureInfo.DefaultThreadCurrentCulture = Nothing
+                Sql("UPDATE Settings SET AutoSMS_Absence1=0")
+            End Try
+        End Using
+    End Sub
+End Class
