@@ -277,8 +277,13 @@ Module ExportExcel
                 exportfile.Close()
                 exportfile = Nothing
                 ' This opens the file in its associated program. While that program holds it, the
-                ' next export of the same name is refused by the check above.
-                Process.Start(Folder & "\" & FileName)
+                ' next export of the same name is refused by the check above. Where no program
+                ' opens .csv files (Mono's shell execute cannot), the file stays written and the
+                ' export goes on with the next table.
+                Try
+                    Process.Start(Folder & "\" & FileName)
+                Catch ex As System.ComponentModel.Win32Exception
+                End Try
                 GC.Collect()
             Next
             MsgBox("Η εξαγωγή ολοκληρώθηκε.")

@@ -23,7 +23,7 @@ Partial Public Class FrmStudentChoices
                     Dim sTeacherId As String = TsangiLine("teacherid")
                     ' Every teacherid in dtClasses must exist in dtTeachers, since (0) throws on
                     ' an empty match.
-                    Dim sTeacherName As String = (From Teacher In dtTeachers Where Teacher.Field(Of String)("teacherid") = sTeacherId).Select(Function(Teacher) Teacher("name"))(0)
+                    Dim sTeacherName As String = (From Teacher In dtTeachers Where Teacher.Field(Of String)("teacher id") = sTeacherId).Select(Function(Teacher) Teacher("name"))(0)
                     Dim sClassId As String = TsangiLine("class id")
                     ' Takes the first dtClasses row with this class id, which is the current row
                     ' unless ids repeat.
@@ -316,9 +316,9 @@ Partial Public Class FrmStudentChoices
 
             ' The new GUID is both the stored enc_key and the key for every value encrypted below.
             My.Settings.xGUID = System.Guid.NewGuid().ToString()
-            Dim sPath As String = Decrypt(My.Settings.ServerPassword, "YOUR_SETTINGS_KEY")
-            Dim sUserName As String = Decrypt(My.Settings.ServerUserName, "YOUR_SETTINGS_KEY")
-            Dim sServerPath As String = Decrypt(My.Settings.DatabasePath, "YOUR_SETTINGS_KEY")
+            Dim sPath As String = Decrypt(My.Settings.ServerPassword, "ENCRYPTION_KEY_PLACEHOLDER")
+            Dim sUserName As String = Decrypt(My.Settings.ServerUserName, "ENCRYPTION_KEY_PLACEHOLDER")
+            Dim sServerPath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
             ' sPath holds the decrypted ServerPassword and is written to ServerPassword;
             ' sServerPath is written to ServerPath.
             sSql = "UPDATE tblCredentials SET enc_key = '" & My.Settings.xGUID &

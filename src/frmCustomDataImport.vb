@@ -375,8 +375,8 @@ Public Class frmCustomDataImport
     End Function
 
     ''' <summary>
-    ''' Writes deleted, then modified, then added rows. AcceptChanges is never called, so callers
-    ''' reload afterwards to clear the row states.
+    ''' Writes deleted, then modified, then added rows, then accepts the changes, so the reload
+    ''' that follows finds nothing left to save.
     ''' </summary>
     Private Sub savedgvTeachers()
         Dim a As String
@@ -495,6 +495,7 @@ Public Class frmCustomDataImport
 
             Next
         End If
+        dgvTeachers_DataSource.AcceptChanges()
     End Sub
 
     ''' <summary>
@@ -591,8 +592,8 @@ Public Class frmCustomDataImport
 
                 If dt.Rows.Count = 0 Then
 
-                    ' NoSubs is concatenated as the text True or False.
-                    a = "INSERT INTO Teachers (PMP,FullName,TotSub,TPforSub,NoSubs,TPforSub2) VALUES ('" & SqlText(PMP) & "', '" & SqlText(TeacherName) & "', " & TotSub & ", " & TPforSub & ", " & NoSubs & ", " & TPforSub2 & ")"
+                    ' NoSubs is written as 1 or 0.
+                    a = "INSERT INTO Teachers (PMP,FullName,TotSub,TPforSub,NoSubs,TPforSub2) VALUES ('" & SqlText(PMP) & "', '" & SqlText(TeacherName) & "', " & TotSub & ", " & TPforSub & ", " & If(NoSubs, 1, 0) & ", " & TPforSub2 & ")"
                     RunSqlAccessR(a, -10, 0)
 
 
@@ -612,7 +613,7 @@ Public Class frmCustomDataImport
 
                 Else
 
-                    a = "UPDATE Teachers SET PMP ='" & SqlText(PMP) & "', FullName ='" & SqlText(TeacherName) & "', TotSub =" & TotSub & ", TPforSub=" & TPforSub & ", NoSubs=" & NoSubs & ", TPforSub2=" & TPforSub2 & " WHERE TeacherID=" & TeacherID
+                    a = "UPDATE Teachers SET PMP ='" & SqlText(PMP) & "', FullName ='" & SqlText(TeacherName) & "', TotSub =" & TotSub & ", TPforSub=" & TPforSub & ", NoSubs=" & If(NoSubs, 1, 0) & ", TPforSub2=" & TPforSub2 & " WHERE TeacherID=" & TeacherID
                     RunSqlAccessR(a, -10, 0)
                     ' Carries a rename into TimeTable by matching the old name.
                     a = "UPDATE TimeTable SET TeacherName ='" & SqlText(TeacherName) & "' WHERE TeacherName='" & SqlText(dt.Rows(0)("FullName")) & "'"

@@ -81,8 +81,9 @@ Partial Public Class frmRegistration_RegisterStudent
             If TypeOf c Is TextBox Then
                 Dim txt As TextBox = c
                 ' This removes the apostrophes outright; the user sees the changed text in the
-                ' box.
-                txt.Text = Replace(txt.Text, "'", "")
+                ' box. String.Replace keeps an empty box "" (VB's Replace gives Nothing, which Mono's
+                ' TextBox reports as a change every time, so the e-mail handlers would recurse).
+                txt.Text = txt.Text.Replace("'", "")
             End If
             ' --> COMBOBOX
             If TypeOf c Is ComboBox Then

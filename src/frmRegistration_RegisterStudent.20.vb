@@ -151,8 +151,9 @@ Partial Public Class frmRegistration_RegisterStudent
         Me.Cursor = Cursors.WaitCursor
         Dim ChildForm As FrmGeneralSettings = My.Forms.FrmGeneralSettings
         Dim TabP As TabPage
-        ' Keeps only TabPage8, so this menu opens general settings with just that tab.
-        For Each TabP In ChildForm.TabControl1.TabPages
+        ' Keeps only TabPage8, so this menu opens general settings with just that tab. The pages
+        ' are walked on a copy of the list, since each removal changes the collection.
+        For Each TabP In ChildForm.TabControl1.TabPages.Cast(Of TabPage).ToList()
             If TabP.Name = "TabPage8" Then Continue For
             ChildForm.TabControl1.TabPages.Remove(TabP)
         Next
@@ -251,7 +252,7 @@ Partial Public Class frmRegistration_RegisterStudent
     ''' are the field stem, so this assumes a single-digit field number. A name ending in "s" is a
     ''' _Yes box, so its partner is the matching _No box.
     ''' </summary>
-    Private Sub ChkCustomField_Yes_No_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCustomField1_Yes.CheckedChanged, chkCustomField2_Yes.CheckedChanged, chkCustomField3_Yes.CheckedChanged, chkCustomField4_Yes.CheckedChanged, chkCustomField5_Yes.CheckedChanged, chkCustomField2_No.CheckedChanged, chkCustomField3_No.CheckedChanged, chkCustomField4_No.CheckedChanged, chkCustomField5_No.CheckedChanged
+    Private Sub ChkCustomField_Yes_No_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCustomField1_Yes.CheckedChanged, chkCustomField2_Yes.CheckedChanged, chkCustomField3_Yes.CheckedChanged, chkCustomField4_Yes.CheckedChanged, chkCustomField5_Yes.CheckedChanged, chkCustomField1_No.CheckedChanged, chkCustomField2_No.CheckedChanged, chkCustomField3_No.CheckedChanged, chkCustomField4_No.CheckedChanged, chkCustomField5_No.CheckedChanged
         ' Controls without a name cannot be paired.
         If sender.name = "" Then Exit Sub
         Dim TabP As TabPage = TabControl1.TabPages("TabPage10")

@@ -92,9 +92,10 @@ Partial Public Class frmRegistration_RegisterStudent
                         ' Runs only when the character at ii + 1 exists and is not the last one. A
                         ' υ in the final position is handled by the block further down.
                         If (ii + 1) <> g_st.Length - 1 And (ii + 1) <= g_st.Length - 1 Then
-                            ' The comparison character is upper-cased and stripped of diacritics,
-                            ' so the sets below only need to list unaccented capitals.
-                            Dim first_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(UCase(g_st(ii + 1)))
+                            ' The comparison character, the letter after the υ, is upper-cased and
+                            ' stripped of diacritics, so the sets below only need to list unaccented
+                            ' capitals.
+                            Dim first_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(UCase(g_st(ii + 2)))
                             ' Voiced consonants and vowels. When this set matches and the next
                             ' letter is a υ, the pair is written with V, as in AV or av.
                             If first_ch_nostress = "Β" _
@@ -246,9 +247,9 @@ Partial Public Class frmRegistration_RegisterStudent
                                 roman_st = roman_st & "g"
                         End Select
                     Else
-                        ' The following letter is upper-cased and stripped of diacritics before
-                        ' the tests below.
-                        Dim next_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(UCase(g_st(ii + 1)))
+                        ' The following letter is stripped of diacritics and keeps its case, which
+                        ' the pairs below follow (γγ gives ng, Γκ gives Gk).
+                        Dim next_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(g_st(ii + 1))
 
                         ' Gamma is written alone only when the next letter is not one of γ, κ, ξ
                         ' or χ. Otherwise one of the blocks below writes the pair and consumes the
@@ -437,7 +438,7 @@ Partial Public Class frmRegistration_RegisterStudent
                         ' Same position rule as for alpha: the character at ii + 1 must exist and
                         ' must not be the last one.
                         If (ii + 1) <> g_st.Length - 1 And (ii + 1) <= g_st.Length - 1 Then
-                            Dim first_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(UCase(g_st(ii + 1)))
+                            Dim first_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(UCase(g_st(ii + 2)))
                             If first_ch_nostress = "Β" _
                             Or first_ch_nostress = "Γ" _
                             Or first_ch_nostress = "Δ" _
@@ -591,7 +592,7 @@ Partial Public Class frmRegistration_RegisterStudent
                         ' No bounds check is needed here beyond this one: the Else branch is
                         ' reached only when a next character exists.
                         If ii + 1 <> g_st.Length - 1 Then
-                            Dim first_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(UCase(g_st(ii + 1)))
+                            Dim first_ch_nostress As Char = My.Forms.frmSelectTeacher.RemoveDiacritics(UCase(g_st(ii + 2)))
                             If first_ch_nostress = "Β" _
                             Or first_ch_nostress = "Γ" _
                             Or first_ch_nostress = "Δ" _

@@ -197,7 +197,7 @@ Partial Public Class frmSelectAbsentStudents
 
                 'If explodes group can be entered n the Absence table with an AM = "99",then
                 ' I can insert everyone the directly into Absence table.
-                Dim dbPath As String = MyModule.Decrypt(My.Settings.DatabasePath, "<decryption-key>")
+                Dim dbPath As String = MyModule.Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
 
                 sSQL = "INSERT INTO Absence ( StudentID, AbDate, TmSynd, Subject, Period, Teacher, Delay, ExcusePermit, Uniform, Disturb, GoneToActivity ) SELECT Students.StudentID, '" & datestr & "', '" & lnk_lblTmhmaSyndidaskalia.Text & "', '" & sSubject & "', " & absper & ", '" & TeacherName & "', " & 0 & ", " & 0 & ", " & 0 & ", " & 0 & ", " & 0 & " FROM Students WHERE (((Students.[AM]) In (" & Str & ")));"
                 RunSqlAccessR(sSQL, -10, 0)

@@ -2,7 +2,7 @@ Partial Public Class frmStudentAbsenceDetails
     Inherits System.Windows.Forms.Form
 
     Private Sub ShowDGV()
-        Dim PasswordDB As String = Decrypt(My.Settings.DatabasePath, "DECRYPTION_KEY_PLACEHOLDER")
+        Dim PasswordDB As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
         Dim SelectedSubject As String
         Dim dgv As DataTable
 

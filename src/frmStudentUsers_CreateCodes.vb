@@ -1443,7 +1443,7 @@ Public Class frmStudentUsers_CreateCodes
         Dim SQL As String
         Dim dt As DataTable
 
-        Dim vDecryptedText As String = Decrypt(My.Settings.RemoteDataSource, "YOUR_DECRYPTION_KEY")
+        Dim vDecryptedText As String = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER")
         Dim vIP As String = ""
         If InStr(vDecryptedText, ",") > 0 Then
             vIP = Strings.Left(vDecryptedText, InStr(vDecryptedText, ",") - 1)

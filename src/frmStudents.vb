@@ -109,7 +109,7 @@ Public Class frmStudents
             DataGridView1.Columns("PMP").ReadOnly = False
             DataGridView1.Columns("TeMobile").ReadOnly = False
             DataGridView1.Columns("userEmail").ReadOnly = False
-            DataGridView1.Columns("YPPANEmail").ReadOnly = False
+            DataGridView1.Columns("YPPANemail").ReadOnly = False
             pbStudentImage.Visible = False
             cmdAddPicture.Visible = False
             cmdDeletePicture.Visible = False

@@ -67,10 +67,37 @@ Public Module TestHost
         Melvirel.MyModule.DataSource = Server
         Melvirel.MyModule.UserID = If(Environment.GetEnvironmentVariable("MELVIREL_SQL_LOGIN"), "sa")
         Melvirel.MyModule.Password = If(Environment.GetEnvironmentVariable("MELVIREL_SQL_PASSWORD"), "StandIn-Pass1")
+        If Own IsNot Nothing Then
+            Melvirel.MyModule.InitialCatalog = Own
+            Return
+        End If
         If Catalog IsNot Nothing Then
             Melvirel.MyModule.InitialCatalog = Catalog
             Return
         End If
+        Catalog = NewCatalog()
+        ' MySqlModule fixes its connection when first used, which in the program is after start-up connected.
+        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(Melvirel.MySqlModule).TypeHandle)
+    End Sub
+
+    Private Own As String
+
+    ''' <summary>For tests of jobs that empty whole tables: a catalog of their own, until the result is disposed.</summary>
+    Public Function OwnCatalog() As IDisposable
+        Prepare()
+        Own = NewCatalog()
+        Return New OwnCatalogScope
+    End Function
+
+    Private Class OwnCatalogScope
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Own = Nothing
+            Prepare()
+        End Sub
+    End Class
+
+    Private Function NewCatalog() As String
         Dim name = "MelvirelTest" & DateTime.Now.ToString("HHmmssfff")
         Melvirel.MyModule.InitialCatalog = "master"
         Sql("CREATE DATABASE [" & name & "]")
@@ -78,8 +105,8 @@ Public Module TestHost
         Melvirel.AlterDatabase.caa()
         Melvirel.CreateStoredProcedures.DropStoredProcedure()
         Melvirel.CreateStoredProcedures.CreateStoredProcedure()
-        Catalog = name
-    End Sub
+        Return name
+    End Function
 
     ''' <summary>Answers each message box the program opens, on any thread, with the next queued answer or OK.</summary>
     Private Sub Watch(state As Object)

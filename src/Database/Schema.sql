@@ -124,7 +124,7 @@ CREATE TABLE [dbo].[tblUsers] (
     [TeMobile] nvarchar(50) NULL,
     [userEmail] nvarchar(255) NULL,
     [YPPANemail] nvarchar(255) NULL,
-    [userEidikotita] nvarchar(255) NULL
+    [userEidikotita] nvarchar(255) NOT NULL DEFAULT ''
 )
 GO
 IF OBJECT_ID(N'dbo.tblCredentials') IS NULL

@@ -1,0 +1,290 @@
+Imports Xunit
+Imports Melvirel
+Imports ClosedXML.Excel
+
+''' <summary>
+''' FrmStudentChoices, the new school year's data load: the teachers and their timetable from the
+''' school's Program.xlsx, the pupils with their classes and co-teaching groups from TimeTable.xlsx,
+''' the same from aSc's Program.xml (myXMLmodule.ReadXML), the restore of the *_bak copies, and the
+''' wipes of declared tests and activities. The menu button itself ends by restarting the program
+''' (Process.Start + End), so the tests call the loaders it runs, as it runs them.
+''' </summary>
+Public Class StudentChoicesTests
+    Implements IDisposable
+    ' These jobs empty whole tables (teachers, timetable, tests, activities): they run on a catalog of their own.
+    Private ReadOnly Catalog As IDisposable = TestHost.OwnCatalog()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Catalog.Dispose()
+    End Sub
+    Private Shared ReadOnly Days() As String = {"Δευτέρα", "Τρίτη", "Τετάρτη", "Πέμπτη", "Παρασκευή"}
+
+    ''' <summary>
+    ''' The safety copies the menu button takes before a load (SELECT INTO *_bak), so that the
+    ''' program's RestoreBak can give the other tests their tables back afterwards.
+    ''' </summary>
+    Private Shared Sub Backup()
+        For Each t In {"Teachers", "TimeTable", "Students", "StudentChoices"}
+            TestHost.Sql("IF OBJECT_ID('" & t & "_bak', 'U') IS NOT NULL DROP TABLE " & t & "_bak; SELECT * INTO " & t & "_bak FROM " & t)
+        Next
+    End Sub
+
+    Private Shared Sub Restore()
+        Dim f As New FrmStudentChoices
+        RegistrationHost.Call(f, "RestoreBak")
+        f.Dispose()
+    End Sub
+
+    ''' <summary>The folders the loaders read from: the program's folder (Application.StartupPath) and the current one.</summary>
+    Private Shared Function Place(name As String, write As Action(Of String)) As List(Of String)
+        Dim paths As New List(Of String)
+        For Each folder In {Application.StartupPath, Environment.CurrentDirectory}.Distinct()
+            Dim p = IO.Path.Combine(folder, name)
+            write(p)
+            paths.Add(p)
+        Next
+        Return paths
+    End Function
+
+    Private Shared Sub Remove(paths As List(Of String))
+        For Each p In paths
+            If IO.File.Exists(p) Then IO.File.Delete(p)
+        Next
+    End Sub
+
+    ''' <summary>The school's timetable sheet: period numbers in row 2, a teacher row (classes) with the row below it (room / subject).</summary>
+    Private Shared Sub WriteProgramXlsx(path As String)
+        Using wb As New XLWorkbook()
+            Dim ws = wb.AddWorksheet("Sheet1")
+            ws.Cell(1, 1).SetValue("Ωρολόγιο Πρόγραμμα")
+            For d = 0 To 4
+                ws.Cell(2, 4 + d * 2).SetValue("1")
+                ws.Cell(2, 5 + d * 2).SetValue("2")
+            Next
+            ws.Cell(3, 1).SetValue(RegistrationHost.TeacherFullName)
+            ws.Cell(3, 3).SetValue("ΦΙΛ")
+            ws.Cell(3, 4).SetValue("Α86")
+            ws.Cell(4, 4).SetValue("Αίθ12 / Νέα Ελληνικά")
+            ws.Cell(3, 7).SetValue("Β86")
+            ws.Cell(4, 7).SetValue("Αίθ14 / Ιστορία")
+            ws.Cell(5, 1).SetValue("Κυριάκου Πέτρος")
+            ws.Cell(5, 3).SetValue("ΜΑΘ")
+            ws.Cell(5, 5).SetValue("Α86_ΜΑΘ")
+            ws.Cell(6, 5).SetValue("Αίθ20 / Μαθηματικά")
+            wb.SaveAs(path)
+        End Using
+    End Sub
+
+    Private Shared Sub WriteTimeTableXlsx(path As String)
+        Using wb As New XLWorkbook()
+            Dim ws = wb.AddWorksheet("Συνδιδασκαλιών_ανά_Μαθητή")
+            Dim rows = {({"ΟΝΟΜΑ", "ΑΡ.ΜΗΤ.", "Κατεύθυνση", "Είδίκευση", "Νέο Τμήμα", "", "", ""}),
+                        ({"Αντωνίου Ελένη", "8601", "Θετική", "", "Α86", "", "Α86_ΦΥΣ", "Α86_ΧΗΜ"}),
+                        ({"Βασιλείου Πέτρος", "8602", "Κλασική", "", "Α86", "", "Α86_ΙΣΤ", ""}),
+                        ({"Αντωνίου Ελένη", "18601", "Θετική", "", "Ε86", "", "Ε86_ΑΓΓ", ""})}
+            For r = 0 To rows.Length - 1
+                For c = 0 To rows(r).Length - 1
+                    If rows(r)(c) <> "" Then ws.Cell(r + 1, c + 1).SetValue(rows(r)(c))
+                Next
+            Next
+            wb.SaveAs(path)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The school's own Excel files ("Ωρολόγιο"): the teachers (the PMP of a known name is kept),
+    ''' their timetable (five days read from the period numbers), and the pupils of this year with
+    ''' their co-teaching groups. A pupil no longer in the file goes, and so does the special-class
+    ''' copy of that pupil (an AM longer than AM_Length whose last AM_Length digits name the pupil);
+    ''' the copy of a pupil who stays is kept.
+    ''' </summary>
+    <Fact>
+    Public Sub ExcelFiles_LoadTeachersTimetableStudentsAndChoices()
+        RegistrationHost.Seed()
+        Assert.Equal(4, MyModule.AM_Length)
+        TestHost.Sql("DELETE FROM Teachers WHERE FullName=N'Κυριάκου Πέτρος'")
+        TestHost.Sql("DELETE FROM Students WHERE AM IN (8601, 8602, 18601, 8603, 18603)")
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Guardian, Class, OMP) VALUES (8603, N'Αποφοίτησε', N'Ανδρέας', N'', N'Γ86', N''), (18603, N'Αποφοίτησε', N'Ανδρέας', N'', N'Ε86', N'')")
+        Dim considered = TestHost.Sql("SELECT ConsiderCurrentYear FROM Settings").Rows(0)(0)
+        TestHost.Sql("UPDATE Settings SET ConsiderCurrentYear=0")
+        RegistrationHost.Reload()
+        Backup()
+        Dim program = Place("Program.xlsx", AddressOf WriteProgramXlsx)
+        Dim timetable = Place("TimeTable.xlsx", AddressOf WriteTimeTableXlsx)
+        Try
+            Dim f As New FrmStudentChoices
+            f.Show()
+            Application.DoEvents()
+            RegistrationHost.Call(f, "LoadTeachersIntoDatabase")
+            Dim teachers = TestHost.Sql("SELECT PMP, FullName, TotSub FROM Teachers ORDER BY FullName")
+            Assert.Equal({RegistrationHost.TeacherFullName, "Κυριάκου Πέτρος"}, teachers.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("FullName"))).ToArray())
+            Assert.Equal(RegistrationHost.TeacherPMP, teachers.Rows(0)("PMP"))
+            Assert.Equal(7, CInt(teachers.Rows(1)("TotSub")))
+
+            RegistrationHost.Call(f, "CmdLoadTeacherProgramFromExcel")
+            Dim tt = TestHost.Sql("SELECT TeacherName, [Day], Period, Subject, TmSynd, Room FROM TimeTable ORDER BY TeacherName, [Day], Period")
+            Assert.Equal(20, tt.Rows.Count)
+            Dim mon1 = tt.Select("TeacherName='" & RegistrationHost.TeacherFullName & "' AND Day='Δευτέρα' AND Period=1").Single()
+            Assert.Equal("Α86", mon1("TmSynd"))
+            Assert.Equal("Νέα Ελληνικά", mon1("Subject"))
+            Assert.Equal("Αίθ12 ", mon1("Room"))
+            Dim tue2 = tt.Select("TeacherName='" & RegistrationHost.TeacherFullName & "' AND Day='Τρίτη' AND Period=2").Single()
+            Assert.Equal("Β86", tue2("TmSynd"))
+            Assert.Equal("Α86_ΜΑΘ", tt.Select("TeacherName='Κυριάκου Πέτρος' AND Day='Δευτέρα' AND Period=2").Single()("TmSynd"))
+            Assert.Equal(Days.OrderBy(Function(d) d).ToArray(), tt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Day"))).Distinct().OrderBy(Function(d) d).ToArray())
+
+            ' This year's pupils (not a new year), and "do not ask again".
+            TestHost.Answers.Enqueue(DialogResult.No)
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            RegistrationHost.Call(f, "LoadMathitesTmhmataChoices")
+            Application.DoEvents()
+            Dim st = TestHost.Sql("SELECT AM, LastName, FirstName, Class, OMP FROM Students WHERE AM IN (8601, 8602, 18601, 8603, 18603) ORDER BY AM")
+            Assert.Equal({8601, 8602, 18601}, st.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("AM"))).ToArray())
+            Assert.Equal("Αντωνίου", st.Rows(0)("LastName"))
+            Assert.Equal("Ελένη", st.Rows(0)("FirstName"))
+            Assert.Equal("Α86", st.Rows(0)("Class"))
+            Assert.Equal("Θετική", st.Rows(0)("OMP"))
+            Assert.Equal("Ε86", st.Rows(2)("Class"))
+            Dim choices = TestHost.Sql("SELECT Students.AM, Choice FROM StudentChoices JOIN Students ON Students.StudentID=StudentChoices.StudentID WHERE Students.AM IN (8601, 8602, 18601) ORDER BY Students.AM, Choice")
+            Assert.Equal({"8601 Α86_ΦΥΣ", "8601 Α86_ΧΗΜ", "8602 Α86_ΙΣΤ", "18601 Ε86_ΑΓΓ"}, choices.Rows.Cast(Of DataRow).Select(Function(r) r("AM") & " " & r("Choice")).ToArray())
+            Assert.True(CBool(TestHost.Sql("SELECT ConsiderCurrentYear FROM Settings").Rows(0)(0)))
+            f.Close()
+            f.Dispose()
+        Finally
+            Remove(program)
+            Remove(timetable)
+            TestHost.Sql("UPDATE Settings SET ConsiderCurrentYear=@p0", considered)
+            Restore()
+            RegistrationHost.Seed()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' aSc's Program.xml: the timetable from the cards (an entire-class group gives the class, a
+    ''' group gives class_group, a seminar group gives each pupil's class_subject_group, which is
+    ''' also exported for TimeTable.xlsx), the teachers, the days with an 8th period, and the class
+    ''' teachers (tblExtraDuties type 2).
+    ''' </summary>
+    <Fact>
+    Public Sub AscXml_LoadsTimetableTeachersAndClassTeachers()
+        RegistrationHost.Seed()
+        Dim days8 = TestHost.Sql("SELECT days8 FROM Settings").Rows(0)(0)
+        TestHost.Sql("DELETE FROM Teachers WHERE FullName=N'Κυριάκου Πέτρος'")
+        TestHost.Sql("DELETE FROM tblExtraDuties WHERE dtClass IN (N'Α86', N'Β86')")
+        RegistrationHost.Reload()
+        Dim xml = "<?xml version=""1.0"" encoding=""UTF-8""?>" &
+            "<timetable ascttversion=""2019"">" &
+            "<daysdefs options=""canadd"" columns=""id,name,short,days""><daysdef id=""D1"" name=""Δευτέρα"" short=""Δε"" days=""10000""/><daysdef id=""D2"" name=""Τρίτη"" short=""Τρ"" days=""01000""/></daysdefs>" &
+            "<termsdefs options=""canadd"" columns=""id,name,short,terms""><termsdef id=""T"" name=""Όλο το έτος"" short=""Ολ"" terms=""1""/></termsdefs>" &
+            "<subjects options=""canadd"" columns=""id,name,short""><subject id=""S1"" name=""Φυσική"" short=""ΦΥΣ""/><subject id=""S2"" name=""Ιστορία"" short=""ΙΣΤ""/></subjects>" &
+            "<teachers options=""canadd"" columns=""id,name,short""><teacher id=""T1"" name=""" & RegistrationHost.TeacherFullName & """ short=""ΙΜ""/><teacher id=""T2"" name=""Κυριάκου Πέτρος"" short=""ΚΠ""/></teachers>" &
+            "<classrooms options=""canadd"" columns=""id,name,short""><classroom id=""R1"" name=""Εργαστήριο Φυσικής"" short=""ΕΦ""/></classrooms>" &
+            "<classes options=""canadd"" columns=""id,name,short,teacherid""><class id=""C1"" name=""Α86"" short=""Α86"" teacherid=""T1""/><class id=""C2"" name=""Β86"" short=""Β86"" teacherid=""""/></classes>" &
+            "<groups options=""canadd"" columns=""id,classid,name,entireclass""><group id=""G1"" classid=""C1"" name=""Όλη η τάξη"" entireclass=""1""/><group id=""G2"" classid=""C1"" name=""Ομάδα 1"" entireclass=""0""/></groups>" &
+            "<students options=""canadd"" columns=""id,classid,name""><student id=""ST1"" classid=""C2"" name=""Αντωνίου Ελένη"" firstname=""Ελένη"" lastname=""Αντωνίου"" email="""" mobile="""" number=""8611"" partner_id=""""/></students>" &
+            "<studentsubjects options=""canadd"" columns=""studentid,subjectid""><studentsubject studentid=""ST1"" subjectid=""S1"" seminargroup=""1"" importance="""" alternatefor=""""/></studentsubjects>" &
+            "<lessons options=""canadd"" columns=""id,classids,subjectid""><lesson id=""L1"" classids=""C1"" subjectid=""S1"" teacherids=""T1"" classroomids=""R1"" groupids=""G1"" seminargroup=""""/>" &
+            "<lesson id=""L2"" classids=""C1,C2"" subjectid=""S2"" teacherids=""T2"" classroomids="""" groupids=""G2"" seminargroup=""""/>" &
+            "<lesson id=""L3"" classids=""C2"" subjectid=""S1"" teacherids=""T2"" classroomids=""R1"" groupids="""" seminargroup=""1""/></lessons>" &
+            "<cards options=""canadd"" columns=""lessonid,period,days""><card lessonid=""L1"" classroomids=""R1"" period=""1"" terms=""1"" days=""10000""/>" &
+            "<card lessonid=""L2"" classroomids="""" period=""8"" terms=""1"" days=""01000""/>" &
+            "<card lessonid=""L3"" classroomids=""R1"" period=""2"" terms=""1"" days=""10000""/></cards>" &
+            "</timetable>"
+        Backup()
+        Dim files = Place("Program.xml", Sub(p) IO.File.WriteAllText(p, xml, New Text.UTF8Encoding(False)))
+        Dim since = DateTime.Now
+        Try
+            Dim f As New FrmStudentChoices
+            f.Show()
+            Application.DoEvents()
+            f.rbAsc.Checked = True
+            f.chkStudentNamesClassesChoices.Checked = False
+            RegistrationHost.Call(f, "LoadTeachersIntoDatabaseFromAsc")
+            Dim tt = TestHost.Sql("SELECT TeacherName, [Day], Period, Subject, TmSynd, Room FROM TimeTable ORDER BY Period")
+            Assert.Equal(3, tt.Rows.Count)
+            Assert.Equal({RegistrationHost.TeacherFullName, "Δευτέρα", "1", "Φυσική", "Α86", "Εργαστήριο Φυσικής"}, tt.Rows(0).ItemArray.Select(Function(v) v.ToString()).ToArray())
+            Assert.Equal({"Κυριάκου Πέτρος", "Δευτέρα", "2", "Φυσική", "Β86_Φυσική_1", "Εργαστήριο Φυσικής"}, tt.Rows(1).ItemArray.Select(Function(v) v.ToString()).ToArray())
+            Assert.Equal({"Κυριάκου Πέτρος", "Τρίτη", "8", "Ιστορία", "Α86,Β86_Ομάδα 1", ""}, tt.Rows(2).ItemArray.Select(Function(v) v.ToString()).ToArray())
+            Assert.Equal("Τρίτη", TestHost.Sql("SELECT days8 FROM Settings").Rows(0)(0))
+            Dim teachers = TestHost.Sql("SELECT PMP, FullName FROM Teachers ORDER BY FullName")
+            Assert.Equal({RegistrationHost.TeacherFullName, "Κυριάκου Πέτρος"}, teachers.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("FullName"))).ToArray())
+            Assert.Equal(RegistrationHost.TeacherPMP, teachers.Rows(0)("PMP"))
+
+            ' The pupils of the seminar groups, exported for TimeTable.xlsx.
+            Dim book = RegistrationHost.ShownWorkbook(since, "8611")
+            Assert.NotNull(book)
+            Using book
+                Dim ws = book.Worksheet(1)
+                Assert.Equal("ΟΝΟΜΑ", ws.Cell(1, 1).GetString())
+                Assert.Equal({"Αντωνίου Ελένη", "8611", "", "", "Β86"}, Enumerable.Range(1, 5).Select(Function(c) ws.Cell(2, c).GetString()).ToArray())
+                Assert.Equal("Β86_Φυσική_1", ws.Cell(2, 10).GetString())
+            End Using
+
+            RegistrationHost.Call(f, "LoadTeachersYpeythinousIntoDatabaseFromAsc")
+            Dim duties = TestHost.Sql("SELECT dtTeacherName, dtClass, dtApproved FROM tblExtraDuties WHERE dtType=2 AND dtClass IN (N'Α86', N'Β86')")
+            Assert.Equal(1, duties.Rows.Count)
+            Assert.Equal(RegistrationHost.TeacherFullName, duties.Rows(0)("dtTeacherName"))
+            Assert.Equal("Α86", duties.Rows(0)("dtClass"))
+            f.Close()
+            f.Dispose()
+        Finally
+            Remove(files)
+            TestHost.Sql("UPDATE Settings SET days8=@p0", days8)
+            Restore()
+            RegistrationHost.Seed()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The safety copies taken before a load (Teachers_bak, TimeTable_bak, Students_bak,
+    ''' StudentChoices_bak) are put back by RestoreBak, which a failed load calls: the tables hold
+    ''' the copied rows again, the copies are gone, and a new pupil still gets its own StudentID.
+    ''' </summary>
+    <Fact>
+    Public Sub RestoreBak_PutsTheSafetyCopiesBack()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM Students WHERE AM IN (8621, 8622)")
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8621, N'Σάββα', N'Ηλίας', N'Β87', N'')")
+        Backup()
+        Dim before = TestHost.Sql("SELECT COUNT(*) FROM Students").Rows(0)(0)
+        ' A load that went wrong half way.
+        TestHost.Sql("DELETE FROM Students WHERE AM=8621")
+        TestHost.Sql("DELETE FROM Teachers")
+        Dim f As New FrmStudentChoices
+        RegistrationHost.Call(f, "RestoreBak")
+        f.Dispose()
+        Assert.Equal(before, TestHost.Sql("SELECT COUNT(*) FROM Students").Rows(0)(0))
+        Assert.Equal(1, TestHost.Sql("SELECT COUNT(*) FROM Students WHERE AM=8621").Rows(0)(0))
+        Assert.Equal(1, TestHost.Sql("SELECT COUNT(*) FROM Teachers WHERE PMP=@p0", RegistrationHost.TeacherPMP).Rows(0)(0))
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM sys.objects WHERE name LIKE '%[_]bak'").Rows(0)(0))
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8622, N'Σάββα', N'Μαρίνα', N'Β87', N'')")
+        Dim ids = TestHost.Sql("SELECT StudentID FROM Students WHERE AM IN (8621, 8622) ORDER BY AM")
+        Assert.False(IsDBNull(ids.Rows(1)(0)))
+        Assert.True(CInt(ids.Rows(1)(0)) > CInt(ids.Rows(0)(0)))
+        RegistrationHost.Seed()
+    End Sub
+
+    ''' <summary>The wipes: all declared tests and all activities go, and their numbering starts again.</summary>
+    <Fact>
+    Public Sub DeleteTestsAndActivities()
+        RegistrationHost.Seed()
+        TestHost.Sql("INSERT INTO tblDeclareTest (tstSubject) VALUES (N'Φυσική')")
+        TestHost.Sql("INSERT INTO Activities (ActName) VALUES (N'Εκδρομή')")
+        Dim f As New FrmStudentChoices
+        f.Show()
+        Application.DoEvents()
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdDeleteTests.PerformClick()
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdDeleteAllActivities.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM tblDeclareTest").Rows(0)(0))
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Activities").Rows(0)(0))
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Τα διαγωνίσματα έχουν διαγραφεί με επιτυχία."))
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Οι δραστηριότητες έχουν διαγραφεί με επιτυχία."))
+        TestHost.Sql("INSERT INTO tblDeclareTest (tstSubject) VALUES (N'Φυσική')")
+        Assert.Equal(1, CInt(TestHost.Sql("SELECT MAX(DeclareTestID) FROM tblDeclareTest").Rows(0)(0)))
+        f.Close()
+        f.Dispose()
+    End Sub
+End Class

@@ -1,0 +1,101 @@
+Imports Xunit
+Imports Melvirel
+
+''' <summary>
+''' frmEditStudentsSynd: pupils are added to and removed from a co-teaching group (a pupil whose
+''' timetable would clash is refused), the changes are saved into StudentChoices, and a pupil put
+''' in a special class gets a special-class copy whose AM is the class code, a counter and the
+''' pupil's AM padded to AM_Length.
+''' </summary>
+Public Class StudentSyndTests
+
+    Private Shared Sub Pick(grid As DataGridView, column As String, value As Object)
+        Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(column).Value.ToString() = value.ToString())
+        grid.CurrentCell = row.Cells(column)
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function AMs(grid As DataGridView) As Integer()
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("AM").Value)).OrderBy(Function(a) a).ToArray()
+    End Function
+
+    Private Shared Function Choices(am As Integer) As String()
+        Return TestHost.Sql("SELECT Choice FROM StudentChoices JOIN Students ON Students.StudentID=StudentChoices.StudentID WHERE AM=@p0 ORDER BY Choice", am).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub CoTeachingGroups_AddRemoveSaveAndSpecialClass()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM tblAddStudentsToSynd")
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd LIKE N'Γ88%'")
+        TestHost.Sql("DELETE FROM StudentChoices WHERE StudentID IN (SELECT StudentID FROM Students WHERE Class LIKE N'Γ88%' OR AM IN (8801, 8802, 8803) OR AM LIKE '%8802')")
+        TestHost.Sql("DELETE FROM Students WHERE Class LIKE N'Γ88%' OR AM IN (8801, 8802, 8803) OR AM LIKE '%8802'")
+        For Each t In {({"Δευτέρα", "1", "Φυσική", "Γ88_ΦΥΣ"}), ({"Δευτέρα", "1", "Χημεία", "Γ88_ΧΗΜ"}), ({"Δευτέρα", "2", "Αγγλικά", "Γ88"}), ({"Τρίτη", "1", "Στήριξη", "Γ88_ΣΤΗΡ"})}
+            TestHost.Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) VALUES (@p0, @p1, @p2, @p3, @p4, N'')", RegistrationHost.TeacherFullName, t(0), CInt(t(1)), t(2), t(3))
+        Next
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Guardian, Class, OMP) VALUES (8801, N'Αλεξάνδρου', N'Ραφαήλ', N'', N'Γ88', N''), (8802, N'Βαρνάβα', N'Ιωάννα', N'Γονέας', N'Γ88', N''), (8803, N'Γεωργίου', N'Σάββας', N'', N'Γ88', N'')")
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Γ88_ΦΥΣ' FROM Students WHERE AM=8801")
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Γ88_ΧΗΜ' FROM Students WHERE AM=8803")
+        RegistrationHost.Reload()
+
+        Dim f As New frmEditStudentsSynd
+        f.Show()
+        Application.DoEvents()
+        Assert.DoesNotContain(f.dgvSynd.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("Συνδιδασκαλία").Value) = "Γ88")
+        Pick(f.dgvSynd, "Συνδιδασκαλία", "Γ88_ΦΥΣ")
+        Assert.Equal({8801}, AMs(f.dgvSyndStudents))
+        Pick(f.dgvTmSynd, "Τμήμα", "Γ88")
+        Assert.Equal({8802, 8803}, AMs(f.dgvStudents))
+        Dim red = f.dgvStudents.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("AM").Value) = 8803)
+        Assert.Equal(Drawing.Color.Red, red.Cells(1).Style.BackColor)
+
+        ' Added; the clashing pupil is refused with the clash.
+        Pick(f.dgvStudents, "AM", 8802)
+        f.cmdAdd1.PerformClick()
+        Assert.Equal({8801, 8802}, AMs(f.dgvSyndStudents))
+        Pick(f.dgvStudents, "AM", 8803)
+        f.cmdAdd1.PerformClick()
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.StartsWith("Σύγκρουση στο Πρόγραμμα") AndAlso m.Contains("Δευτέρα 1 Γ88_ΧΗΜ"))
+        Assert.Equal({8801, 8802}, AMs(f.dgvSyndStudents))
+        ' Removed.
+        Pick(f.dgvSyndStudents, "AM", 8801)
+        f.cmdRemove1.PerformClick()
+        Assert.Equal({8802}, AMs(f.dgvSyndStudents))
+        Assert.Equal({"Γ88_ΦΥΣ"}, Choices(8801))
+
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdSave.PerformClick()
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Οι αλλαγές στις συνδιδασκαλίες των μαθητών αποθηκεύτηκαν με επιτυχία"))
+        Assert.Empty(Choices(8801))
+        Assert.Equal({"Γ88_ΦΥΣ"}, Choices(8802))
+        Assert.Equal({"Γ88_ΧΗΜ"}, Choices(8803))
+
+        ' A special class (code 1, Στήριξη): the pupil gets a copy with AM 1 0 8802 in the class.
+        TestHost.Messages.Clear()
+        Pick(f.dgvSynd, "Συνδιδασκαλία", "Γ88_ΣΤΗΡ")
+        f.rbSpecialClasses.Checked = True
+        f.cbSpecialClasses.SelectedValue = 1
+        Pick(f.dgvTmSynd, "Τμήμα", "Γ88")
+        Pick(f.dgvStudents, "AM", 8802)
+        f.cmdAdd1.PerformClick()
+        Assert.Equal(1, CInt(TestHost.Sql("SELECT stCode FROM tblAddStudentsToSynd WHERE Choice=N'Γ88_ΣΤΗΡ'").Rows(0)(0)))
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdSave.PerformClick()
+        Application.DoEvents()
+        Dim copy = TestHost.Sql("SELECT AM, LastName, FirstName, Guardian, Class FROM Students WHERE Class=N'Γ88_ΣΤΗΡ'").Rows.Cast(Of DataRow).Single()
+        Assert.Equal(108802, CInt(copy("AM")))
+        Assert.Equal("Βαρνάβα", copy("LastName"))
+        Assert.Equal("Γονέας", copy("Guardian"))
+        ' Saving again adds no second copy.
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdSave.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(1, TestHost.Sql("SELECT COUNT(*) FROM Students WHERE Class=N'Γ88_ΣΤΗΡ'").Rows(0)(0))
+        f.Close()
+        f.Dispose()
+        TestHost.Sql("DELETE FROM tblAddStudentsToSynd")
+        TestHost.Sql("DELETE FROM Students WHERE AM=108802")
+    End Sub
+End Class

@@ -1,0 +1,225 @@
+Imports Xunit
+Imports Melvirel
+
+''' <summary>
+''' frmStudents (pupils: add, rename, delete, photos; teachers: mobile and e-mail inline) and
+''' FrmStudentAccessSettings (what the web portal shows).
+''' </summary>
+Public Class StudentTests
+
+    Private Shared Function Png(path As String, color As Drawing.Color) As String
+        Using bmp As New Drawing.Bitmap(30, 40)
+            Using g = Drawing.Graphics.FromImage(bmp)
+                g.Clear(color)
+            End Using
+            bmp.Save(path, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Return path
+    End Function
+
+    Private Shared Sub SelectRow(grid As DataGridView, column As String, value As String)
+        Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(column).Value) = value)
+        grid.CurrentCell = row.Cells(column)
+    End Sub
+
+    ''' <summary>
+    ''' Administration > Students: a pupil is added (also to the registrations), renamed and given
+    ''' a new AM, given a photo from a file and has it removed, and is deleted with everything that
+    ''' belongs to the pupil.
+    ''' </summary>
+    <Fact>
+    Public Sub Students_AddRenamePhotoAndDelete()
+        RegistrationHost.Seed()
+        For Each am In {8401, 8402}
+            TestHost.Sql("DELETE FROM StudentChoices WHERE StudentID IN (SELECT StudentID FROM Students WHERE AM=@p0)", am)
+            TestHost.Sql("DELETE FROM Students WHERE AM=@p0", am)
+            TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=@p0", am)
+        Next
+        RegistrationHost.Reload()
+        Dim f As New frmStudents
+        f.Show()
+        Application.DoEvents()
+        f.txtAM.Text = "8401"
+        f.txtLastName.Text = "Παναγιώτου"
+        f.txtFirstName.Text = "Χρύσω"
+        f.cbClass.Text = "Β84"
+        f.cbOMP.Text = "Θετική"
+        f.CmdAdd.PerformClick()
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("ο μαθητής προστέθηκε κανονικά."))
+        Dim st = TestHost.Sql("SELECT StudentID, LastName, Class, OMP FROM Students WHERE AM=8401").Rows.Cast(Of DataRow).Single()
+        Assert.Equal("Β84", st("Class"))
+        Assert.Equal("Παναγιώτου", TestHost.Sql("SELECT LastName FROM tblRegistration_Students WHERE AM=8401").Rows(0)(0))
+        Assert.Contains(f.DataGridView1.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("AM").Value) = "8401")
+
+        ' Typing a known AM loads the pupil for an update; the new AM and name are saved.
+        f.txtAM.Text = "8401"
+        Assert.Equal("Ενημέρωση", f.CmdAdd.Text)
+        Assert.Equal("Χρύσω", f.txtFirstName.Text)
+        f.txtLastName.Text = "Παναγιώτου-Λοΐζου"
+        f.txtAM_New.Text = "8402"
+        f.CmdAdd.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Students WHERE AM=8401").Rows(0)(0))
+        Assert.Equal("Παναγιώτου-Λοΐζου", TestHost.Sql("SELECT LastName FROM Students WHERE AM=8402").Rows(0)(0))
+
+        ' A photo from a file, then removed.
+        Dim photo = Png(IO.Path.Combine(IO.Path.GetTempPath(), "8402.png"), Drawing.Color.SteelBlue)
+        SelectRow(f.DataGridView1, "AM", "8402")
+        RegistrationHost.FileDialogPick(photo)
+        f.cmdAddPicture.PerformClick()
+        Application.DoEvents()
+        Dim bytes = CType(TestHost.Sql("SELECT Photo FROM Students WHERE AM=8402").Rows(0)(0), Byte())
+        Using img = Drawing.Image.FromStream(New IO.MemoryStream(bytes))
+            Assert.Equal(30, img.Width)
+            Assert.Equal(40, img.Height)
+        End Using
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdDeletePicture.PerformClick()
+        Application.DoEvents()
+        Assert.True(IsDBNull(TestHost.Sql("SELECT Photo FROM Students WHERE AM=8402").Rows(0)(0)))
+        IO.File.Delete(photo)
+
+        ' Delete: the pupil, its choices and its registration rows.
+        Dim id = CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=8402").Rows(0)(0))
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'ΦΥΣ84')", id)
+        TestHost.Sql("INSERT INTO tblRegistration_Students (AM, LastName) VALUES (8402, N'Παναγιώτου-Λοΐζου')")
+        SelectRow(f.DataGridView1, "AM", "8402")
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdDelete.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Students WHERE AM=8402").Rows(0)(0))
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM StudentChoices WHERE StudentID=@p0", id).Rows(0)(0))
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM tblRegistration_Students WHERE AM=8402").Rows(0)(0))
+        Assert.DoesNotContain(f.DataGridView1.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("AM").Value) = "8402")
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Administration > Students > Teachers lists the teachers with their mobile and e-mails, the
+    ''' only columns (with PMP) open to typing. (Saving what is typed rests on
+    ''' DataGridView.IsCurrentRowDirty, which Mono's DataGridView never sets, so it is not run here.)
+    ''' </summary>
+    <Fact>
+    Public Sub Teachers_ListedWithMobileAndEmailOpenToTyping()
+        RegistrationHost.Seed()
+        TestHost.Sql("UPDATE tblUsers SET TeMobile=N'99840001', userEmail=N'm.ioannou@example.org' WHERE userPMP=@p0", RegistrationHost.TeacherPMP)
+        RegistrationHost.Reload()
+        Dim f As New frmStudents
+        f.Show()
+        Application.DoEvents()
+        f.rbTeachers.Checked = True
+        Application.DoEvents()
+        Dim row = f.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("PMP").Value.ToString() = RegistrationHost.TeacherPMP)
+        Assert.Equal(RegistrationHost.TeacherFullName, row.Cells("FullName").Value)
+        Assert.Equal("99840001", row.Cells("TeMobile").Value)
+        Assert.Equal("m.ioannou@example.org", row.Cells("userEmail").Value)
+        Assert.Equal({"PMP", "TeMobile", "userEmail", "YPPANemail"}, f.DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) Not c.ReadOnly).Select(Function(c) c.Name).ToArray())
+        Assert.False(f.CmdAdd.Visible)
+        f.rbStudents.Checked = True
+        Assert.True(f.DataGridView1.Columns.Contains("StudentID"))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' FrmStudentAccessSettings writes each switch as it changes: absences and how many weeks
+    ''' back, exams, offences, test grades and the club-choice window; opened again it shows them.
+    ''' </summary>
+    <Fact>
+    Public Sub AccessSettings_EachSwitchIsSavedAndShownAgain()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM tblStudentUsers_Settings")
+        Dim f As New FrmStudentAccessSettings
+        f.Show()
+        Application.DoEvents()
+        Assert.Equal(1, TestHost.Sql("SELECT COUNT(*) FROM tblStudentUsers_Settings").Rows(0)(0))
+        Assert.False(f.cbViewAbsenceFor.Enabled)
+        f.chkAllowAccessToAbsence.Checked = True
+        Assert.True(f.cbViewAbsenceFor.Enabled)
+        f.cbViewAbsenceFor.SelectedItem = "8"
+        f.chkAllowAccessToExamsStudents.Checked = True
+        f.chkAllowAccessToOffencesStudents.Checked = True
+        f.chkAllowAccessToTestGradesStudent.Checked = True
+        f.dtpAllowClubsFrom_Date.Value = New Date(2027, 1, 11, 8, 0, 0)
+        f.dtpAllowClubsTo_Date.Value = New Date(2027, 1, 15, 14, 30, 0)
+        f.chkAllowAccessToClubs.Checked = True
+        f.Close()
+        f.Dispose()
+
+        Dim s = TestHost.Sql("SELECT * FROM tblStudentUsers_Settings").Rows(0)
+        Assert.Equal(1, CInt(s("AllowAccessToAbsence")))
+        Assert.Equal(8, CInt(s("ViewAbsenceFor")))
+        Assert.Equal(1, CInt(s("AllowAccessToExamsStudents")))
+        Assert.Equal(0, CInt(s("AllowAccessToExamsTeachers")))
+        Assert.Equal(1, CInt(s("AllowAccessToOffencesStudents")))
+        Assert.Equal(1, CInt(s("AllowAccessToTestGradesStudent")))
+        Assert.Equal(1, CInt(s("AllowAccessToClubs")))
+        Assert.Equal(New Date(2027, 1, 11, 8, 0, 0), CDate(s("AllowClubsFrom_Date")))
+        Assert.Equal(New Date(2027, 1, 15, 14, 30, 0), CDate(s("AllowClubsTo_Date")))
+
+        Dim g As New FrmStudentAccessSettings
+        g.Show()
+        Application.DoEvents()
+        Assert.True(g.chkAllowAccessToAbsence.Checked)
+        Assert.Equal("8", g.cbViewAbsenceFor.Text)
+        Assert.True(g.chkAllowAccessToClubs.Checked)
+        Assert.Equal(New Date(2027, 1, 11), g.dtpAllowClubsFrom_Date.Value.Date)
+        g.chkAllowAccessToAbsence.Checked = False
+        Assert.False(g.cbViewAbsenceFor.Enabled)
+        g.Close()
+        g.Dispose()
+        Assert.Equal(0, CInt(TestHost.Sql("SELECT AllowAccessToAbsence FROM tblStudentUsers_Settings").Rows(0)(0)))
+    End Sub
+
+    ''' <summary>
+    ''' Photos in bulk from a folder: a file named after a pupil's AM becomes that pupil's photo,
+    ''' and "default" goes to every pupil left without one.
+    ''' </summary>
+    <Fact>
+    Public Sub Students_PhotosInBulkFromAFolder()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM Students WHERE AM IN (8403, 8404)")
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8403, N'Ρούσου', N'Άννα', N'Β84', N''), (8404, N'Σοφοκλέους', N'Λία', N'Β84', N'')")
+        RegistrationHost.Reload()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "photos-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Png(IO.Path.Combine(folder, "8403.png"), Drawing.Color.SteelBlue)
+        Using bmp As New Drawing.Bitmap(12, 12)
+            bmp.Save(IO.Path.Combine(folder, "default.png"), Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Try
+            Dim f As New frmStudents
+            f.Show()
+            Application.DoEvents()
+            SelectRow(f.DataGridView1, "AM", "8403")
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            RegistrationHost.WhenShown(Function(d) d.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm",
+                                       Sub(d)
+                                           Dim dlg = CType(d.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(d), FolderBrowserDialog)
+                                           dlg.SelectedPath = folder
+                                           CType(GetType(FolderBrowserDialog).GetField("okButton", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dlg), Button).PerformClick()
+                                       End Sub)
+            f.cmdAddPictureBulk.PerformClick()
+            Application.DoEvents()
+            Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η φόρτωση των φωτογραφιών ολοκληρώθηκε με επιτυχία"))
+            For Each p In {({"8403", "30"}), ({"8404", "12"})}
+                Dim bytes = CType(TestHost.Sql("SELECT Photo FROM Students WHERE AM=@p0", CInt(p(0))).Rows(0)(0), Byte())
+                Using img = Drawing.Image.FromStream(New IO.MemoryStream(bytes))
+                    Assert.Equal(CInt(p(1)), img.Width)
+                End Using
+            Next
+
+            ' All photos deleted.
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            f.cmdDeletePictureAll.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Students WHERE Photo IS NOT NULL").Rows(0)(0))
+            f.Close()
+            f.Dispose()
+        Finally
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+End Class
