@@ -29,11 +29,17 @@ if ! lpstat -r 2>/dev/null | grep -q "is running"; then cupsd || /usr/sbin/cupsd
 if ! lpstat -p PDF >/dev/null 2>&1; then
     lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null || lpadmin -p PDF -v cups-pdf:/ -E
 fi
+# The PPD gives A4 as 595x842 points, which Mono reads as a Custom 826x1169 paper; 595.44 points
+# make it 827x1169, Mono's PaperKind.A4, which the program's prints pick.
+if [ -f /etc/cups/ppd/PDF.ppd ]; then
+    sed -i '/^\*\(PageSize\|PageRegion\|ImageableArea\|PaperDimension\) A4\//s/595 842/595.44 842/' /etc/cups/ppd/PDF.ppd
+fi
 lpoptions -d PDF >/dev/null 2>&1 || true
 
 cd "$ROOT"
 dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -o .run/sqlserver -v q -nologo
 dotnet build stubs/WebSms/WebSms.vbproj -c Release -o .run/websms -v q -nologo
+dotnet build stubs/Windows/AutoUpdate/AutoUpdate.vbproj -o .run/windows -v q -nologo
 dotnet build tests/Melvirel.Tests.vbproj -v q -nologo
 
 mkdir -p "$MELVIREL_SQL_DATA"

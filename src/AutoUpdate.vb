@@ -108,7 +108,7 @@ Public Class AutoUpdate
         Dim local_AbsenceUpdatePath = "update.dat"
         Dim local_AbsencePath = "Melvirel.exe"
 
-        Dim dbName As String = Assembly.GetEntryAssembly.GetName.Name
+        Dim dbName As String = Assembly.GetExecutingAssembly.GetName.Name
         Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
         Dim searchfolder As String = DatabasePath & dbName & "\"
         CommandLine = Replace(Command(), RestartCommand, "")

@@ -31,7 +31,7 @@ Partial Public Class FrmSubstitutes
                         Dim dayname As String = GetDayNameByDate(DateTimePicker1.Value)
                         ' Reads the co-teaching group's timetable for the selected weekday so it
                         ' can be recorded as absent from its own lessons.
-                        Dim TimeTable2 = From TimeTable In TimeTable_ Where TimeTable.Item("Teacher") = dgvCoChanges.Item("Τμήμα/Συνδιδασκαλία", CoChangeRowIndex).Value AndAlso TimeTable.Item("Day") = dayname Select Day = TimeTable.Item("Day"), Period_ = TimeTable.Item("Period"), TmSynd = TimeTable.Item("TmSynd"), Room = TimeTable.Item("Room")
+                        Dim TimeTable2 = From TimeTable In TimeTable_ Where TimeTable.Item("TmSynd") = dgvCoChanges.Item("Τμήμα/Συνδιδασκαλία", CoChangeRowIndex).Value AndAlso TimeTable.Item("Day") = dayname Select Day = TimeTable.Item("Day"), Period_ = TimeTable.Item("Period"), TmSynd = TimeTable.Item("TmSynd"), Room = TimeTable.Item("Room")
                         dt = New DataTable
                         dt.Columns.Add("Day", Type.GetType("System.String"))
                         dt.Columns.Add("Period", Type.GetType("System.Int32"))
@@ -295,7 +295,7 @@ Partial Public Class FrmSubstitutes
                 If Not IsDBNull(AbscentTeacherRow.Cells("Όνομα").value) _
                 AndAlso AbscentTeacherRow.Cells("Όνομα").value <> "" Then
 
-                    Dim TimeTable4 = From TimeTable In TimeTable_ Where TimeTable.Item("Teacher") = AbscentTeacherRow.Cells("Όνομα").value AndAlso TimeTable.Item("Day") = GetDayNameByDate(DateTimePicker1.Value) Select TimeTable.Item("TmSynd") Distinct
+                    Dim TimeTable4 = From TimeTable In TimeTable_ Where TimeTable.Item("TeacherName") = AbscentTeacherRow.Cells("Όνομα").value AndAlso TimeTable.Item("Day") = GetDayNameByDate(DateTimePicker1.Value) Select TimeTable.Item("TmSynd") Distinct
                     Dim dt3 = New DataTable
                     dt3.Columns.Add("TmSynd", Type.GetType("System.String"))
 
@@ -311,6 +311,8 @@ Partial Public Class FrmSubstitutes
                         Else
                             decide3 = False
                         End If
+                        ' The grid was refilled, so the scan starts again on its new rows.
+                        Exit For
                     Else
                         decide3 = True
                     End If

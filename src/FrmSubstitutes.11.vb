@@ -14,7 +14,7 @@ Partial Public Class FrmSubstitutes
 
         Dim MyDateToString = DateTimePicker1.Value.ToString("yyyy/MM/dd")
 
-        Dim MySubstitutions = From Substitutes In Substitutes_ Where Substitutes.Field(Of Date)("DateCalendar") = MyDateToString Select FullName = Substitutes("FullName"), Period = Substitutes("Period")
+        Dim MySubstitutions = From Substitutes In Substitutes_ Where Substitutes.Field(Of String)("dte") = MyDateToString Select FullName = Substitutes("FullName"), Period = Substitutes("Period")
 
         Dim DataTable1 = New DataTable
         'Ονόματα στηλών που αντιστοιχούν στο print time table
@@ -125,7 +125,7 @@ Partial Public Class FrmSubstitutes
 
         DataTable1.Columns.Add(MyDayName, System.Type.GetType("System.String"))
 
-        Dim MyQuery = From TimeTable In TimeTable_ Where TimeTable.Field(Of String)("DayName") = MyDayName AndAlso TimeTable.Field(Of String)("Synd") = stTeacherName Order By TimeTable("Period") Select TimeTable("TmSynd")
+        Dim MyQuery = From TimeTable In TimeTable_ Where TimeTable.Field(Of String)("Day") = MyDayName AndAlso TimeTable.Field(Of String)("TeacherName") = stTeacherName Order By TimeTable("Period") Select TimeTable("TmSynd")
 
         For Each NewRow In MyQuery
             Dim NewDataRow As DataRow = DataTable1.NewRow()
@@ -189,7 +189,7 @@ Partial Public Class FrmSubstitutes
                 'Displays the day program this substitutor should substitute for
                 Dim MySubstitutorName As String = dgvCoChanges(SubstitutorColumnHeader, SelectedRow).Value
 
-                Dim MyQuery = From TimeTable In TimeTable_ Where TimeTable.Field(Of String)("DayName") = MyDayName AndAlso TimeTable.Field(Of String)("Synd") = MySubstitutorName Order By TimeTable("Period") Select TimeTable("TmSynd")
+                Dim MyQuery = From TimeTable In TimeTable_ Where TimeTable.Field(Of String)("Day") = MyDayName AndAlso TimeTable.Field(Of String)("TeacherName") = MySubstitutorName Order By TimeTable("Period") Select TimeTable("TmSynd")
 
                 'Creates a new datatable with columns the Weekday,
                 'that contains information only for the selected substitutor's replacing dates

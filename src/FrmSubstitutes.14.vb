@@ -96,7 +96,7 @@ Partial Public Class FrmSubstitutes
                                 ' the timetable and for the rN room column.
                                 Dim Subperiod As Int32 = mtg.ColumnIndex
                                 Dim TeacherRooms = (From TimeTable In TimeTable_
-                                       Where TimeTable!DayNum = Subsdate _
+                                       Where TimeTable!Day = Subsdate _
                                        And TimeTable!Period = Subperiod _
                                        And TimeTable!TeacherName = AbTeacher _
                                        Select TimeTable!Room)
@@ -135,13 +135,13 @@ Partial Public Class FrmSubstitutes
                                 mnuCell.Items.Add("Διαθέσιμες Αίθουσες")
                                 mnuCell.Items.Add("-------------------")
                                 Dim Rooms As List(Of Object) = (From TimeTable In TimeTable_
-                                                               Where TimeTable!DayNum = Subsdate _
+                                                               Where TimeTable!Day = Subsdate _
                                                                And TimeTable!Period = Subperiod
                                                                Select TimeTable!Room).Distinct.ToList
                                 ' These are all distinct rooms used on this day in any period,
                                 ' sorted, listed after the rooms freed by moves.
                                 Dim ExtraRooms As List(Of Object) = (From TimeTable In TimeTable_
-                                                                    Where TimeTable!DayNum = Subsdate
+                                                                    Where TimeTable!Day = Subsdate
                                                                     Order By TimeTable!Room
                                                                     Select TimeTable!Room).Distinct.ToList
                                 For Each aaa In AbscentRoomsNew
@@ -197,9 +197,9 @@ Partial Public Class FrmSubstitutes
                                 ' column.
                                 Dim Subdepartment As String = dgvAbscent.Item(mnuColumnIndex, mnuRowIndex + 1).Value
                                 Dim TeacherRooms = (From TimeTable In TimeTable_
-                                                    Where TimeTable!DayNum = Subsdate _
+                                                    Where TimeTable!Day = Subsdate _
                                                     And TimeTable!Period = Subperiod _
-                                                    And TimeTable!Department = Subdepartment
+                                                    And TimeTable!TmSynd = Subdepartment
                                                     Order By TimeTable!Period
                                                     Select TimeTable!TeacherName, TimeTable!Period)
                                 mnuCell.Items.Add("Καθηγητές Ημέρας")
@@ -221,7 +221,7 @@ Partial Public Class FrmSubstitutes
                                     ' letter and ".".
                                     Dim ShortName As String = Microsoft.VisualBasic.Left(AbTeacher, InStr(AbTeacher, " ") + 1) & "."
                                     Dim TeachersDepartment = (From TimeTable In TimeTable_
-                                                              Where TimeTable!Department = Subdepartment
+                                                              Where TimeTable!TmSynd = Subdepartment
                                                               Order By TimeTable!TeacherName
                                                               Select TimeTable!TeacherName).Distinct
 
@@ -245,13 +245,13 @@ Partial Public Class FrmSubstitutes
                                     Next
                                 Else
                                     Dim TeachersDepartment = (From TimeTable In TimeTable_
-                                                              Where TimeTable!Department = Subdepartment
+                                                              Where TimeTable!TmSynd = Subdepartment
                                                               Order By TimeTable!TeacherName
                                                               Select TimeTable!TeacherName).Distinct
                                     ' Without a timetable row for the absent teacher, the short
                                     ' name is taken from the first teacher the class query yields.
                                     Dim TeacherFirst As Object = (From TimeTable In TimeTable_
-                                                              Where TimeTable!Department = Subdepartment
+                                                              Where TimeTable!TmSynd = Subdepartment
                                                               Select TimeTable!TeacherName).Distinct()(0)
                                     Dim ShortName As String = Microsoft.VisualBasic.Left(TeacherFirst, InStr(TeacherFirst, " ") + 1) & "."
                                     mnuCell.Items.Add("==================================")

@@ -52,13 +52,13 @@ Partial Public Class FrmSubstitutes
         Dim M As Integer
         Dim stDte As String = dt.ToString("yyyy/MM/dd")
         Dim ThereIsRecord = (From TimeTable In TimeTable_ Where TimeTable("TeacherName") = stFullName And TimeTable("Day") = DayOfWeek Order By TimeTable("Period") Select TeacherName = TimeTable("TeacherName"), Day = TimeTable("Day"), Period = TimeTable("Period"), TmSynd = TimeTable("TmSynd"), Room = TimeTable("Room"))
-        ' No timetable rows under this name for the day, so the name is looked up as a Tmeterxhs
-        ' of students and the day's lessons of its first class are used instead.
+        ' No timetable rows under this name for the day, so the name is looked up as the class
+        ' of students and the day's lessons of that class are used instead.
         If ThereIsRecord.Count = 0 Then
 
             'A ΤΜΗΜΑΤΑΡΧΗΣ BLOCK
-            Dim Classes = (From Students In Students_ Where Students("TmeterxhsName") = stFullName Select Students("Class")).Distinct.ToList
-            Dim StIDs = (From Students In Students_ Where Students("TmeterxhsName") = stFullName Select Students("StudentID")).ToList
+            Dim Classes = (From Students In Students_ Where Students("Class") = stFullName Select Students("Class")).Distinct.ToList
+            Dim StIDs = (From Students In Students_ Where Students("Class") = stFullName Select Students("StudentID")).ToList
             Dim Choices = (From StudentChoices In StudentChoices_ Where StudentChoices("StudentID") = StIDs(1) Select StudentChoices("Choice")).Distinct.ToList
             ThereIsRecord = (From TimeTable In TimeTable_ Where TimeTable("Day") = DayOfWeek And TimeTable("TmSynd") = Classes(0) Order By TimeTable("Period") Select TeacherName = TimeTable("TmSynd"), Day = TimeTable("Day"), Period = TimeTable("Period"), TmSynd = TimeTable("TmSynd"), Room = TimeTable("Room"))
             'M! ΤΜΗΜΑΤΑΡΧΗΣ BLOCK
@@ -190,10 +190,10 @@ Partial Public Class FrmSubstitutes
 
             ' *********** Παρακάτω φτιάχνεται το "Abs_Tch_final", DataTable με τους καθηγητές που ΕΧΟΥΝ ΗΔΗ ΔΗΛΩΘΕΙ για Απουσία ή Αναπλήρωση με ημερομηνία ίδια με την ημερομηνία υπό δήλωση  *************
 
-            Dim AbTch = (From AbscentTeachers In AbscentTeachers_ Where AbscentTeachers("AbDate") = dt Select FullName = AbscentTeachers("FullName"), AbDate = AbscentTeachers("AbDate"))
+            Dim AbTch = (From AbscentTeachers In AbscentTeachers_ Where AbscentTeachers("AbDate") = dt.Date And AbscentTeachers("FullName") = stFullName Select FullName = AbscentTeachers("FullName"), AbDate = AbscentTeachers("AbDate"))
 
-            ' From here the table holds every absence already recorded for dt, whatever the name.
-            ' Any row blocks the insert at 237.
+            ' From here the table holds the absence already recorded for this name on dt. Any row
+            ' blocks the insert below.
             Abs_Tch_final = New DataTable
             Abs_Tch_final.Columns.Add("FullName", Type.GetType("System.String"))
             Abs_Tch_final.Columns.Add("AbDate", Type.GetType("System.DateTime"))
@@ -207,8 +207,8 @@ Partial Public Class FrmSubstitutes
 
             Dim Substitutes_final As DataTable
 
-            ' Substitute entries for dt, whatever the name. Any row leads to the check at 227.
-            Dim Substitutes_tmp = (From Substitutes In Substitutes_ Where Substitutes("dte") = dt Select FullName = Substitutes("FullName"), dte = Substitutes("dte"), Period = Substitutes("Period"), SubToWho = Substitutes("SubToWho"))
+            ' Substitute entries of this name for dt. Any row leads to the check below.
+            Dim Substitutes_tmp = (From Substitutes In Substitutes_ Where Substitutes("dte") = dt.ToString("yyyy/MM/dd") And Substitutes("FullName") = stFullName Select FullName = Substitutes("FullName"), dte = Substitutes("dte"), Period = Substitutes("Period"), SubToWho = Substitutes("SubToWho"))
             Substitutes_final = New DataTable
             Substitutes_final.Columns.Add("FullName", Type.GetType("System.String"))
             Substitutes_final.Columns.Add("dte", Type.GetType("System.DateTime"))
@@ -248,7 +248,7 @@ Partial Public Class FrmSubstitutes
                 ' Doubling single quotes keeps a name such as O'Neil inside its SQL literal.
                 Dim Esc = Function(s As String) Replace(s, "'", "''")
 
-                ' The date takes the same yyyy/MM/dd form as the in-memory row at 270, so both
+                ' The date takes the same yyyy/MM/dd form as the in-memory row below, so both
                 ' copies match.
                 SQLiteQuery = "INSERT INTO AbscentTeachers (FullName, AbDate, " &
                                                  "p1, r1, " &
@@ -274,7 +274,7 @@ Partial Public Class FrmSubstitutes
                 UpdateLastDateTimeSaved()
 
                 ' The in-memory AbscentTeachers_ gets the same row, so a second double-click on
-                ' this date is caught at 237 without reloading.
+                ' this date is caught above without reloading.
                 Dim row = AbscentTeachers_.NewRow
                 row("FullName") = stFullName
                 row("AbDate") = DateTimePicker1.Value.ToString("yyyy/MM/dd")

@@ -4,8 +4,7 @@ Partial Public Class FrmSubstitutes
     ''' <summary>
     ''' Fills dgvP_R with ranked substitutes for the period in column ColumnIndex. RowIndex is
     ''' the first row of a three-row block in dgvAbscent. Its next row holds the entry for that
-    ''' period, and column ColumnIndex - 1 of that row holds the name used for the student
-    ''' lookup.
+    ''' period, the class or group whose students are counted.
     ''' </summary>
     Private Sub FilldgvP_R(ColumnIndex As Integer, RowIndex As Integer)
 
@@ -47,14 +46,9 @@ Partial Public Class FrmSubstitutes
         Dim choicesTable As DataTable
         Dim X As String
 
-        ' The StudentIDs of the students of a class, in Students_ order.
-        Dim StudentClassPair_ = Function(ClassName As Object) (From Students In Students_ Where Students.Item("Class") = ClassName Select Students.Item("StudentID")).ToList
-        ' The grid column index is used as the period number.
+        ' The students of the group taught in the clicked period.
         Dim choicesCount = (From StudentChoices In StudentChoices_
-                            Where StudentChoices.Item("StudentID") = StudentClassPair_(dgvAbscent.Item(ColumnIndex - 1, RowIndex + 1).Value).Item(0) _
-                                And StudentChoices.Item("ClassName") = Me.Text _
-                                And StudentChoices.Item("Period") = ColumnIndex _
-                                And StudentChoices.Item("dte") = DateTimePicker1.Value.ToString("yyyy/MM/dd")
+                            Where StudentChoices.Item("Choice") = dgvAbscent.Item(ColumnIndex, RowIndex + 1).Value
                             Select StudentID = StudentChoices.Item("StudentID"), Choice = StudentChoices.Item("Choice")).Distinct
 
         choicesTable = New DataTable
@@ -73,9 +67,7 @@ Partial Public Class FrmSubstitutes
         ' becomes a row.
         If choicesTable.Rows.Count = 0 Then
             Dim studentClasses = From Students In Students_
-                                 Where Students.Item("FullName") = dgvAbscent.Item(ColumnIndex - 1, RowIndex + 1).Value _
-                                     And Students.Item("dte") = DateTimePicker1.Value.ToString("yyyy/MM/dd") _
-                                     And Students.Item("Period") = ColumnIndex
+                                 Where Students.Item("Class") = dgvAbscent.Item(ColumnIndex, RowIndex + 1).Value
                                  Group By [Class] = Students.Item("Class") Into Group
                                  From g In Group
                                  Select [Class] = g.Item("Class"), Count = Group.Count
@@ -109,8 +101,7 @@ Partial Public Class FrmSubstitutes
 
         'SUBSTITUTES
         Dim SubstitutesChoices = From AbscentTeachers In AbscentTeachers_
-                                 Where AbscentTeachers.Item("dte") = StartDate _
-                                     And AbscentTeachers.Item("FullName") = dgvAbscent.Item(1, RowIndex + 1).Value
+                                 Where AbscentTeachers.Item("AbDate") = StartDate
                                  Select FullName = AbscentTeachers.Item("FullName")
 
         Dim AbsTable = New DataTable
@@ -178,13 +169,13 @@ Partial Public Class FrmSubstitutes
                                Select TeacherName = g.Item("TeacherName")
                                Distinct).ToList
 
-        ' Teachers with DayPeriods or more timetable rows on day X are left out as already
-        ' full that day.
+        ' Teachers with DayPeriods or more free periods on day X are not at school that day and
+        ' are left out.
         Dim DayPeriods As Integer = 7
         If hasoctaoro Then DayPeriods = 8
 
         Dim TeachersFullDay = (From TimeTable In TimeTable_
-                               Where TimeTable.Item("Day") = X
+                               Where TimeTable.Item("Day") = X And TimeTable.Item("TmSynd") = ""
                                Group By TeacherName = TimeTable.Item("TeacherName") Into Group
                                From g In Group
                                Where Group.Count >= DayPeriods
@@ -196,12 +187,13 @@ Partial Public Class FrmSubstitutes
                       Join Teachers In Teachers_ On TimeTable.Item("TeacherName") Equals Teachers.Item("FullName")
                       Where TimeTable.Item("Day") = X _
                           AndAlso TimeTable.Item("Period") = ColumnIndex _
+                          AndAlso TimeTable.Item("TmSynd") = "" _
                           AndAlso Not NotAbsTemp.Contains(ControlChars.Quote & TimeTable.Item("TeacherName").ToString & ControlChars.Quote) _
                           AndAlso Not TeachersAtLimit.Contains(TimeTable.Item("TeacherName")) _
                           AndAlso Not TeachersFullDay.Contains(TimeTable.Item("TeacherName"))
                       Select TeacherName = TimeTable.Item("TeacherName"), TotSub = Teachers.Item("TotSub"), TPforSub = Teachers.Item("TPforSub"), TPforSub2 = Teachers.Item("TPforSub2")
 
-        ' Candidates are the teachers with a timetable row on this day and period, matched by
+        ' Candidates are the teachers free (empty TmSynd) on this day and period, matched by
         ' name to Teachers_. A teacher with two such rows appears twice.
         Dim stTable = New DataTable
         stTable.Columns.Add("TeacherName", Type.GetType("System.String"))

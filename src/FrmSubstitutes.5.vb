@@ -132,15 +132,10 @@ Partial Public Class FrmSubstitutes
                 Dim xxx As String = dgvAbscent.Item(0, RowIndex).Value
                 Dim OoO As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
                 Dim DayStr As String = GetDayNameByDate(OoO)
-                ' Looks up the timetable entry for this weekday and period. When none is found,
-                ' the lookup is repeated with SupportPerNo, and only the first match, pp(0), is
-                ' used.
-                Dim Dbrec = TimeTable_.AsEnumerable().Where(Function(v) v("TmDay") = DayStr And v("PerNo") = mot)
+                ' Looks up the teacher's timetable entry for this weekday and period; only the
+                ' first match, pp(0), is used.
+                Dim Dbrec = TimeTable_.AsEnumerable().Where(Function(v) v("Day") = DayStr And v("Period") = mot And v("TeacherName") = xxx)
                 Dim pp = Dbrec.Select(Function(TimeTable) New With {Key .Room = TimeTable("Room"), .TmSynd = TimeTable("TmSynd")})
-                If pp.Count = 0 Then
-                    Dbrec = TimeTable_.AsEnumerable().Where(Function(v) v("TmDay") = DayStr And v("SupportPerNo") = mot)
-                    pp = Dbrec.Select(Function(TimeTable) New With {Key .Room = TimeTable("Room"), .TmSynd = TimeTable("TmSynd")})
-                End If
                 ' When no timetable entry matches, nothing is written and the grid is left
                 ' unchanged.
                 If pp.Count > 0 Then

@@ -38,10 +38,9 @@ Partial Public Class FrmSubstitutes
         ' Every date comparison below is done on strings in this yyyy/MM/dd form.
         Dim SelectedDte As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
 
-        ' dte is parsed with CDate and reformatted, so the match does not depend on how the
-        ' stored text is written. Names repeat if a teacher has several absence rows for the
-        ' date.
-        Dim LeipoynShmera = (From AbscentTeachers In mdCopyTablesToPublicVar.AbscentTeachers_ Where AbscentTeachers.Field(Of Integer)("day") = SelectedDayName And CDate(AbscentTeachers.Field(Of String)("dte")).ToString("yyyy/MM/dd") = SelectedDte Select AbscentTeachers("FullName")).ToList
+        ' AbDate is reformatted, so the match ignores the time of day. Names repeat if a teacher
+        ' has several absence rows for the date.
+        Dim LeipoynShmera = (From AbscentTeachers In mdCopyTablesToPublicVar.AbscentTeachers_ Where CDate(AbscentTeachers("AbDate")).ToString("yyyy/MM/dd") = SelectedDte Select AbscentTeachers("FullName")).ToList
         ' Copied into a DataTable so the next query can join on the FullName column.
         Dim LeipoynShmeraDataTable As New DataTable
         LeipoynShmeraDataTable.Columns.Add("FullName", Type.GetType("System.String"))
@@ -54,13 +53,13 @@ Partial Public Class FrmSubstitutes
         'Νέα άβαντα
         If IsNothing(mdCopyTablesToPublicVar.TimeTable_) Then CopyTableTimeTable_()
 
-        ' A timetable row counts if its dte is the selected date, or if dte is NULL and it has
-        ' a TeacherName. The same filter is repeated in every timetable query below.
+        ' The absent teachers' lessons of the day; a free period has an empty TmSynd. Every
+        ' timetable query below keeps only rows with a TeacherName.
         Dim qMepoiaTmhmataExoynAytoiPoyLeipoyn = (From mepoiatmhmataexoynaytoipoyleipoyn In mdCopyTablesToPublicVar.TimeTable_
                                                   Join LeipoynShmeras In LeipoynShmeraDataTable
                                                     On mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") Equals LeipoynShmeras("FullName")
-                                                  Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = SelectedDayName And
-                                                    ((mepoiatmhmataexoynaytoipoyleipoyn.Field(Of String)("dte") = SelectedDte) OrElse (IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn.Field(Of Date?)("dte")) AndAlso mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value))
+                                                  Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = SelectedDayName And mepoiatmhmataexoynaytoipoyleipoyn("TmSynd") <> "" And
+                                                    mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value
                                                   Select New With {Key .FullName = LeipoynShmeras("FullName"), Key .TmSynd = mepoiatmhmataexoynaytoipoyleipoyn("TmSynd"), Key .TeacherName = mepoiatmhmataexoynaytoipoyleipoyn("TeacherName"), Key .Period = mepoiatmhmataexoynaytoipoyleipoyn("Period")}).ToList
         Dim qMepoiaTmhmataExoynAytoiPoyLeipoynDataTable As New DataTable
         qMepoiaTmhmataExoynAytoiPoyLeipoynDataTable.Columns.Add("FullName", Type.GetType("System.String"))
@@ -81,12 +80,11 @@ Partial Public Class FrmSubstitutes
         Dim qMepoiaTmhmataExoynPoy = (From mepoiatmhmataexoynaytoipoyleipoyn In mdCopyTablesToPublicVar.TimeTable_
                                       Join Meaytatatmhmata In qMepoiaTmhmataExoynAytoiPoyLeipoynDataTable
                                         On mepoiatmhmataexoynaytoipoyleipoyn("TmSynd") Equals Meaytatatmhmata("TmSynd")
-                                      Where mepoiatmhmataexoynaytoipoyleipoyn("Period") = Meaytatatmhmata("Period") And
-                                        ((mepoiatmhmataexoynaytoipoyleipoyn.Field(Of String)("dte") = SelectedDte) OrElse (IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn.Field(Of Date?)("dte")) AndAlso mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value))
+                                      Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = SelectedDayName And mepoiatmhmataexoynaytoipoyleipoyn("Period") = NoOfPer And Not LeipoynShmera.Contains(mepoiatmhmataexoynaytoipoyleipoyn("TeacherName")) And
+                                        mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value
                                       Select New With {Key .TeacherName = mepoiatmhmataexoynaytoipoyleipoyn("TeacherName"), Key .Day = mepoiatmhmataexoynaytoipoyleipoyn("Day"), Key .Period = mepoiatmhmataexoynaytoipoyleipoyn("Period"), Key .TmSynd = mepoiatmhmataexoynaytoipoyleipoyn("TmSynd")}).ToList
-        ' Holds timetable rows for the same TmSynd and Period as an absent teacher's lesson,
-        ' with no Day filter, so rows from any day match. The absent teachers' own rows are
-        ' included.
+        ' Holds the other teachers' lessons of the day in the last period (NoOfPer) with a class
+        ' of an absent teacher: the lessons a single swap can bring forward.
         Dim qMepoiaTmhmataExoynPoy_DataTable As New DataTable
         qMepoiaTmhmataExoynPoy_DataTable.Columns.Add("TeacherName", Type.GetType("System.String"))
         qMepoiaTmhmataExoynPoy_DataTable.Columns.Add("Day", Type.GetType("System.String"))
@@ -105,13 +103,11 @@ Partial Public Class FrmSubstitutes
         Dim qPoioiExoynMathimataHmeraYPeriodos = (From mepoiatmhmataexoynaytoipoyleipoyn In mdCopyTablesToPublicVar.TimeTable_
                                                   Join Meaytatatmhmata In qMepoiaTmhmataExoynAytoiPoyLeipoynDataTable
                                                     On mepoiatmhmataexoynaytoipoyleipoyn("TmSynd") Equals Meaytatatmhmata("TmSynd")
-                                                  Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = CInt(Me.DateTimePicker1.Value.ToString("%d")) And Not IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn("Day")) And 'Τα default  τα έχει IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn("TeacherName"))
-                                                        mepoiatmhmataexoynaytoipoyleipoyn("Period") = Meaytatatmhmata("Period") And
-                                                        ((mepoiatmhmataexoynaytoipoyleipoyn.Field(Of String)("dte") = SelectedDte) OrElse (IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn.Field(Of Date?)("dte")) AndAlso mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value))
+                                                  Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = SelectedDayName And Not LeipoynShmera.Contains(mepoiatmhmataexoynaytoipoyleipoyn("TeacherName")) And
+                                                        mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value
                                                   Select New With {Key .TeacherName = mepoiatmhmataexoynaytoipoyleipoyn("TeacherName"), Key .Day = mepoiatmhmataexoynaytoipoyleipoyn("Day"), Key .Period = mepoiatmhmataexoynaytoipoyleipoyn("Period"), Key .TmSynd = mepoiatmhmataexoynaytoipoyleipoyn("TmSynd")}).ToList
-        ' Day is compared with the day of the month, not with SelectedDayName. The "%" prefix
-        ' makes "d" a custom specifier, giving the day number with no leading zero instead of
-        ' the short date pattern.
+        ' Holds every lesson of the day that the other teachers give to a class of an absent
+        ' teacher: the first step of a double swap.
         Dim qPoioiExoynMathimataHmeraYPeriodos_DataTable As New DataTable
         qPoioiExoynMathimataHmeraYPeriodos_DataTable.Columns.Add("TeacherName", Type.GetType("System.String"))
         qPoioiExoynMathimataHmeraYPeriodos_DataTable.Columns.Add("Day", Type.GetType("System.String"))
@@ -130,13 +126,13 @@ Partial Public Class FrmSubstitutes
         Dim qPoioiExoynMathimataHmeraYPeriodos2 = (From mepoiatmhmataexoynaytoipoyleipoyn In mdCopyTablesToPublicVar.TimeTable_
                                                    Join poioiexoynmathimathn7meaytatatmhmata In qMepoiaTmhmataExoynPoy_DataTable
                                                      On mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") Equals poioiexoynmathimathn7meaytatatmhmata("TeacherName")
-                                                   Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = CInt(Me.DateTimePicker1.Value.ToString("%d")) And Not IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn("Day")) And 'Τα default  τα έχει IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn("TeacherName"))
-                                                         mepoiatmhmataexoynaytoipoyleipoyn("Period") = poioiexoynmathimathn7meaytatatmhmata("Period") And
-                                                         ((mepoiatmhmataexoynaytoipoyleipoyn.Field(Of String)("dte") = SelectedDte) OrElse (IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn.Field(Of Date?)("dte")) AndAlso mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value))
+                                                   Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = SelectedDayName And
+                                                         mepoiatmhmataexoynaytoipoyleipoyn("TmSynd") = "" And
+                                                         mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value
                                                    Select New With {Key .TeacherName = mepoiatmhmataexoynaytoipoyleipoyn("TeacherName"), Key .Day = mepoiatmhmataexoynaytoipoyleipoyn("Day"), Key .Period = mepoiatmhmataexoynaytoipoyleipoyn("Period"), Key .TmSynd = mepoiatmhmataexoynaytoipoyleipoyn("TmSynd")}).ToList
 
-        ' Candidates from the timetable query above that have no saved substitute for this
-        ' date are copied into this table by the loop below.
+        ' The free periods of the day of the last-period teachers above. Those with no saved
+        ' substitution in that period on this date are copied into this table by the loop below.
         Dim qPoioiExoynMathimata_DataTable As New DataTable
 
         qPoioiExoynMathimata_DataTable.Columns.Add("TeacherName", Type.GetType("System.String"))
@@ -156,9 +152,7 @@ Partial Public Class FrmSubstitutes
             ' saved rows for one absent teacher and one for another give 2, 2, 1, which
             ' Distinct below reduces to 2, 1.
             Dim q = From sqlResult_t5 In sqlEx
-                    Where sqlResult_t5("TmSynd") = qPoioiExoynMathimathn7meaytatatmhmata.TmSynd And
-                          sqlResult_t5("TeacherName") = qPoioiExoynMathimathn7meaytatatmhmata.TeacherName And
-                          sqlResult_t5("Day") = qPoioiExoynMathimathn7meaytatatmhmata.Day And
+                    Where sqlResult_t5("FullName").ToString.StartsWith(qPoioiExoynMathimathn7meaytatatmhmata.TeacherName) And
                           sqlResult_t5("Period") = qPoioiExoynMathimathn7meaytatatmhmata.Period
                     Group By FullName = sqlResult_t5("FullName") Into Group
                     From g In Group
@@ -181,8 +175,8 @@ Partial Public Class FrmSubstitutes
                 qDistinctDt.Rows.Add(dr)
             End If
             ' Only the first count is read, and it is 0 only when nothing matched. So a
-            ' candidate is kept only when no saved substitute for this date has the same
-            ' TmSynd, TeacherName, Day and Period.
+            ' free period is kept only when the teacher has no saved substitution (plain or
+            ' "Αντί") in that period on this date.
             If qDistinctDt.Rows.Item(0).Item("Cnt") = 0 Then
                 Dim dr As DataRow = qPoioiExoynMathimata_DataTable.NewRow()
                 dr("TeacherName") = qPoioiExoynMathimathn7meaytatatmhmata.TeacherName
@@ -193,14 +187,14 @@ Partial Public Class FrmSubstitutes
             End If
         Next
 
-        ' Holds the timetable entries in the same period for teachers found by the
-        ' day-of-month query above. The loop below removes those already saved for this date.
+        ' Holds the free periods of the day of the teachers found by the query above. The loop
+        ' below removes those already taken by a substitution on this date.
         Dim qPoioiExoynMathimata2 = (From mepoiatmhmataexoynaytoipoyleipoyn In mdCopyTablesToPublicVar.TimeTable_
                                      Join poioiexoynmathimameaytatatmhmata In qPoioiExoynMathimataHmeraYPeriodos_DataTable
                                        On mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") Equals poioiexoynmathimameaytatatmhmata("TeacherName")
-                                     Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = CInt(Me.DateTimePicker1.Value.ToString("%d")) And Not IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn("Day")) And
-                                           mepoiatmhmataexoynaytoipoyleipoyn("Period") = poioiexoynmathimameaytatatmhmata("Period") And
-                                           ((mepoiatmhmataexoynaytoipoyleipoyn.Field(Of String)("dte") = SelectedDte) OrElse (IsDBNull(mepoiatmhmataexoynaytoipoyleipoyn.Field(Of Date?)("dte")) AndAlso mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value))
+                                     Where mepoiatmhmataexoynaytoipoyleipoyn("Day") = SelectedDayName And
+                                           mepoiatmhmataexoynaytoipoyleipoyn("TmSynd") = "" And
+                                           mepoiatmhmataexoynaytoipoyleipoyn("TeacherName") IsNot DBNull.Value
                                      Select New With {Key .TeacherName = mepoiatmhmataexoynaytoipoyleipoyn("TeacherName"), Key .Day = mepoiatmhmataexoynaytoipoyleipoyn("Day"), Key .Period = mepoiatmhmataexoynaytoipoyleipoyn("Period"), Key .TmSynd = mepoiatmhmataexoynaytoipoyleipoyn("TmSynd")}).ToList
         Dim qPoioiExoynMathimata2_DataTable As New DataTable
         qPoioiExoynMathimata2_DataTable.Columns.Add("TeacherName", Type.GetType("System.String"))
@@ -211,9 +205,7 @@ Partial Public Class FrmSubstitutes
         For Each qPoioiExoynMathimameaytatatmhmata In qPoioiExoynMathimata2
 
             Dim q = From sqlResult_t5 In sqlEx
-                    Where sqlResult_t5("TmSynd") = qPoioiExoynMathimameaytatatmhmata.TmSynd And
-                          sqlResult_t5("TeacherName") = qPoioiExoynMathimameaytatatmhmata.TeacherName And
-                          sqlResult_t5("Day") = qPoioiExoynMathimameaytatatmhmata.Day And
+                    Where sqlResult_t5("FullName").ToString.StartsWith(qPoioiExoynMathimameaytatatmhmata.TeacherName) And
                           sqlResult_t5("Period") = qPoioiExoynMathimameaytatatmhmata.Period
                     Group By FullName = sqlResult_t5("FullName") Into Group
                     From g In Group
@@ -367,8 +359,7 @@ Partial Public Class FrmSubstitutes
             ' this date. The day is again compared with the day of the month.
             Dim ApousiesPosoLeipoyn = From AbsentTeacher In mdCopyTablesToPublicVar.AbscentTeachers_
                                       Where AbsentTeacher("FullName") = AnGinetaiMonhAllagh("Απών") And
-                                            AbsentTeacher.Field(Of Integer)("day") = Me.DateTimePicker1.Value.ToString("%d") And
-                                            CDate(AbsentTeacher.Field(Of String)("dte")).ToString("yyyy/MM/dd") = SelectedDte
+                                            CDate(AbsentTeacher("AbDate")).ToString("yyyy/MM/dd") = SelectedDte
                                       Select AbsentTeacher
             If ApousiesPosoLeipoyn.Count > 0 Then
                 Dim dr As DataRow = result.NewRow
@@ -402,8 +393,7 @@ Partial Public Class FrmSubstitutes
         For Each AnGinetaiAllhAllagh In allChanges2
             Dim ApousiesPosoLeipoyn = From AbsentTeacher In mdCopyTablesToPublicVar.AbscentTeachers_
                                       Where AbsentTeacher("FullName") = AnGinetaiAllhAllagh("Απών") And
-                                            AbsentTeacher.Field(Of Integer)("day") = Me.DateTimePicker1.Value.ToString("%d") And
-                                            CDate(AbsentTeacher.Field(Of String)("dte")).ToString("yyyy/MM/dd") = SelectedDte
+                                            CDate(AbsentTeacher("AbDate")).ToString("yyyy/MM/dd") = SelectedDte
                                       Select AbsentTeacher
             If ApousiesPosoLeipoyn.Count > 0 Then
                 Dim newrow As DataRow = ResultHidding.NewRow

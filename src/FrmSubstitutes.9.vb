@@ -6,15 +6,13 @@ Partial Public Class FrmSubstitutes
     ''' period is added. More than 4 is red, exactly 4 is orange, otherwise green.
     ''' </summary>
     Private Sub AddColourCodesToReplacements()
-        ' The day name follows the current culture and must match a column name of TimeTable_.
-        Dim DayOfClass = DateTimePicker1.Value.ToString("dddd")
+        Dim DayOfClass = GetDayNameByDate(DateTimePicker1.Value)
         Dim d As DataTable
         Dim dr As DataRow
         For Each row As DataGridViewRow In dgvCoChanges.Rows
             Dim TeacherName As String = row.Cells("Αντικαταστάτης 1").Value
-            ' Row index equals period minus one only while the teacher has one row per period. A
-            ' free period is marked "---", not left empty.
-            Dim y = From TimeTable In TimeTable_ Where TimeTable("Teacher") = TeacherName And TimeTable(DayOfClass) <> "" Order By TimeTable("Period") Select TimeTable("TmSynd")
+            ' Row index equals period minus one only while the teacher has one row per period.
+            Dim y = From TimeTable In TimeTable_ Where TimeTable("TeacherName") = TeacherName And TimeTable("Day") = DayOfClass Order By TimeTable("Period") Select TimeTable("TmSynd")
             d = New DataTable()
             d.Columns.Add(DayOfClass, Type.GetType("System.String")) 'Add more columns as required
             For Each obj In y
@@ -67,7 +65,7 @@ Partial Public Class FrmSubstitutes
                 ' VB names are case-insensitive, so this reassigns TeacherName, which the query
                 ' below reads.
                 teachername = row.Cells("Αντικαταστάτης 2").Value
-                Dim y2 = From TimeTable In TimeTable_ Where TimeTable("Teacher") = TeacherName And TimeTable(DayOfClass) <> "" Order By TimeTable("Period") Select TimeTable("TmSynd")
+                Dim y2 = From TimeTable In TimeTable_ Where TimeTable("TeacherName") = TeacherName And TimeTable("Day") = DayOfClass Order By TimeTable("Period") Select TimeTable("TmSynd")
                 d = New DataTable()
                 d.Columns.Add(DayOfClass, Type.GetType("System.String")) 'Add more columns as required
                 For Each obj In y2
@@ -119,7 +117,7 @@ Partial Public Class FrmSubstitutes
         Dim DayOfClass As String = GetDayNameByDate(DateTimePicker1.Value)
         For Each row As DataGridViewRow In dgvP_R.Rows
             Dim TeacherName As String = row.Cells("Όνομα").Value
-            Dim y = From TimeTable In TimeTable_ Where TimeTable("Teacher") = TeacherName And TimeTable(DayOfClass) <> "" Order By TimeTable("Period") Select TimeTable("TmSynd")
+            Dim y = From TimeTable In TimeTable_ Where TimeTable("TeacherName") = TeacherName And TimeTable("Day") = DayOfClass Order By TimeTable("Period") Select TimeTable("TmSynd")
             Dim d = New DataTable()
             d.Columns.Add(DayOfClass, Type.GetType("System.String")) 'Add more columns as required
             For Each obj In y
@@ -195,13 +193,12 @@ Partial Public Class FrmSubstitutes
         Dim d As DataTable
         Dim dr As DataRow
         If FullName <> "" Then
-            ' This matches any existing record for this date, period and absent teacher, whatever
-            ' its FullName. The absent teacher's name is read from column 0 of the row below the
-            ' edited cell.
+            ' This matches the records of this substitute for this date and period, whoever they
+            ' cover.
             Dim q = From Substitutes In Substitutes_ Where
                     Substitutes("dte") = dte And
                     Substitutes("Period") = e.ColumnIndex And
-                    Substitutes("SubToWho") = dgvAbscent.Item(0, e.RowIndex + 1).Value
+                    Substitutes("FullName") = FullName
                     Select New With {.FullName = Substitutes("FullName"), .dte = Substitutes("dte"), .Period = Substitutes("Period"), .SubToWho = Substitutes("SubToWho")}
             d = New DataTable()
             d.Columns.Add("FullName", Type.GetType("System.String"))

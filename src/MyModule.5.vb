@@ -245,7 +245,7 @@ Partial Module MyModule
                 Dim strDestinationFolder As String = BackUpFolder & "\" & strDatabaseFileName
 
                 'Έλεγχος για το αν ο SQL SERVER έχει δικαιώματα εκτέλεσης στο Backup Folder
-                strSql = "SELECT  DSS.service_account FROM    sys.dm_server_services AS DSS WHERE DSS.servicename='SQL Server (SQLEXPRESS)';"
+                strSql = "SELECT  DSS.service_account FROM    sys.dm_server_services AS DSS WHERE DSS.servicename='SQL Server (" & Replace(Split(Split(DataSource, "\")(1), ",")(0), "'", "''") & ")';"
                 Dim SQLServerName As Object = RunSqlAccessR(strSql).Rows(0).Item(0)
                 ' The SQL Server service account needs rights on the path BACKUP writes to.
                 AddFileSecurity(strBas, SQLServerName, "FullControl")
@@ -258,7 +258,7 @@ Partial Module MyModule
 
                 ' COPY_ONLY leaves the server's regular backup sequence untouched. INIT overwrites
                 ' the previous Absence.bak at this path.
-                strSql = "BACKUP DATABASE [Absence] TO  DISK = N'" & strEndBas & "Absence.bak' WITH COPY_ONLY, NOFORMAT, INIT,  NAME = N'Absence-Full Database Backup', SKIP, NOREWIND, NOUNLOAD,  STATS = 10"
+                strSql = "BACKUP DATABASE [" & Replace(InitialCatalog, "]", "]]") & "] TO  DISK = N'" & strEndBas & "Absence.bak' WITH COPY_ONLY, NOFORMAT, INIT,  NAME = N'Absence-Full Database Backup', SKIP, NOREWIND, NOUNLOAD,  STATS = 10"
 
                 RunSqlAccessR(strSql)
 

@@ -160,7 +160,8 @@ Module SubstitutesModule
             xlSheet.Range(X & ":" & X).RowHeight = RowColourHeight
             xlSheet.Range(X & ":" & X).Font.Bold = TriState.True
             ' Each absent teacher takes three rows, so the name cell in column A is merged over
-            ' them. Only the top cell's value is kept.
+            ' them. Only the top cell's value is kept, so the name (second row) is moved up first.
+            xlSheet.Cells(X, 1) = xlSheet.Cells(X + 1, 1).Value
             xlSheet.Range("A" & X & ":A" & X + 2).Merge()
         Next
 

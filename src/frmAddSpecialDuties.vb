@@ -152,9 +152,10 @@ Public Class frmAddSpecialDuties
                                                   ComboName.IndexOf("__") - (ComboName.IndexOf("_") + 1)))
                         If CtrlNum = MaxComboNum Then
                             DirectCast(ctrl, ComboBox).SelectedValue = Item
-                            ' Only the first stored class of the type is tested for DBNull before
-                            ' the right combos are filled.
-                            If IsDBNull(TeacherDuties(0)) = False Then
+                            ' Only the first stored class of the type is tested before the right
+                            ' combos are filled. A duty without a class is saved with an empty
+                            ' dtClass, which fills nothing.
+                            If IsDBNull(TeacherDuties(0)) = False AndAlso TeacherDuties(0) <> "" Then
                                 For Each St As String In TeacherDuties
                                     Dim ItemNum As Integer = 0
                                     For Each cc As Control In Controls
@@ -290,7 +291,8 @@ Public Class frmAddSpecialDuties
                 Next
         End Select
 
-        ' CStr of an empty selection gives Nothing, which leads to SelectedValue 0 below.
+        ' CStr of an empty selection gives Nothing, which leads to SelectedValue 0 below. The
+        ' value is restored as the Int32 of the Κωδικός column.
         Dim CurValue As String = CStr(CurrentCombo.SelectedValue)
         Dim CurrComboName As String = CStr(CurrentCombo.Name)
         Dim CurrComboFirst As Integer = CInt(Mid(CurrComboName,
@@ -324,7 +326,7 @@ Public Class frmAddSpecialDuties
         If IsNothing(CurValue) = True Then
             CurrentCombo.SelectedValue = 0
         Else
-            CurrentCombo.SelectedValue = CurValue
+            CurrentCombo.SelectedValue = CInt(CurValue)
         End If
         AddHandler CurrentCombo.SelectedIndexChanged, AddressOf Cb1_SelectedIndexChanged
         Me.Cursor = Cursors.Default
@@ -473,7 +475,7 @@ Public Class frmAddSpecialDuties
         If IsNothing(CurValue) = True Then
             CurrentCombo.SelectedValue = 0
         Else
-            CurrentCombo.SelectedValue = CurValue
+            CurrentCombo.SelectedValue = CInt(CurValue)
         End If
         AddHandler CurrentCombo.SelectedIndexChanged, AddressOf Cb1_SelectedIndexChanged
         Me.Cursor = Cursors.Default

@@ -99,7 +99,7 @@ Public Class frmApproveOrNotSpecialDuties
         If is_Dirty = True Then
 
             sql = "SELECT * FROM tblExtraDuties;"
-            Dim tblExtraDuties = RunSqlAccessR(sql)
+            Dim tblExtraDuties As DataTable = RunSqlAccessR(sql)
 
             ' Without this key, Merge has no id to match rows on.
             tblExtraDuties.PrimaryKey = {tblExtraDuties.Columns("DutyId")}
@@ -144,7 +144,9 @@ Public Class frmApproveOrNotSpecialDuties
             'change Form Text by removing asterisc at the end
             If (Microsoft.VisualBasic.Right(Me.Text, 3) = "(*)") Then Me.Text = Microsoft.VisualBasic.Left(Me.Text, InStr(Me.Text, "(*)") - 1)
 
-            Me.Dispose()
+            ' Closed, not disposed: a modal window that disposes itself leaves the modal loop of
+            ' the window that opened it running under Mono, so that window can no longer close.
+            Me.Close()
         Else
             MsgBox("Δεν έχουν γίνει αλλαγές που να χρειάζονται αποθήκευση.", MsgBoxStyle.Information, "Αποθήκευση")
         End If

@@ -438,6 +438,8 @@ Partial Public Class frmMain
         Command = "DELETE FROM Absence_Delay WHERE tblOffences_StudentsID NOT IN (SELECT tblOffences_StudentsID FROM tblOffences_Students)"
         RunSqlAccessR(Command, -10, 0)
 
+        ' The idle timer, once the login has switched UserID to the SQL login it checks.
+        Form1_Load(sender, e)
     End Sub
 
 End Class

@@ -127,7 +127,7 @@ Partial Public Class frmMain
         cmdReports.Enabled = True
         pbReport.Visible = False
     End Sub
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(sender As Object, e As EventArgs)
         If UserID = "sqllogin" Then
             Timer1.Interval = 1000
             Timer1.Start()

@@ -40,7 +40,7 @@ Partial Public Class frmMain
                     Dim BackUpDirectory As System.IO.DirectoryInfo
                     Dim SQLCreateFinished As Boolean
                     Dim BackUpCreateTime As System.Diagnostics.Stopwatch
-                    SqlCommand = "SELECT  DSS.service_account FROM    sys.dm_server_services AS DSS WHERE DSS.servicename='SQL Server (SQLEXPRESS)';"
+                    SqlCommand = "SELECT  DSS.service_account FROM    sys.dm_server_services AS DSS WHERE DSS.servicename='SQL Server (" & Replace(Split(Split(DataSource, "\")(1), ",")(0), "'", "''") & ")';"
                     ' Rows(0) requires the server to list a service with exactly this name. The
                     ' account found here is the one that writes the .bak during BACKUP TO DISK.
                     ServiceAccount = RunSqlAccessR(SqlCommand, -10, 0).Rows(0).Item(0)
@@ -61,7 +61,7 @@ Partial Public Class frmMain
                     ' Single quotes in the path are doubled so it fits inside the N'...' literal.
                     ' COPY_ONLY keeps this backup out of the server's regular backup sequence, and
                     ' INIT overwrites any backup sets already in the file.
-                    SqlCommand = "BACKUP DATABASE [Absence] TO  DISK = N'" + Replace(SQLBackupPath, "'", "''") + "Absence.bak' WITH COPY_ONLY, NOFORMAT, INIT,  NAME = N'Absence-Full Database Backup', SKIP, NOREWIND, NOUNLOAD,  STATS = 10"
+                    SqlCommand = "BACKUP DATABASE [" & Replace(InitialCatalog, "]", "]]") & "] TO  DISK = N'" + Replace(SQLBackupPath, "'", "''") + "Absence.bak' WITH COPY_ONLY, NOFORMAT, INIT,  NAME = N'Absence-Full Database Backup', SKIP, NOREWIND, NOUNLOAD,  STATS = 10"
                     RunSqlAccessR(SqlCommand, -10, 0)
                     t = 5
                     FinalPath = SQLBackupPath
@@ -112,9 +112,9 @@ Partial Public Class frmMain
                     Call EndConnectToRemoteServer()
                     t = 13
                     FinalPath = SaveFileBackup.FileName
-                    ' Cuts the path at the last backslash to get the target folder. For example,
-                    ' "D:\Backups\Absence.bak" gives "D:\Backups".
-                    FinalPath = Microsoft.VisualBasic.Left(FinalPath, InStrRev(FinalPath, "\") - 1)
+                    ' The folder of the chosen file. For example, "D:\Backups\Absence.bak" gives
+                    ' "D:\Backups".
+                    FinalPath = Path.GetDirectoryName(FinalPath)
                     BackUpDirectory = New System.IO.DirectoryInfo(FinalPath)
 
                     t = 14
@@ -214,9 +214,9 @@ Error: " & t & vbNewLine & ex.Message & "
                 DataSource = Decrypt(My.Settings.DataSource, "ENCRYPTION_KEY_PLACEHOLDER")
                 ' DataSource must have the form server\instance. The part after the first
                 ' backslash names the instance, and the service name is built from it. For
-                ' example, "PC01\SQLEXPRESS" looks up "SQL Server (SQLEXPRESS)". This handler has
+                ' example, "PC01\SQLEXPRESS,1433" looks up "SQL Server (SQLEXPRESS)". This handler has
                 ' no Try, so a DataSource without a backslash throws out of it.
-                SQLServerVertion = DataSource.Split(("\"))(1)
+                SQLServerVertion = DataSource.Split(("\"))(1).Split(","c)(0)
                 SqlCommand = "SELECT  DSS.service_account FROM    sys.dm_server_services AS DSS WHERE DSS.servicename='SQL Server (" & Replace(SQLServerVertion, "'", "''") & ")';"
                 ServiceAccount = RunSqlAccessR(SqlCommand, -10, 0).Rows(0).Item(0)
                 Call AddFileSecurity(sPath, ServiceAccount, "FullControl")

@@ -464,7 +464,7 @@ Partial Public Class frmMain
         F.Dispose()
         Me.Cursor = Cursors.Default
     End Sub
-    Private Sub msMainMenu_Admin_Xronodiagramma_Click(sender As Object, e As EventArgs)
+    Private Sub msMainMenu_Admin_Xronodiagramma_Click(sender As Object, e As EventArgs) Handles msMainMenu_Admin_Xronodiagramma.Click
         Me.Cursor = Cursors.WaitCursor
         If UserPrivilages() = 0 Then
             Dim F As New frmXronodiagramma

@@ -140,13 +140,13 @@ Partial Public Class FrmSubstitutes
                 ' example, "Nikos Αντί 7" finds " Αντί" at 6, and Left(…, 5) gives "Nikos".
                 Dim TeacherNAme As String = Strings.Left(SubItem.FullName, InStr(SubItem.FullName, " Αντί") - 1)
                 Dim SubToWho As String = (From AbscentTeachers In AbscentTeachers_
-                            Where AbscentTeachers!TeacherName = SubItem.FullName _
-                            And AbscentTeachers!dt = SubItem.dte
+                            Where AbscentTeachers!FullName = SubItem.SubToWho _
+                            And AbscentTeachers!AbDate = SubItem.dte
                             Select AbscentTeachers).FirstOrDefault.Item(2 + (2 * SubItem.Period) - 1)
 
                 Dim SuggToWho = (From AbscentTeachers In AbscentTeachers_
-                            Where AbscentTeachers!TeacherName = SubToWho _
-                                And AbscentTeachers!dt = SubItem.dte
+                            Where AbscentTeachers!FullName = SubToWho _
+                                And AbscentTeachers!AbDate = SubItem.dte
                             Select AbscentTeachers)
 
                 Dim ThereAreAbsentCopysInOtherPeriods As Boolean = False
@@ -188,13 +188,9 @@ Partial Public Class FrmSubstitutes
         mfrmAbsents.ShowDialog()
         mfrmAbsents = Nothing
     End Sub
-    ''' <summary>
-    ''' This acts on the My.Forms default instance, not the dialog created in
-    ''' btnAbsenceReasons_Click.
-    ''' </summary>
     Private Sub FrmSubstitutes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         'delete unsaved δηλώσεις αποχής from AbscentTeachers
-        My.Forms.frmSubstitutes_Reason.DeleteRemovedAbsents()
+        frmSubstitutes_Reason.DeleteRemovedAbsents()
 
     End Sub
 

@@ -125,7 +125,7 @@ Public Class frmSubstitutes_Reason
 
         AddDirtyEvent(Me)
     End Sub
-    Public Sub DeleteRemovedAbsents()
+    Public Shared Sub DeleteRemovedAbsents()
         Dim sqlstr = "DELETE  FROM [Substitutes_Reasons] WHERE Substitutes_ReasonsID IN (SELECT  [Substitutes_ReasonsID] FROM [Substitutes_Reasons] left join AbscentTeachers on Substitutes_Reasons.AbDate=AbscentTeachers.AbDate and Substitutes_Reasons.FullName=AbscentTeachers.FullName WHERE AbscentTeachers.FullName IS Null)"
         RunSqlAccessR(sqlstr, -10, 0)
     End Sub

@@ -71,14 +71,22 @@ Public Module TestHost
             Melvirel.MyModule.InitialCatalog = Own
             Return
         End If
-        If Catalog IsNot Nothing Then
-            Melvirel.MyModule.InitialCatalog = Catalog
-            Return
+        ' Each test class gets its own catalog, so that one class's rows never meet another's.
+        Dim testClass = New StackTrace().GetFrames().Select(Function(f) f.GetMethod().DeclaringType).
+            FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.GetMethods().Any(Function(m) m.GetCustomAttributes(GetType(FactAttribute), True).Any()))
+        Dim key = If(testClass Is Nothing, "", testClass.FullName)
+        If Not Catalogs.TryGetValue(key, Catalog) Then
+            Catalog = NewCatalog()
+            Catalogs(key) = Catalog
         End If
-        Catalog = NewCatalog()
-        ' MySqlModule fixes its connection when first used, which in the program is after start-up connected.
+        Melvirel.MyModule.InitialCatalog = Catalog
+        ' MySqlModule fixes its connection when first used, which in the program is after start-up connected to its one catalog.
         Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(Melvirel.MySqlModule).TypeHandle)
+        Dim connection = GetType(Melvirel.MySqlModule).GetField("connectionString", BindingFlags.NonPublic Or BindingFlags.Static)
+        connection.SetValue(Nothing, Text.RegularExpressions.Regex.Replace(CStr(connection.GetValue(Nothing)), "Database=[^;]*;", "Database=" & Catalog & ";"))
     End Sub
+
+    Private ReadOnly Catalogs As New Dictionary(Of String, String)
 
     Private Own As String
 
@@ -98,7 +106,7 @@ Public Module TestHost
     End Class
 
     Private Function NewCatalog() As String
-        Dim name = "MelvirelTest" & DateTime.Now.ToString("HHmmssfff")
+        Dim name = "MelvirelTest" & DateTime.Now.Ticks
         Melvirel.MyModule.InitialCatalog = "master"
         Sql("CREATE DATABASE [" & name & "]")
         Melvirel.MyModule.InitialCatalog = name

@@ -203,7 +203,8 @@ CREATE TABLE [dbo].[Students] (
     [Guardian] nvarchar(255) NULL,
     [Class] nvarchar(255) NULL,
     [OMP] nvarchar(255) NULL,
-    [Photo] varbinary(max) NULL
+    [Photo] varbinary(max) NULL,
+    [WritingEntry] nvarchar(255) NULL DEFAULT N'1ο Τετράμηνο'
 )
 GO
 IF OBJECT_ID(N'dbo.StudentChoices') IS NULL
@@ -511,9 +512,9 @@ CREATE TABLE [dbo].[Activities] (
     [ActCategoryID] int NULL,
     [ActDesc] nvarchar(max) NULL,
     [ActPeriod] nvarchar(max) NULL,
-    [ActDate] nvarchar(max) NULL,
+    [ActDate] nvarchar(max) NOT NULL DEFAULT '',
     [ActTmSynd] nvarchar(max) NULL,
-    [ActAM] nvarchar(max) NULL,
+    [ActAM] nvarchar(max) NOT NULL DEFAULT '',
     [ActRptText] nvarchar(max) NULL,
     [ActRptString] nvarchar(max) NULL,
     [ActTeacherName] nvarchar(255) NULL,

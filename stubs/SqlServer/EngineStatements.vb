@@ -811,8 +811,13 @@ Partial Public Class SqlEngine
                 f.Emit(MakeOutcome(cols, rows))
                 Return 0
             Case "xp_delete_file"
-                ' xp_delete_file type, folder, extension, date[, subfolders]: deletes backup files older than the date.
+                ' xp_delete_file type, folder, extension, date[, subfolders]: deletes backup files older than the date;
+                ' xp_delete_file type, file: deletes that one backup file.
                 Dim folder = HostPath(ArgText(args, 1))
+                If args.Count = 2 AndAlso IO.File.Exists(folder) Then
+                    IO.File.Delete(folder)
+                    Return 0
+                End If
                 Dim ext = If(ArgText(args, 2), "bak").TrimStart("."c)
                 Dim before = If(args.Count > 3, Udfs.Dt(args(3).Value), DateTime.MaxValue)
                 If IO.Directory.Exists(folder) Then
