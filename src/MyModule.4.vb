@@ -35,18 +35,24 @@ Partial Module MyModule
             End If
         End If
 
-        strSQL = "SELECT * FROM Absence_Delay;"
+        ' The justification of each period is kept in tblJustifyAbsence (frmAbsenceJustify); a period
+        ' without one reads as empty.
+        strSQL = "SELECT Absence_Delay.*, ISNULL(tblJustifyAbsence.AbJustification, '') AS AbJustification FROM Absence_Delay LEFT JOIN tblJustifyAbsence ON tblJustifyAbsence.StudentID=Absence_Delay.StudentID AND tblJustifyAbsence.Period=Absence_Delay.Period AND tblJustifyAbsence.AbDate=Absence_Delay.AbDate;"
         ' This loads late arrivals for all students. The queries below filter them by StudentID in
         ' memory.
         Dim aDelayTable As DataTable = RunSqlAccessR(strSQL, -10, 0)
 
-        strSQL = "SELECT * FROM Absence WHERE StudentID=" & StudentID
+        strSQL = "SELECT Absence.*, ISNULL(tblJustifyAbsence.AbJustification, '') AS AbJustification FROM Absence LEFT JOIN tblJustifyAbsence ON tblJustifyAbsence.StudentID=Absence.StudentID AND tblJustifyAbsence.Period=Absence.Period AND tblJustifyAbsence.AbDate=Absence.AbDate WHERE Absence.StudentID=" & StudentID
 
         ' The key must be set before Merge so that rows already in Absence_ with the same
         ' AbsenceID are updated instead of added again. Repeated calls then do not inflate the
         ' counts. Absence_ keeps other students' rows, hence the StudentID filters.
         Absence_.PrimaryKey = {Absence_.Columns("AbsenceID")}
         Absence_.Merge(RunSqlAccessR(strSQL, -10, 0))
+
+        ' The term of entry is read from Students: Students_ holds only the columns CopyTableStudents_ loads.
+        aTable = RunSqlAccessR("SELECT WritingEntry FROM Students WHERE StudentID=" & StudentID, -10, 0)
+        Dim WritingEntry As String = If(aTable.Rows.Count > 0, aTable.Rows(0)("WritingEntry").ToString, "")
 
         ' Grouping by AbsenceID counts each absence once, even if the join matches more than one
         ' Students_ row. Period 0 rows and the four listed justifications are left out. For
@@ -63,7 +69,7 @@ Partial Module MyModule
                     AndAlso Absence("AbJustification") <> "Αποβολή" _
                     AndAlso Absence("AbJustification") <> "Δικαιολογημένη Ιατρού" _
                     AndAlso Absence("AbJustification") <> "Δικαιολογημένη Γονέα/Κηδεμόνα" _
-                    AndAlso If(Students("WritingEntry") = "2ο Τετράμηνο", Absence.Field(Of Date)("AbDate").Year = Year(ToDate), 1 = 1)
+                    AndAlso If(WritingEntry = "2ο Τετράμηνο", Absence.Field(Of Date)("AbDate").Year = Year(ToDate), 1 = 1)
                   Group By AbsenceID = Absence("AbsenceID") Into Group, Count()
                   Select Group.Count()).Count
 
@@ -79,7 +85,7 @@ Partial Module MyModule
                     AndAlso Absence_Delay("AbJustification") <> "Αποβολή" _
                     AndAlso Absence_Delay("AbJustification") <> "Δικαιολογημένη Ιατρού" _
                     AndAlso Absence_Delay("AbJustification") <> "Δικαιολογημένη Γονέα/Κηδεμόνα" _
-                    AndAlso If(Students("WritingEntry") = "2ο Τετράμηνο", Absence_Delay.Field(Of Date)("AbDate").Year = Year(ToDate), 1 = 1)
+                    AndAlso If(WritingEntry = "2ο Τετράμηνο", Absence_Delay.Field(Of Date)("AbDate").Year = Year(ToDate), 1 = 1)
                   Group By Absence_DelayID = Absence_Delay("Absence_DelayID") Into Group, Count()
                   Select Group.Count()).Count
 
@@ -112,7 +118,7 @@ Partial Module MyModule
                     AndAlso If(FromDateSpecified, Absence("AbDate") >= FromDate, 1 = 1) _
                     AndAlso If(ToDateSpecified, Absence("AbDate") <= ToDate, 1 = 1) _
                     AndAlso Absence("Period") <> 0 _
-                    AndAlso Students("WritingEntry") = "1ο Τετράμηνο" _
+                    AndAlso WritingEntry = "1ο Τετράμηνο" _
                     AndAlso Absence("AbJustification") <> "Αχαρακτήριστη" _
                     AndAlso Absence("AbJustification") <> "Απόβαση" _
                     AndAlso Absence("AbJustification") <> "Αποβολή" _
@@ -157,7 +163,7 @@ Partial Module MyModule
                     AndAlso If(ToDateSpecified, Absence("AbDate") <= ToDate, 1 = 1) _
                     AndAlso Absence("Period") <> 0 _
                     AndAlso Not aChoices.Contains(Absence("Subject")) _
-                    AndAlso Not aClasses.Contains(Absence("Class"))
+                    AndAlso Not aClasses.Contains(Absence("TmSynd"))
                   Group By Period = Absence("Period"), AbDate = Absence("AbDate") Into Group, Count()
                   Select Group.Count()).Count
 

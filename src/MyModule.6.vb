@@ -39,17 +39,17 @@ Partial Module MyModule
     End Sub
     Public Function StudentsWhoHaveTest(MinMaxDates() As Date, MinMaxPeriods() As Integer, Optional ActivityID As Integer = -1)
         Dim getClasses = (From tblDeclareTest In tblDeclareTest_
-                            Where tblDeclareTest("tstTmSynd") = ActivityID).Select(Function(tblDeclareTest) tblDeclareTest("tstTmSynd")).ToList
+                            Where tblDeclareTest("tstTestDate") >= MinMaxDates(0).Date AndAlso tblDeclareTest("tstTestDate") <= MinMaxDates(1).Date AndAlso tblDeclareTest("tstPeriod") >= MinMaxPeriods(0) AndAlso tblDeclareTest("tstPeriod") <= MinMaxPeriods(1)).Select(Function(tblDeclareTest) tblDeclareTest("tstTmSynd")).ToList
         Dim getClasses2 = (From Student In Students_ Join tblDeclareTest In tblDeclareTest_ On Student("Class") Equals tblDeclareTest("tstTmSynd")
-                           Where tblDeclareTest("tstTmSynd") = ActivityID Select Student("Class")).Distinct.ToList
+                           Where getClasses.Contains(tblDeclareTest("tstTmSynd")) Select Student("Class")).Distinct.ToList
         Dim getStudents = (From Students In Students_
-                           Where Students("Class") = ActivityID).Select(Function(Students) Students("StudentID")).ToList
+                           Where getClasses.Contains(Students("Class"))).Select(Function(Students) Students("StudentID")).ToList
 
         Dim gjui = (From Students In Students_ Group Join StudentChoices In StudentChoices_ On Students("StudentID") Equals StudentChoices("StudentID") Into Group From StudentChoice In Group.DefaultIfEmpty() Order By Students("LastName"), Students("FirstName") Select Right(Students("AM"), AM_Length)).Distinct.ToList
         Dim getStudents2 = (From StudentChoices In StudentChoices_
-                           Where StudentChoices("tstTmSynd") = ActivityID).Select(Function(StudentChoices) StudentChoices("StudentID")).ToList
+                           Where getClasses.Contains(StudentChoices("Choice"))).Select(Function(StudentChoices) StudentChoices("StudentID")).ToList
         Dim getStudents3 = (From Students In Students_
-                          Where getStudents2.Contains(Students("StudentID"))).Select(Function(Students) Right(Students("AM"), AM_Length))
+                          Where getStudents.Contains(Students("StudentID")) OrElse getStudents2.Contains(Students("StudentID"))).Select(Function(Students) Right(Students("AM"), AM_Length))
 
         Dim SelectedStudentsAM = getStudents3
 
@@ -58,8 +58,8 @@ Partial Module MyModule
         ' zeros are also lost: with AM "000123" and AM_Length 4, Right gives "0123", which is
         ' stored as 123.
         dt.Columns.Add("AM", System.Type.GetType("System.Int32"))
-        ' The query is only evaluated here. It selects students whose StudentChoices rows have
-        ' tstTmSynd equal to ActivityID.
+        ' The query is only evaluated here. It selects students whose class or choice has a test
+        ' declared between the two dates and the two periods.
         For Each itm As String In SelectedStudentsAM
             Dim row As DataRow = dt.NewRow()
             row("AM") = itm

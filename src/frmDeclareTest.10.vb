@@ -8,8 +8,8 @@ Partial Public Class frmDeclareTest
 #End Region
 
     ''' <summary>
-    ''' Repaints dgvStudents, marking in goldenrod the students listed in an active activity for the
-    ''' chosen class and date that has BriefColumn and Statistical unset.
+    ''' Repaints dgvStudents, marking in goldenrod the students listed in an activity of the chosen
+    ''' class on the chosen date.
     ''' </summary>
     Private Sub dgvStudentTests_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvStudentTests.DataSourceChanged
         For Each row As DataGridViewRow In dgvStudents.Rows
@@ -40,12 +40,8 @@ Partial Public Class frmDeclareTest
 
         'Takes students that will be tested
         Dim Activity_StudentsWillBeTestedArray = From Activity In Activities_
-                                                 Where Activity.Field(Of String)("tmsyndstr") = ClassString _
-                                                       And Activity.Field(Of Date)("dtpDate") = TMSDateString _
-                                                       And Activity.Field(Of String)("ActSofia").StartsWith("Δια") _
-                                                       And Activity.Field(Of Boolean)("BriefColumn") = False _
-                                                       And Not Activity.Field(Of Boolean)("Statistical") _
-                                                       And Activity.Field(Of Boolean)("active")
+                                                 Where Split(Activity("ActTmSynd").ToString, ",").Contains(ClassString) _
+                                                       And Split(Activity("ActDate").ToString, ";").Contains(TMSDateString)
                                                  Select Split(Activity("ActAM"), ",")
         'Color Students who will be Tested
         Dim Presence = False

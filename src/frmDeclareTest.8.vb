@@ -50,9 +50,10 @@ Partial Public Class frmDeclareTest
                                                                            Select Student("Class")).Distinct.ToList
 
                 If Not DistinctClassesOfAllTestsTmSynd_.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then
-                    StudentsID = (From Students In Students_
-                                  Where Not StudentsID.Contains(Students("StudentID"))
-                                  Select Students("StudentID")).ToList
+                    ' The test is for a co-teaching group: its pupils are those who chose it.
+                    StudentsID = StudentsID.Union(From StudentChoices In StudentChoices_
+                                                  Where AllTmSynd.Contains(StudentChoices("Choice"))
+                                                  Select StudentChoices("StudentID")).ToList
                 End If
 
                 Dim StudentsWithChoiceTmSynd_ As List(Of String) = (From Students In Students_

@@ -2,7 +2,8 @@ Partial Public Class frmDeclareTest
     Inherits System.Windows.Forms.Form
 
     Private Sub dgvStudents_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvStudents.SelectionChanged
-        If dgvStudents.Rows.Count > 0 Then
+        ' While the grid is rebound, or the form disposed, Mono raises this with no current row.
+        If dgvStudents.Rows.Count > 0 AndAlso dgvStudents.CurrentRow IsNot Nothing AndAlso Not Disposing Then
             ' The check runs only after the dates grid has been bound.
             If Not IsNothing(dgvAllOrAvailableDates.DataSource) Then
                 'Έλεγχος για δραστηριότητα που πρέπει να προσέξει ο καθηγητής, έτσι ώστε ο μαθητής να μην απουσιάσει από το διαγώνισμα
@@ -37,16 +38,16 @@ Partial Public Class frmDeclareTest
                 ' culture's date separator.
                 Dim SelectedDate As String = ParseFrCalendar.ToString("yyyy/MM/dd")
 
-                Dim Activities = (From StudentChoices In StudentChoices_.AsEnumerable() Join Students In Students_.AsEnumerable() On StudentChoices("StudentID") Equals Students("StudentID") Where Students("AM") = dSelStudentAM AndAlso StudentChoices("ActDate") = SelectedDate Select StudentChoices("Choice")).ToList
+                Dim Activities = (From StudentChoices In StudentChoices_.AsEnumerable() Join Students In Students_.AsEnumerable() On StudentChoices("StudentID") Equals Students("StudentID") Where Students("AM") = dSelStudentAM Select StudentChoices("Choice")).ToList
 
                 Dim Tmsyndlessons = (From Students In Students_.AsEnumerable() Group By AM = Students("AM"), [Class] = Students("Class") Into Group From g In Group Where g("AM") = dSelStudentAM Select g("Class")).ToList
 
-                Dim DeclaredClasses = (From Student In Students_.AsEnumerable() Join tblDeclareTest In tblDeclareTest_.AsEnumerable() On Student("Class") Equals tblDeclareTest("tstTmSynd") Where tblDeclareTest("tstStudentAM") = dSelStudentAM Select Student("Class")).Distinct.ToList
+                Dim DeclaredClasses = (From Student In Students_.AsEnumerable() Join tblDeclareTest In tblDeclareTest_.AsEnumerable() On Student("Class") Equals tblDeclareTest("tstTmSynd") Where Student("AM") = dSelStudentAM Select Student("Class")).Distinct.ToList
                 If Not DeclaredClasses.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then
                     Tmsyndlessons = (From Students In Students_.AsEnumerable() Group By AM = Students("AM"), [Class] = Students("Class") Into Group From g In Group Where g("AM") = dSelStudentAM Select g("Class")).ToList
                 End If
 
-                Dim tstDeclare = (From tblDeclareTest In tblDeclareTest_.AsEnumerable() Where tblDeclareTest("tstStudentAM") = dSelStudentAM Select ΤμήμαΣυνδιδασκαλία = tblDeclareTest("tstTmSynd"), Μάθημα = tblDeclareTest("tstSubject"), ΗμΔιαγωνίσματος = tblDeclareTest("tstTestDate"), Περίοδος = tblDeclareTest("tstPeriod"), Καθηγητής = tblDeclareTest("tstTeacher"), testType = tblDeclareTest("TestType"))
+                Dim tstDeclare = (From tblDeclareTest In tblDeclareTest_.AsEnumerable() Where Tmsyndlessons.Contains(tblDeclareTest("tstTmSynd")) OrElse Activities.Contains(tblDeclareTest("tstTmSynd")) Select ΤμήμαΣυνδιδασκαλία = tblDeclareTest("tstTmSynd"), Μάθημα = tblDeclareTest("tstSubject"), ΗμΔιαγωνίσματος = tblDeclareTest("tstTestDate"), Περίοδος = tblDeclareTest("tstPeriod"), Καθηγητής = tblDeclareTest("tstTeacher"), testType = tblDeclareTest("TestType"))
 
                 Dim dt As New DataTable
                 dt.Columns.Add("Τμήμα/Συνδιδασκαλία", Type.GetType("System.String"))

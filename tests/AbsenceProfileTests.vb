@@ -12,12 +12,7 @@ Namespace Absences
     Public Class AbsenceProfileTests
         Private Shared ReadOnly Monday As New Date(2026, 3, 2)
 
-        ' MyModule.CalculateAbsenceTotals reads columns that Absence_, Absence_Delay and Students_ do
-        ' not have (AbJustification, WritingEntry, Class) and throws. These tests pass once it is
-        ' mended; until then they are skipped.
-        Private Const NeedsCalculateAbsenceTotals As String = "MyModule.CalculateAbsenceTotals reads AbJustification, WritingEntry and Class, which its tables lack"
-
-        <Fact(Skip:=NeedsCalculateAbsenceTotals)>
+        <Fact>
         Public Sub FrmStudentProfile_ShowsTotalsFiveTimesSubjectsAndContactDetails()
             Const Teacher As String = "Προφίλ Πρώτος"
             Login(Teacher)
@@ -54,7 +49,7 @@ Namespace Absences
         ''' The class teacher sees the day's absences of the class by period and classifies them; the
         ''' save writes one justification a period (frmAbsenceJustify, from frmMain's class menu).
         ''' </summary>
-        <Fact(Skip:=NeedsCalculateAbsenceTotals)>
+        <Fact>
         Public Sub FrmAbsenceJustify_SavesTheClassTeachersJustifications()
             Const Teacher As String = "Υπεύθυνος Δικαιολογήσεων"
             Login(Teacher)
@@ -100,7 +95,7 @@ Namespace Absences
         ''' CalculateAbsenceTotals: absences plus the lateness turned into absences (each period once),
         ''' the sheets (7 a day), and the counts of each justification.
         ''' </summary>
-        <Fact(Skip:=NeedsCalculateAbsenceTotals)>
+        <Fact>
         Public Sub CalculateAbsenceTotals_CountsAbsencesSheetsAndJustifications()
             Const Teacher As String = "Σύνολα Κανόνας"
             Login(Teacher)
@@ -113,15 +108,18 @@ Namespace Absences
             ' a period with one it does not.
             Sql("INSERT INTO Absence_Delay (StudentID, AbDate, TmSynd, Subject, Period, Teacher, Delay) VALUES (@p0, @p1, N'Τ96', N'Φυσική', 5, @p2, 0)", id, Monday, Teacher)
             Sql("INSERT INTO Absence_Delay (StudentID, AbDate, TmSynd, Subject, Period, Teacher, Delay) VALUES (@p0, @p1, N'Τ96', N'Φυσική', 1, @p2, 0)", id, Monday, Teacher)
-            Sql("INSERT INTO tblJustifyAbsence (StudentID, Period, AbDate, AbJustification) VALUES (@p0, 1, @p1, N'Δικαιολογημένη Ιατρού')", id, Monday)
-            Sql("INSERT INTO tblJustifyAbsence (StudentID, Period, AbDate, AbJustification) VALUES (@p0, 2, @p1, N'Αδικαιολόγητη')", id, Monday)
+            ' A period justified by a doctor or a parent does not count as an absence.
+            Sql("INSERT INTO tblJustifyAbsence (StudentID, Period, AbDate, AbJustification) VALUES (@p0, 1, @p1, N'Αδικαιολόγητη')", id, Monday)
+            Sql("INSERT INTO tblJustifyAbsence (StudentID, Period, AbDate, AbJustification) VALUES (@p0, 2, @p1, N'Δικαιολογημένη Ιατρού')", id, Monday)
             LoadTables()
             Dim totals = MyModule.CalculateAbsenceTotals(id, Nothing, Date.MinValue, Date.MinValue)
-            Assert.Equal(4, totals(0))
+            Assert.Equal(3, totals(0))
+            ' Item 1 is counted only for a student entered in the first term, as Students has it by default.
+            Assert.Equal(2, totals(1))
             Assert.Equal(14, totals(2))
             Assert.Equal({0, 1, 0, 1, 0}, totals.Skip(4).ToArray())
             Dim physics = MyModule.CalculateAbsenceTotals(id, "Φυσική", Monday, Monday)
-            Assert.Equal(3, physics(0))
+            Assert.Equal(2, physics(0))
             Assert.Equal(7, physics(2))
         End Sub
     End Class

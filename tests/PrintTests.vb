@@ -1,0 +1,40 @@
+Imports Xunit
+Imports Melvirel
+
+Namespace Absences
+
+    ''' <summary>
+    ''' Printing on A4 through the program's own code: the default printer is cups-pdf, whose A4
+    ''' paper Mono recognises as PaperKind.A4 once scripts/setup.sh has made the PPD's size exact.
+    ''' </summary>
+    Public Class PrintTests
+        Private Shared ReadOnly Monday As New Date(2026, 3, 2)
+
+        ''' <summary>
+        ''' The day report (frmDailyAbsenceReport, print menu) is printed by «Εκτύπωση»
+        ''' (MyPrintModule.PrintAbsenceReport) on landscape A4. Mono's libgdiplus leaves out the text
+        ''' the report draws into its boxes, so the printout is recognised by its landscape A4 page.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmDailyAbsenceReport_PrintsOnLandscapeA4()
+            Const Teacher As String = "Εκτύπωση Ημερήσιας Πρώτη"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8391, "Μαυρομμάτη", "Μυρτώ", "Τ9Π")
+            AddLesson(Teacher, Monday, 3, "Τ9Π", "Βιολογία")
+            AddAbsence(8391, Monday, 3, "Τ9Π", "Βιολογία", Teacher)
+            LoadTables()
+            Dim text As String = Nothing
+            Using dlg As New WhenShown(Of frmDailyAbsenceReport)(
+                Sub(d)
+                    d.dtpAbsenceReportDate.Value = Monday
+                    text = PrintedText(Sub() d.btnPrint.PerformClick(), Nothing)
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Print_DailyAbsenceReport_Click")
+            End Using
+            Assert.NotNull(text)
+            Assert.Equal("841 x 595", LastPdfPageSize())
+        End Sub
+    End Class
+End Namespace
