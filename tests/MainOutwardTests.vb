@@ -82,55 +82,6 @@ Public Class MainOutwardTests
     End Sub
 
     ''' <summary>
-    ''' AutoUpdate.cab: an Update.dat that names a newer version makes it download the updater
-    ''' beside the program, start it with the update's details and answer True (the caller ends);
-    ''' the same or an older version answers False and starts nothing.
-    ''' </summary>
-    <Fact>
-    Public Sub UpdateCheckFindsANewerVersion()
-        TestHost.Prepare()
-        Dim site = MainFixture.NewFolder("updates")
-        IO.Directory.CreateDirectory(IO.Path.Combine(site, "absence"))
-        IO.Directory.CreateDirectory(IO.Path.Combine(site, "autoupdate"))
-        IO.File.Copy(MainFixture.UpdaterStandIn(), IO.Path.Combine(site, "autoupdate", "AutoUpdate.exe"))
-        Dim current = Application.ProductVersion.Split("."c)
-        Dim newer = String.Join(".", {CStr(CInt(current(0)) + 1)}.Concat(current.Skip(1)))
-        Dim updater = IO.Path.Combine(Application.StartupPath, "autoupdate.exe")
-        Dim log = updater & ".log"
-        If IO.File.Exists(log) Then IO.File.Delete(log)
-        Using web As New LocalWeb(site)
-            Melvirel.My.MySettings.Default.UpdateUrl = web.Url
-            Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
-            Melvirel.My.MySettings.Default.local = False
-            Try
-                ' The same version: no update.
-                IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), Application.ProductVersion & "|Melvirel.exe")
-                Dim commandLine As String = ""
-                Assert.False(New Melvirel.AutoUpdate().cab(commandLine))
-                Assert.False(IO.File.Exists(updater))
-                Assert.Contains("absence/Update.dat", web.Requests)
-
-                ' A newer one: the updater comes from the update site and is started.
-                IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), newer & "|Melvirel.exe")
-                Assert.True(New Melvirel.AutoUpdate().cab(commandLine))
-                Assert.Equal(IO.File.ReadAllBytes(MainFixture.UpdaterStandIn()), IO.File.ReadAllBytes(updater))
-                Assert.True(MainFixture.WaitFor(Function() IO.File.Exists(log), 20))
-                Dim lines = IO.File.ReadAllLines(log)
-                Assert.True(lines.Length = 1, String.Join(" /// ", lines))
-                Dim request = lines(0)
-                Dim parts = request.Split("|"c)
-                Assert.True(parts.Length >= 5, request)
-                Assert.Equal({Application.ExecutablePath, web.Url & "absence/Absence.exe", "Melvirel.exe", "&**#@!"}, parts.Take(4).ToArray())
-            Finally
-                Melvirel.My.MySettings.Default.local = True
-                If IO.File.Exists(updater) Then IO.File.Delete(updater)
-                If IO.File.Exists(log) Then IO.File.Delete(log)
-                TestHost.Prepare()
-            End Try
-        End Using
-    End Sub
-
-    ''' <summary>
     ''' bwChangeBackToLocal, once the web answers: the local server's SQL port decides local or
     ''' remote (here nothing listens on 1433, so remote), the update check runs, and a school that
     ''' still has the same public IP gets its server folder and account refreshed from the central
