@@ -162,16 +162,9 @@ Public Class TimeTableAdminTests
                 Assert.Equal("Μάθημα", f.dgvShowSynd.Item("Μάθημα", row).Value)
                 f.cmdExport2excel.PerformClick()
             End Sub))
-        Dim ws = ShownWorkbook(since)
-        Dim found = False
-        For r = 1 To 2000
-            If CStr(ws.Cells(r, 1).Value) = "ΤΛ-ΣΥΝΔ" Then
-                found = True
-                Assert.Equal("Μάθημα", CStr(ws.Cells(r, 2).Value))
-                Exit For
-            End If
-        Next
-        Assert.True(found)
+        Dim wb = RegistrationHost.ShownWorkbook(since, "ΤΛ-ΣΥΝΔ")
+        Dim cell = wb.Worksheets.SelectMany(Function(ws) ws.CellsUsed()).First(Function(c) c.GetString() = "ΤΛ-ΣΥΝΔ")
+        Assert.Equal("Μάθημα", cell.CellRight().GetString())
     End Sub
 
     ''' <summary>
