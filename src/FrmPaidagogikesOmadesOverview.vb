@@ -226,7 +226,7 @@ Public Class FrmPaidagogikesOmadesOverview
             "(SELECT DISTINCT Students.AM FROM [Students]  JOIN StudentChoices on StudentChoices.StudentID=Students.StudentID  " & _
             "WHERE Class='" & Selection & "' OR Choice='" & Selection & "'))" & _
             ")" & _
-            ") " & _
+            " " & _
             "ORDER BY Subject"
 
         ' DtC lists every subject taught in any group these students belong to, through a choice

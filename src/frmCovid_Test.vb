@@ -990,7 +990,8 @@ SELECT DISTINCT Choice AS [Τμήμα/Συνδιδασκαλία], 2 AS Sorting 
     Private Sub mnuCovidTestSettings_GeneralSettings_Click(sender As Object, e As EventArgs) Handles mnuCovidTestSettings_GeneralSettings.Click
         Me.Cursor = Cursors.WaitCursor
         Dim frmSettings As FrmGeneralSettings = My.Forms.FrmGeneralSettings
-        For Each tp As TabPage In frmSettings.TabControl1.TabPages
+        frmSettings.TabControl1.SelectedTab = frmSettings.TabPage21
+        For Each tp As TabPage In frmSettings.TabControl1.TabPages.Cast(Of TabPage).ToList()
             ' Only the tab named TabPage21 is left for this dialog.
             If tp.Name <> "TabPage21" Then
                 frmSettings.TabControl1.TabPages.Remove(tp)

@@ -233,7 +233,7 @@ Public Class FrmFaultReport
             Dim minutes As Integer = 0
             Dim seconds As Integer = 0
             For Each dgr As DataGridViewRow In dgvSolution.Rows
-                Dim parts() As String = Split(dgr.Cells("Χρόνος Λύσης").Value, ":")
+                Dim parts() As String = Split(Convert.ToString(dgr.Cells("Χρόνος Λύσης").Value), ":")
                 If parts.Length = 3 Then
                     hours = hours + parts(0)
                     minutes = minutes + parts(1)
@@ -342,7 +342,7 @@ Public Class FrmFaultReport
             sql = "EXEC SavePCProblem N'" & My.Settings.xGUID & "', N'" & TeacherName & "', N'" & Specialty & "', N'" & FullRoomName & "', N'" & CodeName & "', " &
                 DeviceType & ", N'" & DeviceNameAsReported & "', N'" & ReportDate & "', N'" & SeenDate & "', " & ReportedProblem & ", N'" &
                 ReportedProblemDescription & "', N'" & ResponsibleTeacherName & "', " & If(MarkedAsFinished = True, 1, 0) & ", N'" &
-                MarkedAsFinishedTeacherName & "', " & If(MarkedAsFinished = True, 1, 0) & ", N'" & MarkedAsFinishedComments & "', N'" & MarkedAsFinishedDate & "', N'" & CreatedUser & "'"
+                MarkedAsFinishedTeacherName & "', " & If(MarkedAsFinished = True, 1, 0) & ", N'" & MarkedAsFinishedTeacherName & "', N'" & MarkedAsFinishedComments & "', N'" & MarkedAsFinishedDate & "'"
             RunSqlAccessR(sql, -10, 0)
             MsgBox("Η αναφορά αποθηκεύτηκε με επιτυχία.", vbInformation, "Αποθήκευση")
             Me.Cursor = Cursors.Default
@@ -729,7 +729,7 @@ Public Class FrmFaultReport
                         position += rectangle.Height
                         sqlResult_Solution_Count += 1
                     End If
-                    Dim timeParts() As String = Split(solutionRow.Item("Χρόνος Λύσης"), ":")
+                    Dim timeParts() As String = Split(Convert.ToString(solutionRow.Item("Χρόνος Λύσης")), ":")
                     If timeParts.Length = 3 Then
                         hours = hours + timeParts(0)
                         minutes = minutes + timeParts(1)

@@ -109,7 +109,7 @@ Public Class frmFaultReport_AddDeviceType
         If myAnswer = MsgBoxResult.Yes Then
             ' This only removes the row from the grid; the device type and its linked reports and
             ' solutions are deleted from the database on Save.
-            dgvDeviceTypes.Rows.Remove(dgvDeviceTypes.CurrentRow)
+            CType(dgvDeviceTypes.CurrentRow.DataBoundItem, DataRowView).Delete()
         Else
             MsgBox("Η διαγραφή ακυρώθηκε.", MsgBoxStyle.Information, "Διαγραφή")
         End If
@@ -124,7 +124,7 @@ Public Class frmFaultReport_AddDeviceType
             ' Stops at one row because the last grid row is the placeholder for new entries, which
             ' cannot be removed.
             While dgvDeviceTypes.RowCount > 1
-                dgvDeviceTypes.Rows.RemoveAt(0)
+                CType(dgvDeviceTypes.Rows(0).DataBoundItem, DataRowView).Delete()
             End While
 
         Else

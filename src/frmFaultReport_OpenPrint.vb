@@ -94,7 +94,7 @@ Public Class frmFaultReport_OpenPrint
         Dim parts As String()
         Dim currentMin As Integer = 0
         For Each line As Object In timefil
-            parts = Split(line, ":")
+            parts = Split(Convert.ToString(line), ":")
             If parts.Length = 3 Then
                 currentMin += parts(0) * 60 + parts(1) + parts(2) \ 60
             End If
@@ -130,7 +130,7 @@ Public Class frmFaultReport_OpenPrint
             ' Seconds carry into minutes and minutes into hours on each row. "00:50:40" plus
             ' "00:20:30" gives "01:11:10", while teacherMin gets only 70.
             For Each line As Object In timefilTeach
-                parts = Split(line, ":")
+                parts = Split(Convert.ToString(line), ":")
                 If parts.Length = 3 Then
                     teacherMin += parts(0) * 60 + parts(1) + parts(2) \ 60
                     currentMinHr += parts(0)

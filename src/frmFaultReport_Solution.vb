@@ -129,7 +129,7 @@ Public Class frmFaultReport_Solution
         txtDiagnosedProblem.Text = tbl.Rows(0)("Πρόβλημα που εντοπίστηκε")
         txtSolution.Text = tbl.Rows(0)("Λύση")
         dtpSolvedDate.Value = tbl.Rows(0)("Ημ. Επίλυσης")
-        dtpTimeSpent.Value = CDate((Now.ToString("yyyy/MM/dd")) & " " & tbl.Rows(0)("Χρόνος Λύσης"))
+        dtpTimeSpent.Value = CDate((Now.ToString("yyyy/MM/dd")) & " " & Convert.ToString(tbl.Rows(0)("Χρόνος Λύσης")))
 
         For Each c As Control In Me.Controls
             If TypeOf c Is ComboBox Then

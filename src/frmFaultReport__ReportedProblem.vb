@@ -143,7 +143,7 @@ Public Class frmFaultReport__ReportedProblem
             Case vbYes
                 ' Removal only marks the bound DataRow as Deleted. The database changes only when
                 ' Save is pressed, which also deletes the linked reports and solutions.
-                dgvReportedProblem.Rows.Remove(dgvReportedProblem.CurrentRow)
+                CType(dgvReportedProblem.CurrentRow.DataBoundItem, DataRowView).Delete()
             Case vbNo
                 MsgBox("Η διαγραφή ακυρώθηκε.",
                    vbInformation,
@@ -162,7 +162,7 @@ Public Class frmFaultReport__ReportedProblem
                 ' cannot be removed. Every earlier row is removed from the bound table the same
                 ' way as a single delete.
                 Do While dgvReportedProblem.RowCount > 1
-                    dgvReportedProblem.Rows.RemoveAt(0)
+                    CType(dgvReportedProblem.Rows(0).DataBoundItem, DataRowView).Delete()
                 Loop
             Case vbNo
                 MsgBox("Η διαγραφή ακυρώθηκε.",

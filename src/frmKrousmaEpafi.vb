@@ -432,7 +432,8 @@ Public Class frmKrousmaEpafi
         ' TabPage1 and TabPage2 are kept only when the user has approved duty type 15 or 2, or
         ' when UserPrivilages() returns 0. TabPage3 is never removed.
         If Not (VallowUserEditDeleteDelStudent Or UserPrivilages() = 0) Then
-            For Each ct As Windows.Forms.TabPage In TabControl1.TabPages
+            TabControl1.SelectedTab = TabPage3
+            For Each ct As Windows.Forms.TabPage In TabControl1.TabPages.Cast(Of Windows.Forms.TabPage).ToList()
                 If TabCtrlArr.Contains(ct.Name) Then Call TabControl1.TabPages.Remove(ct)
             Next
         End If

@@ -19,7 +19,8 @@ Partial Public Class frmStudentSpecialNeeds
         ' Users without special-needs rights keep only the page whose Name is "tpMyStudents"; the
         ' match is on Name, so renaming that page would remove it as well.
         If isBDSpecialNeeds() = False Then
-            For Each tp As TabPage In TabControl1.TabPages
+            TabControl1.SelectedTab = tpMyStudents
+            For Each tp As TabPage In TabControl1.TabPages.Cast(Of TabPage).ToList()
                 If tp.Name <> "tpMyStudents" Then
                     TabControl1.TabPages.Remove(tp)
                 End If

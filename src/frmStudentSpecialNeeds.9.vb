@@ -24,7 +24,8 @@ Partial Public Class frmStudentSpecialNeeds
         Me.Cursor = Cursors.WaitCursor
         generalSettings = FrmGeneralSettings
         ' Only the page named "TabPage23" is kept for this dialog.
-        For Each objTabpage As TabPage In generalSettings.TabControl1.TabPages
+        generalSettings.TabControl1.SelectedTab = generalSettings.TabPage23
+        For Each objTabpage As TabPage In generalSettings.TabControl1.TabPages.Cast(Of TabPage).ToList()
             If objTabpage.Name <> "TabPage23" Then
                 generalSettings.TabControl1.TabPages.Remove(objTabpage)
             End If
@@ -108,7 +109,7 @@ Partial Public Class frmStudentSpecialNeeds
             Else
                 sms_ = "Β"
             End If
-            Dim blankFileURL As String = "https://downloads.example/templates/blank-evaluation.dotx?dl=1"
+            Dim blankFileURL As String = My.Settings("SpecialNeedsTemplateUrl")
             ' The template lives in the temp folder only for this run and is deleted after the
             ' loop.
             Dim blankFilePath As String = System.IO.Path.GetTempPath & "Αξιολόγηση μαθητή - Χωρίς Οδηγίες.dotx"
@@ -130,7 +131,7 @@ Partial Public Class frmStudentSpecialNeeds
             Next cell
             For Each teacherAm As String In selectedTeachers
                 Dim teachers_l = From tb In dtSpecialNeedsStudents
-                                 Where tb.Field(Of String)("HomeTeacher_AM") = teacherAm
+                                 Where CStr(tb("AM")) = teacherAm
                                  Select tb
                 ' Only the first record for this home teacher supplies the support, home and
                 ' exemption subject lists.
@@ -142,7 +143,7 @@ Partial Public Class frmStudentSpecialNeeds
                     Dim lstHomeSubjects As List(Of String) = frmStudentSpecialNeedsAddEdit.ret_ListOfHomeSubjects(homeSubjects)
                     Dim lstApallages As List(Of String) = frmStudentSpecialNeedsAddEdit.ret_ListOfApallagesSubjects(apallages)
                     Dim students_l = From st In Students_
-                                     Where st.Field(Of String)("HomeTeacher_AM") = teacherAm
+                                     Where CStr(st("AM")) = teacherAm
                                      Select st
                     If students_l.ToList.Count > 0 Then
                         ' These are set only when a student is found. Otherwise the values from an
@@ -150,14 +151,14 @@ Partial Public Class frmStudentSpecialNeeds
                         StudentNameAM = students_l.ToList.FirstOrDefault()("AM") & " " & students_l.ToList.FirstOrDefault()("LastName") & " " & students_l.ToList.FirstOrDefault()("FirstName")
                         className_ = students_l.ToList.FirstOrDefault()("Class")
                     End If
-                    Dim students As List(Of Object) = (From st In Students_ Where st.Field(Of String)("HomeTeacher_AM") = teacherAm Select st("StudentID")).ToList()
-                    Dim students_Classes = From st In Students_ Where st.Field(Of String)("HomeTeacher_AM") = teacherAm Select st("Class")
+                    Dim students As List(Of Object) = (From st In Students_ Where CStr(st("AM")) = teacherAm Select st("StudentID")).ToList()
+                    Dim students_Classes = From st In Students_ Where CStr(st("AM")) = teacherAm Select st("Class")
                     Dim students_StudentChoices = From sc In StudentChoices_ Where students.Contains(sc("StudentID")) Select sc("Choice")
                     ' Union removes duplicates. Timetable rows match if their Class is either a
                     ' student's class or one of the students' choices.
                     Dim students_unionLists As List(Of Object) = students_Classes.Union(students_StudentChoices).ToList()
                     ' This gives one entry per teacher and subject pair.
-                    Dim TeacherLessons = (From tt In TimeTable_ Where students_unionLists.Contains(tt.Field(Of String)("Class")) Select TeacherName = tt("TeacherName"), Subject = tt("Subject") Distinct).ToList()
+                    Dim TeacherLessons = (From tt In TimeTable_ Where students_unionLists.Contains(tt.Field(Of String)("TmSynd")) Select TeacherName = tt("TeacherName"), Subject = tt("Subject") Distinct).ToList()
                     ' Only subjects in the home-teaching list produce a sheet.
                     Dim result = (From s In TeacherLessons Where lstHomeSubjects.Contains(s.Subject) Select s).ToList()
                     'copy blank document

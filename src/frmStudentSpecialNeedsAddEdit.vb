@@ -144,7 +144,7 @@ Public Class frmStudentSpecialNeedsAddEdit
 
         ' Only the support tab stays attached at start. The other tabs are attached by
         ' txtProblems_TextChanged when their codes are chosen.
-        For Each tp As TabPage In Me.tcExtraSettings.TabPages
+        For Each tp As TabPage In Me.tcExtraSettings.TabPages.Cast(Of TabPage).ToList()
             Dim names2 As String() = New String() {"tpStirixi"}
             If Not names2.Contains(tp.Name) Then
                 tcExtraSettings.TabPages.Remove(tp)
