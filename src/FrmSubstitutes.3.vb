@@ -59,7 +59,7 @@ Partial Public Class FrmSubstitutes
             'A ΤΜΗΜΑΤΑΡΧΗΣ BLOCK
             Dim Classes = (From Students In Students_ Where Students("Class") = stFullName Select Students("Class")).Distinct.ToList
             Dim StIDs = (From Students In Students_ Where Students("Class") = stFullName Select Students("StudentID")).ToList
-            Dim Choices = (From StudentChoices In StudentChoices_ Where StudentChoices("StudentID") = StIDs(1) Select StudentChoices("Choice")).Distinct.ToList
+            Dim Choices = (From StudentChoices In StudentChoices_ Where StudentChoices("StudentID") = StIDs(0) Select StudentChoices("Choice")).Distinct.ToList
             ThereIsRecord = (From TimeTable In TimeTable_ Where TimeTable("Day") = DayOfWeek And TimeTable("TmSynd") = Classes(0) Order By TimeTable("Period") Select TeacherName = TimeTable("TmSynd"), Day = TimeTable("Day"), Period = TimeTable("Period"), TmSynd = TimeTable("TmSynd"), Room = TimeTable("Room"))
             'M! ΤΜΗΜΑΤΑΡΧΗΣ BLOCK
 

@@ -188,15 +188,6 @@ Public NotInheritable Class SubstitutesFixture
             Return Nothing
         End Try
     End Function
-
-    ''' <summary>The newest workbook the Excel stand-in saved for the user since a moment.</summary>
-    Public Shared Function ShownWorkbook(since As DateTime) As Object
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "Office")
-        Dim book = IO.Directory.GetFiles(folder, "*.xlsx").Where(Function(x) IO.File.GetLastWriteTime(x) >= since.AddSeconds(-1)).OrderByDescending(Function(x) IO.File.GetLastWriteTime(x)).FirstOrDefault()
-        Assert.NotNull(book)
-        Dim app As New Microsoft.Office.Interop.Excel.Application
-        Return app.Workbooks.Open(book).Sheets(1)
-    End Function
 End Class
 
 ''' <summary>FrmSubstitutes: declare an absent teacher, ranked candidates, assign a substitute.</summary>
@@ -640,15 +631,18 @@ Public Class SubstitutesTests
             Assert.Contains(Messages, Function(m) m.EndsWith("Η εξαγωγή ολοκληρώθηκε."))
             Assert.Equal(day, CDate(Sql("SELECT maxDateToViewSubstitutes FROM Settings").Rows(0)(0)))
 
-            Dim ws = ShownWorkbook(since)
-            Assert.Equal("ΔΕΛΤΙΟ ΑΝΑΠΛΗΡΩΣΕΩΝ / ΑΛΛΑΓΩΝ ΚΑΘΗΓΗΤΩΝ", CStr(ws.Cells(1, 1).Value))
-            Assert.Equal("ΗΜΕΡΑ: " & day.ToString("dddd"), CStr(ws.Cells(2, 1).Value))
-            Assert.Equal("2η Περίοδος", CStr(ws.Cells(3, 3).Value))
-            Dim top = 4 + lessons - 1
-            Assert.Equal(cover, CStr(ws.Cells(top, 3).Value))
-            Assert.Equal("ΣΚ1", CStr(ws.Cells(top + 1, 3).Value))
-            Assert.Equal("Ρ91", CStr(ws.Cells(top + 2, 3).Value))
-            Assert.Equal(absent, CStr(ws.Cells(top, 1).Value))
+            Using wb = RegistrationHost.ShownWorkbook(since, absent)
+                Assert.NotNull(wb)
+                Dim ws = wb.Worksheet(1)
+                Assert.Equal("ΔΕΛΤΙΟ ΑΝΑΠΛΗΡΩΣΕΩΝ / ΑΛΛΑΓΩΝ ΚΑΘΗΓΗΤΩΝ", ws.Cell(1, 1).GetString())
+                Assert.Equal("ΗΜΕΡΑ: " & day.ToString("dddd"), ws.Cell(2, 1).GetString())
+                Assert.Equal("2η Περίοδος", ws.Cell(3, 3).GetString())
+                Dim top = 4 + lessons - 1
+                Assert.Equal(cover, ws.Cell(top, 3).GetString())
+                Assert.Equal("ΣΚ1", ws.Cell(top + 1, 3).GetString())
+                Assert.Equal("Ρ91", ws.Cell(top + 2, 3).GetString())
+                Assert.Equal(absent, ws.Cell(top, 1).GetString())
+            End Using
         Finally
             Sql("UPDATE Settings SET maxDateToViewSubstitutes=NULL")
             f.Close()
@@ -959,6 +953,160 @@ Public Class SubstitutesTests
             Assert.Equal(8, f.dgvAbscent.Columns.Count)
         Finally
             Sql("UPDATE Settings SET days8=N''")
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+    ''' <summary>
+    ''' With "classes" picked the list holds the classes of the students; a double-click declares a
+    ''' class absent with its lessons and rooms of the day, every period starting as ΕΞΩ Β.Δ.; a
+    ''' class of one student too.
+    ''' </summary>
+    <Fact>
+    Public Sub Classes_ListedAndAClassDeclaredAbsent()
+        LogInAdmin()
+        Dim day As New Date(2026, 11, 2)
+        Dim teacher = "Τριανταφύλλου Τάκης"
+        AddTeacher(teacher, Monday, {"", "ΣΥ1/Ρ41", "", "ΣΥ1/Ρ42", "", "ΣΥ2/Ρ43", ""})
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9501, N'Φιλίππου', N'Φαίδρα', N'ΣΥ1'), (9502, N'Χρυσού', N'Χλόη', N'ΣΥ1'), (9503, N'Ψάλτη', N'Ψυχή', N'ΣΥ2')")
+        Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'ΣΥ-ΟΜΑΔΑ' FROM Students WHERE AM IN (9501, 9503)")
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            f.rbClasses.Checked = True
+            Application.DoEvents()
+            Assert.Equal("Τμήμα", f.dgvTeachers.Columns(0).Name)
+            Assert.NotEqual(-1, GridRow(f.dgvTeachers, 0, "ΣΥ1"))
+            Assert.Equal(-1, GridRow(f.dgvTeachers, 0, teacher))
+            DeclareAbsent(f, "ΣΥ1")
+            Dim at = Sql("SELECT p1, p2, r2, p3, p4, r4 FROM AbscentTeachers WHERE FullName=N'ΣΥ1' AND AbDate=@p0", day).Rows.Cast(Of DataRow).Single()
+            Assert.Equal("", at("p1"))
+            Assert.Equal("ΣΥ1", at("p2"))
+            Assert.Equal("Ρ41", at("r2"))
+            Assert.Equal("", at("p3"))
+            Assert.Equal("Ρ42", at("r4"))
+            Assert.Equal({2, 4}, Sql("SELECT Period FROM Substitutes WHERE SubToWho=N'ΣΥ1' AND dte=@p0 ORDER BY Period", day.ToString("yyyy/MM/dd")).Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray())
+            Assert.Equal("ΕΞΩ Β.Δ.", SubstituteOf("ΣΥ1", day, 4))
+            ' A class of one student as well.
+            DeclareAbsent(f, "ΣΥ2")
+            Assert.Equal("Ρ43", Sql("SELECT r6 FROM AbscentTeachers WHERE FullName=N'ΣΥ2' AND AbDate=@p0", day).Rows(0)(0))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The Print menu's student catalogues, one page per class: of every absent class, of the
+    ''' classes absent in the last period, and of the periods left without a substitute. Mono's
+    ''' printing draws none of their text, so each PDF is known by its pages and their boxes:
+    ''' eight header boxes and eight for the one student of each class.
+    ''' </summary>
+    <Fact>
+    Public Sub StudentCatalogues_AllPeriods_LastPeriod_NoSubstitute_ToPdf()
+        LogInAdmin()
+        Dim day As New Date(2026, 12, 14)
+        Dim absent = "Absent Mu", cover = "Cover Nu"
+        AddTeacher(absent, Monday, {"", "CAT1/R81", "", "CAT3/R83", "", "", "CAT2/R82"})
+        AddTeacher(cover, Monday, {"CAT4/R84", "", "", "", "", "", ""})
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9511, N'Catalog', N'One', N'CAT1'), (9512, N'Catalog', N'Two', N'CAT2'), (9513, N'Catalog', N'Three', N'CAT3')")
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            Dim lessons = GridRow(f.dgvAbscent, 0, absent)
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, lessons - 1)
+            f.dgvAbscent.Item(2, lessons - 1).Value = cover
+            Application.DoEvents()
+            Assert.Equal(cover, SubstituteOf(absent, day, 2))
+
+            For Each job In {(f.mnuPrint_StudentCatalogue_AllPeriods, 3), (f.mnuPrint_StudentCatalogue_Only7period, 1), (f.mnuPrint_StudentCatalogue_NoSubstitute, 2)}
+                Dim since = DateTime.Now
+                OkThePrintDialog()
+                job.Item1.PerformClick()
+                Rethrow()
+                Assert.NotNull(RegistrationHost.WaitForPdf(since, Function(pdf) RegistrationHost.PdfPages(pdf) = job.Item2 AndAlso TimeTableGridPrintTests.CellBoxes(pdf) = 16 * job.Item2))
+            Next
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>The release date picker shows the stored date and saves the one picked in Settings.</summary>
+    <Fact>
+    Public Sub ReleaseDate_ShownAndSavedFromItsPicker()
+        LogInAdmin()
+        FillCaches()
+        Sql("UPDATE Settings SET maxDateToViewSubstitutes='2026/10/02'")
+        Dim f = OpenForm(New Date(2026, 9, 14))
+        Try
+            Assert.Equal(New Date(2026, 10, 2), f.dtmaxDateToViewSubstitutes.Value.Date)
+            Assert.Equal(New Date(2026, 10, 2), CDate(Sql("SELECT maxDateToViewSubstitutes FROM Settings").Rows(0)(0)))
+            f.dtmaxDateToViewSubstitutes.Value = New Date(2026, 10, 9)
+            Assert.Equal(New Date(2026, 10, 9), CDate(Sql("SELECT maxDateToViewSubstitutes FROM Settings").Rows(0)(0)))
+        Finally
+            Sql("UPDATE Settings SET maxDateToViewSubstitutes=NULL")
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+    ''' <summary>
+    ''' A class that a single swap frees is offered no double swap, though a chain of two teachers
+    ''' could free it as well.
+    ''' </summary>
+    <Fact>
+    Public Sub Swaps_NoDoubleSwapForAClassWithASingleOne()
+        LogInAdmin()
+        Dim day As New Date(2026, 12, 21)
+        Dim absent = "Μεταξάς Μάριος", last = "Νικολάου Νεφέλη", first = "Ξυδάκης Ξάνθος"
+        AddTeacher(absent, Monday, {"", "", "ΣΧ1/Ρ35", "", "", "", ""})
+        ' Free in period 3, with ΣΧ1 in the last period: a single swap. Free in 5 as well, where
+        ' the first teacher, free in 3, has ΣΧ1: a double swap.
+        AddTeacher(last, Monday, {"ΣΧ2/Ρ36", "", "", "", "", "", "ΣΧ1/Ρ35"})
+        AddTeacher(first, Monday, {"ΣΧ3/Ρ37", "", "", "", "ΣΧ1/Ρ35", "", ""})
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            Dim one = Assert.Single(CoChangeRows(f, absent))
+            Assert.Equal(last, one.Cells("Αντικαταστάτης 1").Value)
+            Assert.Equal(3, one.Cells("Περίοδος Νέα 1").Value)
+            Assert.Equal(7, one.Cells("Περίοδος Παλιά 1").Value)
+            Assert.True(IsDBNull(one.Cells("Αντικαταστάτης 2").Value))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Picking a candidate shows their timetable of the day beside the list, the period of the
+    ''' chosen cell in red.
+    ''' </summary>
+    <Fact>
+    Public Sub CandidateDay_ShownWithTheChosenPeriodInRed()
+        LogInAdmin()
+        Dim day As New Date(2026, 12, 28)
+        Dim absent = "Ορφανού Όλγα", candidate = "Παπαδάκης Παύλος"
+        AddTeacher(absent, Monday, {"", "ΣΨ1/Ρ38", "", "", "", "", ""})
+        AddTeacher(candidate, Monday, {"ΣΨ2/Ρ39", "", "ΣΨ3/Ρ39", "", "", "", ""})
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
+            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
+            Application.DoEvents()
+            Dim row = ColumnValues(f.dgvP_R, "Όνομα").IndexOf(candidate)
+            Assert.NotEqual(-1, row)
+            f.dgvP_R.CurrentCell = f.dgvP_R.Item(0, row)
+            Application.DoEvents()
+            Assert.Equal(candidate, f.lblTeacherName.Text)
+            Assert.Equal({"ΣΨ2", "", "ΣΨ3", "", "", "", ""}, ColumnValues(f.dgvDayProg, Monday).ToArray())
+            Assert.Equal(Color.Red, f.dgvDayProg.Item(Monday, 1).Style.BackColor)
+        Finally
             f.Close()
             f.Dispose()
         End Try

@@ -46,15 +46,11 @@ Public Class TimeTableSearchTests
                 Assert.Equal(2, f.dgvResults.Rows.Count)
                 f.cmdExportToExcel.PerformClick()
             End Sub))
-        Dim ws = ShownWorkbook(since)
-        Dim cells As New List(Of String)
-        For r = 1 To 5
-            For c = 1 To 3
-                cells.Add(CStr(ws.Cells(r, c).Value))
-            Next
-        Next
-        Assert.Contains(classTeacher, cells)
-        Assert.Contains(groupTeacher, cells)
+        Using wb = RegistrationHost.ShownWorkbook(since, groupTeacher)
+            Assert.NotNull(wb)
+            Dim cells = wb.Worksheets.SelectMany(Function(ws) ws.CellsUsed()).Select(Function(c) c.GetString()).ToList()
+            Assert.Contains(classTeacher, cells)
+        End Using
     End Sub
 
     ''' <summary>
