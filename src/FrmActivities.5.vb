@@ -73,9 +73,8 @@ Partial Public Class FrmActivities
         Dim AMs = (From res In Student_AMs Select res.Item("ActAM")).ToList
         Dim Absent = (From res In Student_AMs Where res.Item("actAbscent") Select res.Item("ActAM")).ToList
 
-        ' Classes with a student whose StudentID is in Absent and whose tstWarned is True are
-        ' dropped from the printed class list.
-        Dim SelTmSyndiasmoi = (From Students In Students_ Where Absent.Contains(Students.Item("StudentID")) AndAlso Students.Item("tstWarned") = True Select Students.Item("Class")).Distinct
+        ' Classes with a student whose AM is in Absent are dropped from the printed class list.
+        Dim SelTmSyndiasmoi = (From Students In Students_ Where Absent.Contains(Students.Item("AM")) Select Students.Item("Class")).Distinct
         For Each row In SelTmSyndiasmoi
             Select Case True
                 Case Syndiasmoi.Contains(row)

@@ -15,7 +15,7 @@ Partial Public Class frmClubs
             clubid = CInt(Val(dgvStudentClubChoices.Item(mnuColumnIndex, mnuRowIndex).Value))
             str = ""
         End If
-        Dim result = (From tc In tblClubs_ Where tc.Field(Of Int16)("tblClubsID") = clubid Select tc("Name"))
+        Dim result = (From tc In tblClubs_ Where tc.Field(Of Int32)("tblClubsID") = clubid Select tc("Name"))
         If result.Count > 0 Then
             str = CStr(result(0))
         End If

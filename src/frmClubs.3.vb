@@ -152,7 +152,7 @@ Partial Public Class frmClubs
 
         'if text was entered instead of selecting
         Dim qClubsName = From tc In tblClubs_.AsEnumerable
-                         Where tc("ClubsID") = ClubsID
+                         Where tc("tblClubsID") = ClubsID
                          Select tc("Name")
         If qClubsName.Count > 0 Then
             ClubsName = qClubsName(0)  'the first element of clubs

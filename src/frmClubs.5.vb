@@ -40,25 +40,25 @@ Partial Public Class frmClubs
                 ' branch, as do DBNull and zero IDs. An ID not found in tblClubs_ also shows
                 ' blank.
                 If Not IsDBNull(AMsChoice.Choice1) AndAlso Val(AMsChoice.Choice1) <> 0 Then
-                    Dim Choice1 = From tc In tblClubs_ Where tc("ClubID") = Val(AMsChoice.Choice1) Select tc("Name")
+                    Dim Choice1 = From tc In tblClubs_ Where tc("tblClubsID") = Val(AMsChoice.Choice1) Select tc("Name")
                     If Choice1.Count > 0 Then dr("Επιλογή 1") = Choice1(0) Else dr("Επιλογή 1") = ""
                 Else
                     dr("Επιλογή 1") = ""
                 End If
                 If Not IsDBNull(AMsChoice.Choice2) AndAlso Val(AMsChoice.Choice2) <> 0 Then
-                    Dim Choice2 = From tc In tblClubs_ Where tc("ClubID") = Val(AMsChoice.Choice2) Select tc("Name")
+                    Dim Choice2 = From tc In tblClubs_ Where tc("tblClubsID") = Val(AMsChoice.Choice2) Select tc("Name")
                     If Choice2.Count > 0 Then dr("Επιλογή 2") = Choice2(0) Else dr("Επιλογή 2") = ""
                 Else
                     dr("Επιλογή 2") = ""
                 End If
                 If Not IsDBNull(AMsChoice.Choice3) AndAlso Val(AMsChoice.Choice3) <> 0 Then
-                    Dim Choice3 = From tc In tblClubs_ Where tc("ClubID") = Val(AMsChoice.Choice3) Select tc("Name")
+                    Dim Choice3 = From tc In tblClubs_ Where tc("tblClubsID") = Val(AMsChoice.Choice3) Select tc("Name")
                     If Choice3.Count > 0 Then dr("Επιλογή 3") = Choice3(0) Else dr("Επιλογή 3") = ""
                 Else
                     dr("Επιλογή 3") = ""
                 End If
                 If Not IsDBNull(AMsChoice.club) AndAlso Val(AMsChoice.club) <> 0 Then
-                    Dim club = From tc In tblClubs_ Where tc("ClubID") = Val(AMsChoice.club) Select tc("Name")
+                    Dim club = From tc In tblClubs_ Where tc("tblClubsID") = Val(AMsChoice.club) Select tc("Name")
                     If club.Count > 0 Then dr("Όμιλος") = club(0) Else dr("Όμιλος") = ""
                 Else
                     dr("Όμιλος") = ""

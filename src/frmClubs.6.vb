@@ -31,7 +31,7 @@ Partial Public Class frmClubs
                         '
                         str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, mnuRowIndex).Value().ToString()
                         '
-                        Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                        Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                         ' Indexing a query in VB returns Nothing when nothing matches, so an
                         ' unknown value leaves its slot at 0 rather than throwing.
                         Dim retvalue = myclub(0)
@@ -43,7 +43,7 @@ Partial Public Class frmClubs
                         '
                         str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, mnuRowIndex).Value().ToString()
                         '
-                        Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                        Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                         Dim retvalue = myclub(0)
                         If Not IsNothing(retvalue) Then
                             StudentClubChoices(1) = retvalue
@@ -53,7 +53,7 @@ Partial Public Class frmClubs
                         '
                         str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, mnuRowIndex).Value().ToString()
                         '
-                        Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                        Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                         Dim retvalue = myclub(0)
                         If Not IsNothing(retvalue) Then
                             StudentClubChoices(2) = retvalue
@@ -63,7 +63,7 @@ Partial Public Class frmClubs
                         '
                         str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, mnuRowIndex).Value().ToString()
                         '
-                        Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                        Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                         Dim retvalue = myclub(0)
                         If Not IsNothing(retvalue) Then
                             StudentClubChoices(3) = retvalue
@@ -150,7 +150,7 @@ Partial Public Class frmClubs
                             '
                             str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, rowIndex).Value().ToString()
                             '
-                            Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                            Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                             Dim retvalue = myclub(0)
                             If Not IsNothing(retvalue) Then
                                 StudentClubChoices(0) = retvalue
@@ -160,7 +160,7 @@ Partial Public Class frmClubs
                             '
                             str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, rowIndex).Value().ToString()
                             '
-                            Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                            Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                             Dim retvalue = myclub(0)
                             If Not IsNothing(retvalue) Then
                                 StudentClubChoices(1) = retvalue
@@ -170,7 +170,7 @@ Partial Public Class frmClubs
                             '
                             str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, rowIndex).Value().ToString()
                             '
-                            Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                            Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                             Dim retvalue = myclub(0)
                             If Not IsNothing(retvalue) Then
                                 StudentClubChoices(2) = retvalue
@@ -180,7 +180,7 @@ Partial Public Class frmClubs
                             '
                             str_Clubsid = dgvStudentClubChoices.Item(MyDataGridViewColumn.Index, rowIndex).Value().ToString()
                             '
-                            Dim myclub = From tc In tblClubs_ Where tc("tblClubsID") = str_Clubsid Select tc("tblClubsID")
+                            Dim myclub = From tc In tblClubs_ Where tc("Name") = str_Clubsid Select tc("tblClubsID")
                             Dim retvalue = myclub(0)
                             If Not IsNothing(retvalue) Then
                                 StudentClubChoices(3) = retvalue

@@ -257,8 +257,8 @@ Partial Public Class frmClubs
             ' Clubs already printed on earlier pages (icount < LastRec) are counted but not drawn.
             If LastRec <= icount Then 'we use this statement after the new page is created (Printed) icount starts from 0
 
-                Dim q3 = From ct As DataRow In tblClubsTeachers_ Where ct.Item("tblClubsID") = ts.tblClubsID Select TeacherName = ct.Item("TeacherName"), Supervisor = ct.Item("Supervisor")
-                Dim q4 = From cs As DataRow In tblClubsStudents_ Where cs.Item("tblClubsID") = ts.tblClubsID Select cs
+                Dim q3 = From ct As DataRow In tblClubsTeachers_ Where ct.Item("ClubsID") = ts.tblClubsID Select TeacherName = ct.Item("TeacherName"), Supervisor = ct.Item("Supervisor")
+                Dim q4 = From cs As DataRow In tblClubsStudents_ Where cs.Item("club") = CStr(ts.tblClubsID) Select cs
                 Dim StudCount As Integer = q4.Count
                 ' The default row height is 110. It drops to 44 when there is no description
                 ' column but there are count and teacher columns.

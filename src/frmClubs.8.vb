@@ -260,7 +260,7 @@ Partial Public Class frmClubs
                 '****************************************************************************
                 'Values
                 Dim tblClubsStudentsTitle = (From tc In tblClubs_
-                                             Where tc!Name = dgp).Select(Function(tc) tc!tblClubsID)
+                                             Where tc!Name = dgp).Select(Function(tc) CStr(tc!tblClubsID))
 
                 ' Every club row with this name contributes its ID, so clubs sharing a name print
                 ' as one merged list. Students are sorted by class, then surname, then first name.
@@ -268,9 +268,9 @@ Partial Public Class frmClubs
                 ' must come out the same on each call.
                 Dim qry = From cs In tblClubsStudents_
                           Join st In Students_ On cs.Field(Of Integer)("StudentID") Equals st.Field(Of Integer)("StudentID")
-                          Where tblClubsStudentsTitle.Contains(cs!tblClubsID)
+                          Where tblClubsStudentsTitle.Contains(cs!club)
                           Order By st.Field(Of String)("Class"), st.Field(Of String)("LastName"), st.Field(Of String)("FirstName")
-                          Select AM = st.Field(Of Long)("AM"),
+                          Select AM = st.Field(Of Integer)("AM"),
                                  LastName = st.Field(Of String)("LastName"),
                                  FirstName = st.Field(Of String)("FirstName"),
                                  [Class] = st.Field(Of String)("Class")

@@ -97,15 +97,12 @@ Partial Public Class frmDeclareTest
 
         'Takes students who was tested
         Dim StudentsWhoWasTested = (From tblDeclareTest In tblDeclareTest_
-                                    Where tblDeclareTest.Field(Of Date)("testDate") = strTestDate _
-                                          And tblDeclareTest.Field(Of String)("testSubject") = Subject _
-                                          And tblDeclareTest.Field(Of String)("tstTmSynd") = ClassOrSyndi _
-                                          And Not tblDeclareTest.Field(Of Boolean)("TstSelection")
+                                    Where tblDeclareTest.Field(Of Date)("tstTestDate") = strTestDate _
+                                          And tblDeclareTest.Field(Of String)("tstSubject") = Subject _
+                                          And tblDeclareTest.Field(Of String)("tstTmSynd") = ClassOrSyndi
                                     Select tblDeclareTest("tstTmSynd")).ToList
         Dim StudentsWhoChosedToBeTested = (From StudentChoices In StudentChoices_
-                                           Where StudentChoices.Field(Of Date)("ChoiceDate") = strTestDate _
-                                           And StudentChoices.Field(Of String)("Subject") = Subject _
-                                           And StudentChoices.Field(Of String)("ClassOrSyndi") Like "*" + ClassOrSyndi + "*"
+                                           Where StudentChoices.Field(Of String)("Choice") Like "*" + ClassOrSyndi + "*"
                                            Select StudentChoices("StudentID")).ToList
         Dim StudentsArray = (From Students In Students_
                              Where Students.Field(Of String)("Class") = ClassOrSyndi _
@@ -113,7 +110,6 @@ Partial Public Class frmDeclareTest
         Dim ABC = (From Students In Students_
                    Join StudentChoices In StudentChoices_
                    On Students("StudentID") Equals StudentChoices("StudentID")
-                   Where Not (StudentChoices("ChoiceDate") = strTestDate And StudentChoices("Subject") = Subject)
                    Group By AM = Students("AM") _
                        , LastName = Students("LastName") _
                        , FirstName = Students("FirstName") _
@@ -122,14 +118,9 @@ Partial Public Class frmDeclareTest
                    From g In Group
                    Select g.Students("AM") Distinct).ToList
 
-        ' Active students of the class with the given Statutory value and neither TempDel nor
-        ' EntryRight set; these are the students coloured below.
+        ' The students of the class; these are the students coloured below.
         Dim StudentsArray2 = From Students In Students_ _
-                             Where Students.Field(Of String)("Class") = ClassOrSyndi _
-                                   And Students.Field(Of String)("Statutory") = "ΜΟΝΙΜΟΣ" _
-                                   And Not Students.Field(Of Boolean)("TempDel") _
-                                   And Not Students.Field(Of Boolean)("EntryRight") _
-                                   And Students.Field(Of Boolean)("active")
+                             Where Students.Field(Of String)("Class") = ClassOrSyndi
                              Select Students("AM")
         Dim dt As New DataTable
 

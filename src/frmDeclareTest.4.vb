@@ -75,7 +75,7 @@ Partial Public Class frmDeclareTest
                 Dim studentsQuery = From Students In Students_
                                     Group Join StudentChoices In StudentChoices_ On Students!StudentID Equals StudentChoices!StudentID Into Group
                                     From StudentChoices In Group.DefaultIfEmpty
-                                    Where Equals(lclTmOrSyndForTestSere, StudentChoices!StudentClass)
+                                    Where Equals(lclTmOrSyndForTestSere, Students!Class)
                                     Order By Students!LastName, Students!FirstName
                                     Select Microsoft.VisualBasic.Right(CStr(Students!AM), AM_Length)
 
@@ -96,7 +96,7 @@ Partial Public Class frmDeclareTest
 
                         Dim choices = From StudentChoices In StudentChoices_
                                       Join Students In Students_ On StudentChoices!StudentID Equals Students!StudentID
-                                      Where Microsoft.VisualBasic.Right(Students!AM, AM_Length) = sstudent And Equals(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value, StudentChoices!StudentClass) And lclTestDtStr = StudentChoices!ChoiceDate
+                                      Where Microsoft.VisualBasic.Right(Students!AM, AM_Length) = sstudent
                                       Select StudentChoices!Choice
                         Dim ChoicesList = choices.ToList
                         '-----------(end)----------------------------------------------------------------------------------------------------------
@@ -122,7 +122,7 @@ Partial Public Class frmDeclareTest
                         '-----------(ends)----------------------------------------------------------------------------------------------------------
 
                         Dim lclStudentsSubjectOnDt = From tblDeclareTest In tblDeclareTest_
-                                                     Where StudentClassesDistinct.Contains(tblDeclareTest!tstTmSynd) And ChoicesList.Contains(tblDeclareTest!tstSubject) And tblDeclareTest!tstTestDate = lclTestDtStr
+                                                     Where (StudentClassesDistinct.Contains(tblDeclareTest!tstTmSynd) Or ChoicesList.Contains(tblDeclareTest!tstTmSynd)) And tblDeclareTest!tstTestDate = lclTestDtStr
                                                      Select ΤμήμαΣυνδιδασκαλία = tblDeclareTest!tstTmSynd, Μάθημα = tblDeclareTest!tstSubject, ΗμΔιαγωνίσματος = tblDeclareTest!tstTestDate, Περίοδος = tblDeclareTest!tstPeriod, Καθηγητής = tblDeclareTest!tstTeacher
 
                         Dim lclRow As DataRow

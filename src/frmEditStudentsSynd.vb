@@ -529,7 +529,11 @@ Public Class frmEditStudentsSynd
 
             Chng = True
 
-            For Each r As DataGridViewRow In dgvStudents.Rows
+            ' Rows are read by index, as Windows' row enumerator reads them; Mono's refuses to go
+            ' on once the grid is reloaded.
+            Dim i As Integer = 0
+            While i < dgvStudents.Rows.Count
+                Dim r As DataGridViewRow = dgvStudents.Rows(i)
                 dgvStudents.CurrentCell = r.Cells(1)
                 Dim Ch As Boolean = False
                 Dim StCh As String = ""
@@ -538,8 +542,8 @@ Public Class frmEditStudentsSynd
                     AddStudentToSynd()
                     Chng = False
                 End If
-
-            Next
+                i += 1
+            End While
 
         End While
 

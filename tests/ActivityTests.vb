@@ -98,6 +98,29 @@ Public NotInheritable Class ActivityFixture
     Public Shared Function StudentId(am As Integer) As Integer
         Return CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=@p0", am).Rows(0)(0))
     End Function
+
+    ''' <summary>
+    ''' Prints through the click with the school's name set to the marker (the print dialog answered
+    ''' OK) and gives the text of the PDF that holds the marker: other runs print to the same folder,
+    ''' and of these prints Mono's printing keeps little more than the school's name.
+    ''' </summary>
+    Public Shared Function PrintMarked(marker As String, click As Action) As String
+        Dim school = TestHost.Sql("SELECT SchoolName FROM Settings").Rows(0)(0)
+        Try
+            TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+            Dim since = DateTime.Now
+            FormDriver.PrintDialogOK()
+            click()
+            FormDriver.Pump()
+            Dim text = FormDriver.WaitForPdf(since, marker)
+            Assert.Equal(0, FormDriver.PendingDialogs)
+            Return text
+        Finally
+            TestHost.Sql("UPDATE Settings SET SchoolName=@p0", school)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+        End Try
+    End Function
 End Class
 
 ''' <summary>FrmActivities and FrmAddActivity: the list of activities, a new activity, its recurrence, editing, copying and deletion.</summary>
@@ -506,6 +529,73 @@ Public Class ActivityTests
         f.Close()
         f.Dispose()
         FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>
+    ''' The participant list of an activity with a pupil marked absent is printed: the absent pupil is
+    ''' found by the AM (here a pupil whose AM is another participant's StudentID, as happens in a school).
+    ''' </summary>
+    <Fact>
+    Public Sub ParticipantList_IsPrinted_WithAnAbsentPupil()
+        ActivityFixture.Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("yyyy/MM/dd")
+        Dim id = ActivityFixture.AddActivityRow("Επίσκεψη στη Βουλή", today, "99;99")
+        Dim am = ActivityFixture.StudentId(6201)
+        TestHost.Sql("DELETE FROM Students WHERE AM=@p0", am)
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (@p0, N'Ζήσης', N'Νίκος', N'Β7')", am)
+        TestHost.Sql("INSERT INTO Activities_ActAM (ActivityID, ActAM, tstWarned, actAbscent, actAbscentTeacher, AbActDate) VALUES (@p0, @p1, 0, 1, @p2, @p3)", id, am, ActivityFixture.Leader, today)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+        Dim f As New Global.Melvirel.FrmActivities(True)
+        Try
+        f.Show()
+        FormDriver.Pump()
+        f.dgvActivities.ClearSelection()
+        f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
+        Row(f, id).Selected = True
+        Assert.NotNull(ActivityFixture.PrintMarked("ACTABSENT1", Sub() f.cmdPrintStudentList.PerformClick()))
+        FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+            TestHost.Sql("DELETE FROM Students WHERE AM=@p0", am)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' FrmDDK's other prints: the class lists, the class grading and a pupil's yearly participation
+    ''' report (also the version for the pupil to check) and diploma with the report.
+    ''' </summary>
+    <Fact>
+    Public Sub DDK_PrintsTheClassListsGradingAndParticipation()
+        ActivityFixture.Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("yyyy/MM/dd")
+        Dim id = ActivityFixture.AddActivityRow("Περιβαλλοντική ομάδα", today, "99;99")
+        TestHost.Sql("INSERT INTO Activities_ddk_Approve (ActivityID, Approved, ApprovalTeacher, ApprovalComments, ApprovedDateDate) VALUES (@p0, 1, @p1, N'', GETDATE())", id, ActivityFixture.Leader)
+        Dim f As New Global.Melvirel.FrmDDK
+        Try
+            f.Show()
+            FormDriver.Pump()
+            f.chkShowAll.Checked = True
+            FormDriver.Pump()
+            Dim cls = f.dgvClasses.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Τμήμα").Value) = ActivityFixture.ClassName)
+            f.dgvClasses.ClearSelection()
+            f.dgvClasses.CurrentCell = cls.Cells(0)
+            cls.Selected = True
+            FormDriver.Pump()
+            Assert.NotNull(ActivityFixture.PrintMarked("DDKCLASS1", Sub() f.cmdPrint.PerformClick()))
+            Assert.NotNull(ActivityFixture.PrintMarked("DDKGRADES2", Sub() f.mnuPrint_Class_Grades.PerformClick()))
+            f.dgvStudents.CurrentCell = f.dgvStudents.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("AM").Value) = "6201").Cells("AM")
+            f.dgvStudents.CurrentRow.Selected = True
+            FormDriver.Pump()
+            Assert.NotNull(ActivityFixture.PrintMarked("DDKPUPIL3", Sub() f.cmdPrint_Student_Symmetoxi.PerformClick()))
+            Assert.NotNull(ActivityFixture.PrintMarked("DDKCHECK4", Sub() f.cmdPrint_Student_SymmetoxiToVerify.PerformClick()))
+            Assert.NotNull(ActivityFixture.PrintMarked("DDKDIPLOMA5", Sub() f.cmdPrint_Student_Diploma_with_analytikh.PerformClick()))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
     End Sub
 
     ''' <summary>

@@ -20,6 +20,152 @@ Public Class ClubTests
         Return f.dgvClubNames.Rows.Cast(Of DataGridViewRow).SingleOrDefault(Function(r) CStr(r.Cells("Όνομα Ομίλου").Value) = name)
     End Function
 
+    ''' <summary>Pupils of class Δ6 with no club rows, and an enabled, visible, approved club of the given name (ClubCode its id, as frmClubs_CreateNew makes it).</summary>
+    Private Shared Function AddClub(name As String, Optional descr As String = "") As Integer
+        TestHost.Sql("INSERT INTO tblClubs (Name, Descr, MaxSt, Enabled, Visible, Locked, Approved, ClubRoom) VALUES (@p0, @p1, 20, 1, 1, 0, 1, N'')", name, descr)
+        Dim id = CInt(TestHost.Sql("SELECT MAX(tblClubsID) FROM tblClubs WHERE Name=@p0", name).Rows(0)(0))
+        TestHost.Sql("UPDATE tblClubs SET ClubCode=@p1 WHERE tblClubsID=@p0", id, CStr(id))
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblClubs_()
+        Return id
+    End Function
+
+    Private Const Pupils As String = "Δ6"
+
+    Private Shared Sub AddPupils()
+        For Each id In TestHost.Sql("SELECT StudentID FROM Students WHERE AM IN (6401, 6402)").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToList()
+            TestHost.Sql("DELETE FROM tblClubsStudents WHERE StudentID=@p0", id)
+        Next
+        TestHost.Sql("DELETE FROM Students WHERE AM IN (6401, 6402)")
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (6401, N'Καλογήρου', N'Λήδα', @p0)", Pupils)
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (6402, N'Λαμπράκης', N'Μάριος', @p0)", Pupils)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+    End Sub
+
+    Private Shared Function ChoicesOf(am As Integer) As DataRow
+        Return TestHost.Sql("SELECT Choice1, Choice2, Choice3, club FROM tblClubsStudents WHERE StudentID=(SELECT StudentID FROM Students WHERE AM=@p0)", am).Rows.Cast(Of DataRow).SingleOrDefault()
+    End Function
+
+    ''' <summary>Right-clicks a grid's cell and picks the item of that text from the menu the click filled.</summary>
+    Private Shared Sub PickFromMenu(dgv As DataGridView, menu As ContextMenuStrip, column As String, row As Integer, item As String)
+        Dim r = dgv.GetCellDisplayRectangle(dgv.Columns(column).Index, row, False)
+        FormDriver.Raise(dgv, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, r.X + 3, r.Y + 3, 0))
+        Dim it = menu.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = item)
+        FormDriver.Raise(menu, "OnItemClicked", New ToolStripItemClickedEventArgs(it))
+        FormDriver.Pump()
+    End Sub
+
+    ''' <summary>
+    ''' Pupils' club choices: the class is ticked in the tree, a first choice is picked from the menu
+    ''' (and becomes the pupil's club), a second typed as the club's code; the choices are saved and shown
+    ''' by name when the pupils are listed again.
+    ''' </summary>
+    <Fact>
+    Public Sub StudentChoices_ArePickedTypedAndShownAgain()
+        Seed()
+        AddPupils()
+        Dim chess = AddClub("Όμιλος Δοκιμής Σκακιού")
+        Dim drama = AddClub("Όμιλος Δοκιμής Θεάτρου")
+        Dim f As New Global.Melvirel.frmClubs
+        Try
+            f.Show()
+            FormDriver.Pump()
+            f.TabControl1.SelectedTab = f.TabPage2
+            FormDriver.Pump()
+            Dim cls = f.tvStudents.Nodes(0).Nodes.Cast(Of TreeNode).SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)).Single(Function(n) n.Text = Pupils)
+            cls.Checked = True
+            FormDriver.Pump()
+            Dim grid = f.dgvStudentClubChoices
+            Assert.Equal({6401, 6402}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("AM").Value)).ToArray())
+
+            PickFromMenu(grid, f.cmsClubs, "Επιλογή 1", 0, "Όμιλος Δοκιμής Σκακιού")
+            Dim c = ChoicesOf(6401)
+            Assert.Equal({CStr(chess), "0", "0", CStr(chess)}, {CStr(c("Choice1")), CStr(c("Choice2")), CStr(c("Choice3")), CStr(c("club"))})
+            Assert.Equal("Όμιλος Δοκιμής Σκακιού", grid.Rows(0).Cells("Όμιλος").Value)
+
+            grid.Rows(0).Cells("Επιλογή 2").Value = CStr(drama)
+            FormDriver.Pump()
+            c = ChoicesOf(6401)
+            Assert.Equal({CStr(chess), CStr(drama), "0", CStr(chess)}, {CStr(c("Choice1")), CStr(c("Choice2")), CStr(c("Choice3")), CStr(c("club"))})
+            Assert.Equal("Όμιλος Δοκιμής Θεάτρου", grid.Rows(0).Cells("Επιλογή 2").Value)
+            Assert.Null(ChoicesOf(6402))
+
+            cls.Checked = False
+            cls.Checked = True
+            FormDriver.Pump()
+            Assert.Equal({"Όμιλος Δοκιμής Σκακιού", "Όμιλος Δοκιμής Θεάτρου", "", "Όμιλος Δοκιμής Σκακιού"},
+                         {"Επιλογή 1", "Επιλογή 2", "Επιλογή 3", "Όμιλος"}.Select(Function(n) CStr(grid.Rows(0).Cells(n).Value)).ToArray())
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>A teacher's club is picked from the menu and then made its supervisor; the empty item removes the teacher's row.</summary>
+    <Fact>
+    Public Sub TeacherClub_IsPicked_MadeSupervisor_AndCleared()
+        Seed()
+        Dim chess = AddClub("Όμιλος Δοκιμής Ρητορικής")
+        TestHost.Sql("DELETE FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader)
+        TestHost.Sql("IF NOT EXISTS (SELECT * FROM Teachers WHERE FullName=@p0) INSERT INTO Teachers (PMP, FullName) VALUES (N'ACT62', @p0)", ActivityFixture.Leader)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
+        Dim f As New Global.Melvirel.frmClubs
+        Try
+            f.Show()
+            FormDriver.Pump()
+            f.TabControl1.SelectedTab = f.TabPage6
+            FormDriver.Pump()
+            Dim grid = f.dgvTeachersClubChoices
+            Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Όνομα Καθηγητή").Value) = ActivityFixture.Leader).Index
+            PickFromMenu(grid, f.cmsTeacherClubs, "Όμιλος", row, "Όμιλος Δοκιμής Ρητορικής")
+            Dim t = TestHost.Sql("SELECT ClubsID, Supervisor FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader).Rows.Cast(Of DataRow).Single()
+            Assert.Equal(chess, CInt(t("ClubsID")))
+            Assert.Equal("Όμιλος Δοκιμής Ρητορικής", grid.Rows(row).Cells("Όμιλος").Value)
+
+            Dim cell = grid.GetCellDisplayRectangle(grid.Columns("Υπεύθυνος").Index, row, False)
+            FormDriver.Raise(grid, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, cell.X + 3, cell.Y + 3, 0))
+            Assert.True(CBool(TestHost.Sql("SELECT Supervisor FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader).Rows(0)(0)))
+
+            PickFromMenu(grid, f.cmsTeacherClubs, "Όμιλος", row, "")
+            Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader).Rows(0)(0))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>The club descriptions, a club's presence list (with its pupil) and a class's choice sheet are printed.</summary>
+    <Fact>
+    Public Sub Prints_DescriptionsClubListAndClassChoiceSheet()
+        Seed()
+        AddPupils()
+        Dim chess = AddClub("Όμιλος Δοκιμής Αστρονομίας", "Παρατήρηση του ουρανού")
+        TestHost.Sql("INSERT INTO tblClubsStudents (StudentID, Choice1, Choice2, Choice3, club) SELECT StudentID, @p0, N'0', N'0', @p0 FROM Students WHERE AM=6401", CStr(chess))
+        Dim f As New Global.Melvirel.frmClubs
+        Try
+            f.Show()
+            FormDriver.Pump()
+            ' Mono's libgdiplus loses all the text of these prints (it is drawn into layout rectangles),
+            ' so what is checked is that each job runs through its pages to the printer without error.
+            Dim print = Sub(item As ToolStripItem)
+                            Dim since = DateTime.Now
+                            FormDriver.PrintDialogOK()
+                            item.PerformClick()
+                            FormDriver.Pump()
+                            Assert.NotNull(FormDriver.WaitForPdf(since))
+                            Assert.Equal(0, FormDriver.PendingDialogs)
+                        End Sub
+            print(f.msPrint_Clubs_ClubDescription)
+            print(f.msPrint_Students_Clubs_Presence.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Όμιλος Δοκιμής Αστρονομίας"))
+            print(f.msPrint_Students_Class_ChoseClub.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = Pupils))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Club_IsCreated_SetUp_Renamed_AndDeleted()
         Seed()

@@ -152,6 +152,40 @@ Public Class DeclareTestGradesTests
         FormDriver.NoErrors()
     End Sub
 
+    ''' <summary>The listed tests are exported to an Excel workbook and printed.</summary>
+    <Fact>
+    Public Sub Tests_AreExportedToExcel_AndPrinted()
+        DeclareTestGradesFixture()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+        TestHost.Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstDecDate, tstPeriod, tstTeacher, tstWarned, tstWarnedTestsHash, tstActWarned, TestType, TestIncludeInReports) VALUES (@p0, N'Άλγεβρα Εξαγωγής', @p1, @p2, 6, @p3, 0, N'0', 0, 2, 1)", DeclareTestFixture.ClassName, today.AddDays(5), today, DeclareTestFixture.Maths)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
+        Dim f As New Global.Melvirel.FrmEditTests
+        Try
+            f.Show()
+            FormDriver.Pump()
+            Dim since = DateTime.Now
+            f.cmdExport2Excel.PerformClick()
+            FormDriver.Pump()
+            Using book = RegistrationHost.ShownWorkbook(since, "Άλγεβρα Εξαγωγής")
+                Assert.NotNull(book)
+                Dim sheet = book.Worksheets.First(Function(w) w.CellsUsed().Any(Function(c) c.GetString() = "Άλγεβρα Εξαγωγής"))
+                Dim cell = sheet.CellsUsed().First(Function(c) c.GetString() = "Άλγεβρα Εξαγωγής")
+                Dim headers = sheet.Row(1).CellsUsed().Select(Function(c) c.GetString()).ToList()
+                Assert.Contains("Μάθημα", headers)
+                Assert.Equal("Μάθημα", sheet.Cell(1, cell.Address.ColumnNumber).GetString())
+                Dim row = sheet.Row(cell.Address.RowNumber).CellsUsed().Select(Function(c) c.GetString()).ToList()
+                Assert.Contains(DeclareTestFixture.ClassName, row)
+                Assert.Contains("20 Λεπτά", row)
+            End Using
+
+            Assert.NotNull(ActivityFixture.PrintMarked("EDITTESTS1", Sub() f.cmdPrint.PerformClick()))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     Private Shared Sub DeclareTestGradesFixture()
         DeclareTestFixture.Seed()
     End Sub

@@ -195,6 +195,83 @@ Public Class DeclareTestTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The week view: each day around the chosen date gets a column with the subjects each pupil is
+    ''' tested on that day, from the class's tests and from the tests of the groups the pupil chose; the
+    ''' number of days shown is kept as the user's preference.
+    ''' </summary>
+    <Fact>
+    Public Sub WeekView_ShowsEachPupilsTestsPerDay_AndKeepsTheDaysChosen()
+        Seed()
+        Dim monday = NextMonday()
+        ChooseGroup(6302)
+        AddTest(Group, "Γαλλικά", DeclareTestFixture.Physics, monday, 4)
+        AddTest(DeclareTestFixture.ClassName, "Φυσική", DeclareTestFixture.Physics, monday.AddDays(1), 3)
+        Global.Melvirel.MyModule.CurrentUserID = 6399
+        TestHost.Sql("DELETE FROM tblUserPreferences WHERE UserID=6399")
+        Dim f As New Global.Melvirel.frmDeclareTest
+        Try
+            f.Show()
+            FormDriver.Pump()
+            f.dgvAllOrAvailableDates.CurrentCell = MondayRow(f).Cells(0)
+            FormDriver.Pump()
+            f.cmdShowWeek.PerformClick()
+            FormDriver.Pump()
+            ' The days are added to the grid's table (Mono's grid does not show columns added to its
+            ' bound table, which Windows' grid does), so the table is read.
+            Dim week = CType(f.dgvStudents.DataSource, DataTable)
+            Dim day = Function(d As Date) d.ToString("dddd, dd/MM")
+            Dim cell = Function(am As Integer, d As Date) CStr(week.Rows.Find(CStr(am))(day(d)))
+            Assert.Equal("8", f.cbNumberOfDaysToShowTestsFor.Text)
+            Assert.Equal(4 + 8, week.Columns.Count)
+            Assert.Equal({"", "Γαλλικά", ""}, DeclareTestFixture.AMs.Select(Function(am) cell(am, monday)).ToArray())
+            Assert.Equal({"Φυσική", "Φυσική", "Φυσική"}, DeclareTestFixture.AMs.Select(Function(am) cell(am, monday.AddDays(1))).ToArray())
+            Assert.Equal(3, week.Rows.Count)
+
+            f.cbNumberOfDaysToShowTestsFor.SelectedItem = "10"
+            FormDriver.Pump()
+            Assert.Equal(10, CInt(TestHost.Sql("SELECT NumberOfDaysToShowTestsFor FROM tblUserPreferences WHERE UserID=6399").Rows(0)(0)))
+            Assert.Equal(4 + 10, week.Columns.Count)
+            Assert.Equal("Φυσική", cell(6301, monday.AddDays(1)))
+
+            ' Back to the list of the pupil's tests.
+            f.cmdShowWeek.PerformClick()
+            FormDriver.Pump()
+            Assert.Equal(4, week.Columns.Count)
+            Assert.True(f.dgvStudentTests.Visible)
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Clicking a test in the pupil's list colours the class's pupils in that row's colour (the second row blue).</summary>
+    <Fact>
+    Public Sub ListedTest_Click_ColoursTheClasssPupils()
+        Seed()
+        Dim monday = NextMonday()
+        ChooseGroup(6302)
+        AddTest(Group, "Γαλλικά", DeclareTestFixture.Physics, monday.AddDays(2), 4)
+        AddTest(DeclareTestFixture.ClassName, "Φυσική", DeclareTestFixture.Physics, monday.AddDays(1), 3)
+        Dim f As New Global.Melvirel.frmDeclareTest
+        Try
+            f.Show()
+            FormDriver.Pump()
+            f.dgvAllOrAvailableDates.CurrentCell = MondayRow(f).Cells(0)
+            f.dgvStudents.CurrentCell = PupilRow(f, 6302).Cells(0)
+            FormDriver.Pump()
+            Assert.Equal({"Γαλλικά", "Φυσική"}, f.dgvStudentTests.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Μάθημα").Value)).ToArray())
+            f.dgvStudentTests.CurrentCell = f.dgvStudentTests.Rows(1).Cells("Μάθημα")
+            FormDriver.Pump()
+            Assert.Equal("6301:Blue 6302:Blue 6303:Blue", Colours(f))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>MyModule.StudentsWhoHaveTest: the pupils whose class or chosen group has a test between the two dates and within the two periods.</summary>
     <Fact>
     Public Sub StudentsWhoHaveTest_GivesThePupilsOfTheClassesAndGroupsWithATest()

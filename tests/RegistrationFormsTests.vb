@@ -226,4 +226,35 @@ Public Class RegistrationFormsTests
             restore()
         End Try
     End Sub
+    ''' <summary>
+    ''' In Settings > Totals the class choices list the pupils: class B registered this year, and
+    ''' class B not re-registered (class A last year without a class-B registration this year).
+    ''' </summary>
+    <Fact>
+    Public Sub Totals_ClassListsOfRegisteredAndNotReRegistered()
+        RegistrationHost.Seed()
+        SeedStudent(8311, "Α", "Ιακώβου", "Β", RegistrationHost.SchoolYear())
+        SeedStudent(8312, "Θ", "Καλλή", "Α", RegistrationHost.SchoolYear(-1))
+        Dim f As New frmRegistration_RegisterStudent
+        f.Show()
+        Application.DoEvents()
+        Dim registered As New List(Of Integer)
+        Dim notRegistered As New List(Of Integer)
+        RegistrationHost.WhenShown(Of frmRegistration_Totals)(
+            Sub(t)
+                t.rbBReg.Checked = True
+                registered.AddRange(t.dgvStudents.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("AM").Value)))
+                t.rbBΝοReg.Checked = True
+                notRegistered.AddRange(t.dgvStudents.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("AM").Value)))
+                t.Close()
+            End Sub)
+        f.mnuSettings_Totals.PerformClick()
+        Application.DoEvents()
+        Assert.Contains(8311, registered)
+        Assert.DoesNotContain(8312, registered)
+        Assert.Contains(8312, notRegistered)
+        Assert.DoesNotContain(8311, notRegistered)
+        f.Close()
+        f.Dispose()
+    End Sub
 End Class

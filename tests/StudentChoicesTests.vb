@@ -6,8 +6,9 @@ Imports ClosedXML.Excel
 ''' FrmStudentChoices, the new school year's data load: the teachers and their timetable from the
 ''' school's Program.xlsx, the pupils with their classes and co-teaching groups from TimeTable.xlsx,
 ''' the same from aSc's Program.xml (myXMLmodule.ReadXML), the restore of the *_bak copies, and the
-''' wipes of declared tests and activities. The menu button itself ends by restarting the program
-''' (Process.Start + End), so the tests call the loaders it runs, as it runs them.
+''' wipes of declared tests, activities, users and the whole database. The menu button itself ends
+''' by restarting the program (Process.Start + End), so the tests call the loaders it runs, as it
+''' runs them; the wipes, which also restart it, run with the restart made to fail (RestartTried).
 ''' </summary>
 Public Class StudentChoicesTests
     Implements IDisposable
@@ -262,6 +263,108 @@ Public Class StudentChoicesTests
         Assert.False(IsDBNull(ids.Rows(1)(0)))
         Assert.True(CInt(ids.Rows(1)(0)) > CInt(ids.Rows(0)(0)))
         RegistrationHost.Seed()
+    End Sub
+
+    ''' <summary>
+    ''' Runs a job that ends by restarting the program (Process.Start("Melvirel.exe") and then End,
+    ''' which would end the test process too) from an empty working folder with an empty PATH: Mono
+    ''' finds no Melvirel.exe to start and throws before End is reached. True when the restart was
+    ''' tried.
+    ''' </summary>
+    Private Shared Function RestartTried(job As Action) As Boolean
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "melvirel-norestart-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim keepDir = Environment.CurrentDirectory
+        Dim keepPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.CurrentDirectory = dir
+        Environment.SetEnvironmentVariable("PATH", dir)
+        Try
+            job()
+        Catch ex As ComponentModel.Win32Exception
+            Return True
+        Finally
+            Environment.CurrentDirectory = keepDir
+            Environment.SetEnvironmentVariable("PATH", keepPath)
+            IO.Directory.Delete(dir, True)
+        End Try
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Delete users: every user goes and the numbering starts again with the one administrator
+    ''' (privilege 0, approved) that lets the restarted program be logged into.
+    ''' </summary>
+    <Fact>
+    Public Sub DeleteUsers_LeavesOnlyTheAdministratorAndRestarts()
+        RegistrationHost.Seed()
+        TestHost.Sql("INSERT INTO tblUsers (UserName, userPMP, userPrivilages, userApproved) VALUES (N'teacher87', N'8701', 5, 1)")
+        Dim f As New FrmStudentChoices
+        f.Show()
+        Application.DoEvents()
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        Assert.True(RestartTried(Sub() f.cmdDeleteUsers.PerformClick()))
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Οι χρήστες έχουν διαγραφεί με επιτυχία."))
+        Dim u = TestHost.Sql("SELECT UsersID, UserName, userPMP, userPassword, userPrivilages, userApproved FROM tblUsers").Rows.Cast(Of DataRow).Single()
+        Assert.Equal(1, CInt(u("UsersID")))
+        Assert.Equal("Admin", u("UserName"))
+        Assert.Equal("00000", u("userPMP"))
+        Assert.Equal(MyModule.Encrypt("YOUR_ADMIN_PASSWORD", "YOUR_ADMIN_PASSWORD"), u("userPassword"))
+        Assert.Equal(0, CInt(u("userPrivilages")))
+        Assert.True(CBool(u("userApproved")))
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Clear all: every table is emptied; the administrator, the Settings row (periods of the
+    ''' 7- and 8-period day) and the credentials are written again, the credentials under a new
+    ''' key (this PC's new xGUID) with the server paths read from the program's settings.
+    ''' </summary>
+    <Fact>
+    Public Sub ClearAll_EmptiesTheDatabaseAndSeedsAdminSettingsAndCredentials()
+        RegistrationHost.Seed()
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8711, N'Σταύρου', N'Άννα', N'Α87', N'')")
+        TestHost.Sql("INSERT INTO tblRegistration_Students (AM, LastName) VALUES (8711, N'Σταύρου')")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) VALUES (@p0, N'Τρίτη', 1, N'Φυσική', N'Α87', N'')", RegistrationHost.TeacherFullName)
+        TestHost.Sql("INSERT INTO tblCredentials (enc_key) VALUES (N'old')")
+        With Global.Melvirel.My.MySettings.Default
+            Dim keep = { .ServerPassword, .ServerUserName, .DatabasePath}
+            .ServerPassword = MyModule.Encrypt("backup-pass", "ENCRYPTION_KEY_PLACEHOLDER")
+            .ServerUserName = MyModule.Encrypt("backup-user", "ENCRYPTION_KEY_PLACEHOLDER")
+            .DatabasePath = MyModule.Encrypt("\\backup\db", "ENCRYPTION_KEY_PLACEHOLDER")
+            Dim f As New FrmStudentChoices
+            Try
+                f.Show()
+                Application.DoEvents()
+                TestHost.Answers.Enqueue(DialogResult.Yes)
+                Assert.True(RestartTried(Sub() f.cmdClearAll.PerformClick()))
+                Assert.Contains(TestHost.Messages, Function(m) m.Contains("Τα στοιχεία της βάσης δεδομένων έχουν διαγραφεί με επιτυχία."))
+                For Each t In {"Students", "Teachers", "TimeTable", "tblRegistration_Students"}
+                    Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM " & t).Rows(0)(0))
+                Next
+                Assert.Equal("Admin", TestHost.Sql("SELECT UserName FROM tblUsers").Rows.Cast(Of DataRow).Single()(0))
+                Dim s = TestHost.Sql("SELECT SchoolType, per7, per8, days8 FROM Settings").Rows.Cast(Of DataRow).Single()
+                Assert.Equal(3, CInt(s("SchoolType")))
+                Assert.Equal(7, CStr(s("per7")).Split(";"c).Length)
+                Assert.Equal("07:30-08:10", CStr(s("per8")).Split(";"c)(0))
+                Assert.Equal(8, CStr(s("per8")).Split(";"c).Length)
+                Assert.Equal("", s("days8"))
+                Dim key = .xGUID
+                Assert.NotEqual(RegistrationHost.AdminGuid, key)
+                Dim c = TestHost.Sql("SELECT CredentialsID, enc_key, sqllogin, sqlpassword, ServerPath, ServerUsername, ServerPassword FROM tblCredentials").Rows.Cast(Of DataRow).Single()
+                Assert.Equal(1, CInt(c("CredentialsID")))
+                Assert.Equal(key, c("enc_key"))
+                Assert.Equal(MyModule.UserID, MyModule.Decrypt(c("sqllogin"), key))
+                Assert.Equal(MyModule.Password, MyModule.Decrypt(c("sqlpassword"), key))
+                Assert.Equal("\\backup\db", MyModule.Decrypt(c("ServerPath"), key))
+                Assert.Equal("backup-user", MyModule.Decrypt(c("ServerUsername"), key))
+                Assert.Equal("backup-pass", MyModule.Decrypt(c("ServerPassword"), key))
+            Finally
+                .ServerPassword = keep(0)
+                .ServerUserName = keep(1)
+                .DatabasePath = keep(2)
+                f.Dispose()
+            End Try
+        End With
     End Sub
 
     ''' <summary>The wipes: all declared tests and all activities go, and their numbering starts again.</summary>

@@ -97,4 +97,60 @@ Public Class StudentCustomDataImportTests
         f.Close()
         f.Dispose()
     End Sub
+    ''' <summary>Puts text on the clipboard as Excel copies cells: the CSV format, as a stream.</summary>
+    Private Shared Sub CopyAsExcel(csv As String)
+        Dim t As New Threading.Thread(Sub()
+                                          Dim d As New DataObject()
+                                          d.SetData(DataFormats.CommaSeparatedValue, New IO.MemoryStream(Text.Encoding.Default.GetBytes(csv)))
+                                          Clipboard.SetDataObject(d, True)
+                                      End Sub)
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        t.Join()
+    End Sub
+
+    ''' <summary>
+    ''' Ctrl+V in the timetable grid pastes rows copied from Excel (fields split on ';') from the
+    ''' current cell on, over the rows there and appending rows past the end, which the save then
+    ''' writes; rows wider than the columns left from the current cell are refused.
+    ''' </summary>
+    <Fact>
+    Public Sub Timetable_PasteFromExcelAndSave()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Γ89'")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 1, N'Φιλολογία', N'Γ89', N'Α3')", RegistrationHost.TeacherFullName)
+        Dim f As New frmCustomDataImport
+        f.Show()
+        Application.DoEvents()
+        f.chkAllowNewEntries.Checked = True
+        f.TabControl1.SelectedTab = f.TabPage2
+        Application.DoEvents()
+        f.txtTmSynd.Text = "Γ89"
+        Dim grid = f.dgvTeachers
+        Dim ctrlV As New KeyEventArgs(Keys.Control Or Keys.V)
+        Dim copied = RegistrationHost.TeacherFullName & ";Παρασκευή;6;Βιολογία;Β5;Γ89" & vbCrLf &
+                     RegistrationHost.TeacherFullName & ";Παρασκευή;7;Χημεία;Β6;Γ89" & vbCrLf
+
+        ' Six fields from the day column on do not fit the grid's columns: refused.
+        CopyAsExcel(copied)
+        TestHost.Messages.Clear()
+        grid.CurrentCell = grid.Rows(0).Cells("Μέρα")
+        RegistrationHost.Call(f, "dgvTeacherNames_KeyDown", grid, ctrlV)
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("The copy values doesn't mach with the columns headers"))
+        Assert.Equal("Τετάρτη", grid.Rows(0).Cells("Μέρα").Value)
+
+        CopyAsExcel(copied)
+        ' From the first row's name on: the first row is overwritten, the second appended.
+        grid.CurrentCell = grid.Rows(0).Cells("Ονοματεπώνυμο")
+        RegistrationHost.Call(f, "dgvTeacherNames_KeyDown", grid, ctrlV)
+        Application.DoEvents()
+        Assert.Equal("Βιολογία", grid.Rows(0).Cells("Μάθημα").Value)
+        f.cmdSavedgvTeachers.PerformClick()
+        Application.DoEvents()
+        Dim rows = TestHost.Sql("SELECT [Day], Period, Subject, Room FROM TimeTable WHERE TmSynd=N'Γ89' AND TeacherName=@p0 ORDER BY Period", RegistrationHost.TeacherFullName)
+        Assert.Equal({"Παρασκευή 6 Βιολογία Β5", "Παρασκευή 7 Χημεία Β6"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("Day") & " " & r("Period") & " " & r("Subject") & " " & r("Room")).ToArray())
+        f.Close()
+        f.Dispose()
+    End Sub
 End Class

@@ -98,4 +98,79 @@ Public Class StudentSyndTests
         TestHost.Sql("DELETE FROM tblAddStudentsToSynd")
         TestHost.Sql("DELETE FROM Students WHERE AM=108802")
     End Sub
+    ''' <summary>
+    ''' Add all puts every pupil of the class who has no clash into the group (the clashing one is
+    ''' left out), Remove all takes them out again; Clear drops the pending changes of the group
+    ''' and Clear all those of every group. The error lists show a pupil with two lessons at once
+    ''' (with both lessons) and the pupils short of the weekly hours (with the periods missing).
+    ''' </summary>
+    <Fact>
+    Public Sub CoTeachingGroups_AddAllRemoveAllClearAndErrorLists()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM tblAddStudentsToSynd")
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd LIKE N'Γ87%' OR TmSynd LIKE N'Β87%'")
+        TestHost.Sql("DELETE FROM StudentChoices WHERE StudentID IN (SELECT StudentID FROM Students WHERE AM IN (8701, 8702, 8703, 8704))")
+        TestHost.Sql("DELETE FROM Students WHERE AM IN (8701, 8702, 8703, 8704)")
+        For Each t In {({"Δευτέρα", "1", "Φυσική", "Γ87_ΦΥΣ"}), ({"Δευτέρα", "1", "Χημεία", "Γ87_ΧΗΜ"}), ({"Δευτέρα", "2", "Αγγλικά", "Γ87"}),
+                       ({"Τρίτη", "3", "Ιστορία", "Β87_Α"}), ({"Τρίτη", "3", "Γεωγραφία", "Β87_Β"})}
+            TestHost.Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) VALUES (@p0, @p1, @p2, @p3, @p4, N'')", RegistrationHost.TeacherFullName, t(0), CInt(t(1)), t(2), t(3))
+        Next
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Guardian, Class, OMP) VALUES (8701, N'Ανδρέου', N'Ηλίας', N'', N'Γ87', N''), (8702, N'Βασιλείου', N'Ρένα', N'', N'Γ87', N''), (8703, N'Γρηγορίου', N'Νίκος', N'', N'Γ87', N''), (8704, N'Δαυίδ', N'Άννα', N'', N'Β87', N'')")
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Γ87_ΧΗΜ' FROM Students WHERE AM=8701")
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Β87_Α' FROM Students WHERE AM=8704")
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Β87_Β' FROM Students WHERE AM=8704")
+        RegistrationHost.Reload()
+        Dim pending = Function() CInt(TestHost.Sql("SELECT COUNT(*) FROM tblAddStudentsToSynd WHERE Choice=N'Γ87_ΦΥΣ'").Rows(0)(0))
+
+        Dim f As New frmEditStudentsSynd
+        f.Show()
+        Application.DoEvents()
+        Pick(f.dgvSynd, "Συνδιδασκαλία", "Γ87_ΦΥΣ")
+        Pick(f.dgvTmSynd, "Τμήμα", "Γ87")
+        Assert.Equal({8701, 8702, 8703}, AMs(f.dgvStudents))
+        f.cmdAddAll.PerformClick()
+        Assert.Equal({8702, 8703}, AMs(f.dgvSyndStudents))
+        Assert.Equal({8701}, AMs(f.dgvStudents))
+        Assert.Equal(2, pending())
+        f.cmdRemoveAll.PerformClick()
+        Assert.Empty(AMs(f.dgvSyndStudents))
+        Assert.Equal(2, CInt(TestHost.Sql("SELECT COUNT(*) FROM tblAddStudentsToSynd WHERE Choice=N'Γ87_ΦΥΣ' AND AddSynd=0").Rows(0)(0)))
+
+        ' Clear: this group's pending changes go.
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdClear.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(0, pending())
+        Assert.Equal({8701, 8702, 8703}, AMs(f.dgvStudents))
+
+        ' Clear all: every group's pending changes go, and their numbering starts again.
+        f.cmdAddAll.PerformClick()
+        Assert.Equal(2, pending())
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdClearAll.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(0, CInt(TestHost.Sql("SELECT COUNT(*) FROM tblAddStudentsToSynd").Rows(0)(0)))
+        Assert.Empty(AMs(f.dgvSyndStudents))
+        TestHost.Sql("INSERT INTO tblAddStudentsToSynd (StudentID, Choice, AddSynd, stCode) VALUES (0, N'Γ87_ΦΥΣ', 1, 0)")
+        Assert.Equal(1, CInt(TestHost.Sql("SELECT MAX(AddStudentsToSyndID) FROM tblAddStudentsToSynd").Rows(0)(0)))
+        TestHost.Sql("DELETE FROM tblAddStudentsToSynd")
+
+        ' The error lists, filled when special classes are chosen.
+        TestHost.Messages.Clear()
+        f.rbSpecialClasses.Checked = True
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.StartsWith("Σφάλμα") AndAlso m.Contains("Γ87 8702 Βασιλείου Ρένα") AndAlso m.Contains("Β87 8704 Δαυίδ Άννα"))
+        ' Each list shows the details of its current row, the first.
+        Assert.Equal(8704, CInt(f.dgvMoreHours.CurrentRow.Cells("ΑΜ").Value))
+        Assert.Equal("Τρίτη", f.dgvMoreHours.CurrentRow.Cells("Μέρα").Value)
+        Assert.Equal({"Β87_Α", "Β87_Β"}, f.dgvMoreHours_Details.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("Τμ/Συνδ").Value)).OrderBy(Function(s) s).ToArray())
+        Assert.Equal({8704, 8701, 8702, 8703}, f.dgvLessHours.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("ΑΜ").Value)).Where(Function(a) a < 8800).ToArray())
+        Assert.Equal(8704, CInt(f.dgvLessHours.CurrentRow.Cells("ΑΜ").Value))
+        Dim missing = f.dgvLessHours_Details.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("Μέρα").Value & " " & r.Cells("Περίοδος").Value).ToList()
+        Assert.Contains("Δευτέρα 1", missing)
+        Assert.Contains("Δευτέρα 2", missing)
+        Assert.DoesNotContain("Τρίτη 3", missing)
+        f.Close()
+        f.Dispose()
+    End Sub
 End Class

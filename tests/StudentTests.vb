@@ -98,27 +98,59 @@ Public Class StudentTests
 
     ''' <summary>
     ''' Administration > Students > Teachers lists the teachers with their mobile and e-mails, the
-    ''' only columns (with PMP) open to typing. (Saving what is typed rests on
-    ''' DataGridView.IsCurrentRowDirty, which Mono's DataGridView never sets, so it is not run here.)
+    ''' only columns (with PMP) open to typing; what is typed is saved when the cell is left, and an
+    ''' e-mail that is not one is refused with the program's message.
     ''' </summary>
     <Fact>
-    Public Sub Teachers_ListedWithMobileAndEmailOpenToTyping()
+    Public Sub Teachers_MobileAndEmailTypedInTheGridAreSaved()
         RegistrationHost.Seed()
-        TestHost.Sql("UPDATE tblUsers SET TeMobile=N'99840001', userEmail=N'm.ioannou@example.org' WHERE userPMP=@p0", RegistrationHost.TeacherPMP)
+        TestHost.Sql("UPDATE tblUsers SET TeMobile=N'99840001', userEmail=N'm.ioannou@example.org', YPPANemail=N'' WHERE userPMP=@p0", RegistrationHost.TeacherPMP)
         RegistrationHost.Reload()
         Dim f As New frmStudents
         f.Show()
         Application.DoEvents()
         f.rbTeachers.Checked = True
         Application.DoEvents()
-        Dim row = f.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("PMP").Value.ToString() = RegistrationHost.TeacherPMP)
+        Dim grid = f.DataGridView1
+        Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("PMP").Value.ToString() = RegistrationHost.TeacherPMP)
         Assert.Equal(RegistrationHost.TeacherFullName, row.Cells("FullName").Value)
         Assert.Equal("99840001", row.Cells("TeMobile").Value)
         Assert.Equal("m.ioannou@example.org", row.Cells("userEmail").Value)
-        Assert.Equal({"PMP", "TeMobile", "userEmail", "YPPANemail"}, f.DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) Not c.ReadOnly).Select(Function(c) c.Name).ToArray())
+        Assert.Equal({"PMP", "TeMobile", "userEmail", "YPPANemail"}, grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) Not c.ReadOnly).Select(Function(c) c.Name).ToArray())
         Assert.False(f.CmdAdd.Visible)
+
+        ' The save rests on IsCurrentRowDirty. Mono's DataGridView never marks a cell dirty, so
+        ' outside virtual mode it is always False; in virtual mode it asks RowDirtyStateNeeded,
+        ' answered here as Windows answers it for a row whose cell was typed into.
+        Dim typed = False
+        grid.VirtualMode = True
+        AddHandler grid.RowDirtyStateNeeded, Sub(s, e) e.Response = typed
+        Dim type = Sub(column As String, text As String)
+                       grid.CurrentCell = row.Cells(column)
+                       Assert.True(grid.BeginEdit(True))
+                       grid.EditingControl.Text = text
+                       Assert.True(grid.EndEdit())
+                       typed = True
+                   End Sub
+        Dim user = Function() TestHost.Sql("SELECT TeMobile, userEmail, YPPANemail FROM tblUsers WHERE userPMP=@p0", RegistrationHost.TeacherPMP).Rows(0)
+        type("TeMobile", "99840002")
+        grid.CurrentCell = row.Cells("userEmail")
+        Assert.Equal("99840002", user()("TeMobile"))
+        Assert.Equal("99840002", mdCopyTablesToPublicVar.tblUsers_.Select("userPMP='" & RegistrationHost.TeacherPMP & "'")(0)("TeMobile"))
+
+        TestHost.Messages.Clear()
+        type("userEmail", "m.ioannou-at-example.org")
+        grid.CurrentCell = row.Cells("YPPANemail")
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.StartsWith("Λάθος email"))
+        Assert.Equal("m.ioannou@example.org", user()("userEmail"))
+        type("userEmail", " maria.ioannou@example.org ")
+        type("YPPANemail", "ioannou.m@schools.example")
+        grid.CurrentCell = row.Cells("PMP")
+        Assert.Equal("maria.ioannou@example.org", user()("userEmail"))
+        Assert.Equal("ioannou.m@schools.example", user()("YPPANemail"))
         f.rbStudents.Checked = True
-        Assert.True(f.DataGridView1.Columns.Contains("StudentID"))
+        Assert.True(grid.Columns.Contains("StudentID"))
         f.Close()
         f.Dispose()
     End Sub
