@@ -12,17 +12,13 @@ export MELVIREL_SQL_LOGIN=sa MELVIREL_SQL_PASSWORD=StandIn-Pass1
 # Windows programs that the program starts (net.exe) have stand-ins in stubs/Windows.
 export PATH="$ROOT/stubs/Windows:$PATH"
 
-PKGS="mono-complete xvfb xauth fonts-dejavu-core cups printer-driver-cups-pdf poppler-utils"
+PKGS="mono-complete xvfb xauth fonts-dejavu-core cups printer-driver-cups-pdf poppler-utils gcc libc6-dev libxss1"
 MISSING=""
 for p in $PKGS; do dpkg -s "$p" >/dev/null 2>&1 || MISSING="$MISSING $p"; done
 if [ -n "$MISSING" ]; then
     apt-get update
     DEBIAN_FRONTEND=noninteractive apt-get install -y $MISSING
 fi
-
-# A Greek Windows' locale values, as frmMain.3.vb reads them.
-csharp -e 'var k=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\CodePage"); k.SetValue("ACP","1253"); k.SetValue("OEMCP","737"); k.SetValue("MACCP","10006"); var l=Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SYSTEM\CurrentControlSet\Control\Nls\Language"); l.SetValue("Default","0408"); l.SetValue("InstallLanguage","0408");' || true
-test -f /etc/mono/registry/LocalMachine/system/currentcontrolset/control/nls/language/values.xml
 
 # Printing ends as a PDF in ~/PDF through cups-pdf.
 if ! lpstat -r 2>/dev/null | grep -q "is running"; then cupsd || /usr/sbin/cupsd; sleep 1; fi
@@ -40,6 +36,13 @@ cd "$ROOT"
 dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -o .run/sqlserver -v q -nologo
 dotnet build stubs/WebSms/WebSms.vbproj -c Release -o .run/websms -v q -nologo
 dotnet build stubs/Windows/AutoUpdate/AutoUpdate.vbproj -o .run/windows -v q -nologo
+dotnet build scripts/Prepare/Prepare.vbproj -o .run/prepare -v q -nologo
+# A Greek Windows' locale values, as frmMain.3.vb reads them.
+mono .run/prepare/Prepare.exe registry
+test -f /etc/mono/registry/LocalMachine/system/currentcontrolset/control/nls/language/values.xml
+# user32.dll (frmMain's idle timer) → stubs/Windows/user32.c; scripts/test.sh puts its folder on
+# LD_LIBRARY_PATH, where Mono finds "user32.dll" as libuser32.so, and scripts/start.sh maps it.
+gcc -shared -fPIC -O2 -o .run/windows/libuser32.so stubs/Windows/user32.c -ldl
 dotnet build tests/Melvirel.Tests.vbproj -v q -nologo
 
 mkdir -p "$MELVIREL_SQL_DATA"

@@ -15,16 +15,10 @@ export MELVIREL_EXE="$ROOT/src/bin/Debug/net48/Melvirel.exe"
 # at once, as they do for a school that cannot reach them.
 export MELVIREL_NOWHERE="127.0.0.1:1"
 
-# user32.dll (frmMain's idle timer) → stubs/Windows/user32.c
-mkdir -p .run/windows
-if ! command -v gcc >/dev/null || ! dpkg -s libxss1 >/dev/null 2>&1; then
-    apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y gcc libc6-dev libxss1
-fi
-gcc -shared -fPIC -O2 -o .run/windows/libuser32.so stubs/Windows/user32.c -ldl
+# user32.dll (frmMain's idle timer): stubs/Windows/user32.c, built by setup.sh.
 export MELVIREL_USER32="$ROOT/.run/windows/libuser32.so"
 
 # The program's settings in Melvirel.exe.config and the catalog with its schema (scripts/Prepare).
-dotnet build scripts/Prepare/Prepare.vbproj -o .run/prepare -v q -nologo
 mono .run/prepare/Prepare.exe settings
 
 # Under Mono, My.Settings.Save writes every user setting to the user's user.config, those the program

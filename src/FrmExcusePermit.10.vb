@@ -200,15 +200,15 @@ Partial Public Class FrmExcusePermit
                 ΗμέραΤρέχουσαΗμερομηνία_In = GetDayNameByDate(dtpLeaveDateTime_Date_In.Value)
 
 
-                ' Matches the grid's AM_In cell against StudentID as text. Item(0) needs at least
+                ' Matches the grid's AM_In cell against AM as text. Item(0) needs at least
                 ' one matching student.
                 StudentID_In = (From st In Students_
-                    Where st("StudentID").ToString = dgvData.Cells("AM_In").Value
+                    Where st("AM").ToString = dgvData.Cells("AM_In").Value
                     Select st("StudentID")).ToList().Item(0)
                 ' The student's classes are the base class plus every choice in StudentChoices_.
                 ' Union drops duplicates, so a choice equal to the base class is kept once.
                 stClass_Inas = (From st In Students_
-               Where st("StudentID").ToString = dgvData.Cells("AM_In").Value
+               Where st("AM").ToString = dgvData.Cells("AM_In").Value
                Select st("Class")).Union(From sc In StudentChoices_
                     Where sc("StudentID") = CInt(StudentID_In) _
                     Select sc("Choice")).ToList
@@ -216,7 +216,7 @@ Partial Public Class FrmExcusePermit
                 ' Teachers whose timetable entry has the same day name, the same period and any of
                 ' the student's classes. Only the first one is printed.
                 StudSchedule_In = (From tt In TimeTable_
-                Where tt("Day").ToString = ΗμέραΤρέχουσαΗμερομηνία_In AndAlso tt("Period").ToString = CStr(Period_In) AndAlso stClass_Inas.Contains(tt("Class"))
+                Where tt("Day").ToString = ΗμέραΤρέχουσαΗμερομηνία_In AndAlso tt("Period").ToString = CStr(Period_In) AndAlso stClass_Inas.Contains(tt("TmSynd"))
                 Select tt("TeacherName")).ToList
 
 

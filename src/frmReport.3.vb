@@ -52,26 +52,26 @@ Partial Public Class frmReport
             ' With no selected student nothing is bound and the no-data label remains.
             If IsNothing(dgvStudents.CurrentRow) = False Then
 
-                ' This AM value is matched below against StudentID as well as against AM.
+                ' This AM value is matched below against the students' AM.
                 Dim Student As Long = dgvStudents.CurrentRow.Cells("AM").Value
 
-                ' The student's choices. Only timetable lessons whose Name is one of them are
+                ' The student's choices. Only timetable lessons whose Subject is one of them are
                 ' kept.
-                Dim Choices As List(Of Object) = StudentChoices_.AsEnumerable.Join(Students_.AsEnumerable, Function(StudentChoices) StudentChoices("StudentID"), Function(Students) Students("StudentID"), Function(StudentChoices, Students) New With {StudentChoices, Students}).Where(Function(a) a.Students("StudentID") = Student).Select(Function(a) a.StudentChoices("Choice")).ToList
+                Dim Choices As List(Of Object) = StudentChoices_.AsEnumerable.Join(Students_.AsEnumerable, Function(StudentChoices) StudentChoices("StudentID"), Function(Students) Students("StudentID"), Function(StudentChoices, Students) New With {StudentChoices, Students}).Where(Function(a) a.Students("AM") = Student).Select(Function(a) a.StudentChoices("Choice")).ToList
                 ' The student's classes that occur as TmSynd in the timetable, sorted and without
                 ' duplicates.
-                Dim SynLyk As List(Of Object) = Students_.AsEnumerable.Join(TimeTable_.AsEnumerable, Function(Students) Students("Class"), Function(TimeTable) TimeTable("TmSynd"), Function(Students, TimeTable) New With {Students, TimeTable}).Where(Function(a) a.Students("StudentID") = Student).OrderBy(Function(a) a.Students("Class")).Select(Function(a) a.Students("Class")).Distinct.ToList
+                Dim SynLyk As List(Of Object) = Students_.AsEnumerable.Join(TimeTable_.AsEnumerable, Function(Students) Students("Class"), Function(TimeTable) TimeTable("TmSynd"), Function(Students, TimeTable) New With {Students, TimeTable}).Where(Function(a) a.Students("AM") = Student).OrderBy(Function(a) a.Students("Class")).Select(Function(a) a.Students("Class")).Distinct.ToList
 
                 If Student.ToString.Length > AM_Length Then
 
-                    SynLyk = Students_.AsEnumerable.Join(TimeTable_.AsEnumerable, Function(Students) Students("Class"), Function(TimeTable) TimeTable("TmSynd"), Function(Students, TimeTable) New With {Students, TimeTable}).Where(Function(a) a.Students("StudentID") = Student).OrderBy(Function(a) a.Students("Class")).Select(Function(a) a.Students("Class")).Distinct.ToList
+                    SynLyk = Students_.AsEnumerable.Join(TimeTable_.AsEnumerable, Function(Students) Students("Class"), Function(TimeTable) TimeTable("TmSynd"), Function(Students, TimeTable) New With {Students, TimeTable}).Where(Function(a) a.Students("AM") = Student).OrderBy(Function(a) a.Students("Class")).Select(Function(a) a.Students("Class")).Distinct.ToList
 
                 End If
 
                 ' The base weekly program: lessons matching one of the choices and one of the
                 ' classes, ordered by period.
                 Dim AbsenceTeacher = From TimeTable In TimeTable_
-                                     Where Choices.Any(Function(f) f = TimeTable("Name")) _
+                                     Where Choices.Any(Function(f) f = TimeTable("Subject")) _
                                          AndAlso SynLyk.Any(Function(f) f = TimeTable("TmSynd")) _
                                          AndAlso TimeTable("Period") <> Nothing
                                      Order By TimeTable("Period")
@@ -125,13 +125,13 @@ Partial Public Class frmReport
 
                         If StudentsList(I).ToString.Length > AM_Length Then
 
-                            ' Choices are looked up under the six-character StudentID, while
+                            ' Choices are looked up under the six-character AM, while
                             ' classes are looked up under the full longer AM.
-                            Dim StudentChoices2 As List(Of Object) = StudentChoices_.AsEnumerable.Join(Students_.AsEnumerable, Function(StudentChoices) StudentChoices("StudentID"), Function(Students) Students("StudentID"), Function(StudentChoices, Students) New With {StudentChoices, Students}).Where(Function(a) a.Students("StudentID") = StudentsList(I).ToString.Substring(0, 6)).Select(Function(a) a.StudentChoices("Choice")).ToList
-                            Dim SynLyk2 As List(Of Object) = Students_.AsEnumerable.Join(TimeTable_.AsEnumerable, Function(Students) Students("Class"), Function(TimeTable) TimeTable("TmSynd"), Function(Students, TimeTable) New With {Students, TimeTable}).Where(Function(a) a.Students("StudentID") = StudentsList(I)).OrderBy(Function(a) a.Students("Class")).Select(Function(a) a.Students("Class")).Distinct.ToList
+                            Dim StudentChoices2 As List(Of Object) = StudentChoices_.AsEnumerable.Join(Students_.AsEnumerable, Function(StudentChoices) StudentChoices("StudentID"), Function(Students) Students("StudentID"), Function(StudentChoices, Students) New With {StudentChoices, Students}).Where(Function(a) a.Students("AM") = StudentsList(I).ToString.Substring(0, 6)).Select(Function(a) a.StudentChoices("Choice")).ToList
+                            Dim SynLyk2 As List(Of Object) = Students_.AsEnumerable.Join(TimeTable_.AsEnumerable, Function(Students) Students("Class"), Function(TimeTable) TimeTable("TmSynd"), Function(Students, TimeTable) New With {Students, TimeTable}).Where(Function(a) a.Students("AM") = StudentsList(I)).OrderBy(Function(a) a.Students("Class")).Select(Function(a) a.Students("Class")).Distinct.ToList
 
                             Dim AbsenceTeacher2 = From TimeTable In TimeTable_
-                                                  Where StudentChoices2.Any(Function(f) f = TimeTable("Name")) _
+                                                  Where StudentChoices2.Any(Function(f) f = TimeTable("Subject")) _
                                                       AndAlso SynLyk2.Any(Function(f) f = TimeTable("TmSynd")) _
                                                       AndAlso TimeTable("Period") <> Nothing
                                                   Order By TimeTable("Period")

@@ -171,6 +171,49 @@ Namespace Absences
             End Try
         End Sub
 
+        ''' <summary>
+        ''' The late-entry tab: a student entering late is saved in tblExcusePermit_In with its
+        ''' justification and the person contacted, and the permit is printed.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmExcusePermit_IssuesALateEntryAndPrintsIt()
+            Const Teacher As String = "Άδειες Δεύτερος"
+            Login(Teacher)
+            Dim id = AddStudent(8313, "Ζαχαράκη", "Ζωή", "Τ9Σ")
+            Sql("DELETE FROM tblExcusePermit_In WHERE AM=N'8313'")
+            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            LoadTables()
+            Using dlg As New WhenShown(Of FrmExcusePermit)(
+                Sub(d)
+                    d.TabControl1.SelectedIndex = 1
+                    Application.DoEvents()
+                    Dim node = AllNodes(d.tvStudents_In.Nodes).First(Function(n) n.Text = "8313 Ζαχαράκη Ζωή" AndAlso n.Parent.Text = "Τ9Σ")
+                    node.Checked = True
+                    Assert.Equal({"8313"}, Column(d.dgvStudents_In, "AM_In"))
+                    d.txtReason_In.Text = "Καθυστέρηση λεωφορείου"
+                    d.txtContacted.Text = "Μητέρα"
+                    d.cbJustify_In.SelectedValue = 1
+                    d.dtpLeaveDateTime_Time_In.Value = today.AddHours(9)
+                    d.tsbSave.PerformClick()
+                    Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η Αποθήκευση ολοκληρώθηκε με επιτυχία."))
+                    ' The permit's page is drawn as it prints (Mono's libgdiplus leaves its text out of
+                    ' the PDF, so the page is not read back).
+                    Using print As New WhenShown(Of Form)(Sub(p) CType(p.AcceptButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.AcceptButton IsNot Nothing)
+                        d.tsbPrint.PerformClick()
+                    End Using
+                    d.Close()
+                End Sub)
+                MainMenu("CmdExcusePermit_Click")
+            End Using
+            Dim permit = Sql("SELECT StudentID, Reason, LeaveDateTime, TeacherName, Contacted, Justified FROM tblExcusePermit_In WHERE AM=N'8313'").Rows.Cast(Of DataRow).Single()
+            Assert.Equal(id, CInt(permit("StudentID")))
+            Assert.Equal("Καθυστέρηση λεωφορείου", permit("Reason"))
+            Assert.Equal(today.AddHours(9), CDate(permit("LeaveDateTime")))
+            Assert.Equal("Μητέρα", permit("Contacted"))
+            Assert.Equal(1, CInt(permit("Justified")))
+            Assert.Equal(Teacher, permit("TeacherName"))
+        End Sub
+
         Private Shared Iterator Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each n As TreeNode In nodes
                 Yield n

@@ -291,6 +291,43 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' frmReport: a student's week shows the lessons of his class in the subjects he chose (red
+        ''' where nobody recorded an absence) and paints his absences over them.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmReport_ShowsAStudentsWeekWithTheLessonsOfHisChoices()
+            Const Teacher As String = "Αναφορές Δεύτερος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8323, "Ιωαννίδη", "Ιφιγένεια", "Τ9Ρ")
+            AddStudent(8324, "Κυριακίδη", "Κική", "Τ9Ρ")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Γερμανικά')", id)
+            AddLesson(Teacher, Monday, 1, "Τ9Ρ", "Γερμανικά")
+            AddLesson(Teacher, Monday.AddDays(1), 3, "Τ9Ρ", "Γερμανικά")
+            AddLesson(Teacher, Monday.AddDays(2), 4, "Τ9Ρ", "Ισπανικά")
+            AddAbsence(8323, Monday, 1, "Τ9Ρ", "Γερμανικά", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmReport)(
+                Sub(d)
+                    d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ9Ρ").Cells(0)
+                    d.dgvStudents.CurrentCell = RowOf(d.dgvStudents, "AM", 8323).Cells("AM")
+                    d.dtpFrom.Value = Monday
+                    Assert.Equal("1", d.lblTotal.Text)
+                    Dim first = d.dgvWeek.Rows(0).Cells("Δευτέρα - 02/03/2026")
+                    Assert.Equal(Teacher, CStr(first.Value))
+                    Assert.Equal(Drawing.Color.Red, first.Style.BackColor)
+                    Dim third = d.dgvWeek.Rows(2).Cells("Τρίτη - 03/03/2026")
+                    Assert.Equal(Teacher, CStr(third.Value))
+                    Assert.Equal(Drawing.Color.Red, third.Style.ForeColor)
+                    ' A lesson of a subject he did not choose is not his.
+                    Assert.True(IsDBNull(d.dgvWeek.Rows(3).Cells("Τετάρτη - 04/03/2026").Value))
+                    d.Close()
+                End Sub)
+                MainMenu("CmdReports_Click")
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The day's absence sheet of a class, printed landscape (frmPrintClassAbsenceSheet from the
         ''' print menu, per class).
         ''' </summary>

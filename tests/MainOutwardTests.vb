@@ -82,6 +82,92 @@ Public Class MainOutwardTests
     End Sub
 
     ''' <summary>
+    ''' AutoUpdate.cab: an Update.dat that names a newer version makes it download the updater
+    ''' beside the program, start it with the update's details and answer True (the caller ends);
+    ''' the same version answers False and starts nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateCheckFindsANewerVersion()
+        TestHost.Prepare()
+        Dim site = MainFixture.NewFolder("updates")
+        IO.Directory.CreateDirectory(IO.Path.Combine(site, "absence"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(site, "autoupdate"))
+        IO.File.Copy(MainFixture.UpdaterStandIn(), IO.Path.Combine(site, "autoupdate", "AutoUpdate.exe"))
+        Dim current = Application.ProductVersion.Split("."c)
+        Dim newer = String.Join(".", {CStr(CInt(current(0)) + 1)}.Concat(current.Skip(1)))
+        Dim updater = IO.Path.Combine(Application.StartupPath, "autoupdate.exe")
+        Dim log = updater & ".log"
+        If IO.File.Exists(log) Then IO.File.Delete(log)
+        Using web As New LocalWeb(site)
+            Melvirel.My.MySettings.Default.UpdateUrl = web.Url
+            Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
+            Melvirel.My.MySettings.Default.local = False
+            Try
+                ' The same version: no update.
+                IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), Application.ProductVersion & "|Melvirel.exe")
+                Dim commandLine As String = ""
+                Dim sw = Stopwatch.StartNew()
+                Assert.False(New Melvirel.AutoUpdate().cab(commandLine))
+                Assert.False(IO.File.Exists(updater))
+                Assert.Contains("absence/Update.dat", web.Requests)
+
+                ' A newer one: the updater comes from the update site and is started.
+                IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), newer & "|Melvirel.exe")
+                Assert.True(New Melvirel.AutoUpdate().cab(commandLine))
+                Dim t1 = sw.Elapsed.TotalSeconds
+                Assert.True(IO.File.Exists(updater), "not downloaded to " & updater & "; messages: " & String.Join(" | ", TestHost.Messages))
+                Assert.Equal(IO.File.ReadAllBytes(MainFixture.UpdaterStandIn()), IO.File.ReadAllBytes(updater))
+                ' The updater, once started, writes its request as one line of its log.
+                Dim seen = MainFixture.WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).EndsWith(vbLf), 40)
+                Assert.True(seen, $"no {log} after {sw.Elapsed.TotalSeconds:0.0}s (cab {t1:0.0}s); messages: " & String.Join(" | ", TestHost.Messages))
+                Dim lines = IO.File.ReadAllLines(log)
+                Assert.True(lines.Length = 1, String.Join(" /// ", lines))
+                Dim request = lines(0)
+                Dim parts = request.Split("|"c)
+                Assert.True(parts.Length >= 5, request)
+                Assert.Equal({Application.ExecutablePath, web.Url & "absence/Absence.exe", "Melvirel.exe", "&**#@!"}, parts.Take(4).ToArray())
+            Finally
+                Melvirel.My.MySettings.Default.local = True
+                If IO.File.Exists(updater) Then IO.File.Delete(updater)
+                If IO.File.Exists(log) Then IO.File.Delete(log)
+                TestHost.Prepare()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An update that cannot be fetched (Update.dat names a newer version, the updater is missing
+    ''' from the site) stops the program: cab says why, answers True so that the caller ends (with
+    ''' no internet connection it does not end by itself) and goes back to the local server.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateThatCannotBeFetchedStopsTheProgram()
+        TestHost.Prepare()
+        Dim site = MainFixture.NewFolder("brokenupdate")
+        IO.Directory.CreateDirectory(IO.Path.Combine(site, "absence"))
+        Dim current = Application.ProductVersion.Split("."c)
+        IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), String.Join(".", {CStr(CInt(current(0)) + 1)}.Concat(current.Skip(1))) & "|Melvirel.exe")
+        Dim updater = IO.Path.Combine(Application.StartupPath, "autoupdate.exe")
+        Using web As New LocalWeb(site)
+            Melvirel.My.MySettings.Default.UpdateUrl = web.Url
+            Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
+            Melvirel.My.MySettings.Default.local = False
+            Try
+                Assert.True(New Melvirel.AutoUpdate().cab(""))
+                Assert.Contains("autoupdate/AutoUpdate.exe", web.Requests)
+                Assert.Contains(TestHost.Messages, Function(m) m.Contains("Παρουσιάστηκε πρόβλημα με την αυτόματη ενημέρωση"))
+                Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εφαρμογή δεν μπορεί να συνεχίσει χωρίς τον έλεγχο για ενημερώσεις"))
+                Assert.True(Melvirel.My.MySettings.Default.local)
+                Assert.False(IO.File.Exists(updater & ".log"))
+            Finally
+                Melvirel.My.MySettings.Default.local = True
+                If IO.File.Exists(updater) Then IO.File.Delete(updater)
+                TestHost.Prepare()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' bwChangeBackToLocal, once the web answers: the local server's SQL port decides local or
     ''' remote (here nothing listens on 1433, so remote), the update check runs, and a school that
     ''' still has the same public IP gets its server folder and account refreshed from the central

@@ -126,9 +126,11 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' With the SQL login of a logged-in user the idle timer runs with Settings.TimeOut; the
-    ''' warning it opens closes the program when its count-down ends, and keeps the session on
-    ''' "Cancel".
+    ''' With the SQL login of a logged-in user the idle timer runs with Settings.TimeOut. Each tick
+    ''' asks user32's GetLastInputInfo (the stand-in reads the X server's idle time; nothing types
+    ''' into the tests' Xvfb) how long the user has been idle: within the time-out nothing happens;
+    ''' past it the warning opens, "Συνέχεια Εργασίας" (Cancel) keeps the session and the end of its
+    ''' count-down closes the window.
     ''' </summary>
     <Fact>
     Public Sub IdleTimerAndAutoClose()
@@ -139,32 +141,50 @@ Public Class MainWindowTests
         If TestHost.Sql("SELECT COUNT(*) AS n FROM sys.database_principals WHERE name = N'sqllogin'").Rows(0)("n") = 0 Then
             TestHost.Sql("CREATE USER sqllogin FROM LOGIN sqllogin; EXEC sp_addrolemember 'db_owner', 'sqllogin'")
         End If
-        Dim old = MainFixture.SetSettings("TimeOut", 3)
+        ' Ten hours: longer than the tests' display has been idle.
+        Dim old = MainFixture.SetSettings("TimeOut", 600)
         Dim main As New Melvirel.frmMain
+        Dim tick As Action = Sub() MainFixture.CallPrivate(main, "Timer1_Tick", main.Timer1, EventArgs.Empty)
+        ' A window's first showing on the display may count as input there: the idle branches wait
+        ' until the display has been idle for over a second.
+        Dim idle = Function()
+                       Dim info As New Melvirel.frmMain.LASTINPUTINFO With {.cbSize = 8}
+                       Return Melvirel.frmMain.GetLastInputInfo(info) AndAlso Environment.TickCount - info.dwTime > 1500
+                   End Function
         Try
             Melvirel.MyModule.UserID = "sqllogin"
             Melvirel.MyModule.Password = "SqlLogin-Pass1"
             MainFixture.CallPrivate(main, "Form1_Load", main, EventArgs.Empty)
             Assert.True(main.Timer1.Enabled)
             Assert.Equal(1000, main.Timer1.Interval)
-            Assert.Equal(3 * 60, CInt(MainFixture.Field(main, "TimeOutSeconds")))
+            Assert.Equal(600 * 60, CInt(MainFixture.Field(main, "TimeOutSeconds")))
             main.Timer1.Stop()
+            Assert.Empty(MainFixture.Opened(tick))
+            Assert.False(main.IsDisposed)
+
+            ' No time-out: the display's idle time is past it.
+            TestHost.Sql("UPDATE Settings SET TimeOut=0")
+            MainFixture.CallPrivate(main, "Form1_Load", main, EventArgs.Empty)
+            main.Timer1.Stop()
+            Assert.True(MainFixture.WaitFor(idle, 20))
+            Dim shown = MainFixture.Opened(tick, Sub(f) f.BeginInvoke(Sub() CType(f, Melvirel.frmAutoClose).cmdContinue.PerformClick()))
+            Assert.IsType(Of Melvirel.frmAutoClose)(Assert.Single(shown))
+            Assert.False(main.IsDisposed)
+            Assert.True(main.Timer1.Enabled)
+            main.Timer1.Stop()
+
+            ' The count-down's last second passes with no answer.
+            Assert.True(MainFixture.WaitFor(idle, 20))
+            Dim sw = Stopwatch.StartNew()
+            shown = MainFixture.Opened(tick, Sub(f) f.BeginInvoke(Sub() CType(f, Melvirel.frmAutoClose).CountDownSeconds = 1))
+            Assert.IsType(Of Melvirel.frmAutoClose)(Assert.Single(shown))
+            Assert.InRange(sw.Elapsed.TotalSeconds, 0.5, 30)
+            Assert.True(main.IsDisposed)
         Finally
             TestHost.Prepare()
             MainFixture.RestoreSettings(old)
             main.Dispose()
         End Try
-
-        ' The warning counts down and then answers OK, which frmMain takes as "close".
-        Dim warn As New Melvirel.frmAutoClose With {.CountDownSeconds = 2}
-        Dim sw = Stopwatch.StartNew()
-        Assert.Equal(DialogResult.OK, warn.ShowDialog())
-        Assert.InRange(sw.Elapsed.TotalSeconds, 1, 10)
-        ' "Συνέχεια Εργασίας" (Cancel) keeps the session.
-        warn = New Melvirel.frmAutoClose
-        Dim result As DialogResult
-        MainFixture.Opened(Sub() result = warn.ShowDialog(), Sub(f) f.BeginInvoke(Sub() CType(f, Melvirel.frmAutoClose).cmdContinue.PerformClick()))
-        Assert.Equal(DialogResult.Cancel, result)
     End Sub
 
     ''' <summary>The tables the workers fill, emptied so that each is seen filled by its worker.</summary>

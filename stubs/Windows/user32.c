@@ -1,8 +1,9 @@
 /*
  * Stand-in for Windows' user32.dll GetLastInputInfo, which frmMain's idle timer (Timer1_Tick) calls
  * through P/Invoke to close the program after Settings.TimeOut minutes without input. Mono has no
- * user32; scripts/start.sh builds this file into .run/windows/libuser32.so and maps "user32.dll" to
- * it in Melvirel.exe.config (<dllmap>).
+ * user32; scripts/setup.sh builds this file into .run/windows/libuser32.so, scripts/start.sh maps
+ * "user32.dll" to it in Melvirel.exe.config (<dllmap>), and scripts/test.sh puts its folder on
+ * LD_LIBRARY_PATH, where Mono finds "user32.dll" as libuser32.so in the test process.
  *
  * LASTINPUTINFO.dwTime is the tick count (Environment.TickCount: milliseconds of CLOCK_MONOTONIC
  * under Mono) of the last keyboard or mouse input. The X server's idle time comes from the
