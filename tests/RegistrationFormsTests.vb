@@ -227,6 +227,175 @@ Public Class RegistrationFormsTests
         End Try
     End Sub
     ''' <summary>
+    ''' File > Print students > of a co-teaching group: the cards of the pupils who have the group
+    ''' among their choices (StudentChoices), whatever their class, in one job.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintSynd_PrintsTheCardsOfThePupilsOfTheGroup()
+        RegistrationHost.Seed()
+        Dim restore = RegistrationHost.PrintSettings("Λύκειο8321")
+        Try
+            Dim r As New frmRegistration_RegisterStudent
+            r.Show()
+            Application.DoEvents()
+            For Each p In {({"8321", "Θεμιστοκλέους"}), ({"8322", "Ιωσήφ"}), ({"8323", "Κλεάνθους"})}
+                SeedStudent(CInt(p(0)), "Α", p(1), "Β", RegistrationHost.SchoolYear())
+                TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=@p0", p(0))
+                TestHost.Sql("DELETE FROM tblRegistration_Registration WHERE AM=@p0", p(0))
+                RegistrationHost.FillNewStudent(r, p(0), p(1))
+                r.mnuFile_Save.PerformClick()
+            Next
+            r.Close()
+            r.Dispose()
+            TestHost.Sql("DELETE FROM StudentChoices WHERE Choice=N'Γ84_ΦΥΣ'")
+            TestHost.Sql("DELETE FROM Students WHERE AM IN (8321, 8322, 8323)")
+            TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (8321, N'Θεμιστοκλέους', N'Μαθητής', N'Γ84'), (8322, N'Ιωσήφ', N'Μαθητής', N'Γ85'), (8323, N'Κλεάνθους', N'Μαθητής', N'Γ84')")
+            TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Γ84_ΦΥΣ' FROM Students WHERE AM IN (8321, 8322)")
+            RegistrationHost.Reload()
+            Dim perCard = If(CInt(TestHost.Sql("SELECT COUNT(*) FROM tblRegistration_CustomFields WHERE CustomFieldEnabled=1").Rows(0)(0)) > 0, 6, 4)
+
+            Dim f As New frmRegistration_RegisterStudent
+            f.Show()
+            Application.DoEvents()
+            Dim print = f.mnuFile.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(m) m.Text = "Εκτύπωση μαθητών")
+            Dim bySynd = print.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(m) m.Text = "Εκτύπωση μαθητών Συνδιδασκαλίας")
+            Dim since = DateTime.Now
+            RegistrationHost.PrintDialogOK()
+            bySynd.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(m) m.Text = "Γ84_ΦΥΣ").PerformClick()
+            Application.DoEvents()
+            Dim pdf = RegistrationHost.WaitForPdf(since, "Λύκειο8321")
+            Assert.NotNull(pdf)
+            Assert.Equal(2 * perCard, RegistrationHost.PdfPages(pdf))
+            f.Close()
+            f.Dispose()
+        Finally
+            TestHost.Sql("DELETE FROM StudentChoices WHERE Choice=N'Γ84_ΦΥΣ'")
+            TestHost.Sql("DELETE FROM Students WHERE AM IN (8321, 8322, 8323)")
+            restore()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' File > Print registration only: the registration page of the card (and the custom-fields
+    ''' page after it when custom fields are on) of the stored pupil; an unsaved record is refused
+    ''' with the program's message and nothing is printed.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintOnlyReg_PrintsTheRegistrationPage()
+        RegistrationHost.Seed()
+        Dim restore = RegistrationHost.PrintSettings("Λύκειο8325")
+        Try
+            Dim id = SeedStudent(8325, "Θ", "Λαμπριανού", "Β", RegistrationHost.SchoolYear())
+            ' A custom field on: the registration page is followed by a second page.
+            TestHost.Sql("DELETE FROM tblRegistration_CustomFields WHERE CustomFieldCode=83")
+            TestHost.Sql("INSERT INTO tblRegistration_CustomFields (CustomFieldCode, CustomFieldLongText, CustomFieldOrder, CustomFieldType, CustomFieldEnabled) VALUES (83, N'Συμμετοχή στη χορωδία', 1, 1, 1)")
+            Dim f As New frmRegistration_RegisterStudent With {._StudentID = id}
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal("Λαμπριανού", f.txtLastName.Text)
+            Dim since = DateTime.Now
+            RegistrationHost.PrintDialogOK()
+            f.mnuFile_PrintOnlyReg.PerformClick()
+            Application.DoEvents()
+            ' libgdiplus loses the text of this page (drawn in layout rectangles), so the job is
+            ' told by its two pages without text.
+            Dim pdf = RegistrationHost.WaitForPdf(since, Function(file) RegistrationHost.PdfPages(file) = 2 AndAlso RegistrationHost.PdfText(file).Trim(ChrW(12), " "c, ChrW(10)) = "")
+            Assert.NotNull(pdf)
+
+            TestHost.Messages.Clear()
+            f.mnuFileNew.PerformClick()
+            f.mnuFile_PrintOnlyReg.PerformClick()
+            Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εγγραφή δεν είναι αποθηκευμένη. Η εκτύπωση δεν μπορεί να προχωρήσει."))
+            f.Close()
+            f.Dispose()
+        Finally
+            TestHost.Sql("DELETE FROM tblRegistration_CustomFields WHERE CustomFieldCode=83")
+            restore()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The keys of File > Open: Down and Up move along the list, Enter opens the pupil chosen,
+    ''' Escape closes the list and leaves the form as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub OpenStudent_KeysMoveOpenAndClose()
+        RegistrationHost.Seed()
+        SeedStudent(8331, "Α", "Μαρκίδης", "Β", RegistrationHost.SchoolYear(-1))
+        Dim second = SeedStudent(8332, "Α", "Νεοφύτου", "Β", RegistrationHost.SchoolYear(-1))
+        Dim f As New frmRegistration_RegisterStudent
+        f.Show()
+        Application.DoEvents()
+        Dim key = Sub(o As frmRegistration_OpenStudent, k As Keys) RegistrationHost.Call(o, "FrmRegistration_OpenStudent_KeyDown", o, New KeyEventArgs(k))
+        Dim rows As New List(Of Integer)
+        RegistrationHost.WhenShown(Of frmRegistration_OpenStudent)(
+            Sub(o)
+                o.txtSearch.Text = "833"
+                key(o, Keys.Down)
+                rows.Add(o.dgvOpen.CurrentRow.Index)
+                key(o, Keys.Down)
+                rows.Add(o.dgvOpen.CurrentRow.Index)
+                key(o, Keys.Up)
+                rows.Add(o.dgvOpen.CurrentRow.Index)
+                key(o, Keys.Down)
+                key(o, Keys.Enter)
+            End Sub)
+        f.mnuFile_Open.PerformClick()
+        Application.DoEvents()
+        Assert.Equal({1, 1, 0}, rows.ToArray())
+        Assert.Equal(second, f._StudentID)
+        Assert.Equal("Νεοφύτου", f.txtLastName.Text)
+
+        RegistrationHost.WhenShown(Of frmRegistration_OpenStudent)(
+            Sub(o)
+                o.txtSearch.Text = "833"
+                key(o, Keys.Up)
+                key(o, Keys.Escape)
+            End Sub)
+        f.mnuFile_Open.PerformClick()
+        Application.DoEvents()
+        Assert.Equal(second, f._StudentID)
+        Assert.Equal("Νεοφύτου", f.txtLastName.Text)
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' In Settings > Totals a line of the class-A track table (track and sex, or the track's
+    ''' total) lists this year's class-A pupils of that track.
+    ''' </summary>
+    <Fact>
+    Public Sub Totals_TrackLineListsItsPupils()
+        RegistrationHost.Seed()
+        SeedStudent(8341, "Θ", "Ξενοφώντος", "Α", RegistrationHost.SchoolYear())
+        SeedStudent(8342, "Α", "Ορφανίδης", "Α", RegistrationHost.SchoolYear())
+        SeedStudent(8343, "Α", "Παντελή", "Α", RegistrationHost.SchoolYear(-1))
+        TestHost.Sql("UPDATE tblRegistration_Registration SET OMP=N'Τεχνική834' WHERE AM IN (8341, 8342, 8343)")
+        Dim f As New frmRegistration_RegisterStudent
+        f.Show()
+        Application.DoEvents()
+        Dim lists As New Dictionary(Of String, Integer())
+        RegistrationHost.WhenShown(Of frmRegistration_Totals)(
+            Sub(t)
+                For Each r As DataGridViewRow In t.dgvKatA.Rows
+                    If CStr(r.Cells("ΟΜΠ").Value) <> "Τεχνική834" Then Continue For
+                    t.dgvKatA.CurrentCell = r.Cells("ΟΜΠ")
+                    lists(CStr(r.Cells("Φύλο").Value)) = t.dgvStudents.Rows.Cast(Of DataGridViewRow).Select(Function(x) CInt(x.Cells("AM").Value)).ToArray()
+                Next
+                lists("rbAReg") = {If(t.rbAReg.Checked, 1, 0)}
+                t.Close()
+            End Sub)
+        f.mnuSettings_Totals.PerformClick()
+        Application.DoEvents()
+        Assert.Equal({8341, 8342}, lists("Σύνολο"))
+        Assert.Equal({8341}, lists("Θ"))
+        Assert.Equal({8342}, lists("Α"))
+        Assert.Equal({1}, lists("rbAReg"))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' In Settings > Totals the class choices list the pupils: class B registered this year, and
     ''' class B not re-registered (class A last year without a class-B registration this year).
     ''' </summary>

@@ -367,6 +367,124 @@ Public Class RegistrationTests
     End Sub
 
     ''' <summary>
+    ''' File > Print all registrations > Class A > the stored year: the cards of the pupils
+    ''' registered in class A in Settings.SchoolYear itself, not those of the year after it.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintAllClassA_PreviousYearPrintsThatYearsCards()
+        Seed()
+        Dim saved = TestHost.Sql("SELECT SchoolYear FROM Settings").Rows(0)
+        Dim restore = RegistrationHost.PrintSettings("Λύκειο8114")
+        TestHost.Sql("UPDATE Settings SET SchoolYear=@p0", RegistrationHost.SchoolYear(-1))
+        TestHost.Sql("DELETE FROM tblRegistration_Registration WHERE Class=N'Α' AND (SchoolYear=@p0 OR reSchoolYear=@p0)", RegistrationHost.SchoolYear(-1))
+        RegistrationHost.Reload()
+        Try
+            Dim f As New frmRegistration_RegisterStudent
+            f.Show()
+            Application.DoEvents()
+            ' Two pupils registered in class A in the stored year.
+            For Each p In {({"8114", "Παύλου"}), ({"8115", "Ρούσου"})}
+                TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=@p0", p(0))
+                TestHost.Sql("DELETE FROM tblRegistration_Registration WHERE AM=@p0", p(0))
+                TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=@p0", p(0))
+                RegistrationHost.FillNewStudent(f, p(0), p(1))
+                f.cmbClass.Text = "Α"
+                f.mnuFile_Save.PerformClick()
+                TestHost.Sql("UPDATE tblRegistration_Registration SET SchoolYear=@p1 WHERE AM=@p0", p(0), RegistrationHost.SchoolYear(-1))
+            Next
+            ' One registered in class A in the year after it.
+            TestHost.Sql("DELETE FROM tblRegistration_Registration WHERE AM=8116")
+            TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=8116")
+            TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=8116")
+            RegistrationHost.FillNewStudent(f, "8116", "Σωτηρίου")
+            f.cmbClass.Text = "Α"
+            f.mnuFile_Save.PerformClick()
+            Assert.Equal(RegistrationHost.SchoolYear(), TestHost.Sql("SELECT SchoolYear FROM tblRegistration_Registration WHERE AM=8116").Rows(0)(0))
+            Dim perCard = If(CInt(TestHost.Sql("SELECT COUNT(*) FROM tblRegistration_CustomFields WHERE CustomFieldEnabled=1").Rows(0)(0)) > 0, 6, 4)
+            Dim since = DateTime.Now
+            RegistrationHost.PrintDialogOK()
+            f.mnuFile_PrintAllReg_ClassA_Prev.PerformClick()
+            Application.DoEvents()
+            Dim pdf = RegistrationHost.WaitForPdf(since, "Λύκειο8114")
+            Assert.NotNull(pdf)
+            Assert.Equal(2 * perCard, RegistrationHost.PdfPages(pdf))
+            f.Close()
+            f.Dispose()
+        Finally
+            TestHost.Sql("UPDATE Settings SET SchoolYear=@p0", saved("SchoolYear"))
+            restore()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The e-mail and refugee boxes: "no e-mail" clears both parents' boxes and a parent's box
+    ''' clears it; the parent chosen without an address hands the choice to the other (3, the
+    ''' mother); a parent's refugee origin and ID are cleared when the answer is not "ΝΑΙ".
+    ''' </summary>
+    <Fact>
+    Public Sub EmailAndRefugeeBoxes_SavedAsTheyAreLeft()
+        Seed()
+        TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=8117")
+        TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=8117")
+        TestHost.Sql("DELETE FROM tblRegistration_Registration WHERE AM=8117")
+        Dim f As New frmRegistration_RegisterStudent
+        f.Show()
+        Application.DoEvents()
+        RegistrationHost.FillNewStudent(f, "8117", "Τσιάκκα")
+        f.txtF_Email.Text = ""
+        f.txtM_Email.Text = "mitera8117@example.org"
+        f.chkEmailFather.Checked = True
+        f.chkEmailMother.Checked = True
+        f.chkNoEmail.Checked = True
+        Assert.False(f.chkEmailFather.Checked OrElse f.chkEmailMother.Checked)
+        f.chkEmailFather.Checked = True
+        Assert.False(f.chkNoEmail.Checked)
+
+        f.cbMotherRefugee.SelectedItem = "ΝΑΙ"
+        Assert.True(f.txtMotherRefugee_ID.Enabled)
+        f.txtMotherRefugee_From.Text = "Κερύνεια"
+        f.txtMotherRefugee_ID.Text = "M-8117"
+        f.cbMotherRefugee.SelectedItem = "ΟΧΙ"
+        Assert.False(f.txtMotherRefugee_ID.Enabled)
+        Assert.Equal("", f.txtMotherRefugee_From.Text)
+        f.cbFatherRefugee.SelectedItem = "ΝΑΙ"
+        f.txtFatherRefugee_From.Text = "Αμμόχωστος"
+        f.txtFatherRefugee_ID.Text = "F-8117"
+        f.mnuFile_Save.PerformClick()
+        Dim st = TestHost.Sql("SELECT DefaultEmail, FatherRefugee, FatherRefugee_From, FatherRefugee_ID, MotherRefugee, MotherRefugee_From, MotherRefugee_ID FROM tblRegistration_Students WHERE AM=8117").Rows.Cast(Of DataRow).Single()
+        Assert.Equal(3, CInt(st("DefaultEmail")))
+        Assert.True(CBool(st("FatherRefugee")))
+        Assert.Equal("Αμμόχωστος", st("FatherRefugee_From"))
+        Assert.Equal("F-8117", st("FatherRefugee_ID"))
+        Assert.False(CBool(st("MotherRefugee")))
+        Assert.Equal("", st("MotherRefugee_From"))
+        Assert.Equal("", st("MotherRefugee_ID"))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The type-ahead lists of the form are filled from the stored registrations: surnames,
+    ''' fathers' names (from fathers and from boys), birth places and schools of origin.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoComplete_OffersStoredValues()
+        Seed()
+        SeedTwoYears(8118, "Υψηλάντη")
+        TestHost.Sql("UPDATE tblRegistration_Students SET FatherName=N'Φιλόθεος', BirthPlace=N'Πάφος8118' WHERE AM=8118")
+        TestHost.Sql("UPDATE tblRegistration_Registration SET SchoolOfOrigin=N'Δημοτικό8118' WHERE AM=8118")
+        Dim f As New frmRegistration_RegisterStudent
+        f.Show()
+        Application.DoEvents()
+        Assert.Contains("Υψηλάντη", f.txtLastName.AutoCompleteCustomSource.Cast(Of String))
+        Assert.Contains("Φιλόθεος", f.txtFatherName.AutoCompleteCustomSource.Cast(Of String))
+        Assert.Contains("Πάφος8118", f.txtBirthPlace.AutoCompleteCustomSource.Cast(Of String))
+        Assert.Contains("Δημοτικό8118", f.txtSchoolOfOrigin.AutoCompleteCustomSource.Cast(Of String))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' A custom field's Yes and No boxes stay opposite whichever is clicked, and the answer saved
     ''' is the one last given (field 1 too).
     ''' </summary>

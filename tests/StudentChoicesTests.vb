@@ -8,7 +8,8 @@ Imports ClosedXML.Excel
 ''' the same from aSc's Program.xml (myXMLmodule.ReadXML), the restore of the *_bak copies, and the
 ''' wipes of declared tests, activities, users and the whole database. The menu button itself ends
 ''' by restarting the program (Process.Start + End), so the tests call the loaders it runs, as it
-''' runs them; the wipes, which also restart it, run with the restart made to fail (RestartTried).
+''' runs them; the button itself and the wipes, which also restart it, run with the restart made to
+''' fail (RestartTried).
 ''' </summary>
 Public Class StudentChoicesTests
     Implements IDisposable
@@ -365,6 +366,94 @@ Public Class StudentChoicesTests
                 f.Dispose()
             End Try
         End With
+    End Sub
+
+    ''' <summary>
+    ''' The menu button itself, from the school's Excel files: it takes the *_bak copies, loads the
+    ''' teachers, their timetable and this year's pupils with their groups, opens the four checks
+    ''' (non-teachers, orphan entries, orphan tests, incomplete timetable), drops the portal codes
+    ''' of pupils who left and points the others at their new StudentID, drops the copies and
+    ''' restarts the program. The loaders read the files from the program's folder and from the
+    ''' working folder, so they are placed in both (the restart runs from an empty working folder).
+    ''' </summary>
+    <Fact>
+    Public Sub LoadButton_LoadsEverythingChecksAndRestarts()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM Teachers WHERE FullName=N'Κυριάκου Πέτρος'")
+        TestHost.Sql("DELETE FROM Students WHERE AM IN (8601, 8602, 18601, 8603, 18603)")
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Guardian, Class, OMP) VALUES (8601, N'Αντωνίου', N'Ελένη', N'', N'Β86', N''), (8603, N'Αποφοίτησε', N'Ανδρέας', N'', N'Γ86', N'')")
+        Dim oldId = CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=8601").Rows(0)(0))
+        For Each am In {8601, 8603}
+            TestHost.Sql("INSERT INTO tblStudentUsers (StudentUserName, StudentPassword) VALUES (@p0, N'x')", "parent" & am)
+            Dim uid = TestHost.Sql("SELECT tblStudentUsersID FROM tblStudentUsers WHERE StudentUserName=@p0", "parent" & am).Rows(0)(0)
+            TestHost.Sql("INSERT INTO tblStudentUsers_UserMappings (isTeacher, UserID, StudentID, StudentAM, StudentVerificationPassPhrase) VALUES (0, @p0, @p1, @p2, N'')", uid, oldId, am)
+        Next
+        RegistrationHost.Reload()
+        Dim placed As New List(Of String)
+        Dim shown As New List(Of String)
+        For Each check In {GetType(frmRemoveNonTeachers), GetType(frmOrphanEntries), GetType(frmOrphanTests), GetType(frmIncompleteTimeTable)}
+            RegistrationHost.WhenShown(Function(d) d.GetType() Is check, Sub(d)
+                                                                          shown.Add(d.GetType().Name)
+                                                                          d.Close()
+                                                                      End Sub)
+        Next
+        Dim f As New FrmStudentChoices
+        Try
+            f.Show()
+            Application.DoEvents()
+            TestHost.Sql("UPDATE Settings SET ConsiderCurrentYear=0")
+            f.rbOrologio.Checked = True
+            f.chkTeacherNames.Checked = True
+            f.chkTeacherTimeTable.Checked = True
+            f.chkStudentNamesClassesChoices.Checked = True
+            ' Sure? Yes; not a new year; do not ask again.
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            TestHost.Answers.Enqueue(DialogResult.No)
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            Assert.True(RestartTried(Sub()
+                                         placed.AddRange(Place("Program.xlsx", AddressOf WriteProgramXlsx))
+                                         placed.AddRange(Place("TimeTable.xlsx", AddressOf WriteTimeTableXlsx))
+                                         f.cmdStudentClassesAndChoices.PerformClick()
+                                     End Sub))
+            Assert.Contains(TestHost.Messages, Function(m) m.Contains("Οι πληροφορίες έχουν καταχωρηθεί με επιτυχία."))
+            Assert.Equal({"frmRemoveNonTeachers", "FrmOrphanEntries", "frmOrphanTests", "frmIncompleteTimeTable"}, shown.ToArray())
+            Assert.Equal({RegistrationHost.TeacherFullName, "Κυριάκου Πέτρος"}, TestHost.Sql("SELECT FullName FROM Teachers ORDER BY FullName").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+            Assert.Equal(20, CInt(TestHost.Sql("SELECT COUNT(*) FROM TimeTable").Rows(0)(0)))
+            Assert.Equal({8601, 8602, 18601}, TestHost.Sql("SELECT AM FROM Students WHERE AM IN (8601, 8602, 18601, 8603, 18603) ORDER BY AM").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray())
+            Assert.Equal("Α86", TestHost.Sql("SELECT Class FROM Students WHERE AM=8601").Rows(0)(0))
+            Assert.Equal(2, CInt(TestHost.Sql("SELECT COUNT(*) FROM StudentChoices JOIN Students ON Students.StudentID=StudentChoices.StudentID WHERE Students.AM=8601").Rows(0)(0)))
+            ' The codes of the pupil who left go; the other pupil's mapping follows the new StudentID.
+            Assert.Equal({"parent8601"}, TestHost.Sql("SELECT StudentUserName FROM tblStudentUsers").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+            Dim map = TestHost.Sql("SELECT StudentAM, StudentID FROM tblStudentUsers_UserMappings").Rows.Cast(Of DataRow).Single()
+            Assert.Equal(8601, CInt(map("StudentAM")))
+            Assert.Equal(CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=8601").Rows(0)(0)), CInt(map("StudentID")))
+            Assert.Equal(0, CInt(TestHost.Sql("SELECT COUNT(*) FROM sys.objects WHERE name LIKE '%[_]bak'").Rows(0)(0)))
+        Finally
+            RegistrationHost.ClearDialogs()
+            Remove(placed)
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opening the form marks the data as not this school year's (ConsiderCurrentYear=0) when
+    ''' Settings.SchoolYear is not the school year of the server's date (it starts in August), and
+    ''' leaves the mark alone when it is.
+    ''' </summary>
+    <Fact>
+    Public Sub Load_MarksAnEarlierSchoolYearAsNotCurrent()
+        RegistrationHost.Seed()
+        Dim now = MyModule.GetDateTimeFromSQLServer()
+        Dim y = If(now.Month >= 8, now.Year, now.Year - 1)
+        For Each c In {({y - 1 & "-" & y, False}), ({y & " - " & (y + 1), True})}
+            TestHost.Sql("UPDATE Settings SET SchoolYear=@p0, ConsiderCurrentYear=1", c(0))
+            Dim f As New FrmStudentChoices
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal(CBool(c(1)), CBool(TestHost.Sql("SELECT ConsiderCurrentYear FROM Settings").Rows(0)(0)))
+            f.Close()
+            f.Dispose()
+        Next
     End Sub
 
     ''' <summary>The wipes: all declared tests and all activities go, and their numbering starts again.</summary>

@@ -173,4 +173,44 @@ Public Class StudentSyndTests
         f.Close()
         f.Dispose()
     End Sub
+    ''' <summary>
+    ''' With "co-teaching groups" chosen instead of "classes", the right-hand list offers the
+    ''' groups, and a group picked there lists its pupils who are not yet in the group being
+    ''' edited; one added from it is saved into StudentChoices.
+    ''' </summary>
+    <Fact>
+    Public Sub CoTeachingGroups_PupilsTakenFromAnotherGroup()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM tblAddStudentsToSynd")
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd LIKE N'Γ89%'")
+        TestHost.Sql("DELETE FROM StudentChoices WHERE StudentID IN (SELECT StudentID FROM Students WHERE AM IN (8901, 8902, 8903))")
+        TestHost.Sql("DELETE FROM Students WHERE AM IN (8901, 8902, 8903)")
+        For Each t In {({"Δευτέρα", "3", "Βιολογία", "Γ89_ΒΙΟ"}), ({"Τρίτη", "3", "Γεωγραφία", "Γ89_ΓΕΩ"})}
+            TestHost.Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) VALUES (@p0, @p1, @p2, @p3, @p4, N'')", RegistrationHost.TeacherFullName, t(0), CInt(t(1)), t(2), t(3))
+        Next
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Guardian, Class, OMP) VALUES (8901, N'Δαυίδ', N'Ανδρέας', N'', N'Γ89', N''), (8902, N'Ελευθερίου', N'Μαρία', N'', N'Β89', N''), (8903, N'Ζαχαρίου', N'Πέτρος', N'', N'Γ89', N'')")
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Γ89_ΒΙΟ' FROM Students WHERE AM=8901")
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'Γ89_ΓΕΩ' FROM Students WHERE AM IN (8901, 8902)")
+        RegistrationHost.Reload()
+
+        Dim f As New frmEditStudentsSynd
+        f.Show()
+        Application.DoEvents()
+        Pick(f.dgvSynd, "Συνδιδασκαλία", "Γ89_ΒΙΟ")
+        f.rbSyndidaskalia.Checked = True
+        Application.DoEvents()
+        Assert.True(f.dgvTmSynd.Columns.Contains("Συνδιδασκαλία"))
+        Pick(f.dgvTmSynd, "Συνδιδασκαλία", "Γ89_ΓΕΩ")
+        Assert.Equal({8902}, AMs(f.dgvStudents))
+        Pick(f.dgvStudents, "AM", 8902)
+        f.cmdAdd1.PerformClick()
+        Assert.Equal({8901, 8902}, AMs(f.dgvSyndStudents))
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdSave.PerformClick()
+        Application.DoEvents()
+        Assert.Equal({"Γ89_ΒΙΟ", "Γ89_ΓΕΩ"}, Choices(8902))
+        f.Close()
+        f.Dispose()
+        TestHost.Sql("DELETE FROM tblAddStudentsToSynd")
+    End Sub
 End Class
