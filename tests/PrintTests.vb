@@ -13,7 +13,8 @@ Namespace Absences
         ''' <summary>
         ''' The day report (frmDailyAbsenceReport, print menu) is printed by «Εκτύπωση»
         ''' (MyPrintModule.PrintAbsenceReport) on landscape A4. Mono's libgdiplus leaves out the text
-        ''' the report draws into its boxes, so the printout is recognised by its landscape A4 page.
+        ''' the report draws into its boxes, so the printout is recognised by its landscape A4 page
+        ''' without text and the boxes of its tables.
         ''' </summary>
         <Fact>
         Public Sub FrmDailyAbsenceReport_PrintsOnLandscapeA4()
@@ -24,17 +25,14 @@ Namespace Absences
             AddLesson(Teacher, Monday, 3, "Τ9Π", "Βιολογία")
             AddAbsence(8391, Monday, 3, "Τ9Π", "Βιολογία", Teacher)
             LoadTables()
-            Dim text As String = Nothing
             Using dlg As New WhenShown(Of frmDailyAbsenceReport)(
                 Sub(d)
                     d.dtpAbsenceReportDate.Value = Monday
-                    text = PrintedText(Sub() d.btnPrint.PerformClick(), Nothing)
+                    AbsencePrintTests.PrintedPage(Sub() d.btnPrint.PerformClick(), "841 x 595", 50)
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_DailyAbsenceReport_Click")
             End Using
-            Assert.NotNull(text)
-            Assert.Equal("841 x 595", LastPdfPageSize())
         End Sub
     End Class
 End Namespace

@@ -1,0 +1,206 @@
+Imports Xunit
+Imports Melvirel
+Imports Melvirel.mdCopyTablesToPublicVar
+
+Namespace Absences
+
+    ''' <summary>
+    ''' The absence forms' printouts on the cups-pdf printer. Other runs print into the same ~/PDF, so
+    ''' a printout is found by a marker set as the school's name (ActivityFixture.PrintMarked) where
+    ''' Mono's libgdiplus keeps that text, and otherwise by its page: orientation, no text, and the
+    ''' number of boxes drawn.
+    ''' </summary>
+    Public Class AbsencePrintTests
+        Private Shared ReadOnly Monday As New Date(2026, 3, 2)
+
+        ''' <summary>
+        ''' Presses OK on the print dialog that click opens and returns the PDF written since, of one
+        ''' page in size ("841 x 595" landscape A4) with no text and boxes stroked rectangles.
+        ''' </summary>
+        Friend Shared Function PrintedPage(click As Action, size As String, boxes As Integer) As String
+            Dim since = DateTime.Now
+            RegistrationHost.PrintDialogOK()
+            click()
+            Dim pdf = RegistrationHost.WaitForPdf(since, Function(file) Poppler("pdfinfo", """" & file & """") IsNot Nothing AndAlso
+                Text.RegularExpressions.Regex.Match(Poppler("pdfinfo", """" & file & """"), "Page size:\s+(\d+ x \d+)").Groups(1).Value = size AndAlso
+                RegistrationHost.PdfPages(file) = 1 AndAlso RegistrationHost.PdfText(file).Trim() = "" AndAlso
+                TimeTableGridPrintTests.CellBoxes(file) = boxes)
+            Assert.True(pdf IsNot Nothing, "no one-page " & size & " PDF with " & boxes & " boxes; new PDFs: " &
+                String.Join(", ", IO.Directory.GetFiles(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), "*.pdf").
+                    Where(Function(f) IO.File.GetLastWriteTime(f) >= since.AddSeconds(-1)).Select(Function(f) IO.Path.GetFileName(f) & "=" & TimeTableGridPrintTests.CellBoxes(f))))
+            Return pdf
+        End Function
+
+        ''' <summary>
+        ''' frmTotals prints the list of totals («Εκτύπωση», landscape) and each student's totals by
+        ''' subject (the second «Εκτύπωση»). The first button is hidden in the designer (Visible =
+        ''' False), so its click handler is called as its click would.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmTotals_PrintsTheListAndEachStudentsTotals()
+            Const Teacher As String = "Εκτυπώσεις Συνόλων"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8501, "Αργυρού", "Αλίκη", "Τ5Α")
+            AddLesson(Teacher, Monday, 1, "Τ5Α", "Βιολογία")
+            AddAbsence(8501, Monday, 1, "Τ5Α", "Βιολογία", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmTotals)(
+                Sub(t)
+                    Assert.Contains("Σύνολα Απουσιών", ActivityFixture.PrintMarked("ABS2TOTALSLIST", Sub() Handle(t, "cmdPrint_Click", t.cmdPrint, EventArgs.Empty)))
+                    Assert.Contains("ΚΑΤΑΣΤΑΣΗ ΑΠΟΥΣΙΩΝ", ActivityFixture.PrintMarked("ABS2TOTALSSTUDENT", Sub() t.cmdPrint2.PerformClick()))
+                    t.Close()
+                End Sub)
+                MainMenu("CmdTotals_Click")
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' frmClassTotals prints its grid (landscape, one box per cell and header: libgdiplus keeps
+        ''' none of its text) and the class's year totals.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmClassTotals_PrintsTheGridAndTheYearTotals()
+            Const Teacher As String = "Εκτυπώσεις Τμήματος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8511, "Βαρβάκη", "Βέρα", "Τ5Β")
+            AddStudent(8512, "Γκίκα", "Γεωργία", "Τ5Β")
+            AddAbsence(8511, Monday, 1, "Τ5Β", "Αρχαία", Teacher)
+            AddAbsence(8511, Monday.AddDays(1), 2, "Τ5Β", "Αρχαία", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmClassTotals)(
+                Sub(d)
+                    d.rbWeek.Checked = True
+                    d.dtpFrom.Value = Monday
+                    Dim columns = d.DataGridView1.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible)
+                    PrintedPage(Sub() d.cmdPrint.PerformClick(), "841 x 595", columns * (d.DataGridView1.Rows.Count + 1))
+                    Assert.Contains("ΣΥΝΟΛΟ ΑΠΟΥΣΙΩΝ", ActivityFixture.PrintMarked("ABS2CLASSYEAR", Sub() d.cmdYearTotals.PerformClick()))
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_ClassAbsence_Item_Clicked", New ToolStripMenuItem("Τ5Β"))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' A student's absence details (from the teacher's totals) export their grid to Excel, one
+        ''' cell per period with class, subject, lateness and teacher, and print landscape.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentAbsenceDetails_ExportsAndPrintsTheStudentsAbsences()
+            Const Teacher As String = "Εκτυπώσεις Λεπτομερειών"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8521, "Δαμιανού", "Δανάη", "Τ5Γ")
+            AddLesson(Teacher, Monday, 1, "Τ5Γ", "Λατινικά")
+            AddAbsence(8521, Monday, 1, "Τ5Γ", "Λατινικά", Teacher)
+            Sql("UPDATE Absence SET Delay=10 WHERE StudentID=@p0", id)
+            LoadTables()
+            Using totals As New WhenShown(Of frmTotals)(
+                Sub(t)
+                    Dim row = RowOf(t.DataGridView1, "ΑΜ", 8521)
+                    t.DataGridView1.CurrentCell = row.Cells(0)
+                    Using details As New WhenShown(Of frmStudentAbsenceDetails)(
+                        Sub(d)
+                            d.rbDates.Checked = True
+                            d.dtpTo.Value = Monday.AddDays(6)
+                            d.dtpFrom.Value = Monday
+                            ' The period's cell holds the lines class, subject, lateness and teacher.
+                            Dim cell = CStr(d.DataGridView2.Rows(0).Cells("1η Περ.").Value)
+                            Assert.Contains("Καθ:10", cell)
+                            Assert.EndsWith(Teacher, cell)
+                            Dim since = DateTime.Now
+                            d.cmdExportToExcel.PerformClick()
+                            ' The workbook's XML keeps each line break as a line feed.
+                            Using book = RegistrationHost.ShownWorkbook(since, cell.Replace(vbCr, ""))
+                                Assert.NotNull(book)
+                                Assert.True(book.Worksheets.First().CellsUsed().Any(Function(c) c.GetString() = "Δευτέρα"))
+                            End Using
+                            Assert.Contains("ΚΑΤΑΣΤΑΣΗ ΑΠΟΥΣΙΩΝ ΜΑΘΗΤΗ", ActivityFixture.PrintMarked("ABS2DETAILS", Sub() d.cmdPrint.PerformClick()))
+                            d.Close()
+                        End Sub)
+                        Handle(t, "DataGridView1_CellDoubleClick", t.DataGridView1, New DataGridViewCellEventArgs(0, row.Index))
+                    End Using
+                    t.Close()
+                End Sub)
+                MainMenu("CmdTotals_Click")
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' frmAbsenceJustify prints the class's sheet landscape: its page draws the heading and the
+        ''' date's box (libgdiplus keeps none of its text). «Εκτύπωση» is disabled in the designer,
+        ''' so its click handler is called as its click would.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmAbsenceJustify_PrintsTheClassSheet()
+            Const Teacher As String = "Εκτυπώσεις Δικαιολογήσεων"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8531, "Ελευθερίου", "Ελπίδα", "Τ5Δ")
+            AddLesson(Teacher, Monday, 1, "Τ5Δ", "Μαθηματικά")
+            AddAbsence(8531, Monday, 1, "Τ5Δ", "Μαθηματικά", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmAbsenceJustify)(
+                Sub(d)
+                    d.DateTimePicker1.Value = Monday
+                    PrintedPage(Sub() Handle(d, "CmdPrint_Click", d.cmdPrint, EventArgs.Empty), "841 x 595", 1)
+                    TestHost.Answers.Enqueue(DialogResult.No)
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_JustifyAbsence_Item_Clicked", New ToolStripMenuItem("Τ5Δ"))
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The roster of a period prints as «Κατάλογος Μαθητών» without the «Απών» column, which
+        ''' comes back on the screen afterwards.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmSelectAbsentStudents_PrintsTheRoster()
+            Const Teacher As String = "Εκτυπώσεις Καταλόγου"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8551, "Θεοφίλου", "Θεανώ", "Τ5Ζ")
+            AddLesson(Teacher, Monday, 2, "Τ5Ζ", "Πληροφορική")
+            LoadTables()
+            Dim f As New FrmAbsence
+            f.Show()
+            f.DateTimePicker1.Value = Monday
+            Using dlg As New WhenShown(Of frmSelectAbsentStudents)(
+                Sub(d)
+                    Assert.Contains("Κατάλογος Μαθητών", ActivityFixture.PrintMarked("ABS2ROSTER", Sub() d.cmdPrint.PerformClick()))
+                    Assert.True(d.DataGridView2.Columns("Απών").Visible)
+                    d.Close()
+                End Sub)
+                ClickCell(f, "DataGridView1_CellClick", f.DataGridView2, "AM", -1)
+            End Using
+            f.Close()
+            f.Dispose()
+        End Sub
+
+        ''' <summary>The print menu's per-teacher sheet: the chosen teacher's day (frmPrintClassAbsenceSheet, PrintAbsence).</summary>
+        <Fact>
+        Public Sub FrmPrintClassAbsenceSheet_PrintsATeachersDay()
+            Const Teacher As String = "Εκτυπώσεις Καθηγητή"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Sql("DELETE FROM Teachers WHERE FullName=@p0", Teacher)
+            Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'AB25', @p0)", Teacher)
+            AddStudent(8561, "Ιασονίδη", "Ισμήνη", "Τ5Η")
+            AddLesson(Teacher, Monday, 1, "Τ5Η", "Γεωμετρία")
+            AddAbsence(8561, Monday, 1, "Τ5Η", "Γεωμετρία", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
+                Sub(d)
+                    d.DateTimePicker1.Value = Monday
+                    d.cbClass.SelectedIndex = d.cbClass.FindStringExact(Teacher)
+                    Assert.Equal(Teacher, d.cbClass.Text)
+                    Assert.Contains("ΑΠΟΥΣΙΟΛΟΓΙΟ ΚΑΘΗΓΗΤΗ", ActivityFixture.PrintMarked("ABS2TEACHERSHEET", Sub() d.cmdPrint.PerformClick()))
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Print_ClassAbsence_Teacher_Click")
+            End Using
+        End Sub
+    End Class
+End Namespace
