@@ -12,7 +12,7 @@ export MELVIREL_SQL_LOGIN=sa MELVIREL_SQL_PASSWORD=StandIn-Pass1
 # Windows programs that the program starts (net.exe) have stand-ins in stubs/Windows.
 export PATH="$ROOT/stubs/Windows:$PATH"
 
-PKGS="mono-complete xvfb xauth fonts-dejavu-core cups printer-driver-cups-pdf poppler-utils gcc libc6-dev libxss1"
+PKGS="mono-complete xvfb xauth fonts-dejavu-core cups printer-driver-cups-pdf poppler-utils gcc libc6-dev libxss1 libxtst6"
 MISSING=""
 for p in $PKGS; do dpkg -s "$p" >/dev/null 2>&1 || MISSING="$MISSING $p"; done
 if [ -n "$MISSING" ]; then

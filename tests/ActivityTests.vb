@@ -673,4 +673,26 @@ Public Class ActivityTests
         s.Dispose()
         FormDriver.NoErrors()
     End Sub
+
+    ''' <summary>frmActivities_Approve prints the action record form of the chosen ΔΔΚ activity.</summary>
+    <Fact>
+    Public Sub Approve_PrintsTheActionRecordForm()
+        ActivityFixture.Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("yyyy/MM/dd")
+        Dim id = ActivityFixture.AddActivityRow("Εθελοντική δράση για το ΔΔΚ", today, "99;99")
+        Dim ap As New Global.Melvirel.frmActivities_Approve
+        Try
+            ap.Show()
+            FormDriver.Pump()
+            Dim r = ap.dgvActivities.Rows.Cast(Of DataGridViewRow).Single(Function(x) CInt(x.Cells("ActivityID").Value) = id)
+            ap.dgvActivities.CurrentCell = r.Cells("ActivityID")
+            Dim text = ActivityFixture.PrintMarked("APPROVEFORM1", Sub() ap.cmdPrintEntypoDrasis.PerformClick())
+            Assert.NotNull(text)
+            Assert.Contains("ΕΝΤΥΠΟ ΚΑΤΑΓΡΑΦΗΣ ΔΡΑΣΗΣ", text)
+            FormDriver.NoErrors()
+        Finally
+            ap.Close()
+            ap.Dispose()
+        End Try
+    End Sub
 End Class

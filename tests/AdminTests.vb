@@ -552,4 +552,45 @@ Public Class AdminTests
             TestHost.Prepare()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' With Shift held, "Αντίγραφο στον τοπικό Server" writes the whole database as XML
+    ''' (FrmExams.BackupExams(0)) to the chosen file, and "Επαναφορά από τον τοπικό Server" reads such
+    ''' a file back into the tables (FrmExams.RestoreExams) and restarts the program.
+    ''' </summary>
+    <Fact>
+    Public Sub ShiftHeldBacksUpAndRestoresTheDatabaseAsXml()
+        ' The XML backup reads the catalog the program connected to first (MySqlModule), this class's.
+        MainFixture.LogIn("mw_xmlbackup", "Διαχεριστής", "Συστήματος", "00000", 0)
+        MainFixture.LoadTables()
+        TestHost.Sql("DELETE FROM Teachers WHERE PMP=@p0", MarkerPMP)
+        TestHost.Sql("INSERT INTO Teachers (PMP, FullName) VALUES (@p0, N'Αντίγραφο Ασφαλείας')", MarkerPMP)
+        Dim file = IO.Path.Combine(MainFixture.NewFolder("xmlbackup"), "FullDBBackUp.xml")
+        Dim main As New Melvirel.frmMain
+        Try
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            MainFixture.WithKeysHeld(Keys.Shift, Sub() MainFixture.Opened(Sub() MainFixture.Click(main.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer), MainFixture.ChooseFile(file)))
+            Assert.Contains("Επιβεβαίωση: Θέλετε να δημιουργήσετε αντίγραφο ασφαλείας της βάσης δεδομένων;", TestHost.Messages)
+            Assert.Contains("Επιτυχία: Το αντίγραφο ασφαλείας δημιουργήθηκε με επιτυχία: " & file, TestHost.Messages)
+            Dim ds As New DataSet
+            ds.ReadXml(file, XmlReadMode.ReadSchema)
+            Assert.Contains("tblUsers", ds.Tables.Cast(Of DataTable).Select(Function(t) t.TableName))
+            Assert.Single(ds.Tables("Teachers").Select("PMP = '" & MarkerPMP & "'"))
+            ' No copy in the server's backup folder: that is the path without Shift.
+            Assert.DoesNotContain(TestHost.Messages, Function(m) m.StartsWith("Δημιουργία αντιγράφου"))
+
+            TestHost.Sql("DELETE FROM Teachers WHERE PMP=@p0", MarkerPMP)
+            TestHost.Messages.Clear()
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            Dim restarted As Boolean
+            MainFixture.WithKeysHeld(Keys.Shift, Sub() restarted = MainFixture.RestartTried(Sub() MainFixture.Opened(Sub() MainFixture.Click(main.msMainMenu_Admin_AdminSettings_RestoreFromLocalServer), MainFixture.ChooseFile(file))))
+            Assert.True(restarted)
+            Assert.Contains("Επιτυχία: Η επαναφορά ολοκληρώθηκε με επιτυχία από το αρχείο: " & file, TestHost.Messages)
+            Assert.Contains("Επανεκκίνηση: Η εφαρμογή θα επανεκκινήσει για να εφαρμοστούν οι αλλαγές.", TestHost.Messages)
+            Assert.Equal(1, MarkerCount())
+            Assert.Equal(1, TestHost.Sql("SELECT * FROM tblUsers WHERE UserName=N'mw_xmlbackup'").Rows.Count)
+        Finally
+            main.Dispose()
+        End Try
+    End Sub
 End Class

@@ -84,11 +84,10 @@ Public Class CovidTests
         ModalScripts.CallPrivate(f, "cmsSelectDate_ItemClicked", f.cmsSelectDate, New ToolStripItemClickedEventArgs(item))
     End Sub
 
-    ''' <summary>The texts of the workbook the Excel stand-in saved (Office folder under temp) since start.</summary>
-    Private Shared Function ExportedCells(start As DateTime) As List(Of String)
-        Dim officeDir = Path.Combine(Path.GetTempPath(), "Office")
-        Dim book = Directory.GetFiles(officeDir, "*.xlsx").Where(Function(x) File.GetLastWriteTimeUtc(x) >= start).OrderBy(Function(x) File.GetLastWriteTimeUtc(x)).Last()
-        Using wb As New ClosedXML.Excel.XLWorkbook(book)
+    ''' <summary>The texts of the workbook the Excel stand-in saved after start with the text in it.</summary>
+    Private Shared Function ExportedCells(start As DateTime, text As String) As List(Of String)
+        Using wb = RegistrationHost.ShownWorkbook(start, text)
+            Assert.True(wb IsNot Nothing, "no workbook with " & text)
             Return wb.Worksheet(1).CellsUsed().Select(Function(c) c.GetString()).ToList()
         End Using
     End Function
@@ -129,10 +128,9 @@ Public Class CovidTests
                 ChooseMenuItem(f, "Ημερομηνία Διενέργειας Rapid Test")
                 Assert.Null(Expiry(A4))
                 Assert.Contains(TestHost.Messages, Function(m) m.Contains("Μη έγκυρη επιλογή"))
-                Dim start = DateTime.UtcNow.AddSeconds(-1)
+                Dim start = DateTime.Now
                 f.btnExport2Excel.PerformClick()
-                Dim cells = ExportedCells(start)
-                Assert.Contains("Βασιλείου", cells)
+                Dim cells = ExportedCells(start, "Βασιλείου")
                 Assert.Contains(SafePass, cells)
             End Sub)
     End Sub
@@ -229,10 +227,9 @@ Public Class CovidTests
                 Application.DoEvents()
                 Assert.Equal({A2, A3}, listed())
                 Assert.Equal("Γ22", f.dgvResult.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("ΑΜ").Value) = A3).Cells("Αίθουσα").Value)
-                Dim start = DateTime.UtcNow.AddSeconds(-1)
+                Dim start = DateTime.Now
                 f.btnExport2Excel.PerformClick()
-                Dim cells = ExportedCells(start)
-                Assert.Contains("Γεωργίου", cells)
+                Dim cells = ExportedCells(start, "Γεωργίου")
                 Assert.DoesNotContain("Δημητρίου", cells)
             End Sub)
     End Sub
@@ -371,6 +368,85 @@ Public Class CovidTests
             End Sub)
     End Sub
 
+    ''' <summary>Clicks a button cell of frmKrousmaEpafi's records list in the row of the student.</summary>
+    Private Shared Sub ClickRecordCell(f As Global.Melvirel.frmKrousmaEpafi, am As Integer, column As String)
+        Dim row = RowOf(f.dgvContacts_ViewEdit, am)
+        f.dgvContacts_ViewEdit.CurrentCell = row.Cells(column)
+        ModalScripts.CallPrivate(f, "dgvContacts_ViewEdit_CellClick", f.dgvContacts_ViewEdit, New DataGridViewCellEventArgs(row.Cells(column).ColumnIndex, row.Index))
+    End Sub
+
+    <Fact>
+    Public Sub ContactGetsAnAbsenceActivityUntilItsReturnDate()
+        Dim today = Seed()
+        Dim zero = today.AddDays(-2)
+        SeedRecords(today, zero)
+        Sql("DELETE FROM Activities WHERE ActivityID IN (SELECT ActivityID FROM Activities_ActAM WHERE ActAM IN (@p0, @p1, @p2, @p3))", A1, A2, A3, A4)
+        Sql("DELETE FROM Activities_ActAM WHERE ActAM IN (@p0, @p1, @p2, @p3)", A1, A2, A3, A4)
+        Sql("UPDATE Settings SET SchoolYear=@p0", If(today.Month >= 7, today.Year, today.Year - 1) & "-" & If(today.Month >= 7, today.Year + 1, today.Year))
+        ' The student's group has a test during the activity's days.
+        Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd IN (@p0, @p1)", ClassName, Group)
+        Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (@p0, N'Αγγλικά', @p1, 3, @p2)", Group, today.AddDays(2), Admin)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentChoices_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableActivities_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableAbsence_()
+        Dim activity = 0
+        ModalScripts.RunFromMain(Of Global.Melvirel.frmKrousmaEpafi)("msMainMenu_COVID_KrousmataEpafes_Click",
+            Sub(f)
+                f.TabControl1.SelectedTab = f.TabPage2
+                Application.DoEvents()
+                ' The contact's activity: daily from tomorrow to the day before the return, in the COVID category, locked.
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmActivityRecurrence)(
+                    Sub(r)
+                        Assert.True(r.rbDaily.Checked)
+                        Assert.Equal(today.AddDays(1), r.dtpStartDate.Value.Date)
+                        Assert.Equal(zero.AddDays(5), r.dtpEndDate.Value.Date)
+                        r.cmdOk.PerformClick()
+                    End Sub)
+                ModalScripts.ExpectForm(Of Global.Melvirel.FrmAddActivity)(
+                    Sub(a)
+                        Assert.Equal("ΑΥΤΟΠΕΡΙΟΡΙΣΜΟΣ ΛΟΓΩ COVID-19", a.cbActName.Text)
+                        Assert.Equal(today.AddDays(1).ToString("yyyy/MM/dd") & ";Daily;Every;1;Date;" & zero.AddDays(5).ToString("yyyy/MM/dd") & ";", a.lblReccurence.Tag)
+                        ' The student has a test in those days: saved all the same.
+                        TestHost.Answers.Enqueue(DialogResult.Yes)
+                        a.cmdSave.PerformClick()
+                    End Sub)
+                ClickRecordCell(f, A2, "Δημιουργία Δραστηριότητας")
+                Dim warning = TestHost.Messages.Single(Function(m) m.Contains("έχουν διαγώνισμα"))
+                Assert.Contains(CStr(A2), warning)
+                activity = CInt(RowOf(f.dgvContacts_ViewEdit, A2).Cells("ID Δραστηριότητας").Value)
+                Dim link = Sql("SELECT ActivityID, ActivityDate FROM tblCOVID_KrousmaEpafi WHERE StudentAM=@p0", A2).Rows(0)
+                Assert.Equal(activity, CInt(link("ActivityID")))
+                Assert.Equal(today, CDate(link("ActivityDate")).Date)
+                Dim saved = Sql("SELECT * FROM Activities WHERE ActivityID=@p0", activity).Rows(0)
+                Assert.Equal(CStr(A2), saved("ActAM"))
+                Assert.Equal(String.Join(";", {1, 2, 3}.Select(Function(d) today.AddDays(d).ToString("yyyy/MM/dd"))), saved("ActDate"))
+                Assert.True(CBool(saved("ActivityLocked")))
+                Assert.False(CBool(saved("IncludeInDDK")))
+                ' A second one is refused.
+                ClickRecordCell(f, A2, "Δημιουργία Δραστηριότητας")
+                Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η δραστηριότητα υπάρχει ήδη."))
+                ' Edit opens it; once it is deleted elsewhere, the link goes.
+                ModalScripts.ExpectForm(Of Global.Melvirel.FrmAddActivity)(
+                    Sub(a)
+                        Assert.StartsWith(today.ToString("yyyyMMdd") & " - " & ClassName & " " & A2, a.txtActDesc.Text)
+                        a.cmdCancel.PerformClick()
+                    End Sub)
+                ClickRecordCell(f, A2, "Επεξεργασία-Τερματισμός Δραστηριότητας")
+                Sql("DELETE FROM Activities WHERE ActivityID=@p0", activity)
+                ClickRecordCell(f, A2, "Επεξεργασία-Τερματισμός Δραστηριότητας")
+                Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η δραστηριότητα δεν υπάρχει."))
+                Assert.True(IsDBNull(RowOf(f.dgvContacts_ViewEdit, A2).Cells("ID Δραστηριότητας").Value))
+            End Sub)
+        Assert.True(IsDBNull(Sql("SELECT ActivityID FROM tblCOVID_KrousmaEpafi WHERE StudentAM=@p0", A2).Rows(0)(0)))
+        Dim student = Sql("SELECT ActAM, tstWarned FROM Activities_ActAM WHERE ActivityID=@p0", activity).Rows.Cast(Of DataRow).Single()
+        Assert.Equal(A2, CInt(student("ActAM")))
+        Assert.Equal(1, CInt(student("tstWarned")))
+    End Sub
+
     <Fact>
     Public Sub TeacherWithoutCovidDutySeesOnlyTheLists()
         Dim today = Seed()
@@ -394,7 +470,7 @@ Public Class CovidTests
         Dim today = Seed()
         SeedRecords(today, today.AddDays(-2))
         Dim pdfDir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim start = DateTime.UtcNow.AddSeconds(-1)
+        Dim start = DateTime.Now
         Dim pdfBefore = If(Directory.Exists(pdfDir), Directory.GetFiles(pdfDir).ToList(), New List(Of String))
         ModalScripts.RunFromMain(Of Global.Melvirel.frmKrousmaEpafi)("msMainMenu_COVID_KrousmataEpafes_Click",
             Sub(f)
@@ -406,8 +482,7 @@ Public Class CovidTests
                 f.btnExport2Excel.PerformClick()
             End Sub)
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εξαγωγή ολοκληρώθηκε."))
-        Dim cells = ExportedCells(start)
-        Assert.Contains("Βασιλείου", cells)
+        Dim cells = ExportedCells(start, "Βασιλείου")
         Assert.Contains("Γεωργίου", cells)
         Assert.Contains("Τελική Ημερομηνία Επιστροφής", cells)
         Assert.True(ModalScripts.WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir, "*.pdf").Except(pdfBefore).Any(), 60), "no PDF in " & pdfDir)

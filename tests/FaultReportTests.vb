@@ -25,7 +25,7 @@ Public Class FaultReportTests
         Sql("DELETE FROM tblPCProblems_Solution")
         Sql("DELETE FROM tblPCProblems_DeviceType WHERE DeviceType IN (N'Ηχεία', N'Ηχεία Τάξης', N'Κάμερα')")
         Sql("DELETE FROM tblUsers WHERE xGUID IN (@p0, @p1, @p2)", ReporterGuid, TechGuid, AdminGuid)
-        Sql("DELETE FROM tblExtraDuties WHERE dtTeacherName IN (@p0, @p1)", Tech, Reporter)
+        Sql("DELETE FROM tblExtraDuties WHERE dtTeacherName IN (@p0, @p1, @p2)", Tech, Reporter, AdminName)
         Sql("DELETE FROM tblExtraRooms WHERE RoomCode=@p0", Room)
         Dim add = "INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved) VALUES (@p0, @p1, @p2, @p3, @p4, N'x', @p5, @p6, 1)"
         Sql(add, "frteacher", "Μιχάλης", "Σταύρου", "FR8300", "ΦΙΛ", ReporterGuid, 2)
@@ -139,7 +139,7 @@ Public Class FaultReportTests
     End Sub
 
     ''' <summary>Adds a solution step through frmFaultReport_Solution with the time it took.</summary>
-    Private Shared Sub AddSolution(fr As Global.Melvirel.FrmFaultReport, hours As Integer, minutes As Integer, solution As String)
+    Private Shared Sub AddSolution(fr As Global.Melvirel.FrmFaultReport, hours As Integer, minutes As Integer, solution As String, Optional withButton As Boolean = False)
         ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport_Solution)(
             Sub(s)
                 Assert.Equal("HP-83", s.txtDeviceNameAsReported.Text)
@@ -149,8 +149,12 @@ Public Class FaultReportTests
                 s.dtpTimeSpent.Value = s.dtpTimeSpent.Value.Date.AddHours(hours).AddMinutes(minutes)
                 s.btnSave.PerformClick()
             End Sub)
-        ' A click on the empty list of steps.
-        ModalScripts.CallPrivate(fr, "DgvSolution_Click", fr.dgvSolution, EventArgs.Empty)
+        If withButton Then
+            fr.btnAddSolution.PerformClick()
+        Else
+            ' A click on the empty list of steps.
+            ModalScripts.CallPrivate(fr, "DgvSolution_Click", fr.dgvSolution, EventArgs.Empty)
+        End If
     End Sub
 
     <Fact>
@@ -216,14 +220,66 @@ Public Class FaultReportTests
     End Sub
 
     <Fact>
+    Public Sub AdministratorAddsStepsWhoseTimesAddUp()
+        Seed()
+        Report("Εκτυπωτής", "Δεν Εκτυπώνει")
+        Dim id = CInt(Sql("SELECT PCProblemsID FROM tblPCProblems").Rows(0)(0))
+        ' The administrator is in charge of another room, so he sees this report among the others'.
+        Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (@p0, 8, N'Α-84', 1)", AdminName)
+        LogIn(AdminName, AdminGuid)
+        MyReports(
+            Sub(op)
+                OpenReport(op, op.dgvFaultReports_Others, id,
+                    Sub(fr)
+                        Assert.True(fr.btnAddSolution.Visible)
+                        AddSolution(fr, 0, 40, "Καθαρισμός", True)
+                        AddSolution(fr, 1, 35, "Αλλαγή κυλίνδρου", True)
+                        Assert.Equal(2, fr.dgvSolution.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+                        Assert.Equal("02:15:00", fr.lblTimeNeeded.Text)
+                    End Sub)
+            End Sub)
+        Assert.Equal({"Αλλαγή κυλίνδρου", "Καθαρισμός"}, Sql("SELECT Solution FROM tblPCProblems_Solution WHERE tblPCProblems_ReportedProblemID=@p0 ORDER BY Solution", id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+        Assert.Equal({AdminName}, Sql("SELECT DISTINCT RespondedTeacherName FROM tblPCProblems_Solution WHERE tblPCProblems_ReportedProblemID=@p0", id).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub AllProblemsOfADeviceTypeAreDeletedWithTheirReports()
+        Seed()
+        Report("Εκτυπωτής", "Δεν Εκτυπώνει")
+        Sql("INSERT INTO tblPCProblems_DeviceType (DeviceType) VALUES (N'Κάμερα')")
+        Dim camera = Id("tblPCProblems_DeviceType", "tblPCProblems_DeviceTypeID", "DeviceType", "Κάμερα")
+        Sql("INSERT INTO tblPCProblems_ReportedProblem (DeviceType, ReportedProblem) VALUES (@p0, N'Θολή εικόνα')", camera)
+        Sql("INSERT INTO tblPCProblems_ReportedProblem (DeviceType, ReportedProblem) VALUES (@p0, N'Δεν συνδέεται')", camera)
+        Report("Κάμερα", "Θολή εικόνα")
+        LogIn(AdminName, AdminGuid)
+        ModalScripts.RunFromMain(Of Global.Melvirel.FrmFaultReport)("CmdFaultReport_Click",
+            Sub(f)
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport__ReportedProblem)(
+                    Sub(d)
+                        d.cbDeviceType.SelectedValue = camera
+                        TestHost.Answers.Enqueue(DialogResult.Yes)
+                        d.btnDeleteAll.PerformClick()
+                        Assert.Equal(0, d.dgvReportedProblem.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+                        d.btnSave.PerformClick()
+                        d.Close()
+                    End Sub)
+                ModalScripts.CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
+            End Sub)
+        Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0", camera).Rows.Count)
+        Assert.Equal(0, Sql("SELECT * FROM tblPCProblems WHERE DeviceType=@p0", camera).Rows.Count)
+        ' The type itself and the other reports stay.
+        Assert.Equal(1, Sql("SELECT * FROM tblPCProblems_DeviceType WHERE tblPCProblems_DeviceTypeID=@p0", camera).Rows.Count)
+        Assert.Equal(1, Sql("SELECT * FROM tblPCProblems").Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub ReportIsPrintedAndDeleted()
         Seed()
         Report("Εκτυπωτής", "Δεν Εκτυπώνει")
         Report("Βιντεοπροβολέας", "Δεν ξεκινά")
         Dim reportIds = Sql("SELECT PCProblemsID FROM tblPCProblems ORDER BY PCProblemsID").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray()
         Sql("INSERT INTO tblPCProblems_Solution (tblPCProblems_ReportedProblemID, DeviceTypeAsSolved, DeviceNameAsSolved, DeviceSerialNumber, ReportedProblemAsSolved, RespondedTeacherName, DiagnosedProblem, Solution, SolvedDate, TimeSpent) SELECT PCProblemsID, DeviceType, DeviceNameAsReported, N'', ReportedProblem, @p0, N'Σκόνη', N'Καθαρισμός', GETDATE(), '1900-01-01 00:20:00' FROM tblPCProblems", Tech)
-        Dim pdfDir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim pdfBefore = If(Directory.Exists(pdfDir), Directory.GetFiles(pdfDir).ToList(), New List(Of String))
+        Dim since = DateTime.Now
         LogIn(Tech, TechGuid)
         MyReports(
             Sub(op)
@@ -275,7 +331,8 @@ Public Class FaultReportTests
             End Sub)
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems WHERE PCProblemsID=@p0", reportIds(1)).Rows.Count)
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_Solution").Rows.Count)
-        Assert.True(ModalScripts.WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir, "*.pdf").Except(pdfBefore).Any(), 60), "no PDF in " & pdfDir)
+        ' The description is among the texts that reach the PDF.
+        Assert.NotNull(RegistrationHost.WaitForPdf(since, "Κολλάει το χαρτί"))
     End Sub
 
     <Fact>

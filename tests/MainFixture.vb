@@ -248,6 +248,64 @@ Friend NotInheritable Class MainFixture
         End Try
     End Function
 
+    ''' <summary>
+    ''' Runs the action with modifier keys held on the tests' X display, pressed through its XTEST
+    ''' extension (libXtst) into a small window of the test that has the X focus: Mono reads
+    ''' Control.ModifierKeys (and so My.Computer.Keyboard) from the key events its windows receive,
+    ''' not from the X server. The keys are let go afterwards, and checked to be up again.
+    ''' </summary>
+    Shared Sub WithKeysHeld(held As Keys, action As Action)
+        Dim syms As New List(Of Integer)
+        If (held And Keys.Shift) = Keys.Shift Then syms.Add(&HFFE1)    ' Shift_L
+        If (held And Keys.Control) = Keys.Control Then syms.Add(&HFFE3) ' Control_L
+        If (held And Keys.Alt) = Keys.Alt Then syms.Add(&HFFE9)        ' Alt_L
+        Using target As New Form With {.ShowInTaskbar = False, .Text = "keys"}
+            target.Show()
+            Application.DoEvents()
+            Dim display = XOpenDisplay(IntPtr.Zero)
+            If display = IntPtr.Zero Then Throw New InvalidOperationException("no X display")
+            Try
+                Dim codes = syms.Select(Function(k) CUInt(XKeysymToKeycode(display, New IntPtr(k)))).ToList()
+                Dim press = Sub(down As Boolean)
+                                XSetInputFocus(display, target.Handle, 2, IntPtr.Zero)
+                                For Each c In codes
+                                    XTestFakeKeyEvent(display, c, down, IntPtr.Zero)
+                                Next
+                                XSync(display, False)
+                            End Sub
+                press(True)
+                Try
+                    If Not WaitFor(Function() (Control.ModifierKeys And held) = held, 10) Then Throw New InvalidOperationException("the keys " & held.ToString() & " did not reach the test's window")
+                    action()
+                Finally
+                    press(False)
+                    If Not WaitFor(Function() (Control.ModifierKeys And held) = Keys.None, 10) Then Throw New InvalidOperationException("the keys " & held.ToString() & " stayed down")
+                End Try
+            Finally
+                XCloseDisplay(display)
+            End Try
+        End Using
+    End Sub
+
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XOpenDisplay(name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XCloseDisplay(display As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XSync(display As IntPtr, discard As Boolean) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XKeysymToKeycode(display As IntPtr, keysym As IntPtr) As Byte
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XSetInputFocus(display As IntPtr, window As IntPtr, revertTo As Integer, time As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libXtst.so.6")>
+    Private Shared Function XTestFakeKeyEvent(display As IntPtr, keycode As UInteger, isPress As Boolean, delay As IntPtr) As Integer
+    End Function
+
     ''' <summary>The repository's folder (the one holding scripts/ and stubs/).</summary>
     Shared Function RepoRoot() As String
         Dim d = New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
@@ -286,8 +344,34 @@ Friend NotInheritable Class MainFixture
         Finally
             Environment.CurrentDirectory = keep
         End Try
-        WaitFor(Function() IO.File.Exists(log), seconds)
+        ' The stand-in makes its log and then writes the line into it: wait for the whole line.
+        WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).EndsWith(vbLf), seconds)
         Return If(IO.File.Exists(log), IO.File.ReadAllLines(log), New String() {})
+    End Function
+
+    ''' <summary>
+    ''' Runs a job that ends by restarting the program (Process.Start("Melvirel.exe") and then End,
+    ''' which would end the test process too) from an empty working folder with an empty PATH: Mono
+    ''' finds no Melvirel.exe to start and throws before End is reached. True when the restart was
+    ''' tried.
+    ''' </summary>
+    Shared Function RestartTried(job As Action) As Boolean
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "melvirel-norestart-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim keepDir = Environment.CurrentDirectory
+        Dim keepPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.CurrentDirectory = dir
+        Environment.SetEnvironmentVariable("PATH", dir)
+        Try
+            job()
+        Catch ex As ComponentModel.Win32Exception
+            Return True
+        Finally
+            Environment.CurrentDirectory = keepDir
+            Environment.SetEnvironmentVariable("PATH", keepPath)
+            IO.Directory.Delete(dir, True)
+        End Try
+        Return False
     End Function
 End Class
 

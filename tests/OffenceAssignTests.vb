@@ -180,4 +180,32 @@ Public Class OffenceAssignTests
         f.Dispose()
         FormDriver.NoErrors()
     End Sub
+
+    ''' <summary>The secretary's report of an assigned suspension is printed on portrait A4, with a row for each period.</summary>
+    <Fact>
+    Public Sub Assigned_Suspension_IsPrintedForTheSecretary()
+        OffenceFixture.Seed()
+        Timetable()
+        Dim id = OffenceFixture.FileOffence("Κάπνισμα στην τουαλέτα", temp:=False)
+        OffenceFixture.Punish(id, 0, 1)     ' 2 περίοδοι αποβολή
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableAbsence_()
+        Dim f = Open(id, 6102)
+        Try
+            FormDriver.Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 2), 3))
+            FormDriver.Pump()
+            Assert.Equal(2, CInt(TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", OffenceFixture.StudentId(6102)).Rows(0)(0)))
+            f.dgvPunishments.CurrentRow.Selected = True
+            Dim since = DateTime.Now
+            FormDriver.PrintDialogOK()
+            f.cmdPrintSecretary.PerformClick()
+            FormDriver.Pump()
+            Assert.Equal(0, FormDriver.PendingDialogs)
+            ' The text is left out by Mono (see PrintedBoxes): a heading bar, then five cells for the heading and each of the two periods.
+            Assert.NotNull(PrintedBoxes.WaitFor(since, "595 x 841", 1 + 5 * (1 + 2)))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class

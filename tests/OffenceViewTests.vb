@@ -150,4 +150,94 @@ Public Class OffenceViewTests
         f.Dispose()
         FormDriver.NoErrors()
     End Sub
+
+    ''' <summary>
+    ''' The assistant head prints the punishment overview of his class from the menu. Mono's
+    ''' libgdiplus leaves out the text this print draws into its boxes, so the printout is found by its
+    ''' landscape A4 page without text and its boxes: per pupil a row, and one of six cells per punishment.
+    ''' </summary>
+    <Fact>
+    Public Sub StudentPunishments_PrintsTheClassOverview()
+        OffenceFixture.Seed()
+        Dim id = OffenceFixture.FileOffence("Αντιγραφή σε διαγώνισμα", temp:=False)
+        OffenceFixture.Punish(id, 0, 0)
+        Dim f As New Global.Melvirel.FrmViewStudentPunishments(0, False)
+        Try
+            f.Show()
+            FormDriver.Pump()
+            Dim cls = f.dgvClasses.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Τμήμα").Value) = OffenceFixture.ClassName)
+            f.dgvClasses.ClearSelection()
+            f.dgvClasses.CurrentCell = cls.Cells("Τμήμα")
+            cls.Selected = True
+            FormDriver.Pump()
+            Dim since = DateTime.Now
+            FormDriver.PrintDialogOK()
+            f.msMainMenu_Print_PrintClassPunishmentOverview.PerformClick()
+            FormDriver.Pump()
+            Assert.Equal(0, FormDriver.PendingDialogs)
+            Assert.NotNull(PrintedBoxes.WaitFor(since, "841 x 595", 2 * (1 + 6)))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+End Class
+
+''' <summary>
+''' Finds a printout whose text Mono's libgdiplus left out: the first PDF cups-pdf wrote since the
+''' given time with the given page size, no text, and exactly the given number of rectangles stroked.
+''' </summary>
+Public NotInheritable Class PrintedBoxes
+    Public Shared Function WaitFor(since As DateTime, size As String, boxes As Integer) As String
+        Dim dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim watch = Stopwatch.StartNew()
+        While watch.Elapsed.TotalSeconds < 60
+            For Each file In IO.Directory.GetFiles(dir, "*.pdf")
+                If IO.File.GetLastWriteTime(file) < since.AddSeconds(-1) Then Continue For
+                If FormDriver.PdfText(file).Trim() <> "" OrElse Not Info(file).Contains(size) Then Continue For
+                If Count(file) = boxes Then Return file
+            Next
+            Application.DoEvents()
+            Threading.Thread.Sleep(250)
+        End While
+        Return Nothing
+    End Function
+
+    Private Shared Function Info(file As String) As String
+        Try
+            Dim psi As New ProcessStartInfo("pdfinfo", """" & file & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+            Using p = Process.Start(psi)
+                Dim text = p.StandardOutput.ReadToEnd()
+                p.WaitForExit()
+                Return text
+            End Using
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>The rectangles stroked ("re S") in the PDF's Flate-compressed content streams.</summary>
+    Public Shared Function Count(file As String) As Integer
+        Dim bytes = IO.File.ReadAllBytes(file)
+        Dim raw = Global.System.Text.Encoding.GetEncoding(28591).GetString(bytes)
+        Dim total = 0
+        Dim at = raw.IndexOf("stream" & vbLf)
+        While at >= 0
+            Dim start = at + 7
+            Dim [end] = raw.IndexOf("endstream", start)
+            If [end] < 0 Then Exit While
+            Try
+                Using ms As New IO.MemoryStream(bytes, start + 2, [end] - start - 2)
+                    Using z As New IO.Compression.DeflateStream(ms, IO.Compression.CompressionMode.Decompress)
+                        Dim content = New IO.StreamReader(z, Global.System.Text.Encoding.GetEncoding(28591)).ReadToEnd()
+                        total += Global.System.Text.RegularExpressions.Regex.Matches(content, "\sre\s+S\s").Count
+                    End Using
+                End Using
+            Catch ex As Exception
+            End Try
+            at = raw.IndexOf("stream" & vbLf, [end] + 9)
+        End While
+        Return total
+    End Function
 End Class

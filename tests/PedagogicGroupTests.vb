@@ -144,4 +144,48 @@ Public Class PedagogicGroupTests
             End Sub)
         Assert.True(ModalScripts.WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir, "*.pdf").Except(pdfBefore).Any(), 60), "no PDF in " & pdfDir)
     End Sub
+
+    <Fact>
+    Public Sub SchoolOfType2ShowsAllClassesHidesAColumnAndPrintsCompact()
+        Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+        Const S3 As Integer = 8403
+        Sql("DELETE FROM Students WHERE AM=@p0", S3)
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (@p0, N'Μάρκου', N'Ελένη', N'Ζ7', N'')", S3)
+        Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Πέμπτη', 2, @p1, N'Ζ7', N'Β2')", OtherTeacher, OtherSubject)
+        Dim add = "INSERT INTO tblPO (POTeacherName, POStudentID, POGrade, POComments, POSubject, PODate) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)"
+        Sql(add, Teacher, StudentId(S1), "Ε2: 17 - 19", Remark1, Subject, today)
+        Sql(add, OtherTeacher, StudentId(S2), "Ε5: 10 - 13", Remark3, OtherSubject, today)
+        Dim schoolType = Sql("SELECT SchoolType FROM Settings").Rows(0)(0)
+        Sql("UPDATE Settings SET SchoolType=2")
+        Dim since = DateTime.Now
+        Try
+            ModalScripts.RunFromMain(Of Global.Melvirel.FrmPaidagogikesOmadesOverview)("MsMainMenu_PO_ViewData_Click",
+                Sub(f)
+                    Dim classes = Function() f.dgvTmSynd.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Τμήμα/Συνδιδασκαλία").Value)).ToArray()
+                    Assert.Equal({ClassName}, classes())
+                    ' Every class with lessons and students, for a teacher of privilege 3 or less.
+                    f.chkShowAll.Checked = True
+                    Assert.Contains("Ζ7", classes())
+                    f.dgvTmSynd.CurrentCell = f.dgvTmSynd.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = ClassName).Cells(0)
+                    Application.DoEvents()
+                    ' The column chooser of the header corner hides the other subject.
+                    ModalScripts.CallPrivate(f, "DgvOverview_CellMouseClick", f.dgvOverview, New DataGridViewCellMouseEventArgs(-1, -1, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)))
+                    Dim chooser = CType(GetType(Global.Melvirel.FrmPaidagogikesOmadesOverview).GetField("mCheckedListBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), CheckedListBox)
+                    Dim other = chooser.Items.IndexOf(OtherSubject)
+                    Assert.True(chooser.GetItemChecked(other))
+                    chooser.SetItemChecked(other, False)
+                    Assert.False(f.dgvOverview.Columns(OtherSubject).Visible)
+                    Assert.True(f.dgvOverview.Columns(Subject).Visible)
+                    Assert.True(f.chkPrintCompact.Visible)
+                    f.chkPrintCompact.Checked = True
+                    ModalScripts.AcceptPrint()
+                    f.cmdPrint.PerformClick()
+                End Sub)
+        Finally
+            Sql("UPDATE Settings SET SchoolType=@p0", schoolType)
+        End Try
+        ' Under libgdiplus the text of this print does not reach the PDF: only that a page came out is checked.
+        Assert.NotNull(RegistrationHost.WaitForPdf(since, Function(file) RegistrationHost.PdfPages(file) > 0))
+    End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.IO
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Packaging
@@ -111,8 +110,12 @@ Public Class SpecialNeedsTests
     <Fact>
     Public Sub AdministratorSeesEveryListAfterTypingThePassword()
         Seed()
+        ' A record of a student no longer in the school goes when the window opens.
+        Sql("DELETE FROM Students WHERE AM=8199")
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category) VALUES (8199, N'ΚΟ')")
         OpenFromMain(AdminPassword,
             Sub(f)
+                Assert.Equal(0, Sql("SELECT * FROM tblSpecialNeedsStudents WHERE AM=8199").Rows.Count)
                 Assert.Equal(11, f.TabControl1.TabPages.Count)
                 Assert.Contains(Pupil, Ams(f.dgvSpecialNeedsStudents))
                 Assert.DoesNotContain(NewPupil, Ams(f.dgvSpecialNeedsStudents))
@@ -224,6 +227,24 @@ Public Class SpecialNeedsTests
     End Sub
 
     <Fact>
+    Public Sub DeletingTheLastRecordStartsTheNumberingAgain()
+        Using TestHost.OwnCatalog()
+            Seed()
+            OpenFromMain(AdminPassword,
+                Sub(f)
+                    Dim row = Rows(f.dgvSpecialNeedsStudents).Single(Function(r) CInt(r.Cells("ΑΜ").Value) = Pupil)
+                    f.dgvSpecialNeedsStudents.CurrentCell = row.Cells("Επώνυμο")
+                    TestHost.Answers.Enqueue(DialogResult.Yes)
+                    f.btnDelete.PerformClick()
+                    Assert.Empty(Rows(f.dgvSpecialNeedsStudents))
+                End Sub)
+            Assert.Equal(0, Sql("SELECT * FROM tblSpecialNeedsStudents").Rows.Count)
+            Sql("INSERT INTO tblSpecialNeedsStudents (AM, category) VALUES (@p0, N'ΚΟ')", NewPupil)
+            Assert.Equal(1, CInt(Sql("SELECT tblSpecialNeedsStudentsID FROM tblSpecialNeedsStudents").Rows(0)(0)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HomeTeacherIsAddedThroughTheGrid()
         Seed()
         OpenFromMain(AdminPassword,
@@ -306,20 +327,6 @@ Public Class SpecialNeedsTests
         Assert.Contains("Συνδετική Λειτουργός", text)
     End Sub
 
-    ''' <summary>Adds the template address setting when My.Settings does not define it yet, and points it at url.</summary>
-    Private Shared Sub PointTemplateSettingAt(url As String)
-        Dim s = Global.Melvirel.My.MySettings.Default
-        If s.Properties("SpecialNeedsTemplateUrl") Is Nothing Then
-            Dim p As New SettingsProperty("SpecialNeedsTemplateUrl") With {
-                .PropertyType = GetType(String), .DefaultValue = "", .SerializeAs = SettingsSerializeAs.String,
-                .Provider = s.Providers.Cast(Of SettingsProvider)().First()}
-            p.Attributes.Add(GetType(UserScopedSettingAttribute), New UserScopedSettingAttribute())
-            s.Properties.Add(p)
-            If s.PropertyValues("SpecialNeedsTemplateUrl") Is Nothing Then s.PropertyValues.Add(New SettingsPropertyValue(p))
-        End If
-        s("SpecialNeedsTemplateUrl") = url
-    End Sub
-
     ''' <summary>A template with the bookmarks the home-tuition form fills.</summary>
     Private Shared Sub MakeTemplate(path As String)
         Using doc = WordprocessingDocument.Create(path, WordprocessingDocumentType.Template)
@@ -343,7 +350,7 @@ Public Class SpecialNeedsTests
         Seed()
         Dim template = Path.Combine(ModalScripts.NewFolder("sn-template"), "blank.dotx")
         MakeTemplate(template)
-        PointTemplateSettingAt(New Uri(template).AbsoluteUri)
+        Global.Melvirel.My.MySettings.Default("SpecialNeedsTemplateUrl") = New Uri(template).AbsoluteUri
         Dim folder = ModalScripts.NewFolder("sn-home")
         OpenFromMain(AdminPassword,
             Sub(f)

@@ -267,31 +267,6 @@ Public Class StudentChoicesTests
     End Sub
 
     ''' <summary>
-    ''' Runs a job that ends by restarting the program (Process.Start("Melvirel.exe") and then End,
-    ''' which would end the test process too) from an empty working folder with an empty PATH: Mono
-    ''' finds no Melvirel.exe to start and throws before End is reached. True when the restart was
-    ''' tried.
-    ''' </summary>
-    Private Shared Function RestartTried(job As Action) As Boolean
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "melvirel-norestart-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(dir)
-        Dim keepDir = Environment.CurrentDirectory
-        Dim keepPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.CurrentDirectory = dir
-        Environment.SetEnvironmentVariable("PATH", dir)
-        Try
-            job()
-        Catch ex As ComponentModel.Win32Exception
-            Return True
-        Finally
-            Environment.CurrentDirectory = keepDir
-            Environment.SetEnvironmentVariable("PATH", keepPath)
-            IO.Directory.Delete(dir, True)
-        End Try
-        Return False
-    End Function
-
-    ''' <summary>
     ''' Delete users: every user goes and the numbering starts again with the one administrator
     ''' (privilege 0, approved) that lets the restarted program be logged into.
     ''' </summary>
@@ -303,7 +278,7 @@ Public Class StudentChoicesTests
         f.Show()
         Application.DoEvents()
         TestHost.Answers.Enqueue(DialogResult.Yes)
-        Assert.True(RestartTried(Sub() f.cmdDeleteUsers.PerformClick()))
+        Assert.True(MainFixture.RestartTried(Sub() f.cmdDeleteUsers.PerformClick()))
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Οι χρήστες έχουν διαγραφεί με επιτυχία."))
         Dim u = TestHost.Sql("SELECT UsersID, UserName, userPMP, userPassword, userPrivilages, userApproved FROM tblUsers").Rows.Cast(Of DataRow).Single()
         Assert.Equal(1, CInt(u("UsersID")))
@@ -337,7 +312,7 @@ Public Class StudentChoicesTests
                 f.Show()
                 Application.DoEvents()
                 TestHost.Answers.Enqueue(DialogResult.Yes)
-                Assert.True(RestartTried(Sub() f.cmdClearAll.PerformClick()))
+                Assert.True(MainFixture.RestartTried(Sub() f.cmdClearAll.PerformClick()))
                 Assert.Contains(TestHost.Messages, Function(m) m.Contains("Τα στοιχεία της βάσης δεδομένων έχουν διαγραφεί με επιτυχία."))
                 For Each t In {"Students", "Teachers", "TimeTable", "tblRegistration_Students"}
                     Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM " & t).Rows(0)(0))
@@ -410,7 +385,7 @@ Public Class StudentChoicesTests
             TestHost.Answers.Enqueue(DialogResult.Yes)
             TestHost.Answers.Enqueue(DialogResult.No)
             TestHost.Answers.Enqueue(DialogResult.Yes)
-            Assert.True(RestartTried(Sub()
+            Assert.True(MainFixture.RestartTried(Sub()
                                          placed.AddRange(Place("Program.xlsx", AddressOf WriteProgramXlsx))
                                          placed.AddRange(Place("TimeTable.xlsx", AddressOf WriteTimeTableXlsx))
                                          f.cmdStudentClassesAndChoices.PerformClick()

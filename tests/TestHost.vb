@@ -61,6 +61,7 @@ Public Module TestHost
             .PublicIPResolver = "127.0.0.1"
             .PublicIPUrl = Nowhere
             .PublicIPUrl2 = Nowhere
+            .Item("SpecialNeedsTemplateUrl") = Nowhere
             Melvirel.MyModule.GetMyServerCredentials()
             Melvirel.MyModule.DS_Local = .DS_Local
         End With

@@ -47,7 +47,8 @@ Module Prepare
             {"PublicIPResolver", "127.0.0.1"}, {"PublicIPUrl", nowhere}, {"PublicIPUrl2", nowhere & "ip.php"},
             {"Melvirel_cy_com_websms_www_WebsmsService", If(Env("MELVIREL_WEBSMS_URL"), nowhere & "webservices/soap.php")},
             {"SmsCytaUrl", nowhere & "sendsms.aspx"}, {"SmsMicroSmsUrl", nowhere & "sendapixmlsms.asp"}, {"SmsEasySmsUrl", nowhere & "api"},
-            {"SmsSendMeSmsUrl", nowhere & "sendapixmlsms.asp"}, {"SmsGtDigitalUrl", nowhere & "sendsms.aspx"}}
+            {"SmsSendMeSmsUrl", nowhere & "sendapixmlsms.asp"}, {"SmsGtDigitalUrl", nowhere & "sendsms.aspx"},
+            {"SpecialNeedsTemplateUrl", nowhere & "blank-evaluation.dotx"}}
         Dim sys = ", System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089"
         Dim config = XDocument.Load(exe & ".config")
         config.Root.Elements().Where(Function(e) {"configSections", "userSettings", "applicationSettings", "dllmap"}.Contains(e.Name.LocalName)).Remove()

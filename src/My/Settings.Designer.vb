@@ -361,6 +361,15 @@ Namespace My
                 Return CType(Me("SmsGtDigitalUrl"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://downloads.example/templates/blank-evaluation.dotx?dl=1")>  _
+        Public ReadOnly Property SpecialNeedsTemplateUrl() As String
+            Get
+                Return CType(Me("SpecialNeedsTemplateUrl"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
