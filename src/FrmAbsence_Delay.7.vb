@@ -22,7 +22,7 @@ Function LoadAMsWithDelaysThatNeedNothing(stClass As String)
 
             Dim In_Class_Students_ToExclude = (From adp In Absence_Delay_Punishments_.AsEnumerable Join Absence In Absence_.AsEnumerable
                                              On adp("AbsenceID") Equals Absence("AbsenceID")
-                                             Join Students In Students_.AsEnumerable On Absence("StudentID") Equals Students("StudentID") Where adp("Class") = stClass
+                                             Join Students In Students_.AsEnumerable On Absence("StudentID") Equals Students("StudentID") Where Students("Class") = stClass
                                                           Select adp("AbsenceID")).ToList
 
             ' One row per absence, carrying that student's count and sum of Delay. Distinct drops

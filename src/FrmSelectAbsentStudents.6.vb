@@ -53,10 +53,10 @@ Partial Public Class frmSelectAbsentStudents
                 ' shown.
                 If actstr <> "" Then tooltip += "Λαμβάνει μέρος στη δραστηριότητα:" & vbNewLine & actstr
                 If tooltip = "" Then
-                    Dim stu = From Student In Students_ Where Student.Item("AdamID") = AM
+                    Dim stu = From Student In Students_ Where Student.Item("AM") = AM
                         Select Student.Item("StudentID")
                     Dim stuID As List(Of Object) = stu.ToList
-                    ' If no student has this AdamID, the lateness check is skipped. Otherwise the
+                    ' If no student has this AM, the lateness check is skipped. Otherwise the
                     ' first StudentID found is used.
                     If stuID.Count <> 0 Then
                         ' Absence_ stores the period one lower than the label, e.g. label "3"
@@ -72,7 +72,7 @@ Partial Public Class frmSelectAbsentStudents
                     End If
                 End If
                 If tooltip = "" Then
-                    Dim stu = From Student In Students_ Where Student.Item("AdamID") = AM
+                    Dim stu = From Student In Students_ Where Student.Item("AM") = AM
                                 Select Student.Item("StudentID")
                     Dim stuID As List(Of Object) = stu.ToList
                     If stuID.Count <> 0 Then

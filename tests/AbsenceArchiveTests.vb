@@ -68,6 +68,39 @@ Namespace Absences
             End Using
         End Sub
 
+        ''' <summary>
+        ''' frmReport's «SMS» (shown to the administrator) opens frmReport_SMS on the day of the
+        ''' totals, listing the students absent in the chosen period.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmReport_OpensTheDaysAbsenceSms()
+            Const Teacher As String = "Αρχείο Μηνυμάτων"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8631, "Ξενάκη", "Ξανθή", "Τ6Δ")
+            AddLesson(Teacher, Monday, 1, "Τ6Δ", "Φυσική")
+            AddAbsence(8631, Monday, 1, "Τ6Δ", "Φυσική", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmReport)(
+                Sub(r)
+                    r.dtpTotals.Value = Monday
+                    Assert.True(r.SMS.Visible)
+                    Using sms As New WhenShown(Of frmReport_SMS)(
+                        Sub(m)
+                            Assert.Equal(Monday, m.dtpTotals.Value.Date)
+                            m.txtAbForPeriod.Text = "1"
+                            Dim ams = CType(m.dgvTotals.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(x) CStr(x("AM"))).ToArray()
+                            Assert.Contains("8631", ams)
+                            m.Close()
+                        End Sub)
+                        r.SMS.PerformClick()
+                    End Using
+                    r.Close()
+                End Sub)
+                MainMenu("CmdReports_Click")
+            End Using
+        End Sub
+
         Private Shared Iterator Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each n As TreeNode In nodes
                 Yield n

@@ -213,5 +213,72 @@ Namespace Absences
             End Using
             Assert.Empty(Sql("SELECT * FROM Absence_Delay WHERE StudentID=@p0", id).Rows)
         End Sub
+
+        ''' <summary>
+        ''' «Αποστολή SMS» of a student's absence details (opened from the teacher's totals) writes
+        ''' the week's absences, a day a line with its periods, and the totals into frmSMS with the
+        ''' student ticked; frmSMS sends it to the parent's mobile through the WebSMS stand-in.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentAbsenceDetails_TextsTheAbsencesToTheParents()
+            Const Teacher As String = "Έξοδος Μηνυμάτων"
+            Const Phone As String = "99845101"
+            Using ws As New WebSmsStandIn(25)
+                Login(Teacher)
+                ClearTeacher(Teacher)
+                AddStudent(8451, "Μακρή", "Μυρτώ", "Τ9Ν")
+                AddLesson(Teacher, Monday, 1, "Τ9Ν", "Γεωγραφία")
+                AddAbsence(8451, Monday, 1, "Τ9Ν", "Γεωγραφία", Teacher)
+                AddAbsence(8451, Monday, 2, "Τ9Ν", "Γεωγραφία", Teacher)
+                Sql("DELETE FROM tblRegistration_Students WHERE AM=8451")
+                Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, StMobNo, F_MobPhone, M_MobPhone, DefaultTel) VALUES (8451, N'Μακρή', N'Μυρτώ', N'', @p0, N'', 2)", Phone)
+                Sql("DELETE FROM tblSMS")
+                Sql("DELETE FROM tblSMSGroups")
+                Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'1.', N'Μαθητές', N'')")
+                Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'1.1.', N'Τ9Ν', N'')")
+                Sql("INSERT INTO tblSMSGroups (ItemNumber, ItemText, Arguments) VALUES (N'1.1.1.', N'8451 Μακρή Μυρτώ', N'')")
+                ' The WebSMS account, saved through frmSMSsettings as the SMS tests save it.
+                GetType(SmsTests).GetMethod("SaveProvider", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {WebSmsStandIn.Password})
+                LoadTables()
+                CopyTableStudentTelephones_()
+                Try
+                    Using totals As New WhenShown(Of frmTotals)(
+                        Sub(t)
+                            Dim row = RowOf(t.DataGridView1, "ΑΜ", 8451)
+                            t.DataGridView1.CurrentCell = row.Cells(0)
+                            Using details As New WhenShown(Of frmStudentAbsenceDetails)(
+                                Sub(d)
+                                    d.rbDates.Checked = True
+                                    d.dtpTo.Value = Monday.AddDays(6)
+                                    d.dtpFrom.Value = Monday
+                                    Assert.True(d.cmdSendSMS.Visible)
+                                    Using sms As New WhenShown(Of frmSMS)(
+                                        Sub(m)
+                                            Assert.Equal("Ο μαθητής/τρια Μακρή Μυρτώ για το διάστημα 02/03 - 08/03 απουσίασε-καθυστέρησε να μπει στην τάξη τη(ν):" & vbCrLf &
+                                                         "Δευ: 02/03 - 1η, 2η περίοδο" & vbCrLf & "Σύνολο απουσιών περιόδου: 2" & vbCrLf & "Σύνολο καθυστερήσεων περιόδου: 0", m.txtSMS.Text)
+                                            m.cmdSend.PerformClick()
+                                            m.Close()
+                                        End Sub)
+                                        d.cmdSendSMS.PerformClick()
+                                    End Using
+                                    d.Close()
+                                End Sub)
+                                Handle(t, "DataGridView1_CellDoubleClick", t.DataGridView1, New DataGridViewCellEventArgs(0, row.Index))
+                            End Using
+                            t.Close()
+                        End Sub)
+                        MainMenu("CmdTotals_Click")
+                    End Using
+                    Dim line = Assert.Single(ws.Sent())
+                    Assert.Equal(Phone, line(3))
+                    Assert.StartsWith("Ο μαθητής/τρια Μακρή Μυρτώ για το διάστημα 02/03 - 08/03", line(5))
+                    Assert.Contains("Δευ: 02/03 - 1η, 2η περίοδο", line(5))
+                    Assert.Contains(TestHost.Messages, Function(m) m.Contains("Το μήνυμα στάληκε με επιτυχία."))
+                Finally
+                    Sql("DELETE FROM tblSMSGroups")
+                    Sql("DELETE FROM tblSMS")
+                End Try
+            End Using
+        End Sub
     End Class
 End Namespace

@@ -59,6 +59,52 @@ Namespace Absences
             Assert.Equal(5, CInt((CDate(leave("slReturnDateTime")) - CDate(leave("slLeaveDateTime"))).TotalMinutes))
         End Sub
 
+        ''' <summary>
+        ''' The archive of short leaves: a leave of two students saved through the form shows their
+        ''' return times; a changed return time is saved, «Διαγραφή μαθητή» removes one student and
+        ''' «Διαγραφή αποχώρησης» the leave.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentSmallLeave_ArchiveMarksReturnAndDeletes()
+            Const Teacher As String = "Αποχωρήσεις Αρχείο"
+            Login(Teacher)
+            Sql("DELETE FROM tblSmallLeave_Leave WHERE slTeacherName=@p0", Teacher)
+            Sql("DELETE FROM tblSmallLeave_Students WHERE slAM IN (8321, 8322)")
+            AddStudent(8321, "Ηλιάδη", "Ήρα", "Τ9Ρ")
+            AddStudent(8322, "Θεοδώρου", "Θάλεια", "Τ9Ρ")
+            Sql("DELETE FROM tblExtraDuties WHERE dtClass=N'Τ9Ρ'")
+            Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (N'Υπεύθυνος Τ9Ρ', 3, N'Τ9Ρ', 1)")
+            LoadTables()
+            Using dlg As New WhenShown(Of frmStudentSmallLeave)(
+                Sub(d)
+                    Using pick As New WhenShown(Of frmSelectStudent)(
+                        Sub(s)
+                            s.txtOffenders.Text = "8321 Ηλιάδη Ήρα, 8322 Θεοδώρου Θάλεια"
+                            s.cmdOK.PerformClick()
+                        End Sub)
+                        d.btnSelectStudents.PerformClick()
+                    End Using
+                    d.dgvleaveReason.CurrentCell = RowOf(d.dgvleaveReason, "Λόγος", "Άλλος Λόγος").Cells("Λόγος")
+                    d.btnSave.PerformClick()
+                    d.dgvLeaveArchive.CurrentCell = d.dgvLeaveArchive.Rows(0).Cells("Λόγος Αποχώρησης")
+                    Assert.Equal({"8322", "8321"}, Column(d.dgvSelectedLeaveStudents, "ΑΜ"))
+                    Dim leaveTime = CDate(Sql("SELECT slLeaveDateTime FROM tblSmallLeave_Leave WHERE slTeacherName=@p0", Teacher).Rows(0)(0))
+                    Dim back = leaveTime.Date.AddHours(leaveTime.Hour).AddMinutes(leaveTime.Minute + 20)
+                    RowOf(d.dgvSelectedLeaveStudents, "ΑΜ", 8321).Cells("Ώρα Επιστροφής").Value = back
+                    d.dgvSelectedLeaveStudents.CurrentCell = RowOf(d.dgvSelectedLeaveStudents, "ΑΜ", 8322).Cells("ΑΜ")
+                    d.btnDeleteStudent.PerformClick()
+                    Assert.Equal({"8321"}, Column(d.dgvSelectedLeaveStudents, "ΑΜ"))
+                    Assert.Equal(back, CDate(Sql("SELECT slReturnDateTime FROM tblSmallLeave_Students WHERE slAM=N'8321'").Rows(0)(0)))
+                    Assert.Empty(Sql("SELECT * FROM tblSmallLeave_Students WHERE slAM=N'8322'").Rows)
+                    d.btnDeleteLeave.PerformClick()
+                    Assert.Equal(0, d.dgvLeaveArchive.Rows.Count)
+                    d.Close()
+                End Sub)
+                MainMenu("btnStudentSmallLeave_Click")
+            End Using
+            Assert.Empty(Sql("SELECT * FROM tblSmallLeave_Leave WHERE slTeacherName=@p0", Teacher).Rows)
+        End Sub
+
         ''' <summary>The administrator ticks a teacher's visiting periods per day; they are saved and shown again.</summary>
         <Fact>
         Public Sub FrmTeacherVisitHours_SavesATeachersVisitingPeriods()
@@ -212,6 +258,34 @@ Namespace Absences
             Assert.Equal("Μητέρα", permit("Contacted"))
             Assert.Equal(1, CInt(permit("Justified")))
             Assert.Equal(Teacher, permit("TeacherName"))
+        End Sub
+
+        ''' <summary>
+        ''' A saved permit to leave school prints one upright A4 page a student (Mono's libgdiplus
+        ''' keeps none of its text, and it draws no box); an unsaved one is not printed.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmExcusePermit_PrintsTheLeavePermit()
+            Const Teacher As String = "Άδειες Εκτύπωση"
+            Login(Teacher)
+            AddStudent(8331, "Ιωάννου", "Ιουλία", "Τ9Τ")
+            Sql("DELETE FROM tblExcusePermit WHERE AM=N'8331'")
+            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            LoadTables()
+            Using dlg As New WhenShown(Of FrmExcusePermit)(
+                Sub(d)
+                    AllNodes(d.tvStudents.Nodes).First(Function(n) n.Text = "8331 Ιωάννου Ιουλία" AndAlso n.Parent.Text = "Τ9Τ").Checked = True
+                    d.txtReason.Text = "Αγώνες"
+                    d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
+                    d.dtpReturnDateTime.Value = today.AddHours(13)
+                    d.tsbPrint.PerformClick()
+                    Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εγγραφή δεν είναι αποθηκευμένη και δεν μπορεί να εκτυπωθεί."))
+                    d.tsbSave.PerformClick()
+                    AbsencePrintTests.PrintedPage(Sub() d.tsbPrint.PerformClick(), "595 x 841", 0)
+                    d.Close()
+                End Sub)
+                MainMenu("CmdExcusePermit_Click")
+            End Using
         End Sub
 
         Private Shared Iterator Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)

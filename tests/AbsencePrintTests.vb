@@ -179,6 +179,33 @@ Namespace Absences
             f.Dispose()
         End Sub
 
+        ''' <summary>
+        ''' FrmAbsence_Delay's «Συγκεντρωτικής Κατάστασης Τμήματος» prints the selected class landscape:
+        ''' a box for AM, surname and name and one for each late arrival, in the header and in each
+        ''' student's row (a student without lateness gets empty ones).
+        ''' </summary>
+        <Fact>
+        Public Sub FrmAbsence_Delay_PrintsTheClassOverview()
+            Const Teacher As String = "Εκτυπώσεις Καθυστερήσεων"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8571, "Κυριακίδη", "Κλειώ", "Τ5Κ")
+            AddStudent(8572, "Λαμπράκη", "Λένα", "Τ5Κ")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ5Κ-Γαλλικά')", id)
+            AddAbsence(8571, Monday, 1, "Τ5Κ", "Φυσική", Teacher)
+            AddAbsence(8571, Monday.AddDays(1), 2, "Τ5Κ", "Χημεία", Teacher)
+            Sql("UPDATE Absence SET Delay=10 WHERE StudentID=@p0", id)
+            LoadTables()
+            Using dlg As New WhenShown(Of FrmAbsence_Delay)(
+                Sub(d)
+                    d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ5Κ").Cells(0)
+                    PrintedPage(Sub() d.mnuPrint_ClassOverview.PerformClick(), "841 x 595", (3 + 2) * 3)
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_Delay_Click")
+            End Using
+        End Sub
+
         ''' <summary>The print menu's per-teacher sheet: the chosen teacher's day (frmPrintClassAbsenceSheet, PrintAbsence).</summary>
         <Fact>
         Public Sub FrmPrintClassAbsenceSheet_PrintsATeachersDay()

@@ -46,6 +46,37 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' The profile shows the student's stored photo; a click enlarges it three times (keeping its
+        ''' right edge) and a second click brings it back.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentProfile_ShowsThePhotoAndEnlargesItOnClick()
+            Const Teacher As String = "Προφίλ Φωτογραφία"
+            Login(Teacher)
+            Dim id = AddStudent(8263, "Ζαφειρίου", "Ζηνοβία", "Τ95")
+            Dim photo As Byte()
+            Using bmp As New System.Drawing.Bitmap(30, 40), ms As New IO.MemoryStream
+                bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png)
+                photo = ms.ToArray()
+            End Using
+            Sql("UPDATE Students SET Photo=@p0 WHERE StudentID=@p1", photo, id)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmStudentProfile)(
+                Sub(d)
+                    Dim pb = d.pbStudentImage
+                    Assert.NotNull(pb.BackgroundImage)
+                    Assert.Equal(New System.Drawing.Size(30, 40), pb.BackgroundImage.Size)
+                    Handle(d, "pbStudentImage_Click", pb, EventArgs.Empty)
+                    Assert.Equal(New System.Drawing.Size(480, 639), pb.Size)
+                    Handle(d, "pbStudentImage_Click", pb, EventArgs.Empty)
+                    Assert.Equal(New System.Drawing.Size(160, 213), pb.Size)
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_StudentProfile_Class_Item_Clicked", New ToolStripMenuItem("8263 Ζαφειρίου Ζηνοβία") With {.Tag = CStr(id)})
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The class teacher sees the day's absences of the class by period and classifies them; the
         ''' save writes one justification a period (frmAbsenceJustify, from frmMain's class menu).
         ''' </summary>

@@ -84,6 +84,59 @@ Namespace Absences
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The class teacher punishes a student's late arrivals up to the chosen one as an offence
+        ''' («Παρατήρηση»): the offence is saved with the delays linked to it and shown in the next
+        ''' column; «Ανάθεση» opens the offence's assignment, and deleting the measure removes the
+        ''' offence and its links.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmAbsence_Delay_PunishesLatenessAsAnOffence()
+            Const Teacher As String = "Καθυστερήσεις Ποινές"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8203, "Ρήγα", "Ρένα", "Τ9Π")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ9Π-Γαλλικά')", id)
+            ' The offence goes to the class's approved duties (the class teacher).
+            Sql("DELETE FROM tblExtraDuties WHERE dtClass=N'Τ9Π'")
+            Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (N'Υπεύθυνος Τ9Π', 3, N'Τ9Π', 1)")
+            AddAbsence(8203, Monday, 1, "Τ9Π", "Φυσική", Teacher)
+            AddAbsence(8203, Monday.AddDays(1), 2, "Τ9Π", "Χημεία", Teacher)
+            Sql("UPDATE Absence SET Delay = CASE WHEN Period = 1 THEN 10 ELSE 15 END WHERE StudentID=@p0", id)
+            LoadTables()
+            Dim delays = Sql("SELECT AbsenceID FROM Absence WHERE StudentID=@p0", id).Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).OrderBy(Function(x) x).ToArray()
+            Using WithSetting("DelayManagement", 1)
+                Using dlg As New WhenShown(Of FrmAbsence_Delay)(
+                    Sub(d)
+                        d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ9Π").Cells(0)
+                        d.cmbPunishmentChoices.SelectedValue = 0
+                        d.dgvStudents.CurrentCell = RowOf(d.dgvStudents, "ΑΜ", 8203).Cells("Ημ. 2ης Καθυστέρησης")
+                        d.cmdAddPunishment.PerformClick()
+                        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Το Παιδαγωγικό Μέτρο (Π.Μ.) επιβλήθηκε με επιτυχία."))
+                        Dim measure = RowOf(d.dgvStudents, "ΑΜ", 8203).Cells("Ημ. 3ης Καθυστέρησης")
+                        Assert.Contains("ofID: ", CStr(measure.Value))
+                        Assert.StartsWith("Σύνολα: Καθ.: 2 - Λεπτά: 25" & vbCrLf & "Τιμωρημένες: Καθ.: 2", CStr(RowOf(d.dgvStudents, "ΑΜ", 8203).Cells("Καθυστερήσεις").Value))
+                        d.dgvStudents.CurrentCell = measure
+                        Using assign As New WhenShown(Of frmOffence_Assign)(Sub(a) a.Close())
+                            Handle(d, "LlblOffence_Assign_LinkClicked", d.llblOffence_Assign, New LinkLabelLinkClickedEventArgs(Nothing))
+                        End Using
+                        Dim links = Sql("SELECT AbsenceID, OffenceID FROM Absence_Delay_Punishments WHERE AbsenceID IN (@p0, @p1)", delays(0), delays(1)).Rows.Cast(Of DataRow).ToList()
+                        Assert.Equal(delays, links.Select(Function(r) CInt(r("AbsenceID"))).OrderBy(Function(x) x).ToArray())
+                        Dim offence = CInt(links(0)("OffenceID"))
+                        Assert.Equal(offence, CInt(links(1)("OffenceID")))
+                        Assert.Equal("Καθυστερεί συστηματικά να μπει στην τάξη", CStr(Sql("SELECT OffenceName FROM tblOffences WHERE OffenceID=@p0", offence).Rows(0)(0)))
+                        d.dgvStudents.CurrentCell = RowOf(d.dgvStudents, "ΑΜ", 8203).Cells("Ημ. 3ης Καθυστέρησης")
+                        TestHost.Answers.Enqueue(DialogResult.Yes)
+                        d.cmdDeletePun.PerformClick()
+                        Assert.Empty(Sql("SELECT * FROM tblOffences WHERE OffenceID=@p0", offence).Rows)
+                        Assert.Empty(Sql("SELECT * FROM Absence_Delay_Punishments WHERE OffenceID=@p0", offence).Rows)
+                        d.Close()
+                    End Sub)
+                    MainMenu("MsMainMenu_YT_Delay_Click")
+                End Using
+            End Using
+        End Sub
+
         ''' <summary>The administrator's list of every absence deletes the selected ones.</summary>
         <Fact>
         Public Sub FrmViewDeleteAbsence_DeletesTheSelectedAbsences()
@@ -341,19 +394,18 @@ Namespace Absences
             AddLesson(Teacher, Monday, 1, "Τ9Γ", "Γεωμετρία")
             AddAbsence(8331, Monday, 1, "Τ9Γ", "Γεωμετρία", Teacher)
             LoadTables()
-            Dim text As String = Nothing
             Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
                 Sub(d)
                     d.cbClass.SelectedIndex = d.cbClass.FindStringExact("Τ9Γ")
                     d.DateTimePicker1.Value = Monday
                     ' Mono's libgdiplus leaves out the text this sheet draws into its cells, so the sheet
-                    ' is recognised by its landscape A4 page.
-                    text = PrintedText(Sub() d.cmdPrint.PerformClick(), Nothing)
+                    ' is recognised by its landscape A4 page without text and the boxes of its grid (the
+                    ' whole sheet: its 26 student rows, the day's lessons and the footer).
+                    AbsencePrintTests.PrintedPage(Sub() d.cmdPrint.PerformClick(), "841 x 595", 436)
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_ClassAbsence_Class_Click")
             End Using
-            Assert.Equal("841 x 595", LastPdfPageSize())
         End Sub
 
         ''' <summary>

@@ -1029,7 +1029,7 @@ GO
 IF OBJECT_ID(N'dbo.COVID_Test') IS NULL
 CREATE TABLE [dbo].[COVID_Test] (
     [COVID_TestID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [StudentAM] int NULL,
+    [StudentAM] bigint NULL,
     [ExpiryDate] datetime NULL,
     [ct_RegDate] datetime NULL,
     [ct_TeacherName] nvarchar(255) NULL,

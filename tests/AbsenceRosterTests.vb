@@ -1,0 +1,118 @@
+Imports System.Reflection
+Imports System.Drawing
+Imports Xunit
+Imports Melvirel
+Imports Melvirel.mdCopyTablesToPublicVar
+
+Namespace Absences
+
+    ''' <summary>
+    ''' frmSelectAbsentStudents' roster beyond the save: the week tooltip of a student's row and the
+    ''' COVID tests (the expired ones marked, the link to frmCovid_Test).
+    ''' </summary>
+    Public Class AbsenceRosterTests
+        Private Shared ReadOnly Monday As New Date(2026, 3, 9)
+
+        ''' <summary>
+        ''' The tooltip of the row under the mouse: the lateness recorded for the student the period
+        ''' before, nothing for a student without any, and the day's activity of the period for every row.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmSelectAbsentStudents_TooltipShowsLatenessAndTheActivity()
+            Const Teacher As String = "Κατάλογος Συμβουλές"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim late = AddStudent(8701, "Αλεξάνδρου", "Αγγελική", "Τ7Α")
+            AddStudent(8702, "Βασιλείου", "Βικτώρια", "Τ7Α")
+            AddLesson(Teacher, Monday, 2, "Τ7Α", "Φυσική")
+            AddAbsence(8701, Monday, 1, "Τ7Α", "Φυσική", Teacher)
+            Sql("UPDATE Absence SET Delay=10 WHERE StudentID=@p0", late)
+            Sql("DELETE FROM Activities WHERE ActName=N'Ημέρα Βιβλίου'")
+            LoadTables()
+            Dim f As New FrmAbsence
+            f.Show()
+            f.DateTimePicker1.Value = Monday
+            Try
+                Using dlg As New WhenShown(Of frmSelectAbsentStudents)(
+                    Sub(d)
+                        Assert.Equal("Καθυστέρηση: 10", TipOver(d, 8701))
+                        Assert.Equal("", TipOver(d, 8702))
+                        Sql("INSERT INTO Activities (ActName, ActDesc, ActPeriod, ActDate, ActTmSynd, ActAM, ActRptText, ActTeacherName, ActSupervisor) VALUES (N'Ημέρα Βιβλίου', N'', N'2;3', @p0, N'', N'0', N'', @p1, N'')", Monday.ToString("yyyy/MM/dd"), Teacher)
+                        CopyTableActivities_()
+                        Dim tip = TipOver(d, 8702)
+                        Assert.StartsWith("Λαμβάνει μέρος στη δραστηριότητα:", tip)
+                        Assert.Contains("Περίοδος(οι): 2 - 3", tip)
+                        Assert.Contains("Καταχωρήθηκε από: " & Teacher, tip)
+                        d.Close()
+                    End Sub)
+                    ClickCell(f, "DataGridView1_CellClick", f.DataGridView2, "AM", -1)
+                End Using
+            Finally
+                Sql("DELETE FROM Activities WHERE ActTeacherName=@p0", Teacher)
+                CopyTableActivities_()
+                f.Close()
+                f.Dispose()
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' With Settings.AllowManageOfCovidTests the roster marks the students whose test expired
+        ''' before the day, and «Διαχείριση Covid Test» opens frmCovid_Test and loads the roster again.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmSelectAbsentStudents_MarksExpiredCovidTestsAndOpensThem()
+            Const Teacher As String = "Κατάλογος Covid"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8711, "Γεωργίου", "Γαρυφαλλιά", "Τ7Β")
+            AddStudent(8712, "Δημητρίου", "Δώρα", "Τ7Β")
+            AddLesson(Teacher, Monday, 3, "Τ7Β", "Χημεία")
+            Sql("DELETE FROM COVID_Test WHERE StudentAM IN (8711, 8712)")
+            Sql("INSERT INTO COVID_Test (StudentAM, ExpiryDate) VALUES (8711, @p0)", Monday.AddDays(-1))
+            Sql("INSERT INTO COVID_Test (StudentAM, ExpiryDate) VALUES (8712, @p0)", Monday.AddDays(7))
+            LoadTables()
+            Using WithSetting("AllowManageOfCovidTests", True)
+                Dim f As New FrmAbsence
+                f.Show()
+                f.DateTimePicker1.Value = Monday
+                Try
+                    Using dlg As New WhenShown(Of frmSelectAbsentStudents)(
+                        Sub(d)
+                            Assert.True(d.llblCovid.Visible)
+                            Assert.Equal(Color.BlueViolet, RowOf(d.DataGridView2, "ΑΜ", 8711).Cells("Επίθετο").Style.BackColor)
+                            Assert.NotEqual(Color.BlueViolet, RowOf(d.DataGridView2, "ΑΜ", 8712).Cells("Επίθετο").Style.BackColor)
+                            Using covid As New WhenShown(Of frmCovid_Test)(Sub(c) c.Close())
+                                Handle(d, "llblCovid_LinkClicked", d.llblCovid, New LinkLabelLinkClickedEventArgs(Nothing))
+                            End Using
+                            Assert.Equal(Color.BlueViolet, RowOf(d.DataGridView2, "ΑΜ", 8711).Cells("Επίθετο").Style.BackColor)
+                            d.Close()
+                        End Sub)
+                        ClickCell(f, "DataGridView1_CellClick", f.DataGridView3, "AM", -1)
+                    End Using
+                Finally
+                    f.Close()
+                    f.Dispose()
+                End Try
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Puts the mouse over the student's surname in the roster and asks the grid's
+        ''' CellToolTipTextNeeded handler for the tooltip, as the grid does when the mouse rests there.
+        ''' </summary>
+        Private Shared Function TipOver(d As frmSelectAbsentStudents, am As Integer) As String
+            Dim grid = d.DataGridView2
+            Dim row = RowOf(grid, "ΑΜ", am)
+            Dim column = row.Cells("Επίθετο").ColumnIndex
+            grid.FirstDisplayedScrollingRowIndex = row.Index
+            Dim box = grid.GetCellDisplayRectangle(column, row.Index, False)
+            Cursor.Position = grid.PointToScreen(New Point(box.X + box.Width \ 2, box.Y + box.Height \ 2))
+            Application.DoEvents()
+            Dim make = GetType(DataGridViewCellToolTipTextNeededEventArgs).GetConstructors(BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).First()
+            Dim args = make.GetParameters().Select(Function(p) If(p.ParameterType Is GetType(String), CObj(""), If(p.Name.ToLower().StartsWith("row"), CObj(row.Index), CObj(column)))).ToArray()
+            Dim e = CType(make.Invoke(args), DataGridViewCellToolTipTextNeededEventArgs)
+            Handle(d, "DataGridView2_CellToolTipTextNeeded", grid, e)
+            Return e.ToolTipText
+        End Function
+    End Class
+End Namespace
