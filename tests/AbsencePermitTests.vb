@@ -281,7 +281,7 @@ Namespace Absences
                     d.tsbPrint.PerformClick()
                     Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εγγραφή δεν είναι αποθηκευμένη και δεν μπορεί να εκτυπωθεί."))
                     d.tsbSave.PerformClick()
-                    AbsencePrintTests.PrintedPage(Sub() d.tsbPrint.PerformClick(), "595 x 841", 0)
+                    RegistrationHost.PrintedPage(Sub() d.tsbPrint.PerformClick(), "595 x 841", 0)
                     d.Close()
                 End Sub)
                 MainMenu("CmdExcusePermit_Click")

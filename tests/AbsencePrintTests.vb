@@ -14,24 +14,6 @@ Namespace Absences
         Private Shared ReadOnly Monday As New Date(2026, 3, 2)
 
         ''' <summary>
-        ''' Presses OK on the print dialog that click opens and returns the PDF written since, of one
-        ''' page in size ("841 x 595" landscape A4) with no text and boxes stroked rectangles.
-        ''' </summary>
-        Friend Shared Function PrintedPage(click As Action, size As String, boxes As Integer) As String
-            Dim since = DateTime.Now
-            RegistrationHost.PrintDialogOK()
-            click()
-            Dim pdf = RegistrationHost.WaitForPdf(since, Function(file) Poppler("pdfinfo", """" & file & """") IsNot Nothing AndAlso
-                Text.RegularExpressions.Regex.Match(Poppler("pdfinfo", """" & file & """"), "Page size:\s+(\d+ x \d+)").Groups(1).Value = size AndAlso
-                RegistrationHost.PdfPages(file) = 1 AndAlso RegistrationHost.PdfText(file).Trim() = "" AndAlso
-                TimeTableGridPrintTests.CellBoxes(file) = boxes)
-            Assert.True(pdf IsNot Nothing, "no one-page " & size & " PDF with " & boxes & " boxes; new PDFs: " &
-                String.Join(", ", IO.Directory.GetFiles(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), "*.pdf").
-                    Where(Function(f) IO.File.GetLastWriteTime(f) >= since.AddSeconds(-1)).Select(Function(f) IO.Path.GetFileName(f) & "=" & TimeTableGridPrintTests.CellBoxes(f))))
-            Return pdf
-        End Function
-
-        ''' <summary>
         ''' frmTotals prints the list of totals («Εκτύπωση», landscape) and each student's totals by
         ''' subject (the second «Εκτύπωση»). The first button is hidden in the designer (Visible =
         ''' False), so its click handler is called as its click would.
@@ -74,7 +56,7 @@ Namespace Absences
                     d.rbWeek.Checked = True
                     d.dtpFrom.Value = Monday
                     Dim columns = d.DataGridView1.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible)
-                    PrintedPage(Sub() d.cmdPrint.PerformClick(), "841 x 595", columns * (d.DataGridView1.Rows.Count + 1))
+                    RegistrationHost.PrintedPage(Sub() d.cmdPrint.PerformClick(), "841 x 595", columns * (d.DataGridView1.Rows.Count + 1))
                     Assert.Contains("ΣΥΝΟΛΟ ΑΠΟΥΣΙΩΝ", ActivityFixture.PrintMarked("ABS2CLASSYEAR", Sub() d.cmdYearTotals.PerformClick()))
                     d.Close()
                 End Sub)
@@ -144,7 +126,7 @@ Namespace Absences
             Using dlg As New WhenShown(Of frmAbsenceJustify)(
                 Sub(d)
                     d.DateTimePicker1.Value = Monday
-                    PrintedPage(Sub() Handle(d, "CmdPrint_Click", d.cmdPrint, EventArgs.Empty), "841 x 595", 1)
+                    RegistrationHost.PrintedPage(Sub() Handle(d, "CmdPrint_Click", d.cmdPrint, EventArgs.Empty), "841 x 595", 1)
                     TestHost.Answers.Enqueue(DialogResult.No)
                     d.Close()
                 End Sub)
@@ -199,7 +181,7 @@ Namespace Absences
             Using dlg As New WhenShown(Of FrmAbsence_Delay)(
                 Sub(d)
                     d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ5Κ").Cells(0)
-                    PrintedPage(Sub() d.mnuPrint_ClassOverview.PerformClick(), "841 x 595", (3 + 2) * 3)
+                    RegistrationHost.PrintedPage(Sub() d.mnuPrint_ClassOverview.PerformClick(), "841 x 595", (3 + 2) * 3)
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_YT_Delay_Click")

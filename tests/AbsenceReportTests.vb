@@ -401,7 +401,7 @@ Namespace Absences
                     ' Mono's libgdiplus leaves out the text this sheet draws into its cells, so the sheet
                     ' is recognised by its landscape A4 page without text and the boxes of its grid (the
                     ' whole sheet: its 26 student rows, the day's lessons and the footer).
-                    AbsencePrintTests.PrintedPage(Sub() d.cmdPrint.PerformClick(), "841 x 595", 436)
+                    RegistrationHost.PrintedPage(Sub() d.cmdPrint.PerformClick(), "841 x 595", 436)
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_ClassAbsence_Class_Click")

@@ -13,20 +13,6 @@ Namespace Absences
     ''' by the test, and the handling of the program's modal dialogs.
     ''' </summary>
     Friend Module AbsenceFixture
-        ''' <summary>The culture frmMain's Load sets on a Greek Windows.</summary>
-        Sub GreekCulture()
-            Dim c As New CultureInfo("el-GR")
-            With c.DateTimeFormat
-                .ShortDatePattern = "d/M/yyyy"
-                .LongDatePattern = "dddd, d MMMM yyyy"
-                .ShortTimePattern = "HH:mm"
-                .LongTimePattern = "HH:mm:ss"
-                .FirstDayOfWeek = DayOfWeek.Monday
-            End With
-            Thread.CurrentThread.CurrentCulture = c
-            CultureInfo.DefaultThreadCurrentCulture = c
-        End Sub
-
         ''' <summary>Prepares the catalog, logs the teacher in as FrmLogin does and makes sure the «Κανένας» student exists.</summary>
         Sub Login(teacher As String)
             TestHost.Prepare()

@@ -17,7 +17,7 @@ Public NotInheritable Class ActivityFixture
 
     Public Shared Sub Seed()
         TestHost.Prepare()
-        OffenceFixture.GreekCulture()
+        GreekCulture()
         FormDriver.ClearDialogs()
         Dim ids = TestHost.Sql("SELECT StudentID FROM Students WHERE AM IN (6201, 6202, 6203)").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToList()
         For Each id In ids
@@ -44,7 +44,7 @@ Public NotInheritable Class ActivityFixture
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableActivities_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableAbsence_()
-        OffenceFixture.LogIn(Leader, LeaderGuid)
+        LogIn(Leader, LeaderGuid)
     End Sub
 
     Public Shared Function ClassNode(f As Global.Melvirel.FrmAddActivity) As TreeNode
@@ -95,10 +95,6 @@ Public NotInheritable Class ActivityFixture
         Return id
     End Function
 
-    Public Shared Function StudentId(am As Integer) As Integer
-        Return CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=@p0", am).Rows(0)(0))
-    End Function
-
     ''' <summary>
     ''' Prints through the click with the school's name set to the marker (the print dialog answered
     ''' OK) and gives the text of the PDF that holds the marker: other runs print to the same folder,
@@ -109,13 +105,7 @@ Public NotInheritable Class ActivityFixture
         Try
             TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
             Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
-            Dim since = DateTime.Now
-            FormDriver.PrintDialogOK()
-            click()
-            FormDriver.Pump()
-            Dim text = FormDriver.WaitForPdf(since, marker)
-            Assert.Equal(0, FormDriver.PendingDialogs)
-            Return text
+            Return FormDriver.Printed(click, marker)
         Finally
             TestHost.Sql("UPDATE Settings SET SchoolName=@p0", school)
             Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
@@ -136,7 +126,7 @@ Public Class ActivityTests
         ActivityFixture.Seed()
         Dim f As New Global.Melvirel.FrmActivities(True)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Dim count As String = Nothing
         FormDriver.OnDialog(Of Global.Melvirel.FrmAddActivity)(
             Sub(a)
@@ -148,7 +138,7 @@ Public Class ActivityTests
                 If a.Visible Then a.Close()
             End Sub)
         f.cmdAddActivity.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(0, FormDriver.PendingDialogs)
         Assert.Equal("Συμμετέχουν 3 μαθητές/τριες στη δραστηριότητα.", count)
 
@@ -190,7 +180,7 @@ Public Class ActivityTests
         Dim rule As String = Nothing
         Try
         f.Show()
-        FormDriver.Pump()
+        Pump()
         ActivityFixture.Fill(f, description)
         f.chkNonSchoolTime.Checked = True
         f.cbDDKGrade.SelectedItem = "2"
@@ -214,13 +204,13 @@ Public Class ActivityTests
                 rule = r.strRecurrence
             End Sub)
         f.cbRpt.Checked = True
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(0, FormDriver.PendingDialogs)
         Assert.Contains(text, f.lblReccurence.Text)
         Assert.Equal(rule, f.lblReccurence.Tag)
         Assert.False(f.dtpActDate.Enabled)
         f.cmdSave.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Finally
             f.Dispose()
         End Try
@@ -240,9 +230,9 @@ Public Class ActivityTests
         Dim id = ActivityFixture.AddActivityRow("Θεατρικό εργαστήρι", today, "99;99")
         Dim f As New Global.Melvirel.FrmActivities(True)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
-        FormDriver.Pump()
+        Pump()
 
         Dim loaded As String = Nothing
         FormDriver.OnDialog(Of Global.Melvirel.FrmAddActivity)(
@@ -255,7 +245,7 @@ Public Class ActivityTests
                 If a.Visible Then a.Close()
             End Sub)
         f.cmdEditActivity.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("Θεατρικό εργαστήρι | " & ActivityFixture.ActName & " | Συμμετέχουν 3 μαθητές/τριες στη δραστηριότητα.", loaded)
         Dim act = TestHost.Sql("SELECT ActDesc, ActAM, ActTmSynd FROM Activities WHERE ActivityID=@p0", id).Rows(0)
         Assert.Equal("Θεατρικό εργαστήρι (αλλαγή)", act("ActDesc"))
@@ -274,7 +264,7 @@ Public Class ActivityTests
                 If a.Visible Then a.Close()
             End Sub)
         f.cmdCopyActivity.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Dim copy = ActivityFixture.ActivityId("Θεατρικό εργαστήρι (αντίγραφο)")
         Assert.NotEqual(id, copy)
         Assert.Equal({6201, 6203}, ActivityFixture.Participants(copy))
@@ -284,7 +274,7 @@ Public Class ActivityTests
         f.dgvActivities.CurrentCell = Row(f, copy).Cells("Όνομα")
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdDeleteActivity.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Activities WHERE ActivityID=@p0", copy).Rows(0)(0))
         Assert.Empty(ActivityFixture.Participants(copy))
         Assert.Null(Row(f, copy))
@@ -300,21 +290,21 @@ Public Class ActivityTests
         ActivityFixture.Seed()
         Dim day = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
         Dim id = ActivityFixture.AddActivityRow("Επίσκεψη σε μουσείο", day.ToString("yyyy/MM/dd"), "2;3;4")
-        TestHost.Sql("INSERT INTO Absence (StudentID, AbDate, TmSynd, Subject, Period, Teacher) VALUES (@p0, @p1, @p2, N'Ιστορία', 3, @p3)", ActivityFixture.StudentId(6202), day, ActivityFixture.ClassName, ActivityFixture.Leader)
+        TestHost.Sql("INSERT INTO Absence (StudentID, AbDate, TmSynd, Subject, Period, Teacher) VALUES (@p0, @p1, @p2, N'Ιστορία', 3, @p3)", StudentId(6202), day, ActivityFixture.ClassName, ActivityFixture.Leader)
         Dim f As New Global.Melvirel.FrmActivities(True)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
         Assert.Equal("2 - 4", Row(f, id).Cells("Περίοδος(οι)").Value)
         f.cmdDeleteActivity.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("6202 Δημητρίου Κώστας") AndAlso m.Contains("Η διαγραφή δεν μπορεί να συνεχίσει."))
         Assert.Equal(1, TestHost.Sql("SELECT COUNT(*) FROM Activities WHERE ActivityID=@p0", id).Rows(0)(0))
 
-        TestHost.Sql("DELETE FROM Absence WHERE StudentID=@p0", ActivityFixture.StudentId(6202))
+        TestHost.Sql("DELETE FROM Absence WHERE StudentID=@p0", StudentId(6202))
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdDeleteActivity.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Activities WHERE ActivityID=@p0", id).Rows(0)(0))
         f.Close()
         f.Dispose()
@@ -331,7 +321,7 @@ Public Class ActivityTests
         TestHost.Sql("DELETE FROM Activities_ActAM WHERE ActivityID=@p0 AND ActAM=6201", b)
         Dim f As New Global.Melvirel.FrmActivities(True)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Dim visible = Function() {a, b}.Where(Function(i) Row(f, i).Visible).ToArray()
         Assert.Equal({a, b}, visible())
 
@@ -340,27 +330,27 @@ Public Class ActivityTests
         Dim pick = Sub(i As Integer) CType(f.BindingContext(f.dgvActivities.DataSource), CurrencyManager).Position = Row(f, i).Index
         pick(a)
         f.chkDate.Checked = True
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({a}, visible())
         Assert.Contains("Ημερομηνία: ", f.lblFilterText.Text)
         pick(b)
         f.dtpDate.Value = day.AddDays(1)
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({b}, visible())
         f.chkDate.Checked = False
         pick(b)
         f.cbPeriod.SelectedItem = "5"
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({b}, visible())
         Assert.Contains("Περίοδος: 5", f.lblFilterText.Text)
         f.cbPeriod.SelectedIndex = 0
         pick(a)
         f.cbStudent.SelectedItem = "6201 Γεωργίου Ελένη " & ActivityFixture.ClassName
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({a}, visible())
         f.cbStudent.SelectedIndex = 0
         f.cbTeacher.SelectedItem = ActivityFixture.Leader
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({a, b}, visible())
         f.Close()
         f.Dispose()
@@ -375,20 +365,20 @@ Public Class ActivityTests
         Dim id = ActivityFixture.AddActivityRow("Εκδρομή στο βουνό", today, "99;99")
         Dim f As New Global.Melvirel.FrmActivities(True)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
         Dim counts As String = Nothing
         FormDriver.OnDialog(Of Global.Melvirel.FrmActivities_Absence)(
             Sub(a)
                 Dim r = a.dgvActivity_Absence.Rows.Cast(Of DataGridViewRow).Single(Function(x) CInt(x.Cells("ΑΜ").Value) = 6203)
                 a.dgvActivity_Absence.CurrentCell = r.Cells("ΑΠΩΝ/ΑΠΟΥΣΑ")
-                FormDriver.Raise(a.dgvActivity_Absence, "OnCellClick", New DataGridViewCellEventArgs(r.Cells("ΑΠΩΝ/ΑΠΟΥΣΑ").ColumnIndex, r.Index))
+                Raise(a.dgvActivity_Absence, "OnCellClick", New DataGridViewCellEventArgs(r.Cells("ΑΠΩΝ/ΑΠΟΥΣΑ").ColumnIndex, r.Index))
                 counts = a.lblTotal.Text & "/" & a.lblPresent.Text & "/" & a.lblAbscent.Text
                 a.cmdSave.PerformClick()
                 If a.Visible Then a.Close()
             End Sub)
         f.cmdAbsence.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("3/2/1", counts)
         Dim rows = TestHost.Sql("SELECT ActAM, actAbscent, actAbscentTeacher, AbActDate FROM Activities_ActAM WHERE ActivityID=@p0 ORDER BY ActAM", id).Rows.Cast(Of DataRow).ToList()
         Assert.False(CBool(rows(0)("actAbscent")))
@@ -411,11 +401,11 @@ Public Class ActivityTests
         Dim id = ActivityFixture.AddActivityRow("Παράσταση για το ΔΔΚ", today, "99;99")
         Dim ap As New Global.Melvirel.frmActivities_Approve
         ap.Show()
-        FormDriver.Pump()
+        Pump()
         Dim r = ap.dgvActivities.Rows.Cast(Of DataGridViewRow).Single(Function(x) CInt(x.Cells("ActivityID").Value) = id)
         Assert.False(CBool(r.Cells("Εγκρίθηκε").Value))
-        FormDriver.Raise(ap.dgvActivities, "OnCellContentClick", New DataGridViewCellEventArgs(r.Cells("Εγκρίθηκε").ColumnIndex, r.Index))
-        FormDriver.Pump()
+        Raise(ap.dgvActivities, "OnCellContentClick", New DataGridViewCellEventArgs(r.Cells("Εγκρίθηκε").ColumnIndex, r.Index))
+        Pump()
         Dim appr = TestHost.Sql("SELECT * FROM Activities_ddk_Approve WHERE ActivityID=@p0", id).Rows.Cast(Of DataRow).Single()
         Assert.True(CBool(appr("Approved")))
         Assert.Equal(ActivityFixture.Leader, appr("ApprovalTeacher"))
@@ -423,7 +413,7 @@ Public Class ActivityTests
         r = ap.dgvActivities.Rows.Cast(Of DataGridViewRow).Single(Function(x) CInt(x.Cells("ActivityID").Value) = id)
         Assert.True(CBool(r.Cells("Εγκρίθηκε").Value))
         r.Cells("Σχόλια").Value = "Εγκρίνεται με 2 μονάδες"
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("Εγκρίνεται με 2 μονάδες", TestHost.Sql("SELECT ApprovalComments FROM Activities_ddk_Approve WHERE ActivityID=@p0", id).Rows(0)(0))
         Assert.Equal(1, TestHost.Sql("SELECT COUNT(*) FROM Activities_ddk_Approve WHERE ActivityID=@p0", id).Rows(0)(0))
         ap.Close()
@@ -431,10 +421,10 @@ Public Class ActivityTests
 
         Dim f As New Global.Melvirel.FrmActivities(True)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
         f.cmdEditActivity.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η δραστηριότητα έχει ήδη εγκριθεί από τον υπεύθυνο του ΔΔΚ"))
         f.Close()
         f.Dispose()
@@ -448,13 +438,13 @@ Public Class ActivityTests
         Dim f = Global.Melvirel.My.MyProject.Forms.FrmAddActivity
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             ActivityFixture.Fill(f, "Χορωδία εκδήλωσης")
             f.chkNonSchoolTime.Checked = True
             f.cbDDKGrade.SelectedItem = "2"
             Assert.True(f.btnSaveAndApprove.Visible)
             f.btnSaveAndApprove.PerformClick()
-            FormDriver.Pump()
+            Pump()
         Finally
             f.Dispose()
         End Try
@@ -472,7 +462,7 @@ Public Class ActivityTests
         ActivityFixture.Seed()
         Dim f As New Global.Melvirel.FrmActivities_Categories
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Assert.True(f.cmdReset.Visible)
         Dim table = CType(f.dgvMain.DataSource, DataTable)
         Dim builtIn = table.Rows.Count
@@ -482,7 +472,7 @@ Public Class ActivityTests
         semep.Delete()
         table.Rows.Add(Nothing, "Κ. ΝΕΑ ΚΑΤΗΓΟΡΙΑ", "1. Ρομποτική", "Διαγωνισμός ρομποτικής", "1,2")
         f.btnSave.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Dim names = TestHost.Sql("SELECT Activity_ThirdName FROM Activities_Categories").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList()
         Assert.Contains("Globe 2027", names)
         Assert.DoesNotContain("SEMEP", names)
@@ -491,7 +481,7 @@ Public Class ActivityTests
 
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdReset.PerformClick()
-        FormDriver.Pump()
+        Pump()
         names = TestHost.Sql("SELECT Activity_ThirdName FROM Activities_Categories").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList()
         Assert.Equal(builtIn, names.Count)
         Assert.Contains("SEMEP", names)
@@ -509,23 +499,12 @@ Public Class ActivityTests
         Dim id = ActivityFixture.AddActivityRow("Ομάδα ρομποτικής του σχολείου", today, "99;99")
         Dim f As New Global.Melvirel.FrmActivities(True)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.dgvActivities.ClearSelection()
         f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
         Row(f, id).Selected = True
-        Dim since = DateTime.Now
-        FormDriver.PrintDialogOK()
-        f.cmdPrintStudentList.PerformClick()
-        FormDriver.Pump()
-        Assert.NotNull(FormDriver.WaitForPdf(since, "Σχολείο"))
-        Assert.Equal(0, FormDriver.PendingDialogs)
-
-        since = DateTime.Now
-        FormDriver.PrintDialogOK()
-        f.cmdPrintEntypoDrasis.PerformClick()
-        FormDriver.Pump()
-        Assert.NotNull(FormDriver.WaitForPdf(since, "Σχολείο"))
-        Assert.Equal(0, FormDriver.PendingDialogs)
+        Assert.NotNull(FormDriver.Printed(Sub() f.cmdPrintStudentList.PerformClick(), "Σχολείο"))
+        Assert.NotNull(FormDriver.Printed(Sub() f.cmdPrintEntypoDrasis.PerformClick(), "Σχολείο"))
         f.Close()
         f.Dispose()
         FormDriver.NoErrors()
@@ -540,7 +519,7 @@ Public Class ActivityTests
         ActivityFixture.Seed()
         Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("yyyy/MM/dd")
         Dim id = ActivityFixture.AddActivityRow("Επίσκεψη στη Βουλή", today, "99;99")
-        Dim am = ActivityFixture.StudentId(6201)
+        Dim am = StudentId(6201)
         TestHost.Sql("DELETE FROM Students WHERE AM=@p0", am)
         TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (@p0, N'Ζήσης', N'Νίκος', N'Β7')", am)
         TestHost.Sql("INSERT INTO Activities_ActAM (ActivityID, ActAM, tstWarned, actAbscent, actAbscentTeacher, AbActDate) VALUES (@p0, @p1, 0, 1, @p2, @p3)", id, am, ActivityFixture.Leader, today)
@@ -548,7 +527,7 @@ Public Class ActivityTests
         Dim f As New Global.Melvirel.FrmActivities(True)
         Try
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.dgvActivities.ClearSelection()
         f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
         Row(f, id).Selected = True
@@ -575,19 +554,19 @@ Public Class ActivityTests
         Dim f As New Global.Melvirel.FrmDDK
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             f.chkShowAll.Checked = True
-            FormDriver.Pump()
+            Pump()
             Dim cls = f.dgvClasses.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Τμήμα").Value) = ActivityFixture.ClassName)
             f.dgvClasses.ClearSelection()
             f.dgvClasses.CurrentCell = cls.Cells(0)
             cls.Selected = True
-            FormDriver.Pump()
+            Pump()
             Assert.NotNull(ActivityFixture.PrintMarked("DDKCLASS1", Sub() f.cmdPrint.PerformClick()))
             Assert.NotNull(ActivityFixture.PrintMarked("DDKGRADES2", Sub() f.mnuPrint_Class_Grades.PerformClick()))
             f.dgvStudents.CurrentCell = f.dgvStudents.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("AM").Value) = "6201").Cells("AM")
             f.dgvStudents.CurrentRow.Selected = True
-            FormDriver.Pump()
+            Pump()
             Assert.NotNull(ActivityFixture.PrintMarked("DDKPUPIL3", Sub() f.cmdPrint_Student_Symmetoxi.PerformClick()))
             Assert.NotNull(ActivityFixture.PrintMarked("DDKCHECK4", Sub() f.cmdPrint_Student_SymmetoxiToVerify.PerformClick()))
             Assert.NotNull(ActivityFixture.PrintMarked("DDKDIPLOMA5", Sub() f.cmdPrint_Student_Diploma_with_analytikh.PerformClick()))
@@ -613,7 +592,7 @@ Public Class ActivityTests
         ' Opened from the activity list.
         Dim list As New Global.Melvirel.FrmActivities(True)
         list.Show()
-        FormDriver.Pump()
+        Pump()
         Dim opened = False
         FormDriver.OnDialog(Of Global.Melvirel.FrmDDK)(
             Sub(d)
@@ -621,50 +600,45 @@ Public Class ActivityTests
                 d.Close()
             End Sub)
         list.cmdDDK.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.True(opened)
         list.Close()
         list.Dispose()
 
         Dim f As New Global.Melvirel.FrmDDK
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.chkShowAll.Checked = True
-        FormDriver.Pump()
+        Pump()
         Dim cls = f.dgvClasses.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Τμήμα").Value) = ActivityFixture.ClassName)
         f.dgvClasses.CurrentCell = cls.Cells(0)
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(3, f.dgvStudents.Rows.Count)
         f.dgvStudents.CurrentCell = f.dgvStudents.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("AM").Value) = "6202").Cells("AM")
-        FormDriver.Pump()
+        Pump()
         Assert.Contains("Δημητρίου Κώστας", f.lblStudentName.Text)
         ' Mono's RichTextBox reads the list's RTF (\ansicpg1253 with Greek letters written as they are)
         ' without the code page, so only the date of the activity can be read back.
         Assert.Contains(Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("dd/MM/yyyy"), f.rtxtActivities.Text)
         Assert.Contains("4.", f.rtxtActivities.Text)
 
-        Dim since = DateTime.Now
-        FormDriver.PrintDialogOK()
         f.dgvStudents.CurrentRow.Selected = True
-        f.cmdPrint_Student_Diploma.PerformClick()
-        FormDriver.Pump()
-        Assert.NotNull(FormDriver.WaitForPdf(since, "Σχολείο"))
-        Assert.Equal(0, FormDriver.PendingDialogs)
+        Assert.NotNull(FormDriver.Printed(Sub() f.cmdPrint_Student_Diploma.PerformClick(), "Σχολείο"))
         f.Close()
         f.Dispose()
 
         ' The search by category.
         Dim s As New Global.Melvirel.frmDDK_Search
         s.Show()
-        FormDriver.Pump()
+        Pump()
         Dim cat = s.dgvActivities.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Activity_ThirdName").Value) = ActivityFixture.ActName)
-        FormDriver.Raise(s.dgvActivities, "OnCellContentClick", New DataGridViewCellEventArgs(s.dgvActivities.Columns("Selected").Index, cat.Index))
-        FormDriver.Pump()
+        Raise(s.dgvActivities, "OnCellContentClick", New DataGridViewCellEventArgs(s.dgvActivities.Columns("Selected").Index, cat.Index))
+        Pump()
         Assert.Equal(3, s.dgvStudents.Rows.Count)
         Assert.All(s.dgvStudents.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal(2, CInt(r.Cells("Σύνολο ΔΔΚ").Value)))
         Dim pupil = s.dgvStudents.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ΑΜ").Value) = 6203)
-        FormDriver.Raise(s.dgvStudents, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, pupil.Index))
-        FormDriver.Pump()
+        Raise(s.dgvStudents, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, pupil.Index))
+        Pump()
         Dim shown = Application.OpenForms.OfType(Of Global.Melvirel.FrmDDK).Single(Function(x) x.Visible)
         Assert.Contains("Ευαγγέλου Μαρία", shown.lblStudentName.Text)
         shown.Close()
@@ -683,7 +657,7 @@ Public Class ActivityTests
         Dim ap As New Global.Melvirel.frmActivities_Approve
         Try
             ap.Show()
-            FormDriver.Pump()
+            Pump()
             Dim r = ap.dgvActivities.Rows.Cast(Of DataGridViewRow).Single(Function(x) CInt(x.Cells("ActivityID").Value) = id)
             ap.dgvActivities.CurrentCell = r.Cells("ActivityID")
             Dim text = ActivityFixture.PrintMarked("APPROVEFORM1", Sub() ap.cmdPrintEntypoDrasis.PerformClick())

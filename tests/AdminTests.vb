@@ -16,7 +16,7 @@ Public Class AdminTests
     Private Shared Function AdminWithServerFolder(ByRef share As String) As Melvirel.frmMain
         MainFixture.LogIn("mw_backup", "Διαχεριστής", "Συστήματος", "00000", 0)
         MainFixture.LoadTables()
-        share = MainFixture.NewFolder("share")
+        share = NewFolder("share")
         Melvirel.My.MySettings.Default.DatabasePath = Melvirel.MyModule.Encrypt(MainFixture.ServerFolder(share), Key)
         Melvirel.My.MySettings.Default.DataSource = Melvirel.MyModule.Encrypt(TestHost.Server, Key)
         Melvirel.My.MySettings.Default.local = True
@@ -25,7 +25,7 @@ Public Class AdminTests
         Dim main As New Melvirel.frmMain
         ' Backup and restore are enabled once the check of the server ends with the local one.
         Assert.False(main.msMainMenu_Admin_AdminSettings_BackUp.Enabled)
-        MainFixture.CallPrivate(main, "BwChangeBackToLocal_RunWorkerCompleted", main.bwChangeBackToLocal, New ComponentModel.RunWorkerCompletedEventArgs(Nothing, Nothing, False))
+        CallPrivate(main, "BwChangeBackToLocal_RunWorkerCompleted", main.bwChangeBackToLocal, New ComponentModel.RunWorkerCompletedEventArgs(Nothing, Nothing, False))
         Assert.True(main.msMainMenu_Admin_AdminSettings_BackUp.Enabled)
         Assert.True(main.msMainMenu_Admin_AdminSettings_Restore.Enabled)
         Return main
@@ -57,7 +57,7 @@ Public Class AdminTests
         Using TestHost.OwnCatalog()
             Dim share As String = Nothing
             Dim main = AdminWithServerFolder(share)
-            Dim target = IO.Path.Combine(MainFixture.NewFolder("bak"), "Σχολείο-αντίγραφο.bak")
+            Dim target = IO.Path.Combine(NewFolder("bak"), "Σχολείο-αντίγραφο.bak")
             TestHost.Answers.Enqueue(DialogResult.Yes)
             MainFixture.Opened(Sub() MainFixture.Click(main.msMainMenu_Admin_AdminSettings_BackUp), MainFixture.ChooseFile(target))
             Assert.Contains("Αντίγραφο ασφαλείας: Η διαδικασία δημιουργίας αντιγράφου ασφαλείας ολοκληρώθηκε.", TestHost.Messages)
@@ -90,14 +90,14 @@ Public Class AdminTests
         Using TestHost.OwnCatalog()
             Dim share As String = Nothing
             Dim main = AdminWithServerFolder(share)
-            Dim folder = MainFixture.NewFolder("autobackup")
+            Dim folder = NewFolder("autobackup")
             Dim today As Date = Melvirel.MyModule.GetDateTimeFromSQLServer()
             Dim old = MainFixture.SetSettings("EnableAutoBackUp", 1, "AutoBackUpFolder", folder, "AutoBackUpUserName", "backup",
                                               "AutoBackUpPassword", Melvirel.MyModule.Encrypt("Backup-Pass1", "YOUR_DECRYPTION_KEY"))
             Try
                 TestHost.Sql("DELETE FROM tblAutoBackUp")
                 main.bwAutoBackUp.RunWorkerAsync()
-                Assert.True(MainFixture.WaitFor(Function() Not main.bwAutoBackUp.IsBusy, 150))
+                Assert.True(WaitFor(Function() Not main.bwAutoBackUp.IsBusy, 150))
                 Dim gz = IO.Path.Combine(folder, today.ToString("yyyy-MM-dd"), "Absence.bak.gz")
                 Assert.True(IO.File.Exists(gz))
                 Dim bak = gz.Substring(0, gz.Length - 3)
@@ -113,7 +113,7 @@ Public Class AdminTests
                 ' Done for today: a second start makes no other backup.
                 IO.File.Delete(gz)
                 main.bwAutoBackUp.RunWorkerAsync()
-                Assert.True(MainFixture.WaitFor(Function() Not main.bwAutoBackUp.IsBusy, 60))
+                Assert.True(WaitFor(Function() Not main.bwAutoBackUp.IsBusy, 60))
                 Assert.False(IO.File.Exists(gz))
                 Assert.Equal(1, TestHost.Sql("SELECT * FROM tblAutoBackUp").Rows.Count)
 
@@ -123,7 +123,7 @@ Public Class AdminTests
                 Dim serverFolder = BackupDirectory()
                 Dim before = IO.Directory.GetFiles(serverFolder, "*_" & Melvirel.MyModule.InitialCatalog & ".bak")
                 main.bwAutoBackUp.RunWorkerAsync()
-                Assert.True(MainFixture.WaitFor(Function() Not main.bwAutoBackUp.IsBusy, 60))
+                Assert.True(WaitFor(Function() Not main.bwAutoBackUp.IsBusy, 60))
                 Dim made = IO.Directory.GetFiles(serverFolder, "*_" & Melvirel.MyModule.InitialCatalog & ".bak").Except(before).ToList()
                 Assert.Single(made)
                 AssertIsBackup(made(0))
@@ -247,7 +247,7 @@ Public Class AdminTests
                 Assert.Equal(today.ToString("yyyy/MM/dd"), Melvirel.MyModule.Decrypt(CStr(sync("Field1")), "YOUR_ENCRYPTION_KEY"))
                 Assert.Equal("0", Melvirel.MyModule.Decrypt(CStr(sync("Field2")), "YOUR_ENCRYPTION_KEY"))
 
-                Dim opened = MainFixture.Opened(Sub() MainFixture.CallPrivate(frm, "llblSchoolType_LinkClicked", frm.llblSchoolType, New LinkLabelLinkClickedEventArgs(Nothing)))
+                Dim opened = MainFixture.Opened(Sub() CallPrivate(frm, "llblSchoolType_LinkClicked", frm.llblSchoolType, New LinkLabelLinkClickedEventArgs(Nothing)))
                 Assert.Contains(opened, Function(f) f.GetType().Name = "frmPeriodTimes")
                 Assert.Equal("Γυμνάσιο", frm.llblSchoolType.Text)
             Finally
@@ -310,7 +310,7 @@ Public Class AdminTests
         MainFixture.LogIn("mw_logo", "Διαχεριστής", "Συστήματος", "00000", 0)
         MainFixture.LoadTables()
         Dim old = MainFixture.SetSettings("SchoolLogo", Nothing)
-        Dim png = IO.Path.Combine(MainFixture.NewFolder("logo"), "logo.png")
+        Dim png = IO.Path.Combine(NewFolder("logo"), "logo.png")
         Using bmp As New Bitmap(24, 16)
             bmp.SetPixel(3, 4, Color.Blue)
             bmp.Save(png, Drawing.Imaging.ImageFormat.Png)
@@ -319,7 +319,7 @@ Public Class AdminTests
         Try
             frm.Show()
             Assert.Null(frm.pbSchoolLogo.BackgroundImage)
-            MainFixture.Opened(Sub() MainFixture.CallPrivate(frm, "llblAddLogo_LinkClicked", frm.llblAddLogo, New LinkLabelLinkClickedEventArgs(Nothing)), MainFixture.ChooseFile(png))
+            MainFixture.Opened(Sub() CallPrivate(frm, "llblAddLogo_LinkClicked", frm.llblAddLogo, New LinkLabelLinkClickedEventArgs(Nothing)), MainFixture.ChooseFile(png))
             Dim stored = TestHost.Sql("SELECT SchoolLogo FROM Settings").Rows(0)("SchoolLogo")
             Assert.False(IsDBNull(stored))
             Using img = Image.FromStream(New IO.MemoryStream(CType(stored, Byte())))
@@ -328,7 +328,7 @@ Public Class AdminTests
             Assert.NotNull(frm.pbSchoolLogo.BackgroundImage)
 
             TestHost.Answers.Enqueue(DialogResult.Yes)
-            MainFixture.CallPrivate(frm, "llblDeleteLogo_LinkClicked", frm.llblDeleteLogo, New LinkLabelLinkClickedEventArgs(Nothing))
+            CallPrivate(frm, "llblDeleteLogo_LinkClicked", frm.llblDeleteLogo, New LinkLabelLinkClickedEventArgs(Nothing))
             Assert.True(IsDBNull(TestHost.Sql("SELECT SchoolLogo FROM Settings").Rows(0)("SchoolLogo")))
             Assert.Null(frm.pbSchoolLogo.BackgroundImage)
             Assert.Contains("Διαγραφή Λογότυπου: Το λογότυπο διαγράφηκε με επιτυχία.", TestHost.Messages)
@@ -346,7 +346,7 @@ Public Class AdminTests
     <Fact>
     Public Sub PersonalSettingsRegisterNewUser()
         TestHost.Prepare()
-        MainFixture.GreekCulture()
+        GreekCulture()
         Melvirel.My.MySettings.Default.xGUID = ""
         TestHost.Sql("DELETE FROM tblUsers WHERE UserName=N'mw_newuser'")
         TestHost.Sql("DELETE FROM Teachers WHERE FullName=N'Κωνσταντίνου Μαρία'")
@@ -359,14 +359,14 @@ Public Class AdminTests
         Melvirel.My.MyProject.Application.SplashScreen = New Melvirel.frmSplash
         Try
             Dim opened = MainFixture.Opened(
-                Sub() MainFixture.CallPrivate(login, "LlblCreateUser_LinkClicked", login.llblCreateUser, New LinkLabelLinkClickedEventArgs(Nothing)),
+                Sub() CallPrivate(login, "LlblCreateUser_LinkClicked", login.llblCreateUser, New LinkLabelLinkClickedEventArgs(Nothing)),
                 MainFixture.OnDialog(Sub(f)
                                       If TypeOf f Is Melvirel.frmPersonalSettings Then
                                           Dim p = CType(f, Melvirel.frmPersonalSettings)
                                           p.txtUserName.Text = "mw_newuser"
                                           p.txtUserFirstName.Text = "Μαρία"
                                           p.txtUserLastName.Text = "Κωνσταντίνου"
-                                          MainFixture.CallPrivate(p, "lblInfo_Click", p.lblInfo, EventArgs.Empty)
+                                          CallPrivate(p, "lblInfo_Click", p.lblInfo, EventArgs.Empty)
                                           generated = p.txtUserPMP.Text
                                           p.cmbUserSpecialty.Text = "Φιλολογικών"
                                           p.cmbPosition.SelectedValue = 5
@@ -427,7 +427,7 @@ Public Class AdminTests
                                       steps.Add(p.txtUserName.Text & "|" & p.txtUserPMP.Text & "|" & p.txtPassword.Text)
                                       steps.Add(p.txtSpecialDuties.Text)
                                       steps.Add(p.llblSpecialDuties.Enabled.ToString())
-                                      MainFixture.CallPrivate(p, "llblSpecialDuties_LinkClicked", p.llblSpecialDuties, New LinkLabelLinkClickedEventArgs(Nothing))
+                                      CallPrivate(p, "llblSpecialDuties_LinkClicked", p.llblSpecialDuties, New LinkLabelLinkClickedEventArgs(Nothing))
                                       p.txtUserName.Text = "mw_taken"
                                       p.cmdOk.PerformClick()
                                       steps.Add(String.Join(" | ", TestHost.Messages))
@@ -520,7 +520,7 @@ Public Class AdminTests
         Dim shown As String = Nothing
         Try
             settings.Show()
-            MainFixture.Opened(Sub() MainFixture.CallPrivate(settings, "llblDatabasePath_LinkClicked", settings.llblDatabasePath, New LinkLabelLinkClickedEventArgs(Nothing)),
+            MainFixture.Opened(Sub() CallPrivate(settings, "llblDatabasePath_LinkClicked", settings.llblDatabasePath, New LinkLabelLinkClickedEventArgs(Nothing)),
                                MainFixture.OnDialog(Sub(f)
                                                         Dim d = CType(f, Melvirel.frmSelectDatabase)
                                                         shown = d.txtDataSource.Text & "|" & d.txtInitialCatalog.Text & "|" & d.txtUserID.Text
@@ -565,7 +565,7 @@ Public Class AdminTests
         MainFixture.LoadTables()
         TestHost.Sql("DELETE FROM Teachers WHERE PMP=@p0", MarkerPMP)
         TestHost.Sql("INSERT INTO Teachers (PMP, FullName) VALUES (@p0, N'Αντίγραφο Ασφαλείας')", MarkerPMP)
-        Dim file = IO.Path.Combine(MainFixture.NewFolder("xmlbackup"), "FullDBBackUp.xml")
+        Dim file = IO.Path.Combine(NewFolder("xmlbackup"), "FullDBBackUp.xml")
         Dim main As New Melvirel.frmMain
         Try
             TestHost.Answers.Enqueue(DialogResult.Yes)

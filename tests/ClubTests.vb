@@ -6,10 +6,10 @@ Public Class ClubTests
 
     Private Shared Sub Seed()
         TestHost.Prepare()
-        OffenceFixture.GreekCulture()
+        GreekCulture()
         FormDriver.ClearDialogs()
         TestHost.Sql("DELETE FROM tblClubs WHERE Name LIKE N'Όμιλος Δοκιμής%'")
-        OffenceFixture.LogIn(ActivityFixture.Leader, ActivityFixture.LeaderGuid)
+        LogIn(ActivityFixture.Leader, ActivityFixture.LeaderGuid)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
@@ -48,10 +48,10 @@ Public Class ClubTests
     ''' <summary>Right-clicks a grid's cell and picks the item of that text from the menu the click filled.</summary>
     Private Shared Sub PickFromMenu(dgv As DataGridView, menu As ContextMenuStrip, column As String, row As Integer, item As String)
         Dim r = dgv.GetCellDisplayRectangle(dgv.Columns(column).Index, row, False)
-        FormDriver.Raise(dgv, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, r.X + 3, r.Y + 3, 0))
+        Raise(dgv, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, r.X + 3, r.Y + 3, 0))
         Dim it = menu.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = item)
-        FormDriver.Raise(menu, "OnItemClicked", New ToolStripItemClickedEventArgs(it))
-        FormDriver.Pump()
+        Raise(menu, "OnItemClicked", New ToolStripItemClickedEventArgs(it))
+        Pump()
     End Sub
 
     ''' <summary>
@@ -68,12 +68,12 @@ Public Class ClubTests
         Dim f As New Global.Melvirel.frmClubs
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             f.TabControl1.SelectedTab = f.TabPage2
-            FormDriver.Pump()
+            Pump()
             Dim cls = f.tvStudents.Nodes(0).Nodes.Cast(Of TreeNode).SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)).Single(Function(n) n.Text = Pupils)
             cls.Checked = True
-            FormDriver.Pump()
+            Pump()
             Dim grid = f.dgvStudentClubChoices
             Assert.Equal({6401, 6402}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("AM").Value)).ToArray())
 
@@ -83,7 +83,7 @@ Public Class ClubTests
             Assert.Equal("Όμιλος Δοκιμής Σκακιού", grid.Rows(0).Cells("Όμιλος").Value)
 
             grid.Rows(0).Cells("Επιλογή 2").Value = CStr(drama)
-            FormDriver.Pump()
+            Pump()
             c = ChoicesOf(6401)
             Assert.Equal({CStr(chess), CStr(drama), "0", CStr(chess)}, {CStr(c("Choice1")), CStr(c("Choice2")), CStr(c("Choice3")), CStr(c("club"))})
             Assert.Equal("Όμιλος Δοκιμής Θεάτρου", grid.Rows(0).Cells("Επιλογή 2").Value)
@@ -91,7 +91,7 @@ Public Class ClubTests
 
             cls.Checked = False
             cls.Checked = True
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({"Όμιλος Δοκιμής Σκακιού", "Όμιλος Δοκιμής Θεάτρου", "", "Όμιλος Δοκιμής Σκακιού"},
                          {"Επιλογή 1", "Επιλογή 2", "Επιλογή 3", "Όμιλος"}.Select(Function(n) CStr(grid.Rows(0).Cells(n).Value)).ToArray())
             FormDriver.NoErrors()
@@ -112,9 +112,9 @@ Public Class ClubTests
         Dim f As New Global.Melvirel.frmClubs
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             f.TabControl1.SelectedTab = f.TabPage6
-            FormDriver.Pump()
+            Pump()
             Dim grid = f.dgvTeachersClubChoices
             Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Όνομα Καθηγητή").Value) = ActivityFixture.Leader).Index
             PickFromMenu(grid, f.cmsTeacherClubs, "Όμιλος", row, "Όμιλος Δοκιμής Ρητορικής")
@@ -123,7 +123,7 @@ Public Class ClubTests
             Assert.Equal("Όμιλος Δοκιμής Ρητορικής", grid.Rows(row).Cells("Όμιλος").Value)
 
             Dim cell = grid.GetCellDisplayRectangle(grid.Columns("Υπεύθυνος").Index, row, False)
-            FormDriver.Raise(grid, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, cell.X + 3, cell.Y + 3, 0))
+            Raise(grid, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, cell.X + 3, cell.Y + 3, 0))
             Assert.True(CBool(TestHost.Sql("SELECT Supervisor FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader).Rows(0)(0)))
 
             PickFromMenu(grid, f.cmsTeacherClubs, "Όμιλος", row, "")
@@ -145,17 +145,10 @@ Public Class ClubTests
         Dim f As New Global.Melvirel.frmClubs
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             ' Mono's libgdiplus loses all the text of these prints (it is drawn into layout rectangles),
             ' so what is checked is that each job runs through its pages to the printer without error.
-            Dim print = Sub(item As ToolStripItem)
-                            Dim since = DateTime.Now
-                            FormDriver.PrintDialogOK()
-                            item.PerformClick()
-                            FormDriver.Pump()
-                            Assert.NotNull(FormDriver.WaitForPdf(since))
-                            Assert.Equal(0, FormDriver.PendingDialogs)
-                        End Sub
+            Dim print = Sub(item As ToolStripItem) Assert.NotNull(FormDriver.Printed(Sub() item.PerformClick()))
             print(f.msPrint_Clubs_ClubDescription)
             print(f.msPrint_Students_Clubs_Presence.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Όμιλος Δοκιμής Αστρονομίας"))
             print(f.msPrint_Students_Class_ChoseClub.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = Pupils))
@@ -171,7 +164,7 @@ Public Class ClubTests
         Seed()
         Dim f As New Global.Melvirel.frmClubs
         f.Show()
-        FormDriver.Pump()
+        Pump()
         FormDriver.OnDialog(Of Global.Melvirel.frmClubs_CreateNew)(
             Sub(c)
                 c.txtClubName.Text = "Όμιλος Δοκιμής Ρομποτικής"
@@ -179,7 +172,7 @@ Public Class ClubTests
                 If c.Visible Then c.Close()
             End Sub)
         f.btnNewClub.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Dim club = TestHost.Sql("SELECT * FROM tblClubs WHERE Name=@p0", "Όμιλος Δοκιμής Ρομποτικής").Rows.Cast(Of DataRow).Single()
         Dim id = CInt(club("tblClubsID"))
         Assert.Equal(CStr(id), club("ClubCode"))
@@ -188,14 +181,14 @@ Public Class ClubTests
         Dim r = ClubRow(f, "Όμιλος Δοκιμής Ρομποτικής")
         Assert.NotNull(r)
         f.dgvClubNames.CurrentCell = r.Cells("Όνομα Ομίλου")
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("Όμιλος Δοκιμής Ρομποτικής", f.lblSelectedClubName.Text)
         f.txtDescr.Text = "Κατασκευή και προγραμματισμός ρομπότ"
         f.txtMaxSt.Text = "15"
         f.chkEnabled.Checked = True
         f.chkVisible.Checked = True
         f.chkApproved.Checked = True
-        FormDriver.Pump()
+        Pump()
         club = TestHost.Sql("SELECT * FROM tblClubs WHERE tblClubsID=@p0", id).Rows(0)
         Assert.Equal("Κατασκευή και προγραμματισμός ρομπότ", club("Descr"))
         Assert.Equal(15, CInt(club("MaxSt")))
@@ -211,14 +204,14 @@ Public Class ClubTests
                 If c.Visible Then c.Close()
             End Sub)
         f.btnEditClub.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("Όμιλος Δοκιμής Ρομποτικής ΙΙ", TestHost.Sql("SELECT Name FROM tblClubs WHERE tblClubsID=@p0", id).Rows(0)(0))
         Assert.NotNull(ClubRow(f, "Όμιλος Δοκιμής Ρομποτικής ΙΙ"))
 
         f.dgvClubNames.CurrentCell = ClubRow(f, "Όμιλος Δοκιμής Ρομποτικής ΙΙ").Cells("Όνομα Ομίλου")
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdDelete.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM tblClubs WHERE tblClubsID=@p0", id).Rows(0)(0))
         Assert.Null(ClubRow(f, "Όμιλος Δοκιμής Ρομποτικής ΙΙ"))
         f.Close()

@@ -76,12 +76,12 @@ Public Class CovidTests
     ''' <summary>Right-clicks a cell as the user does, so the form builds its date menu and remembers the cell.</summary>
     Private Shared Sub RightClick(f As Global.Melvirel.frmCovid_Test, cell As DataGridViewCell)
         Dim r = f.dgvStudents.GetCellDisplayRectangle(cell.ColumnIndex, cell.RowIndex, False)
-        ModalScripts.CallPrivate(f, "dgvStudents_MouseDown", f.dgvStudents, New MouseEventArgs(MouseButtons.Right, 1, r.X + 2, r.Y + 2, 0))
+        CallPrivate(f, "dgvStudents_MouseDown", f.dgvStudents, New MouseEventArgs(MouseButtons.Right, 1, r.X + 2, r.Y + 2, 0))
     End Sub
 
     Private Shared Sub ChooseMenuItem(f As Global.Melvirel.frmCovid_Test, text As String)
         Dim item = f.cmsSelectDate.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text.Trim() = text)
-        ModalScripts.CallPrivate(f, "cmsSelectDate_ItemClicked", f.cmsSelectDate, New ToolStripItemClickedEventArgs(item))
+        CallPrivate(f, "cmsSelectDate_ItemClicked", f.cmsSelectDate, New ToolStripItemClickedEventArgs(item))
     End Sub
 
     ''' <summary>The texts of the workbook the Excel stand-in saved after start with the text in it.</summary>
@@ -144,7 +144,7 @@ Public Class CovidTests
                 f.btnMore.PerformClick()
                 Application.DoEvents()
                 Dim row = RowOf(f.dgvStudents, A1)
-                ModalScripts.CallPrivate(f, "dgvStudents_CellClick", f.dgvStudents, New DataGridViewCellEventArgs(f.dgvStudents.Columns("2η Δόση").Index, row.Index))
+                CallPrivate(f, "dgvStudents_CellClick", f.dgvStudents, New DataGridViewCellEventArgs(f.dgvStudents.Columns("2η Δόση").Index, row.Index))
                 Assert.True(CBool(Sql("SELECT IsVaccinated2 FROM COVID_Test WHERE StudentAM=@p0", A1).Rows(0)(0)))
                 ' Second dose: valid DurationOfVaccination (360 days = 12 months) after it; the teacher accepts.
                 TestHost.Answers.Enqueue(DialogResult.Yes)
@@ -186,7 +186,7 @@ Public Class CovidTests
                             gs.nudDurationOfIllness.Value = 90
                             gs.cmdSave.PerformClick()
                         End Sub)
-                    ModalScripts.CallPrivate(f, "mnuCovidTestSettings_GeneralSettings_Click", Nothing, EventArgs.Empty)
+                    CallPrivate(f, "mnuCovidTestSettings_GeneralSettings_Click", Nothing, EventArgs.Empty)
                     ' The saved durations, then the safe passes they give.
                     ModalScripts.ExpectForm(Of Global.Melvirel.FrmGeneralSettings)(
                         Sub(gs)
@@ -194,7 +194,7 @@ Public Class CovidTests
                             gs.cmdUpdateCovidDates.PerformClick()
                             gs.Close()
                         End Sub)
-                    ModalScripts.CallPrivate(f, "mnuCovidTestSettings_GeneralSettings_Click", Nothing, EventArgs.Empty)
+                    CallPrivate(f, "mnuCovidTestSettings_GeneralSettings_Click", Nothing, EventArgs.Empty)
                 End Sub)
             Dim s = Sql("SELECT DurationOfRapidTest, DurationOfIllness FROM Settings").Rows(0)
             Assert.Equal(2, CInt(s(0)))
@@ -244,7 +244,7 @@ Public Class CovidTests
         row.Cells("Σχόλια").Value = kind
         f.dgvContacts.CurrentCell = row.Cells(ZeroCol)
         row.Cells(ZeroCol).Value = zero
-        ModalScripts.CallPrivate(f, "dgvContacts_CellEndEdit", f.dgvContacts, New DataGridViewCellEventArgs(row.Cells(ZeroCol).ColumnIndex, row.Index))
+        CallPrivate(f, "dgvContacts_CellEndEdit", f.dgvContacts, New DataGridViewCellEventArgs(row.Cells(ZeroCol).ColumnIndex, row.Index))
     End Sub
 
     <Fact>
@@ -372,7 +372,7 @@ Public Class CovidTests
     Private Shared Sub ClickRecordCell(f As Global.Melvirel.frmKrousmaEpafi, am As Integer, column As String)
         Dim row = RowOf(f.dgvContacts_ViewEdit, am)
         f.dgvContacts_ViewEdit.CurrentCell = row.Cells(column)
-        ModalScripts.CallPrivate(f, "dgvContacts_ViewEdit_CellClick", f.dgvContacts_ViewEdit, New DataGridViewCellEventArgs(row.Cells(column).ColumnIndex, row.Index))
+        CallPrivate(f, "dgvContacts_ViewEdit_CellClick", f.dgvContacts_ViewEdit, New DataGridViewCellEventArgs(row.Cells(column).ColumnIndex, row.Index))
     End Sub
 
     <Fact>
@@ -485,6 +485,6 @@ Public Class CovidTests
         Dim cells = ExportedCells(start, "Βασιλείου")
         Assert.Contains("Γεωργίου", cells)
         Assert.Contains("Τελική Ημερομηνία Επιστροφής", cells)
-        Assert.True(ModalScripts.WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir, "*.pdf").Except(pdfBefore).Any(), 60), "no PDF in " & pdfDir)
+        Assert.True(WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir, "*.pdf").Except(pdfBefore).Any(), 60), "no PDF in " & pdfDir)
     End Sub
 End Class

@@ -30,7 +30,7 @@ Public Class DeclareTestFilterTests
         DeclareTestFixture.Seed()
         TestHost.Sql("DELETE FROM tblDeclareTest")
         TestHost.Sql("DELETE FROM StudentChoices WHERE Choice=N'Γαλλικά Α'")
-        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Γαλλικά Α')", DeclareTestFixture.StudentId(6301))
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Γαλλικά Α')", StudentId(6301))
         TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Γαλλικά Α'")
         TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τρίτη', 1, N'Γαλλικά', N'Γαλλικά Α', N'Α6')", DeclareTestFixture.Physics)
         TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τρίτη', 2, N'Χημεία', @p1, N'Εργ')", DeclareTestFixture.Physics, DeclareTestFixture.ClassName)
@@ -38,7 +38,7 @@ Public Class DeclareTestFilterTests
         TestHost.Sql("INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved) VALUES (N'DT60', N'', @p0, N'DT60', N'ΠΕ', N'x', @p1, 2, 1)", Head, HeadGuid)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentChoices_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
-        OffenceFixture.LogIn(Head, HeadGuid)
+        LogIn(Head, HeadGuid)
     End Sub
 
     ''' <summary>The head, who declares no test herself, lists one subject's tests of every teacher, then one day's tests ordered by period.</summary>
@@ -53,7 +53,7 @@ Public Class DeclareTestFilterTests
         Dim f As New Global.Melvirel.FrmEditTests
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             Assert.True(f.cbShowAllTeachers.Visible)
             Assert.True(f.cbShowTestsByDate.Visible)
             Assert.True(f.cbShowTestsByClass.Visible)
@@ -61,26 +61,26 @@ Public Class DeclareTestFilterTests
             Assert.Empty(Ids(f))
 
             f.cbShowAllTeachers.Checked = True
-            FormDriver.Pump()
+            Pump()
             Assert.True(f.cmbSubject.Enabled)
             Assert.False(f.cmdDeleteTest.Visible)
             f.cmbSubject.SelectedItem = "Μαθηματικά"
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({maths1, maths2}, Ids(f))
             Assert.All(f.dgvEditTests.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal(DeclareTestFixture.Maths, r.Cells("Καθηγητής").Value))
             f.cmbSubject.SelectedItem = "Φυσική"
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({physics}, Ids(f))
 
             f.cbShowTestsByDate.Checked = True
-            FormDriver.Pump()
+            Pump()
             Assert.False(f.cbShowAllTeachers.Checked)
             Assert.False(f.dtpFrom.Visible)
             f.dtpTestDate.Value = today.AddDays(3)
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({physics, maths1}, Ids(f))
             f.dtpTestDate.Value = today.AddDays(6)
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({maths2}, Ids(f))
             FormDriver.NoErrors()
         Finally
@@ -104,20 +104,20 @@ Public Class DeclareTestFilterTests
         Dim f As New Global.Melvirel.FrmEditTests
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             f.cbShowTestsByClass.Checked = True
-            FormDriver.Pump()
+            Pump()
             Assert.True(f.cmbClasses.Enabled)
             Assert.Equal("Όλα τα τμήματα", f.cmbClasses.Items(0))
             f.dtpTo.Value = today.AddDays(10)
             f.cmbClasses.SelectedItem = DeclareTestFixture.ClassName
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({maths, french}, Ids(f))
             Assert.DoesNotContain(other, Ids(f))
             Assert.Equal({"Μαθηματικά", "Γαλλικά", "Φυσική", "Χημεία"}, Subjects(f))
 
             f.chkShowOnlyNoTest.Checked = True
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({"Φυσική", "Χημεία"}, Subjects(f).OrderBy(Function(s) s).ToArray())
             Assert.Empty(Ids(f))
             Dim chem = f.dgvEditTests.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Μάθημα").Value) = "Χημεία")
@@ -140,16 +140,16 @@ Public Class DeclareTestFilterTests
         Dim oldOpen = AddTest(DeclareTestFixture.ClassName, "Μαθηματικά", DeclareTestFixture.Maths, today.AddDays(-30), 2)
         Dim returned = AddTest(DeclareTestFixture.ClassName, "Μαθηματικά", DeclareTestFixture.Maths, today.AddDays(2), 2, today.AddDays(5))
         Dim open = AddTest(DeclareTestFixture.ClassName, "Μαθηματικά", DeclareTestFixture.Maths, today.AddDays(9), 5)
-        OffenceFixture.LogIn(DeclareTestFixture.Maths, DeclareTestFixture.MathsGuid)
+        LogIn(DeclareTestFixture.Maths, DeclareTestFixture.MathsGuid)
 
         Dim f As New Global.Melvirel.FrmEditTests
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             Assert.False(f.cbShowAllTeachers.Visible)
             Assert.Equal({returned, open}, Ids(f))
             f.chkViewAllNotReturned.Checked = True
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({open}, Ids(f))
         Finally
             f.Close()
@@ -160,11 +160,11 @@ Public Class DeclareTestFilterTests
         f = New Global.Melvirel.FrmEditTests
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             Assert.Equal(today.AddDays(-30), f.dtpFrom.Value.Date)
             Assert.Equal({oldOpen, returned, open}, Ids(f))
             f.chkViewAllNotReturned.Checked = True
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({oldOpen, open}, Ids(f))
             FormDriver.NoErrors()
         Finally

@@ -16,7 +16,7 @@ Public NotInheritable Class DeclareTestFixture
 
     Public Shared Sub Seed()
         TestHost.Prepare()
-        OffenceFixture.GreekCulture()
+        GreekCulture()
         FormDriver.ClearDialogs()
         Dim ids = TestHost.Sql("SELECT StudentID FROM Students WHERE AM IN (6301, 6302, 6303)").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToList()
         For Each id In ids
@@ -44,7 +44,7 @@ Public NotInheritable Class DeclareTestFixture
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableActivities_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
-        OffenceFixture.LogIn(Maths, MathsGuid)
+        LogIn(Maths, MathsGuid)
     End Sub
 
     ''' <summary>A test of class Α6 declared by the mathematics teacher, written as frmDeclareTest saves it.</summary>
@@ -52,10 +52,6 @@ Public NotInheritable Class DeclareTestFixture
         TestHost.Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstDecDate, tstPeriod, tstTeacher, tstWarned, tstWarnedTestsHash, tstActWarned, TestType, TestIncludeInReports) VALUES (@p0, N'Μαθηματικά', @p1, @p2, @p3, @p4, 0, N'0', 0, 1, 1)", ClassName, d, d.AddDays(-7), period, Maths)
         Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
         Return CInt(TestHost.Sql("SELECT MAX(DeclareTestID) FROM tblDeclareTest WHERE tstTmSynd=@p0", ClassName).Rows(0)(0))
-    End Function
-
-    Public Shared Function StudentId(am As Integer) As Integer
-        Return CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=@p0", am).Rows(0)(0))
     End Function
 End Class
 
@@ -76,10 +72,10 @@ Public Class DeclareTestGradesTests
 
         Dim f As New Global.Melvirel.FrmEditTests
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({future}, Ids(f).ToArray())
         f.dtpFrom.Value = today.AddDays(-10)
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({past, future}, Ids(f).ToArray())
         Dim row = f.dgvEditTests.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("DeclareTestID").Value) = past)
         Assert.Equal(Color.Gray, row.Cells("Μάθημα").Style.ForeColor)
@@ -99,7 +95,7 @@ Public Class DeclareTestGradesTests
                 g.txtTstComment.Text = "Κεφάλαιο 3"
                 g.DtretDate.Value = today
                 g.cmdSave.PerformClick()
-                FormDriver.Pump()
+                Pump()
                 FormDriver.OnDialog(Of Global.Melvirel.frmEditTests_AddGrades_Overview)(
                     Sub(o)
                         Dim last = o.dgvGrades.Rows.Cast(Of DataGridViewRow).Select(Function(x) String.Join(";", x.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(If(c.Value Is Nothing OrElse IsDBNull(c.Value), "", c.Value.ToString())))))
@@ -113,11 +109,11 @@ Public Class DeclareTestGradesTests
                                          End Sub))
             End Sub)
         f.cmdAddGrades.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(DeclareTestFixture.ClassName & " | Μαθηματικά | 3", seen)
         Dim saved = TestHost.Sql("SELECT StudentID, Grade, StudentComment FROM tblDeclareTest_Grades WHERE DeclareTestID=@p0 ORDER BY Grade DESC", past).Rows.Cast(Of DataRow).ToList()
         Assert.Equal({18.0, 15.5, 12.0}, saved.Select(Function(r) CDbl(r("Grade"))).ToArray())
-        Assert.Equal(DeclareTestFixture.StudentId(6301), CInt(saved(0)("StudentID")))
+        Assert.Equal(StudentId(6301), CInt(saved(0)("StudentID")))
         Dim t = TestHost.Sql("SELECT tstComment, tstRetDate FROM tblDeclareTest WHERE DeclareTestID=@p0", past).Rows(0)
         Assert.Equal("Κεφάλαιο 3", t("tstComment"))
         Assert.Equal(today, CDate(t("tstRetDate")))
@@ -134,15 +130,15 @@ Public Class DeclareTestGradesTests
         DeclareTestGradesFixture()
         Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
         Dim id = DeclareTestFixture.AddTest(today.AddDays(3), 4)
-        TestHost.Sql("INSERT INTO tblDeclareTest_Grades (DeclareTestID, StudentID, Grade, StudentComment) VALUES (@p0, @p1, 17, N'')", id, DeclareTestFixture.StudentId(6302))
+        TestHost.Sql("INSERT INTO tblDeclareTest_Grades (DeclareTestID, StudentID, Grade, StudentComment) VALUES (@p0, @p1, 17, N'')", id, StudentId(6302))
         Dim f As New Global.Melvirel.FrmEditTests
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.dgvEditTests.CurrentCell = f.dgvEditTests.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("DeclareTestID").Value) = id).Cells("Μάθημα")
         TestHost.Answers.Enqueue(DialogResult.Yes)
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdDeleteTest.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Empty(Ids(f))
         Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM tblDeclareTest WHERE DeclareTestID=@p0", id).Rows(0)(0))
         Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM tblDeclareTest_Grades WHERE DeclareTestID=@p0", id).Rows(0)(0))
@@ -162,10 +158,10 @@ Public Class DeclareTestGradesTests
         Dim f As New Global.Melvirel.FrmEditTests
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             Dim since = DateTime.Now
             f.cmdExport2Excel.PerformClick()
-            FormDriver.Pump()
+            Pump()
             Using book = RegistrationHost.ShownWorkbook(since, "Άλγεβρα Εξαγωγής")
                 Assert.NotNull(book)
                 Dim sheet = book.Worksheets.First(Function(w) w.CellsUsed().Any(Function(c) c.GetString() = "Άλγεβρα Εξαγωγής"))

@@ -35,7 +35,7 @@ Public Class DeclareTestTests
     Private Shared Sub ChooseGroup(am As Integer)
         TestHost.Sql("DELETE FROM StudentChoices WHERE Choice=@p0", Group)
         TestHost.Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=@p0", Group)
-        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, @p1)", DeclareTestFixture.StudentId(am), Group)
+        TestHost.Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, @p1)", StudentId(am), Group)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentChoices_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
     End Sub
@@ -67,7 +67,7 @@ Public Class DeclareTestTests
             End Sub)
         f.dgvAllOrAvailableDates.CurrentCell = MondayRow(f).Cells(0)
         f.cmdSave.PerformClick()
-        FormDriver.Pump()
+        Pump()
         If seen Is Nothing Then FormDriver.ClearDialogs()
         Return seen
     End Function
@@ -107,7 +107,7 @@ Public Class DeclareTestTests
                     End Sub))
             End Sub)
         Dim main As New Global.Melvirel.frmMain
-        FormDriver.CallHandler(main, "CmdDeclareTest_Click")
+        CallPrivate(main, "CmdDeclareTest_Click", Nothing, EventArgs.Empty)
         main.Dispose()
         If failure IsNot Nothing Then Throw failure
         Assert.Equal("6301:White 6302:Orange 6303:White", before)
@@ -141,7 +141,7 @@ Public Class DeclareTestTests
         Dim f As New Global.Melvirel.frmDeclareTest
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
 
             ' The class has a test later that day: the new one is saved, found and deleted again.
             AddTest(DeclareTestFixture.ClassName, "Μαθηματικά", DeclareTestFixture.Maths, monday, 5)
@@ -212,11 +212,11 @@ Public Class DeclareTestTests
         Dim f As New Global.Melvirel.frmDeclareTest
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             f.dgvAllOrAvailableDates.CurrentCell = MondayRow(f).Cells(0)
-            FormDriver.Pump()
+            Pump()
             f.cmdShowWeek.PerformClick()
-            FormDriver.Pump()
+            Pump()
             ' The days are added to the grid's table (Mono's grid does not show columns added to its
             ' bound table, which Windows' grid does), so the table is read.
             Dim week = CType(f.dgvStudents.DataSource, DataTable)
@@ -229,14 +229,14 @@ Public Class DeclareTestTests
             Assert.Equal(3, week.Rows.Count)
 
             f.cbNumberOfDaysToShowTestsFor.SelectedItem = "10"
-            FormDriver.Pump()
+            Pump()
             Assert.Equal(10, CInt(TestHost.Sql("SELECT NumberOfDaysToShowTestsFor FROM tblUserPreferences WHERE UserID=6399").Rows(0)(0)))
             Assert.Equal(4 + 10, week.Columns.Count)
             Assert.Equal("Φυσική", cell(6301, monday.AddDays(1)))
 
             ' Back to the list of the pupil's tests.
             f.cmdShowWeek.PerformClick()
-            FormDriver.Pump()
+            Pump()
             Assert.Equal(4, week.Columns.Count)
             Assert.True(f.dgvStudentTests.Visible)
             FormDriver.NoErrors()
@@ -257,13 +257,13 @@ Public Class DeclareTestTests
         Dim f As New Global.Melvirel.frmDeclareTest
         Try
             f.Show()
-            FormDriver.Pump()
+            Pump()
             f.dgvAllOrAvailableDates.CurrentCell = MondayRow(f).Cells(0)
             f.dgvStudents.CurrentCell = PupilRow(f, 6302).Cells(0)
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({"Γαλλικά", "Φυσική"}, f.dgvStudentTests.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Μάθημα").Value)).ToArray())
             f.dgvStudentTests.CurrentCell = f.dgvStudentTests.Rows(1).Cells("Μάθημα")
-            FormDriver.Pump()
+            Pump()
             Assert.Equal("6301:Blue 6302:Blue 6303:Blue", Colours(f))
             FormDriver.NoErrors()
         Finally

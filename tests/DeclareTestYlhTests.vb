@@ -19,19 +19,19 @@ Public Class DeclareTestYlhTests
 
         Dim f As New Global.Melvirel.frmYlh
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal(DeclareTestFixture.ClassName, f.dgvTmhmaSyndidaskalia.Rows(0).Cells("Τμήμα/Συνδιδασκαλία").Value)
         Dim content = Function() f.dgvYlh.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Ύλη").Value)).ToArray()
         Assert.Equal({"Ανισώσεις πρώτου βαθμού", "Εξισώσεις πρώτου βαθμού"}, content())
         Assert.Equal(today.AddDays(-6).ToString("dddd"), f.dgvYlh.Rows(0).Cells("Μέρα").Value)
         f.dtpFrom.Value = today.AddDays(-10)
-        FormDriver.Pump()
+        Pump()
         Assert.Equal({"Ανισώσεις πρώτου βαθμού"}, content())
 
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "Office")
         Dim since = DateTime.Now.AddSeconds(-1)
         f.cmdExport2Excel.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Dim book = IO.Directory.GetFiles(folder, "*.xlsx").Where(Function(p) IO.File.GetLastWriteTime(p) >= since).OrderByDescending(Function(p) IO.File.GetLastWriteTime(p)).FirstOrDefault()
         Assert.NotNull(book)
         Using z = ZipFile.OpenRead(book)
@@ -39,12 +39,7 @@ Public Class DeclareTestYlhTests
             Assert.Contains("Ανισώσεις πρώτου βαθμού", text)
         End Using
 
-        since = DateTime.Now
-        FormDriver.PrintDialogOK()
-        f.cmdPrint.PerformClick()
-        FormDriver.Pump()
-        Assert.NotNull(FormDriver.WaitForPdf(since, "Σχολείο"))
-        Assert.Equal(0, FormDriver.PendingDialogs)
+        Assert.NotNull(FormDriver.Printed(Sub() f.cmdPrint.PerformClick(), "Σχολείο"))
         f.Close()
         f.Dispose()
         FormDriver.NoErrors()

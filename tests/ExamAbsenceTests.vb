@@ -37,15 +37,15 @@ Public Class ExamAbsenceTests
             f.txtAbscentSearchTerm.Text = "Δημητρ"
             Pump()
             Assert.Equal({"8104"}, GridColumn(day, "ΑΜ"))
-            Invoke(f, "dgvAbsenceStudentsPerDate_CellDoubleClick", day, New DataGridViewCellEventArgs(0, 0))
+            CallPrivate(f, "dgvAbsenceStudentsPerDate_CellDoubleClick", day, New DataGridViewCellEventArgs(0, 0))
             Assert.Equal({"8104|" & Greek & "|"}, Absences())
-            Invoke(f, "dgvAbsenceStudentsPerDate_CellDoubleClick", day, New DataGridViewCellEventArgs(0, 0))
+            CallPrivate(f, "dgvAbsenceStudentsPerDate_CellDoubleClick", day, New DataGridViewCellEventArgs(0, 0))
             Assert.Single(Absences())
             Assert.Contains(Messages, Function(m) m.Contains("Η εγγραφή υπάρχει ήδη."))
             Dim all = f.dgvAbscentAll
             Assert.Equal({"8104"}, GridColumn(all, "ΑΜ"))
             all.Rows(0).Cells("Λόγος Απουσίας").Value = "Ασθένεια"
-            Invoke(f, "dgvAbscentAll_CellEndEdit", all, New DataGridViewCellEventArgs(all.Columns("Λόγος Απουσίας").Index, 0))
+            CallPrivate(f, "dgvAbscentAll_CellEndEdit", all, New DataGridViewCellEventArgs(all.Columns("Λόγος Απουσίας").Index, 0))
             Assert.Equal({"8104|" & Greek & "|Ασθένεια"}, Absences())
             f.cbAbscent_ShowAll.Checked = True
             Pump()

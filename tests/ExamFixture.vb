@@ -20,20 +20,8 @@ Public MustInherit Class ExamFixture
     Public Shared ReadOnly Teachers As String() = {"Εξ Αλεξίου Άννα", "Εξ Βασιλείου Βάσος", "Εξ Γεωργίου Γιώργος"}
     Public Shared ReadOnly Rooms As String() = {"ΕΞ-101", "ΕΞ-102", "ΕΞ-103"}
 
-    ''' <summary>Exceptions the program's event handlers raised while the message loop ran (Application.ThreadException).</summary>
-    Private Shared ReadOnly HandlerErrors As New List(Of Exception)
     Private Shared Hooked As Boolean
     Private Shared ReadOnly TakenHandlers As New List(Of Tuple(Of Reflection.FieldInfo, Object))
-
-    ''' <summary>Pumps the message loop and fails with the first exception a handler raised meanwhile.</summary>
-    Public Shared Sub Pump()
-        Application.DoEvents()
-        If HandlerErrors.Count > 0 Then
-            Dim ex = HandlerErrors(0)
-            HandlerErrors.Clear()
-            Throw New Exception("An event handler failed: " & ex.ToString(), ex)
-        End If
-    End Sub
 
     ''' <summary>Greek culture as frmMain's Load sets it, a fresh exam data set and the in-memory tables.</summary>
     Public Shared Sub Seed()
@@ -51,19 +39,11 @@ Public MustInherit Class ExamFixture
             Hooked = True
         End If
         HandlerErrors.Clear()
-        Dim GreekDate As New CultureInfo("el-GR")
-        With GreekDate.DateTimeFormat
-            .ShortDatePattern = "d/M/yyyy"
-            .LongDatePattern = "dddd, d MMMM yyyy"
-            .ShortTimePattern = "HH:mm"
-            .LongTimePattern = "HH:mm:ss"
-            .FirstDayOfWeek = DayOfWeek.Monday
-        End With
         If OriginalCulture Is Nothing Then
             OriginalCulture = Thread.CurrentThread.CurrentCulture
             OriginalSettings = Sql("SELECT SchoolType, SchoolName, SchoolYear, MaxStPerRoom_Exams, ExamsStudentSortMode FROM Settings").Rows(0).ItemArray
         End If
-        Thread.CurrentThread.CurrentCulture = GreekDate
+        GreekCulture()
 
         RemoveRows()
         Sql("UPDATE Settings SET SchoolType=3, SchoolName=@p0, SchoolYear=N'2025-2026', MaxStPerRoom_Exams=2, ExamsStudentSortMode=0", School)
@@ -141,6 +121,7 @@ Public MustInherit Class ExamFixture
             h.Item1.SetValue(Nothing, h.Item2)
         Next
         TakenHandlers.Clear()
+        HandlerErrors.Clear()
         Hooked = False
     End Sub
 
@@ -183,7 +164,7 @@ Public MustInherit Class ExamFixture
     Public Shared Sub SelectOMP(f As Global.Melvirel.FrmExams)
         Dim idx = f.cbOMPs.FindStringExact(OMP)
         If f.cbOMPs.SelectedIndex = idx Then
-            Invoke(f, "CbOMPs_SelectedIndexChanged", f.cbOMPs, EventArgs.Empty)
+            CallPrivate(f, "CbOMPs_SelectedIndexChanged", f.cbOMPs, EventArgs.Empty)
         Else
             f.cbOMPs.SelectedIndex = idx
         End If
@@ -306,23 +287,15 @@ Public MustInherit Class ExamFixture
     ''' <summary>
     ''' The text of the PDF that cups-pdf wrote into ~/PDF after <paramref name="since"/> and that
     ''' holds <paramref name="mark"/> (other runs print into the same folder), read with
-    ''' Ghostscript's txtwrite device; waits up to a minute for the print queue.
+    ''' pdftotext -layout; waits up to a minute for the print queue.
     ''' </summary>
     Public Shared Function PrintedText(since As DateTime, mark As String) As String
-        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim seen As New HashSet(Of String)
-        For i = 1 To 120
-            If IO.Directory.Exists(folder) Then
-                For Each fi In New IO.DirectoryInfo(folder).GetFiles("*.pdf").Where(Function(x) x.LastWriteTime >= since.AddSeconds(-2) AndAlso Not seen.Contains(x.FullName))
-                    Dim text = PdfText(fi.FullName)
-                    If text Is Nothing Then Continue For
-                    seen.Add(fi.FullName)
-                    If text.Contains(mark) Then Return text
-                Next
-            End If
-            Threading.Thread.Sleep(500)
-        Next
-        Throw New Xunit.Sdk.XunitException("No PDF holding """ & mark & """ was printed.")
+        Dim text As String = Nothing
+        If RegistrationHost.WaitForPdf(since.AddSeconds(-1), Function(file)
+                                                                  text = PdfText(file)
+                                                                  Return text IsNot Nothing AndAlso text.Contains(mark)
+                                                              End Function) Is Nothing Then Throw New Xunit.Sdk.XunitException("No PDF holding """ & mark & """ was printed.")
+        Return text
     End Function
 
     ''' <summary>
@@ -341,26 +314,5 @@ Public MustInherit Class ExamFixture
         Catch ex As Exception
             Return Nothing
         End Try
-    End Function
-
-    ''' <summary>Runs a handler of the form that the designer joined by Handles (private to the form).</summary>
-    Public Shared Sub Invoke(f As Object, name As String, ParamArray args() As Object)
-        Dim m = f.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
-        If m Is Nothing Then Throw New MissingMethodException(f.GetType().Name, name)
-        Try
-            m.Invoke(f, args)
-        Catch ex As Reflection.TargetInvocationException
-            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-        End Try
-    End Sub
-
-    ''' <summary>Calls a private function of the form and returns its value.</summary>
-    Public Shared Function Invoke2(f As Object, name As String, ParamArray args() As Object) As Object
-        Dim m = f.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
-        Return m.Invoke(f, args)
-    End Function
-
-    Public Shared Function Field(f As Object, name As String) As Object
-        Return f.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)
     End Function
 End Class

@@ -16,7 +16,7 @@ Public Class ExamParametersTests
     ''' <summary>A right-click in a grid cell, as the user makes it.</summary>
     Friend Shared Sub RightClick(f As Object, handler As String, grid As DataGridView, col As Integer, row As Integer)
         Dim r = grid.GetCellDisplayRectangle(col, row, False)
-        Invoke(f, handler, grid, New MouseEventArgs(MouseButtons.Right, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0))
+        CallPrivate(f, handler, grid, New MouseEventArgs(MouseButtons.Right, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0))
     End Sub
 
     Private Shared Function GridRow(grid As DataGridView, column As String, value As String) As DataGridViewRow
@@ -39,7 +39,7 @@ Public Class ExamParametersTests
             RightClick(f, "dgvSubjectProperties_MouseDown", grid, grid.Columns("Ώρα Λήξης").Index, greekRow.Index)
             Dim items = f.dgvStudentParametersContextMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToList()
             Assert.Equal({"Να οριστεί στα επιλεγμένα ως ώρα λήξης η: 10:00", "Να οριστεί στα επιλεγμένα ως ώρα λήξης η: 12:00"}, items)
-            Invoke(f, "DgvStudentParametersContextMenu_ItemClicked", f.dgvStudentParametersContextMenu, New ToolStripItemClickedEventArgs(f.dgvStudentParametersContextMenu.Items(1)))
+            CallPrivate(f, "DgvStudentParametersContextMenu_ItemClicked", f.dgvStudentParametersContextMenu, New ToolStripItemClickedEventArgs(f.dgvStudentParametersContextMenu.Items(1)))
             f.cmdSaveProperties.PerformClick()
             Dim subjects = Sql("SELECT ExamsSubject, Separate, StartTime, EndTime FROM tblExams_Subjects ORDER BY ExamsSubject")
             Assert.Equal({Maths & " 2 08:00-12:00", Greek & " 1 08:00-12:00"}, subjects.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1) & " " & r(2) & "-" & r(3)))
@@ -64,7 +64,7 @@ Public Class ExamParametersTests
             Dim zoe = GridRow(grid, "AM", "8106")
             RightClick(f, "DgvStudentParameters_MouseDown", grid, grid.Columns("Μάθημα 2").Index, zoe.Index)
             Dim item = f.dgvStudentParametersContextMenu.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = Maths)
-            Invoke(f, "DgvStudentParametersContextMenu_ItemClicked", f.dgvStudentParametersContextMenu, New ToolStripItemClickedEventArgs(item))
+            CallPrivate(f, "DgvStudentParametersContextMenu_ItemClicked", f.dgvStudentParametersContextMenu, New ToolStripItemClickedEventArgs(item))
             f.cmdSaveStudentParameters.PerformClick()
             Assert.Equal(3, Sql("SELECT facilities FROM tblExams_Students WHERE AM=8103 AND ExamsSubject=@p0", Greek).Rows(0)(0))
             Assert.Equal({Maths, Greek}, Sql("SELECT ExamsSubject FROM tblExams_Students WHERE AM=8106 ORDER BY ExamsSubject").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
@@ -154,7 +154,7 @@ Public Class ExamParametersTests
             ShowTab(f.TabControl2, f.TabPage15)
             Dim sms = CStr(WhileShown(Of Global.Melvirel.frmSMS)(Sub() f.cmdSMS_Preview.PerformClick(),
                 Function(d) d.txtSMS.Text & "|" & String.Join(",", Checked(d.tvContacts.Nodes))))
-            Assert.Equal("<Πληκρολογήστε το μήνυμα σας για το μάθημα " & Invoke2(f, "getFixedExamSubject", Maths) & ">|8101 Αντωνίου Άρης", sms)
+            Assert.Equal("<Πληκρολογήστε το μήνυμα σας για το μάθημα " & CallPrivate(f, "getFixedExamSubject", Maths) & ">|8101 Αντωνίου Άρης", sms)
             f.rbByDate.Checked = True
             f.dtSubjectByDate.Value = New Date(2026, 6, 2)
             Pump()
@@ -249,7 +249,7 @@ Public Class ExamParametersTests
             ShowTab(f.TabControl2, f.TabPage6)
             Dim grid = f.dgvStudentParameters
             grid.CurrentCell = GridRow(grid, "AM", "8103").Cells("AM")
-            Dim opened = WhileShown(Of Global.Melvirel.frmStudentSpecialNeedsAddEdit)(Sub() Invoke(f, "dgvStudentParameters_CellDoubleClick", grid, New DataGridViewCellEventArgs(0, grid.CurrentCell.RowIndex)),
+            Dim opened = WhileShown(Of Global.Melvirel.frmStudentSpecialNeedsAddEdit)(Sub() CallPrivate(f, "dgvStudentParameters_CellDoubleClick", grid, New DataGridViewCellEventArgs(0, grid.CurrentCell.RowIndex)),
                 Function(d) d._tblSpecialNeedsStudentsID)
             Assert.Equal(id, CInt(opened))
         Finally

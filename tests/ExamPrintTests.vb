@@ -12,15 +12,6 @@ Public Class ExamPrintTests
     End Sub
 
 
-    Private Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.Text = text Then Return n
-            Dim c = FindNode(n.Nodes, text)
-            If c IsNot Nothing Then Return c
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>Tab 9: a ticked student's exam programme is printed with the student's subjects and dates.</summary>
     <Fact>
     Public Sub PrintsStudentProgramme()

@@ -103,7 +103,7 @@ Public Class ExamRoomsTests
             Dim firstRoom = before(0).Item2
             ' The second student of the first room moves to a new room.
             f.dgvStudentsPerRoom.CurrentCell = f.dgvStudentsPerRoom(1, 1)
-            Invoke(f, "DgvStudentsPerRoomContextMenu_ItemClicked", f.dgvStudentsPerRoomContextMenu, New ToolStripItemClickedEventArgs(New ToolStripMenuItem("Μετακίνηση σε Νέα Αίθουσα")))
+            CallPrivate(f, "DgvStudentsPerRoomContextMenu_ItemClicked", f.dgvStudentsPerRoomContextMenu, New ToolStripItemClickedEventArgs(New ToolStripMenuItem("Μετακίνηση σε Νέα Αίθουσα")))
             Dim moved = Seating(f)
             Assert.Equal(4, moved.Select(Function(s) s.Item2).Distinct().Count())
             Assert.NotEqual(firstRoom, moved.First(Function(s) s.Item1 = before(1).Item1).Item2)
@@ -111,7 +111,7 @@ Public Class ExamRoomsTests
             f.dgvStudentsPerRoom.ClearSelection()
             f.dgvStudentsPerRoom.CurrentCell = f.dgvStudentsPerRoom(7, 0)
             f.dgvStudentsPerRoom(7, 0).Selected = True
-            Invoke(f, "DgvStudentsPerRoomContextMenu_SubItemClicked", New ToolStripMenuItem(firstRoom), EventArgs.Empty)
+            CallPrivate(f, "DgvStudentsPerRoomContextMenu_SubItemClicked", New ToolStripMenuItem(firstRoom), EventArgs.Empty)
             moved = Seating(f)
             Assert.Equal({before(0).Item1, before(2).Item1}.OrderBy(Function(a) a), moved.Where(Function(s) s.Item2 = firstRoom).Select(Function(s) s.Item1).OrderBy(Function(a) a))
             f.cmdSaveRooms.PerformClick()
@@ -149,9 +149,9 @@ Public Class ExamRoomsTests
             Dim col = f.dgvRooms.Columns.Cast(Of DataGridViewColumn).First(Function(c) TypeOf c Is DataGridViewComboBoxColumn AndAlso CStr(f.dgvRooms(c.Index, 0).Value) = "ΕΞ-101").Index
             ' R101 is the code of a room of the school with no exam in it (tblExtraRooms).
             Dim other = "R101"
-            Invoke(f, "dgvRooms_CellBeginEdit", f.dgvRooms, New DataGridViewCellCancelEventArgs(col, 0))
+            CallPrivate(f, "dgvRooms_CellBeginEdit", f.dgvRooms, New DataGridViewCellCancelEventArgs(col, 0))
             f.dgvRooms(col, 0).Value = other
-            Invoke(f, "dgvRooms_CellEndEdit", f.dgvRooms, New DataGridViewCellEventArgs(col, 0))
+            CallPrivate(f, "dgvRooms_CellEndEdit", f.dgvRooms, New DataGridViewCellEventArgs(col, 0))
             f.cmdSaveRooms.PerformClick()
             Assert.Equal({"8101 " & other & " " & Teachers(2), "8102 " & other & " " & Teachers(2)}, Sql("SELECT AM, ExamRoom, Supervisor FROM tblExams_Students WHERE ExamsSubject=@p0 AND AM IN (8101, 8102) ORDER BY AM", Greek).Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1) & " " & r(2)))
         Finally

@@ -26,7 +26,7 @@ Public Class ExamSubjectsTests
         Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8107, N'Ηλιάδης', N'Ηλίας', N'Γ9', N'')")
         Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Πέμπτη', 1, N'Φυσική', N'Γ9', N'ΕΞ-103')", Teachers(2))
         Dim main As New Global.Melvirel.frmMain
-        Dim shown = WhileShown(Of Global.Melvirel.FrmExams)(Sub() Invoke(main, "Button1_Click", main.cmdExams, EventArgs.Empty),
+        Dim shown = WhileShown(Of Global.Melvirel.FrmExams)(Sub() CallPrivate(main, "Button1_Click", main.cmdExams, EventArgs.Empty),
             Function(fx)
                 Return Field(fx, "TimeTable2Use")
             End Function)
@@ -124,7 +124,7 @@ Public Class ExamTimeTableTests
         Application.DoEvents()
         Dim idx = SubjectsListed(f).IndexOf(subject)
         Assert.True(idx >= 0, subject & " is not offered for " & day.ToShortDateString())
-        Invoke(f, "DgvExamSubjects_CellDoubleClick", f.dgvExamSubjects, New DataGridViewCellEventArgs(0, idx))
+        CallPrivate(f, "DgvExamSubjects_CellDoubleClick", f.dgvExamSubjects, New DataGridViewCellEventArgs(0, idx))
     End Sub
 
     Private Shared Function Saved() As List(Of String)
@@ -167,7 +167,7 @@ Public Class ExamTimeTableTests
             Dim tt = CType(f.dgvExamTimeTable.DataSource, DataTable)
             Dim col = tt.Columns.IndexOf(Day2.ToString("ddd dd/MM/yy"))
             f.dgvExamTimeTable.CurrentCell = f.dgvExamTimeTable(col, 0)
-            Invoke(f, "dgvExamTimeTableContextMenu_SubItemClicked", New ToolStripMenuItem(New Date(2026, 6, 4).ToString("ddd dd/MM/yy")), EventArgs.Empty)
+            CallPrivate(f, "dgvExamTimeTableContextMenu_SubItemClicked", New ToolStripMenuItem(New Date(2026, 6, 4).ToString("ddd dd/MM/yy")), EventArgs.Empty)
             f.dtExamDate.Value = New Date(2026, 6, 5)
             f.txtCustomSubject.Text = "Ελληνομάθεια"
             f.cmdAddCustomSubject.PerformClick()

@@ -73,7 +73,7 @@ Public Class ExamSupervisionTests
             f.dgvRoomsForExams.ClearSelection()
             f.dgvRoomsForExams.CurrentCell = extra(0).Cells("Αίθουσα")
             extra(0).Cells("Αίθουσα").Selected = True
-            Invoke(f, "DgvRoomsForExams_CellClick", f.dgvRoomsForExams, New DataGridViewCellEventArgs(extra(0).Cells("Αίθουσα").ColumnIndex, extra(0).Index))
+            CallPrivate(f, "DgvRoomsForExams_CellClick", f.dgvRoomsForExams, New DataGridViewCellEventArgs(extra(0).Cells("Αίθουσα").ColumnIndex, extra(0).Index))
             Assert.True(f.cmdDeleteSup.Enabled)
             f.cmdDeleteSup.PerformClick()
             Pump()
@@ -193,10 +193,10 @@ Public Class ExamSupervisionTests
             Dim row = Function(t As String) grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("ΟΝΟΜΑΤΕΠΩΝΥΜΟ").Value) = t)
             Assert.Equal("ΕΞ-101", row(Teachers(2)).Cells(day1).Value)
             Assert.Equal("ΕΞ-102", row(Teachers(1)).Cells(day1).Value)
-            Invoke(f, "DgvTeacherSup_CellValidating", grid, Validating(grid.Columns(day1).Index, row(Teachers(0)).Index, "ΕΞ-103"))
+            CallPrivate(f, "DgvTeacherSup_CellValidating", grid, Validating(grid.Columns(day1).Index, row(Teachers(0)).Index, "ΕΞ-103"))
             Assert.Equal({"8105 ΕΞ-103 " & Teachers(0), "8106 ΕΞ-103 " & Teachers(0)}, Supervisors(Greek).Where(Function(s) s.Contains("ΕΞ-103")))
             ' The column chooser: a right click on the corner lists the columns; unticking one hides it.
-            Invoke(f, "DgvOverview_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(-1, -1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+            CallPrivate(f, "DgvOverview_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(-1, -1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
             Dim chooser = CType(Field(f, "mCheckedListBox"), CheckedListBox)
             Dim item = chooser.Items.IndexOf(day1)
             chooser.SetItemChecked(item, False)
@@ -317,7 +317,7 @@ Public Class ExamSupervisionTests
             ' The header menu copies day 1 into day 2: Teachers(1) becomes unavailable there too.
             ExamParametersTests.RightClick(f, "dgvTeacherAvailability_MouseDown", grid, grid.Columns(day2).Index, -1)
             Dim copy = CType(f.dgvTeacherAvailabilityContextMenu.Items(0), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "από " & day1 & " σε " & day2)
-            Invoke(f, "dgvTeacherAvailabilityContextMenu_SubItemClicked", copy, EventArgs.Empty)
+            CallPrivate(f, "dgvTeacherAvailabilityContextMenu_SubItemClicked", copy, EventArgs.Empty)
             row(Teachers(2)).Cells(day2).Value = 2
             f.cmdSaveAvailableTeachers.PerformClick()
             Assert.Equal({Teachers(1) & " 2026/06/01 08:00 0", Teachers(1) & " 2026/06/02 08:00 0", Teachers(2) & " 2026/06/02 08:00 2"}, Availability())

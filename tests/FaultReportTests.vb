@@ -36,9 +36,7 @@ Public Class FaultReportTests
     End Sub
 
     Private Shared Sub LogIn(name As String, guid As String)
-        Global.Melvirel.My.MySettings.Default.xGUID = guid
-        Global.Melvirel.MyModule.TeacherName = name
-        Global.Melvirel.mdCopyTablesToPublicVar.CopytblUsersTable_()
+        TestHost.LogIn(name, guid)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblExtraDuties_()
     End Sub
@@ -114,7 +112,7 @@ Public Class FaultReportTests
                             op.Close()
                         End Try
                     End Sub)
-                ModalScripts.CallPrivate(f, "MainMenu_MyReports_OpenPrintReport_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "MainMenu_MyReports_OpenPrintReport_Click", Nothing, EventArgs.Empty)
             End Sub)
     End Sub
 
@@ -135,7 +133,7 @@ Public Class FaultReportTests
                     fr.Close()
                 End Try
             End Sub)
-        ModalScripts.CallPrivate(op, "dgvFaultReports_My_CellDoubleClick", dgv, New DataGridViewCellEventArgs(row.Cells("Καθηγητής").ColumnIndex, row.Index))
+        CallPrivate(op, "dgvFaultReports_My_CellDoubleClick", dgv, New DataGridViewCellEventArgs(row.Cells("Καθηγητής").ColumnIndex, row.Index))
     End Sub
 
     ''' <summary>Adds a solution step through frmFaultReport_Solution with the time it took.</summary>
@@ -153,7 +151,7 @@ Public Class FaultReportTests
             fr.btnAddSolution.PerformClick()
         Else
             ' A click on the empty list of steps.
-            ModalScripts.CallPrivate(fr, "DgvSolution_Click", fr.dgvSolution, EventArgs.Empty)
+            CallPrivate(fr, "DgvSolution_Click", fr.dgvSolution, EventArgs.Empty)
         End If
     End Sub
 
@@ -184,7 +182,7 @@ Public Class FaultReportTests
                         fr.chkMarkedAsFinished.Checked = True
                         Assert.False(fr.btnAddSolution.Enabled)
                         fr.txtMarkedAsFinishedComments.Text = "Λειτουργεί κανονικά"
-                        ModalScripts.CallPrivate(fr, "LlblSaveComments_LinkClicked", fr.llblSaveComments, Nothing)
+                        CallPrivate(fr, "LlblSaveComments_LinkClicked", fr.llblSaveComments, Nothing)
                     End Sub)
                 ' Opened by the teacher in charge: received; finished: green.
                 Dim p = Sql("SELECT * FROM tblPCProblems WHERE PCProblemsID=@p0", id).Rows(0)
@@ -263,7 +261,7 @@ Public Class FaultReportTests
                         d.btnSave.PerformClick()
                         d.Close()
                     End Sub)
-                ModalScripts.CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
             End Sub)
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0", camera).Rows.Count)
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems WHERE DeviceType=@p0", camera).Rows.Count)
@@ -288,7 +286,7 @@ Public Class FaultReportTests
                     Sub(fr)
                         Assert.True(fr.MainMenu_Print.Visible)
                         ModalScripts.AcceptPrint()
-                        ModalScripts.CallPrivate(fr, "MainMenu_Print_One_Click", Nothing, EventArgs.Empty)
+                        CallPrivate(fr, "MainMenu_Print_One_Click", Nothing, EventArgs.Empty)
                     End Sub)
                 ' A step is corrected, then removed.
                 OpenReport(op, op.dgvFaultReports_Me, reportIds(0),
@@ -304,7 +302,7 @@ Public Class FaultReportTests
                                 sol.btnSave.PerformClick()
                             End Sub)
                         fr.dgvSolution.CurrentCell = fr.dgvSolution.Rows(0).Cells("Λύση")
-                        ModalScripts.CallPrivate(fr, "DgvSolution_CellClick", fr.dgvSolution, New DataGridViewCellEventArgs(fr.dgvSolution.Columns("Λύση").Index, 0))
+                        CallPrivate(fr, "DgvSolution_CellClick", fr.dgvSolution, New DataGridViewCellEventArgs(fr.dgvSolution.Columns("Λύση").Index, 0))
                         Assert.Equal("00:25:00", fr.lblTimeNeeded.Text)
                     End Sub)
                 Dim fixedStep = Sql("SELECT Solution, TimeSpent FROM tblPCProblems_Solution WHERE tblPCProblems_ReportedProblemID=@p0", reportIds(0)).Rows(0)
@@ -318,7 +316,7 @@ Public Class FaultReportTests
                                 sol.cmdDelete.PerformClick()
                             End Sub)
                         fr.dgvSolution.CurrentCell = fr.dgvSolution.Rows(0).Cells("Λύση")
-                        ModalScripts.CallPrivate(fr, "DgvSolution_CellClick", fr.dgvSolution, New DataGridViewCellEventArgs(fr.dgvSolution.Columns("Λύση").Index, 0))
+                        CallPrivate(fr, "DgvSolution_CellClick", fr.dgvSolution, New DataGridViewCellEventArgs(fr.dgvSolution.Columns("Λύση").Index, 0))
                         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_Solution WHERE tblPCProblems_ReportedProblemID=@p0", reportIds(0)).Rows.Count)
                     End Sub)
                 ' The second report goes, with its solution.
@@ -376,7 +374,7 @@ Public Class FaultReportTests
                         d.btnSave.PerformClick()
                         d.Close()
                     End Sub)
-                ModalScripts.CallPrivate(f, "MainMenu_Settings_DeviceType_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "MainMenu_Settings_DeviceType_Click", Nothing, EventArgs.Empty)
                 Dim speakers = Id("tblPCProblems_DeviceType", "tblPCProblems_DeviceTypeID", "DeviceType", "Ηχεία Τάξης")
                 ' Its problems.
                 ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport__ReportedProblem)(
@@ -388,7 +386,7 @@ Public Class FaultReportTests
                         d.btnSave.PerformClick()
                         d.Close()
                     End Sub)
-                ModalScripts.CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
             End Sub)
         Dim speakersId = Id("tblPCProblems_DeviceType", "tblPCProblems_DeviceTypeID", "DeviceType", "Ηχεία Τάξης")
         Assert.Equal({"Βουίζει", "Δεν ακούγεται"}, Sql("SELECT ReportedProblem FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0 ORDER BY ReportedProblem", speakersId).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
@@ -409,7 +407,7 @@ Public Class FaultReportTests
                         d.btnSave.PerformClick()
                         d.Close()
                     End Sub)
-                ModalScripts.CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
                 Assert.Equal(1, Sql("SELECT * FROM tblPCProblems WHERE DeviceType=@p0", speakersId).Rows.Count)
                 ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport_AddDeviceType)(
                     Sub(d)
@@ -420,7 +418,7 @@ Public Class FaultReportTests
                         d.btnSave.PerformClick()
                         d.Close()
                     End Sub)
-                ModalScripts.CallPrivate(f, "MainMenu_Settings_DeviceType_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "MainMenu_Settings_DeviceType_Click", Nothing, EventArgs.Empty)
             End Sub)
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_DeviceType WHERE tblPCProblems_DeviceTypeID=@p0", speakersId).Rows.Count)
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0", speakersId).Rows.Count)

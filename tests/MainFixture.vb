@@ -14,20 +14,6 @@ Imports System.Threading
 Friend NotInheritable Class MainFixture
     Public Const CentralCatalog As String = "UsageStatistics"
 
-    ''' <summary>The culture frmMain's Load sets on a Greek Windows.</summary>
-    Shared Sub GreekCulture()
-        Dim c As New CultureInfo("el-GR")
-        With c.DateTimeFormat
-            .ShortDatePattern = "d/M/yyyy"
-            .LongDatePattern = "dddd, d MMMM yyyy"
-            .ShortTimePattern = "HH:mm"
-            .LongTimePattern = "HH:mm:ss"
-            .FirstDayOfWeek = DayOfWeek.Monday
-        End With
-        Thread.CurrentThread.CurrentCulture = c
-        CultureInfo.DefaultThreadCurrentCulture = c
-    End Sub
-
     ''' <summary>
     ''' Prepares the catalog and logs a user in as FrmLogin does: the tblUsers row (made once, with
     ''' the empty texts RegUser stores) carries this PC's xGUID; returns its UsersID.
@@ -68,22 +54,6 @@ Friend NotInheritable Class MainFixture
             Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
         End Try
     End Sub
-
-    ''' <summary>Calls an event handler (or any instance method) of an object by name.</summary>
-    Shared Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
-        Dim m = target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        Try
-            Return m.Invoke(target, args)
-        Catch ex As TargetInvocationException
-            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-            Return Nothing
-        End Try
-    End Function
-
-    ''' <summary>A private field's value.</summary>
-    Shared Function Field(target As Object, name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(target)
-    End Function
 
     ''' <summary>
     ''' Runs the action and returns the forms it showed, in order. Each modal dialog is closed once
@@ -165,17 +135,12 @@ Friend NotInheritable Class MainFixture
     ''' </summary>
     Shared Function ChooseFile(path As String) As Action(Of Form)
         Return Sub(f)
-                   Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
-                   Dim ownerField = f.GetType().GetField("owner", flags)
-                   Dim owner = If(ownerField Is Nothing, Nothing, TryCast(ownerField.GetValue(f), FileDialog))
+                   Dim owner = TryCast(Field(f, "owner"), FileDialog)
                    If owner Is Nothing Then
                        f.BeginInvoke(Sub() f.Close())
                        Return
                    End If
-                   f.BeginInvoke(Sub()
-                                     CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(owner), ComboBox).Text = path
-                                     CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(owner), Button).PerformClick()
-                                 End Sub)
+                   f.BeginInvoke(Sub() TypeFileName(owner, path))
                End Sub
     End Function
 
@@ -187,17 +152,6 @@ Friend NotInheritable Class MainFixture
     ''' </summary>
     Shared Function ServerFolder(folder As String) As String
         Return String.Concat(Enumerable.Repeat("..\", 40)) & folder.TrimStart("/"c).Replace("/"c, "\"c) & "\"
-    End Function
-
-    ''' <summary>Pumps the UI thread's messages until the condition holds or the time is up.</summary>
-    Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 60) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        While Not condition()
-            If sw.Elapsed.TotalSeconds > seconds Then Return False
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-        Return True
     End Function
 
     ''' <summary>Sets Settings columns and returns their former values, for Restore.</summary>
@@ -320,13 +274,6 @@ Friend NotInheritable Class MainFixture
         Return IO.Path.Combine(RepoRoot(), ".run", "windows", "autoupdate.exe")
     End Function
 
-    ''' <summary>A new empty folder under the temp folder.</summary>
-    Shared Function NewFolder(name As String) As String
-        Dim d = IO.Path.Combine(IO.Path.GetTempPath(), "melvirel-" & name & "-" & DateTime.Now.ToString("HHmmssfff"))
-        IO.Directory.CreateDirectory(d)
-        Return d
-    End Function
-
     ''' <summary>
     ''' Runs the action with the working folder moved to a folder where Melvirel.exe is the updater's
     ''' stand-in, so a restart of the program (Process.Start("Melvirel.exe")) is recorded in its log
@@ -356,8 +303,7 @@ Friend NotInheritable Class MainFixture
     ''' tried.
     ''' </summary>
     Shared Function RestartTried(job As Action) As Boolean
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "melvirel-norestart-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(dir)
+        Dim dir = NewFolder("norestart")
         Dim keepDir = Environment.CurrentDirectory
         Dim keepPath = Environment.GetEnvironmentVariable("PATH")
         Environment.CurrentDirectory = dir

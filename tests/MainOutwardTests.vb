@@ -26,7 +26,7 @@ Public Class MainOutwardTests
                 TestHost.Sql("DELETE FROM Sync")
                 Dim counts = TestHost.Sql("SELECT (SELECT COUNT(*) FROM tblUsers) AS u, (SELECT COUNT(*) FROM Students) AS s, (SELECT COUNT(*) FROM Absence) AS a, (SELECT COUNT(*) FROM tblExtraDuties) AS d").Rows(0)
                 main.bwSendUsageStatistics.RunWorkerAsync()
-                Assert.True(MainFixture.WaitFor(Function() Not main.bwSendUsageStatistics.IsBusy))
+                Assert.True(WaitFor(Function() Not main.bwSendUsageStatistics.IsBusy))
                 Dim sent = MainFixture.Central("SELECT * FROM usgStats WHERE SchoolName=@p0", values:={school})
                 Assert.Equal(1, sent.Rows.Count)
                 Dim row = sent.Rows(0)
@@ -44,7 +44,7 @@ Public Class MainOutwardTests
                 Assert.InRange(CInt(Melvirel.MyModule.Decrypt(CStr(sync.Rows(0)("Field2")), SyncKey)), 2, 7)
 
                 main.bwSendUsageStatistics.RunWorkerAsync()
-                Assert.True(MainFixture.WaitFor(Function() Not main.bwSendUsageStatistics.IsBusy))
+                Assert.True(WaitFor(Function() Not main.bwSendUsageStatistics.IsBusy))
                 Assert.Equal(1, MainFixture.Central("SELECT * FROM usgStats WHERE SchoolName=@p0", values:={school}).Rows.Count)
             Finally
                 MainFixture.RestoreSettings(old)
@@ -69,7 +69,7 @@ Public Class MainOutwardTests
         End Try
         Try
             Dim args As New Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs(True, thrown)
-            MainFixture.CallPrivate(Melvirel.My.MyProject.Application, "MyApplication_UnhandledException", Melvirel.My.MyProject.Application, args)
+            CallPrivate(Melvirel.My.MyProject.Application, "MyApplication_UnhandledException", Melvirel.My.MyProject.Application, args)
             Dim logged = MainFixture.Central("SELECT * FROM tblErrorLog WHERE Message LIKE @p0", values:={text & " At line number:%"})
             Assert.Equal(1, logged.Rows.Count)
             Assert.Equal(Melvirel.MyModule.TeacherName, CStr(logged.Rows(0)("erTeacherName")))
@@ -89,7 +89,7 @@ Public Class MainOutwardTests
     <Fact>
     Public Sub UpdateCheckFindsANewerVersion()
         TestHost.Prepare()
-        Dim site = MainFixture.NewFolder("updates")
+        Dim site = NewFolder("updates")
         IO.Directory.CreateDirectory(IO.Path.Combine(site, "absence"))
         IO.Directory.CreateDirectory(IO.Path.Combine(site, "autoupdate"))
         IO.File.Copy(MainFixture.UpdaterStandIn(), IO.Path.Combine(site, "autoupdate", "AutoUpdate.exe"))
@@ -118,7 +118,7 @@ Public Class MainOutwardTests
                 Assert.True(IO.File.Exists(updater), "not downloaded to " & updater & "; messages: " & String.Join(" | ", TestHost.Messages))
                 Assert.Equal(IO.File.ReadAllBytes(MainFixture.UpdaterStandIn()), IO.File.ReadAllBytes(updater))
                 ' The updater, once started, writes its request as one line of its log.
-                Dim seen = MainFixture.WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).EndsWith(vbLf), 40)
+                Dim seen = WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).EndsWith(vbLf), 40)
                 Assert.True(seen, $"no {log} after {sw.Elapsed.TotalSeconds:0.0}s (cab {t1:0.0}s); messages: " & String.Join(" | ", TestHost.Messages))
                 Dim lines = IO.File.ReadAllLines(log)
                 Assert.True(lines.Length = 1, String.Join(" /// ", lines))
@@ -143,7 +143,7 @@ Public Class MainOutwardTests
     <Fact>
     Public Sub UpdateThatCannotBeFetchedStopsTheProgram()
         TestHost.Prepare()
-        Dim site = MainFixture.NewFolder("brokenupdate")
+        Dim site = NewFolder("brokenupdate")
         IO.Directory.CreateDirectory(IO.Path.Combine(site, "absence"))
         Dim current = Application.ProductVersion.Split("."c)
         IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), String.Join(".", {CStr(CInt(current(0)) + 1)}.Concat(current.Skip(1))) & "|Melvirel.exe")
@@ -183,7 +183,7 @@ Public Class MainOutwardTests
         MainFixture.Central("DELETE FROM tblSchoolSettings WHERE SchoolPublicIP=@p0", values:={Ip})
         MainFixture.Central("INSERT INTO tblSchoolSettings (SchoolPublicIP, SchoolName, ServerUserName, DatabasePath, ServerPassword, DataSource, InitialCatalog, UserID, Password, RemoteDataSource) " &
                             "VALUES (@p0, N'Λύκειο Επιστροφής', N'melvirel', @p1, N'Share-Pass2', N'127.0.0.1\SQLEXPRESS', N'Absence', N'sqllogin', N'x', @p2)", values:={Ip, newPath, remote})
-        Dim site = MainFixture.NewFolder("web")
+        Dim site = NewFolder("web")
         IO.File.WriteAllText(IO.Path.Combine(site, "index.html"), "<html></html>")
         IO.File.WriteAllText(IO.Path.Combine(site, "ip"), "<html><head><title>Current IP Check</title></head><body>Current IP Address: " & Ip & "</body></html>")
         Dim main As New Melvirel.frmMain
@@ -200,7 +200,7 @@ Public Class MainOutwardTests
                 main.msMainMenu_Admin_AdminSettings_BackUp.Enabled = True
                 main.msMainMenu_Admin_AdminSettings_Restore.Enabled = True
                 main.bwChangeBackToLocal.RunWorkerAsync()
-                Assert.True(MainFixture.WaitFor(Function() Not main.bwChangeBackToLocal.IsBusy AndAlso main.msMainMenu_Admin_AdminSettings_Restore.Enabled = False, 120))
+                Assert.True(WaitFor(Function() Not main.bwChangeBackToLocal.IsBusy AndAlso main.msMainMenu_Admin_AdminSettings_Restore.Enabled = False, 120))
                 With Melvirel.My.MySettings.Default
                     Assert.False(.local)
                     Assert.Equal(newPath, Melvirel.MyModule.Decrypt(.DatabasePath, Key))
@@ -226,7 +226,7 @@ Public Class MainOutwardTests
         TestHost.Prepare()
         ' The central catalog may name other update sites (tblUpdateSettings, made if missing).
         MainFixture.CentralOnStandIn()
-        Using web As New LocalWeb(MainFixture.NewFolder("noupdates"))
+        Using web As New LocalWeb(NewFolder("noupdates"))
             Melvirel.My.MySettings.Default.UpdateUrl = web.Url
             Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
             Try

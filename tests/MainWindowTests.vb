@@ -88,7 +88,7 @@ Public Class MainWindowTests
                                        Return TestHost.Messages.Exists(Function(m) m.StartsWith(start))
                                    End SyncLock
                                End Function
-                Assert.True(MainFixture.WaitFor(Function() main.cmdAbsence.Enabled AndAlso reminded(NoAbsences) AndAlso reminded(NoMaterial)), "reminders: " & String.Join(" | ", TestHost.Messages))
+                Assert.True(WaitFor(Function() main.cmdAbsence.Enabled AndAlso reminded(NoAbsences) AndAlso reminded(NoMaterial)), "reminders: " & String.Join(" | ", TestHost.Messages))
                 Assert.Contains(Melvirel.mdCopyTablesToPublicVar.TaughtMaterial_.Rows.Cast(Of DataRow), Function(r) CStr(r("Content")) = "Η Φιλική Εταιρεία")
                 Assert.Contains(Melvirel.mdCopyTablesToPublicVar.Absence_.Rows.Cast(Of DataRow), Function(r) CInt(r("StudentID")) = studentId)
                 Assert.Contains(Melvirel.mdCopyTablesToPublicVar.StudentChoices_.Rows.Cast(Of DataRow), Function(r) CStr(r("Choice")) = "Β92-Ιστ")
@@ -144,7 +144,7 @@ Public Class MainWindowTests
         ' Ten hours: longer than the tests' display has been idle.
         Dim old = MainFixture.SetSettings("TimeOut", 600)
         Dim main As New Melvirel.frmMain
-        Dim tick As Action = Sub() MainFixture.CallPrivate(main, "Timer1_Tick", main.Timer1, EventArgs.Empty)
+        Dim tick As Action = Sub() CallPrivate(main, "Timer1_Tick", main.Timer1, EventArgs.Empty)
         ' A window's first showing on the display may count as input there: the idle branches wait
         ' until the display has been idle for over a second.
         Dim idle = Function()
@@ -154,19 +154,19 @@ Public Class MainWindowTests
         Try
             Melvirel.MyModule.UserID = "sqllogin"
             Melvirel.MyModule.Password = "SqlLogin-Pass1"
-            MainFixture.CallPrivate(main, "Form1_Load", main, EventArgs.Empty)
+            CallPrivate(main, "Form1_Load", main, EventArgs.Empty)
             Assert.True(main.Timer1.Enabled)
             Assert.Equal(1000, main.Timer1.Interval)
-            Assert.Equal(600 * 60, CInt(MainFixture.Field(main, "TimeOutSeconds")))
+            Assert.Equal(600 * 60, CInt(Field(main, "TimeOutSeconds")))
             main.Timer1.Stop()
             Assert.Empty(MainFixture.Opened(tick))
             Assert.False(main.IsDisposed)
 
             ' No time-out: the display's idle time is past it.
             TestHost.Sql("UPDATE Settings SET TimeOut=0")
-            MainFixture.CallPrivate(main, "Form1_Load", main, EventArgs.Empty)
+            CallPrivate(main, "Form1_Load", main, EventArgs.Empty)
             main.Timer1.Stop()
-            Assert.True(MainFixture.WaitFor(idle, 20))
+            Assert.True(WaitFor(idle, 20))
             Dim shown = MainFixture.Opened(tick, Sub(f) f.BeginInvoke(Sub() CType(f, Melvirel.frmAutoClose).cmdContinue.PerformClick()))
             Assert.IsType(Of Melvirel.frmAutoClose)(Assert.Single(shown))
             Assert.False(main.IsDisposed)
@@ -174,7 +174,7 @@ Public Class MainWindowTests
             main.Timer1.Stop()
 
             ' The count-down's last second passes with no answer.
-            Assert.True(MainFixture.WaitFor(idle, 20))
+            Assert.True(WaitFor(idle, 20))
             Dim sw = Stopwatch.StartNew()
             shown = MainFixture.Opened(tick, Sub(f) f.BeginInvoke(Sub() CType(f, Melvirel.frmAutoClose).CountDownSeconds = 1))
             Assert.IsType(Of Melvirel.frmAutoClose)(Assert.Single(shown))
@@ -208,13 +208,13 @@ Public Class MainWindowTests
                 ' The class menus are built at start-up, one item per class of the user, and pass the
                 ' item's class (or its student) to their forms.
                 Dim item As New ToolStripMenuItem With {.Text = StudentClass}
-                Dim classTotals = MainFixture.Opened(Sub() MainFixture.CallPrivate(main, "MsMainMenu_YT_ClassAbsence_Item_Clicked", item, EventArgs.Empty)).OfType(Of Melvirel.frmClassTotals).Single()
+                Dim classTotals = MainFixture.Opened(Sub() CallPrivate(main, "MsMainMenu_YT_ClassAbsence_Item_Clicked", item, EventArgs.Empty)).OfType(Of Melvirel.frmClassTotals).Single()
                 Assert.Equal(StudentClass, classTotals.lblClass.Text)
-                Dim justify = MainFixture.Opened(Sub() MainFixture.CallPrivate(main, "MsMainMenu_YT_JustifyAbsence_Item_Clicked", item, EventArgs.Empty)).OfType(Of Melvirel.frmAbsenceJustify).Single()
+                Dim justify = MainFixture.Opened(Sub() CallPrivate(main, "MsMainMenu_YT_JustifyAbsence_Item_Clicked", item, EventArgs.Empty)).OfType(Of Melvirel.frmAbsenceJustify).Single()
                 Assert.Equal(StudentClass, justify.YTClass)
                 Dim studentId = CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=@p0", StudentAM).Rows(0)("StudentID"))
                 Dim studentItem As New ToolStripMenuItem With {.Text = StudentAM & " Μενελάου Ιωάννα", .Tag = studentId}
-                Dim profile = MainFixture.Opened(Sub() MainFixture.CallPrivate(main, "MsMainMenu_YT_StudentProfile_Class_Item_Clicked", studentItem, EventArgs.Empty)).OfType(Of Melvirel.frmStudentProfile).Single()
+                Dim profile = MainFixture.Opened(Sub() CallPrivate(main, "MsMainMenu_YT_StudentProfile_Class_Item_Clicked", studentItem, EventArgs.Empty)).OfType(Of Melvirel.frmStudentProfile).Single()
                 Assert.Equal(studentId, CInt(profile.StudentID))
 
                 ' Each item of the menus and the form it opens; the Help links, log out/exit and the
@@ -302,9 +302,9 @@ Public Class MainWindowTests
                 ' The arguments each item passes to its form.
                 Assert.Equal(1, CType(opened("msMainMenu_Print_ClassAbsence_Class"), Melvirel.frmPrintClassAbsenceSheet).ClassTeacher)
                 Assert.Equal(2, CType(opened("msMainMenu_Print_ClassAbsence_Teacher"), Melvirel.frmPrintClassAbsenceSheet).ClassTeacher)
-                Assert.Equal("1", CStr(MainFixture.Field(opened("MsMainMenu_Print_TmSyndCatalog"), "PrintCatalogue")))
-                Assert.Equal("-1", CStr(MainFixture.Field(opened("msMainMenu_Print_PhotoCatalog"), "PrintCatalogue")))
-                Assert.Equal("-1", CStr(MainFixture.Field(opened("msMainMenu_Offense_New"), "OffenceID")))
+                Assert.Equal("1", CStr(Field(opened("MsMainMenu_Print_TmSyndCatalog"), "PrintCatalogue")))
+                Assert.Equal("-1", CStr(Field(opened("msMainMenu_Print_PhotoCatalog"), "PrintCatalogue")))
+                Assert.Equal("-1", CStr(Field(opened("msMainMenu_Offense_New"), "OffenceID")))
                 Assert.True(CType(opened("msMainMenu_Substitutes_My"), Melvirel.frmSubTotals).ShowOnlyMe)
                 Dim view = CType(opened("msMainMenu_Substitutes_View"), Melvirel.FrmSubstitutes)
                 Assert.False(view.dgvAbscent.Enabled)
@@ -313,7 +313,7 @@ Public Class MainWindowTests
                 Assert.True(totals.chkClass.Checked)
                 Assert.True(totals.rb5x.Checked)
                 Assert.Equal("Print All", CStr(totals.Tag))
-                Assert.True(CBool(MainFixture.Field(opened("cmdActivities"), "allowEdit")))
+                Assert.True(CBool(Field(opened("cmdActivities"), "allowEdit")))
                 ' The personal settings come prefilled with the user's own row; the position cannot be changed.
                 Dim personal = CType(opened("cmdSettings"), Melvirel.frmPersonalSettings)
                 Assert.Equal(AdminUser, personal.txtUserName.Text)
@@ -321,7 +321,7 @@ Public Class MainWindowTests
                 Assert.Equal(0, CInt(personal.cmbPosition.SelectedValue))
                 Assert.False(personal.cmbPosition.Enabled)
                 ' The general settings may change the idle time-out, which is read again when they close.
-                Assert.Equal(7 * 60, CInt(MainFixture.Field(main, "TimeOutSeconds")))
+                Assert.Equal(7 * 60, CInt(Field(main, "TimeOutSeconds")))
 
             Finally
                 MainFixture.RestoreSettings(old)

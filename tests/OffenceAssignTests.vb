@@ -32,9 +32,9 @@ Public Class OffenceAssignTests
     End Function
 
     Private Shared Function Open(id As Integer, am As Integer) As Global.Melvirel.frmOffence_Assign
-        Dim f As New Global.Melvirel.frmOffence_Assign(OffenceFixture.StudentId(am), id, False)
+        Dim f As New Global.Melvirel.frmOffence_Assign(StudentId(am), id, False)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Return f
     End Function
 
@@ -57,13 +57,13 @@ Public Class OffenceAssignTests
         Dim tue = Column(f, 1)
         Assert.Equal(OffenceFixture.ClassTeacher, f.dgvWeek(tue, 1).Value)
         f.rbWeekSubject.Checked = True
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("Μάθημα Τρί2", f.dgvWeek(tue, 1).Value)
 
         ' A click on Tuesday's 6th period assigns 6th and 7th, then the 1st of Wednesday.
-        FormDriver.Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(tue, 5))
-        FormDriver.Pump()
-        Dim rows = TestHost.Sql("SELECT AbDate, Period, TmSynd, Subject, Teacher, Suspended, Suspended_home FROM Absence_Delay WHERE StudentID=@p0 ORDER BY AbDate, Period", OffenceFixture.StudentId(6101)).Rows.Cast(Of DataRow).ToList()
+        Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(tue, 5))
+        Pump()
+        Dim rows = TestHost.Sql("SELECT AbDate, Period, TmSynd, Subject, Teacher, Suspended, Suspended_home FROM Absence_Delay WHERE StudentID=@p0 ORDER BY AbDate, Period", StudentId(6101)).Rows.Cast(Of DataRow).ToList()
         Assert.Equal(3, rows.Count)
         Assert.Equal({ThisMonday().AddDays(1), ThisMonday().AddDays(1), ThisMonday().AddDays(2)}, rows.Select(Function(r) CDate(r("AbDate"))).ToArray())
         Assert.Equal({6, 7, 1}, rows.Select(Function(r) CInt(r("Period"))).ToArray())
@@ -77,8 +77,8 @@ Public Class OffenceAssignTests
 
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdDelete.PerformClick()
-        FormDriver.Pump()
-        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", OffenceFixture.StudentId(6101)).Rows(0)(0))
+        Pump()
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", StudentId(6101)).Rows(0)(0))
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η διαγραφή ολοκληρώθηκε με επιτυχία"))
         f.Close()
         f.Dispose()
@@ -100,7 +100,7 @@ Public Class OffenceAssignTests
         Dim f = Open(id, 6102)
         Assert.Equal("2 μέρες αποβολή", f.dgvPunishments.CurrentRow.Cells("Παιδαγωγικό Μέτρο").Value)
         f.chkNonConsecutiveDays.Checked = True
-        FormDriver.Pump()
+        Pump()
         Assert.True(f.GroupBox1.Enabled)
         Assert.Equal("2", f.lblTotalDays.Text)
         Dim mon = ThisMonday()
@@ -108,13 +108,13 @@ Public Class OffenceAssignTests
         f.pt1DtpTo.Value = mon
         f.pt2DtpFrom.Value = mon.AddDays(2)
         f.pt2DtpTo.Value = mon.AddDays(2)
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("0", f.lblDaysLeft.Text)
         Assert.True(f.btnSaveNonConsecutive.Enabled)
         f.btnSaveNonConsecutive.PerformClick()
-        FormDriver.Pump()
+        Pump()
 
-        Dim rows = TestHost.Sql("SELECT AbDate, Period, Suspended_home FROM Absence_Delay WHERE StudentID=@p0 ORDER BY AbDate, Period", OffenceFixture.StudentId(6102)).Rows.Cast(Of DataRow).ToList()
+        Dim rows = TestHost.Sql("SELECT AbDate, Period, Suspended_home FROM Absence_Delay WHERE StudentID=@p0 ORDER BY AbDate, Period", StudentId(6102)).Rows.Cast(Of DataRow).ToList()
         Assert.Equal(14, rows.Count)
         Assert.Equal({mon, mon.AddDays(2)}, rows.Select(Function(r) CDate(r("AbDate"))).Distinct().ToArray())
         Assert.Equal(Enumerable.Range(1, 7).Concat(Enumerable.Range(1, 7)).ToArray(), rows.Select(Function(r) CInt(r("Period"))).ToArray())
@@ -140,20 +140,20 @@ Public Class OffenceAssignTests
         OffenceFixture.Punish(id, 0, 1)     ' 2 περίοδοι αποβολή
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableAbsence_()
         Dim f = Open(id, 6101)
-        FormDriver.Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 3), 2))
-        FormDriver.Pump()
-        Assert.Equal(2, CInt(TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", OffenceFixture.StudentId(6101)).Rows(0)(0)))
+        Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 3), 2))
+        Pump()
+        Assert.Equal(2, CInt(TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", StudentId(6101)).Rows(0)(0)))
 
         Dim since = DateTime.Now
         FormDriver.PrintDialogOK()
         f.btnPrint_Offence.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.NotNull(FormDriver.WaitForPdf(since, "Περιγραφή του συμβάντος: Διακοπή μαθήματος."))
 
         since = DateTime.Now
         FormDriver.PrintDialogOK()
         f.cmdPrint.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.NotNull(FormDriver.WaitForPdf(since, "Σχολείο"))
 
         ' The SMS preview opens frmSMS with the text for the parents and the pupil ticked.
@@ -169,7 +169,7 @@ Public Class OffenceAssignTests
                 s.Close()
             End Sub)
         f.cmdSMSPreview.PerformClick()
-        FormDriver.Pump()
+        Pump()
         TestHost.Sql("DELETE FROM tblSMSGroups WHERE ItemNumber LIKE N'61.%'")
         Assert.NotNull(text)
         Assert.Contains("2 περίοδοι αποβολή", text)
@@ -191,17 +191,17 @@ Public Class OffenceAssignTests
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableAbsence_()
         Dim f = Open(id, 6102)
         Try
-            FormDriver.Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 2), 3))
-            FormDriver.Pump()
-            Assert.Equal(2, CInt(TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", OffenceFixture.StudentId(6102)).Rows(0)(0)))
+            Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 2), 3))
+            Pump()
+            Assert.Equal(2, CInt(TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", StudentId(6102)).Rows(0)(0)))
             f.dgvPunishments.CurrentRow.Selected = True
             Dim since = DateTime.Now
             FormDriver.PrintDialogOK()
             f.cmdPrintSecretary.PerformClick()
-            FormDriver.Pump()
+            Pump()
             Assert.Equal(0, FormDriver.PendingDialogs)
-            ' The text is left out by Mono (see PrintedBoxes): a heading bar, then five cells for the heading and each of the two periods.
-            Assert.NotNull(PrintedBoxes.WaitFor(since, "595 x 841", 1 + 5 * (1 + 2)))
+            ' The text is left out by Mono (see RegistrationHost.PrintedPage): a heading bar, then five cells for the heading and each of the two periods.
+            Assert.NotNull(RegistrationHost.PrintedPage(since, "595 x 841", 1 + 5 * (1 + 2)))
             FormDriver.NoErrors()
         Finally
             f.Close()

@@ -5,8 +5,7 @@ Imports Xunit
 ''' <summary>
 ''' Drives the modal dialogs a job opens (ShowDialog blocks the test until the dialog closes): a
 ''' handler queued with OnDialog runs once on the first visible form of its type, from a timer that
-''' ticks inside the dialog's own message loop. Raise calls a control's protected On… method, as a
-''' click or a link click would.
+''' ticks inside the dialog's own message loop.
 ''' </summary>
 Public NotInheritable Class FormDriver
     Private Shared ReadOnly Pending As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
@@ -53,27 +52,8 @@ Public NotInheritable Class FormDriver
         Next
     End Sub
 
-    ''' <summary>Calls the protected On… method of a control (OnLinkClicked, OnClick, OnCellDoubleClick, …).</summary>
-    Public Shared Sub Raise(target As Object, method As String, args As EventArgs)
-        Dim m = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, New Type() {args.GetType()}, Nothing)
-        If m Is Nothing Then m = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        m.Invoke(target, New Object() {args})
-    End Sub
-
     Public Shared Sub ClickLink(link As LinkLabel)
         Raise(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(link.Links(0)))
-    End Sub
-
-    ''' <summary>Calls a form's private handler by name with (Nothing, EventArgs.Empty) or the given arguments.</summary>
-    Public Shared Sub CallHandler(target As Object, name As String, Optional args As EventArgs = Nothing)
-        Dim m = target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        m.Invoke(target, New Object() {Nothing, If(args, EventArgs.Empty)})
-    End Sub
-
-    Public Shared Sub Pump()
-        For i = 1 To 5
-            Application.DoEvents()
-        Next
     End Sub
 
     ''' <summary>No unhandled error was shown (Mono reports an exception in a form's event as an "Error" box).</summary>
@@ -83,33 +63,22 @@ Public NotInheritable Class FormDriver
 
     ''' <summary>The text of the first PDF cups-pdf wrote since the given time that holds every one of the given strings.</summary>
     Public Shared Function WaitForPdf(since As DateTime, ParamArray texts() As String) As String
-        Dim dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim watch = Stopwatch.StartNew()
-        While watch.Elapsed.TotalSeconds < 60
-            If IO.Directory.Exists(dir) Then
-                For Each file In IO.Directory.GetFiles(dir, "*.pdf")
-                    If IO.File.GetLastWriteTime(file) < since.AddSeconds(-1) Then Continue For
-                    Dim text = PdfText(file)
-                    If texts.All(Function(t) text.Contains(t)) Then Return text
-                Next
-            End If
-            Application.DoEvents()
-            Threading.Thread.Sleep(250)
-        End While
-        Return Nothing
+        Dim file = RegistrationHost.WaitForPdf(since, texts)
+        Return If(file Is Nothing, Nothing, RegistrationHost.PdfText(file))
     End Function
 
-    Public Shared Function PdfText(file As String) As String
-        Try
-            Dim psi As New ProcessStartInfo("pdftotext", """" & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = Text.Encoding.UTF8}
-            Using p = Process.Start(psi)
-                Dim text = p.StandardOutput.ReadToEnd()
-                p.WaitForExit()
-                Return text
-            End Using
-        Catch ex As Exception
-            Return ""
-        End Try
+    ''' <summary>
+    ''' Prints through click with Mono's print dialog answered and returns the text of the PDF that
+    ''' holds every one of the texts (Nothing when none came); no dialog is left waiting.
+    ''' </summary>
+    Public Shared Function Printed(click As Action, ParamArray texts() As String) As String
+        Dim since = DateTime.Now
+        PrintDialogOK()
+        click()
+        Pump()
+        Dim text = WaitForPdf(since, texts)
+        Assert.Equal(0, PendingDialogs)
+        Return text
     End Function
 End Class
 
@@ -131,28 +100,10 @@ Public NotInheritable Class OffenceFixture
     Public Const BDPassword As String = "BD-Pass6"
     Public Shared ReadOnly AMs As Integer() = {6101, 6102}
 
-    Public Shared Function StudentId(am As Integer) As Integer
-        Return CInt(TestHost.Sql("SELECT StudentID FROM Students WHERE AM=@p0", am).Rows(0)(0))
-    End Function
-
     Public Shared Function StudentText(am As Integer) As String
         Dim r = TestHost.Sql("SELECT AM, Class, LastName, FirstName FROM Students WHERE AM=@p0", am).Rows(0)
         Return r("AM") & " " & r("Class") & " " & r("LastName") & " " & r("FirstName")
     End Function
-
-    ''' <summary>The culture frmMain's Load sets on a Greek Windows.</summary>
-    Public Shared Sub GreekCulture()
-        Dim c As New Globalization.CultureInfo("el-GR")
-        With c.DateTimeFormat
-            .ShortDatePattern = "d/M/yyyy"
-            .LongDatePattern = "dddd, d MMMM yyyy"
-            .ShortTimePattern = "HH:mm"
-            .LongTimePattern = "HH:mm:ss"
-            .FirstDayOfWeek = DayOfWeek.Monday
-        End With
-        Threading.Thread.CurrentThread.CurrentCulture = c
-        Globalization.CultureInfo.DefaultThreadCurrentCulture = c
-    End Sub
 
     Public Shared Sub Seed()
         TestHost.Prepare()
@@ -194,18 +145,11 @@ Public NotInheritable Class OffenceFixture
                      pmp.ToLower(), parts(1), parts(0), pmp, Global.Melvirel.MyModule.Encrypt(password, password), guid, privileges)
     End Sub
 
-    ''' <summary>Who is at the keyboard, as FrmLogin leaves it: the teacher's name and the computer's xGUID.</summary>
-    Public Shared Sub LogIn(name As String, guid As String)
-        Global.Melvirel.MyModule.TeacherName = name
-        Global.Melvirel.My.MySettings.Default.xGUID = guid
-        Global.Melvirel.mdCopyTablesToPublicVar.CopytblUsersTable_()
-    End Sub
-
     ''' <summary>A new offence through Frmoffense: picks both pupils in frmSelectStudent, fills the report and saves it (temporarily or for good).</summary>
     Public Shared Function FileOffence(name As String, temp As Boolean) As Integer
         Dim f As New Global.Melvirel.Frmoffense(-1)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         FormDriver.OnDialog(Of Global.Melvirel.frmSelectStudent)(
             Sub(s)
                 s.txtOffenders.Text = String.Join(", ", AMs.Select(Function(a) StudentText(a)))
@@ -221,7 +165,7 @@ Public NotInheritable Class OffenceFixture
         f.chkSug5.Checked = True
         TestHost.Answers.Enqueue(DialogResult.Yes)
         If temp Then f.cmdTempSave.PerformClick() Else f.cmdSave.PerformClick()
-        FormDriver.Pump()
+        Pump()
         f.is_Dirty = False
         f.Close()
         f.Dispose()
@@ -233,15 +177,15 @@ Public NotInheritable Class OffenceFixture
         LogIn(BD, BDGuid)
         Dim f As New Global.Melvirel.Frmoffense(id)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.cmdPunish.PerformClick()
-        FormDriver.Pump()
+        Pump()
         f.chklbPunishment.SetItemChecked(0, True)
         f.cbPun_PerDay.SelectedIndex = unitIndex
         f.cbPun_No.SelectedIndex = countIndex
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdPun_Save.PerformClick()
-        FormDriver.Pump()
+        Pump()
         f.Close()
         f.Dispose()
     End Sub
@@ -264,7 +208,7 @@ Public Class OffenceTests
         Assert.Equal("Παρακαλώ όπως επιβληθεί αποβολή;Παρακαλώ όπως ενημερωθούν οι γονείς/κηδεμόνες", off("ofSugestions"))
         Assert.Equal(0, CInt(off("ofSavedTemp")))
         Dim pupils = TestHost.Sql("SELECT ofStudentID, ofPun_SavedTemp FROM tblOffences_Students WHERE of_st_OffenceID=@p0 ORDER BY ofStudentID", id)
-        Assert.Equal({OffenceFixture.StudentId(6101), OffenceFixture.StudentId(6102)}, pupils.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray())
+        Assert.Equal({StudentId(6101), StudentId(6102)}, pupils.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray())
         Assert.All(pupils.Rows.Cast(Of DataRow), Sub(r) Assert.Equal(1, CInt(r("ofPun_SavedTemp"))))
     End Sub
 
@@ -276,7 +220,7 @@ Public Class OffenceTests
 
         Dim f As New Global.Melvirel.Frmoffense(id)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("Καθυστέρηση στο μάθημα", f.txtOffenceName.Text)
         Assert.Equal("Αυλή", f.cbOfLocation.Text)
         Assert.Equal("10:50", f.dtOfTime.Value.ToString("HH:mm"))
@@ -291,7 +235,7 @@ Public Class OffenceTests
         f.chkSug1.Checked = False
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdSave.PerformClick()
-        FormDriver.Pump()
+        Pump()
         f.Dispose()
 
         Dim off = TestHost.Sql("SELECT * FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)
@@ -301,10 +245,10 @@ Public Class OffenceTests
         Assert.Equal(2, TestHost.Sql("SELECT * FROM tblOffences_Students WHERE of_st_OffenceID=@p0", id).Rows.Count)
 
         ' Submitted, it opens read-only; the assistant head who opens it marks it as seen.
-        OffenceFixture.LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
+        LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
         f = New Global.Melvirel.Frmoffense(id)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Assert.True(f.txtOffenceDetails.ReadOnly)
         Assert.False(f.cmdSave.Enabled OrElse f.cmdDelete.Enabled)
         Assert.True(f.cmdEnableEditing.Visible AndAlso f.cmdPunish.Visible)
@@ -319,10 +263,10 @@ Public Class OffenceTests
         Dim id = OffenceFixture.FileOffence("Χρήση κινητού", temp:=True)
         Dim f As New Global.Melvirel.Frmoffense(id)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdDelete.PerformClick()
-        FormDriver.Pump()
+        Pump()
         f.Dispose()
         Assert.Equal(0, TestHost.Sql("SELECT * FROM tblOffences WHERE OffenceID=@p0", id).Rows.Count)
         Assert.Equal(0, TestHost.Sql("SELECT * FROM tblOffences_Students WHERE of_st_OffenceID=@p0", id).Rows.Count)
@@ -338,13 +282,13 @@ Public Class OffenceTests
     Public Sub EnableEditing_AsksTheInvolvedTeachersPasswords()
         OffenceFixture.Seed()
         Dim id = OffenceFixture.FileOffence("Αντιγραφή σε διαγώνισμα", temp:=False)
-        OffenceFixture.LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
+        LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
         Dim asked As New List(Of String)
 
         For Each attempt In {"wrong", "right"}
             Dim f As New Global.Melvirel.Frmoffense(id)
             f.Show()
-            FormDriver.Pump()
+            Pump()
             asked.Clear()
             For Each pwd In {OffenceFixture.ReporterPassword, If(attempt = "right", OffenceFixture.ClassTeacherPassword, "Not-It")}
                 Dim p = pwd
@@ -357,7 +301,7 @@ Public Class OffenceTests
             Next
             TestHost.Answers.Enqueue(DialogResult.Yes)
             f.cmdEnableEditing.PerformClick()
-            FormDriver.Pump()
+            Pump()
             Assert.Equal({OffenceFixture.Reporter, OffenceFixture.ClassTeacher}, asked.ToArray())
             Assert.Equal(0, FormDriver.PendingDialogs)
             f.Close()
@@ -376,12 +320,12 @@ Public Class OffenceTests
     Public Sub Punishment_IsImposedAndSubmitted_WithParentContact()
         OffenceFixture.Seed()
         Dim id = OffenceFixture.FileOffence("Βία σε συμμαθητή", temp:=False)
-        OffenceFixture.LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
+        LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
         Dim f As New Global.Melvirel.Frmoffense(id)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.cmdPunish.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.True(f.pnlPunishment.Visible)
         Assert.Equal(3, f.cbPun_Students.Items.Count)
         Assert.Equal(0, CInt(f.cbPun_Students.SelectedValue))
@@ -400,7 +344,7 @@ Public Class OffenceTests
         f.is_Dirty = True
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdPun_Save.PerformClick()
-        FormDriver.Pump()
+        Pump()
         f.Close()
         f.Dispose()
 
@@ -424,11 +368,11 @@ Public Class OffenceTests
         Dim id = OffenceFixture.FileOffence("Κάπνισμα στις τουαλέτες", temp:=False)
         Dim f As New Global.Melvirel.Frmoffense(id)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         Dim since = DateTime.Now
         FormDriver.PrintDialogOK()
         f.cmdPrint.PerformClick()
-        FormDriver.Pump()
+        Pump()
         ' Mono's printing (libgdiplus) drops text drawn in rectangles lower than its line, so only
         ' the report's details box is looked for in the PDF.
         Dim text = FormDriver.WaitForPdf(since, "Περιγραφή του συμβάντος: Κάπνισμα στις τουαλέτες.")
@@ -446,12 +390,12 @@ Public Class OffenceTests
         OffenceFixture.Punish(id, 0, 0)
         Dim f As New Global.Melvirel.Frmoffense(id)
         f.Show()
-        FormDriver.Pump()
+        Pump()
         f.cmdPunish.PerformClick()
-        FormDriver.Pump()
-        f.cbPun_Students.SelectedValue = OffenceFixture.StudentId(6102)
-        FormDriver.Pump()
-        Assert.Equal("1 περίοδος αποβολή", TestHost.Sql("SELECT ofPun_Punishment FROM tblOffences_Students WHERE of_st_OffenceID=@p0 AND ofStudentID=@p1", id, OffenceFixture.StudentId(6102)).Rows(0)(0))
+        Pump()
+        f.cbPun_Students.SelectedValue = StudentId(6102)
+        Pump()
+        Assert.Equal("1 περίοδος αποβολή", TestHost.Sql("SELECT ofPun_Punishment FROM tblOffences_Students WHERE of_st_OffenceID=@p0 AND ofStudentID=@p1", id, StudentId(6102)).Rows(0)(0))
         Assert.True(f.chklbPunishment.GetItemChecked(0))
         Assert.Equal("1", f.cbPun_No.Text)
         Assert.False(f.cmdPun_Save.Enabled)
@@ -464,7 +408,7 @@ Public Class OffenceTests
                 h.Close()
             End Sub)
         f.cmdPun_PunishmentHistory.PerformClick()
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("6102 Βασιλείου Άννα | 1", history)
 
         Dim assign As String = Nothing
@@ -474,7 +418,7 @@ Public Class OffenceTests
                 a.Close()
             End Sub)
         FormDriver.ClickLink(f.llblOffence_Assign)
-        FormDriver.Pump()
+        Pump()
         Assert.Equal("6102 Βασιλείου Άννα | 1 περίοδος αποβολή", assign)
         f.Close()
         f.Dispose()

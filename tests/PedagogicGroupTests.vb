@@ -41,10 +41,6 @@ Public Class PedagogicGroupTests
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
     End Sub
 
-    Private Shared Function StudentId(am As Integer) As Integer
-        Return CInt(Sql("SELECT StudentID FROM Students WHERE AM=@p0", am).Rows(0)(0))
-    End Function
-
     Private Shared Function Entry(am As Integer) As DataRow
         Return Sql("SELECT * FROM tblPO WHERE POStudentID=@p0 AND POSubject=@p1", StudentId(am), Subject).Rows.Cast(Of DataRow).SingleOrDefault()
     End Function
@@ -142,7 +138,7 @@ Public Class PedagogicGroupTests
                 ModalScripts.AcceptPrint()
                 f.cmdPrint.PerformClick()
             End Sub)
-        Assert.True(ModalScripts.WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir, "*.pdf").Except(pdfBefore).Any(), 60), "no PDF in " & pdfDir)
+        Assert.True(WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir, "*.pdf").Except(pdfBefore).Any(), 60), "no PDF in " & pdfDir)
     End Sub
 
     <Fact>
@@ -170,7 +166,7 @@ Public Class PedagogicGroupTests
                     f.dgvTmSynd.CurrentCell = f.dgvTmSynd.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = ClassName).Cells(0)
                     Application.DoEvents()
                     ' The column chooser of the header corner hides the other subject.
-                    ModalScripts.CallPrivate(f, "DgvOverview_CellMouseClick", f.dgvOverview, New DataGridViewCellMouseEventArgs(-1, -1, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)))
+                    CallPrivate(f, "DgvOverview_CellMouseClick", f.dgvOverview, New DataGridViewCellMouseEventArgs(-1, -1, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0)))
                     Dim chooser = CType(GetType(Global.Melvirel.FrmPaidagogikesOmadesOverview).GetField("mCheckedListBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), CheckedListBox)
                     Dim other = chooser.Items.IndexOf(OtherSubject)
                     Assert.True(chooser.GetItemChecked(other))

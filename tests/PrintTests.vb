@@ -28,7 +28,7 @@ Namespace Absences
             Using dlg As New WhenShown(Of frmDailyAbsenceReport)(
                 Sub(d)
                     d.dtpAbsenceReportDate.Value = Monday
-                    AbsencePrintTests.PrintedPage(Sub() d.btnPrint.PerformClick(), "841 x 595", 50)
+                    RegistrationHost.PrintedPage(Sub() d.btnPrint.PerformClick(), "841 x 595", 50)
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_DailyAbsenceReport_Click")

@@ -35,7 +35,7 @@ Public Class RegistrationFormsTests
                     t.Close()
                 Else
                     t.dgvStudents.CurrentCell = row.Cells("AM")
-                    RegistrationHost.Call(t, "DgvStudents_CellDoubleClick", t.dgvStudents, New DataGridViewCellEventArgs(row.Cells("AM").ColumnIndex, row.Index))
+                    CallPrivate(t, "DgvStudents_CellDoubleClick", t.dgvStudents, New DataGridViewCellEventArgs(row.Cells("AM").ColumnIndex, row.Index))
                 End If
             End Sub)
         f.mnuSettings_Totals.PerformClick()
@@ -96,7 +96,7 @@ Public Class RegistrationFormsTests
             Sub(x)
                 x.txtSearch.Text = "Ευσταθίου"
                 x.dgvOpen.CurrentCell = x.dgvOpen.Rows(0).Cells("AM")
-                RegistrationHost.Call(x, "dgvOpen_CellDoubleClick", x.dgvOpen, New DataGridViewCellEventArgs(1, 0))
+                CallPrivate(x, "dgvOpen_CellDoubleClick", x.dgvOpen, New DataGridViewCellEventArgs(1, 0))
                 Assert.Contains(x.dgvExcluded.Rows.Cast(Of DataGridViewRow), Function(r) CInt(r.Cells("AM").Value) = 8305)
                 x.Close()
             End Sub)
@@ -110,7 +110,7 @@ Public Class RegistrationFormsTests
             Sub(o)
                 o.txtSearch.Text = "Ευσταθίου"
                 o.dgvOpen.CurrentCell = o.dgvOpen.Rows(0).Cells("AM")
-                RegistrationHost.Call(o, "DgvOpen_CellDoubleClick", Nothing, Nothing)
+                CallPrivate(o, "DgvOpen_CellDoubleClick", Nothing, Nothing)
                 o.Close()
             End Sub)
         f.mnuFile_Open.PerformClick()
@@ -122,7 +122,7 @@ Public Class RegistrationFormsTests
             Sub(x)
                 Dim row = x.dgvExcluded.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("AM").Value) = 8305)
                 x.dgvExcluded.CurrentCell = row.Cells("AM")
-                RegistrationHost.Call(x, "dgvExcluded_CellDoubleClick", x.dgvExcluded, New DataGridViewCellEventArgs(1, row.Index))
+                CallPrivate(x, "dgvExcluded_CellDoubleClick", x.dgvExcluded, New DataGridViewCellEventArgs(1, row.Index))
                 x.Close()
             End Sub)
         f.mnuSettings_Exclude.PerformClick()
@@ -326,7 +326,7 @@ Public Class RegistrationFormsTests
         Dim f As New frmRegistration_RegisterStudent
         f.Show()
         Application.DoEvents()
-        Dim key = Sub(o As frmRegistration_OpenStudent, k As Keys) RegistrationHost.Call(o, "FrmRegistration_OpenStudent_KeyDown", o, New KeyEventArgs(k))
+        Dim key = Sub(o As frmRegistration_OpenStudent, k As Keys) CallPrivate(o, "FrmRegistration_OpenStudent_KeyDown", o, New KeyEventArgs(k))
         Dim rows As New List(Of Integer)
         RegistrationHost.WhenShown(Of frmRegistration_OpenStudent)(
             Sub(o)

@@ -4,8 +4,8 @@ Imports Melvirel
 
 ''' <summary>
 ''' Helpers for the registration and student-administration tests: an administrator logged in on
-''' this PC as FrmLogin leaves it, private handlers called by name, and modal dialogs (the
-''' program's own forms, Mono's print and file dialogs) answered while they are open.
+''' this PC as FrmLogin leaves it, modal dialogs (the program's own forms, Mono's print and file
+''' dialogs) answered while they are open, and the printed PDFs and exported workbooks found.
 ''' </summary>
 Public Class RegistrationHost
     Public Const AdminGuid As String = "registration-test-admin"
@@ -49,20 +49,6 @@ Public Class RegistrationHost
                    Reload()
                End Sub
     End Function
-
-    ''' <summary>The culture frmMain's Load sets on a Greek Windows.</summary>
-    Public Shared Sub GreekCulture()
-        Dim c As New Globalization.CultureInfo("el-GR")
-        With c.DateTimeFormat
-            .ShortDatePattern = "d/M/yyyy"
-            .LongDatePattern = "dddd, d MMMM yyyy"
-            .ShortTimePattern = "HH:mm"
-            .LongTimePattern = "HH:mm:ss"
-            .FirstDayOfWeek = DayOfWeek.Monday
-        End With
-        Threading.Thread.CurrentThread.CurrentCulture = c
-        Globalization.CultureInfo.DefaultThreadCurrentCulture = c
-    End Sub
 
     ''' <summary>Fills the in-memory tables again, as frmMain's workers do.</summary>
     Public Shared Sub Reload()
@@ -110,17 +96,6 @@ Public Class RegistrationHost
         Return y & "-" & (y + 1)
     End Function
 
-    ''' <summary>Calls a private member of the program by name.</summary>
-    Public Shared Function [Call](target As Object, name As String, ParamArray args() As Object) As Object
-        Dim m = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
-        Return m.Invoke(target, args)
-    End Function
-
-    ''' <summary>Reads or sets a private field of the program by name.</summary>
-    Public Shared Function Field(target As Object, name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(target)
-    End Function
-
     ''' <summary>Runs action on the first visible form that matches, once, while a modal loop is running.</summary>
     Public Shared Sub WhenShown(match As Func(Of Form, Boolean), action As Action(Of Form))
         If DialogWatcher Is Nothing Then
@@ -143,13 +118,7 @@ Public Class RegistrationHost
     ''' <summary>Picks the file in Mono's open/save dialog the next time one opens.</summary>
     Public Shared Sub FileDialogPick(path As String)
         WhenShown(Function(f) f.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso f.Text <> "Print",
-                  Sub(f)
-                      Dim dlg = f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
-                      Dim box = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dlg), Control)
-                      box.Text = path
-                      Dim ok = CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dlg), Button)
-                      ok.PerformClick()
-                  End Sub)
+                  Sub(f) TypeFileName(Field(f, "owner"), path))
     End Sub
 
     Public Shared Sub ClearDialogs()
@@ -163,8 +132,7 @@ Public Class RegistrationHost
             If Not f.Visible Then Continue For
             ' Message boxes go to the test log as they open (an SQL error is followed by End).
             If f.GetType().Name = "MessageBoxForm" AndAlso Traced.Add(f) Then
-                Dim field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                Console.WriteLine("[message] " & f.Text & ": " & If(field IsNot Nothing, CStr(field.GetValue(f)), ""))
+                Console.WriteLine("[message] " & f.Text & ": " & CStr(Field(f, "msgbox_text")))
             End If
             Dim hit = Pending.FirstOrDefault(Function(p) p.Key(f))
             If hit.Key IsNot Nothing Then
@@ -230,6 +198,31 @@ Public Class RegistrationHost
             Threading.Thread.Sleep(250)
         End While
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Presses OK on the print dialog that click opens and returns the PDF written since, as
+    ''' PrintedPage(since, …) finds it.
+    ''' </summary>
+    Public Shared Function PrintedPage(click As Action, size As String, boxes As Integer) As String
+        Dim since = DateTime.Now
+        PrintDialogOK()
+        click()
+        Return PrintedPage(since, size, boxes)
+    End Function
+
+    ''' <summary>
+    ''' A printout whose text Mono's libgdiplus left out: the PDF cups-pdf wrote since, of one page
+    ''' in size ("841 x 595" landscape A4) with no text and exactly boxes stroked rectangles
+    ''' (TimeTableGridPrintTests.CellBoxes). Fails, naming the PDFs written meanwhile, when there is none.
+    ''' </summary>
+    Public Shared Function PrintedPage(since As DateTime, size As String, boxes As Integer) As String
+        Dim pdf = WaitForPdf(since, Function(file) Text.RegularExpressions.Regex.Match(Tool("pdfinfo", """" & file & """"), "Page size:\s+(\d+ x \d+)").Groups(1).Value = size AndAlso
+            PdfPages(file) = 1 AndAlso PdfText(file).Trim() = "" AndAlso TimeTableGridPrintTests.CellBoxes(file) = boxes)
+        Assert.True(pdf IsNot Nothing, "no one-page " & size & " PDF with " & boxes & " boxes; new PDFs: " &
+            String.Join(", ", IO.Directory.GetFiles(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), "*.pdf").
+                Where(Function(f) IO.File.GetLastWriteTime(f) >= since.AddSeconds(-1)).Select(Function(f) IO.Path.GetFileName(f) & "=" & TimeTableGridPrintTests.CellBoxes(f))))
+        Return pdf
     End Function
 
     ''' <summary>The text of a PDF, through poppler's pdftotext (installed with cups).</summary>

@@ -56,7 +56,7 @@ Public Class RegistrationTests
                 o.chkShowAll.Checked = True
                 o.txtSearch.Text = "Χριστοδούλου"
                 o.dgvOpen.CurrentCell = o.dgvOpen.Rows(0).Cells("AM")
-                RegistrationHost.Call(o, "DgvOpen_CellDoubleClick", Nothing, Nothing)
+                CallPrivate(o, "DgvOpen_CellDoubleClick", Nothing, Nothing)
             End Sub)
         g.mnuFile_Open.PerformClick()
         Application.DoEvents()
@@ -265,12 +265,12 @@ Public Class RegistrationTests
         f.mnuFileNew.PerformClick()
         f.txtLastName.Text = "Ευθυμίου"
         f.txtFirstName.Text = "Ευάγγελος"
-        RegistrationHost.Call(f, "TxtLastNameRoman_GotFocus", f.txtLastNameRoman, EventArgs.Empty)
-        RegistrationHost.Call(f, "TxtFirstNameRoman_GotFocus", f.txtFirstNameRoman, EventArgs.Empty)
+        CallPrivate(f, "TxtLastNameRoman_GotFocus", f.txtLastNameRoman, EventArgs.Empty)
+        CallPrivate(f, "TxtFirstNameRoman_GotFocus", f.txtFirstNameRoman, EventArgs.Empty)
         Assert.Equal("Efthymiou", f.txtLastNameRoman.Text)
         Assert.Equal("Evangelos", f.txtFirstNameRoman.Text)
         f.txtLastName.Text = "Παπαδόπουλος"
-        RegistrationHost.Call(f, "TxtLastNameRoman_GotFocus", f.txtLastNameRoman, EventArgs.Empty)
+        CallPrivate(f, "TxtLastNameRoman_GotFocus", f.txtLastNameRoman, EventArgs.Empty)
         Assert.Equal("Efthymiou", f.txtLastNameRoman.Text)
         f.Close()
         f.Dispose()

@@ -148,15 +148,6 @@ Public Class SmsTests
         Return CInt(dt.Rows(0)("m"))
     End Function
 
-    Private Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.Text = text Then Return n
-            Dim found = FindNode(n.Nodes, text)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     <Fact>
     Public Sub ProviderSettings_SaveAndShowTheWebSmsAccount()
         Seed()

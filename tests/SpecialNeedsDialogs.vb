@@ -64,27 +64,13 @@ Public NotInheritable Class ModalScripts
     ''' <summary>The common dialog (Mono shows it as a DialogForm) behind a window, or Nothing.</summary>
     Private Shared Function Owner(f As Form) As Object
         If f.GetType().Name <> "DialogForm" Then Return Nothing
-        Return f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-    End Function
-
-    Private Shared Function Field(o As Object, name As String) As Object
-        Dim t = o.GetType()
-        While t IsNot Nothing
-            Dim fi = t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-            If fi IsNot Nothing Then Return fi.GetValue(o)
-            t = t.BaseType
-        End While
-        Return Nothing
+        Return Field(f, "owner")
     End Function
 
     ''' <summary>Answers the next Save/Open file dialog with this path.</summary>
     Public Shared Sub SaveFileAs(path As String)
         Expect(Function(f) TypeOf Owner(f) Is FileDialog,
-               Sub(f)
-                   Dim dlg = Owner(f)
-                   CType(Field(dlg, "fileNameComboBox"), ComboBox).Text = path
-                   CType(Field(dlg, "openSaveButton"), Button).PerformClick()
-               End Sub)
+               Sub(f) TypeFileName(Owner(f), path))
     End Sub
 
     ''' <summary>Answers the next folder dialog with this folder.</summary>
@@ -100,17 +86,6 @@ Public NotInheritable Class ModalScripts
     Public Shared Sub AcceptPrint()
         Expect(Function(f) TypeOf Owner(f) Is PrintDialog, Sub(f) f.DialogResult = DialogResult.OK)
     End Sub
-
-    ''' <summary>Lets the message loop run until cond holds or the time is up.</summary>
-    Public Shared Function WaitFor(cond As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
-        Dim until = DateTime.Now.AddSeconds(seconds)
-        While Not cond()
-            If DateTime.Now > until Then Return False
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
-        Return True
-    End Function
 
     ''' <summary>Throws the first error a script met, and fails when an expected window never came.</summary>
     Public Shared Sub Check()
@@ -146,34 +121,6 @@ Public NotInheritable Class ModalScripts
         End Try
         Check()
     End Sub
-
-    ''' <summary>Calls a member the form keeps private (an event handler), as its control would.</summary>
-    Public Shared Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
-        Dim m = target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        Try
-            Return m.Invoke(target, args)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
-    End Function
-
-    ''' <summary>Runs body in a Greek Windows' culture, as the program expects its dates.</summary>
-    Public Shared Sub InGreek(body As Action)
-        Dim before = Thread.CurrentThread.CurrentCulture
-        Thread.CurrentThread.CurrentCulture = New CultureInfo("el-GR")
-        Try
-            body()
-        Finally
-            Thread.CurrentThread.CurrentCulture = before
-        End Try
-    End Sub
-
-    ''' <summary>A new empty folder under the temp folder.</summary>
-    Public Shared Function NewFolder(name As String) As String
-        Dim d = Path.Combine(Path.GetTempPath(), name & "-" & Guid.NewGuid().ToString("N").Substring(0, 8))
-        Directory.CreateDirectory(d)
-        Return d
-    End Function
 
     ''' <summary>When MELVIREL_MODAL_LOG names a file, what the watcher sees and does is written there.</summary>
     Private Shared Sub Log(msg As String)

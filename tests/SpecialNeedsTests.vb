@@ -67,9 +67,7 @@ Public Class SpecialNeedsTests
 
     ''' <summary>The user as FrmLogin leaves it, and the in-memory tables as frmMain's workers fill them.</summary>
     Private Shared Sub LogIn(name As String, guid As String)
-        Global.Melvirel.My.MySettings.Default.xGUID = guid
-        Global.Melvirel.MyModule.TeacherName = name
-        Global.Melvirel.mdCopyTablesToPublicVar.CopytblUsersTable_()
+        TestHost.LogIn(name, guid)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentChoices_()
@@ -260,7 +258,7 @@ Public Class SpecialNeedsTests
                         ht.btnSave.PerformClick()
                         ht.Close()
                     End Sub)
-                ModalScripts.CallPrivate(f, "mnuAddHomeTeachers_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "mnuAddHomeTeachers_Click", Nothing, EventArgs.Empty)
             End Sub)
         Dim saved = Sql("SELECT * FROM tblSpecialNeedsStudents_HomeTeachers WHERE LastName=N'Κωνσταντίνου'").Rows.Cast(Of DataRow).Single()
         Assert.Equal("Σοφία", saved("FirstName"))
@@ -271,11 +269,11 @@ Public Class SpecialNeedsTests
     <Fact>
     Public Sub CatalogueOfTheListIsSavedAsWord()
         Seed()
-        Dim file = Path.Combine(ModalScripts.NewFolder("sn-catalogue"), "Κατάλογος.docx")
+        Dim file = Path.Combine(NewFolder("sn-catalogue"), "Κατάλογος.docx")
         OpenFromMain(AdminPassword,
             Sub(f)
                 ModalScripts.SaveFileAs(file)
-                ModalScripts.CallPrivate(f, "mnuPrint_All_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "mnuPrint_All_Click", Nothing, EventArgs.Empty)
             End Sub)
         Assert.True(System.IO.File.Exists(file), "no .docx at " & file)
         Dim text = DocxText(file)
@@ -290,13 +288,13 @@ Public Class SpecialNeedsTests
     <Fact>
     Public Sub CatalogueOfMyStudentsIsSavedUnderTheTeachersName()
         Seed()
-        Dim folder = ModalScripts.NewFolder("sn-mine")
+        Dim folder = NewFolder("sn-mine")
         OpenFromMain(AdminPassword,
             Sub(f)
                 ShowTab(f, f.tpMyStudents)
                 ' The folder of the chosen file is kept; the file is named after the teacher.
                 ModalScripts.SaveFileAs(Path.Combine(folder, "κάτι.docx"))
-                ModalScripts.CallPrivate(f, "mnuPrint_All_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "mnuPrint_All_Click", Nothing, EventArgs.Empty)
             End Sub)
         Dim file = Path.Combine(folder, Admin & ".docx")
         Assert.True(System.IO.File.Exists(file), "made: " & String.Join(", ", Directory.GetFiles(folder)))
@@ -308,7 +306,7 @@ Public Class SpecialNeedsTests
     <Fact>
     Public Sub SupportEvaluationFormIsSavedPerTeacherAndStudent()
         Seed()
-        Dim folder = ModalScripts.NewFolder("sn-support")
+        Dim folder = NewFolder("sn-support")
         OpenFromMain(AdminPassword,
             Sub(f)
                 ShowTab(f, f.TabPage2)
@@ -317,7 +315,7 @@ Public Class SpecialNeedsTests
                 row.Selected = True
                 Application.DoEvents()
                 ModalScripts.SaveFileAs(Path.Combine(folder, Admin & ".docx"))
-                ModalScripts.CallPrivate(f, "mnuPrint_Axiologisi_stirixis_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "mnuPrint_Axiologisi_stirixis_Click", Nothing, EventArgs.Empty)
             End Sub)
         Dim file = Path.Combine(folder, Admin & " - " & Pupil & " Παπαδοπούλου Μαρία.docx")
         Assert.True(System.IO.File.Exists(file), "made: " & String.Join(", ", Directory.GetFiles(folder)))
@@ -348,10 +346,10 @@ Public Class SpecialNeedsTests
     <Fact>
     Public Sub HomeTuitionEvaluationFormIsFilledFromTheTemplate()
         Seed()
-        Dim template = Path.Combine(ModalScripts.NewFolder("sn-template"), "blank.dotx")
+        Dim template = Path.Combine(NewFolder("sn-template"), "blank.dotx")
         MakeTemplate(template)
         Global.Melvirel.My.MySettings.Default("SpecialNeedsTemplateUrl") = New Uri(template).AbsoluteUri
-        Dim folder = ModalScripts.NewFolder("sn-home")
+        Dim folder = NewFolder("sn-home")
         OpenFromMain(AdminPassword,
             Sub(f)
                 ShowTab(f, f.tpKatoikon)
@@ -360,7 +358,7 @@ Public Class SpecialNeedsTests
                 f.dgvKatoikon.CurrentCell = row.Cells("Επώνυμο")
                 row.Cells("Επώνυμο").Selected = True
                 ModalScripts.ChooseFolder(folder)
-                ModalScripts.CallPrivate(f, "mnuPrint_AxiologisiMathiti_Mh_Exetazomena_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "mnuPrint_AxiologisiMathiti_Mh_Exetazomena_Click", Nothing, EventArgs.Empty)
             End Sub)
         Dim file = Path.Combine(folder, Pupil & " Παπαδοπούλου Μαρία - " & Admin & ".docx")
         Assert.True(System.IO.File.Exists(file), "made: " & String.Join(", ", Directory.GetFiles(folder)))
@@ -391,7 +389,7 @@ Public Class SpecialNeedsTests
                         gs.chkAllowUsersToViewSpecialNeeds.Checked = True
                         gs.cmdSave.PerformClick()
                     End Sub)
-                ModalScripts.CallPrivate(f, "mnuSettings_GeneralSettings_Click", Nothing, EventArgs.Empty)
+                CallPrivate(f, "mnuSettings_GeneralSettings_Click", Nothing, EventArgs.Empty)
             End Sub)
         Dim s = Sql("SELECT Syndetiki, AllowUsersToViewSpecialNeeds FROM Settings").Rows(0)
         Assert.Equal("Μαρίνα Χαραλάμπους", s("Syndetiki"))

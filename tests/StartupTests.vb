@@ -215,7 +215,7 @@ Public Class StartupTests
             shown = MainFixture.Opened(Sub() frm = LogIn(TeacherUser, TeacherPassword))
             AssertLoggedIn(frm, TeacherUser)
             Assert.Equal({"frmViewEditOffences", "FrmSubstitutes", "frmFaultReport_OpenPrint"}, names(shown))
-            Assert.Equal(offenceId, CInt(MainFixture.Field(shown.Single(Function(f) f.GetType().Name = "frmViewEditOffences"), "OffenceID")))
+            Assert.Equal(offenceId, CInt(Field(shown.Single(Function(f) f.GetType().Name = "frmViewEditOffences"), "OffenceID")))
             Assert.False(CType(shown.Single(Function(f) f.GetType().Name = "FrmSubstitutes"), Melvirel.FrmSubstitutes).dgvAbscent.Enabled)
         Finally
             TestHost.Prepare()
@@ -304,7 +304,7 @@ Public Class StartupTests
         Dim school = CentralSchool()
         Dim old = ConnectionSettings()
         Dim login As New Melvirel.FrmLogin
-        Dim click As Action = Sub() MainFixture.CallPrivate(login, "LblChangeSchool_Click", login.lblChangeSchool, EventArgs.Empty)
+        Dim click As Action = Sub() CallPrivate(login, "LblChangeSchool_Click", login.lblChangeSchool, EventArgs.Empty)
         Try
             Melvirel.My.MySettings.Default.local = True
             Dim shown = MainFixture.Opened(click)
@@ -354,7 +354,7 @@ Public Class StartupTests
         MainFixture.CentralOnStandIn()
         Dim old = ConnectionSettings()
         Dim login As New Melvirel.FrmLogin
-        Dim move As Action = Sub() MainFixture.CallPrivate(login, "LblSchoolName_MouseMove", login.lblSchoolName, New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0))
+        Dim move As Action = Sub() CallPrivate(login, "LblSchoolName_MouseMove", login.lblSchoolName, New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0))
         Try
             Assert.Empty(MainFixture.Opened(move))
             Dim shown As List(Of Form) = Nothing

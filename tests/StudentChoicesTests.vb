@@ -33,7 +33,7 @@ Public Class StudentChoicesTests
 
     Private Shared Sub Restore()
         Dim f As New FrmStudentChoices
-        RegistrationHost.Call(f, "RestoreBak")
+        CallPrivate(f, "RestoreBak")
         f.Dispose()
     End Sub
 
@@ -117,13 +117,13 @@ Public Class StudentChoicesTests
             Dim f As New FrmStudentChoices
             f.Show()
             Application.DoEvents()
-            RegistrationHost.Call(f, "LoadTeachersIntoDatabase")
+            CallPrivate(f, "LoadTeachersIntoDatabase")
             Dim teachers = TestHost.Sql("SELECT PMP, FullName, TotSub FROM Teachers ORDER BY FullName")
             Assert.Equal({RegistrationHost.TeacherFullName, "Κυριάκου Πέτρος"}, teachers.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("FullName"))).ToArray())
             Assert.Equal(RegistrationHost.TeacherPMP, teachers.Rows(0)("PMP"))
             Assert.Equal(7, CInt(teachers.Rows(1)("TotSub")))
 
-            RegistrationHost.Call(f, "CmdLoadTeacherProgramFromExcel")
+            CallPrivate(f, "CmdLoadTeacherProgramFromExcel")
             Dim tt = TestHost.Sql("SELECT TeacherName, [Day], Period, Subject, TmSynd, Room FROM TimeTable ORDER BY TeacherName, [Day], Period")
             Assert.Equal(20, tt.Rows.Count)
             Dim mon1 = tt.Select("TeacherName='" & RegistrationHost.TeacherFullName & "' AND Day='Δευτέρα' AND Period=1").Single()
@@ -138,7 +138,7 @@ Public Class StudentChoicesTests
             ' This year's pupils (not a new year), and "do not ask again".
             TestHost.Answers.Enqueue(DialogResult.No)
             TestHost.Answers.Enqueue(DialogResult.Yes)
-            RegistrationHost.Call(f, "LoadMathitesTmhmataChoices")
+            CallPrivate(f, "LoadMathitesTmhmataChoices")
             Application.DoEvents()
             Dim st = TestHost.Sql("SELECT AM, LastName, FirstName, Class, OMP FROM Students WHERE AM IN (8601, 8602, 18601, 8603, 18603) ORDER BY AM")
             Assert.Equal({8601, 8602, 18601}, st.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("AM"))).ToArray())
@@ -201,7 +201,7 @@ Public Class StudentChoicesTests
             Application.DoEvents()
             f.rbAsc.Checked = True
             f.chkStudentNamesClassesChoices.Checked = False
-            RegistrationHost.Call(f, "LoadTeachersIntoDatabaseFromAsc")
+            CallPrivate(f, "LoadTeachersIntoDatabaseFromAsc")
             Dim tt = TestHost.Sql("SELECT TeacherName, [Day], Period, Subject, TmSynd, Room FROM TimeTable ORDER BY Period")
             Assert.Equal(3, tt.Rows.Count)
             Assert.Equal({RegistrationHost.TeacherFullName, "Δευτέρα", "1", "Φυσική", "Α86", "Εργαστήριο Φυσικής"}, tt.Rows(0).ItemArray.Select(Function(v) v.ToString()).ToArray())
@@ -222,7 +222,7 @@ Public Class StudentChoicesTests
                 Assert.Equal("Β86_Φυσική_1", ws.Cell(2, 10).GetString())
             End Using
 
-            RegistrationHost.Call(f, "LoadTeachersYpeythinousIntoDatabaseFromAsc")
+            CallPrivate(f, "LoadTeachersYpeythinousIntoDatabaseFromAsc")
             Dim duties = TestHost.Sql("SELECT dtTeacherName, dtClass, dtApproved FROM tblExtraDuties WHERE dtType=2 AND dtClass IN (N'Α86', N'Β86')")
             Assert.Equal(1, duties.Rows.Count)
             Assert.Equal(RegistrationHost.TeacherFullName, duties.Rows(0)("dtTeacherName"))
@@ -253,7 +253,7 @@ Public Class StudentChoicesTests
         TestHost.Sql("DELETE FROM Students WHERE AM=8621")
         TestHost.Sql("DELETE FROM Teachers")
         Dim f As New FrmStudentChoices
-        RegistrationHost.Call(f, "RestoreBak")
+        CallPrivate(f, "RestoreBak")
         f.Dispose()
         Assert.Equal(before, TestHost.Sql("SELECT COUNT(*) FROM Students").Rows(0)(0))
         Assert.Equal(1, TestHost.Sql("SELECT COUNT(*) FROM Students WHERE AM=8621").Rows(0)(0))

@@ -135,7 +135,7 @@ Public Class StudentCustomDataImportTests
         CopyAsExcel(copied)
         TestHost.Messages.Clear()
         grid.CurrentCell = grid.Rows(0).Cells("Μέρα")
-        RegistrationHost.Call(f, "dgvTeacherNames_KeyDown", grid, ctrlV)
+        CallPrivate(f, "dgvTeacherNames_KeyDown", grid, ctrlV)
         Application.DoEvents()
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("The copy values doesn't mach with the columns headers"))
         Assert.Equal("Τετάρτη", grid.Rows(0).Cells("Μέρα").Value)
@@ -143,7 +143,7 @@ Public Class StudentCustomDataImportTests
         CopyAsExcel(copied)
         ' From the first row's name on: the first row is overwritten, the second appended.
         grid.CurrentCell = grid.Rows(0).Cells("Ονοματεπώνυμο")
-        RegistrationHost.Call(f, "dgvTeacherNames_KeyDown", grid, ctrlV)
+        CallPrivate(f, "dgvTeacherNames_KeyDown", grid, ctrlV)
         Application.DoEvents()
         Assert.Equal("Βιολογία", grid.Rows(0).Cells("Μάθημα").Value)
         f.cmdSavedgvTeachers.PerformClick()

@@ -52,22 +52,6 @@ Public NotInheritable Class SubstitutesFixture
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSubstitutes_()
     End Sub
 
-    ''' <summary>Raises a control's event through its protected On… method, so the form's Handles clause runs.</summary>
-    Public Shared Sub Raise(target As Object, method As String, e As EventArgs)
-        Dim m = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing)
-        m.Invoke(target, {e})
-    End Sub
-
-    ''' <summary>Calls a form's private handler or routine by name.</summary>
-    Public Shared Function CallPrivate(target As Object, method As String, ParamArray args() As Object) As Object
-        Dim m = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-        Try
-            Return m.Invoke(target, args)
-        Catch ex As TargetInvocationException
-            Throw ex.InnerException
-        End Try
-    End Function
-
     Public Shared Function GridRow(grid As DataGridView, column As Integer, value As String) As Integer
         For Each r As DataGridViewRow In grid.Rows
             If Convert.ToString(r.Cells(column).Value) = value Then Return r.Index
@@ -151,43 +135,6 @@ Public NotInheritable Class SubstitutesFixture
             Throw New Exception("A dialog's check failed: " & ex.Message, ex)
         End If
     End Sub
-
-    ''' <summary>
-    ''' Waits for a PDF that cups-pdf writes into ~/PDF after since and whose text (read with
-    ''' Ghostscript, which cups-pdf brings) holds every marker; returns that text.
-    ''' </summary>
-    Public Shared Function PrintedPdf(since As DateTime, ParamArray markers() As String) As String
-        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-        Dim deadline = DateTime.Now.AddSeconds(90)
-        Dim seen As New HashSet(Of String)
-        Do
-            If IO.Directory.Exists(folder) Then
-                For Each pdf In IO.Directory.GetFiles(folder, "*.pdf")
-                    If seen.Contains(pdf) OrElse IO.File.GetLastWriteTime(pdf) < since.AddSeconds(-1) Then Continue For
-                    Dim text = PdfText(pdf)
-                    If text Is Nothing Then Continue For
-                    seen.Add(pdf)
-                    If markers.All(Function(m) text.Contains(m)) Then Return text
-                Next
-            End If
-            Application.DoEvents()
-            Threading.Thread.Sleep(250)
-        Loop While DateTime.Now < deadline
-        Return Nothing
-    End Function
-
-    Private Shared Function PdfText(pdf As String) As String
-        Try
-            Dim psi As New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -dSAFER -sDEVICE=txtwrite -o - """ & pdf & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-            Using p = Process.Start(psi)
-                Dim text = p.StandardOutput.ReadToEnd()
-                p.WaitForExit()
-                Return If(p.ExitCode = 0, text, Nothing)
-            End Using
-        Catch ex As Exception
-            Return Nothing
-        End Try
-    End Function
 End Class
 
 ''' <summary>FrmSubstitutes: declare an absent teacher, ranked candidates, assign a substitute.</summary>
@@ -679,13 +626,13 @@ Public Class SubstitutesTests
             OkThePrintDialog()
             f.cmdPrint.PerformClick()
             Rethrow()
-            Assert.NotNull(PrintedPdf(since, School))
+            Assert.NotNull(RegistrationHost.WaitForPdf(since, School))
 
             since = DateTime.Now
             OkThePrintDialog()
             f.cmdPrint2.PerformClick()
             Rethrow()
-            Assert.NotNull(PrintedPdf(since, School))
+            Assert.NotNull(RegistrationHost.WaitForPdf(since, School))
 
         Finally
             Sql("UPDATE Settings SET SchoolName=N'Σχολείο'")

@@ -10,7 +10,8 @@ Imports Xunit
 ''' CreateStoredProcedures) and the in-memory tables are filled as frmMain's workers fill them.
 ''' Message boxes the program shows are answered and recorded by Watch. No test reaches a server
 ''' or URL but 127.0.0.1: Prepare points the program's central server and web addresses at port 1
-''' there, where nothing listens.
+''' there, where nothing listens. The helpers all areas' tests share (culture, login, private
+''' members, events, the message loop) stand here once.
 ''' </summary>
 Public Module TestHost
     Public ReadOnly Messages As New List(Of String)
@@ -117,16 +118,131 @@ Public Module TestHost
         Return name
     End Function
 
+    ''' <summary>The culture frmMain's Load sets on a Greek Windows.</summary>
+    Public Sub GreekCulture()
+        Dim c As New Globalization.CultureInfo("el-GR")
+        With c.DateTimeFormat
+            .ShortDatePattern = "d/M/yyyy"
+            .LongDatePattern = "dddd, d MMMM yyyy"
+            .ShortTimePattern = "HH:mm"
+            .LongTimePattern = "HH:mm:ss"
+            .FirstDayOfWeek = DayOfWeek.Monday
+        End With
+        Threading.Thread.CurrentThread.CurrentCulture = c
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = c
+    End Sub
+
+    ''' <summary>Runs body in a Greek Windows' culture, as the program expects its dates, and puts the culture back.</summary>
+    Public Sub InGreek(body As Action)
+        Dim before = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("el-GR")
+        Try
+            body()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = before
+        End Try
+    End Sub
+
+    ''' <summary>Calls a member of the program by name, private ones (event handlers) included; what it throws comes out as itself.</summary>
+    Public Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
+        Dim m = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
+        If m Is Nothing Then Throw New MissingMethodException(target.GetType().Name, name)
+        Try
+            Return m.Invoke(target, args)
+        Catch ex As TargetInvocationException
+            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>A field's value, private ones and those of base classes included (Nothing when there is none).</summary>
+    Public Function Field(target As Object, name As String) As Object
+        Dim t = target.GetType()
+        While t IsNot Nothing
+            Dim fi = t.GetField(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+            If fi IsNot Nothing Then Return fi.GetValue(target)
+            t = t.BaseType
+        End While
+        Return Nothing
+    End Function
+
+    ''' <summary>Answers Mono's open/save dialog (the FileDialog behind its form) as a user does: the path typed as the file name, then Open/Save pressed.</summary>
+    Public Sub TypeFileName(dialog As Object, path As String)
+        CType(Field(dialog, "fileNameComboBox"), Control).Text = path
+        CType(Field(dialog, "openSaveButton"), Button).PerformClick()
+    End Sub
+
+    ''' <summary>Raises a control's event through its protected On… method (OnClick, OnLinkClicked, OnCellClick, …), so the form's Handles clause runs.</summary>
+    Public Sub Raise(target As Object, method As String, e As EventArgs)
+        Dim m = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance, Nothing, New Type() {e.GetType()}, Nothing)
+        If m Is Nothing Then m = target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+        m.Invoke(target, New Object() {e})
+    End Sub
+
+    ''' <summary>What the program's event handlers threw while a test had taken Application.ThreadException over (ExamFixture.Seed); Pump fails with it.</summary>
+    Public ReadOnly HandlerErrors As New List(Of Exception)
+
+    ''' <summary>Pumps the message loop and fails with the first exception a handler raised meanwhile.</summary>
+    Public Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+        Next
+        If HandlerErrors.Count > 0 Then
+            Dim ex = HandlerErrors(0)
+            HandlerErrors.Clear()
+            Throw New Exception("An event handler failed: " & ex.ToString(), ex)
+        End If
+    End Sub
+
+    ''' <summary>Pumps the UI thread's messages until the condition holds or the time is up.</summary>
+    Public Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 60) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        While Not condition()
+            If sw.Elapsed.TotalSeconds > seconds Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return True
+    End Function
+
+    ''' <summary>A new empty folder under the temp folder.</summary>
+    Public Function NewFolder(name As String) As String
+        Dim d = IO.Path.Combine(IO.Path.GetTempPath(), "melvirel-" & name & "-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        IO.Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>Who is at the keyboard, as FrmLogin leaves it: the teacher's name and the computer's xGUID.</summary>
+    Public Sub LogIn(name As String, guid As String)
+        Melvirel.MyModule.TeacherName = name
+        Melvirel.My.MySettings.Default.xGUID = guid
+        Melvirel.mdCopyTablesToPublicVar.CopytblUsersTable_()
+    End Sub
+
+    ''' <summary>The StudentID of the pupil with this AM.</summary>
+    Public Function StudentId(am As Integer) As Integer
+        Return CInt(Sql("SELECT StudentID FROM Students WHERE AM=@p0", am).Rows(0)(0))
+    End Function
+
+    ''' <summary>The first node with this text anywhere in the tree, or Nothing.</summary>
+    Public Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
+        For Each n As TreeNode In nodes
+            If n.Text = text Then Return n
+            Dim found = FindNode(n.Nodes, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
     ''' <summary>Answers each message box the program opens, on any thread, with the next queued answer or OK.</summary>
     Private Sub Watch(state As Object)
         If Not Threading.Monitor.TryEnter(Answered) Then Return
         Try
             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                 If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso Answered.Add(f) Then
-                    Dim field = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                     Dim answer As DialogResult
                     SyncLock Messages
-                        Messages.Add(f.Text & ": " & If(field IsNot Nothing, CStr(field.GetValue(f)), ""))
+                        Messages.Add(f.Text & ": " & CStr(Field(f, "msgbox_text")))
                         answer = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
                     End SyncLock
                     f.BeginInvoke(Sub() f.DialogResult = answer)

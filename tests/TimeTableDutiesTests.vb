@@ -115,7 +115,7 @@ Public Class TimeTableDutiesTests
                     OkThePrintDialog()
                     f.cmdPrint.PerformClick()
                 End Sub))
-            Assert.NotNull(PrintedPdf(since, School))
+            Assert.NotNull(RegistrationHost.WaitForPdf(since, School))
         Finally
             Sql("UPDATE Settings SET SchoolName=N'Σχολείο'")
             Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()

@@ -54,16 +54,6 @@ Public Class TimeTableGridPrintTests
         Return RegistrationHost.WaitForPdf(since, Function(pdf) RegistrationHost.PdfPages(pdf) = pages AndAlso CellBoxes(pdf) = columns * (rows + pages))
     End Function
 
-    Private Shared Sub InGreek(check As Action)
-        Dim old = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("el-GR")
-        Try
-            check()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = old
-        End Try
-    End Sub
-
     ''' <summary>
     ''' Search > Room prints the grid shown: a room's free periods of the week run over two pages,
     ''' the headers repeated on the second, every row printed once; the room's day fits one page.

@@ -42,17 +42,6 @@ Public Class TimeTableTests
         End Try
     End Sub
 
-    ''' <summary>Runs a check in the culture of a Greek Windows, which the searches' date parsing expects.</summary>
-    Private Shared Sub InGreek(check As Action)
-        Dim old = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("el-GR")
-        Try
-            check()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = old
-        End Try
-    End Sub
-
     ''' <summary>
     ''' Search > Teacher: one selected teacher shows class, subject and room per period; several
     ''' selected show "Teacher (class)" lines in each cell; the teacher's last-seen computer is read
@@ -173,15 +162,6 @@ Public Class TimeTableTests
             End Sub)
     End Sub
 
-    Private Shared Function FindNode(nodes As TreeNodeCollection, text As String) As TreeNode
-        For Each n As TreeNode In nodes
-            If n.Text = text Then Return n
-            Dim found = FindNode(n.Nodes, text)
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>
     ''' Runs a print with the school name set to a marker of its own, and waits for the PDF that
     ''' cups-pdf makes of it. Mono's printing (libgdiplus) draws no text laid out in a rectangle
@@ -193,7 +173,7 @@ Public Class TimeTableTests
         Try
             Dim since = DateTime.Now
             print()
-            Assert.NotNull(PrintedPdf(since, marker))
+            Assert.NotNull(RegistrationHost.WaitForPdf(since, marker))
         Finally
             Sql("UPDATE Settings SET SchoolName=N'Σχολείο'")
             Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()

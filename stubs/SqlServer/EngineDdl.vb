@@ -815,7 +815,9 @@ Partial Public Class SqlEngine
         If rows.Count = 0 Then
             v.Sql = "SELECT " & String.Join(", ", cols.Select(Function(c) "NULL AS " & QI(c))) & " WHERE 0"
         Else
-            v.Sql = String.Join(" UNION ALL ", rows.Select(Function(r) "SELECT " & String.Join(", ", r.Select(Function(x, i) LitValue(ToStorage(x)) & " AS " & QI(cols(i))))))
+            ' One VALUES list, which SQLite does not hold to its limit of 500 compound SELECT terms.
+            v.Sql = "SELECT " & String.Join(", ", cols.Select(Function(c, i) "column" & (i + 1) & " AS " & QI(c))) & " FROM (VALUES " &
+                String.Join(", ", rows.Select(Function(r) "(" & String.Join(", ", r.Select(Function(x) LitValue(ToStorage(x)))) & ")")) & ")"
         End If
         Return v
     End Function
