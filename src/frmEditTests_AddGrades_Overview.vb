@@ -245,7 +245,7 @@ Public Class frmEditTests_AddGrades_Overview
         Else
             Dim ClassesITeachStudents As New Dictionary(Of String, String)
             ClassesITeachStudents = GetSelectedClassesITeach()
-            If Not IsNothing(ClassesITeachStudents) Then
+            If ClassesITeachStudents.Count > 0 Then
                 PrintStudentProgram()
             Else
                 MessageBox.Show("Δεν έχετε επιλέξει κανένα μαθητή ή οι μαθητές που έχετε επιλέξει δεν έχουν κανένα εξεταζόμενο μάθημα.", "Ακύρωση Εκτύπωσης", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)

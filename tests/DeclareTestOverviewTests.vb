@@ -1,0 +1,166 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>frmEditTests_AddGrades_Overview's class and date filters and its print; frmYlh's special-education classes.</summary>
+Public Class DeclareTestOverviewTests
+
+    Private Shared Sub Grade(test As Integer, am As Integer, value As Double)
+        TestHost.Sql("INSERT INTO tblDeclareTest_Grades (DeclareTestID, StudentID, Grade, StudentComment) VALUES (@p0, @p1, @p2, N'')", test, StudentId(am), value)
+    End Sub
+
+    Private Shared Function Cells(f As Global.Melvirel.frmEditTests_AddGrades_Overview) As String()
+        Return f.dgvGrades.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(";", f.dgvGrades.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) CStr(If(r.Cells(c.Index).Value Is Nothing OrElse IsDBNull(r.Cells(c.Index).Value), "", r.Cells(c.Index).Value.ToString()))))).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' The teacher's two classes are listed; the chosen class gives its pupils' grades per test with
+    ''' their means and standard deviations; the dates narrow the tests; both classes print, a page each.
+    ''' </summary>
+    <Fact>
+    Public Sub Overview_FiltersByClassAndDate_AndPrints()
+        DeclareTestFixture.Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
+        TestHost.Sql("DELETE FROM Students WHERE AM=6311")
+        TestHost.Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Α7'")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τρίτη', 1, N'Μαθηματικά', N'Α7', N'Α7')", DeclareTestFixture.Maths)
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (6311, N'Καραγιάννη', N'Λήδα', N'Α7')")
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Dim early = DeclareTestFixture.AddTest(today.AddDays(-20), 2)
+        Dim late = DeclareTestFixture.AddTest(today.AddDays(-5), 5)
+        TestHost.Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstDecDate, tstPeriod, tstTeacher, tstWarned, tstWarnedTestsHash, tstActWarned, TestType, TestIncludeInReports) VALUES (N'Α7', N'Μαθηματικά', @p0, @p0, 1, @p1, 0, N'0', 0, 1, 1)", today.AddDays(-3), DeclareTestFixture.Maths)
+        Dim other = CInt(TestHost.Sql("SELECT MAX(DeclareTestID) FROM tblDeclareTest WHERE tstTmSynd=N'Α7'").Rows(0)(0))
+        Grade(early, 6301, 10) : Grade(early, 6302, 14)
+        Grade(late, 6301, 16) : Grade(late, 6302, 18) : Grade(late, 6303, 12)
+        Grade(other, 6311, 19)
+        Dim d = Function(x As Date) x.ToString("dd/MM")
+
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        Try
+            f.Show()
+            Pump()
+            Assert.Equal({"Α6", "Α7"}, f.dgvClassesITeach.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Τμήμα/Συνδιδασκαλία").Value)).ToArray())
+            Assert.Equal(today.AddDays(-20), f.dtpFrom.Value.Date)
+            Assert.Equal({"6301;Ζαχαρίου;Ιωάννα;Α6;10;16;13;3",
+                          "6302;Ηλιάδης;Θωμάς;Α6;14;18;16;2",
+                          "6303;Θεοδώρου;Ιάσονας;Α6;0;12;12;0",
+                          ";;;Μ.Ο.;12;" & (15.33).ToString() & ";;",
+                          ";;;Τ.Α.;2;" & (2.49).ToString() & ";;"}, Cells(f))
+            Assert.Equal(d(today.AddDays(-20)), f.dgvGrades.Columns(5).Name)
+            Assert.Equal(d(today.AddDays(-5)), f.dgvGrades.Columns(6).Name)
+
+            ' The other class
+            f.dgvClassesITeach.CurrentCell = f.dgvClassesITeach.Rows(1).Cells(0)
+            Pump()
+            Assert.Equal({"6311;Καραγιάννη;Λήδα;Α7;19;19;0", ";;;Μ.Ο.;19;;", ";;;Τ.Α.;0;;"}, Cells(f))
+
+            ' The dates
+            f.dgvClassesITeach.CurrentCell = f.dgvClassesITeach.Rows(0).Cells(0)
+            f.dtpFrom.Value = today.AddDays(-10)
+            Pump()
+            Assert.Equal({"6301;Ζαχαρίου;Ιωάννα;Α6;16;16;0", "6302;Ηλιάδης;Θωμάς;Α6;18;18;0", "6303;Θεοδώρου;Ιάσονας;Α6;12;12;0",
+                          ";;;Μ.Ο.;" & (15.33).ToString() & ";;", ";;;Τ.Α.;" & (2.49).ToString() & ";;"}, Cells(f))
+            f.dtpTo.Value = today.AddDays(-6)
+            Pump()
+            Assert.Equal({";;;Μ.Ο.;;", ";;;Τ.Α.;;"}, Cells(f))
+
+            ' Both classes printed, one page each
+            f.dtpFrom.Value = today.AddDays(-20)
+            f.dtpTo.Value = today
+            Pump()
+            f.dgvClassesITeach.SelectAll()
+            Assert.Equal(2, f.dgvClassesITeach.SelectedRows.Count)
+            ' Mono's printing keeps little more than the school's name, so the page count tells the classes apart.
+            Dim marker = "Γυμνάσιο Επισκόπησης " & DateTime.Now.Ticks
+            Dim school = TestHost.Sql("SELECT SchoolName FROM Settings").Rows(0)(0)
+            Dim pdf As String
+            Try
+                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+                Dim since = DateTime.Now
+                FormDriver.PrintDialogOK()
+                f.cmdPrint.PerformClick()
+                Pump()
+                Assert.Equal(0, FormDriver.PendingDialogs)
+                pdf = RegistrationHost.WaitForPdf(since, marker)
+            Finally
+                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", school)
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+            End Try
+            Assert.NotNull(pdf)
+            Assert.Equal(2, RegistrationHost.PdfPages(pdf))
+            f.Close()
+        Finally
+            f.Dispose()
+        End Try
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>A teacher with no class in the timetable has nothing to print: the message, not the print dialog.</summary>
+    <Fact>
+    Public Sub Overview_Print_WithNoClass_IsCancelled()
+        DeclareTestFixture.Seed()
+        LogIn("Καθηγήτρια Χωρίς Τμήμα", "declaretest-noclass")
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        Try
+            f.Show()
+            Pump()
+            Assert.Equal(0, f.dgvClassesITeach.Rows.Count)
+            FormDriver.PrintDialogOK()
+            f.cmdPrint.PerformClick()
+            Pump()
+            Assert.Equal(1, FormDriver.PendingDialogs)
+            Assert.Contains("Ακύρωση Εκτύπωσης: Δεν έχετε επιλέξει κανένα μαθητή ή οι μαθητές που έχετε επιλέξει δεν έχουν κανένα εξεταζόμενο μάθημα.", TestHost.Messages)
+            f.Close()
+        Finally
+            FormDriver.ClearDialogs()
+            f.Dispose()
+        End Try
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>
+    ''' A teacher with a special-education duty ticks "ΜΟΝΟ τα τμήματα Ειδικής Αγωγής": the list holds
+    ''' the classes with special-education pupils and every teacher of them, and a row shows that
+    ''' teacher's taught material; unticked, the teacher's own classes come back.
+    ''' </summary>
+    <Fact>
+    Public Sub Ylh_SpecialEducationClasses_OfEveryTeacher()
+        DeclareTestFixture.Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'ΤΕ1' OR (TeacherName=@p0 AND TmSynd<>@p1)", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
+        TestHost.Sql("DELETE FROM Students WHERE AM=630901")
+        TestHost.Sql("DELETE FROM TaughtMaterial WHERE TmSynd=N'ΤΕ1'")
+        TestHost.Sql("DELETE FROM tblExtraDuties WHERE dtTeacherName=@p0", DeclareTestFixture.Maths)
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (630901, N'Λαμπράκη', N'Μυρτώ', N'ΤΕ1')")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 4, N'Φυσική', N'ΤΕ1', N'ΤΕ')", DeclareTestFixture.Physics)
+        TestHost.Sql("INSERT INTO TaughtMaterial (Dte, Period, Content, Teacher, TmSynd, Subject) VALUES (@p0, 4, N'Απλές μηχανές', @p1, N'ΤΕ1', N'Φυσική')", today.AddDays(-4), DeclareTestFixture.Physics)
+        TestHost.Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (@p0, 17, N'ΤΕ1', 1)", DeclareTestFixture.Maths)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudents_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTaughtMaterial_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblExtraDuties_()
+
+        Dim f As New Global.Melvirel.frmYlh
+        Try
+            f.Show()
+            Pump()
+            Dim listed = Function() f.dgvTmhmaSyndidaskalia.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("/", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))).ToArray()
+            Assert.True(f.chkEidikiAgogi.Visible)
+            Assert.Equal({"Α6/Μαθηματικά"}, listed())
+            f.chkEidikiAgogi.Checked = True
+            Pump()
+            Assert.Equal({"ΤΕ1/Φυσική/" & DeclareTestFixture.Physics}, listed())
+            Assert.Equal({"Απλές μηχανές"}, f.dgvYlh.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Ύλη").Value)).ToArray())
+            Assert.False(f.lblNoData.Visible)
+            f.chkEidikiAgogi.Checked = False
+            Pump()
+            Assert.Equal({"Α6/Μαθηματικά"}, listed())
+            f.Close()
+        Finally
+            f.Dispose()
+        End Try
+        FormDriver.NoErrors()
+    End Sub
+End Class
