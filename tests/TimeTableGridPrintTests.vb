@@ -2,10 +2,10 @@ Imports Xunit
 Imports Melvirel.Tests.SubstitutesFixture
 
 ''' <summary>
-''' The grid prints of Search > Room and Search > Student (MyPrintModule.dgvPrint). Mono's
-''' printing (libgdiplus) draws none of their text, so each PDF is known by what survives: its
-''' pages and the cell boxes drawn on them, the column headers on each page and one box per
-''' visible cell of each row.
+''' The grid prints of Search > Room (and, from TimeTableTests, Search > Student) through
+''' MyPrintModule.dgvPrint. Mono's printing (libgdiplus) draws none of their text, so each PDF is
+''' known by what survives: its pages and the cell boxes drawn on them, the column headers on each
+''' page and one box per visible cell of each row.
 ''' </summary>
 Public Class TimeTableGridPrintTests
     ''' <summary>The number of stroked rectangles (the cell boxes) in the content streams of a PDF.</summary>
@@ -42,7 +42,7 @@ Public Class TimeTableGridPrintTests
         Return count
     End Function
 
-    Private Shared Function VisibleColumns(grid As DataGridView) As Integer
+    Friend Shared Function VisibleColumns(grid As DataGridView) As Integer
         Return grid.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible)
     End Function
 
@@ -50,7 +50,7 @@ Public Class TimeTableGridPrintTests
     ''' Prints with the dialog's OK and waits for the PDF of pages pages that holds a box for the
     ''' headers of each page and for each cell of the rows.
     ''' </summary>
-    Private Shared Function PrintedGrid(since As DateTime, pages As Integer, rows As Integer, columns As Integer) As String
+    Friend Shared Function PrintedGrid(since As DateTime, pages As Integer, rows As Integer, columns As Integer) As String
         Return RegistrationHost.WaitForPdf(since, Function(pdf) RegistrationHost.PdfPages(pdf) = pages AndAlso CellBoxes(pdf) = columns * (rows + pages))
     End Function
 
@@ -92,35 +92,6 @@ Public Class TimeTableGridPrintTests
                         OkThePrintDialog()
                         f.cmdPrint.PerformClick()
                         Assert.NotNull(PrintedGrid(since, 1, 2, VisibleColumns(f.dgvFreePeriod)))
-                    End Sub))
-            End Sub)
-    End Sub
-
-    ''' <summary>Search > Student prints the student's day shown in its grid, one row per lesson.</summary>
-    <Fact>
-    Public Sub SearchStudent_PrintsTheStudentsDay()
-        LogInAdmin()
-        Global.Melvirel.MyModule.AM_Length = 4
-        Dim one = "Βρεττός Βλάσης", two = "Γαλανού Γεωργούλα"
-        AddTeacher(one, "Πέμπτη", {"ΤΨ1/ΡΨ1", "", "ΤΨ1/ΡΨ1", "", "", "", ""})
-        AddTeacher(two, "Πέμπτη", {"", "ΤΨ1-ΓΑΛ/ΡΨ2", "", "", "", "", ""})
-        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9971, N'Δαμιανού', N'Δέσποινα', N'ΤΨ1')")
-        Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'ΤΨ1-ΓΑΛ' FROM Students WHERE AM=9971")
-        FillCaches()
-        Dim thursday As New Date(2026, 12, 10)
-        InGreek(
-            Sub()
-                Assert.True(OpenFromMain(Of Global.Melvirel.FrmTTStudents)(Sub(m) m.msMainMenu_Search_Student.PerformClick(),
-                    Sub(f)
-                        f.DateTimePicker1.Value = thursday
-                        f.rbamstnm.Checked = True
-                        f.txtAM.Text = "9971"
-                        Application.DoEvents()
-                        Assert.Equal(3, f.DataGridView1.Rows.Count)
-                        Dim since = DateTime.Now
-                        OkThePrintDialog()
-                        f.cmdPrint.PerformClick()
-                        Assert.NotNull(PrintedGrid(since, 1, 3, VisibleColumns(f.DataGridView1)))
                     End Sub))
             End Sub)
     End Sub

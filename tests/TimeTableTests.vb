@@ -125,7 +125,8 @@ Public Class TimeTableTests
 
     ''' <summary>
     ''' Search > Student: where a class is at a period (one summary row when all its students are in
-    ''' one lesson), and a student's whole day by AM, with the lessons of the groups they chose.
+    ''' one lesson), and a student's whole day by AM, with the lessons of the groups they chose,
+    ''' printed from the grid.
     ''' </summary>
     <Fact>
     Public Sub SearchStudent_ClassAtAPeriod_AndAStudentsDay()
@@ -158,6 +159,12 @@ Public Class TimeTableTests
                         Assert.Contains("3 ΤΓ1 ΡΓ1 " & one, day)
                         Assert.Contains("4 ΤΓ1-ΓΑΛ ΡΓ2 " & two, day)
                         Assert.Equal(2, day.Count)
+
+                        ' The day shown is printed, one row per lesson (TimeTableGridPrintTests).
+                        Dim since = DateTime.Now
+                        OkThePrintDialog()
+                        f.cmdPrint.PerformClick()
+                        Assert.NotNull(TimeTableGridPrintTests.PrintedGrid(since, 1, 2, TimeTableGridPrintTests.VisibleColumns(f.DataGridView1)))
                     End Sub))
             End Sub)
     End Sub
