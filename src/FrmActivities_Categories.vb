@@ -127,11 +127,11 @@ Public Class FrmActivities_Categories
     Private Sub BtnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
         Dim chk As MsgBoxResult = MsgBox("Σίγουρα θέλετε να προχωρήσετε με τη διαγραφή;", CType(MsgBoxStyle.YesNo + MsgBoxStyle.Critical, MsgBoxStyle), "Διαγραφή")
         If chk = MsgBoxResult.Yes Then
-            ' CurrentRow can be Nothing or the empty new-row placeholder, which the grid refuses
-            ' to remove. Removal only marks the row deleted in the table; the database changes on
+            ' CurrentRow can be Nothing or the empty new-row placeholder, which has no row to
+            ' delete. Deleting only marks the row deleted in the table; the database changes on
             ' save.
             If IsNothing(Me.dgvMain.CurrentRow) = False AndAlso Me.dgvMain.CurrentRow.IsNewRow = False Then
-                Me.dgvMain.Rows.Remove(Me.dgvMain.CurrentRow)
+                CType(Me.dgvMain.CurrentRow.DataBoundItem, DataRowView).Delete()
             End If
         Else
             MsgBox("Η διαγραφή ακυρώθηκε.", CType(MsgBoxStyle.Information, MsgBoxStyle), "Διαγραφή")
@@ -184,10 +184,10 @@ Public Class FrmActivities_Categories
     Private Sub CmdDeleteAll_Click(sender As Object, e As EventArgs) Handles cmdDeleteAll.Click
         Dim chk As MsgBoxResult = MsgBox("Σίγουρα θέλετε να προχωρήσετε με τη διαγραφή;", CType(MsgBoxStyle.YesNo + MsgBoxStyle.Critical, MsgBoxStyle), "Διαγραφή")
         If chk = MsgBoxResult.Yes Then
-            ' Stops at one row because the last row is the new-row placeholder, which cannot be
-            ' removed. Like single deletion, this only marks rows until Save is pressed.
+            ' Stops at one row because the last row is the new-row placeholder, which has no row
+            ' to delete. Like single deletion, this only marks rows until Save is pressed.
             Do While Me.dgvMain.RowCount > 1
-                Me.dgvMain.Rows.Remove(Me.dgvMain.Rows(0))
+                CType(Me.dgvMain.Rows(0).DataBoundItem, DataRowView).Delete()
             Loop
         Else
             MsgBox("Η διαγραφή ακυρώθηκε.", CType(MsgBoxStyle.Information, MsgBoxStyle), "Διαγραφή")

@@ -456,7 +456,7 @@ Public Class ActivityTests
         FormDriver.NoErrors()
     End Sub
 
-    ''' <summary>FrmActivities_Categories: a category renamed, one added and one deleted, then the built-in list restored.</summary>
+    ''' <summary>FrmActivities_Categories: a category renamed, one added and one deleted with its button, then all deleted and the built-in list restored.</summary>
     <Fact>
     Public Sub Categories_AreEdited_AndReset()
         ActivityFixture.Seed()
@@ -468,8 +468,10 @@ Public Class ActivityTests
         Dim builtIn = table.Rows.Count
         Dim globe = table.Rows.Cast(Of DataRow).Single(Function(r) CStr(r("Όνομα Δραστηριότητας")) = "Globe")
         globe("Όνομα Δραστηριότητας") = "Globe 2027"
-        Dim semep = table.Rows.Cast(Of DataRow).Single(Function(r) CStr(r("Όνομα Δραστηριότητας")) = "SEMEP")
-        semep.Delete()
+        f.dgvMain.CurrentCell = f.dgvMain.Rows.Cast(Of DataGridViewRow).Single(Function(r) Not r.IsNewRow AndAlso CStr(r.Cells("Όνομα Δραστηριότητας").Value) = "SEMEP").Cells(1)
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.btnDelete.PerformClick()
+        Pump()
         table.Rows.Add(Nothing, "Κ. ΝΕΑ ΚΑΤΗΓΟΡΙΑ", "1. Ρομποτική", "Διαγωνισμός ρομποτικής", "1,2")
         f.btnSave.PerformClick()
         Pump()
@@ -479,6 +481,13 @@ Public Class ActivityTests
         Assert.Contains("Διαγωνισμός ρομποτικής", names)
         Assert.Equal("1,2", TestHost.Sql("SELECT ddkGrade FROM Activities_Categories WHERE Activity_ThirdName=@p0", "Διαγωνισμός ρομποτικής").Rows(0)(0))
 
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        f.cmdDeleteAll.PerformClick()
+        Pump()
+        TestHost.Answers.Enqueue(DialogResult.No)
+        f.btnSave.PerformClick()
+        Pump()
+        Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Activities_Categories").Rows(0)(0))
         TestHost.Answers.Enqueue(DialogResult.Yes)
         f.cmdReset.PerformClick()
         Pump()
