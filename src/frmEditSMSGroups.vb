@@ -1006,7 +1006,8 @@ Public Class frmEditSMSGroups
                 transferNode(workingNodes, targetNode)
             End If
             ' Only checked leaves are copied, as clones inserted at the target's own sibling
-            ' index.
+            ' index, or at the end when the target has fewer children (Windows clamps such an
+            ' index; Mono refuses it).
             If WN.Checked And WN.Nodes.Count = 0 Then
                 Dim CopyNode As TreeNode = WN
                 Dim newIndx As Integer
@@ -1015,7 +1016,7 @@ Public Class frmEditSMSGroups
                     Dim ind1 As Integer = targetNode.Index
                     Dim ind2 As Integer = CopyNode.Index
                     newIndx = ind1
-                    targetNode.Nodes.Insert(newIndx, newNode)
+                    targetNode.Nodes.Insert(Math.Min(newIndx, targetNode.Nodes.Count), newNode)
                 End If
             End If
         Next

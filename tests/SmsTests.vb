@@ -307,6 +307,7 @@ Public Class SmsTests
         End Using
     End Sub
 
+    ''' <summary>The permanent recipient deleted and the ticked student copied into that emptied group, then the tree saved.</summary>
     <Fact>
     Public Sub FrmEditSMSGroups_SavesTheTreeWithEachLeafsPhone()
         Seed()
@@ -315,12 +316,15 @@ Public Class SmsTests
         Application.DoEvents()
         f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Διευθυντής")
         f.cmdDelete.PerformClick()
+        FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
+        f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Μόνιμοι Παραλήπτες")
+        f.cmdCopySelected.PerformClick()
         f.cmdSaveChanges.PerformClick()
         f.Close()
         f.Dispose()
         Assert.Contains(Messages, Function(m) m.Contains("Οι ομάδες αποθηκεύτηκαν με επιτυχία"))
         Dim rows = Sql("SELECT SMSGroupID, ItemNumber, ItemText, Arguments FROM tblSMSGroups ORDER BY SMSGroupID").Rows.Cast(Of DataRow).ToList()
-        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|", "0.0.0.|" & StudentNode & "|" & FatherPhone, "1.|Μόνιμοι Παραλήπτες|"},
+        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|", "0.0.0.|" & StudentNode & "|" & FatherPhone, "1.|Μόνιμοι Παραλήπτες|", "1.0.|" & StudentNode & "|" & FatherPhone},
                      rows.Select(Function(r) $"{r("ItemNumber")}|{r("ItemText")}|{r("Arguments")}").ToArray())
         Assert.Equal(1, CInt(rows(0)("SMSGroupID")))
     End Sub
