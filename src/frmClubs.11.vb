@@ -30,8 +30,9 @@ Partial Public Class frmClubs
         Me.Cursor = Cursors.WaitCursor
         With FrmGeneralSettings
             'Remove unwanted tabs
-            For Each tb As TabPage In .TabControl1.TabPages
-                ' Only TabPage19 is left visible in the settings dialog.
+            For Each tb As TabPage In .TabControl1.TabPages.Cast(Of TabPage).ToList()
+                ' Only TabPage19 is left visible in the settings dialog. A copy is walked, because
+                ' the pages are removed inside the loop.
                 If tb.Name <> "TabPage19" Then .TabControl1.TabPages.Remove(tb)
             Next
 

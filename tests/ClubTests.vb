@@ -218,4 +218,28 @@ Public Class ClubTests
         f.Dispose()
         FormDriver.NoErrors()
     End Sub
+
+    ''' <summary>The clubs' settings dialog opens on the clubs tab alone; the "no ΑΜ on prints" setting ticked there is saved and taken up by frmClubs.</summary>
+    <Fact>
+    Public Sub ClubSettings_ShowTheClubsTabAndSaveTheAmSetting()
+        Seed()
+        Dim f As New Global.Melvirel.frmClubs
+        Try
+            f.Show()
+            Pump()
+            Dim pages = CStr(ExamFixture.WhileShown(Of Global.Melvirel.FrmGeneralSettings)(Sub() f.msPrint_ClubSettings.PerformClick(),
+                Function(d)
+                    d.chkclubs_doNOTprintAM.Checked = True
+                    d.cmdSave.PerformClick()
+                    Return String.Join(",", d.TabControl1.TabPages.Cast(Of TabPage).Select(Function(p) p.Name))
+                End Function))
+            Assert.Equal("TabPage19", pages)
+            Assert.True(CBool(TestHost.Sql("SELECT clubs_doNOTprintAM FROM Settings").Rows(0)(0)))
+            Assert.True(CBool(Field(f, "clubs_doNOTprintAM")))
+        Finally
+            TestHost.Sql("UPDATE Settings SET clubs_doNOTprintAM=0")
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
