@@ -474,7 +474,10 @@ JOIN (SELECT AM FROM (SELECT *, COUNT(*) AS cnt FROM (SELECT  [AM],ExamDate FROM
             dt = RunSqlAccessR(SQLstring, -10, 180)
             dgvOtherInfo.DataSource = dt
             ' Fill stretches the columns to the grid width whatever their number, since the column
-            ' count varies between reports and, in Case 0, with the data.
+            ' count varies between reports and, in Case 0, with the data. Filled columns need no
+            ' horizontal scroll bar; with one allowed, Mono's grid shows and hides its two scroll
+            ' bars in turn without end when the rows just fill its height.
+            dgvOtherInfo.ScrollBars = ScrollBars.Vertical
             dgvOtherInfo.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         Else
             dgvOtherInfo.DataSource = Nothing

@@ -198,6 +198,18 @@ Public Class ExamParametersTests
             f.cbOtherInfo.SelectedValue = 2
             Pump()
             Assert.Equal({"8101", "8101", "8102", "8102", "8104", "8104", "8105", "8105"}, Column(f.dgvOtherInfo, "AM").OrderBy(Function(a) a))
+            ' Again in a window sized so that the rows just fill the grid: under Mono its scroll bars
+            ' used to be shown and hidden in turn without end (the handler fails the test instead).
+            Dim full = f.dgvOtherInfo.ColumnHeadersHeight + f.dgvOtherInfo.Rows.Cast(Of DataGridViewRow).Sum(Function(r) r.Height)
+            f.cbOtherInfo.SelectedValue = 0
+            f.WindowState = FormWindowState.Normal
+            f.Height += full - f.dgvOtherInfo.Height
+            Dim toggles = 0
+            AddHandler f.dgvOtherInfo.Controls.OfType(Of VScrollBar).Single().VisibleChanged, Sub() If Threading.Interlocked.Increment(toggles) > 20 Then Throw New InvalidOperationException("the grid's scroll bars toggle without end")
+            f.cbOtherInfo.SelectedValue = 2
+            Pump()
+            Assert.Equal(full, f.dgvOtherInfo.Height)
+            Assert.Equal(8, GridRows(f.dgvOtherInfo).Count())
             Dim since = DateTime.Now
             f.cmdExportOtherInfo2Excel.PerformClick()
             Dim rows = ExportedRows(since)
