@@ -108,8 +108,12 @@ Public Class frmFaultReport_AddDeviceType
         Dim myAnswer As MsgBoxResult = MsgBox("Διαγράφοντας μια συσκευή θα διαγρφούν και όλες οι αναφορές που συσχετίζονται με τη συγκεκριμένη συσκευή." & vbCrLf & "Σίγουρα θέλετε να προχωρήσετε με τη διαγραφή;", MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "Διαγραφή")
         If myAnswer = MsgBoxResult.Yes Then
             ' This only removes the row from the grid; the device type and its linked reports and
-            ' solutions are deleted from the database on Save.
+            ' solutions are deleted from the database on Save. The new row is taken away meanwhile,
+            ' so that the current cell of a deleted last row goes to the row before: Mono's grid
+            ' would move it onto the new row, which adds a blank row and fails the reload on Save.
+            dgvDeviceTypes.AllowUserToAddRows = False
             CType(dgvDeviceTypes.CurrentRow.DataBoundItem, DataRowView).Delete()
+            dgvDeviceTypes.AllowUserToAddRows = True
         Else
             MsgBox("Η διαγραφή ακυρώθηκε.", MsgBoxStyle.Information, "Διαγραφή")
         End If

@@ -142,8 +142,13 @@ Public Class frmFaultReport__ReportedProblem
                             "Διαγραφή προβλήματος")
             Case vbYes
                 ' Removal only marks the bound DataRow as Deleted. The database changes only when
-                ' Save is pressed, which also deletes the linked reports and solutions.
+                ' Save is pressed, which also deletes the linked reports and solutions. The new row
+                ' is taken away meanwhile, so that the current cell of a deleted last row goes to the
+                ' row before: Mono's grid would move it onto the new row, which adds a blank row and
+                ' fails the reload on Save.
+                dgvReportedProblem.AllowUserToAddRows = False
                 CType(dgvReportedProblem.CurrentRow.DataBoundItem, DataRowView).Delete()
+                dgvReportedProblem.AllowUserToAddRows = True
             Case vbNo
                 MsgBox("Η διαγραφή ακυρώθηκε.",
                    vbInformation,

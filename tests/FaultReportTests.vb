@@ -366,8 +366,8 @@ Public Class FaultReportTests
                 ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport_AddDeviceType)(
                     Sub(d)
                         Dim t = CType(d.dgvDeviceTypes.DataSource, DataTable)
-                        t.Rows.Add(DBNull.Value, "Ηχεία")
                         t.Rows.Add(DBNull.Value, "Κάμερα")
+                        t.Rows.Add(DBNull.Value, "Ηχεία")
                         d.btnSave.PerformClick()
                         t = CType(d.dgvDeviceTypes.DataSource, DataTable)
                         t.Rows.Cast(Of DataRow).Single(Function(r) CStr(r(1)) = "Ηχεία")(1) = "Ηχεία Τάξης"
@@ -400,7 +400,7 @@ Public Class FaultReportTests
                 ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport__ReportedProblem)(
                     Sub(d)
                         d.cbDeviceType.SelectedValue = speakersId
-                        Dim row = d.dgvReportedProblem.Rows.Cast(Of DataGridViewRow)().Single(Function(r) Not r.IsNewRow AndAlso CStr(r.Cells("Περιγραφή Προβλήματος").Value) = "Δεν ακούγεται")
+                        Dim row = d.dgvReportedProblem.Rows.Cast(Of DataGridViewRow)().Single(Function(r) Not r.IsNewRow AndAlso CStr(r.Cells("Περιγραφή Προβλήματος").Value) = "Βουίζει")
                         d.dgvReportedProblem.CurrentCell = row.Cells("Περιγραφή Προβλήματος")
                         TestHost.Answers.Enqueue(DialogResult.Yes)
                         d.btnDeleteOne.PerformClick()
