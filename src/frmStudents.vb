@@ -140,7 +140,9 @@ Public Class frmStudents
     End Sub
     Private Sub DataGridView1_CellLeave(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellLeave
         'Αποθηκεύει στο Access τα στοιχεία που εισάγει ο χρήστης στο DataGridView (μόνο για καθηγητές)
-        If DataGridView1.IsCurrentRowDirty Then
+        ' Mono's grid never reports the row dirty outside virtual mode; there a typed value shows as
+        ' the Proposed version it gives the bound row until the row is left.
+        If DataGridView1.IsCurrentRowDirty OrElse CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.HasVersion(DataRowVersion.Proposed) Then
             Me.Validate()
             Dim PMP = Replace(DataGridView1.CurrentRow.Cells("PMP").Value & "", "'", "''")
             Dim TeMobile = Replace(DataGridView1.CurrentRow.Cells("TeMobile").Value & "", "'", "''")

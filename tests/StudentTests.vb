@@ -119,18 +119,10 @@ Public Class StudentTests
         Assert.Equal({"PMP", "TeMobile", "userEmail", "YPPANemail"}, grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) Not c.ReadOnly).Select(Function(c) c.Name).ToArray())
         Assert.False(f.CmdAdd.Visible)
 
-        ' The save rests on IsCurrentRowDirty. Mono's DataGridView never marks a cell dirty, so
-        ' outside virtual mode it is always False; in virtual mode it asks RowDirtyStateNeeded,
-        ' answered here as Windows answers it for a row whose cell was typed into.
-        Dim typed = False
-        grid.VirtualMode = True
-        AddHandler grid.RowDirtyStateNeeded, Sub(s, e) e.Response = typed
         Dim type = Sub(column As String, text As String)
                        grid.CurrentCell = row.Cells(column)
                        Assert.True(grid.BeginEdit(True))
                        grid.EditingControl.Text = text
-                       Assert.True(grid.EndEdit())
-                       typed = True
                    End Sub
         Dim user = Function() TestHost.Sql("SELECT TeMobile, userEmail, YPPANemail FROM tblUsers WHERE userPMP=@p0", RegistrationHost.TeacherPMP).Rows(0)
         type("TeMobile", "99840002")
