@@ -1,83 +1,108 @@
-Imports System.Reflection
 Imports Xunit
 Imports Melvirel.Tests.SubstitutesFixture
 
 ''' <summary>
-''' frmSubstitutes_Reason, the reasons of the day's absences. Under Mono the window cannot be
-''' made: its Designer's Chart1 (System.Windows.Forms.DataVisualization) throws
-''' NotImplementedException in BeginInit, as Mono's charting assembly implements none of it. The
-''' list and the save run here on an instance made without its constructor, with the grid set as
-''' the Designer sets it, on a window of its own; the chart, totals and per-teacher tabs and the
-''' print are not run.
+''' frmSubstitutes_Reason, the reasons of the absences, opened from FrmSubstitutes's reasons button
+''' as the program opens it: the day's reasons (list, edit, save), the totals and the chart, the
+''' counts per teacher and the print of the day's list.
 ''' </summary>
 Public Class SubstitutesReasonTests
-    Private Shared Function ReasonsWindow(host As Form) As Global.Melvirel.frmSubstitutes_Reason
-        Dim r = DirectCast(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Global.Melvirel.frmSubstitutes_Reason)), Global.Melvirel.frmSubstitutes_Reason)
-        ' Never constructed, so never to be finalised as a control.
-        GC.SuppressFinalize(r)
-        Dim grid As New DataGridView With {.AllowUserToAddRows = False, .Dock = DockStyle.Fill}
-        host.Controls.Add(grid)
-        host.Show()
-        r.dgvAbsentsReasonsPerDate = grid
-        Return r
-    End Function
+    ''' <summary>Runs check on the reasons window that FrmSubstitutes's button opens, then closes it.</summary>
+    Private Shared Sub FromTheButton(f As Global.Melvirel.FrmSubstitutes, check As Action(Of Global.Melvirel.frmSubstitutes_Reason))
+        Dim shown = False
+        WhenShown(Function(x) TypeOf x Is Global.Melvirel.frmSubstitutes_Reason,
+            Sub(x)
+                shown = True
+                Try
+                    check(DirectCast(x, Global.Melvirel.frmSubstitutes_Reason))
+                Finally
+                    x.Close()
+                End Try
+            End Sub)
+        f.btnAbsenceReasons.PerformClick()
+        Rethrow()
+        Assert.True(shown)
+    End Sub
 
-    Private Shared Function Row(grid As DataGridView, name As String) As DataGridViewRow
-        Return grid.Rows.Cast(Of DataGridViewRow).Single(Function(x) CStr(x.Cells("Όνομα Απόντα").Value) = name)
+    Private Shared Function Row(grid As DataGridView, column As String, name As String) As DataGridViewRow
+        Return grid.Rows.Cast(Of DataGridViewRow).Single(Function(x) CStr(x.Cells(column).Value) = name)
     End Function
 
     ''' <summary>
     ''' The day's absent teachers are listed (absent classes are not), each with the reason saved
     ''' before; a new reason is inserted, a changed one updated, quotes dropped from the comments;
-    ''' saving with nothing changed saves nothing.
+    ''' saving with nothing changed saves nothing. The per-teacher tab then counts the saved
+    ''' reasons and lists the teacher's days, and the day's list prints a row per absent teacher.
     ''' </summary>
     <Fact>
-    Public Sub Reasons_ListedPerDay_SavedAndUpdated()
+    Public Sub Reasons_ListedPerDay_Saved_CountedPerTeacher_Printed()
         LogInAdmin()
-        Dim day As New Date(2026, 9, 29)
+        Dim day As New Date(2026, 9, 28)
         Dim first = "Ζωγράφου Ζηνοβία", second = "Καραλής Κλεάνθης"
+        AddTeacher(first, "Δευτέρα", {"", "ΣΑΙ1/Ρ1", "", "", "", "", ""})
+        AddTeacher(second, "Δευτέρα", {"", "", "ΣΑΙ2/Ρ2", "", "", "", ""})
         Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9981, N'Λαζάρου', N'Λένα', N'ΣΑΙ1')")
-        Sql("INSERT INTO AbscentTeachers (FullName, AbDate, p2, r2) VALUES (@p0, @p1, N'ΣΑΙ1', N'Ρ1'), (@p2, @p1, N'ΣΑΙ2', N'Ρ2'), (N'ΣΑΙ1', @p1, N'ΣΑΙ1', N'Ρ1')", first, day, second)
-        Sql("INSERT INTO AbscentTeachers (FullName, AbDate, p3, r3) VALUES (N'Άλλης Μέρας', @p0, N'ΣΑΙ1', N'Ρ1')", day.AddDays(1))
-        Sql("INSERT INTO Substitutes_Reasons (FullName, AbDate, FullPart, reason, comments) VALUES (@p0, @p1, 1, 1, N'Από πριν')", second, day)
-        Dim host As New Form
+        FillCaches()
+        Dim f = SubstitutesTests.OpenForm(day)
         Try
-            Dim r = ReasonsWindow(host)
-            Dim grid = r.dgvAbsentsReasonsPerDate
-            CallPrivate(r, "LoaddgvAbsentsReasonsPerDate", day)
-            ' Changes made from here on mark the window dirty, as its Load wires it.
-            CallPrivate(r, "AddDirtyEvent", host)
-            Application.DoEvents()
+            SubstitutesTests.DeclareAbsent(f, first)
+            SubstitutesTests.DeclareAbsent(f, second)
+            f.rbClasses.Checked = True
+            SubstitutesTests.DeclareAbsent(f, "ΣΑΙ1")
+            Sql("INSERT INTO Substitutes_Reasons (FullName, AbDate, FullPart, reason, comments) VALUES (@p0, @p1, 1, 1, N'Από πριν')", second, day)
+            FromTheButton(f,
+                Sub(r)
+                    Dim grid = r.dgvAbsentsReasonsPerDate
+                    Application.DoEvents()
+                    Assert.Equal({first, second}, ColumnValues(grid, "Όνομα Απόντα").OrderBy(Function(n) n).ToArray())
+                    Assert.IsType(Of DataGridViewComboBoxColumn)(grid.Columns("Αιτιολογία"))
+                    Assert.Equal(1, CInt(Row(grid, "Όνομα Απόντα", second).Cells("Αιτιολογία").Value))
+                    Assert.True(CBool(Row(grid, "Όνομα Απόντα", second).Cells("Όλη Μέρα").Value))
+                    Assert.Equal("Από πριν", Row(grid, "Όνομα Απόντα", second).Cells("Σχόλια").Value)
 
-            Assert.Equal({first, second}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Όνομα Απόντα").Value)).OrderBy(Function(n) n).ToArray())
-            Assert.IsType(Of DataGridViewComboBoxColumn)(grid.Columns("Αιτιολογία"))
-            Assert.Equal(1, CInt(Row(grid, second).Cells("Αιτιολογία").Value))
-            Assert.True(CBool(Row(grid, second).Cells("Όλη Μέρα").Value))
-            Assert.Equal("Από πριν", Row(grid, second).Cells("Σχόλια").Value)
+                    Messages.Clear()
+                    Row(grid, "Όνομα Απόντα", first).Cells("Αιτιολογία").Value = 2
+                    Row(grid, "Όνομα Απόντα", first).Cells("Όλη Μέρα").Value = True
+                    Row(grid, "Όνομα Απόντα", first).Cells("Σχόλια").Value = "Σεμινάριο 'Β'"
+                    Row(grid, "Όνομα Απόντα", second).Cells("Αιτιολογία").Value = 3
+                    r.btnSave.PerformClick()
+                    Assert.Contains(Messages, Function(m) m = "Αποθήκευση: Η αποθήκευση ολοκληρώθηκε με επιτυχία.")
+                    Dim saved = Sql("SELECT FullName, FullPart, reason, comments FROM Substitutes_Reasons WHERE AbDate=@p0 ORDER BY FullName", day).Rows.Cast(Of DataRow).ToList()
+                    Assert.Equal(2, saved.Count)
+                    Assert.Equal(first, saved(0)("FullName"))
+                    Assert.True(CBool(saved(0)("FullPart")))
+                    Assert.Equal(2, CInt(saved(0)("reason")))
+                    Assert.Equal("Σεμινάριο Β", saved(0)("comments"))
+                    Assert.Equal(3, CInt(saved(1)("reason")))
+                    Assert.Equal("Από πριν", saved(1)("comments"))
 
-            Messages.Clear()
-            Row(grid, first).Cells("Αιτιολογία").Value = 2
-            Row(grid, first).Cells("Όλη Μέρα").Value = True
-            Row(grid, first).Cells("Σχόλια").Value = "Σεμινάριο 'Β'"
-            Row(grid, second).Cells("Αιτιολογία").Value = 3
-            CallPrivate(r, "btnSave_Click", Nothing, EventArgs.Empty)
-            Assert.Contains(Messages, Function(m) m = "Αποθήκευση: Η αποθήκευση ολοκληρώθηκε με επιτυχία.")
-            Dim saved = Sql("SELECT FullName, FullPart, reason, comments FROM Substitutes_Reasons WHERE AbDate=@p0 ORDER BY FullName", day).Rows.Cast(Of DataRow).ToList()
-            Assert.Equal(2, saved.Count)
-            Assert.Equal(first, saved(0)("FullName"))
-            Assert.True(CBool(saved(0)("FullPart")))
-            Assert.Equal(2, CInt(saved(0)("reason")))
-            Assert.Equal("Σεμινάριο Β", saved(0)("comments"))
-            Assert.Equal(3, CInt(saved(1)("reason")))
-            Assert.Equal("Από πριν", saved(1)("comments"))
+                    Messages.Clear()
+                    r.btnSave.PerformClick()
+                    Assert.Contains(Messages, Function(m) m = "Αποθήκευση: Δεν έχουν γίνει αλλαγές. Η αποθήκευση δεν πραγματοποιήθηκε.")
 
-            Messages.Clear()
-            CallPrivate(r, "btnSave_Click", Nothing, EventArgs.Empty)
-            Assert.Contains(Messages, Function(m) m = "Αποθήκευση: Δεν έχουν γίνει αλλαγές. Η αποθήκευση δεν πραγματοποιήθηκε.")
-            Assert.Equal(2, Sql("SELECT * FROM Substitutes_Reasons WHERE AbDate=@p0", day).Rows.Count)
+                    ' Per teacher: one absence, with the reason saved for it.
+                    r.TabControl1.SelectedTab = r.TabPage3
+                    Application.DoEvents()
+                    Dim teacher = Row(r.dgvDetails, "Όνοματεπώνυμο", first)
+                    Assert.Equal(1, CInt(teacher.Cells("Σύνολο").Value))
+                    Assert.Equal(1, CInt(teacher.Cells("Όλη τη Μέρα").Value))
+                    Assert.Equal(1, CInt(teacher.Cells(Global.Melvirel.MyModule.AbsentTeachersReasonsDic(2)).Value))
+                    r.dgvDetails.CurrentCell = teacher.Cells(0)
+                    Application.DoEvents()
+                    Dim days = r.dgvDetails_PerTeacher.Rows.Cast(Of DataGridViewRow).Single()
+                    Assert.Equal(day, CDate(days.Cells("Ημερομηνία").Value).Date)
+                    Assert.Equal(Global.Melvirel.MyModule.AbsentTeachersReasonsDic(2), days.Cells("Αιτιολογία").Value)
+
+                    ' The day's list: a header row and a row per absent teacher, four boxes each.
+                    r.TabControl1.SelectedTab = r.TabPage1
+                    Dim since = DateTime.Now
+                    OkThePrintDialog()
+                    r.btnPrint.PerformClick()
+                    Assert.NotNull(RegistrationHost.WaitForPdf(since, Function(pdf) RegistrationHost.PdfPages(pdf) = 1 AndAlso TimeTableGridPrintTests.CellBoxes(pdf) = 12))
+                End Sub)
         Finally
-            host.Close()
-            host.Dispose()
+            f.Close()
+            f.Dispose()
         End Try
     End Sub
 End Class

@@ -141,7 +141,7 @@ End Class
 Public Class SubstitutesTests
     Private Const Monday As String = "Δευτέρα"
 
-    Private Shared Function OpenForm(day As Date) As Global.Melvirel.FrmSubstitutes
+    Friend Shared Function OpenForm(day As Date) As Global.Melvirel.FrmSubstitutes
         Dim f As New Global.Melvirel.FrmSubstitutes
         f.Show()
         Application.DoEvents()
@@ -225,7 +225,7 @@ Public Class SubstitutesTests
         Return f.dgvCoChanges.Rows.Cast(Of DataGridViewRow).Where(Function(r) Convert.ToString(r.Cells("Απών").Value) = absent).ToList()
     End Function
 
-    Private Shared Sub DeclareAbsent(f As Global.Melvirel.FrmSubstitutes, name As String)
+    Friend Shared Sub DeclareAbsent(f As Global.Melvirel.FrmSubstitutes, name As String)
         Dim row = GridRow(f.dgvTeachers, 0, name)
         f.dgvTeachers.CurrentCell = f.dgvTeachers.Rows(row).Cells(0)
         Raise(f.dgvTeachers, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, row))
