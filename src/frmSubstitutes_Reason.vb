@@ -280,11 +280,11 @@ Public Class frmSubstitutes_Reason
 
         For Each dr As DataRow In tempAbsTeachers
 
-            For i = 3 To 18
+            For i = 3 To 17 Step 2
                 Dim drNew As DataRow = dt.NewRow
                 drNew("FullName") = dr("FullName")
                 drNew("AbDate") = dr("AbDate")
-                drNew("Period") = i - 2
+                drNew("Period") = (i - 1) / 2
                 drNew("TmSynd") = dr(i)
                 drNew("Room") = dr(i + 1)
                 dt.Rows.Add(drNew)

@@ -105,4 +105,36 @@ Public Class SubstitutesReasonTests
             f.Dispose()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The totals tab counts the absent teachers' lessons (their periods, not their rooms) and its
+    ''' chart counts the absences per weekday.
+    ''' </summary>
+    <Fact>
+    Public Sub Totals_CountTheAbsentLessons_AndTheChartTheAbsencesPerWeekday()
+        Using OwnCatalog()
+            LogInAdmin()
+            Dim day As New Date(2026, 10, 6)
+            Dim first = "Μαυρίδης Μάνος", second = "Νικολάου Νίκη"
+            AddTeacher(first, "Τρίτη", {"ΣΑΚ1/Ρ1", "", "ΣΑΚ2/Ρ2", "", "", "", ""})
+            AddTeacher(second, "Τρίτη", {"", "", "", "ΣΑΚ3/Ρ3", "", "", "ΣΑΚ4/Ρ4"})
+            FillCaches()
+            Dim f = SubstitutesTests.OpenForm(day)
+            Try
+                SubstitutesTests.DeclareAbsent(f, first)
+                SubstitutesTests.DeclareAbsent(f, second)
+                FromTheButton(f,
+                    Sub(r)
+                        r.TabControl1.SelectedTab = r.TabPage2
+                        Application.DoEvents()
+                        Assert.Equal("2", r.lblTotalAtoma.Text)
+                        Assert.Equal("4", r.lblTotalPeriods.Text)
+                        Assert.Equal({0.0, 2.0, 0.0, 0.0, 0.0}, r.Chart1.Series("Αρ. Απόντων").Points.Select(Function(p) p.YValues(0)).ToArray())
+                    End Sub)
+            Finally
+                f.Close()
+                f.Dispose()
+            End Try
+        End Using
+    End Sub
 End Class
