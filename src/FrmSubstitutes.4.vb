@@ -169,13 +169,13 @@ Partial Public Class FrmSubstitutes
                                Select TeacherName = g.Item("TeacherName")
                                Distinct).ToList
 
-        ' Teachers with DayPeriods or more free periods on day X are not at school that day and
-        ' are left out.
-        Dim DayPeriods As Integer = 7
-        If hasoctaoro Then DayPeriods = 8
+        ' Teachers free in every one of the day's periods (NoOfPer) on day X are not at school
+        ' that day and are left out. Only the day's periods are counted, though the timetable may
+        ' hold an 8th slot on every day.
+        Dim DayPeriods As Integer = NoOfPer
 
         Dim TeachersFullDay = (From TimeTable In TimeTable_
-                               Where TimeTable.Item("Day") = X And TimeTable.Item("TmSynd") = ""
+                               Where TimeTable.Item("Day") = X And TimeTable.Item("TmSynd") = "" And TimeTable.Item("Period") <= DayPeriods
                                Group By TeacherName = TimeTable.Item("TeacherName") Into Group
                                From g In Group
                                Where Group.Count >= DayPeriods

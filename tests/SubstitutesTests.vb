@@ -1058,4 +1058,36 @@ Public Class SubstitutesTests
             f.Dispose()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' With an 8th period on another day only (days8), the timetable still holds eight slots a day:
+    ''' on a 7-period day a teacher with one lesson is at school, and a candidate.
+    ''' </summary>
+    <Fact>
+    Public Sub Candidates_OnASevenPeriodDay_CountOnlyItsPeriods()
+        LogInAdmin()
+        Dim day As New Date(2026, 11, 16)
+        Dim absent = "Ραφαηλίδης Ρένος", candidate = "Σαββίδου Σοφία"
+        AddTeacher(absent, Monday, {"", "ΣΞ1/Ρ71", "", "", "", "", ""})
+        AddTeacher(candidate, Monday, {"ΣΞ2/Ρ72", "", "", "", "", "", ""})
+        Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) SELECT TeacherName, [Day], 8, N'', N'', N'' FROM TimeTable WHERE TeacherName IN (@p0, @p1) AND Period=1", absent, candidate)
+        ' Teaching all Tuesday as well, so not among the teachers with (almost) no lessons that week.
+        Sql("UPDATE TimeTable SET Subject=N'Μάθημα', TmSynd=N'ΣΞ3', Room=N'Ρ72' WHERE TeacherName=@p0 AND [Day]=N'Τρίτη' AND Period<8", candidate)
+        FillCaches()
+        Sql("UPDATE Settings SET days8=N'Πέμπτη'")
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
+            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
+            Application.DoEvents()
+            Assert.Contains(candidate, ColumnValues(f.dgvP_R, "Όνομα"))
+        Finally
+            Sql("UPDATE Settings SET days8=N''")
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
 End Class
