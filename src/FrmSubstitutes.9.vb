@@ -193,12 +193,14 @@ Partial Public Class FrmSubstitutes
         Dim d As DataTable
         Dim dr As DataRow
         If FullName <> "" Then
-            ' This matches the records of this substitute for this date and period, whoever they
-            ' cover.
+            ' This matches the records of this substitute for this date and period that cover
+            ' another absence than this slot's. The placeholder Sub_ExoBD is never a duplicate.
             Dim q = From Substitutes In Substitutes_ Where
+                    FullName <> Sub_ExoBD And
                     Substitutes("dte") = dte And
                     Substitutes("Period") = e.ColumnIndex And
-                    Substitutes("FullName") = FullName
+                    Substitutes("FullName") = FullName And
+                    Substitutes("SubToWho") <> dgvAbscent.Item(0, e.RowIndex + 1).Value
                     Select New With {.FullName = Substitutes("FullName"), .dte = Substitutes("dte"), .Period = Substitutes("Period"), .SubToWho = Substitutes("SubToWho")}
             d = New DataTable()
             d.Columns.Add("FullName", Type.GetType("System.String"))

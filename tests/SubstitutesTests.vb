@@ -1090,4 +1090,37 @@ Public Class SubstitutesTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A period given a substitute goes back to ΕΞΩ Β.Δ. when that is typed in again, though another
+    ''' absence holds ΕΞΩ Β.Δ. in the same period.
+    ''' </summary>
+    <Fact>
+    Public Sub Substitute_TypedBackToExoBD_WhileAnotherAbsenceHoldsIt()
+        LogInAdmin()
+        Dim day As New Date(2027, 1, 11)
+        Dim absent = "Τζαννής Τίμος", other = "Υψηλάντη Υβόννη", cover = "Φραγκιάς Φώτης"
+        AddTeacher(absent, Monday, {"", "ΣΟ1/Ρ73", "", "", "", "", ""})
+        AddTeacher(other, Monday, {"", "ΣΟ2/Ρ74", "", "", "", "", ""})
+        AddTeacher(cover, Monday, {"ΣΟ3/Ρ75", "", "", "", "", "", ""})
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, other)
+            DeclareAbsent(f, absent)
+            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
+            f.dgvAbscent.Item(2, block).Value = cover
+            Application.DoEvents()
+            Assert.Equal(cover, SubstituteOf(absent, day, 2))
+            Messages.Clear()
+            f.dgvAbscent.Item(2, block).Value = "ΕΞΩ Β.Δ."
+            Application.DoEvents()
+            Assert.Equal("ΕΞΩ Β.Δ.", SubstituteOf(absent, day, 2))
+            Assert.Empty(Messages)
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
 End Class
