@@ -119,17 +119,20 @@ Partial Public Class FrmSubstitutes
         Next
 
         ' The second substitute is written only after the refill, because the row it targets is
-        ' the newly inserted absence of the co-teaching group.
+        ' the newly inserted absence of the co-teaching group. The refill refills dgvCoChanges as
+        ' well, so the row's values are read before it.
+        Dim CoChange As New Dictionary(Of String, Object)
+        If CoChangeRowIndex <> -1 Then CoChange = dgvCoChanges.Columns.Cast(Of DataGridViewColumn).ToDictionary(Function(c) c.Name, Function(c) dgvCoChanges.Item(c.Index, CoChangeRowIndex).Value)
         FilldgvAbscent()
 
         If CoChangeRowIndex <> -1 Then
 
-            If Not IsDBNull(dgvCoChanges.Item("Αντικαταστάτης 2", CoChangeRowIndex).Value) Then
+            If Not IsDBNull(CoChange("Αντικαταστάτης 2")) Then
 
                 For Each AbscentTeacherRow As DataGridViewRow In dgvAbscent.Rows
                     If Not IsDBNull(AbscentTeacherRow.Cells("Όνομα").value) _
-                    AndAlso AbscentTeacherRow.Cells("Όνομα").value = dgvCoChanges.Item("Τμήμα/Συνδιδασκαλία", CoChangeRowIndex).Value Then
-                        dgvAbscent.Item(dgvCoChanges.Item("Περίοδος Νέα 2", CoChangeRowIndex).Value, AbscentTeacherRow.Index - 1).Value = dgvCoChanges.Item("Αντικαταστάτης 2", CoChangeRowIndex).Value & " Αντί " & dgvCoChanges.Item("Περίοδος Παλιά 2", CoChangeRowIndex).Value
+                    AndAlso AbscentTeacherRow.Cells("Όνομα").value = CoChange("Τμήμα/Συνδιδασκαλία") Then
+                        dgvAbscent.Item(CoChange("Περίοδος Νέα 2"), AbscentTeacherRow.Index - 1).Value = CoChange("Αντικαταστάτης 2") & " Αντί " & CoChange("Περίοδος Παλιά 2")
 
 
                     End If

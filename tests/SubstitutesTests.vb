@@ -1123,4 +1123,31 @@ Public Class SubstitutesTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A double-click on a double swap applies both moves: the first teacher takes the absent
+    ''' period, and the class, now absent in the period the first teacher left, gets the second.
+    ''' </summary>
+    <Fact>
+    Public Sub Swaps_DoubleSwapAppliedByDoubleClick()
+        LogInAdmin()
+        Dim day As New Date(2027, 1, 18)
+        Dim absent = "Χατζή Χρυσάνθη", first = "Ψωμάς Ψάλτης", second = "Ωρολογά Ωραιοζήλη"
+        AddTeacher(absent, Monday, {"", "", "", "ΣΡ1/Ρ76", "", "", ""})
+        AddTeacher(first, Monday, {"ΣΡ2/Ρ77", "", "", "", "ΣΡ1/Ρ76", "", ""})
+        AddTeacher(second, Monday, {"ΣΡ3/Ρ78", "", "", "ΣΡ4/Ρ78", "", "", "ΣΡ1/Ρ76"})
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            Dim swap = Assert.Single(CoChangeRows(f, absent))
+            Assert.Equal(second, swap.Cells("Αντικαταστάτης 2").Value)
+            Raise(f.dgvCoChanges, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, swap.Index))
+            Application.DoEvents()
+            Assert.Equal(first & " Αντί 5", SubstituteOf(absent, day, 4))
+            Assert.Equal(second & " Αντί 7", SubstituteOf("ΣΡ1", day, 5))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
