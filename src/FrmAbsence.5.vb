@@ -173,12 +173,12 @@ Partial Public Class FrmAbsence
     End Sub
 
     ''' <summary>
-    ''' Joined by LockAbsence while the day is unlocked. Saves the edited mark column of the row
+    ''' Handles the eight grids; LockAbsence detaches it while the day is locked. Saves the edited mark column of the row
     ''' (delay, excuse permit, uniform, disturb, activity) into its Absence record and into the
     ''' cached Absence_. The row is found by its AbsenceID, or by date, period and student when it
     ''' has none, as in DataGridView1_CellContentClick.
     ''' </summary>
-    Private Sub DataGridView1_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView1_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit, DataGridView2.CellEndEdit, DataGridView3.CellEndEdit, DataGridView4.CellEndEdit, DataGridView5.CellEndEdit, DataGridView6.CellEndEdit, DataGridView7.CellEndEdit, DataGridView8.CellEndEdit
         Dim AbsenceColumns As New Dictionary(Of String, String) From {{"Καθυστέρηση", "Delay"}, {"Άδ. Εξ.", "ExcusePermit"}, {"Στολή", "Uniform"}, {"Ενόχληση", "Disturb"}, {"Δραστ.", "GoneToActivity"}}
         If e.RowIndex < 0 OrElse Not AbsenceColumns.ContainsKey(sender.Columns(e.ColumnIndex).Name) Then Exit Sub
         Dim Col As String = AbsenceColumns(sender.Columns(e.ColumnIndex).Name)

@@ -500,6 +500,34 @@ Namespace Absences
             Assert.Equal(7, Sql("SELECT Delay FROM Absence WHERE Teacher=@p0 AND AbDate=@p1", Teacher, day).Rows(0)("Delay"))
         End Sub
 
+        ''' <summary>
+        ''' Without Days2Lock (a new catalog) a lateness typed into any period's grid is saved into
+        ''' the absence when the cell's edit ends.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmAbsence_SavesALatenessTypedInAPeriodsGrid()
+            Const Teacher As String = "Απουσιολόγος Ενδέκατος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8191, "Ορφανού", "Όλγα", "Τ89")
+            AddLesson(Teacher, Monday, 3, "Τ89", "Φυσική")
+            AddAbsence(8191, Monday, 3, "Τ89", "Φυσική", Teacher)
+            LoadTables()
+            Using WithSetting("Days2Lock", Nothing)
+                Dim f As New FrmAbsence
+                f.Show()
+                f.DateTimePicker1.Value = Monday
+                Dim grid = f.DataGridView3
+                grid.CurrentCell = RowOf(grid, "AM", 8191).Cells("Καθυστέρηση")
+                Assert.True(grid.BeginEdit(True))
+                grid.EditingControl.Text = "12"
+                Assert.True(grid.EndEdit())
+                f.Close()
+                f.Dispose()
+            End Using
+            Assert.Equal(12, Sql("SELECT Delay FROM Absence WHERE Teacher=@p0", Teacher).Rows(0)("Delay"))
+        End Sub
+
         ''' <summary>The days listed in Settings.days8 have eight periods, the others seven.</summary>
         <Fact>
         Public Sub FrmAbsence_ShowsAnEighthPeriodOnTheDaysOfDays8()
