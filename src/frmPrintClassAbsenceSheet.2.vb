@@ -75,10 +75,9 @@ Partial Public Class frmPrintClassAbsenceSheet
 
             '*************** Διαδικασια που διαβαζει απο το table Teaches τον εκπαιδευτικο της βασης *******
             Dim TeacherPMP As String
-            ' The match is on PMP itself, so TeacherPMP always equals TeacherToPrint. The query
-            ' only confirms the teacher exists.
+            ' TeacherToPrint is the teacher's FullName, as the list shows it; the query finds the PMP.
             Dim TeachersQuery = From Teachers In mdCopyTablesToPublicVar.Teachers_
-                                Where Teachers("PMP").ToString = TeacherToPrint
+                                Where Teachers("FullName").ToString = TeacherToPrint
                                 Select Teachers("PMP")
 
             ' Returning here leaves HasMorePages False, so the job stops at this teacher.
@@ -289,12 +288,11 @@ Partial Public Class frmPrintClassAbsenceSheet
             '*************** Διαβάζει από το table Absence τους απόντες μαθητές για την συγκεκριμένη ημερομηνία
             '*************** και από το table Students τα στοιχεία των απόντων μαθητών
             Dim StudentsAbsence As DataTable
-            ' Absences matched by TmSynd against TeacherToPrint and the chosen date, ordered by
-            ' last name.
+            ' The absences TeacherToPrint entered on the chosen date, ordered by last name.
             Dim studentsQuery = From Absence In mdCopyTablesToPublicVar.Absence_
                                 Join Students In mdCopyTablesToPublicVar.Students_
                                 On Absence("StudentID") Equals Students("StudentID")
-                                Where Absence("TmSynd").ToString = TeacherToPrint _
+                                Where Absence("Teacher").ToString = TeacherToPrint _
                                     And Absence("AbDate") = DateTimePicker1.Value.ToString("yyyy/MM/dd")
                                 Order By Students("LastName")
                                 Select StudentID = Absence("StudentID"), TmSynd = Absence("TmSynd"), Subject = Absence("Subject"),
@@ -349,8 +347,6 @@ Partial Public Class frmPrintClassAbsenceSheet
             ReDim TableOfTotalStudents(NoOfPer)
             ReDim TableOfMeanEntrance(NoOfPer)
 
-            ' The school year's start, as FrmSubstitutes reads it; the roster below compares it with YearStudyID.
-            Dim SchoolYearStart As Date = SemestersDic("A_Start")
             For ntots = 1 To NoOfPer
                 ' Distinct sections absent in this period. Collapsing needs at most one.
                 Dim numbers As Integer = (From row In StudentsAbsence
@@ -377,18 +373,16 @@ Partial Public Class frmPrintClassAbsenceSheet
                 MoreAbsentsTableRows = StudentsAbsence.Select(sqlMoreAbsentsTable)
                 TableOfTotalStudents(ntots) = MoreAbsentsTableRows.Count()
 
-                ' Roster of the printed entry, TeacherToPrint, which the absences above are
-                ' matched to as a TmSynd. It is the same for every period.
+                ' Roster of the period's section (its absences' TmSynd): the students of that class
+                ' and those who chose it.
+                Dim Class2Print As String = (From row In StudentsAbsence Where row("Period").ToString = CStr(ntots) Select row.Field(Of String)("TmSynd")).FirstOrDefault()
                 Dim entraceStudentaQuery = From Students In mdCopyTablesToPublicVar.Students_
-                                           Where Students("ClassSymb").ToString = TeacherToPrint
+                                           Where Students("Class").ToString = Class2Print
                                            Select AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"), [Class] = Students("Class")
                 Dim entraceStudentaOsoiImeras = From Students In mdCopyTablesToPublicVar.Students_
                                                 Join StudentChoice In mdCopyTablesToPublicVar.StudentChoices_
                                                 On Students("StudentID") Equals StudentChoice("StudentID")
-                                                Where StudentChoice("TmhmaClass").ToString = TeacherToPrint _
-                                                    And StudentChoice("YearStudyID") = SchoolYearStart _
-                                                    And StudentChoice("ThesiTmhmaID") Is Nothing _
-                                                    And StudentChoice("KatastasiID").ToString = CStr(1)
+                                                Where StudentChoice("Choice").ToString = Class2Print
                                                 Select AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"), [Class] = Students("Class")
 
                 Dim entraceStudents = entraceStudentaQuery.Union(entraceStudentaOsoiImeras)

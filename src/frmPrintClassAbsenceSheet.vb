@@ -293,7 +293,7 @@ Partial Public Class frmPrintClassAbsenceSheet
             ' Entries are kept only if they have at least one absence, in FullName order.
             For Each te As String In teach
                 Dim HasAbsence As Boolean = (From Absence In Absence_
-                       Where Absence("FullName") = te
+                       Where Absence("Teacher") = te
                        Select Absence("StudentID")).Count > 0
 
                 If HasAbsence Then

@@ -188,24 +188,59 @@ Namespace Absences
             End Using
         End Sub
 
-        ''' <summary>The print menu's per-teacher sheet: the chosen teacher's day (frmPrintClassAbsenceSheet, PrintAbsence).</summary>
+        ''' <summary>
+        ''' The print menu's per-teacher sheet (frmPrintClassAbsenceSheet, PrintAbsence): the chosen
+        ''' teacher's day with the absent student and the taught material, as the print preview shows
+        ''' it. The sheet's cells are drawn in Arial 10.
+        ''' </summary>
         <Fact>
         Public Sub FrmPrintClassAbsenceSheet_PrintsATeachersDay()
             Const Teacher As String = "Εκτυπώσεις Καθηγητή"
             Login(Teacher)
             ClearTeacher(Teacher)
             Sql("DELETE FROM Teachers WHERE FullName=@p0", Teacher)
-            Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'AB25', @p0)", Teacher)
+            Sql("INSERT INTO Teachers (PMP, FullName) VALUES (@p1, @p0)", Teacher, "absence-" & Teacher)
             AddStudent(8561, "Ιασονίδη", "Ισμήνη", "Τ5Η")
-            AddLesson(Teacher, Monday, 1, "Τ5Η", "Γεωμετρία")
+            AddStudent(8562, "Ιωαννίδου", "Ιόλη", "Τ5Η")
             AddAbsence(8561, Monday, 1, "Τ5Η", "Γεωμετρία", Teacher)
+            Sql("INSERT INTO TaughtMaterial (Dte, Period, Content, Teacher, TmSynd, Subject) VALUES (@p0, 1, N'Τρίγωνα', @p1, N'Τ5Η', N'Γεωμετρία')", Monday, Teacher)
             LoadTables()
             Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
                 Sub(d)
                     d.DateTimePicker1.Value = Monday
                     d.cbClass.SelectedIndex = d.cbClass.FindStringExact(Teacher)
-                    Assert.Equal(Teacher, d.cbClass.Text)
-                    Assert.Contains("ΑΠΟΥΣΙΟΛΟΓΙΟ ΚΑΘΗΓΗΤΗ", ActivityFixture.PrintMarked("ABS2TEACHERSHEET", Sub() d.cmdPrint.PerformClick()))
+                    Dim page = PreviewPages(Sub() d.cmdPrint.PerformClick()).Single()
+                    Assert.True(Shows(page, "Ιασονίδη Ισμήνη", New Drawing.Font("Arial", 10)))
+                    Assert.True(Shows(page, "Τρίγωνα", New Drawing.Font("Arial", 10)))
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Print_ClassAbsence_Teacher_Click")
+            End Using
+        End Sub
+
+        ''' <summary>«Όλοι οι Καθηγητές»: a sheet of each teacher with absences, with that teacher's absent students.</summary>
+        <Fact>
+        Public Sub FrmPrintClassAbsenceSheet_PrintsAllTeachersDays()
+            Dim teachers = {"Εκτυπώσεις Όλων", "Εκτυπώσεις Άλλου"}
+            For Each t In teachers
+                Login(t)
+                ClearTeacher(t)
+                Sql("DELETE FROM Teachers WHERE FullName=@p0", t)
+                Sql("INSERT INTO Teachers (PMP, FullName) VALUES (@p1, @p0)", t, "absence-" & t)
+            Next
+            AddStudent(8581, "Κανάρη", "Κλειώ", "Τ5Θ")
+            AddStudent(8582, "Λαμπράκη", "Λήδα", "Τ5Θ")
+            AddAbsence(8581, Monday, 2, "Τ5Θ", "Χημεία", teachers(0))
+            AddAbsence(8582, Monday, 3, "Τ5Θ", "Φυσική", teachers(1))
+            LoadTables()
+            Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
+                Sub(d)
+                    d.DateTimePicker1.Value = Monday
+                    d.cbPrintAll.Checked = True
+                    Dim pages = PreviewPages(Sub() d.cmdPrint.PerformClick())
+                    Dim font As New Drawing.Font("Arial", 10)
+                    Assert.Contains(pages, Function(p) Shows(p, "Κανάρη Κλειώ", font) AndAlso Not Shows(p, "Λαμπράκη Λήδα", font))
+                    Assert.Contains(pages, Function(p) Shows(p, "Λαμπράκη Λήδα", font) AndAlso Not Shows(p, "Κανάρη Κλειώ", font))
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_ClassAbsence_Teacher_Click")

@@ -382,7 +382,9 @@ Namespace Absences
 
         ''' <summary>
         ''' The day's absence sheet of a class, printed landscape (frmPrintClassAbsenceSheet from the
-        ''' print menu, per class).
+        ''' print menu, per class), on a day with taught material; the print preview shows the absent
+        ''' student's row (in Arial 8 bold). Mono's preview cuts the landscape sheet to an upright page,
+        ''' which leaves out the columns of the lessons and their material.
         ''' </summary>
         <Fact>
         Public Sub FrmPrintClassAbsenceSheet_PrintsAClassesDay()
@@ -393,6 +395,7 @@ Namespace Absences
             Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ9Γ-Ισπανικά')", id)
             AddLesson(Teacher, Monday, 1, "Τ9Γ", "Γεωμετρία")
             AddAbsence(8331, Monday, 1, "Τ9Γ", "Γεωμετρία", Teacher)
+            Sql("INSERT INTO TaughtMaterial (Dte, Period, Content, Teacher, TmSynd, Subject) VALUES (@p0, 1, N'Πυθαγόρειο', @p1, N'Τ9Γ', N'Γεωμετρία')", Monday, Teacher)
             LoadTables()
             Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
                 Sub(d)
@@ -402,6 +405,8 @@ Namespace Absences
                     ' is recognised by its landscape A4 page without text and the boxes of its grid (the
                     ' whole sheet: its 26 student rows, the day's lessons and the footer).
                     RegistrationHost.PrintedPage(Sub() d.cmdPrint.PerformClick(), "841 x 595", 436)
+                    Dim page = PreviewPages(Sub() d.cmdPrint.PerformClick()).Single()
+                    Assert.True(Shows(page, "Ιακώβου Ίρις", New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)))
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_ClassAbsence_Class_Click")

@@ -141,6 +141,78 @@ Namespace Absences
             Return cells
         End Function
 
+        ''' <summary>
+        ''' Runs print (a click that prints) and answers the print dialog with Cancel, so the program
+        ''' opens its print preview; returns the preview's pages as the program drew them (Mono's
+        ''' PrintPreviewControl keeps them in page_infos) and closes it. Where the PDF loses the text
+        ''' of a sheet's cells, the preview keeps it.
+        ''' </summary>
+        Function PreviewPages(print As Action) As List(Of Drawing.Image)
+            Dim pages As New List(Of Drawing.Image)
+            Dim preview As New WhenShown(Of PrintPreviewDialog)(
+                Sub(p)
+                    p.PrintPreviewControl.Refresh()
+                    For Each page In CType(GetType(PrintPreviewControl).GetField("page_infos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(p.PrintPreviewControl), Drawing.Printing.PreviewPageInfo())
+                        pages.Add(CType(page.Image.Clone(), Drawing.Image))
+                    Next
+                    p.Close()
+                End Sub)
+            Dim dlg As New WhenShown(Of Form)(Sub(d) CType(d.CancelButton, Button).PerformClick(), Function(d) d.GetType().Name = "DialogForm" AndAlso d.CancelButton IsNot Nothing)
+            Try
+                print()
+            Catch
+                dlg.Cancel()
+                preview.Cancel()
+                Throw
+            End Try
+            dlg.Dispose()
+            preview.Dispose()
+            Return pages
+        End Function
+
+        ''' <summary>
+        ''' Whether page shows text as DrawString draws it in font (libgdiplus puts glyphs on whole
+        ''' pixels): somewhere on the page the ink of the text drawn alone, and no other ink within
+        ''' its bounds.
+        ''' </summary>
+        Function Shows(page As Drawing.Image, text As String, font As Drawing.Font) As Boolean
+            Dim word As New Drawing.Bitmap(800, 60)
+            Using g = Drawing.Graphics.FromImage(word)
+                g.Clear(Drawing.Color.White)
+                g.DrawString(text, font, Drawing.Brushes.Black, 2, 2)
+            End Using
+            Dim w = Ink(word), p = Ink(page)
+            Dim dots = (From y In Enumerable.Range(0, 60) From x In Enumerable.Range(0, 800) Where w(x, y) Select New Drawing.Point(x, y)).ToList()
+            Dim box = New Drawing.Rectangle(dots.Min(Function(d) d.X), dots.Min(Function(d) d.Y), 0, 0)
+            box.Size = New Drawing.Size(dots.Max(Function(d) d.X) - box.X + 1, dots.Max(Function(d) d.Y) - box.Y + 1)
+            For y = 0 To p.GetLength(1) - box.Height
+                For x = 0 To p.GetLength(0) - box.Width
+                    Dim ox = x - box.X, oy = y - box.Y
+                    If dots.All(Function(d) p(d.X + ox, d.Y + oy)) AndAlso
+                       Enumerable.Range(0, box.Width * box.Height).Count(Function(i) p(x + i Mod box.Width, y + i \ box.Width)) = dots.Count Then Return True
+                Next
+            Next
+            Return False
+        End Function
+
+        ''' <summary>The dark pixels of an image.</summary>
+        Private Function Ink(img As Drawing.Image) As Boolean(,)
+            Using b As New Drawing.Bitmap(img)
+                Dim data = b.LockBits(New Drawing.Rectangle(0, 0, b.Width, b.Height), Drawing.Imaging.ImageLockMode.ReadOnly, Drawing.Imaging.PixelFormat.Format32bppArgb)
+                Dim px((data.Stride \ 4) * b.Height - 1) As Integer
+                Runtime.InteropServices.Marshal.Copy(data.Scan0, px, 0, px.Length)
+                b.UnlockBits(data)
+                Dim dark(b.Width - 1, b.Height - 1) As Boolean
+                For y = 0 To b.Height - 1
+                    For x = 0 To b.Width - 1
+                        Dim c = px(y * (data.Stride \ 4) + x)
+                        dark(x, y) = (c >> 24 And 255) > 127 AndAlso (c >> 16 And 255) + (c >> 8 And 255) + (c And 255) < 384
+                    Next
+                Next
+                Return dark
+            End Using
+        End Function
+
         ''' <summary>The PDF PrintedText found last.</summary>
         Public LastPdf As String
 

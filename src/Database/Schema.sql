@@ -365,7 +365,8 @@ CREATE TABLE [dbo].[TaughtMaterial] (
     [Content] nvarchar(max) NULL,
     [Teacher] nvarchar(255) NULL,
     [TmSynd] nvarchar(255) NULL,
-    [Subject] nvarchar(255) NULL
+    [Subject] nvarchar(255) NULL,
+    [SSMA_TimeStamp] varbinary(8) NULL
 )
 GO
 IF OBJECT_ID(N'dbo.tblExcusePermit') IS NULL
