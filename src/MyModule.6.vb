@@ -71,13 +71,17 @@ Partial Module MyModule
 
     ''' <summary>
     ''' Days before a declared test's DateFrom and after its DateTo that FrmExcusePermit still
-    ''' counts as the test's days. No setting holds them, so the window is the test's own dates.
+    ''' counts as the test's days: Days_Plan_Before and Days_Plan_After of the Settings row the
+    ''' program keeps in Settings_ (FrmExcusePermit asks for them for each test it compares), a
+    ''' NULL giving 0.
     ''' </summary>
     Public Function Days_Plan_Before_Obj() As Integer
-        Return 0
+        If IsDBNull(Settings_.Rows(0)("Days_Plan_Before")) Then Return 0
+        Return Settings_.Rows(0)("Days_Plan_Before")
     End Function
     Public Function Days_Plan_After_Obj() As Integer
-        Return 0
+        If IsDBNull(Settings_.Rows(0)("Days_Plan_After")) Then Return 0
+        Return Settings_.Rows(0)("Days_Plan_After")
     End Function
 
 

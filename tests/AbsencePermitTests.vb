@@ -288,6 +288,40 @@ Namespace Absences
             End Using
         End Sub
 
+        ''' <summary>
+        ''' The window around a class's declared tests comes from Settings.Days_Plan_Before (NULL: the
+        ''' test's day alone). The program marks red a student whose class has no test in the window
+        ''' (or one in the leave's periods); a test two days after the leave, in its first period, is
+        ''' in the window only with Days_Plan_Before 2.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmExcusePermit_MarksByTheTestWindowOfTheSettings()
+            Const Teacher As String = "Άδειες Παράθυρο"
+            Login(Teacher)
+            Dim id = AddStudent(8315, "Θεοδώρου", "Θάλεια", "Τ9Ω")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ9Ω-Γαλλικά')", id)
+            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Τ9Ω'")
+            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Ω', N'Ιστορία', @p0, 1, N'Ιστορικός')", today.AddDays(2))
+            LoadTables()
+            Using dlg As New WhenShown(Of FrmExcusePermit)(
+                Sub(d)
+                    d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
+                    d.dtpReturnDateTime.Value = today.AddHours(12)
+                    Using WithSetting("Days_Plan_Before", Nothing)
+                        AllNodes(d.tvStudents.Nodes).First(Function(n) n.Text = "8315 Θεοδώρου Θάλεια").Checked = True
+                        Assert.Equal(Drawing.Color.Red, d.dgvStudents.Rows(0).Cells(0).Style.BackColor)
+                    End Using
+                    Using WithSetting("Days_Plan_Before", 2)
+                        d.dtpReturnDateTime.Value = today.AddHours(12).AddMinutes(30)
+                        Assert.Equal(Drawing.Color.White, d.dgvStudents.Rows(0).Cells(0).Style.BackColor)
+                    End Using
+                    d.Close()
+                End Sub)
+                MainMenu("CmdExcusePermit_Click")
+            End Using
+        End Sub
+
         Private Shared Iterator Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
             For Each n As TreeNode In nodes
                 Yield n

@@ -22,6 +22,8 @@ CREATE TABLE [dbo].[Settings] (
     [TimeOut] int NULL,
     [SEW] int NULL,
     [Days2Lock] int NULL,
+    [Days_Plan_Before] int NULL,
+    [Days_Plan_After] int NULL,
     [TmhmaIncrease] int NULL,
     [DelayType] int NULL,
     [DelayCount] int NULL,
