@@ -22,6 +22,8 @@ CREATE TABLE [dbo].[Settings] (
     [TimeOut] int NULL,
     [SEW] int NULL,
     [Days2Lock] int NULL,
+    [Days_Plan_Before] int NULL,
+    [Days_Plan_After] int NULL,
     [TmhmaIncrease] int NULL,
     [DelayType] int NULL,
     [DelayCount] int NULL,
@@ -365,7 +367,8 @@ CREATE TABLE [dbo].[TaughtMaterial] (
     [Content] nvarchar(max) NULL,
     [Teacher] nvarchar(255) NULL,
     [TmSynd] nvarchar(255) NULL,
-    [Subject] nvarchar(255) NULL
+    [Subject] nvarchar(255) NULL,
+    [SSMA_TimeStamp] varbinary(8) NULL
 )
 GO
 IF OBJECT_ID(N'dbo.tblExcusePermit') IS NULL
