@@ -501,7 +501,7 @@ Public Class frmStudents
         FirstName = Replace(txtFirstName.Text, "'", "")
         LastName = Replace(txtLastName.Text, "'", "")
         Class_ = Replace(cbClass.Text, "'", "")
-        OMP = Replace(cbOMP.Text, "'", "")
+        OMP = cbOMP.Text.Replace("'", "")
         If AM = "" Or FirstName = "" Or LastName = "" Or Class_ = "" Or Not IsNumeric(AM) Then
             MsgBox("Δεν έχετε συμπληρώσει όλα τα στοιχεία του μαθητή." & vbCrLf & _
                               "Η αποθήκευση δεν μπορεί να προχωρήσει.", MsgBoxStyle.Information, _

@@ -23,9 +23,9 @@ Public Class StudentTests
     End Sub
 
     ''' <summary>
-    ''' Administration > Students: a pupil is added (also to the registrations), renamed and given
-    ''' a new AM, given a photo from a file and has it removed, and is deleted with everything that
-    ''' belongs to the pupil.
+    ''' Administration > Students: a pupil is added with no track (also to the registrations),
+    ''' renamed and given a new AM, given a photo from a file and has it removed, and is deleted
+    ''' with everything that belongs to the pupil.
     ''' </summary>
     <Fact>
     Public Sub Students_AddRenamePhotoAndDelete()
@@ -43,12 +43,13 @@ Public Class StudentTests
         f.txtLastName.Text = "Παναγιώτου"
         f.txtFirstName.Text = "Χρύσω"
         f.cbClass.Text = "Β84"
-        f.cbOMP.Text = "Θετική"
+        f.cbOMP.Text = ""
         f.CmdAdd.PerformClick()
         Application.DoEvents()
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("ο μαθητής προστέθηκε κανονικά."))
         Dim st = TestHost.Sql("SELECT StudentID, LastName, Class, OMP FROM Students WHERE AM=8401").Rows.Cast(Of DataRow).Single()
         Assert.Equal("Β84", st("Class"))
+        Assert.Equal("", st("OMP"))
         Assert.Equal("Παναγιώτου", TestHost.Sql("SELECT LastName FROM tblRegistration_Students WHERE AM=8401").Rows(0)(0))
         Assert.Contains(f.DataGridView1.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells("AM").Value) = "8401")
 
