@@ -349,6 +349,9 @@ Partial Public Class frmRegistration_RegisterStudent
         ' run.
         PageNo = PageToPrint
         LastRec = 0
+        ' A print of several cards moves _StudentID through them, so the form's own record, the
+        ' one a save before the print gave, is put back afterwards.
+        Dim CurStudentID As Integer = _StudentID
 
         Dim docToPrint As New Printing.PrintDocument
         AddHandler docToPrint.PrintPage, AddressOf PrintCard2018_PrintPage
@@ -392,6 +395,7 @@ Partial Public Class frmRegistration_RegisterStudent
             preview.Document = docToPrint
             preview.ShowDialog()
         End If
+        _StudentID = CurStudentID
     End Sub
 
     Private Sub PrintCustom(PageToPrint As Integer)

@@ -14,6 +14,8 @@ Partial Public Class frmRegistration_RegisterStudent
     Public Sub PrintCard2018_lim(ByVal PageToPrint As Integer)
         PageNo = PageToPrint
         LastRec = 0
+        ' As in PrintCard2018, the form's own record is put back after the print.
+        Dim CurStudentID As Integer = _StudentID
 
         Dim PrintDoc As New System.Drawing.Printing.PrintDocument
         AddHandler PrintDoc.PrintPage, AddressOf PrintCard2018_lim_PrintPage
@@ -64,6 +66,7 @@ Partial Public Class frmRegistration_RegisterStudent
             PrintPrev.Document = PrintDoc
             PrintPrev.ShowDialog()
         End If
+        _StudentID = CurStudentID
     End Sub
     ''' <summary>
     ''' Same page sequence as PrintCard2018_lim_PrintPage but drawn with the non-lim page routines,

@@ -129,25 +129,19 @@ Partial Public Class frmRegistration_RegisterStudent
     End Sub
 
     Private Sub MnuFile_PrintAllReg_ClassA_This_Click(sender As Object, e As EventArgs) Handles mnuFile_PrintAllReg_ClassA_This.Click
-        ' The print run can change _StudentID, so the current value is saved here and restored
-        ' afterwards.
-        Dim CurStudentID As Integer = _StudentID
         PrintAll_A = True
         PrintPrevYear = False
         ' prevID is reset to -1 before every print run, so nothing carries over from an earlier
         ' one.
         prevID = -1
         Clicked_PrintCard2018(1)
-        _StudentID = CurStudentID
     End Sub
     Private Sub MnuFile_PrintAllReg_ClassA_Prev_Click(sender As Object, e As EventArgs) Handles mnuFile_PrintAllReg_ClassA_Prev.Click
-        Dim CurStudentID As Integer = _StudentID
         PrintAll_A = True
         ' Identical to the current-year command except that PrintPrevYear is True.
         PrintPrevYear = True
         prevID = -1
         Clicked_PrintCard2018(1)
-        _StudentID = CurStudentID
     End Sub
 
     Private Sub mnuSettings_LoadData_MySchool_Click(sender As Object, e As EventArgs) Handles mnuSettings_LoadData_MySchool.Click

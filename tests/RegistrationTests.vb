@@ -329,7 +329,8 @@ Public Class RegistrationTests
 
     ''' <summary>
     ''' File > Print all registrations > Class A > this year: the cards of every pupil registered
-    ''' in class A in the year after Settings.SchoolYear, in one job, one card after the other.
+    ''' in class A in the year after Settings.SchoolYear, in one job, one card after the other. The
+    ''' second pupil is saved when the print asks, and the form keeps the record that save made.
     ''' </summary>
     <Fact>
     Public Sub PrintAllClassA_PrintsEveryClassACard()
@@ -348,16 +349,20 @@ Public Class RegistrationTests
                 TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=@p0", p(0))
                 RegistrationHost.FillNewStudent(f, p(0), p(1))
                 f.cmbClass.Text = "Α"
-                f.mnuFile_Save.PerformClick()
+                If p(0) = "8110" Then f.mnuFile_Save.PerformClick()
             Next
             Dim perCard = If(CInt(TestHost.Sql("SELECT COUNT(*) FROM tblRegistration_CustomFields WHERE CustomFieldEnabled=1").Rows(0)(0)) > 0, 6, 4)
             Dim since = DateTime.Now
+            TestHost.Answers.Enqueue(DialogResult.Yes)
             RegistrationHost.PrintDialogOK()
             f.mnuFile_PrintAllReg_ClassA_This.PerformClick()
             Application.DoEvents()
             Dim pdf = RegistrationHost.WaitForPdf(since, "Λύκειο8110")
             Assert.NotNull(pdf)
             Assert.Equal(2 * perCard, RegistrationHost.PdfPages(pdf))
+            f.txtLastName.Text = "Οικονόμου-Ηλία"
+            f.mnuFile_Save.PerformClick()
+            Assert.Equal({"Οικονόμου-Ηλία"}, TestHost.Sql("SELECT LastName FROM tblRegistration_Students WHERE AM=8111").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
             f.Close()
             f.Dispose()
         Finally
