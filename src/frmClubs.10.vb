@@ -130,7 +130,7 @@ Partial Public Class frmClubs
                 Y = Y + Rec.Height
 
                 ' If several teachers match the class, only the first is printed.
-                Dim ResponsibleProfessors = (From tF In tblExtraDuties_ Where tF.Item("dtClassName") = CL).Select(Function(ed) ed.Item("dtTeacherName"))
+                Dim ResponsibleProfessors = (From tF In tblExtraDuties_ Where tF.Item("dtClass") = CL).Select(Function(ed) ed.Item("dtTeacherName"))
                 X = e.MarginBounds.Left
                 Format.Alignment = StringAlignment.Near
                 Format.LineAlignment = StringAlignment.Center

@@ -142,6 +142,9 @@ Public Class ClubTests
         AddPupils()
         Dim chess = AddClub("Όμιλος Δοκιμής Αστρονομίας", "Παρατήρηση του ουρανού")
         TestHost.Sql("INSERT INTO tblClubsStudents (StudentID, Choice1, Choice2, Choice3, club) SELECT StudentID, @p0, N'0', N'0', @p0 FROM Students WHERE AM=6401", CStr(chess))
+        ' The class's teacher, whom the choice sheet names.
+        TestHost.Sql("DELETE FROM tblExtraDuties WHERE dtClass=@p0", Pupils)
+        TestHost.Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (@p0, 2, @p1, 1)", ActivityFixture.Leader, Pupils)
         Dim f As New Global.Melvirel.frmClubs
         Try
             f.Show()
@@ -151,7 +154,8 @@ Public Class ClubTests
             Dim print = Sub(item As ToolStripItem) Assert.NotNull(FormDriver.Printed(Sub() item.PerformClick()))
             print(f.msPrint_Clubs_ClubDescription)
             print(f.msPrint_Students_Clubs_Presence.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Όμιλος Δοκιμής Αστρονομίας"))
-            print(f.msPrint_Students_Class_ChoseClub.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = Pupils))
+            ' The class's sheet: one portrait page, a header row and 25 pupil rows of 7 boxes.
+            RegistrationHost.PrintedPage(Sub() f.msPrint_Students_Class_ChoseClub.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = Pupils).PerformClick(), "595 x 841", 26 * 7)
             FormDriver.NoErrors()
         Finally
             f.Close()
