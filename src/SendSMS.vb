@@ -195,9 +195,9 @@ Module SendSMS
         Dim Telephones = (From Phone In tblStudentTelephones_
                   Where Phone("AM") = StudentAM
                   Select AM = Phone("AM"),
-               StudentPhone = Phone("StudentPhone"),
-               FatherPhone = Phone("FatherPhone"),
-               MotherPhone = Phone("MotherPhone"),
+               StudentPhone = Phone("StudentPhone").ToString(),
+               FatherPhone = Phone("FatherPhone").ToString(),
+               MotherPhone = Phone("MotherPhone").ToString(),
                PreferredPhone = Phone("PreferredPhone"))
 
         ' SelectedPhone indexes these columns by position: 1 = StudentPhone, 2 = FatherPhone, 3 =
@@ -1744,9 +1744,9 @@ Module SendSMS
                        Where Phone.Item("StudentPhone").ToString() = MobilePhone Or
                              Phone.Item("FatherPhone").ToString() = MobilePhone Or
                              Phone.Item("MotherPhone").ToString() = MobilePhone
-                       Select [StudentPhone] = Phone.Item("StudentPhone"),
-                              [FatherPhone] = Phone.Item("FatherPhone"),
-                              [MotherPhone] = Phone.Item("MotherPhone"),
+                       Select [StudentPhone] = Phone.Item("StudentPhone").ToString(),
+                              [FatherPhone] = Phone.Item("FatherPhone").ToString(),
+                              [MotherPhone] = Phone.Item("MotherPhone").ToString(),
                               [TeacherPhone] = "",
                               [PreferredPhone] = Phone.Item("PreferredPhone")
 
@@ -1857,9 +1857,9 @@ Module SendSMS
                          Phone.Item("FatherPhone").ToString() = MobilePhone Or
                          Phone.Item("MotherPhone").ToString() = MobilePhone
                    Select [AM] = Phone.Item("AM"),
-                   [StudentPhone] = Phone.Item("StudentPhone"),
-                   [FatherPhone] = Phone.Item("FatherPhone"),
-                   [MotherPhone] = Phone.Item("MotherPhone"),
+                   [StudentPhone] = Phone.Item("StudentPhone").ToString(),
+                   [FatherPhone] = Phone.Item("FatherPhone").ToString(),
+                   [MotherPhone] = Phone.Item("MotherPhone").ToString(),
                    [TeacherPhone] = "",
                    [PreferredPhone] = Phone.Item("PreferredPhone"))
 

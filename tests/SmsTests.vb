@@ -227,6 +227,36 @@ Public Class SmsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A student whose own and mother's mobiles are NULL: Mother counts no phone, and an SMS to the
+    ''' father is archived with its recipient.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmSMS_NullMobiles_CountNoPhoneAndTheSmsIsArchived()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Sql("UPDATE tblRegistration_Students SET StMobNo=NULL, M_MobPhone=NULL WHERE AM=@p0", AM)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentTelephones_()
+            Dim before = LastMessageId()
+            Dim f As New Global.Melvirel.frmSMS
+            f.Show()
+            Application.DoEvents()
+            FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
+            f.rbMother.Checked = True
+            Assert.Equal("0", f.lblSingleRecepients.Text)
+            f.rbFather.Checked = True
+            f.txtSMS.Text = "Δοκιμαστικό μήνυμα"
+            f.cmdSend.PerformClick()
+            Application.DoEvents()
+            f.Close()
+            f.Dispose()
+            Assert.Single(ws.Sent())
+            Dim rcp = Sql("SELECT RecepientPhone, RecepientRelation FROM tblMessageRecepient WHERE MessageID > @p0", before).Rows.Cast(Of DataRow).Single()
+            Assert.Equal({FatherPhone, "Πατέρας"}, {rcp("RecepientPhone"), rcp("RecepientRelation")})
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FrmSMS_WrongAccountPassword_ShowsTheErrorAndSendsNothing()
         Using ws As New WebSmsStandIn(25)
