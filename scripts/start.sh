@@ -1,7 +1,8 @@
 #!/bin/bash
 # Starts the stand-ins and the program as a school's PC would: prepares the machine (setup.sh), gives
 # the program its own settings in Melvirel.exe.config (the connection to the SQL Server stand-in
-# encrypted as the program stores it; every other server and URL at 127.0.0.1), creates the catalog
+# encrypted as the program stores it; the home-tuition template at the file shipped in Templates;
+# every other server and URL at 127.0.0.1), creates the catalog
 # with the program's schema if it is new, and runs Melvirel.exe under Mono (under Xvfb when there is
 # no display; its message boxes then wait there unanswered, so give it a DISPLAY to see and answer
 # them). MELVIREL_CATALOG names the catalog (default Absence).

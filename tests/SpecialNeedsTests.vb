@@ -1,7 +1,5 @@
 Imports System.IO
-Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Packaging
-Imports W = DocumentFormat.OpenXml.Wordprocessing
 Imports Xunit
 
 ''' <summary>
@@ -325,30 +323,9 @@ Public Class SpecialNeedsTests
         Assert.Contains("Συνδετική Λειτουργός", text)
     End Sub
 
-    ''' <summary>A template with the bookmarks the home-tuition form fills.</summary>
-    Private Shared Sub MakeTemplate(path As String)
-        Using doc = WordprocessingDocument.Create(path, WordprocessingDocumentType.Template)
-            Dim main = doc.AddMainDocumentPart()
-            Dim body As New W.Body()
-            Dim id = 0
-            For Each name In {"School_Name", "School_Year", "Class", "Student_AM_LastName_FirstName", "Subject", "Teacher_Name"}
-                id += 1
-                body.AppendChild(New W.Paragraph(New W.Run(New W.Text(name & ": ") With {.Space = SpaceProcessingModeValues.Preserve}),
-                                                 New W.BookmarkStart() With {.Name = name, .Id = CStr(id)},
-                                                 New W.Run(New W.Text("____")),
-                                                 New W.BookmarkEnd() With {.Id = CStr(id)}))
-            Next
-            main.Document = New W.Document(body)
-            main.Document.Save()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub HomeTuitionEvaluationFormIsFilledFromTheTemplate()
         Seed()
-        Dim template = Path.Combine(NewFolder("sn-template"), "blank.dotx")
-        MakeTemplate(template)
-        Global.Melvirel.My.MySettings.Default("SpecialNeedsTemplateUrl") = New Uri(template).AbsoluteUri
         Dim folder = NewFolder("sn-home")
         OpenFromMain(AdminPassword,
             Sub(f)
@@ -364,12 +341,12 @@ Public Class SpecialNeedsTests
         Assert.True(System.IO.File.Exists(file), "made: " & String.Join(", ", Directory.GetFiles(folder)))
         Dim text = DocxText(file)
         Dim school = Sql("SELECT SchoolName, SchoolYear FROM Settings").Rows(0)
-        Assert.Contains("School_Name: " & CStr(school("SchoolName")), text)
-        Assert.Contains("School_Year: " & CStr(school("SchoolYear")), text)
-        Assert.Contains("Class: " & ClassName, text)
-        Assert.Contains("Student_AM_LastName_FirstName: " & Pupil & " Παπαδοπούλου Μαρία", text)
-        Assert.Contains("Subject: " & HomeSubject, text)
-        Assert.Contains("Teacher_Name: " & Admin, text)
+        Assert.Contains("Σχολείο: " & CStr(school("SchoolName")), text)
+        Assert.Contains("Σχολική χρονιά: " & CStr(school("SchoolYear")), text)
+        Assert.Contains("Τμήμα: " & ClassName, text)
+        Assert.Contains("Μαθητής/τρια: " & Pupil & " Παπαδοπούλου Μαρία", text)
+        Assert.Contains("Μάθημα: " & HomeSubject, text)
+        Assert.Contains("Καθηγητής/τρια: " & Admin, text)
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εκτύπωση ολοκληρώθηκε"))
         ' Only the home subject gives a form; the support subject and the other teacher's lesson do not.
         Assert.Single(Directory.GetFiles(folder))

@@ -62,7 +62,8 @@ Public Module TestHost
             .PublicIPResolver = "127.0.0.1"
             .PublicIPUrl = Nowhere
             .PublicIPUrl2 = Nowhere
-            .Item("SpecialNeedsTemplateUrl") = Nowhere
+            ' The home-tuition template shipped with the program, as the start command points at it.
+            .Item("SpecialNeedsTemplateUrl") = New Uri(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Melvirel.MyModule).Assembly.Location), "Templates", "SpecialNeedsEvaluation.docx")).AbsoluteUri
             Melvirel.MyModule.GetMyServerCredentials()
             Melvirel.MyModule.DS_Local = .DS_Local
         End With

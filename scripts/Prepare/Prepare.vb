@@ -4,9 +4,11 @@
 '                     registry store.
 '   Prepare settings  gives the program its settings in Melvirel.exe.config (its user settings'
 '                     defaults; the connection values encrypted with the program's own
-'                     MyModule.Encrypt and key, as it stores them) and creates the catalog with its
-'                     schema (src/Database/Schema.sql, batches split at GO as AlterDatabase.caa
-'                     splits them), since LookUpDatabase reads Settings before caa runs.
+'                     MyModule.Encrypt and key, as it stores them; SpecialNeedsTemplateUrl a
+'                     file URL of the shipped Templates\SpecialNeedsEvaluation.docx) and creates
+'                     the catalog with its schema (src/Database/Schema.sql, batches split at GO as
+'                     AlterDatabase.caa splits them), since LookUpDatabase reads Settings before
+'                     caa runs.
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Reflection
@@ -48,7 +50,7 @@ Module Prepare
             {"Melvirel_cy_com_websms_www_WebsmsService", If(Env("MELVIREL_WEBSMS_URL"), nowhere & "webservices/soap.php")},
             {"SmsCytaUrl", nowhere & "sendsms.aspx"}, {"SmsMicroSmsUrl", nowhere & "sendapixmlsms.asp"}, {"SmsEasySmsUrl", nowhere & "api"},
             {"SmsSendMeSmsUrl", nowhere & "sendapixmlsms.asp"}, {"SmsGtDigitalUrl", nowhere & "sendsms.aspx"},
-            {"SpecialNeedsTemplateUrl", nowhere & "blank-evaluation.dotx"}}
+            {"SpecialNeedsTemplateUrl", New Uri(Path.Combine(Path.GetDirectoryName(exe), "Templates", "SpecialNeedsEvaluation.docx")).AbsoluteUri}}
         Dim sys = ", System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089"
         Dim config = XDocument.Load(exe & ".config")
         config.Root.Elements().Where(Function(e) {"configSections", "userSettings", "applicationSettings", "dllmap"}.Contains(e.Name.LocalName)).Remove()
