@@ -117,6 +117,8 @@ Public Class PedagogicGroupTests
         Sql(add, OtherTeacher, StudentId(S2), "Ε5: 10 - 13", Remark3, OtherSubject, today.AddDays(-3))
         ' Older than two months: not shown.
         Sql(add, Teacher, StudentId(S2), "Ε6: 01 - 09", "", Subject, today.AddMonths(-3))
+        ' A group choice of S1: the overview's UNION meets S1's AM as a number and as text, one row.
+        Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Χημ-Ε5')", StudentId(S1))
         Dim pdfDir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim pdfBefore = If(Directory.Exists(pdfDir), Directory.GetFiles(pdfDir).ToList(), New List(Of String))
         ModalScripts.RunFromMain(Of Global.Melvirel.FrmPaidagogikesOmadesOverview)("MsMainMenu_PO_ViewData_Click",

@@ -976,7 +976,7 @@ Friend Class Translator
                 ' SQLite names a compound's columns after the first part; the second part's aliases must not matter.
                 Dim rs = Member(r)
                 If r.IsCompound AndAlso rs = r.Sql Then rs = "SELECT * FROM (" & r.Sql & ")"
-                Dim sql = Member(l) & op & rs
+                Dim sql = Converted(l, res, Member(l)) & op & Converted(r, res, rs)
                 If b.OrderByClause IsNot Nothing OrElse b.OffsetClause IsNot Nothing Then
                     ' SQLite cannot match an ORDER BY term with COLLATE to the columns of a compound whose
                     ' members group ("no such column"), so the compound is ordered as a subquery.
@@ -987,6 +987,16 @@ Friend Class Translator
                 Return res
         End Select
         Throw Unsupported(q.GetType().Name)
+    End Function
+
+    ''' <summary>
+    ''' A member of a compound whose columns SQL Server converts to the compound's types (the type of
+    ''' higher precedence), so that 8801 and '8801' are one value there; sql as it is when none changes.
+    ''' </summary>
+    Private Function Converted(q As TQuery, res As TQuery, sql As String) As String
+        Dim cols = q.Columns.Select(Function(c, i) CoerceTo(New TExpr(QI(c.SqlName), c.Type), res.Columns(i).Type)).ToList()
+        If cols.Select(Function(c, i) c = QI(q.Columns(i).SqlName)).All(Function(same) same) Then Return sql
+        Return "SELECT " & String.Join(", ", cols.Select(Function(c, i) c & If(res.Columns(i).Type.IsText, " COLLATE CI", "") & " AS " & QI(q.Columns(i).SqlName))) & " FROM (" & sql & ")"
     End Function
 
     Private Shared Function Member(q As TQuery) As String
