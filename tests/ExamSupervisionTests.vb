@@ -106,6 +106,24 @@ Public Class ExamSupervisionTests
         End Try
     End Sub
 
+    ''' <summary>Tab 12: opening it moves each extra duty to its own subject's session (CleanSups's UPDATE … FROM, as SQL Server runs it).</summary>
+    <Fact>
+    Public Sub MovesExtraDutiesToTheirSubjectsSessions()
+        Seed()
+        SeedSeating()
+        ' Two extra duties left on a day that is no longer a session.
+        For Each d In {({"ΕΞ-101", Greek}), ({"ΕΞ-102", Maths})}
+            Sql("INSERT INTO tblExams_ExtraRooms (ExamRoom, Comment, ExamDate, StartTime, Supervisor, ExamsSubject) VALUES (@p0, N'Διάδρομος', N'2026/05/04', N'09:00', N'', @p1)", d(0), d(1))
+        Next
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage7)
+            Assert.Equal({"ΕΞ-101 Διάδρομος " & Greek & " 2026/06/01 08:00", "ΕΞ-102 Διάδρομος " & Maths & " 2026/06/02 08:00"}, ExtraDuties())
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>Tab 12: clearing the supervisors of the selected dates keeps the others; clearing all empties every one.</summary>
     <Fact>
     Public Sub ClearsSupervisors()

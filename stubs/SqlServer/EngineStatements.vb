@@ -415,6 +415,9 @@ Partial Public Class SqlEngine
         For Each src In sc.Sources
             If String.Equals(src.ExposedName, name, StringComparison.OrdinalIgnoreCase) AndAlso src.Table IsNot Nothing Then Return src
         Next
+        ' A table that the FROM clause names once, under an alias, is the target too (SQL Server binds it so).
+        Dim once = sc.Sources.Where(Function(src) src.Table IsNot Nothing AndAlso String.Equals(src.Table.Name, name, StringComparison.OrdinalIgnoreCase)).ToList()
+        If once.Count = 1 Then Return once(0)
         Return Nothing
     End Function
 
