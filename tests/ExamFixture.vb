@@ -66,10 +66,6 @@ Public MustInherit Class ExamFixture
         For p = 5 To 6
             Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Πέμπτη', @p1, @p2, N'Γ7', @p3)", Teachers(2), p, Religion, Rooms(0))
         Next
-        ' Who teaches which exam subject to which section, as the papers count reads it.
-        For Each s In {({Teachers(0), Greek, "Γ7"}), ({Teachers(0), Greek, "Γ8"}), ({Teachers(1), Maths, "Γκ7"}), ({Teachers(2), Religion, "Γ7"})}
-            Sql("INSERT INTO tblExams_Supervision (TeacherName, Subject, TmSynd) VALUES (@p0, @p1, @p2)", s(0), s(1), s(2))
-        Next
         For i = 0 To 2
             Sql("INSERT INTO Teachers (PMP, FullName) VALUES (@p0, @p1)", "EX" & i, Teachers(i))
             Dim n = Teachers(i).Split(" "c)
@@ -92,7 +88,7 @@ Public MustInherit Class ExamFixture
 
     ''' <summary>Removes the rows the exam tests make (the exam tables are theirs alone).</summary>
     Private Shared Sub RemoveRows()
-        For Each t In {"tblExams_Students", "tblExams_Subjects", "tblExams_TimeTable", "tblExams_ExtraRooms", "tblExams_SubjectOfficialName", "tblExams_AvailableTeachers", "tblExams_AbscentStudents", "tblExams_Supervision"}
+        For Each t In {"tblExams_Students", "tblExams_Subjects", "tblExams_TimeTable", "tblExams_ExtraRooms", "tblExams_SubjectOfficialName", "tblExams_AvailableTeachers", "tblExams_AbscentStudents"}
             Sql("DELETE FROM " & t)
         Next
         Sql("DELETE FROM StudentChoices WHERE StudentID IN (SELECT StudentID FROM Students WHERE AM BETWEEN 8100 AND 8199)")

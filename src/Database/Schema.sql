@@ -703,13 +703,9 @@ CREATE TABLE [dbo].[tblExams_AbscentStudents] (
     [AbsenceComments] nvarchar(max) NULL
 )
 GO
+-- Who teaches which subject to which section, as the exam supervision totals read it: the teachers' timetable.
 IF OBJECT_ID(N'dbo.tblExams_Supervision') IS NULL
-CREATE TABLE [dbo].[tblExams_Supervision] (
-    [tblExams_SupervisionID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [TeacherName] nvarchar(255) NULL,
-    [Subject] nvarchar(255) NULL,
-    [TmSynd] nvarchar(255) NULL
-)
+EXEC(N'CREATE VIEW [dbo].[tblExams_Supervision] AS SELECT [TeacherName], [Subject], [TmSynd] FROM [dbo].[TimeTable]')
 GO
 IF OBJECT_ID(N'dbo.tblRegistration_Students') IS NULL
 CREATE TABLE [dbo].[tblRegistration_Students] (
