@@ -46,8 +46,8 @@ Partial Public Class FrmExams
         Sql = "SELECT tblExams_StudentsID, Students.AM, LastName, FirstName, Class, ISNULL(ExamsSubject, '') AS ExamsSubject, facilities FROM tblExams_Students RIGHT JOIN Students ON tblExams_Students.AM=Students.AM WHERE LEN(Students.AM)<=" & AM_Length & " AND Students.AM<>" & AM_Kanenas & " ORDER BY Class, LastName, FirstName, AM"
 
         Dim StudentsSubjects As DataTable = RunSqlAccessR(Sql, -10, 0)
-        Dim Students = StudentsSubjects.AsEnumerable.Select(Function(Student) New With {.AM = Student.Item("AM"), .LastName = Student.Item("LastName"),
-                                                            .FirstName = Student.Item("FirstName"), .Class = Student.Item("Class")}).Distinct.ToList
+        Dim Students = StudentsSubjects.AsEnumerable.Select(Function(Student) New With {Key .AM = Student.Item("AM"), Key .LastName = Student.Item("LastName"),
+                                                            Key .FirstName = Student.Item("FirstName"), Key .Class = Student.Item("Class")}).Distinct.ToList
         Dim Subjects As List(Of Object)
         Dim Lesson As String = "Μάθημα "
         For Each Student In Students

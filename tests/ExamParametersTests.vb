@@ -50,7 +50,7 @@ Public Class ExamParametersTests
         End Try
     End Sub
 
-    ''' <summary>Tab 6: an accommodation code typed in and a subject added from the right-click menu are saved for the student.</summary>
+    ''' <summary>Tab 6: one row per student; an accommodation code typed in and a subject added from the right-click menu are saved for the student.</summary>
     <Fact>
     Public Sub SavesStudentAccommodations()
         Seed()
@@ -60,6 +60,7 @@ Public Class ExamParametersTests
             ShowTab(f.TabControl1, f.TabPage4)
             ShowTab(f.TabControl2, f.TabPage6)
             Dim grid = f.dgvStudentParameters
+            Assert.Single(GridRows(grid), Function(r) CStr(r.Cells("AM").Value) = "8101")
             GridRow(grid, "AM", "8103").Cells("Δ1").Value = 3
             Dim zoe = GridRow(grid, "AM", "8106")
             RightClick(f, "DgvStudentParameters_MouseDown", grid, grid.Columns("Μάθημα 2").Index, zoe.Index)
