@@ -28,6 +28,8 @@ Partial Public Class FrmExams
 
     Private dgvRooms_Changed As Boolean = False
     Private dgvRoomsForExams_Changed As Boolean = False
+    ' The session (date, start time) whose rooms dgvRoomsForExams shows, which CmdSaveSups saves.
+    Private dgvRoomsForExams_Date As String, dgvRoomsForExams_Time As DateTime
 
     Dim selected_Teacher_for_addColoursToDates As String = ""
     'CREATING REPORT VARIABLES STARTS

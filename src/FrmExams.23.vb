@@ -242,9 +242,11 @@ SELECT [Choice] AS Class FROM [StudentChoices] JOIN Students on StudentChoices.S
     End Function
     Private Sub CmdSaveSups_Click(sender As Object, e As EventArgs) Handles cmdSaveSups.Click
         Me.Cursor = Cursors.WaitCursor
-        Dim ExamDate As String = Me.dgvRoomsPerDateTime.CurrentRow.Cells("Ημερομηνία").Value
+        ' The session whose rooms are shown: when the unsaved-changes prompt calls this, the
+        ' current row of dgvRoomsPerDateTime has already moved to the session clicked.
+        Dim ExamDate As String = dgvRoomsForExams_Date
         Dim SqlDate = DateTime.ParseExact(ExamDate, format, DateTimeFormatInfo.InvariantInfo, DateTimeStyles.None)
-        Dim StartTime As DateTime = CType(dgvRoomsPerDateTime.CurrentRow.Cells("Ώρα Έναρξης").Value, DateTime)
+        Dim StartTime As DateTime = dgvRoomsForExams_Time
         ' A row with ID 0 updates every student record for this room, date and start time. Any
         ' other ID updates that single extra-room record.
         For Each row As DataGridViewRow In dgvRoomsForExams.Rows

@@ -76,6 +76,7 @@ Partial Public Class FrmExams
         Dim thisDateValue As DateTime = DateTime.ParseExact(day, format,
                                                             DateTimeFormatInfo.InvariantInfo, DateTimeStyles.None)
         Dim time As DateTime = CDate(dgvRoomsPerDateTime.CurrentRow.Cells("Ώρα Έναρξης").Value)
+        dgvRoomsForExams_Date = day : dgvRoomsForExams_Time = time
 
         Dim dt As DataTable = GetRoomsForDateTime(day, time)
 

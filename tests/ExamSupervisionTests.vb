@@ -106,6 +106,29 @@ Public Class ExamSupervisionTests
         End Try
     End Sub
 
+    ''' <summary>Tab 12: a supervisor picked in the first session and saved through the unsaved-changes prompt, on clicking the second session, goes to the first session's room.</summary>
+    <Fact>
+    Public Sub SavesSupervisorsToEditedSessionFromPrompt()
+        Seed()
+        SeedSeating()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage7)
+            f.dgvRoomsForExams.CurrentCell = RoomRow(f, "ΕΞ-101").Cells("Επιτηρητής")
+            f.dgvRoomsForExams.BeginEdit(True)
+            f.dgvRoomsForExams.EditingControl.Text = Teachers(2)
+            f.dgvRoomsForExams.EndEdit()
+            Answers.Enqueue(DialogResult.Yes)
+            f.dgvRoomsPerDateTime.CurrentCell = f.dgvRoomsPerDateTime.Rows(1).Cells("Ημερομηνία")
+            Pump()
+            Assert.Contains(Messages, Function(m) m.Contains("Θέλετε να αποθηκεύσετε τις αλλαγές;"))
+            ' Only the first session's room has the supervisor, none of the second's.
+            Assert.Equal({"8101 ΕΞ-101 " & Teachers(2), "8102 ΕΞ-101 " & Teachers(2)}, Supervisors(Greek).Concat(Supervisors(Maths)).Where(Function(s) Not s.EndsWith(" ")))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>Tab 12: opening it moves each extra duty to its own subject's session (CleanSups's UPDATE … FROM, as SQL Server runs it).</summary>
     <Fact>
     Public Sub MovesExtraDutiesToTheirSubjectsSessions()
