@@ -92,7 +92,7 @@ Partial Public Class FrmExams
                     ' Both sides are formatted the same way, so any time part of ExamDate is
                     ' ignored.
                     Dim ExamList = From sql_r In dt.AsEnumerable
-                                   Where Strings.Format(sql_r!ExamDate, "yyyy/MM/dd") = I.ToString("yyyy/MM/dd")
+                                   Where CDate(sql_r!ExamDate).ToString("yyyy/MM/dd") = I.ToString("yyyy/MM/dd")
                                    Select (sql_r)
 
                     Dim List = ExamList.ToList

@@ -406,10 +406,10 @@ Partial Public Class FrmExams
             e.Graphics.DrawRectangle(Pens.Black, rtf.Left, rtf.Top, rtf.Width, rtf.Height)
             lf = lf + rtf.Width
 
-            ' Matches the special-needs entry on both AM and subject. Only the first match is
-            ' used.
+            ' Matches the special-needs entry on the AM, the one key its rows carry. Only the
+            ' first match is used.
             Dim frm = (From sqld As DataRow In dtstudentswithdiefkolynseis
-                       Where sqld("AM") = frw("AM") AndAlso sqld("ExamsSubject") = frw("Μάθημα")
+                       Where sqld("AM") = frw("AM")
                        Select sqld).ToList()
 
             If frm.Count > 0 Then

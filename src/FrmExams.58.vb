@@ -112,7 +112,7 @@ FROM [tblExams_Students]
             ' into a string and matched as a substring. DBNull becomes "" and never matches.
             Dim rowsOK = From sql In adoRecordset3 Where (sql("diefkolynseis").ToString.Contains(CInt(14)))
                          Select sql
-            If rowsOK.Count > 0 Then adoRecordset3 = rowsOK.CopyToDataTable Else adoRecordset3 = Nothing
+            If rowsOK.Count > 0 Then adoRecordset3 = rowsOK.CopyToDataTable Else adoRecordset3 = adoRecordset3.Clone
 
             Call Sort_Students(adoRecordset3)
             Dim FirstColumnWidth As Integer = 40
