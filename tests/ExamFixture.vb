@@ -203,9 +203,16 @@ Public MustInherit Class ExamFixture
 
     ''' <summary>
     ''' Runs a print job of the program, answering its PrintDialog with OK (the default printer,
-    ''' cups-pdf), and returns the text of the PDF printed that holds <paramref name="mark"/>.
+    ''' cups-pdf), and checks the PDF that this call printed: the school's name, drawn
+    ''' first on the exam prints, carries a mark of this call (other runs print into the same
+    ''' ~/PDF), the PDF has the <paramref name="pages"/> the job should produce, and the program
+    ''' showed no message box meanwhile.
     ''' </summary>
-    Public Shared Function Printed(act As Action, mark As String) As String
+    Public Shared Sub Printed(act As Action, pages As Integer)
+        ' Digits only: pdftotext gives letter pairs such as "ff" back as ligatures.
+        Dim mark = "Λύκειο " & (DateTime.Now.Ticks Mod 100000000).ToString("D8")
+        Global.Melvirel.mdCopyTablesToPublicVar.Settings_.Rows(0)("SchoolName") = mark
+        Messages.Clear()
         Dim since = DateTime.Now
         Dim dialogs As New List(Of String)
         Dim tm As New System.Windows.Forms.Timer With {.Interval = 100}
@@ -227,8 +234,11 @@ Public MustInherit Class ExamFixture
         End Try
         Pump()
         Assert.DoesNotContain(dialogs, Function(d) d.StartsWith("PrintPreviewDialog"))
-        Return PrintedText(since, mark)
-    End Function
+        Assert.Empty(Messages)
+        Dim pdf = RegistrationHost.WaitForPdf(since, mark)
+        If pdf Is Nothing Then Throw New Xunit.Sdk.XunitException("No PDF holding """ & mark & """ was printed.")
+        Assert.Equal(pages, RegistrationHost.PdfPages(pdf))
+    End Sub
 
     ''' <summary>
     ''' Runs <paramref name="act"/> and answers the program's Save or Open file dialog (Mono's
@@ -280,35 +290,6 @@ Public MustInherit Class ExamFixture
         Return rows
     End Function
 
-    ''' <summary>
-    ''' The text of the PDF that cups-pdf wrote into ~/PDF after <paramref name="since"/> and that
-    ''' holds <paramref name="mark"/> (other runs print into the same folder), read with
-    ''' pdftotext -layout; waits up to a minute for the print queue.
-    ''' </summary>
-    Public Shared Function PrintedText(since As DateTime, mark As String) As String
-        Dim text As String = Nothing
-        If RegistrationHost.WaitForPdf(since.AddSeconds(-1), Function(file)
-                                                                  text = PdfText(file)
-                                                                  Return text IsNot Nothing AndAlso text.Contains(mark)
-                                                              End Function) Is Nothing Then Throw New Xunit.Sdk.XunitException("No PDF holding """ & mark & """ was printed.")
-        Return text
-    End Function
-
-    ''' <summary>
-    ''' The school's name, printed at the head of the exam prints. Under Mono most text that the
-    ''' prints lay out in rectangles does not reach the PDF (libgdiplus), so the name, drawn first,
-    ''' is what identifies the job's PDF.
-    ''' </summary>
+    ''' <summary>The school's name as the exam tests set it; Printed puts a mark of its own print in its place.</summary>
     Public Const School As String = "Λύκειο Δοκιμών Εξετάσεων"
-
-    Private Shared Function PdfText(path As String) As String
-        Try
-            Dim p = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & path & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .StandardOutputEncoding = System.Text.Encoding.UTF8})
-            Dim text = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return If(p.ExitCode = 0, text, Nothing)
-        Catch ex As Exception
-            Return Nothing
-        End Try
-    End Function
 End Class

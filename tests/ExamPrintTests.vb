@@ -27,7 +27,7 @@ Public Class ExamPrintTests
             node.Checked = True
             Pump()
             Assert.Equal("Έχετε επιλέξει 1 μαθητές/τριες.", f.lblStudentsSelected.Text)
-            Printed(Sub() f.cmdPrintStudentProgram.PerformClick(), School)
+            Printed(Sub() f.cmdPrintStudentProgram.PerformClick(), 1)
         Finally
             f.Close()
         End Try
@@ -64,7 +64,7 @@ Public Class ExamPrintTests
         SeedSeating()
         Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-101'", Teachers(2))
         Sql("UPDATE tblExams_Students SET facilities=2 WHERE AM=8103")
-        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category, diefkolynseis) VALUES (8103, N'ΚΟ', N'1, 2')")
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category, diefkolynseis) VALUES (8103, N'ΚΟ', N'1, 14')")
         Dim f = Open()
         Try
             ShowTab(f.TabControl1, f.TabPage8)
@@ -73,17 +73,18 @@ Public Class ExamPrintTests
             root.Checked = True
             Pump()
             Assert.StartsWith("Έχετε επιλέξει 5", f.lblRoomsDatesSelected.Text)
-            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), School)
-            Printed(Sub() f.cmdPrintRoomDateSup.PerformClick(), School)
+            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), 5)
+            Printed(Sub() f.cmdPrintRoomDateSup.PerformClick(), 5)
             f.chkPrintWithTeaching.Checked = True
-            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), School)
+            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), 5)
             f.rbDates.Checked = True
             Pump()
             f.tvRooms.Nodes(0).Checked = True
             Pump()
-            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), School)
-            Printed(Sub() f.btnPrintDiefkolinseisRoomCatalog.PerformClick(), School)
-            Printed(Sub() f.btnPrintMikraDialeimmataRoomCatalog.PerformClick(), School)
+            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), 5)
+            ' Each catalogue has the one session of the student with accommodations (code 14: short breaks).
+            Printed(Sub() f.btnPrintDiefkolinseisRoomCatalog.PerformClick(), 1)
+            Printed(Sub() f.btnPrintMikraDialeimmataRoomCatalog.PerformClick(), 1)
         Finally
             f.Close()
         End Try
@@ -104,7 +105,7 @@ Public Class ExamPrintTests
             Assert.NotNull(node)
             node.Checked = True
             Pump()
-            Printed(Sub() f.cmdPrintTeacherProgram.PerformClick(), School)
+            Printed(Sub() f.cmdPrintTeacherProgram.PerformClick(), 1)
             f.chkOnlyHaveData.Checked = True
             f.rbTeachersSpe.Checked = True
             Pump()
@@ -112,7 +113,7 @@ Public Class ExamPrintTests
             Assert.NotNull(node)
             node.Checked = True
             Pump()
-            Printed(Sub() f.cmdPrintTeacherProgram.PerformClick(), School)
+            Printed(Sub() f.cmdPrintTeacherProgram.PerformClick(), 1)
         Finally
             f.Close()
         End Try
@@ -124,7 +125,9 @@ Public Class ExamPrintTests
         Seed()
         SeedSeating()
         Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-101'", Teachers(2))
-        Sql("UPDATE tblExams_Students SET facilities=2 WHERE AM=8103")
+        ' 8105 takes both subjects with accommodations, so report 5 lists the student for the subject selected.
+        Sql("UPDATE tblExams_Students SET facilities=2 WHERE AM=8105")
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category, diefkolynseis) VALUES (8105, N'ΚΟ', N'1, 2')")
         Sql("INSERT INTO tblExams_AbscentStudents (AM, ExamsSubject, AbsenceReason, AbsenceComments) VALUES (8104, @p0, N'Ασθένεια', N'')", Greek)
         Sql("INSERT INTO tblExams_SubjectOfficialName (ExamsSubject, SubjectOfficial, SubjectCode, SchoolType, ExamType) VALUES (@p0, N'ΝΕΑ ΕΛΛΗΝΙΚΑ', N'Γ001', 3, 8)", Greek)
         Dim f = Open()
@@ -135,12 +138,14 @@ Public Class ExamPrintTests
             Pump()
             Assert.Equal({"Όλες οι ώρες", "08:00"}, f.cbPrintWhat_Time.Items.Cast(Of Object).Select(Function(o) CStr(o)))
             f.dgvExetazomena.CurrentCell = f.dgvExetazomena(0, 0)
+            ' The pages: one per exam day for reports 1-4 and 8 (daily, receipts, blackboard, absentees per date), one for the others.
+            Dim pages = {1, 2, 2, 2, 2, 1, 1, 1, 2, 1, 1}
             For i = 0 To f.cbPrintWhat.Items.Count - 1
                 f.cbPrintWhat.SelectedIndex = i
                 Pump()
                 Dim report = CStr(f.cbPrintWhat.Items(i))
                 Try
-                    Printed(Sub() f.cmdPrintSelectedChoice.PerformClick(), School)
+                    Printed(Sub() f.cmdPrintSelectedChoice.PerformClick(), pages(i))
                 Catch ex As Exception
                     Throw New Exception("Report " & i & " (" & report & "): " & ex.Message, ex)
                 End Try
