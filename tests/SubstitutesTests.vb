@@ -141,7 +141,7 @@ End Class
 Public Class SubstitutesTests
     Private Const Monday As String = "Δευτέρα"
 
-    Private Shared Function OpenForm(day As Date) As Global.Melvirel.FrmSubstitutes
+    Friend Shared Function OpenForm(day As Date) As Global.Melvirel.FrmSubstitutes
         Dim f As New Global.Melvirel.FrmSubstitutes
         f.Show()
         Application.DoEvents()
@@ -225,7 +225,7 @@ Public Class SubstitutesTests
         Return f.dgvCoChanges.Rows.Cast(Of DataGridViewRow).Where(Function(r) Convert.ToString(r.Cells("Απών").Value) = absent).ToList()
     End Function
 
-    Private Shared Sub DeclareAbsent(f As Global.Melvirel.FrmSubstitutes, name As String)
+    Friend Shared Sub DeclareAbsent(f As Global.Melvirel.FrmSubstitutes, name As String)
         Dim row = GridRow(f.dgvTeachers, 0, name)
         f.dgvTeachers.CurrentCell = f.dgvTeachers.Rows(row).Cells(0)
         Raise(f.dgvTeachers, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, row))
@@ -1053,6 +1053,98 @@ Public Class SubstitutesTests
             Assert.Equal(candidate, f.lblTeacherName.Text)
             Assert.Equal({"ΣΨ2", "", "ΣΨ3", "", "", "", ""}, ColumnValues(f.dgvDayProg, Monday).ToArray())
             Assert.Equal(Color.Red, f.dgvDayProg.Item(Monday, 1).Style.BackColor)
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' With an 8th period on another day only (days8), the timetable still holds eight slots a day:
+    ''' on a 7-period day a teacher with one lesson is at school, and a candidate.
+    ''' </summary>
+    <Fact>
+    Public Sub Candidates_OnASevenPeriodDay_CountOnlyItsPeriods()
+        LogInAdmin()
+        Dim day As New Date(2026, 11, 16)
+        Dim absent = "Ραφαηλίδης Ρένος", candidate = "Σαββίδου Σοφία"
+        AddTeacher(absent, Monday, {"", "ΣΞ1/Ρ71", "", "", "", "", ""})
+        AddTeacher(candidate, Monday, {"ΣΞ2/Ρ72", "", "", "", "", "", ""})
+        Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) SELECT TeacherName, [Day], 8, N'', N'', N'' FROM TimeTable WHERE TeacherName IN (@p0, @p1) AND Period=1", absent, candidate)
+        ' Teaching all Tuesday as well, so not among the teachers with (almost) no lessons that week.
+        Sql("UPDATE TimeTable SET Subject=N'Μάθημα', TmSynd=N'ΣΞ3', Room=N'Ρ72' WHERE TeacherName=@p0 AND [Day]=N'Τρίτη' AND Period<8", candidate)
+        FillCaches()
+        Sql("UPDATE Settings SET days8=N'Πέμπτη'")
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
+            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
+            Application.DoEvents()
+            Assert.Contains(candidate, ColumnValues(f.dgvP_R, "Όνομα"))
+        Finally
+            Sql("UPDATE Settings SET days8=N''")
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A period given a substitute goes back to ΕΞΩ Β.Δ. when that is typed in again, though another
+    ''' absence holds ΕΞΩ Β.Δ. in the same period.
+    ''' </summary>
+    <Fact>
+    Public Sub Substitute_TypedBackToExoBD_WhileAnotherAbsenceHoldsIt()
+        LogInAdmin()
+        Dim day As New Date(2027, 1, 11)
+        Dim absent = "Τζαννής Τίμος", other = "Υψηλάντη Υβόννη", cover = "Φραγκιάς Φώτης"
+        AddTeacher(absent, Monday, {"", "ΣΟ1/Ρ73", "", "", "", "", ""})
+        AddTeacher(other, Monday, {"", "ΣΟ2/Ρ74", "", "", "", "", ""})
+        AddTeacher(cover, Monday, {"ΣΟ3/Ρ75", "", "", "", "", "", ""})
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, other)
+            DeclareAbsent(f, absent)
+            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
+            f.dgvAbscent.Item(2, block).Value = cover
+            Application.DoEvents()
+            Assert.Equal(cover, SubstituteOf(absent, day, 2))
+            Messages.Clear()
+            f.dgvAbscent.Item(2, block).Value = "ΕΞΩ Β.Δ."
+            Application.DoEvents()
+            Assert.Equal("ΕΞΩ Β.Δ.", SubstituteOf(absent, day, 2))
+            Assert.Empty(Messages)
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A double-click on a double swap applies both moves: the first teacher takes the absent
+    ''' period, and the class, now absent in the period the first teacher left, gets the second.
+    ''' </summary>
+    <Fact>
+    Public Sub Swaps_DoubleSwapAppliedByDoubleClick()
+        LogInAdmin()
+        Dim day As New Date(2027, 1, 18)
+        Dim absent = "Χατζή Χρυσάνθη", first = "Ψωμάς Ψάλτης", second = "Ωρολογά Ωραιοζήλη"
+        AddTeacher(absent, Monday, {"", "", "", "ΣΡ1/Ρ76", "", "", ""})
+        AddTeacher(first, Monday, {"ΣΡ2/Ρ77", "", "", "", "ΣΡ1/Ρ76", "", ""})
+        AddTeacher(second, Monday, {"ΣΡ3/Ρ78", "", "", "ΣΡ4/Ρ78", "", "", "ΣΡ1/Ρ76"})
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            Dim swap = Assert.Single(CoChangeRows(f, absent))
+            Assert.Equal(second, swap.Cells("Αντικαταστάτης 2").Value)
+            Raise(f.dgvCoChanges, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, swap.Index))
+            Application.DoEvents()
+            Assert.Equal(first & " Αντί 5", SubstituteOf(absent, day, 4))
+            Assert.Equal(second & " Αντί 7", SubstituteOf("ΣΡ1", day, 5))
         Finally
             f.Close()
             f.Dispose()
