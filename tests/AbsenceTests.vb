@@ -308,10 +308,6 @@ Namespace Absences
             Sql("INSERT INTO Absence (StudentID, AbDate, TmSynd, Subject, Period, Teacher, Delay, ExcusePermit, Uniform, Disturb, GoneToActivity) SELECT StudentID, @p1, @p2, @p3, @p4, @p5, 0, 0, 0, 0, 0 FROM Students WHERE AM=@p0", am, abDate.ToString("yyyy/MM/dd"), tmSynd, subject, period, teacher)
         End Sub
 
-        Function RowOf(grid As DataGridView, column As String, value As Object) As DataGridViewRow
-            Return grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(column).Value) = CStr(value))
-        End Function
-
         Function Column(grid As DataGridView, name As String) As String()
             Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(name).Value)).ToArray()
         End Function

@@ -19,10 +19,6 @@ Public Class ExamParametersTests
         CallPrivate(f, handler, grid, New MouseEventArgs(MouseButtons.Right, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0))
     End Sub
 
-    Private Shared Function GridRow(grid As DataGridView, column As String, value As String) As DataGridViewRow
-        Return grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(column).Value) = value)
-    End Function
-
     ''' <summary>Tab 5: a typed time and Separate group and a time picked from the right-click menu are saved into the subjects and the timetable.</summary>
     <Fact>
     Public Sub SavesSubjectProperties()
@@ -32,10 +28,10 @@ Public Class ExamParametersTests
         Try
             ShowTab(f.TabControl1, f.TabPage4)
             Dim grid = f.dgvSubjectProperties
-            Dim mathsRow = GridRow(grid, "Μάθημα", Maths)
+            Dim mathsRow = RowOf(grid, "Μάθημα", Maths)
             mathsRow.Cells("Ώρα Λήξης").Value = "12:00"
             mathsRow.Cells("Ξεχωριστά").Value = 2
-            Dim greekRow = GridRow(grid, "Μάθημα", Greek)
+            Dim greekRow = RowOf(grid, "Μάθημα", Greek)
             RightClick(f, "dgvSubjectProperties_MouseDown", grid, grid.Columns("Ώρα Λήξης").Index, greekRow.Index)
             Dim items = f.dgvStudentParametersContextMenu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToList()
             Assert.Equal({"Να οριστεί στα επιλεγμένα ως ώρα λήξης η: 10:00", "Να οριστεί στα επιλεγμένα ως ώρα λήξης η: 12:00"}, items)
@@ -61,8 +57,8 @@ Public Class ExamParametersTests
             ShowTab(f.TabControl2, f.TabPage6)
             Dim grid = f.dgvStudentParameters
             Assert.Single(GridRows(grid), Function(r) CStr(r.Cells("AM").Value) = "8101")
-            GridRow(grid, "AM", "8103").Cells("Δ1").Value = 3
-            Dim zoe = GridRow(grid, "AM", "8106")
+            RowOf(grid, "AM", "8103").Cells("Δ1").Value = 3
+            Dim zoe = RowOf(grid, "AM", "8106")
             RightClick(f, "DgvStudentParameters_MouseDown", grid, grid.Columns("Μάθημα 2").Index, zoe.Index)
             Dim item = f.dgvStudentParametersContextMenu.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = Maths)
             CallPrivate(f, "DgvStudentParametersContextMenu_ItemClicked", f.dgvStudentParametersContextMenu, New ToolStripItemClickedEventArgs(item))
@@ -89,7 +85,7 @@ Public Class ExamParametersTests
             f.btnAutoDiefkolinsis.PerformClick()
             Dim codes = Sql("SELECT AM, facilities FROM tblExams_Students WHERE ExamsSubject=@p0 ORDER BY AM", Greek).Rows.Cast(Of DataRow).Select(Function(r) r(0) & "=" & r(1))
             Assert.Equal({"8101=1", "8102=1", "8103=901", "8104=1", "8105=1", "8106=2"}, codes)
-            Assert.Equal(901, CInt(GridRow(f.dgvStudentParameters, "AM", "8103").Cells("Δ1").Value))
+            Assert.Equal(901, CInt(RowOf(f.dgvStudentParameters, "AM", "8103").Cells("Δ1").Value))
             Answers.Enqueue(DialogResult.Yes)
             f.btnResetFacilities.PerformClick()
             Assert.Equal(0, Sql("SELECT COUNT(*) FROM tblExams_Students WHERE facilities<>1").Rows(0)(0))
@@ -261,7 +257,7 @@ Public Class ExamParametersTests
             ShowTab(f.TabControl1, f.TabPage4)
             ShowTab(f.TabControl2, f.TabPage6)
             Dim grid = f.dgvStudentParameters
-            grid.CurrentCell = GridRow(grid, "AM", "8103").Cells("AM")
+            grid.CurrentCell = RowOf(grid, "AM", "8103").Cells("AM")
             Dim opened = WhileShown(Of Global.Melvirel.frmStudentSpecialNeedsAddEdit)(Sub() CallPrivate(f, "dgvStudentParameters_CellDoubleClick", grid, New DataGridViewCellEventArgs(0, grid.CurrentCell.RowIndex)),
                 Function(d) d._tblSpecialNeedsStudentsID)
             Assert.Equal(id, CInt(opened))

@@ -144,6 +144,11 @@ Public Module TestHost
         End Try
     End Sub
 
+    ''' <summary>The first row of grid whose cell in column shows value.</summary>
+    Public Function RowOf(grid As DataGridView, column As String, value As Object) As DataGridViewRow
+        Return grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(column).Value) = CStr(value))
+    End Function
+
     ''' <summary>Calls a member of the program by name, private ones (event handlers) included; what it throws comes out as itself.</summary>
     Public Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
         Dim m = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
