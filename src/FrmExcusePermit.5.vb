@@ -63,14 +63,10 @@ Partial Public Class FrmExcusePermit
                                     And ExcuseDay <= CDate(tblDeclareTest("tstTestDate")).AddDays(MyModule.Days_Plan_After_Obj()) _
                                     Select Student("Class")).Distinct.ToList
                 ' If the class has no declared test in the window from the test date minus the
-                ' days-before setting to the test date plus the days-after setting, every student
-                ' of the class is used instead. For example, a test on the 10th with 2 days before
-                ' opens the window on the 8th.
-                If Not ClassDeclareTest.Contains(stClass) Then
-                    tstStudentID = (From Students In Students_.AsEnumerable _
-                                    Where Students("Class") Is stClass _
-                                    Select Students("StudentID")).ToList
-                End If
+                ' days-before setting to the test date plus the days-after setting, no student of
+                ' the class has a test. For example, a test on the 10th with 2 days before opens the
+                ' window on the 8th.
+                If Not ClassDeclareTest.Contains(stClass) Then tstStudentID.Clear()
                 Dim stStudentIDwithLesson = (From Students In Students_.AsEnumerable _
                 Group Join StudentChoices In StudentChoices_.AsEnumerable _
                 On Students("StudentID") Equals StudentChoices("StudentID") _

@@ -289,36 +289,41 @@ Namespace Absences
         End Sub
 
         ''' <summary>
-        ''' The window around a class's declared tests comes from Settings.Days_Plan_Before (NULL: the
-        ''' test's day alone). The program marks red a student whose class has no test in the window
-        ''' (or one in the leave's periods); a test two days after the leave, in its first period, is
-        ''' in the window only with Days_Plan_Before 2.
+        ''' The window around a class's declared tests comes from Settings.Days_Plan_Before/After (NULL:
+        ''' the test's day alone). A test of Τ9Ω in the third period and none of Τ9Ψ: a leave in periods
+        ''' 3-4 of that day marks the Τ9Ω student red, one in periods 6-7 or on the next day no one.
         ''' </summary>
         <Fact>
         Public Sub FrmExcusePermit_MarksByTheTestWindowOfTheSettings()
             Const Teacher As String = "Άδειες Παράθυρο"
             Login(Teacher)
-            Dim id = AddStudent(8315, "Θεοδώρου", "Θάλεια", "Τ9Ω")
-            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ9Ω-Γαλλικά')", id)
-            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            For Each id In {AddStudent(8315, "Θεοδώρου", "Θάλεια", "Τ9Ω"), AddStudent(8316, "Ιωαννίδη", "Ίριδα", "Τ9Ψ")}
+                Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Γαλλικά')", id)
+            Next
+            Dim day = MyModule.GetDateTimeFromSQLServer().Date.AddDays(2)
             Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Τ9Ω'")
-            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Ω', N'Ιστορία', @p0, 1, N'Ιστορικός')", today.AddDays(2))
+            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Ω', N'Ιστορία', @p0, 3, N'Ιστορικός')", day)
             LoadTables()
-            Using dlg As New WhenShown(Of FrmExcusePermit)(
-                Sub(d)
-                    d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
-                    d.dtpReturnDateTime.Value = today.AddHours(12)
-                    Using WithSetting("Days_Plan_Before", Nothing)
+            Using before = WithSetting("Days_Plan_Before", Nothing), after = WithSetting("Days_Plan_After", Nothing)
+                Using dlg As New WhenShown(Of FrmExcusePermit)(
+                    Sub(d)
+                        Dim marks = Function() {8315, 8316}.Select(Function(am) RowOf(d.dgvStudents, "AM", am).Cells(0).Style.BackColor.Name).ToArray()
+                        d.dtpLeaveDateTime_Date.Value = day
+                        d.dtpLeaveDateTime_Time.Value = day.AddHours(9).AddMinutes(30)
+                        d.dtpReturnDateTime.Value = day.AddHours(10).AddMinutes(30)
                         AllNodes(d.tvStudents.Nodes).First(Function(n) n.Text = "8315 Θεοδώρου Θάλεια").Checked = True
-                        Assert.Equal(Drawing.Color.Red, d.dgvStudents.Rows(0).Cells(0).Style.BackColor)
-                    End Using
-                    Using WithSetting("Days_Plan_Before", 2)
-                        d.dtpReturnDateTime.Value = today.AddHours(12).AddMinutes(30)
-                        Assert.Equal(Drawing.Color.White, d.dgvStudents.Rows(0).Cells(0).Style.BackColor)
-                    End Using
-                    d.Close()
-                End Sub)
-                MainMenu("CmdExcusePermit_Click")
+                        AllNodes(d.tvStudents.Nodes).First(Function(n) n.Text = "8316 Ιωαννίδη Ίριδα").Checked = True
+                        Assert.Equal({"Red", "White"}, marks())
+                        d.dtpReturnDateTime.Value = day.AddHours(13)
+                        d.dtpLeaveDateTime_Time.Value = day.AddHours(12)
+                        Assert.Equal({"White", "White"}, marks())
+                        d.dtpLeaveDateTime_Time.Value = day.AddHours(9).AddMinutes(30)
+                        d.dtpLeaveDateTime_Date.Value = day.AddDays(1)
+                        Assert.Equal({"White", "White"}, marks())
+                        d.Close()
+                    End Sub)
+                    MainMenu("CmdExcusePermit_Click")
+                End Using
             End Using
         End Sub
 
