@@ -18,7 +18,7 @@ Partial Public Class FrmExcusePermit
                     Dim AM As String = Replace(CStr(Row.Cells(ch_AM).Value), "'", "''")
                     Dim Reason As String = txtReason_In_Out.Text
                     Dim LeaveDateTime As String = dtpLeaveDateTime_Date_In_Out.Value.ToString("yyyy/MM/dd") & " " & dtpLeaveDateTime_Time_In_Out.Value.ToString("HH:mm:ss")
-                    Dim ReturnDateTime As String = dtpReturnDateTime.Value.ToString("yyyy/MM/dd HH:mm:ss")
+                    Dim ReturnDateTime As String = dtpLeaveDateTime_Date_In_Out.Value.ToString("yyyy/MM/dd") & " " & dtpReturnDateTime.Value.ToString("HH:mm:ss")
 
                     Dim CurrentDateTime As String = GetDateTimeFromSQLServer.ToString("yyyy/MM/dd HH:mm:ss")
 

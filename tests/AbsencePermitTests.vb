@@ -151,8 +151,9 @@ Namespace Absences
         End Sub
 
         ''' <summary>
-        ''' A permit to leave school: the student is ticked in the class tree, given a reason and the
-        ''' hours, saved (tblExcusePermit), then found again through «Άνοιγμα» (frmExcusePermit_Open).
+        ''' A permit to leave school: the student is ticked in the class tree, given a reason, a day
+        ''' other than today and the hours, saved (tblExcusePermit, that day in both the leave and the
+        ''' return), then found again through «Άνοιγμα» (frmExcusePermit_Open).
         ''' </summary>
         <Fact>
         Public Sub FrmExcusePermit_IssuesAPermitAndOpensItAgain()
@@ -164,12 +165,13 @@ Namespace Absences
             Sql("DELETE FROM tblRegistration_Students WHERE AM=8311")
             Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, FatherName, FatherLastName, F_MobPhone, M_MobPhone, StMobNo, HomeAddress) VALUES (8311, N'Δελή', N'Δέσποινα', N'Δημήτρης', N'Δελής', N'99831101', N'', N'', N'Οδός Αθηνάς 1')")
             Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            Dim day = today.AddDays(7)
             ' A test of the class in a period of the leave and a two-day activity of a classmate: the
             ' permit marks them, and must not stumble on them.
             Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Τ9Α'")
-            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Α', N'Χημεία', @p0, 5, N'Χημικός')", today)
+            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Α', N'Χημεία', @p0, 5, N'Χημικός')", day)
             Sql("DELETE FROM Activities WHERE ActAM=N'8312'")
-            Sql("INSERT INTO Activities (ActDate, ActPeriod, ActAM) VALUES (@p0, N'1;2;3;4;5;6;7', N'8312')", today.ToString("yyyy/MM/dd") & ";" & today.AddDays(1).ToString("yyyy/MM/dd"))
+            Sql("INSERT INTO Activities (ActDate, ActPeriod, ActAM) VALUES (@p0, N'1;2;3;4;5;6;7', N'8312')", day.ToString("yyyy/MM/dd") & ";" & day.AddDays(1).ToString("yyyy/MM/dd"))
             LoadTables()
             Try
                 Using dlg As New WhenShown(Of FrmExcusePermit)(
@@ -180,6 +182,7 @@ Namespace Absences
                         Assert.Contains("Δημήτρης", d.rtbContactDetails.Text)
                         Assert.Contains("99831101", d.rtbContactDetails.Text)
                         d.txtReason.Text = "Ιατρικό ραντεβού"
+                        d.dtpLeaveDateTime_Date.Value = day
                         d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
                         d.dtpReturnDateTime.Value = today.AddHours(12)
                         d.tsbSave.PerformClick()
@@ -200,15 +203,15 @@ Namespace Absences
                         End Using
                         Assert.Equal({"8311"}, Column(d.dgvStudents, "AM"))
                         Assert.Equal("Ιατρικό ραντεβού", d.txtReason.Text)
-                        Assert.Equal(today.AddHours(12), d.dtpReturnDateTime.Value)
+                        Assert.Equal(day.AddHours(12), d.dtpReturnDateTime.Value)
                         d.Close()
                     End Sub)
                     MainMenu("CmdExcusePermit_Click")
                 End Using
                 Dim permit = Sql("SELECT StudentID, Reason, LeaveDateTime, ReturnDateTime, TeacherName, GroupID, tblExcusePermitID FROM tblExcusePermit WHERE AM=N'8311'").Rows.Cast(Of DataRow).Single()
                 Assert.Equal(id, CInt(permit("StudentID")))
-                Assert.Equal(today.AddHours(10), CDate(permit("LeaveDateTime")))
-                Assert.Equal(today.AddHours(12), CDate(permit("ReturnDateTime")))
+                Assert.Equal(day.AddHours(10), CDate(permit("LeaveDateTime")))
+                Assert.Equal(day.AddHours(12), CDate(permit("ReturnDateTime")))
                 Assert.Equal(Teacher, permit("TeacherName"))
                 Assert.Equal(permit("tblExcusePermitID"), permit("GroupID"))
             Finally
