@@ -151,8 +151,9 @@ Namespace Absences
         End Sub
 
         ''' <summary>
-        ''' A permit to leave school: the student is ticked in the class tree, given a reason and the
-        ''' hours, saved (tblExcusePermit), then found again through «Άνοιγμα» (frmExcusePermit_Open).
+        ''' A permit to leave school: the student is ticked in the class tree, given a reason, a day
+        ''' other than today and the hours, saved (tblExcusePermit, that day in both the leave and the
+        ''' return), then found again through «Άνοιγμα» (frmExcusePermit_Open).
         ''' </summary>
         <Fact>
         Public Sub FrmExcusePermit_IssuesAPermitAndOpensItAgain()
@@ -164,12 +165,13 @@ Namespace Absences
             Sql("DELETE FROM tblRegistration_Students WHERE AM=8311")
             Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, FatherName, FatherLastName, F_MobPhone, M_MobPhone, StMobNo, HomeAddress) VALUES (8311, N'Δελή', N'Δέσποινα', N'Δημήτρης', N'Δελής', N'99831101', N'', N'', N'Οδός Αθηνάς 1')")
             Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            Dim day = today.AddDays(7)
             ' A test of the class in a period of the leave and a two-day activity of a classmate: the
             ' permit marks them, and must not stumble on them.
             Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Τ9Α'")
-            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Α', N'Χημεία', @p0, 5, N'Χημικός')", today)
+            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Α', N'Χημεία', @p0, 5, N'Χημικός')", day)
             Sql("DELETE FROM Activities WHERE ActAM=N'8312'")
-            Sql("INSERT INTO Activities (ActDate, ActPeriod, ActAM) VALUES (@p0, N'1;2;3;4;5;6;7', N'8312')", today.ToString("yyyy/MM/dd") & ";" & today.AddDays(1).ToString("yyyy/MM/dd"))
+            Sql("INSERT INTO Activities (ActDate, ActPeriod, ActAM) VALUES (@p0, N'1;2;3;4;5;6;7', N'8312')", day.ToString("yyyy/MM/dd") & ";" & day.AddDays(1).ToString("yyyy/MM/dd"))
             LoadTables()
             Try
                 Using dlg As New WhenShown(Of FrmExcusePermit)(
@@ -180,6 +182,7 @@ Namespace Absences
                         Assert.Contains("Δημήτρης", d.rtbContactDetails.Text)
                         Assert.Contains("99831101", d.rtbContactDetails.Text)
                         d.txtReason.Text = "Ιατρικό ραντεβού"
+                        d.dtpLeaveDateTime_Date.Value = day
                         d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
                         d.dtpReturnDateTime.Value = today.AddHours(12)
                         d.tsbSave.PerformClick()
@@ -200,15 +203,15 @@ Namespace Absences
                         End Using
                         Assert.Equal({"8311"}, Column(d.dgvStudents, "AM"))
                         Assert.Equal("Ιατρικό ραντεβού", d.txtReason.Text)
-                        Assert.Equal(today.AddHours(12), d.dtpReturnDateTime.Value)
+                        Assert.Equal(day.AddHours(12), d.dtpReturnDateTime.Value)
                         d.Close()
                     End Sub)
                     MainMenu("CmdExcusePermit_Click")
                 End Using
                 Dim permit = Sql("SELECT StudentID, Reason, LeaveDateTime, ReturnDateTime, TeacherName, GroupID, tblExcusePermitID FROM tblExcusePermit WHERE AM=N'8311'").Rows.Cast(Of DataRow).Single()
                 Assert.Equal(id, CInt(permit("StudentID")))
-                Assert.Equal(today.AddHours(10), CDate(permit("LeaveDateTime")))
-                Assert.Equal(today.AddHours(12), CDate(permit("ReturnDateTime")))
+                Assert.Equal(day.AddHours(10), CDate(permit("LeaveDateTime")))
+                Assert.Equal(day.AddHours(12), CDate(permit("ReturnDateTime")))
                 Assert.Equal(Teacher, permit("TeacherName"))
                 Assert.Equal(permit("tblExcusePermitID"), permit("GroupID"))
             Finally
@@ -289,36 +292,41 @@ Namespace Absences
         End Sub
 
         ''' <summary>
-        ''' The window around a class's declared tests comes from Settings.Days_Plan_Before (NULL: the
-        ''' test's day alone). The program marks red a student whose class has no test in the window
-        ''' (or one in the leave's periods); a test two days after the leave, in its first period, is
-        ''' in the window only with Days_Plan_Before 2.
+        ''' The window around a class's declared tests comes from Settings.Days_Plan_Before/After (NULL:
+        ''' the test's day alone). A test of Τ9Ω in the third period and none of Τ9Ψ: a leave in periods
+        ''' 3-4 of that day marks the Τ9Ω student red, one in periods 6-7 or on the next day no one.
         ''' </summary>
         <Fact>
         Public Sub FrmExcusePermit_MarksByTheTestWindowOfTheSettings()
             Const Teacher As String = "Άδειες Παράθυρο"
             Login(Teacher)
-            Dim id = AddStudent(8315, "Θεοδώρου", "Θάλεια", "Τ9Ω")
-            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ9Ω-Γαλλικά')", id)
-            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            For Each id In {AddStudent(8315, "Θεοδώρου", "Θάλεια", "Τ9Ω"), AddStudent(8316, "Ιωαννίδη", "Ίριδα", "Τ9Ψ")}
+                Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Γαλλικά')", id)
+            Next
+            Dim day = MyModule.GetDateTimeFromSQLServer().Date.AddDays(2)
             Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Τ9Ω'")
-            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Ω', N'Ιστορία', @p0, 1, N'Ιστορικός')", today.AddDays(2))
+            Sql("INSERT INTO tblDeclareTest (tstTmSynd, tstSubject, tstTestDate, tstPeriod, tstTeacher) VALUES (N'Τ9Ω', N'Ιστορία', @p0, 3, N'Ιστορικός')", day)
             LoadTables()
-            Using dlg As New WhenShown(Of FrmExcusePermit)(
-                Sub(d)
-                    d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
-                    d.dtpReturnDateTime.Value = today.AddHours(12)
-                    Using WithSetting("Days_Plan_Before", Nothing)
+            Using before = WithSetting("Days_Plan_Before", Nothing), after = WithSetting("Days_Plan_After", Nothing)
+                Using dlg As New WhenShown(Of FrmExcusePermit)(
+                    Sub(d)
+                        Dim marks = Function() {8315, 8316}.Select(Function(am) RowOf(d.dgvStudents, "AM", am).Cells(0).Style.BackColor.Name).ToArray()
+                        d.dtpLeaveDateTime_Date.Value = day
+                        d.dtpLeaveDateTime_Time.Value = day.AddHours(9).AddMinutes(30)
+                        d.dtpReturnDateTime.Value = day.AddHours(10).AddMinutes(30)
                         AllNodes(d.tvStudents.Nodes).First(Function(n) n.Text = "8315 Θεοδώρου Θάλεια").Checked = True
-                        Assert.Equal(Drawing.Color.Red, d.dgvStudents.Rows(0).Cells(0).Style.BackColor)
-                    End Using
-                    Using WithSetting("Days_Plan_Before", 2)
-                        d.dtpReturnDateTime.Value = today.AddHours(12).AddMinutes(30)
-                        Assert.Equal(Drawing.Color.White, d.dgvStudents.Rows(0).Cells(0).Style.BackColor)
-                    End Using
-                    d.Close()
-                End Sub)
-                MainMenu("CmdExcusePermit_Click")
+                        AllNodes(d.tvStudents.Nodes).First(Function(n) n.Text = "8316 Ιωαννίδη Ίριδα").Checked = True
+                        Assert.Equal({"Red", "White"}, marks())
+                        d.dtpReturnDateTime.Value = day.AddHours(13)
+                        d.dtpLeaveDateTime_Time.Value = day.AddHours(12)
+                        Assert.Equal({"White", "White"}, marks())
+                        d.dtpLeaveDateTime_Time.Value = day.AddHours(9).AddMinutes(30)
+                        d.dtpLeaveDateTime_Date.Value = day.AddDays(1)
+                        Assert.Equal({"White", "White"}, marks())
+                        d.Close()
+                    End Sub)
+                    MainMenu("CmdExcusePermit_Click")
+                End Using
             End Using
         End Sub
 
