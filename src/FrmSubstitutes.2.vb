@@ -45,8 +45,8 @@ Partial Public Class FrmSubstitutes
         Next
 
         Dim s As String() = Split(dataset.Rows(0).Item("days8"), ";")
-        ' This is True only when days8 splits into two or more entries.
-        hasoctaoro = s.Length > 1
+        ' True when days8 names any day.
+        hasoctaoro = s(0) <> ""
 
         If s.Contains(MyModule.GetDayNameByDate(DateTimePicker1.Value)) Then
             orario = orario7

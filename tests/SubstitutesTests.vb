@@ -1060,8 +1060,9 @@ Public Class SubstitutesTests
     End Sub
 
     ''' <summary>
-    ''' With an 8th period on another day only (days8), the timetable still holds eight slots a day:
-    ''' on a 7-period day a teacher with one lesson is at school, and a candidate.
+    ''' With an 8th period on one other day only (days8 names a single day), the timetable still holds
+    ''' eight slots a day: on a 7-period day a teacher with one lesson is at school, and with four
+    ''' lessons in the week below the weekly limit of eight-slot days (40 free slots), a candidate.
     ''' </summary>
     <Fact>
     Public Sub Candidates_OnASevenPeriodDay_CountOnlyItsPeriods()
@@ -1071,8 +1072,8 @@ Public Class SubstitutesTests
         AddTeacher(absent, Monday, {"", "ΣΞ1/Ρ71", "", "", "", "", ""})
         AddTeacher(candidate, Monday, {"ΣΞ2/Ρ72", "", "", "", "", "", ""})
         Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) SELECT TeacherName, [Day], 8, N'', N'', N'' FROM TimeTable WHERE TeacherName IN (@p0, @p1) AND Period=1", absent, candidate)
-        ' Teaching all Tuesday as well, so not among the teachers with (almost) no lessons that week.
-        Sql("UPDATE TimeTable SET Subject=N'Μάθημα', TmSynd=N'ΣΞ3', Room=N'Ρ72' WHERE TeacherName=@p0 AND [Day]=N'Τρίτη' AND Period<8", candidate)
+        ' Three lessons on Tuesday as well: 36 free slots of 40.
+        Sql("UPDATE TimeTable SET Subject=N'Μάθημα', TmSynd=N'ΣΞ3', Room=N'Ρ72' WHERE TeacherName=@p0 AND [Day]=N'Τρίτη' AND Period<4", candidate)
         FillCaches()
         Sql("UPDATE Settings SET days8=N'Πέμπτη'")
         Dim f = OpenForm(day)
