@@ -129,12 +129,12 @@ Partial Public Class FrmSubstitutes
                        Select FullName = Substitutes.Item("FullName"), Period = Substitutes.Item("Period")
 
         AbsTable = New DataTable : AbsTable.Columns.Add("FullName", Type.GetType("System.String"))
-        ' Entries containing "Αντί" for this date and period are added to the exclusion list
-        ' alongside the absent teacher.
+        ' The teacher of each entry containing "Αντί" for this date and period, the text before
+        ' " Αντί", is added to the exclusion list alongside the absent teacher.
         For Each I In HasMoved
             If I.FullName.ToString.Contains("Αντί") And ColumnIndex = I.Period Then
                 Dim CTR As DataRow = AbsTable.NewRow
-                CTR.Item("FullName") = I.FullName
+                CTR.Item("FullName") = Split(I.FullName, " Αντί")(0)
                 AbsTable.Rows.Add(CTR)
             End If
         Next

@@ -1151,4 +1151,39 @@ Public Class SubstitutesTests
             f.Dispose()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A teacher a swap moves into a period ("X Αντί 7") teaches there: automatic creation gives
+    ''' another absence of that period the next candidate, and the candidate list leaves them out.
+    ''' </summary>
+    <Fact>
+    Public Sub Swaps_TheMovedTeacherIsNoCandidateForThatPeriod()
+        LogInAdmin()
+        Dim day As New Date(2027, 1, 22) ' a Friday, when the other tests' teachers have no lessons
+        Dim absent = "Αλεξίου Αλίκη", other = "Βουλγαράκης Βύρων", moved = "Γαλάνης Γερβάσιος", cover = "Δρόσου Δέσποινα"
+        AddTeacher(absent, "Παρασκευή", {"", "", "ΣΦ1/Ρ65", "", "", "", ""})
+        AddTeacher(other, "Παρασκευή", {"", "", "ΣΦ2/Ρ66", "", "", "", ""})
+        AddTeacher(moved, "Παρασκευή", {"ΣΦ3/Ρ67", "", "", "ΣΦ4/Ρ67", "", "", "ΣΦ1/Ρ65"}, totSub:=5)
+        AddTeacher(cover, "Παρασκευή", {"ΣΦ5/Ρ68", "", "", "", "", "", ""}, totSub:=1)
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9601, N'Ευαγγέλου', N'Εύα', N'ΣΦ2'), (9602, N'Ζήση', N'Ζωή', N'ΣΦ2')")
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            DeclareAbsent(f, other)
+            f.dudMaxOut.SelectedIndex = f.dudMaxOut.Items.IndexOf("1")
+            f.cmdAutoCreate.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(moved & " Αντί 7", SubstituteOf(absent, day, 3))
+            Assert.Equal(cover, SubstituteOf(other, day, 3))
+            Dim block = GridRow(f.dgvAbscent, 0, other) - 1
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(3, block)
+            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(3, block))
+            Application.DoEvents()
+            Assert.DoesNotContain(moved, ColumnValues(f.dgvP_R, "Όνομα"))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
