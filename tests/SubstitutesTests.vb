@@ -1060,8 +1060,9 @@ Public Class SubstitutesTests
     End Sub
 
     ''' <summary>
-    ''' With an 8th period on another day only (days8), the timetable still holds eight slots a day:
-    ''' on a 7-period day a teacher with one lesson is at school, and a candidate.
+    ''' With an 8th period on one other day only (days8 names a single day), the timetable still holds
+    ''' eight slots a day: on a 7-period day a teacher with one lesson is at school, and with four
+    ''' lessons in the week below the weekly limit of eight-slot days (40 free slots), a candidate.
     ''' </summary>
     <Fact>
     Public Sub Candidates_OnASevenPeriodDay_CountOnlyItsPeriods()
@@ -1071,8 +1072,8 @@ Public Class SubstitutesTests
         AddTeacher(absent, Monday, {"", "ΣΞ1/Ρ71", "", "", "", "", ""})
         AddTeacher(candidate, Monday, {"ΣΞ2/Ρ72", "", "", "", "", "", ""})
         Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) SELECT TeacherName, [Day], 8, N'', N'', N'' FROM TimeTable WHERE TeacherName IN (@p0, @p1) AND Period=1", absent, candidate)
-        ' Teaching all Tuesday as well, so not among the teachers with (almost) no lessons that week.
-        Sql("UPDATE TimeTable SET Subject=N'Μάθημα', TmSynd=N'ΣΞ3', Room=N'Ρ72' WHERE TeacherName=@p0 AND [Day]=N'Τρίτη' AND Period<8", candidate)
+        ' Three lessons on Tuesday as well: 36 free slots of 40.
+        Sql("UPDATE TimeTable SET Subject=N'Μάθημα', TmSynd=N'ΣΞ3', Room=N'Ρ72' WHERE TeacherName=@p0 AND [Day]=N'Τρίτη' AND Period<4", candidate)
         FillCaches()
         Sql("UPDATE Settings SET days8=N'Πέμπτη'")
         Dim f = OpenForm(day)
@@ -1145,6 +1146,41 @@ Public Class SubstitutesTests
             Application.DoEvents()
             Assert.Equal(first & " Αντί 5", SubstituteOf(absent, day, 4))
             Assert.Equal(second & " Αντί 7", SubstituteOf("ΣΡ1", day, 5))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A teacher a swap moves into a period ("X Αντί 7") teaches there: automatic creation gives
+    ''' another absence of that period the next candidate, and the candidate list leaves them out.
+    ''' </summary>
+    <Fact>
+    Public Sub Swaps_TheMovedTeacherIsNoCandidateForThatPeriod()
+        LogInAdmin()
+        Dim day As New Date(2027, 1, 22) ' a Friday, when the other tests' teachers have no lessons
+        Dim absent = "Αλεξίου Αλίκη", other = "Βουλγαράκης Βύρων", moved = "Γαλάνης Γερβάσιος", cover = "Δρόσου Δέσποινα"
+        AddTeacher(absent, "Παρασκευή", {"", "", "ΣΦ1/Ρ65", "", "", "", ""})
+        AddTeacher(other, "Παρασκευή", {"", "", "ΣΦ2/Ρ66", "", "", "", ""})
+        AddTeacher(moved, "Παρασκευή", {"ΣΦ3/Ρ67", "", "", "ΣΦ4/Ρ67", "", "", "ΣΦ1/Ρ65"}, totSub:=5)
+        AddTeacher(cover, "Παρασκευή", {"ΣΦ5/Ρ68", "", "", "", "", "", ""}, totSub:=1)
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9601, N'Ευαγγέλου', N'Εύα', N'ΣΦ2'), (9602, N'Ζήση', N'Ζωή', N'ΣΦ2')")
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            DeclareAbsent(f, other)
+            f.dudMaxOut.SelectedIndex = f.dudMaxOut.Items.IndexOf("1")
+            f.cmdAutoCreate.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(moved & " Αντί 7", SubstituteOf(absent, day, 3))
+            Assert.Equal(cover, SubstituteOf(other, day, 3))
+            Dim block = GridRow(f.dgvAbscent, 0, other) - 1
+            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(3, block)
+            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(3, block))
+            Application.DoEvents()
+            Assert.DoesNotContain(moved, ColumnValues(f.dgvP_R, "Όνομα"))
         Finally
             f.Close()
             f.Dispose()
