@@ -222,7 +222,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                                                   Where IsolatedIDs.Contains(Student("StudentID"))
                                                   Select Student("Class") Distinct).ToList
         ' These are the TmSynd values chosen by this class's students plus the classes of their
-        ' linked records. AM_Kanenas absences are counted only for these.
+        ' linked records. AM_Kanenas absences are kept for these and for the class itself.
         Dim RelatedSections As List(Of Object) = Choices.Union(IsolatedClasses).ToList
         Dim KanenasQuery = From Students In Students_
                  Where Students("AM") = AM_Kanenas
@@ -263,7 +263,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                       Students("StudentID")
                   Where (Students("Class") = CurClass OrElse
                          IsolatedIDs.Contains(Absence("StudentID")) OrElse
-                         (Absence("StudentID") = KanenasID AndAlso RelatedSections.Contains(Absence("TmSynd")))) AndAlso
+                         (Absence("StudentID") = KanenasID AndAlso (RelatedSections.Contains(Absence("TmSynd")) OrElse Absence("TmSynd") = CurClass))) AndAlso
                         Absence("AbDate") = DateTimePicker1.Value.ToString("yyyy/MM/dd")
                   Order By Students("LastName")
                   Select _
@@ -1032,7 +1032,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                 Dim RegularAbsences = (From qab In AbsenceQuery
                                        Join Students In Students_
                                            On qab.AM Equals Students("AM")
-                                       Where qab.Period = Period_ AndAlso Students("AM") \ Mult = 0
+                                       Where qab.Period = Period_ AndAlso Students("AM") \ Mult = 0 AndAlso qab.AM <> AM_Kanenas
                                        Select qab).ToList
                 SuspendedAbs = RegularAbsences.Count
             Catch ex As Exception

@@ -246,5 +246,38 @@ Namespace Absences
                 MainMenu("MsMainMenu_Print_ClassAbsence_Teacher_Click")
             End Using
         End Sub
+
+        ''' <summary>
+        ''' The class sheet of a day with a whole-class lesson where nobody was absent (the roster saves
+        ''' the «Κανένας» pupil with the class as TmSynd): its block shows the subject, the taught
+        ''' material and the teacher, and the period's total of absent pupils stays empty (0).
+        ''' </summary>
+        <Fact>
+        Public Sub FrmPrintClassAbsenceSheet_ShowsAWholeClassLessonWithNobodyAbsent()
+            Const Teacher As String = "Φύλλο Κανενός"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8591, "Μανωλάκη", "Μυρτώ", "Τ5Λ")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ5Λ-Ισπανικά')", id)
+            AddAbsence(CInt(MyModule.AM_Kanenas), Monday, 2, "Τ5Λ", "Ιστορία", Teacher)
+            Sql("INSERT INTO TaughtMaterial (Dte, Period, Content, Teacher, TmSynd, Subject) VALUES (@p0, 2, N'Βυζάντιο', @p1, N'Τ5Λ', N'Ιστορία')", Monday, Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
+                Sub(d)
+                    d.cbClass.SelectedIndex = d.cbClass.FindStringExact("Τ5Λ")
+                    d.DateTimePicker1.Value = Monday
+                    Dim page = PreviewPages(Sub() d.cmdPrint.PerformClick(), True).Single()
+                    Dim font As New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
+                    For Each t In {"Ιστορία", "Βυζάντιο", Teacher}
+                        Assert.True(Shows(page, t, font), t)
+                    Next
+                    ' The totals row («ΣΥΝΟΛΟ ΑΠΟΝΤΩΝ ΜΑΘΗΤΩΝ ΠΕΡΙΟΔΟΥ») below the 26 pupil rows: its 8 cells.
+                    Assert.False(Shows(CType(page, Drawing.Bitmap).Clone(New Drawing.Rectangle(354, 662, 320, 20), page.PixelFormat), "1", font))
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Print_ClassAbsence_Class_Click")
+            End Using
+        End Sub
+
     End Class
 End Namespace

@@ -145,9 +145,11 @@ Namespace Absences
         ''' Runs print (a click that prints) and answers the print dialog with Cancel, so the program
         ''' opens its print preview; returns the preview's pages as the program drew them (Mono's
         ''' PrintPreviewControl keeps them in page_infos) and closes it. Where the PDF loses the text
-        ''' of a sheet's cells, the preview keeps it.
+        ''' of a sheet's cells, the preview keeps it. Mono draws each preview page on a bitmap of the
+        ''' paper upright, so wide first gives the dialog's landscape paper as an upright one of its
+        ''' sides, which keeps the whole landscape page.
         ''' </summary>
-        Function PreviewPages(print As Action) As List(Of Drawing.Image)
+        Function PreviewPages(print As Action, Optional wide As Boolean = False) As List(Of Drawing.Image)
             Dim pages As New List(Of Drawing.Image)
             Dim preview As New WhenShown(Of PrintPreviewDialog)(
                 Sub(p)
@@ -157,7 +159,15 @@ Namespace Absences
                     Next
                     p.Close()
                 End Sub)
-            Dim dlg As New WhenShown(Of Form)(Sub(d) CType(d.CancelButton, Button).PerformClick(), Function(d) d.GetType().Name = "DialogForm" AndAlso d.CancelButton IsNot Nothing)
+            Dim dlg As New WhenShown(Of Form)(
+                Sub(d)
+                    If wide Then
+                        Dim s = CType(d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), PrintDialog).Document.DefaultPageSettings
+                        s.PaperSize = New Drawing.Printing.PaperSize(s.PaperSize.PaperName, s.PaperSize.Height, s.PaperSize.Width)
+                        s.Landscape = False
+                    End If
+                    CType(d.CancelButton, Button).PerformClick()
+                End Sub, Function(d) d.GetType().Name = "DialogForm" AndAlso d.CancelButton IsNot Nothing)
             Try
                 print()
             Catch
