@@ -848,6 +848,7 @@ Partial Public Class frmPrintClassAbsenceSheet
             ' teacher HasMorePages stays False and the job ends.
             If LastRecID < Teachers2Print.Length - 1 Then
                 LastRecID += 1
+                StartPeriod = 1
                 e.HasMorePages = True
                 Exit For
             End If

@@ -218,10 +218,14 @@ Namespace Absences
             End Using
         End Sub
 
-        ''' <summary>«Όλοι οι Καθηγητές»: a sheet of each teacher with absences, with that teacher's absent students.</summary>
+        ''' <summary>
+        ''' «Όλοι οι Καθηγητές»: a sheet of each teacher with absences, with that teacher's absent
+        ''' students. The first («Αγγέλου», 84 absences) runs to a second page; the next ones start
+        ''' at period 1.
+        ''' </summary>
         <Fact>
         Public Sub FrmPrintClassAbsenceSheet_PrintsAllTeachersDays()
-            Dim teachers = {"Εκτυπώσεις Όλων", "Εκτυπώσεις Άλλου"}
+            Dim teachers = {"Εκτυπώσεις Όλων", "Εκτυπώσεις Άλλου", "Εκτυπώσεις Αγγέλου"}
             For Each t In teachers
                 Login(t)
                 ClearTeacher(t)
@@ -232,6 +236,12 @@ Namespace Absences
             AddStudent(8582, "Λαμπράκη", "Λήδα", "Τ5Θ")
             AddAbsence(8581, Monday, 2, "Τ5Θ", "Χημεία", teachers(0))
             AddAbsence(8582, Monday, 3, "Τ5Θ", "Φυσική", teachers(1))
+            For i = 1 To 12
+                AddStudent(8640 + i, "Ξενάκη", "Ξένια " & i, "Τ5Μ")
+                For period = 1 To 7
+                    AddAbsence(8640 + i, Monday, period, "Τ5Μ-Ομάδα", "Θέατρο", teachers(2))
+                Next
+            Next
             LoadTables()
             Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
                 Sub(d)
@@ -241,6 +251,7 @@ Namespace Absences
                     Dim font As New Drawing.Font("Arial", 10)
                     Assert.Contains(pages, Function(p) Shows(p, "Κανάρη Κλειώ", font) AndAlso Not Shows(p, "Λαμπράκη Λήδα", font))
                     Assert.Contains(pages, Function(p) Shows(p, "Λαμπράκη Λήδα", font) AndAlso Not Shows(p, "Κανάρη Κλειώ", font))
+                    Assert.Equal(2, pages.Where(Function(p) Shows(p, teachers(2), New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold))).Count())
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_ClassAbsence_Teacher_Click")
@@ -278,6 +289,5 @@ Namespace Absences
                 MainMenu("MsMainMenu_Print_ClassAbsence_Class_Click")
             End Using
         End Sub
-
     End Class
 End Namespace
