@@ -218,10 +218,14 @@ Namespace Absences
             End Using
         End Sub
 
-        ''' <summary>«Όλοι οι Καθηγητές»: a sheet of each teacher with absences, with that teacher's absent students.</summary>
+        ''' <summary>
+        ''' «Όλοι οι Καθηγητές»: a sheet of each teacher with absences, with that teacher's absent
+        ''' students. The first («Αγγέλου», 84 absences) runs to a second page; the next ones start
+        ''' at period 1.
+        ''' </summary>
         <Fact>
         Public Sub FrmPrintClassAbsenceSheet_PrintsAllTeachersDays()
-            Dim teachers = {"Εκτυπώσεις Όλων", "Εκτυπώσεις Άλλου"}
+            Dim teachers = {"Εκτυπώσεις Όλων", "Εκτυπώσεις Άλλου", "Εκτυπώσεις Αγγέλου"}
             For Each t In teachers
                 Login(t)
                 ClearTeacher(t)
@@ -232,6 +236,12 @@ Namespace Absences
             AddStudent(8582, "Λαμπράκη", "Λήδα", "Τ5Θ")
             AddAbsence(8581, Monday, 2, "Τ5Θ", "Χημεία", teachers(0))
             AddAbsence(8582, Monday, 3, "Τ5Θ", "Φυσική", teachers(1))
+            For i = 1 To 12
+                AddStudent(8640 + i, "Ξενάκη", "Ξένια " & i, "Τ5Μ")
+                For period = 1 To 7
+                    AddAbsence(8640 + i, Monday, period, "Τ5Μ-Ομάδα", "Θέατρο", teachers(2))
+                Next
+            Next
             LoadTables()
             Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
                 Sub(d)
@@ -241,9 +251,42 @@ Namespace Absences
                     Dim font As New Drawing.Font("Arial", 10)
                     Assert.Contains(pages, Function(p) Shows(p, "Κανάρη Κλειώ", font) AndAlso Not Shows(p, "Λαμπράκη Λήδα", font))
                     Assert.Contains(pages, Function(p) Shows(p, "Λαμπράκη Λήδα", font) AndAlso Not Shows(p, "Κανάρη Κλειώ", font))
+                    Assert.Equal(2, pages.Where(Function(p) Shows(p, teachers(2), New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold))).Count())
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_ClassAbsence_Teacher_Click")
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' The class sheet of a day with a whole-class lesson where nobody was absent (the roster saves
+        ''' the «Κανένας» pupil with the class as TmSynd): its block shows the subject, the taught
+        ''' material and the teacher, and the period's total of absent pupils stays empty (0).
+        ''' </summary>
+        <Fact>
+        Public Sub FrmPrintClassAbsenceSheet_ShowsAWholeClassLessonWithNobodyAbsent()
+            Const Teacher As String = "Φύλλο Κανενός"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8591, "Μανωλάκη", "Μυρτώ", "Τ5Λ")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ5Λ-Ισπανικά')", id)
+            AddAbsence(CInt(MyModule.AM_Kanenas), Monday, 2, "Τ5Λ", "Ιστορία", Teacher)
+            Sql("INSERT INTO TaughtMaterial (Dte, Period, Content, Teacher, TmSynd, Subject) VALUES (@p0, 2, N'Βυζάντιο', @p1, N'Τ5Λ', N'Ιστορία')", Monday, Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmPrintClassAbsenceSheet)(
+                Sub(d)
+                    d.cbClass.SelectedIndex = d.cbClass.FindStringExact("Τ5Λ")
+                    d.DateTimePicker1.Value = Monday
+                    Dim page = PreviewPages(Sub() d.cmdPrint.PerformClick(), True).Single()
+                    Dim font As New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)
+                    For Each t In {"Ιστορία", "Βυζάντιο", Teacher}
+                        Assert.True(Shows(page, t, font), t)
+                    Next
+                    ' The totals row («ΣΥΝΟΛΟ ΑΠΟΝΤΩΝ ΜΑΘΗΤΩΝ ΠΕΡΙΟΔΟΥ») below the 26 pupil rows: its 8 cells.
+                    Assert.False(Shows(CType(page, Drawing.Bitmap).Clone(New Drawing.Rectangle(354, 662, 320, 20), page.PixelFormat), "1", font))
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Print_ClassAbsence_Class_Click")
             End Using
         End Sub
     End Class
