@@ -96,7 +96,7 @@ FROM [tblExams_Students]
   JOIN Students ON Students.AM=tblExams_Students.AM
   JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject
   JOIN tblExams_TimeTable ON tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject
-  WHERE ExamRoom='" & SqlRoom & "' AND tblExams_Subjects.StartTime Like '" & itemTime & "%' AND ExamDate='" & EDate & "' AND tblExams_Students.ExamsSubject='" & SqlSubject & "'
+  WHERE ExamRoom='" & SqlRoom & "' AND tblExams_Subjects.StartTime Like '" & itemTime.ToString("HH:mm") & "%' AND ExamDate='" & EDate & "' AND tblExams_Students.ExamsSubject='" & SqlSubject & "'
   ORDER BY Class, LastName, FirstName, AM"
 
             Dim ExamStudents As DataTable = RunSqlAccessR(Query, -10, 0)
@@ -677,12 +677,12 @@ FROM [tblExams_Students]
   JOIN Students ON Students.AM=tblExams_Students.AM
   JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject
   JOIN tblExams_TimeTable ON tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject
-   WHERE ExamRoom='" & SqlRoom & "' AND tblExams_Subjects.StartTime='" & itemTime & "' AND ExamDate='" & EDate & "' AND tblExams_Students.ExamsSubject='" & SqlSubject & "'
+   WHERE ExamRoom='" & SqlRoom & "' AND tblExams_Subjects.StartTime='" & itemTime.ToString("HH:mm") & "' AND ExamDate='" & EDate & "' AND tblExams_Students.ExamsSubject='" & SqlSubject & "'
   UNION
   SELECT [Supervisor]
    , Comment
   FROM [tblExams_ExtraRooms]
-  WHERE ExamRoom='" & SqlRoom & "' AND Comment<>'Ακουστικό' AND Comment<>'Ορθογραφία' AND StartTime='" & itemTime & "' AND ExamDate='" & EDate & "') AS Set01
+  WHERE ExamRoom='" & SqlRoom & "' AND Comment<>'Ακουστικό' AND Comment<>'Ορθογραφία' AND StartTime='" & itemTime.ToString("HH:mm") & "' AND ExamDate='" & EDate & "') AS Set01
   ORDER BY CASE WHEN Comment = 'Επιτήρηση' THEN ' 1' WHEN Comment = 'Διευκολύνσεις' THEN ' 2' WHEN Comment = 'Μεταγραφέας' THEN ' 3' ELSE Supervisor END ASC"
                 Dim rstTeachers As DataTable = MyModule.RunSqlAccessR(sqlteachers, -10, 0)
                 x = e.MarginBounds.Left

@@ -87,9 +87,9 @@ Partial Public Class FrmExams
                         dgvRoomsPerDateTime(col, rw).Style.BackColor = Color.Orange
                     Next
                 End If
-                ' The trailing wildcard lets a stored start time with text after the seconds still
-                ' match, e.g. "09:30:00" matches "09:30:00 ...".
-                foundRows = dtSupervisions.Select("ExamDate='" & examDate.ToString("yyyy/MM/dd") & "' AND StartTime like'" & startTime.ToString("HH:mm:ss") & "*'")
+                ' The trailing wildcard lets a stored start time with text after the minutes still
+                ' match, e.g. "09:30" matches "09:30 ...".
+                foundRows = dtSupervisions.Select("ExamDate='" & examDate.ToString("yyyy/MM/dd") & "' AND StartTime like'" & startTime.ToString("HH:mm") & "*'")
                 If foundRows.Length > 0 Then
                     For col = 0 To dgvRoomsPerDateTime.ColumnCount - 1
                         dgvRoomsPerDateTime(col, rw).Style.BackColor = Color.OrangeRed

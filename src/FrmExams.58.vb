@@ -103,7 +103,7 @@ FROM [tblExams_Students]
   JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject
   JOIN tblExams_TimeTable ON tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject
   JOIN tblSpecialNeedsStudents ON tblSpecialNeedsStudents.AM=tblExams_Students.AM
-  WHERE ExamRoom='" & Replace(Room, "'", "''") & "' AND tblExams_Subjects.StartTime Like '" & iTime & "%' AND ExamDate='" & iDate & "' AND tblExams_Students.ExamsSubject='" & Replace(iSubject, "'", "''") & "'  AND facilities>1
+  WHERE ExamRoom='" & Replace(Room, "'", "''") & "' AND tblExams_Subjects.StartTime Like '" & iTime.ToString("HH:mm") & "%' AND ExamDate='" & iDate & "' AND tblExams_Students.ExamsSubject='" & Replace(iSubject, "'", "''") & "'  AND facilities>1
   ORDER BY Class, LastName, FirstName, AM"
 
             Dim adoRecordset3 As DataTable = CType(RunSqlAccessR(SQL3, -10, 0), DataTable)
@@ -270,7 +270,7 @@ FROM [tblExams_Students]
 
                     Dim TempArr = (From rs In tblRegistration_Students Where rs("AM") = Row.Item("AM") Select rs("Sex"))
                     Dim Sex As String = ""
-                    If TempArr.Count > 0 Then Sex = TempArr(0)
+                    If TempArr.Count > 0 Then Sex = TempArr(0).ToString
                     Dim GendMessage As String = "Στοιχεία Μαθητή/τριας:"
                     ' Sex code "Θ" selects the female label and "Α" the male one. Any other or
                     ' missing value keeps the combined label.
@@ -420,12 +420,12 @@ FROM [tblExams_Students]
   JOIN Students ON Students.AM=tblExams_Students.AM
   JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject
   JOIN tblExams_TimeTable ON tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject
-   WHERE ExamRoom='" & Replace(Room, "'", "''") & "' AND tblExams_Subjects.StartTime='" & iTime & "' AND ExamDate='" & iDate & "' AND tblExams_Students.ExamsSubject='" & Replace(iSubject, "'", "''") & "'
+   WHERE ExamRoom='" & Replace(Room, "'", "''") & "' AND tblExams_Subjects.StartTime='" & iTime.ToString("HH:mm") & "' AND ExamDate='" & iDate & "' AND tblExams_Students.ExamsSubject='" & Replace(iSubject, "'", "''") & "'
   UNION
   SELECT [Supervisor]
    , Comment
   FROM [tblExams_ExtraRooms]
-  WHERE ExamRoom='" & Replace(Room, "'", "''") & "' AND Comment<>'Ακουστικό' AND Comment<>'Ορθογραφία' AND StartTime='" & iTime & "' AND ExamDate='" & iDate & "') AS Set01
+  WHERE ExamRoom='" & Replace(Room, "'", "''") & "' AND Comment<>'Ακουστικό' AND Comment<>'Ορθογραφία' AND StartTime='" & iTime.ToString("HH:mm") & "' AND ExamDate='" & iDate & "') AS Set01
   ORDER BY CASE WHEN Comment = 'Επιτήρηση' THEN ' 1' WHEN Comment = 'Διευκολύνσεις' THEN ' 2' WHEN Comment = 'Μεταγραφέας' THEN ' 3' ELSE Supervisor END ASC"
                     Dim adoRecordset4 As DataTable = CType(RunSqlAccessR(SQL4, -10, 0), DataTable)
                     LeftMargin = e.MarginBounds.Left

@@ -100,7 +100,7 @@ Partial Public Class FrmExams
                   "  JOIN Students ON Students.AM=tblExams_Students.AM" & vbCrLf &
                   "  JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject" & vbCrLf &
                   "  JOIN tblExams_TimeTable ON tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject" & vbCrLf &
-                  "  WHERE ExamRoom='" + Replace(ExamRomAction, "'", "''") + "' AND tblExams_Subjects.StartTime Like '" & examtimeAction & "%' AND " &
+                  "  WHERE ExamRoom='" + Replace(ExamRomAction, "'", "''") + "' AND tblExams_Subjects.StartTime Like '" & examtimeAction.ToString("HH:mm") & "%' AND " &
                             "ExamDate='" + examdateAction + "' AND " &
                             "tblExams_Students.ExamsSubject='" & Replace(examsubjectAction, "'", "''") & "' " &
                             " AND facilities>1" & vbCrLf &
@@ -301,9 +301,8 @@ Partial Public Class FrmExams
                     e.Graphics.DrawString(row("Τμήμα"), fontcontent, Brushes.Black, rect, format)
                     e.Graphics.DrawRectangle(Pens.Black, rect.Left, rect.Top, rect.Width, rect.Height)
                     x += rect.Width
-                    ' Special-needs rows are keyed as student number, "_", subject, and only the
-                    ' first match is used.
-                    Dim studsql = (From sqld In SpecialNeedsStudents Where sqld.Item("examsroom") = row("AM") & "_" & examsubjectAction Select sqld).ToList
+                    ' The special-needs row is the student's, by AM; only the first match is used.
+                    Dim studsql = (From sqld In SpecialNeedsStudents Where sqld.Item("AM") = row("AM") Select sqld).ToList
                     '------------------------------------
                     Dim stud As Object = Nothing
                     Dim diefkolynsis As String = ""

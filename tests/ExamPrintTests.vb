@@ -57,14 +57,26 @@ Public Class ExamPrintTests
         End Try
     End Sub
 
-    ''' <summary>Tab 11: the ticked room and session lists print, plain, with supervisors, and with the teaching teachers; the two room catalogues print too.</summary>
+    ''' <summary>Prints as Printed does, then returns the same job's pages from its print preview, which keeps the text libgdiplus leaves out of the PDF.</summary>
+    Private Shared Function PrintedPages(act As Action, pages As Integer) As List(Of Drawing.Image)
+        Printed(act, pages)
+        Return Absences.PreviewPages(act)
+    End Function
+
+    ''' <summary>Whether one of the pages shows text in Arial of the given size and style, as the prints draw it.</summary>
+    Private Shared Function Shows(pages As List(Of Drawing.Image), text As String, Optional size As Single = 12, Optional style As Drawing.FontStyle = Drawing.FontStyle.Regular) As Boolean
+        Return pages.Any(Function(p) Absences.Shows(p, text, New Drawing.Font("Arial", size, style)))
+    End Function
+
+    ''' <summary>Tab 11: the ticked room and session lists print their students, plain and with the supervisors saved for the room and its extra duty, also in sort mode 1; the two room catalogues print the student with accommodations (code 14: short breaks; no Sex in the registration), the codes' legend and the supervisors.</summary>
     <Fact>
     Public Sub PrintsRoomListsAndCatalogues()
         Seed()
         SeedSeating()
-        Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-101'", Teachers(2))
+        Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-102'", Teachers(2))
+        Sql("INSERT INTO tblExams_ExtraRooms (ExamRoom, Comment, ExamDate, StartTime, Supervisor, ExamsSubject) VALUES (N'ΕΞ-102', N'Διευκολύνσεις', N'2026/06/01', N'08:00', @p0, @p1)", Teachers(0), Greek)
         Sql("UPDATE tblExams_Students SET facilities=2 WHERE AM=8103")
-        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category, diefkolynseis) VALUES (8103, N'ΚΟ', N'1, 14')")
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category, diefkolynseis, comments) VALUES (8103, N'ΚΟ', N'1, 14', N'')")
         Dim f = Open()
         Try
             ShowTab(f.TabControl1, f.TabPage8)
@@ -73,18 +85,27 @@ Public Class ExamPrintTests
             root.Checked = True
             Pump()
             Assert.StartsWith("Έχετε επιλέξει 5", f.lblRoomsDatesSelected.Text)
-            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), 5)
-            Printed(Sub() f.cmdPrintRoomDateSup.PerformClick(), 5)
-            f.chkPrintWithTeaching.Checked = True
-            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), 5)
+            Assert.True(Shows(PrintedPages(Sub() f.cmdPrintRoomDate.PerformClick(), 5), "Αντωνίου Άρης"))
+            Dim pages = PrintedPages(Sub() f.cmdPrintRoomDateSup.PerformClick(), 5)
+            Assert.True(Shows(pages, "Γαβριήλ Γιάννης") AndAlso Shows(pages, Teachers(2)) AndAlso Shows(pages, Teachers(0)))
             f.rbDates.Checked = True
             Pump()
             f.tvRooms.Nodes(0).Checked = True
             Pump()
-            Printed(Sub() f.cmdPrintRoomDate.PerformClick(), 5)
-            ' Each catalogue has the one session of the student with accommodations (code 14: short breaks).
-            Printed(Sub() f.btnPrintDiefkolinseisRoomCatalog.PerformClick(), 1)
-            Printed(Sub() f.btnPrintMikraDialeimmataRoomCatalog.PerformClick(), 1)
+            Assert.True(Shows(PrintedPages(Sub() f.cmdPrintRoomDate.PerformClick(), 5), "Ζαχαρίου Ζωή"))
+            ' Each catalogue has the one session of the student with accommodations.
+            pages = PrintedPages(Sub() f.btnPrintDiefkolinseisRoomCatalog.PerformClick(), 1)
+            Assert.True(Shows(pages, "Γαβριήλ Γιάννης") AndAlso Shows(pages, "Περίοδοι", 9))
+            pages = PrintedPages(Sub() f.btnPrintMikraDialeimmataRoomCatalog.PerformClick(), 1)
+            Assert.True(Shows(pages, "8103 Γαβριήλ Γιάννης Γ7", 12, Drawing.FontStyle.Bold) AndAlso Shows(pages, Teachers(2)) AndAlso Shows(pages, Teachers(0)))
+            ' Sort mode 1 (subject, surname, name, class, AM), set from the menu, sorts the students each room prints.
+            WhileShown(Of Global.Melvirel.FrmGeneralSettings)(Sub() f.mnuExams_Settings_StndsPRoom.PerformClick(),
+                Function(d)
+                    d.cbExamsStudentSortMode.SelectedIndex = 1
+                    d.cmdSave.PerformClick()
+                    Return Nothing
+                End Function)
+            Assert.True(Shows(PrintedPages(Sub() f.cmdPrintRoomDate.PerformClick(), 5), "Βαρνάβα Βάσω"))
         Finally
             f.Close()
         End Try

@@ -394,11 +394,12 @@ Public Class ExamSupervisionTests
         End Try
     End Sub
 
-    ''' <summary>Tab 12: selecting a teacher in the totals marks in bold the sessions in which the teacher's own subject is examined.</summary>
+    ''' <summary>Tab 12: selecting a teacher in the totals marks in bold the sessions in which the teacher's own subject is examined, and OrangeRed the session the teacher already supervises.</summary>
     <Fact>
     Public Sub MarksSessionsOfTeachersOwnSubject()
         Seed()
         SeedSeating()
+        Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamsSubject=@p1", Teachers(0), Maths)
         Dim f = Open()
         Try
             ShowTab(f.TabControl1, f.TabPage7)
@@ -407,6 +408,7 @@ Public Class ExamSupervisionTests
             Pump()
             Dim bold = f.dgvRoomsPerDateTime.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Ημερομηνία").Style.Font IsNot Nothing AndAlso r.Cells("Ημερομηνία").Style.Font.Bold).ToList()
             Assert.Equal({True, False}, bold)
+            Assert.Equal({Drawing.Color.White, Drawing.Color.OrangeRed}, f.dgvRoomsPerDateTime.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Ημερομηνία").Style.BackColor))
         Finally
             f.Close()
         End Try
