@@ -17,7 +17,7 @@ Partial Public Class FrmExams
         ' by the time it is read.
         Parallel.Invoke(
             Sub()
-                Dim tblStr = "SELECT * FROM tblExams_Supervision"
+                Dim tblStr = "SELECT * FROM " & TimeTable2Use
                 tblExamsSupervision = RunSqlAccessR(tblStr, -10, 0)
             End Sub,
             Sub()

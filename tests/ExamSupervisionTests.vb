@@ -20,11 +20,16 @@ Public Class ExamSupervisionTests
         Return Sql("SELECT AM, ExamRoom, Supervisor FROM tblExams_Students WHERE ExamsSubject=@p0 ORDER BY AM", subject).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)) & " " & CStr(r(1)) & " " & CStr(r(2))).ToList()
     End Function
 
-    ''' <summary>Tab 12: the rooms of the first session with their student counts; the supervisors picked are saved for the room's students and counted in the totals.</summary>
+    ''' <summary>Tab 12: the rooms of the first session with their student counts; the supervisors picked are saved for the room's students and counted in the totals, where a class-A section's teacher counts the papers of the subject as the load renames it.</summary>
     <Fact>
     Public Sub SavesSupervisorsOfSession()
         Seed()
         SeedSeating()
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8107, N'Ηλιάδη', N'Ήρα', N'Α1', N'')")
+        Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Παρασκευή', 1, N'Γεωγραφία', N'Α1', N'')", Teachers(2))
+        Sql("INSERT INTO tblExams_TimeTable (ExamsSubject, ExamDate, StartTime, EndTime) VALUES (N'Γεωγραφία (Α)', N'2026/06/02', N'08:00', N'10:00')")
+        Sql("INSERT INTO tblExams_Students (AM, ExamsSubject, facilities, ExamRoom, Supervisor) VALUES (8107, N'Γεωγραφία (Α)', 1, N'', N'')")
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyAllTables()
         Dim f = Open()
         Try
             ShowTab(f.TabControl1, f.TabPage7)
@@ -38,6 +43,7 @@ Public Class ExamSupervisionTests
             Dim totals = f.dgvTotals.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) CStr(r.Cells("ΟΝΟΜΑΤΕΠΩΝΥΜΟ").Value))
             Assert.Equal(6, CInt(totals(Teachers(0)).Cells("Γρ.").Value))
             Assert.Equal(4, CInt(totals(Teachers(1)).Cells("Γρ.").Value))
+            Assert.Equal(1, CInt(totals(Teachers(2)).Cells("Γρ.").Value))
             Assert.Equal(1, CInt(totals(Teachers(2)).Cells("Ε").Value))
             Assert.Equal({"8101 ΕΞ-101 " & Teachers(2), "8102 ΕΞ-101 " & Teachers(2), "8103 ΕΞ-102 " & Teachers(1), "8104 ΕΞ-102 " & Teachers(1), "8105 ΕΞ-103 ", "8106 ΕΞ-103 "}, Supervisors(Greek))
             Assert.All(Supervisors(Maths), Sub(s) Assert.EndsWith(" ", s))

@@ -706,10 +706,6 @@ CREATE TABLE [dbo].[tblExams_AbscentStudents] (
     [AbsenceComments] nvarchar(max) NULL
 )
 GO
--- Who teaches which subject to which section, as the exam supervision totals read it: the teachers' timetable.
-IF OBJECT_ID(N'dbo.tblExams_Supervision') IS NULL
-EXEC(N'CREATE VIEW [dbo].[tblExams_Supervision] AS SELECT [TeacherName], [Subject], [TmSynd] FROM [dbo].[TimeTable]')
-GO
 IF OBJECT_ID(N'dbo.tblRegistration_Students') IS NULL
 CREATE TABLE [dbo].[tblRegistration_Students] (
     [tblRegistration_StudentsID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
