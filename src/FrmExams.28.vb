@@ -378,7 +378,7 @@ FROM [tblExams_Students]
                         textFormat.Alignment = StringAlignment.Far ' - για τα δεξιά οι τίτλοι
                         rectText = New RectangleF(x, y, StudCol6, 30)
                         ' The student's choices, matched against the timetable's
-                        ' TeachersAvailableAM column, give the distinct teacher names that
+                        ' TmSynd column, give the distinct teacher names that
                         ' form this student's legend entry.
                         Dim TeachersAvailableAM As List(Of Object) =
 (From st In Students_
@@ -387,7 +387,7 @@ FROM [tblExams_Students]
  Select sc("Choice")).ToList()
 
                         Dim Teacher As List(Of Object) =
-(From tt In TimeTableSTrows Where TeachersAvailableAM.Contains(tt("TeachersAvailableAM")) Select tt("TeacherName")).Distinct.ToList()
+(From tt In TimeTableSTrows Where TeachersAvailableAM.Contains(tt("TmSynd")) Select tt("TeacherName")).Distinct.ToList()
 
                         Dim strTeacher As String = ""
                         If Teacher.Count > 0 Then
@@ -510,7 +510,7 @@ FROM [tblExams_Students]
  Select sc("Choice")).ToList()
 
                         Dim Teacher As List(Of Object) =
-(From tt In TimeTableSTrows Where TeachersAvailableAM.Contains(tt("TeachersAvailableAM")) Select tt("TeacherName")).Distinct.ToList()
+(From tt In TimeTableSTrows Where TeachersAvailableAM.Contains(tt("TmSynd")) Select tt("TeacherName")).Distinct.ToList()
 
                         Dim strTeacher As String = ""
                         If Teacher.Count > 0 Then

@@ -68,7 +68,7 @@ Public Class ExamPrintTests
         Return pages.Any(Function(p) Absences.Shows(p, text, New Drawing.Font("Arial", size, style)))
     End Function
 
-    ''' <summary>Tab 11: the ticked room and session lists print their students, plain and with the supervisors saved for the room and its extra duty, also in sort mode 1; the two room catalogues print the student with accommodations (code 14: short breaks; no Sex in the registration), the codes' legend and the supervisors.</summary>
+    ''' <summary>Tab 11: the ticked room and session lists print their students, plain, with the supervisors saved for the room and its extra duty and with the teaching teachers, also in sort mode 1; the two room catalogues print the student with accommodations (code 14: short breaks; no Sex in the registration), the codes' legend and the supervisors.</summary>
     <Fact>
     Public Sub PrintsRoomListsAndCatalogues()
         Seed()
@@ -88,6 +88,9 @@ Public Class ExamPrintTests
             Assert.True(Shows(PrintedPages(Sub() f.cmdPrintRoomDate.PerformClick(), 5), "Αντωνίου Άρης"))
             Dim pages = PrintedPages(Sub() f.cmdPrintRoomDateSup.PerformClick(), 5)
             Assert.True(Shows(pages, "Γαβριήλ Γιάννης") AndAlso Shows(pages, Teachers(2)) AndAlso Shows(pages, Teachers(0)))
+            ' With the teaching teachers: the legend names the teacher of the students' choice Γκ7.
+            f.chkPrintWithTeaching.Checked = True
+            Assert.True(Shows(PrintedPages(Sub() f.cmdPrintRoomDate.PerformClick(), 5), Teachers(1)))
             f.rbDates.Checked = True
             Pump()
             f.tvRooms.Nodes(0).Checked = True
