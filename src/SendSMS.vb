@@ -278,10 +278,10 @@ Module SendSMS
             For Each itm As DataRow In dt.Rows
                 ' SelectedPhone 4 and 5 never match this condition, so for them only the teacher
                 ' branch below can add a name.
-                If (SelectedPhone = 2 And MobilePhone = itm("FatherPhone")) Or
-                   (SelectedPhone = 3 And MobilePhone = itm("MotherPhone")) Or
-                   (SelectedPhone = 1 And MobilePhone = itm("StudentPhone")) Or
-                   (SelectedPhone = 0 And MobilePhone = itm(itm("PreferredPhone"))) Then
+                If (SelectedPhone = 2 And MobilePhone = itm("FatherPhone").ToString()) Or
+                   (SelectedPhone = 3 And MobilePhone = itm("MotherPhone").ToString()) Or
+                   (SelectedPhone = 1 And MobilePhone = itm("StudentPhone").ToString()) Or
+                   (SelectedPhone = 0 And MobilePhone = itm(itm("PreferredPhone")).ToString()) Then
                     ' AM is spliced in unquoted, so this lookup expects a numeric AM.
                     SQL = "SELECT AM, LastName, FirstName, Class" &
                           " FROM Students" &

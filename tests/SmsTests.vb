@@ -228,11 +228,11 @@ Public Class SmsTests
     End Sub
 
     ''' <summary>
-    ''' A student whose own and mother's mobiles are NULL: Mother counts no phone, and an SMS to the
-    ''' father is archived with its recipient.
+    ''' A student whose own and mother's mobiles are NULL: Mother counts no phone, a father's number
+    ''' of 7 digits is refused naming the student, and an SMS to the right one is archived with its recipient.
     ''' </summary>
     <Fact>
-    Public Sub FrmSMS_NullMobiles_CountNoPhoneAndTheSmsIsArchived()
+    Public Sub FrmSMS_NullMobiles_CountNoPhoneNameAWrongNumberAndTheSmsIsArchived()
         Using ws As New WebSmsStandIn(25)
             Seed()
             SaveProvider(WebSmsStandIn.Password)
@@ -247,6 +247,13 @@ Public Class SmsTests
             Assert.Equal("0", f.lblSingleRecepients.Text)
             f.rbFather.Checked = True
             f.txtSMS.Text = "Δοκιμαστικό μήνυμα"
+            Sql("UPDATE tblRegistration_Students SET F_MobPhone=N'9973010' WHERE AM=@p0", AM)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentTelephones_()
+            f.cmdSend.PerformClick()
+            Assert.Contains(Messages, Function(m) m.Contains("9973010 Β3 7301 Σμυρνάκη Ελένη Υπάρχουν λιγότεροι από 8 αριθμοί"))
+            Assert.Empty(ws.Sent())
+            Sql("UPDATE tblRegistration_Students SET F_MobPhone=@p1 WHERE AM=@p0", AM, FatherPhone)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentTelephones_()
             f.cmdSend.PerformClick()
             Application.DoEvents()
             f.Close()
