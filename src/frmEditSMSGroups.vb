@@ -793,8 +793,8 @@ Public Class frmEditSMSGroups
                         dragNode = CType(dragNode.Clone(), TreeNode)
                     End If
                     ' The position is the target's own index among its siblings, not a place among
-                    ' its children.
-                    tnSelected.Nodes.Insert(ind, dragNode)
+                    ' its children, or their end when there are fewer (Windows clamps; Mono refuses).
+                    tnSelected.Nodes.Insert(Math.Min(ind, tnSelected.Nodes.Count), dragNode)
 
                 End If
             End If

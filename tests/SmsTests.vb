@@ -366,6 +366,26 @@ Public Class SmsTests
         Assert.Equal(1, CInt(rows(0)("SMSGroupID")))
     End Sub
 
+    ''' <summary>The student dragged onto the permanent recipients, emptied first (a later group with fewer children than its position), then the tree saved.</summary>
+    <Fact>
+    Public Sub FrmEditSMSGroups_DropsADraggedStudentAtTheEndOfAShortGroup()
+        Seed()
+        Dim f As New Global.Melvirel.frmEditSMSGroups
+        f.Show()
+        Application.DoEvents()
+        f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Διευθυντής")
+        f.cmdDelete.PerformClick()
+        Dim at = f.tvContacts.PointToScreen(FindNode(f.tvContacts.Nodes, "Μόνιμοι Παραλήπτες").Bounds.Location + New Drawing.Size(2, 2))
+        Dim drag As New DragEventArgs(New DataObject(FindNode(f.tvContacts.Nodes, StudentNode)), 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move)
+        f.TvContacts_DragOver(f.tvContacts, drag)
+        f.TvContacts_DragDrop(f.tvContacts, drag)
+        f.cmdSaveChanges.PerformClick()
+        f.Close()
+        f.Dispose()
+        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|", "1.|Μόνιμοι Παραλήπτες|", "1.0.|" & StudentNode & "|" & FatherPhone},
+                     Sql("SELECT ItemNumber, ItemText, Arguments FROM tblSMSGroups ORDER BY SMSGroupID").Rows.Cast(Of DataRow).Select(Function(r) $"{r("ItemNumber")}|{r("ItemText")}|{r("Arguments")}").ToArray())
+    End Sub
+
     <Fact>
     Public Sub FrmEditPhoneNumbers_EditsAPhoneAndRemovesAStudentFromTheLists()
         Seed()
