@@ -149,11 +149,16 @@ Public Class ClubTests
         Try
             f.Show()
             Pump()
-            ' Mono's libgdiplus loses all the text of these prints (it is drawn into layout rectangles),
-            ' so what is checked is that each job runs through its pages to the printer without error.
-            Dim print = Sub(item As ToolStripItem) Assert.NotNull(FormDriver.Printed(Sub() item.PerformClick()))
-            print(f.msPrint_Clubs_ClubDescription)
-            print(f.msPrint_Students_Clubs_Presence.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Όμιλος Δοκιμής Αστρονομίας"))
+            ' Mono's libgdiplus loses all the text of these prints from the PDF (it is drawn into layout
+            ' rectangles), so each is read from its own print preview's pages.
+            Dim font As New Drawing.Font("Arial", 12)
+            Dim pages = Absences.PreviewPages(Sub() f.msPrint_Clubs_ClubDescription.PerformClick())
+            ' The club's row: its description, and the last word of its name, which wraps in its cell.
+            Assert.Contains(pages, Function(p) Absences.Shows(p, "Αστρονομίας", font) AndAlso Absences.Shows(p, "Παρατήρηση του ουρανού", font))
+            ' The club's presence list: one page with its pupil, not the class's other pupil.
+            Dim page = Absences.PreviewPages(Sub() f.msPrint_Students_Clubs_Presence.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Όμιλος Δοκιμής Αστρονομίας").PerformClick()).Single()
+            Assert.True(Absences.Shows(page, "Καλογήρου Λήδα", font))
+            Assert.False(Absences.Shows(page, "Λαμπράκης Μάριος", font))
             ' The class's sheet: one portrait page, a header row and 25 pupil rows of 7 boxes.
             RegistrationHost.PrintedPage(Sub() f.msPrint_Students_Class_ChoseClub.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = Pupils).PerformClick(), "595 x 841", 26 * 7)
             FormDriver.NoErrors()
