@@ -344,46 +344,38 @@ Public Class SmsTests
         End Using
     End Sub
 
-    ''' <summary>The permanent recipient deleted and the ticked student copied into that emptied group, then the tree saved.</summary>
-    <Fact>
-    Public Sub FrmEditSMSGroups_SavesTheTreeWithEachLeafsPhone()
+    ''' <summary>
+    ''' The permanent recipient deleted and the student put into that emptied group, a later group with
+    ''' fewer children than its position: ticked and copied, or dragged there; then the tree saved.
+    ''' </summary>
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub FrmEditSMSGroups_SavesTheTreeWithEachLeafsPhone(dragged As Boolean)
         Seed()
         Dim f As New Global.Melvirel.frmEditSMSGroups
         f.Show()
         Application.DoEvents()
         f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Διευθυντής")
         f.cmdDelete.PerformClick()
-        FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
-        f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Μόνιμοι Παραλήπτες")
-        f.cmdCopySelected.PerformClick()
+        Dim group = FindNode(f.tvContacts.Nodes, "Μόνιμοι Παραλήπτες")
+        If dragged Then
+            Dim at = f.tvContacts.PointToScreen(group.Bounds.Location + New Drawing.Size(2, 2))
+            Dim drag As New DragEventArgs(New DataObject(FindNode(f.tvContacts.Nodes, StudentNode)), 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move)
+            f.TvContacts_DragOver(f.tvContacts, drag)
+            f.TvContacts_DragDrop(f.tvContacts, drag)
+        Else
+            FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
+            f.tvContacts.SelectedNode = group
+            f.cmdCopySelected.PerformClick()
+        End If
         f.cmdSaveChanges.PerformClick()
         f.Close()
         f.Dispose()
         Assert.Contains(Messages, Function(m) m.Contains("Οι ομάδες αποθηκεύτηκαν με επιτυχία"))
         Dim rows = Sql("SELECT SMSGroupID, ItemNumber, ItemText, Arguments FROM tblSMSGroups ORDER BY SMSGroupID").Rows.Cast(Of DataRow).ToList()
-        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|", "0.0.0.|" & StudentNode & "|" & FatherPhone, "1.|Μόνιμοι Παραλήπτες|", "1.0.|" & StudentNode & "|" & FatherPhone},
+        Dim leaf = "|" & StudentNode & "|" & FatherPhone
+        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|"}.Concat(If(dragged, {}, {"0.0.0." & leaf})).Concat({"1.|Μόνιμοι Παραλήπτες|", "1.0." & leaf}).ToArray(),
                      rows.Select(Function(r) $"{r("ItemNumber")}|{r("ItemText")}|{r("Arguments")}").ToArray())
         Assert.Equal(1, CInt(rows(0)("SMSGroupID")))
-    End Sub
-
-    ''' <summary>The student dragged onto the permanent recipients, emptied first (a later group with fewer children than its position), then the tree saved.</summary>
-    <Fact>
-    Public Sub FrmEditSMSGroups_DropsADraggedStudentAtTheEndOfAShortGroup()
-        Seed()
-        Dim f As New Global.Melvirel.frmEditSMSGroups
-        f.Show()
-        Application.DoEvents()
-        f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Διευθυντής")
-        f.cmdDelete.PerformClick()
-        Dim at = f.tvContacts.PointToScreen(FindNode(f.tvContacts.Nodes, "Μόνιμοι Παραλήπτες").Bounds.Location + New Drawing.Size(2, 2))
-        Dim drag As New DragEventArgs(New DataObject(FindNode(f.tvContacts.Nodes, StudentNode)), 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move)
-        f.TvContacts_DragOver(f.tvContacts, drag)
-        f.TvContacts_DragDrop(f.tvContacts, drag)
-        f.cmdSaveChanges.PerformClick()
-        f.Close()
-        f.Dispose()
-        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|", "1.|Μόνιμοι Παραλήπτες|", "1.0.|" & StudentNode & "|" & FatherPhone},
-                     Sql("SELECT ItemNumber, ItemText, Arguments FROM tblSMSGroups ORDER BY SMSGroupID").Rows.Cast(Of DataRow).Select(Function(r) $"{r("ItemNumber")}|{r("ItemText")}|{r("Arguments")}").ToArray())
     End Sub
 
     <Fact>
