@@ -228,11 +228,11 @@ Public Class SmsTests
     End Sub
 
     ''' <summary>
-    ''' A student whose own and mother's mobiles are NULL: Mother counts no phone, and an SMS to the
-    ''' father is archived with its recipient.
+    ''' A student whose own and mother's mobiles are NULL: Mother counts no phone, a father's number
+    ''' of 7 digits is refused naming the student, and an SMS to the right one is archived with its recipient.
     ''' </summary>
     <Fact>
-    Public Sub FrmSMS_NullMobiles_CountNoPhoneAndTheSmsIsArchived()
+    Public Sub FrmSMS_NullMobiles_CountNoPhoneNameAWrongNumberAndTheSmsIsArchived()
         Using ws As New WebSmsStandIn(25)
             Seed()
             SaveProvider(WebSmsStandIn.Password)
@@ -247,6 +247,13 @@ Public Class SmsTests
             Assert.Equal("0", f.lblSingleRecepients.Text)
             f.rbFather.Checked = True
             f.txtSMS.Text = "Δοκιμαστικό μήνυμα"
+            Sql("UPDATE tblRegistration_Students SET F_MobPhone=N'9973010' WHERE AM=@p0", AM)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentTelephones_()
+            f.cmdSend.PerformClick()
+            Assert.Contains(Messages, Function(m) m.Contains("9973010 Β3 7301 Σμυρνάκη Ελένη Υπάρχουν λιγότεροι από 8 αριθμοί"))
+            Assert.Empty(ws.Sent())
+            Sql("UPDATE tblRegistration_Students SET F_MobPhone=@p1 WHERE AM=@p0", AM, FatherPhone)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentTelephones_()
             f.cmdSend.PerformClick()
             Application.DoEvents()
             f.Close()
@@ -337,24 +344,36 @@ Public Class SmsTests
         End Using
     End Sub
 
-    ''' <summary>The permanent recipient deleted and the ticked student copied into that emptied group, then the tree saved.</summary>
-    <Fact>
-    Public Sub FrmEditSMSGroups_SavesTheTreeWithEachLeafsPhone()
+    ''' <summary>
+    ''' The permanent recipient deleted and the student put into that emptied group, a later group with
+    ''' fewer children than its position: ticked and copied, or dragged there; then the tree saved.
+    ''' </summary>
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub FrmEditSMSGroups_SavesTheTreeWithEachLeafsPhone(dragged As Boolean)
         Seed()
         Dim f As New Global.Melvirel.frmEditSMSGroups
         f.Show()
         Application.DoEvents()
         f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Διευθυντής")
         f.cmdDelete.PerformClick()
-        FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
-        f.tvContacts.SelectedNode = FindNode(f.tvContacts.Nodes, "Μόνιμοι Παραλήπτες")
-        f.cmdCopySelected.PerformClick()
+        Dim group = FindNode(f.tvContacts.Nodes, "Μόνιμοι Παραλήπτες")
+        If dragged Then
+            Dim at = f.tvContacts.PointToScreen(group.Bounds.Location + New Drawing.Size(2, 2))
+            Dim drag As New DragEventArgs(New DataObject(FindNode(f.tvContacts.Nodes, StudentNode)), 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move)
+            f.TvContacts_DragOver(f.tvContacts, drag)
+            f.TvContacts_DragDrop(f.tvContacts, drag)
+        Else
+            FindNode(f.tvContacts.Nodes, StudentNode).Checked = True
+            f.tvContacts.SelectedNode = group
+            f.cmdCopySelected.PerformClick()
+        End If
         f.cmdSaveChanges.PerformClick()
         f.Close()
         f.Dispose()
         Assert.Contains(Messages, Function(m) m.Contains("Οι ομάδες αποθηκεύτηκαν με επιτυχία"))
         Dim rows = Sql("SELECT SMSGroupID, ItemNumber, ItemText, Arguments FROM tblSMSGroups ORDER BY SMSGroupID").Rows.Cast(Of DataRow).ToList()
-        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|", "0.0.0.|" & StudentNode & "|" & FatherPhone, "1.|Μόνιμοι Παραλήπτες|", "1.0.|" & StudentNode & "|" & FatherPhone},
+        Dim leaf = "|" & StudentNode & "|" & FatherPhone
+        Assert.Equal({"0.|Μαθητές|", "0.0.|Β3|"}.Concat(If(dragged, {}, {"0.0.0." & leaf})).Concat({"1.|Μόνιμοι Παραλήπτες|", "1.0." & leaf}).ToArray(),
                      rows.Select(Function(r) $"{r("ItemNumber")}|{r("ItemText")}|{r("Arguments")}").ToArray())
         Assert.Equal(1, CInt(rows(0)("SMSGroupID")))
     End Sub
