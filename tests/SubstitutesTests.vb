@@ -193,9 +193,7 @@ Public Class SubstitutesTests
             Assert.Equal("Ρ11", f.dgvAbscent.Item(2, block + 2).Value)
 
             ' The candidates for period 2: free teachers at school that day, most owed first.
-            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
-            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
-            Application.DoEvents()
+            ClickPeriod(f, absent, 2)
             Dim names = ColumnValues(f.dgvP_R, "Όνομα")
             Assert.Contains(owed, names)
             Assert.Contains(less, names)
@@ -229,6 +227,14 @@ Public Class SubstitutesTests
         Dim row = GridRow(f.dgvTeachers, 0, name)
         f.dgvTeachers.CurrentCell = f.dgvTeachers.Rows(row).Cells(0)
         Raise(f.dgvTeachers, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, row))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks an absent teacher's cell of a period in dgvAbscent, which lists that period's candidates in dgvP_R.</summary>
+    Friend Shared Sub ClickPeriod(f As Global.Melvirel.FrmSubstitutes, name As String, period As Integer)
+        Dim block = GridRow(f.dgvAbscent, 0, name) - 1
+        f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(period, block)
+        Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(period, block))
         Application.DoEvents()
     End Sub
 
@@ -474,10 +480,7 @@ Public Class SubstitutesTests
         Dim f = OpenForm(day)
         Try
             DeclareAbsent(f, absent)
-            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
-            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
-            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
-            Application.DoEvents()
+            ClickPeriod(f, absent, 2)
 
             ' Calendar weeks from the start of the school year to the selected date.
             Dim weeks = CInt(DateDiff(DateInterval.WeekOfYear, CDate(Global.Melvirel.MyModule.SemestersDic("A_Start")), day))
@@ -525,10 +528,7 @@ Public Class SubstitutesTests
         Dim f = OpenForm(day)
         Try
             DeclareAbsent(f, absent)
-            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
-            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
-            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
-            Application.DoEvents()
+            ClickPeriod(f, absent, 2)
 
             Dim names = ColumnValues(f.dgvP_R, "Όνομα").Where(Function(n) n = done OrElse n = none).ToList()
             Assert.Equal({none, done}, names.ToArray())
@@ -1042,10 +1042,7 @@ Public Class SubstitutesTests
         Dim f = OpenForm(day)
         Try
             DeclareAbsent(f, absent)
-            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
-            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
-            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
-            Application.DoEvents()
+            ClickPeriod(f, absent, 2)
             Dim row = ColumnValues(f.dgvP_R, "Όνομα").IndexOf(candidate)
             Assert.NotEqual(-1, row)
             f.dgvP_R.CurrentCell = f.dgvP_R.Item(0, row)
@@ -1079,10 +1076,7 @@ Public Class SubstitutesTests
         Dim f = OpenForm(day)
         Try
             DeclareAbsent(f, absent)
-            Dim block = GridRow(f.dgvAbscent, 0, absent) - 1
-            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(2, block)
-            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(2, block))
-            Application.DoEvents()
+            ClickPeriod(f, absent, 2)
             Assert.Contains(candidate, ColumnValues(f.dgvP_R, "Όνομα"))
         Finally
             Sql("UPDATE Settings SET days8=N''")
@@ -1176,10 +1170,7 @@ Public Class SubstitutesTests
             Application.DoEvents()
             Assert.Equal(moved & " Αντί 7", SubstituteOf(absent, day, 3))
             Assert.Equal(cover, SubstituteOf(other, day, 3))
-            Dim block = GridRow(f.dgvAbscent, 0, other) - 1
-            f.dgvAbscent.CurrentCell = f.dgvAbscent.Item(3, block)
-            Raise(f.dgvAbscent, "OnCellClick", New DataGridViewCellEventArgs(3, block))
-            Application.DoEvents()
+            ClickPeriod(f, other, 3)
             Assert.DoesNotContain(moved, ColumnValues(f.dgvP_R, "Όνομα"))
         Finally
             f.Close()
