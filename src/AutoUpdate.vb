@@ -22,6 +22,9 @@ Public Class AutoUpdate
         Dim i As Integer = 0
         While validPath = False And i < t_AbsenceUpdatePath.Length
             AbsenceUpdatePath = t_AbsenceUpdatePath(i)
+            AutoUpdatePath = t_AutoUpdatePath(i)
+            AutoUpdateUpdatePath = t_AutoUpdateUpdatePath(i)
+            AbsencePath = t_AbsencePath(i)
             Try
                 sr = New StreamReader(p.OpenRead(AbsenceUpdatePath), System.Text.Encoding.Default)
                 Dim VersionString As String = sr.ReadToEnd()
@@ -266,23 +269,25 @@ endProcess:
         Dim DatabasePath As String = Decrypt(My.Settings.DatabasePath, "ENCRYPTION_KEY_PLACEHOLDER")
         Dim searchfolder As String = DatabasePath & dbName & "\"
         Try
-            Dim wclient As WebClient = New WebClient()
-            Dim srAbsence As StreamReader = Nothing
-            srAbsence = New StreamReader(wclient.OpenRead(searchfolder & local_AbsenceUpdatePath), System.Text.Encoding.Default)
-            Dim strAbsence As String = srAbsence.ReadToEnd()
-            srAbsence.Close()
-            If strAbsence <> "" Then
-                Dim strAbsencetmp() As String = Split(strAbsence, "|")
-                If VersionCompare(strAbsencetmp(0), Application.ProductVersion) = -1 Then
-                    wclient.UploadFile(searchfolder & "Melvirel.exe", Application.StartupPath & "\" & local_AbsencePath)
-                    Dim datastream As Stream = wclient.OpenWrite(searchfolder & local_AbsenceUpdatePath)
-                    Dim bytes As Byte()
-                    bytes = System.Text.Encoding.Default.GetBytes(Application.ProductVersion & "|Melvirel.exe")
-                    datastream.Write(bytes, 0, bytes.Length)
-                    datastream.Close()
-                    srAbsence.Close()
+            Using wclient As WebClient = New WebClient()
+                Dim srAbsence As StreamReader = Nothing
+                srAbsence = New StreamReader(wclient.OpenRead(searchfolder & local_AbsenceUpdatePath), System.Text.Encoding.Default)
+                Dim strAbsence As String = srAbsence.ReadToEnd()
+                srAbsence.Close()
+                If strAbsence <> "" Then
+                    Dim strAbsencetmp() As String = Split(strAbsence, "|")
+                    If VersionCompare(strAbsencetmp(0), Application.ProductVersion) = -1 Then
+                        wclient.UploadFile(searchfolder & "Melvirel.exe", Application.StartupPath & "\" & local_AbsencePath)
+                        Using datastream As Stream = wclient.OpenWrite(searchfolder & local_AbsenceUpdatePath)
+                            Dim bytes As Byte()
+                            bytes = System.Text.Encoding.Default.GetBytes(Application.ProductVersion & "|Melvirel.exe")
+                            datastream.Write(bytes, 0, bytes.Length)
+                            datastream.Close()
+                        End Using
+                        srAbsence.Close()
+                    End If
                 End If
-            End If
+            End Using
         Catch ex As Exception
 
         End Try
@@ -346,11 +351,13 @@ endProcess:
                     File.Delete(TdestinationPath & "Melvirel.exe")
 
 
-                    Dim datastream As Stream = wclient.OpenWrite(DatabasePath & "Melvirel\" & "Update.dat")
-                    Dim bytes As Byte()
-                    bytes = System.Text.Encoding.Default.GetBytes(strAbsencetmp(0) & "|Melvirel.exe")
-                    datastream.Write(bytes, 0, bytes.Length)
-                    datastream.Close()
+                    If Not is_visible Then
+                        Dim datastream As Stream = wclient.OpenWrite(DatabasePath & "Melvirel\" & "Update.dat")
+                        Dim bytes As Byte()
+                        bytes = System.Text.Encoding.Default.GetBytes(strAbsencetmp(0) & "|Melvirel.exe")
+                        datastream.Write(bytes, 0, bytes.Length)
+                        datastream.Close()
+                    End If
                     srAbsence.Close()
                 End If
             End If
@@ -375,7 +382,7 @@ endProcess:
                     hasError = True
                 End Try
                 Dim strAbsencetmp() As String = Split(strAbsence, "|")
-                If hasError = True OrElse strAbsencetmp(0) > FileVersionInfo.GetVersionInfo(DatabasePath & "\AutoUpdate.exe").ProductVersion Then
+                If hasError = True OrElse VersionCompare(strAbsencetmp(0), FileVersionInfo.GetVersionInfo(DatabasePath & "\AutoUpdate.exe").ProductVersion) = 1 Then
                     Dim TdestinationPath As String
                     TdestinationPath = System.IO.Path.GetTempPath()
                     wclient.DownloadFile(searchfolder_Absence, TdestinationPath & "AutoUpdate.exe")
