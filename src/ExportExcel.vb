@@ -30,16 +30,18 @@ Module ExportExcel
             End If
         Next
 
+        Dim nRows As Integer = 1
         For i As Integer = 0 To DGV.RowCount - 1
             If DGV.Rows(i).Visible = True Then
+                nRows += 1
                 nColumns = 0
                 For j As Integer = 0 To DGV.ColumnCount - 1
                     If DGV.Columns(j).Visible = True Then
                         nColumns += 1
                         If Not IsNothing(DGV(j, i).Value) Then
-                            ' Rows are placed by their grid index, so a hidden row leaves its
-                            ' sheet row empty.
-                            oSheet.Cells(i + 2, nColumns) = DGV(j, i).Value
+                            ' Only visible rows are counted, so hidden rows leave no empty
+                            ' sheet row.
+                            oSheet.Cells(nRows, nColumns) = DGV(j, i).Value
                         End If
                     End If
                 Next
@@ -62,6 +64,7 @@ Module ExportExcel
 
         ' The workbook is left open for the user. The releases below only drop this process's
         ' references, and Excel stays running.
+        oExcel.DisplayAlerts = True
         oExcel.Visible = True
         ReleaseObject(oExcel)
         ReleaseObject(oBook)
@@ -120,6 +123,7 @@ Module ExportExcel
             .FitToPagesTall = False
         End With
 
+        oExcel.DisplayAlerts = True
         oExcel.Visible = True
         ReleaseObject(oExcel)
         ReleaseObject(oBook)
@@ -191,6 +195,7 @@ Module ExportExcel
                 .FitToPagesTall = False
             End With
         Next
+        oExcel.DisplayAlerts = True
         oExcel.Visible = True
         ReleaseObject(oExcel)
         ReleaseObject(oBook)
@@ -266,9 +271,9 @@ Module ExportExcel
                     Dim dataList As String = ""
                     For t As Integer = 0 To dt.Columns.Count - 1
                         If t = 0 Then
-                            dataList = dataList & Qualifier & dt.Rows(Records).Item(t).ToString & Qualifier
+                            dataList = dataList & Qualifier & Microsoft.VisualBasic.Strings.Replace(dt.Rows(Records).Item(t).ToString, Qualifier, Qualifier & Qualifier) & Qualifier
                         Else
-                            dataList = dataList & Delimiter & Qualifier & dt.Rows(Records).Item(t).ToString & Qualifier
+                            dataList = dataList & Delimiter & Qualifier & Microsoft.VisualBasic.Strings.Replace(dt.Rows(Records).Item(t).ToString, Qualifier, Qualifier & Qualifier) & Qualifier
                         End If
                     Next
                     exportfile.WriteLine(dataList)
