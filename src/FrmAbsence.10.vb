@@ -14,6 +14,8 @@ Partial Public Class FrmAbsence
 
         'Προσθήκη του event PrintPage
         AddHandler myprint.PrintPage, AddressOf PrintDocument2_PrintPage
+        ' Printing from the preview starts again from the first period.
+        AddHandler myprint.BeginPrint, Sub() StartPeriod = 1
 
         'Δημιουργία ενός αντικειμένου PrintDialog
         Dim myDialog As New PrintDialog
@@ -52,7 +54,10 @@ Partial Public Class FrmAbsence
             PreviewDialog = New PrintPreviewDialog()
             PreviewDialog.Document = myprint
             PreviewDialog.ShowDialog()
+            PreviewDialog.Dispose()
         End If
+        myDialog.Dispose()
+        myprint.Dispose()
 
     End Sub
 
