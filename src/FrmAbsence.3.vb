@@ -64,8 +64,10 @@ Partial Public Class FrmAbsence
                             If IsNumeric(Strings.Right(SubToList.Rows(0).Item("FullName"), 1)) Then
                                 dStr = "SELECT [Subject], [TmSynd] FROM [TimeTable] WHERE TeacherName='" & sqlTeacher & "' AND day='" & dDayName & "' AND Period=" & Strings.Right(SubToList.Rows(0).Item("FullName"), 1)
                                 SubToList = RunSqlAccessR(dStr)
-                                gvqq.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
-                                gvqq.Rows(0).Item("Subject") = SubToList.Rows(0).Item("Subject")
+                                If SubToList.Rows.Count > 0 Then
+                                    gvqq.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
+                                    gvqq.Rows(0).Item("Subject") = SubToList.Rows(0).Item("Subject")
+                                End If
                             Else
                                 Dim _TimeTable_ As EnumerableRowCollection(Of DataRow) = TimeTable_.AsEnumerable.Where(Function(TimeTable) TimeTable("TeacherName") = SubToList.Rows(0).Item("FullName").ToString And TimeTable("Day") = dDayName And TimeTable("Period") = period)
                                 Dim _TimeTableColl_ = (From TimeTable In _TimeTable_ Select TimeTable.Item("Subject")).Distinct.ToList
