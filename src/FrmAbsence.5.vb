@@ -327,7 +327,7 @@ Partial Public Class FrmAbsence
 
     Private Sub DataGridView1_DataError(sender As System.Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGridView1.DataError, DataGridView2.DataError, DataGridView3.DataError, DataGridView4.DataError, DataGridView5.DataError, DataGridView6.DataError, DataGridView7.DataError, DataGridView8.DataError
         MsgBox("Επιτρέπονται μόνο αριθμητικές τιμές.", MsgBoxStyle.Critical, "Error: ")
-        sender.CurrentRow.Cells(sender.Columns.Item("AbsenceID").Index).Value = vbNull
+        sender.CurrentRow.Cells(sender.Columns.Item("AbsenceID").Index).Value = DBNull.Value
     End Sub
 
 End Class
