@@ -277,7 +277,7 @@ Partial Public Class FrmAbsence
         End If
 
         ' Grid 1 must end at least 10 pixels before TextBox1.
-        If ((Me.Controls("DataGridView1").Left + Me.Controls("DataGridView1").Width) > Me.Controls("TextBox1").Left) Then
+        If ((Me.Controls("DataGridView1").Left + Me.Controls("DataGridView1").Width) > (Me.Controls("TextBox1").Left - 10)) Then
             Dim over As Integer = (Me.Controls("DataGridView1").Left + Me.Controls("DataGridView1").Width) - Me.Controls("TextBox1").Left + 10
             For i As Integer = 1 To NoOfPer
                 Me.Controls("DataGridView" & i).Width -= over
