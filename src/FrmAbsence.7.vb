@@ -99,6 +99,7 @@ Partial Public Class FrmAbsence
                 ' first.
                 dtForExcel = row_.CopyToDataTable
                 dtForExcel.DefaultView.Sort = "Ημερομηνία DESC, Περίοδος DESC"
+                dtForExcel = dtForExcel.DefaultView.ToTable
             Else
                 ' The empty table is rebuilt with the same columns, so the count check below
                 ' returns the "no content" message instead of failing.
