@@ -103,7 +103,7 @@ Partial Public Class FrmAbsence_Delay
         sSql = "SELECT DelayManagement FROM Settings"
         tblp = RunSqlAccessR(sSql, -10, 0)
 
-        If Not IsDBNull(tblp.Rows(0)("DelayManagement")) Then
+        If tblp.Rows.Count > 0 AndAlso Not IsDBNull(tblp.Rows(0)("DelayManagement")) Then
             Select Case tblp.Rows(0)("DelayManagement")
                 Case 0
                     PunishDependingOnMinutesCount = False
@@ -118,14 +118,14 @@ Partial Public Class FrmAbsence_Delay
             Me.Absence_Delay_Punishments_ = RunSqlAccessR(sSql, -10, 0)
         End If
 
+        Me.loadcmbPunishmentChoices()
+
         ' SelectionChanged is detached while the classes grid is bound, so the student list is
         ' filled by the direct call below rather than by each selection change during binding.
         RemoveHandler dgvClasses.SelectionChanged, AddressOf DgvClasses_SelectionChanged
         LoadDgvClasses()
         DgvClasses_SelectionChanged(Nothing, Nothing)
         AddHandler dgvClasses.SelectionChanged, AddressOf DgvClasses_SelectionChanged
-
-        Me.loadcmbPunishmentChoices()
 
         ' Removes punishments whose absence row no longer exists.
         sSql4 = "DELETE FROM [Absence_Delay_Punishments] WHERE AbsenceID NOT IN (SELECT [AbsenceID]FROM [Absence])"
