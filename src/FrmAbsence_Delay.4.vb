@@ -1,3 +1,5 @@
+Imports System.Collections
+
 Partial Public Class FrmAbsence_Delay
     Inherits System.Windows.Forms.Form
 
@@ -23,11 +25,9 @@ Partial Public Class FrmAbsence_Delay
                 If Not IsNothing(amsList) AndAlso amsList.Count > 0 Then row.Cells("Τμήμα").Style.BackColor = Color.Red
                 'if all of class have minutes remove color
                 Dim ListNoNeedTogivePunishment = LoadAMsWithDelaysThatNeedNothing(TMHMA)
-                ' In this mode orange compares list sizes, not members: it means every student
-                ' with delays needs no penalty. Two non-empty lists of equal length turn the class
-                ' orange even if they hold different students. Two empty lists (0 = 0) also turn
-                ' it orange instead of green.
-                If Not IsNothing(amsList) AndAlso Not IsNothing(ListNoNeedTogivePunishment) AndAlso amsList.Count = ListNoNeedTogivePunishment.Count Then row.Cells("Τμήμα").Style.BackColor = Color.Orange
+                ' In this mode orange means every student with delays needs no penalty: the lists
+                ' must be non-empty, of equal length and hold the same students.
+                If Not IsNothing(amsList) AndAlso Not IsNothing(ListNoNeedTogivePunishment) AndAlso amsList.Count > 0 AndAlso amsList.Count = ListNoNeedTogivePunishment.Count AndAlso AllIn(amsList, ListNoNeedTogivePunishment) Then row.Cells("Τμήμα").Style.BackColor = Color.Orange
             Next
         Else
             For Each row As DataGridViewRow In dgvClasses.Rows
@@ -208,6 +208,20 @@ Partial Public Class FrmAbsence_Delay
         Cursor = Cursors.Default
 
     End Sub
+
+    Private Function AllIn(items As IEnumerable, pool As IEnumerable) As Boolean
+        For Each item As Object In items
+            Dim found As Boolean = False
+            For Each other As Object In pool
+                If item = other Then
+                    found = True
+                    Exit For
+                End If
+            Next
+            If Not found Then Return False
+        Next
+        Return True
+    End Function
 
 #End Region
 
