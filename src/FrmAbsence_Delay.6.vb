@@ -81,7 +81,7 @@ Partial Public Class FrmAbsence_Delay
                                        Subject = g.Absence("Subject"),
                                        sm = Group.Sum(Function(v) CInt(v.Absence("Delay"))),
                                        abse = Group.Sum(Function(v) CInt(v.Absence("Delay"))) \ MinutesPerAbsence,
-                                       smleft = Group.Sum(Function(v) CInt(v.Absence("Delay"))) - Group.Sum(Function(v) CInt(v.Absence("Delay"))) \ MinutesPerAbsence * MinutesPerAbsence
+                                       smleft = Group.Sum(Function(v) CInt(v.Absence("Delay"))) - (Group.Sum(Function(v) CInt(v.Absence("Delay"))) \ MinutesPerAbsence) * MinutesPerAbsence
                                        Distinct
 
                 If Not AbsencePerMinutes Then
@@ -99,7 +99,7 @@ Partial Public Class FrmAbsence_Delay
                                         Subject = g.Absence("Subject"),
                                         sm = Group.Count(Function(v) CBool(v.Absence("Delay"))),
                                         abse = Group.Count(Function(v) CBool(v.Absence("Delay"))) \ DelayPerAbsence,
-                                        smleft = Group.Sum(Function(v) CInt(v.Absence("Delay"))) - Group.Count(Function(v) CBool(v.Absence("Delay"))) \ DelayPerAbsence * DelayPerAbsence
+                                        smleft = Group.Count(Function(v) CBool(v.Absence("Delay"))) - (Group.Count(Function(v) CBool(v.Absence("Delay"))) \ DelayPerAbsence) * DelayPerAbsence
                                         Distinct).ToList
                     ' Makes smg below count delays rather than minutes; the field keeps this value
                     ' after the call.
