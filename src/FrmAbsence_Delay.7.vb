@@ -23,7 +23,7 @@ Function LoadAMsWithDelaysThatNeedNothing(stClass As String)
             Dim In_Class_Students_ToExclude = (From adp In Absence_Delay_Punishments_.AsEnumerable Join Absence In Absence_.AsEnumerable
                                              On adp("AbsenceID") Equals Absence("AbsenceID")
                                              Join Students In Students_.AsEnumerable On Absence("StudentID") Equals Students("StudentID") Where Students("Class") = stClass
-                                                          Select adp("AbsenceID")).ToList
+                                                          Select Students("StudentID")).ToList
 
             ' One row per absence, carrying that student's count and sum of Delay. Distinct drops
             ' rows that repeat the same values.
@@ -77,7 +77,7 @@ Function LoadAMsWithDelaysThatNeedNothing(stClass As String)
                                                     Order By g.Absence("Subject")
                                                     Select StudentID = g.Students("StudentID"), Subject = g.Absence("Subject"), sm = Group.Count(Function(v) v.Absence("Delay")),
                                                     abse = Group.Count(Function(v) v.Absence("Delay")) \ DelayPerAbsence,
-                                                    smleft = Group.Sum(Function(v) v.Absence("Delay")) - (Group.Count(Function(v) v.Absence("Delay")) \ DelayPerAbsence) * DelayPerAbsence Distinct).ToList
+                                                    smleft = Group.Count(Function(v) v.Absence("Delay")) - (Group.Count(Function(v) v.Absence("Delay")) \ DelayPerAbsence) * DelayPerAbsence Distinct).ToList
                     MinutesPerAbsence = DelayPerAbsence
 
                 End If
