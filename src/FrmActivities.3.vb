@@ -22,6 +22,7 @@ Partial Public Class FrmActivities
         If (vDays).Contains(GetDayNameByDate(dtpDate.Value)) Then
             If Not cbPeriod.Items.Contains(8) Then cbPeriod.Items.Add(8)
         Else
+            If cbPeriod.SelectedItem IsNot Nothing AndAlso cbPeriod.SelectedItem.Equals(8) Then cbPeriod.SelectedIndex = 0
             cbPeriod.Items.Remove(8)
         End If
 
