@@ -233,7 +233,7 @@ Partial Public Class FrmActivities
             If datActLocked.Rows(0)("ActivityLocked") = 1 And UserPrivilages() <> 0 Then
                 'Ο εκπαιδευτικός δεν είναι διαχειριστής
                 Return 1
-            ElseIf UserPrivilages() = 0 Then
+            ElseIf datActLocked.Rows(0)("ActivityLocked") = 1 And UserPrivilages() = 0 Then
                 'Ο εκπαιδευτικός είναι διαχειριστής
                 Return 2
             Else
