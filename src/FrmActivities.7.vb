@@ -26,17 +26,17 @@ Partial Public Class FrmActivities
         Dim vSpacing As Single = 0.0
 
 
-        Dim TitleFont As New Font(FontName, FontSize, STitleFontStyle)
-        Dim SchoolNameFont As New Font(FontName, FontSize + 10, STableColumnsFontStyle)
-        Dim ColumnsFont As New Font(FontName, FontSize, STableColumnsFontStyle)
-        Dim HeaderFont As New Font(FontName, FontSize - 3, SHeaderFontStyle)
-        Dim NormalFont As New Font(FontName, FontSize, SHeaderFontStyle)
-        Dim dgvCellsFont As New Font(FontName, FontSize, SHeaderFontStyle Or SdgvCellsFontStyle)
+        Using TitleFont As New Font(FontName, FontSize, STitleFontStyle),
+              SchoolNameFont As New Font(FontName, FontSize + 10, STableColumnsFontStyle),
+              ColumnsFont As New Font(FontName, FontSize, STableColumnsFontStyle),
+              HeaderFont As New Font(FontName, FontSize - 3, SHeaderFontStyle),
+              NormalFont As New Font(FontName, FontSize, SHeaderFontStyle),
+              dgvCellsFont As New Font(FontName, FontSize, SHeaderFontStyle Or SdgvCellsFontStyle)
         Dim CellBrush As Brush = Brushes.Black
 
         ' This one StringFormat is shared by every cell, so each draw sets Alignment first.
         ' LineLimit shows only whole lines, so text longer than its box is cut at a line boundary.
-        Dim sf1 As New StringFormat(StringFormatFlags.LineLimit)
+        Using sf1 As New StringFormat(StringFormatFlags.LineLimit)
 
         Dim activityIndex As Integer = 0
         ' activityIndex counts every activity, printed or skipped, so after the current one it
@@ -385,6 +385,8 @@ Partial Public Class FrmActivities
 
         Next
 
+        End Using
+        End Using
 
     End Sub
 
