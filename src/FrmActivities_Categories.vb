@@ -119,7 +119,10 @@ Public Class FrmActivities_Categories
 
     Private Sub BtnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         ' The reload picks up the new IDs and starts a clean table. Without it a second save would
-        ' send the same inserts, updates and deletes again.
+        ' send the same inserts, updates and deletes again. Leaving the current row first pushes
+        ' its pending edit into the table.
+        Me.dgvMain.EndEdit()
+        Me.dgvMain.CurrentCell = Nothing
         SaveMain()
         LoadMain()
     End Sub
@@ -168,9 +171,11 @@ Public Class FrmActivities_Categories
     End Function
 
     Private Sub FrmActivities_Categories_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
-        ' Moving focus off the grid ends any cell edit in progress, so it reaches the table before
-        ' the check.
+        ' Moving focus off the grid and leaving the current row push any pending edit into the
+        ' table before the check; an untouched new row is dropped, not added.
         Me.btnSave.Focus()
+        Me.dgvMain.EndEdit()
+        Me.dgvMain.CurrentCell = Nothing
         If CType(CheckIfSaveMainNeeded(), Boolean) = True Then
             Dim chk As MsgBoxResult = MsgBox("Υπάρχουν αλλαγές που δεν έχουν αποθηκευτεί.Θέλετε να αποθηκεύσετε τις αλλαγές;", CType(MsgBoxStyle.YesNo + MsgBoxStyle.Critical, MsgBoxStyle), "Διαγραφή")
             If chk = MsgBoxResult.Yes Then
