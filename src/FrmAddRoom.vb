@@ -124,6 +124,14 @@ Public Class FrmAddRoom
         'for every added row
         dtUpdatedRecords = dgvRooms_DataSource.GetChanges(DataRowState.Added)
         If Not IsNothing(dtUpdatedRecords) Then
+            'check every added row before inserting any of them
+            For Each row As DataRow In dtUpdatedRecords.Rows
+                If row("Τοποθεσία").ToString = "" Then
+                    MsgBox("Η στήλη τοποθεσία δεν μπορεί να είναι κενή. Επιλέξτε από τη λίστα και δοκιμάστε ξανά", MsgBoxStyle.OkOnly, "Σφάλμα")
+                    Me.Cursor = Cursors.Default
+                    Exit Sub
+                End If
+            Next
             For Each row As DataRow In dtUpdatedRecords.Rows
                 'check if the "Τοποθεσία" is null
                 If row("Τοποθεσία").ToString = "" Then
@@ -177,7 +185,7 @@ Public Class FrmAddRoom
         ' '.' removes the selected row without confirmation. The deletion reaches the database
         ' only on Save. Rows are deleted from the bound table (Mono's grid, asked to remove a bound
         ' row, removes only its own row).
-        If dgvRooms.CurrentRow.Selected Then
+        If dgvRooms.CurrentRow.Selected AndAlso Not dgvRooms.CurrentRow.IsNewRow Then
             If e.KeyChar = "."c Then
                 CType(dgvRooms.CurrentRow.DataBoundItem, DataRowView).Delete()
             End If
