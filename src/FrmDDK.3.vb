@@ -82,9 +82,10 @@ Partial Public Class FrmDDK
                 For Each ActName In ActNames
 
                     ' Headings for "Άλλη δραστηριότητα" are never printed. Comparing with the last
-                    ' name printed writes each heading once per run of equal names.
+                    ' name printed writes each heading once per run of equal names within its category.
                     If (ActName.Activity_MainName <> "Άλλη δραστηριότητα") And (ActName.Activity_MainName <> oldMainName) Then
                         oldMainName = ActName.Activity_MainName
+                        oldSecName = ""
                         rtxt.Append("{\fs22\b   " & ActName.Activity_MainName & " \b0 \par ").AppendLine()
                     End If
 
@@ -106,7 +107,7 @@ Partial Public Class FrmDDK
                 Dim oldMainName As String = ""
                 Dim oldSecName As String = ""
 
-                Dim ActNames = From o In sqlRes Where o!ActTmSynd Like "%" & currClass & "%" Order By o!ActDate _
+                Dim ActNames = From o In sqlRes Where o!ActTmSynd Like "*" & currClass & "*" Order By o!ActDate _
                                Group By o!Activity_MainName, o!Activity_SecondaryName Into Group _
                                From g In Group _
                                Select g!ActName, g!ActDesc, g!ActPeriod, g!ActDate, g!ActTmSynd, g!ActAM, g!ActRpt, g!ActRptText, g!ActRptString, g!ActTeacherName, g!ActSupervisor, g!ActCategory, g!NonSchoolTime, g!Activity_MainName, g!Activity_SecondaryName
@@ -120,6 +121,7 @@ Partial Public Class FrmDDK
 
                         If (ActName.Activity_MainName <> "Άλλη δραστηριότητα") And (ActName.Activity_MainName <> oldMainName) Then
                             oldMainName = ActName.Activity_MainName
+                            oldSecName = ""
                             rtxt.Append("{\fs22\b   " & ActName.Activity_MainName & "\b0" & "\par").AppendLine()
                         End If
 
@@ -153,6 +155,7 @@ Partial Public Class FrmDDK
                         If (ActName.Activity_MainName <> "Άλλη δραστηριότητα") And (ActName.Activity_MainName <> oldMainName) Then
 
                             oldMainName = ActName.Activity_MainName
+                            oldSecName = ""
                             rtxt.Append("{\fs22\b   " & ActName.Activity_MainName & "\b0" & "\par").AppendLine()
                         End If
 
