@@ -70,7 +70,10 @@ Partial Public Class FrmDDK
             Dim PPrtV As New PrintPreviewDialog
             PPrtV.Document = PPrt
             PPrtV.ShowDialog()
+            PPrtV.Dispose()
         End If
+        PrtDlg.Dispose()
+        PPrt.Dispose()
 
     End Sub
 
