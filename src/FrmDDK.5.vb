@@ -18,7 +18,7 @@ Partial Public Class FrmDDK
         Dim Sql As String
         Dim dt As DataTable
 
-        Dim AllClasses() As String
+        Dim AllClasses() As String = New String() {}
 
         Dim allClassesToPrint_ As String
         If chkPrintAllClasses.Checked Then
@@ -79,6 +79,7 @@ Partial Public Class FrmDDK
         Dim strFormat As StringFormat = New StringFormat(StringFormatFlags.LineLimit)
         strFormat.Trimming = StringTrimming.EllipsisWord
         Dim br As Brush = Brushes.Black
+        Try
         Dim classCnt As Integer = 0
         For Each CurrentClass As String In AllClasses
             classCnt += 1
@@ -640,6 +641,7 @@ Partial Public Class FrmDDK
                                                 If actRows.Count = ActDetailCounted Then ActDetailIndx = 0
                                             End If
                                         Next
+                                        Activity_SecondaryNameIndx = 0
                                     End If
                                 Next
                                 ' After a student is complete, the nested positions are cleared so
@@ -671,5 +673,15 @@ Partial Public Class FrmDDK
             End If
 
         Next
+        Finally
+            font10Reg.Dispose()
+            font12Reg.Dispose()
+            font12Bold.Dispose()
+            font14Bold.Dispose()
+            font14BoldU.Dispose()
+            font12BoldU.Dispose()
+            font12U.Dispose()
+            strFormat.Dispose()
+        End Try
     End Sub
 End Class
