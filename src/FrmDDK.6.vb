@@ -23,6 +23,12 @@ Partial Public Class FrmDDK
         ' reports selected in ListOfStudentsToPrint.
         Dim PDoc As New PrintDocument()
         AddHandler PDoc.PrintPage, AddressOf PrintDocument3_PrintPage
+        AddHandler PDoc.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+                                        ActivityToPrintIndx = 0
+                                        StudentToPrintIndx = 0
+                                        Prev_StudentToPrintIndx = 0
+                                        PageToPrint = 0
+                                    End Sub
         Dim PrintDialog As New PrintDialog
         PDoc.DefaultPageSettings.Landscape = False
         ' A4 is chosen only if the default printer offers it. Otherwise that printer's own paper
@@ -89,9 +95,10 @@ Partial Public Class FrmDDK
         myPen.DashStyle = Drawing2D.DashStyle.Solid
         Dim drawFormat As New StringFormat(StringFormatFlags.LineLimit)
         drawFormat.Trimming = StringTrimming.EllipsisWord
+        Try
         Dim rect1 As RectangleF
-        ' PageToPrint counts every page emitted, blank ones included. Only the two click handlers
-        ' reset it.
+        ' PageToPrint counts every page emitted, blank ones included. The two click handlers and
+        ' the document's BeginPrint reset it.
         PageToPrint += 1
         ' On an even page that follows a newly advanced student, nothing is drawn and only a
         ' further page is requested. Each student's report therefore starts on an odd page. For
@@ -127,6 +134,17 @@ Partial Public Class FrmDDK
                 End If
             Next
         End If
+        Finally
+            NormalFont10.Dispose()
+            NormalFont12.Dispose()
+            BoldFont12.Dispose()
+            BoldFont14.Dispose()
+            BoldUnderlineFont14.Dispose()
+            BoldUnderlineFont12.Dispose()
+            BoldUnderlineFont.Dispose()
+            myPen.Dispose()
+            drawFormat.Dispose()
+        End Try
     End Sub
 
     Private Sub CmdPrint_Student_Symmetoxi_Click(sender As Object, e As EventArgs) Handles cmdPrint_Student_Symmetoxi.Click
@@ -214,6 +232,7 @@ Partial Public Class FrmDDK
         ' PrintDocument4_PrintPage is attached here, so this document prints one evaluation sheet
         ' per selected class.
         AddHandler PDoc.PrintPage, AddressOf PrintDocument4_PrintPage
+        AddHandler PDoc.BeginPrint, Sub(s As Object, ev As PrintEventArgs) ClassToPrintIndx = 0
         Dim PrintDialog As New PrintDialog
         PDoc.DefaultPageSettings.Landscape = False
         For Ctr As Integer = 0 To PDoc.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1
@@ -275,6 +294,7 @@ Partial Public Class FrmDDK
         myPen.DashStyle = Drawing2D.DashStyle.Solid
         Dim drawFormat As New StringFormat(StringFormatFlags.LineLimit)
         drawFormat.Trimming = StringTrimming.EllipsisWord
+        Try
         Dim curBrush = Brushes.Black
         Dim PrevClassToPrintIndx As Integer = 0
         PrevClassToPrintIndx = 0
@@ -466,6 +486,17 @@ Partial Public Class FrmDDK
                 PrevClassToPrintIndx += 1
             End If
         Next
+        Finally
+            NormalFont10.Dispose()
+            NormalFont12.Dispose()
+            BoldFont12.Dispose()
+            BoldFont14.Dispose()
+            BoldUnderlineFont14.Dispose()
+            BoldUnderlineFont12.Dispose()
+            BoldUnderlineFont.Dispose()
+            myPen.Dispose()
+            drawFormat.Dispose()
+        End Try
 
 
     End Sub
