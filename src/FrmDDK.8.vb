@@ -57,6 +57,8 @@ Partial Public Class FrmDDK
         Dim StrFrmt As New StringFormat(StringFormatFlags.LineLimit)
         StrFrmt.Trimming = StringTrimming.EllipsisWord
 
+        Try
+
         Dim B = Brushes.Black
 
         Dim DescrNewPage As Boolean = False
@@ -216,14 +218,14 @@ Partial Public Class FrmDDK
 
                     leftMargin = e.MarginBounds.Left + 50
                     Dim MyStri As String = Replace(ActivitySecondaryName, vbNewLine, " ")
-                    Dim stringSize As Integer = CInt(e.Graphics.MeasureString(MyStri, PrintFont2, e.MarginBounds.Width - 50, StringFormat.GenericDefault).Height)
+                    Dim stringSize As Integer = CInt(e.Graphics.MeasureString(MyStri, PrintFont22, e.MarginBounds.Width - 50, StringFormat.GenericDefault).Height)
                     stringSize += 5
 
                     ' Height is the measured text plus 5, but never less than one row. The wrap
                     ' width matches the 50 indent.
                     rectf = New RectangleF(leftMargin, Current_Y_Position, e.MarginBounds.Width - 50, Math.Max(ThisY_Size, stringSize))
 
-                    e.Graphics.DrawString(ActivitySecondaryName, PrintFont22, B, rectf, StrFrmt)
+                    e.Graphics.DrawString(MyStri, PrintFont22, B, rectf, StrFrmt)
 
                     lastActivitySecondaryName = ActivitySecondaryName
                     lastActivityThirdName = ""
@@ -272,7 +274,7 @@ Partial Public Class FrmDDK
                         stringSize += 5
 
                         rectf = New RectangleF(leftMargin, Current_Y_Position, e.MarginBounds.Width - 100, Math.Max(ThisY_Size, stringSize))
-                        e.Graphics.DrawString(StudentActivityrw("Activity_ThirdName"), PrintFont2, B, rectf, StrFrmt)
+                        e.Graphics.DrawString(MyActivityThirdName, PrintFont2, B, rectf, StrFrmt)
 
                     End If
 
@@ -445,6 +447,18 @@ Partial Public Class FrmDDK
         ' Reset so the next student starts from the first activity row.
         ActivityToPrintIndx = 0
 
+        Finally
+            PrintFont1.Dispose()
+            PrintFont2.Dispose()
+            PrintFont22.Dispose()
+            PrintFont21.Dispose()
+            PrintFont3.Dispose()
+            PrintFont31.Dispose()
+            PrintFont12.Dispose()
+            myPen.Dispose()
+            StrFrmt.Dispose()
+        End Try
+
     End Sub
 
     Private Sub CmdPrint_Student_Diploma_with_analytikh_Click(sender As Object, e As EventArgs) Handles cmdPrint_Student_Diploma_with_analytikh.Click
@@ -487,6 +501,13 @@ Partial Public Class FrmDDK
     Public Sub PrintDiplomaWithAnalytikh()
         Dim docToPrint As New PrintDocument()
         AddHandler docToPrint.PrintPage, AddressOf PrintDocument6_PrintPage
+        ' Printing from the preview starts the job again, so the positions are reset at its start.
+        AddHandler docToPrint.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+                                              PrintingDiplomaOrAnalytikh = 1
+                                              PageToPrint = 0
+                                              ActivityToPrintIndx = 0
+                                              StudentToPrintIndx = 0
+                                          End Sub
 
         ' Please set this Landscape value depending upon your need only.
         docToPrint.DefaultPageSettings.Landscape = False
