@@ -37,6 +37,7 @@ Partial Public Class FrmDDK
         Dim PenSolid As New Pen(Color.Black) With {.DashStyle = Drawing2D.DashStyle.Solid}
         Dim CA As New StringFormat(StringFormatFlags.LineLimit) With {.Trimming = StringTrimming.EllipsisWord}
         Dim BlackBrush As Brush = Brushes.Black
+        Try
         '-----------------------------------------------------------------------------------------
         'PrintingDiplomaOrAnalytikh == 1 --> Print Diploma
         'PrintingDiplomaOrAnalytikh == 2 --> Print Analytikh
@@ -85,6 +86,15 @@ Partial Public Class FrmDDK
             Else
                 CurrPageIndx += 1
             End If
+        Next
+        Finally
+            DisposeAll(Ar10, Ar11, Ar12, Ar12B, Ar14B, Ar14BU, Ar12BU, Ar08BU, Ar13, Ar14, Ar16, Ar16B, Ar18, Ar18B, Ar20B, Ar22, Ar22B, Ar26B, Ar36, PenSolid, CA)
+        End Try
+    End Sub
+
+    Private Shared Sub DisposeAll(ByVal ParamArray items() As IDisposable)
+        For Each item As IDisposable In items
+            If item IsNot Nothing Then item.Dispose()
         Next
     End Sub
 
