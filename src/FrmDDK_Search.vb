@@ -71,7 +71,7 @@ JOIN Activities_ActAM ON Activities_ActAM.ActivityID=Activities.ActivityID
 JOIN Students ON Students.AM=Activities_ActAM.ActAM
 JOIN Activities_ddk_Approve ON Activities_ddk_Approve.ActivityID=Activities.ActivityID
 
-WHERE Activities_CategoryID IN (" & sql4 & ")
+WHERE Activities_ddk_Approve.Approved=1 AND Activities_CategoryID IN (" & sql4 & ")
 GROUP BY Activities_ActAM.ActAM, LastName, FirstName, Class
 ORDER BY [Σύνολο ΔΔΚ] DESC, LastName, FirstName, Class, Activities_ActAM.ActAM"
         dgtmp = RunSqlAccessR(sql, -10, 0)
