@@ -400,9 +400,10 @@ Public Class FrmEditTests
 
             If chkShowOnlyNoTest.Checked Then
                 Try
-                    ' CopyToDataTable throws when no row matches. The catch then leaves the
-                    ' unfiltered table in place.
-                    dataTable = dataTable.Select("[Ημ. Διαγωνίσματος] IS NULL").CopyToDataTable()
+                    ' CopyToDataTable throws when no row matches, so an empty copy of the table is
+                    ' used in that case.
+                    Dim noTestRows = dataTable.Select("[Ημ. Διαγωνίσματος] IS NULL")
+                    dataTable = If(noTestRows.Length > 0, noTestRows.CopyToDataTable(), dataTable.Clone())
                 Catch ex As Exception
 
                 End Try
@@ -683,6 +684,7 @@ Public Class FrmEditTests
         Dim sFormat As New StringFormat(StringFormatFlags.LineLimit)
         sFormat.Trimming = StringTrimming.EllipsisCharacter
         sFormat.LineAlignment = StringAlignment.Center
+        Try
 
         Dim vSettings = (From Settings In Settings_
                          Select SchoolName = Settings("SchoolName"), SchoolYear = Settings("SchoolYear"))
@@ -950,6 +952,15 @@ Public Class FrmEditTests
 
         Next
 
+        Finally
+            Font_H1.Dispose()
+            Font_H2.Dispose()
+            Font_Bold_Underline.Dispose()
+            Font_Ανακοίνωση.Dispose()
+            Font_TimeTable.Dispose()
+            sFormat.Dispose()
+        End Try
+
     End Sub
 
     ''' <summary>
@@ -964,6 +975,11 @@ Public Class FrmEditTests
         Dim pd As New System.Drawing.Printing.PrintDocument
         Dim pdsb As New PrintDialog
         AddHandler pd.PrintPage, AddressOf PrintDocument2_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts at page 1.
+        AddHandler pd.BeginPrint, Sub(s, ev)
+                                      PageNo = 1
+                                      LastRec = 0
+                                  End Sub
         pd.DefaultPageSettings.Landscape = True
         ' The first A4 size the printer offers is used. If there is none, the printer's default
         ' size stays.
@@ -1066,6 +1082,7 @@ Public Class FrmEditTests
             Dim FrmEditTests_AddGrades As New FrmEditTests_AddGrades
             FrmEditTests_AddGrades.DeclareTestID = DeclareTestID
             FrmEditTests_AddGrades.ShowDialog()
+            FrmEditTests_AddGrades.Dispose()
             FrmEditTests_AddGrades = Nothing
 
             Me.Cursor = Cursors.Default
