@@ -28,6 +28,7 @@ Partial Public Class FrmExams
         For Each col As DataGridViewColumn In dgvRooms.Columns
             If col.CellType Is GetType(DataGridViewComboBoxCell) Then
                 Dim cb As DataGridViewComboBoxColumn = col
+                Dim Excl() As String = CurrRooms
                 ' P is this column's own choice. It is taken out of the exclusion list so it stays
                 ' selectable in its own list.
                 Dim P = CStr(dgvRooms.Rows(0).Cells(col.Index).Value)
@@ -46,12 +47,12 @@ Partial Public Class FrmExams
                                 tmp(tmp.Length - 1) = x
                             End If
                         Next
-                        CurrRooms = tmp
+                        Excl = tmp
                     End If
                 End If
 
                 cb.DataSource = Nothing
-                cb.DataSource = GetAvailableRooms(CurrRooms)
+                cb.DataSource = GetAvailableRooms(Excl)
                 ' "Room" is also the column AutoAssignRooms reads from the available-rooms table.
                 cb.DisplayMember = "Room"
 
@@ -159,7 +160,8 @@ Partial Public Class FrmExams
         DT = RunSqlAccessR(StrSQL, -10, 0)
 
         ' A typed copy without Taxi, so that grid edits to the time columns are parsed as
-        ' DateTime. Διάρκεια is not filled in this method.
+        ' DateTime. The rows that differed only in Taxi are merged into one per subject.
+        ' Διάρκεια is not filled in this method.
         Dim dt1 As New DataTable
         dt1.Columns.Add("Μάθημα", Type.GetType("System.String"))
         dt1.Columns.Add("Ξεχωριστά", Type.GetType("System.Int32"))
@@ -176,6 +178,7 @@ Partial Public Class FrmExams
             dr("Ημ. Εξέτασης") = row("Ημ. Εξέτασης")
             dt1.Rows.Add(dr)
         Next
+        dt1 = dt1.DefaultView.ToTable(True, "Μάθημα", "Ξεχωριστά", "Ώρα Έναρξης", "Ώρα Λήξης", "Διάρκεια", "Ημ. Εξέτασης")
         dgvSubjectProperties.DataSource = dt1
 
         dgvSubjectProperties.Columns("Ημ. Εξέτασης").DefaultCellStyle.Format = "dd MMMM yyyy, dddd"
@@ -228,6 +231,8 @@ Partial Public Class FrmExams
             ' A missing Ξεχωριστά value is saved as 1.
             Dim Separate As Integer = CInt(If(Not IsDBNull(DtRow2("Ξεχωριστά")), DtRow2("Ξεχωριστά"), 1))
             Dim Subject As String = CStr(DtRow2("Μάθημα"))
+            Dim StartT As String = If(IsDBNull(DtRow2("Ώρα Έναρξης")), "00:00", CDate(DtRow2("Ώρα Έναρξης")).ToString("HH:mm"))
+            Dim EndT As String = If(IsDBNull(DtRow2("Ώρα Λήξης")), "00:00", CDate(DtRow2("Ώρα Λήξης")).ToString("HH:mm"))
 
             ' Quotes are doubled to keep the subject inside the SQL literal, e.g. O'Neil becomes
             ' O''Neil. A subject with no tblExams_Subjects row gets no update here, so its
@@ -238,7 +243,7 @@ Partial Public Class FrmExams
             For Each DtRow As DataRow In Dt.Rows
                 SubjectID = CInt(DtRow("tblExams_SubjectsID"))
                 ' Times are stored as "HH:mm" text, e.g. 09:30 is stored as '09:30'.
-                StrSQL = "UPDATE tblExams_Subjects SET Separate = " & Separate & ",StartTime = '" & CDate(DtRow2("Ώρα Έναρξης")).ToString("HH:mm") & "', EndTime = '" & CDate(DtRow2("Ώρα Λήξης")).ToString("HH:mm") & "' WHERE tblExams_SubjectsID=" & SubjectID
+                StrSQL = "UPDATE tblExams_Subjects SET Separate = " & Separate & ",StartTime = '" & StartT & "', EndTime = '" & EndT & "' WHERE tblExams_SubjectsID=" & SubjectID
                 RunSqlAccessR(StrSQL, -10, 0)
             Next
 
@@ -247,12 +252,12 @@ Partial Public Class FrmExams
             Dim SubjectID2 As Integer
             For Each DtRow As DataRow In Dt.Rows
                 SubjectID2 = CInt(DtRow("tblExams_TimeTableID"))
-                StrSQL = "UPDATE tblExams_TimeTable SET StartTime = '" & CDate(DtRow2("Ώρα Έναρξης")).ToString("HH:mm") & "', EndTime = '" & CDate(DtRow2("Ώρα Λήξης")).ToString("HH:mm") & "' WHERE tblExams_TimeTableID=" & SubjectID2
+                StrSQL = "UPDATE tblExams_TimeTable SET StartTime = '" & StartT & "', EndTime = '" & EndT & "' WHERE tblExams_TimeTableID=" & SubjectID2
                 RunSqlAccessR(StrSQL, -10, 0)
             Next
 
             ' Extra rooms receive only the start time.
-            StrSQL = "UPDATE tblExams_ExtraRooms SET StartTime = '" & CDate(DtRow2("Ώρα Έναρξης")).ToString("HH:mm") & "' WHERE ExamsSubject = '" & Replace(Subject, "'", "''") & "'"
+            StrSQL = "UPDATE tblExams_ExtraRooms SET StartTime = '" & StartT & "' WHERE ExamsSubject = '" & Replace(Subject, "'", "''") & "'"
             RunSqlAccessR(StrSQL, -10, 0)
 
         Next
@@ -312,9 +317,8 @@ Partial Public Class FrmExams
                         Dim Subject As String = CStr(dgvStudentsPerRoom.Rows(0).Cells(Convert.ToString(Val(col.Name) + 4)).Value)
                         StrSQL = "SELECT ExamRoom FROM tblExams_Students WHERE AM=" & AM & " AND ExamsSubject='" & Replace(Subject, "'", "''") & "' AND ExamRoom<>''"
                         Dim DtRooms As DataTable = RunSqlAccessR(StrSQL, -10, 0)
-                        ' This branch is skipped while SelectedRooms is Nothing. On the first
-                        ' assignment the student-wide query below is used instead.
-                        If DtRooms.Rows.Count > 0 AndAlso DtRooms.Rows(0)("ExamRoom") <> "" AndAlso (Not IsNothing(SelectedRooms) AndAlso Not SelectedRooms.Contains(CStr(DtRooms.Rows(0)("ExamRoom")))) Then
+                        ' The saved room is used unless another column already holds it.
+                        If DtRooms.Rows.Count > 0 AndAlso DtRooms.Rows(0)("ExamRoom") <> "" AndAlso (IsNothing(SelectedRooms) OrElse Not SelectedRooms.Contains(CStr(DtRooms.Rows(0)("ExamRoom")))) Then
                             Dim s As String = DtRooms.Rows(0)("ExamRoom")
                             If IsNothing(SelectedRooms) Then
                                 ReDim SelectedRooms(0)
