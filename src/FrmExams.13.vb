@@ -88,7 +88,7 @@ Partial Public Class FrmExams
         Dim last_fac As Integer = StartFacilities
         For Each fac_col_ As String In fac_col
             Dim rowsFound As DataRow()
-            rowsFound = sem_st.Select("Μάθημα='" & fac_col_ & "'")
+            rowsFound = sem_st.Select("Μάθημα='" & Replace(fac_col_, "'", "''") & "'")
             For Each rowFound As DataRow In rowsFound
                 rowFound("Διευκόλυνση") = last_fac
             Next
@@ -133,7 +133,7 @@ Partial Public Class FrmExams
 
                         SQLChecked = False
                         Dim rowsFound As DataRow()
-                        rowsFound = sem_st.Select("Μάθημα='" & key & "'")
+                        rowsFound = sem_st.Select("Μάθημα='" & Replace(key, "'", "''") & "'")
 
                         For Each rowFound As DataRow In rowsFound
 
@@ -193,15 +193,15 @@ Partial Public Class FrmExams
                     StartFacilities = StartFacilities
                     '-----------------------------------
 
-                    q = "SELECT DISTINCT SetA.AM, TeacherName, Subject FROM " & TimeTable2Use & " JOIN (SELECT [AM],[Class] FROM [Students] WHERE AM IN (SELECT [AM] FROM [tblSpecialNeedsStudents] WHERE category='ΑΚ') " _
+                    q = "SELECT DISTINCT SetA.AM, TeacherName, Subject FROM " & TimeTable2Use & " JOIN (SELECT [AM],[Class] FROM [Students] WHERE AM IN (SELECT [AM] FROM [tblSpecialNeedsStudents] WHERE CHARINDEX(', ΑΚ, ', ', ' + category + ', ')>0) " _
                    & "UNION " _
-                   & "SELECT AM, Choice FROM StudentChoices JOIN Students ON Students.StudentID=StudentChoices.StudentID WHERE AM IN (SELECT [AM] FROM [tblSpecialNeedsStudents] WHERE category='ΑΚ') ) " _
+                   & "SELECT AM, Choice FROM StudentChoices JOIN Students ON Students.StudentID=StudentChoices.StudentID WHERE AM IN (SELECT [AM] FROM [tblSpecialNeedsStudents] WHERE CHARINDEX(', ΑΚ, ', ', ' + category + ', ')>0) ) " _
                    & "AS SetA ON " & TimeTable2Use & ".TmSynd=SetA.Class JOIN tblExams_Students ON tblExams_Students.AM=SetA.AM AND tblExams_Students.ExamsSubject=" & TimeTable2Use & ".Subject"
 
                     Dim dt_AK As DataTable = RunSqlAccessR(q, -10, 0)
                     If dt_AK.Rows.Count > 0 Then
 
-                        Dim cnt = dt_AK.AsEnumerable().Select(Function(sql_AK) New With {.TeacherName = sql_AK("TeacherName"), .Subject = sql_AK("Subject")}).Distinct().ToList() 'results as rows
+                        Dim cnt = dt_AK.AsEnumerable().Select(Function(sql_AK) New With {Key .TeacherName = sql_AK("TeacherName"), Key .Subject = sql_AK("Subject")}).Distinct().ToList() 'results as rows
 
                         For Each sx In cnt
 
@@ -211,7 +211,7 @@ Partial Public Class FrmExams
                             If sql_students.Count > 0 Then
 
                                 Dim rowsFound As DataRow()
-                                rowsFound = sem_st.Select("Μάθημα='" & sx.Subject & "'")
+                                rowsFound = sem_st.Select("Μάθημα='" & Replace(sx.Subject, "'", "''") & "'")
                                 SQLChecked = False
 
                                 For Each rowFound As DataRow In rowsFound
@@ -243,7 +243,7 @@ Partial Public Class FrmExams
 
                         SQLChecked = False
                         Dim rowsFound As DataRow()
-                        rowsFound = sem_st.Select("Μάθημα='" & key & "'")
+                        rowsFound = sem_st.Select("Μάθημα='" & Replace(key, "'", "''") & "'")
 
                         For Each rowFound As DataRow In rowsFound
 
@@ -269,7 +269,7 @@ Partial Public Class FrmExams
 
                         SQLChecked = False
                         Dim rowsFound As DataRow()
-                        rowsFound = sem_st.Select("Μάθημα='" & key & "'")
+                        rowsFound = sem_st.Select("Μάθημα='" & Replace(key, "'", "''") & "'")
 
                         For Each rowFound As DataRow In rowsFound
 
@@ -315,7 +315,7 @@ Partial Public Class FrmExams
 
                 SQLChecked = False
                 Dim rowsFound As DataRow()
-                rowsFound = sem_st.Select("Μάθημα='" & key & "'")
+                rowsFound = sem_st.Select("Μάθημα='" & Replace(key, "'", "''") & "'")
 
                 For Each rowFound As DataRow In rowsFound
 
