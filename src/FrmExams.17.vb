@@ -406,7 +406,7 @@ ORDER BY TeacherName, ExamDate, StartTime"
 
                         ' Scrolls so the selected row stays visible when it would be at or below
                         ' the bottom of the view.
-                        If row.Index + 2 > dgvTotals.DisplayedRowCount(True) Then
+                        If row.Index + 2 > dgvTotals.FirstDisplayedScrollingRowIndex + dgvTotals.DisplayedRowCount(True) Then
                             dgvTotals.FirstDisplayedScrollingRowIndex = row.Index
 
                         End If
