@@ -57,7 +57,7 @@ Partial Public Class FrmExams
         ' slot adds one less than its group count. For example, three groups at one slot add 2,
         ' and several rows inside one group count once.
         Dim conflicts = From r In resu
-                        Where invigilatorSpots.Overlaps(r.Comments)
+                        Where invigilatorSpots.Overlaps(r.Comments) AndAlso String.CompareOrdinal(r.ExamDate, startdate) >= 0
                         Group r By r.ExamDate, r.StartTime Into grp = Group
                         Let cnt = grp.Count()
                         Where cnt >= 2
