@@ -157,7 +157,7 @@ Partial Public Class FrmExams
         Dim strSQL As String = "SELECT COUNT(*) AS cnt FROM tblExams_Students JOIN tblExams_Subjects ON " &
             "tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject JOIN tblExams_TimeTable ON " &
             "tblExams_Students.ExamsSubject=tblExams_TimeTable.ExamsSubject WHERE ExamRoom<>'' GROUP BY " &
-            "ExamDate, StartTime, ExamRoom"
+            "tblExams_TimeTable.ExamDate, ISNULL(tblExams_Subjects.StartTime,tblExams_TimeTable.StartTime), ExamRoom"
         Dim dt As DataTable = RunSqlAccessR(strSQL, -10, 0)
         ' This counts groups, not students, so the per-group cnt values are not used.
         n += dt.Rows.Count
@@ -213,7 +213,7 @@ Partial Public Class FrmExams
             Dim currentRow As Integer = 0
             ' This places the cursor on today's sessions only when today lies within the listed
             ' date range. Otherwise the first row stays current.
-            If now >= first And now <= last Then
+            If today >= first And today <= last Then
                 For n1 = 0 To dgvRoomsPerDateTime.RowCount - 1
                     If dgvRoomsPerDateTime.Item("Ημερομηνία", n1).Value = today Then
                         currentRow = n1
@@ -284,6 +284,7 @@ Partial Public Class FrmExams
                             dgvRoomsForExams(n1, n).Style.BackColor = Color.LightBlue
                         Next
                         foundFacility = True
+                        Exit For
                     End If
                     If Not foundFacility Then
                         Dim query2 = From f_sql In dt1
@@ -293,9 +294,8 @@ Partial Public Class FrmExams
                             For n1 = 0 To dgvRoomsForExams.ColumnCount - 1
                                 dgvRoomsForExams(n1, n).Style.BackColor = Color.LightGreen
                             Next
-                            ' The first green match ends this scan, so students later in the list
-                            ' are not checked in this pass.
-                            Exit For
+                            ' A green match does not end this scan, so a later special-needs
+                            ' student still turns the row LightBlue.
                         End If
                     End If
                 Next
