@@ -96,12 +96,14 @@ Partial Public Class FrmExams
             Next
         Next
 
-        index = dgvExamDates.CurrentRow.Cells(0).RowIndex
-        Dim dt_tm() As String = GetdgvExamsDateSelectedDate(index)
-        ' Extra rooms of the same date and start time are removed too. Otherwise they would remain
-        ' listed with no regular rooms behind them.
-        Dim sql As String = "DELETE FROM [tblExams_ExtraRooms] WHERE ExamDate='" & dt_tm(0) & "' AND StartTime Like '" & dt_tm(1) & "%'"
-        RunSqlAccessR(sql, -10)
+        If Not IsNothing(dgvExamDates.CurrentRow) Then
+            index = dgvExamDates.CurrentRow.Cells(0).RowIndex
+            Dim dt_tm() As String = GetdgvExamsDateSelectedDate(index)
+            ' Extra rooms of the same date and start time are removed too. Otherwise they would remain
+            ' listed with no regular rooms behind them.
+            Dim sql As String = "DELETE FROM [tblExams_ExtraRooms] WHERE ExamDate='" & dt_tm(0) & "' AND StartTime Like '" & dt_tm(1) & "%'"
+            RunSqlAccessR(sql, -10)
+        End If
 
         'να ενημερωθει ο mydatagrid ωστε να ειναι ενημερωμενος και για PickRoom_Click
         If Not IsNothing(dgvExamDates.CurrentRow) Then
