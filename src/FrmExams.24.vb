@@ -38,12 +38,12 @@ Partial Public Class FrmExams
                 ' restarts at 0 for each grade.
                 tvStudents.Nodes(TopRoot).Nodes(FirstRoot).Nodes.Add(child)
                 Dim row() As DataRow
-                row = dtClasses.Select("Class = '" & child & "'")
+                row = dtClasses.Select("Class = '" & child.Replace("'", "''") & "'")
                 For Each r As DataRow In row
                     dtClasses.Rows.Remove(r)
                 Next
 
-                strSQL = "SELECT Students.AM, LastName, FirstName FROM Students WHERE Class='" & child.Replace("'", "''") & "' ORDER BY LastName, FirstName, Students.AM"
+                strSQL = "SELECT Students.AM, LastName, FirstName FROM Students WHERE Class='" & child.Replace("'", "''") & "' AND AM<>'" & AM_Kanenas & "' AND len(AM)<=" & AM_Length & " ORDER BY LastName, FirstName, Students.AM"
                 Dim dtStudents As DataTable = RunSqlAccessR(strSQL, -10, 0)
                 For Each row2 As DataRow In dtStudents.Rows
                     ' Node text must start with the AM followed by a space. The check handler and
@@ -56,6 +56,7 @@ Partial Public Class FrmExams
             FirstRoot = FirstRoot + 1
         Loop
 
+        If FirstRoot = 0 Then tvStudents.Nodes.Add("Όλοι οι Μαθητές")
         ' FirstRoot now equals the number of grade nodes, which is the index this alphabetical
         ' node gets.
         tvStudents.Nodes(TopRoot).Nodes.Add("Αλφαβητικά")
@@ -337,8 +338,11 @@ ORDER BY Class, LastName, FirstName, AM"
             Dim ppvw As New PrintPreviewDialog
             ppvw.Document = pd
             ppvw.ShowDialog()
+            ppvw.Dispose()
 
         End If
+        ppd.Dispose()
+        pd.Dispose()
     End Sub 'PrintStudentProgram
 
 End Class
