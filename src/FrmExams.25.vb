@@ -33,6 +33,8 @@ Partial Public Class FrmExams
         ' stays false, so the job ends.
         If SchoolYear.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            fnt.Dispose() : fnt16B.Dispose() : fnt13BU.Dispose() : fnt7R.Dispose() : fnt10R.Dispose()
+            literal.Dispose()
             Exit Sub
         End If
 
@@ -177,11 +179,16 @@ Partial Public Class FrmExams
             Dim nr = 1
             Dim RowHeight = 40
             Dim c As Integer = 0
+            Dim mergedRows As New List(Of DataRow)
 
             While c <= dTable.Rows.Count - 1
 
                 ' get data
                 Dim exR As DataRow = dTable.Rows(c)
+                If mergedRows.Contains(exR) Then
+                    c = c + 1
+                    Continue While
+                End If
 
                 Dim examRoom = CStr(exR.Item("ExamRoom"))
                 Dim examSubject = CStr(exR.Item("ExamsSubject"))
@@ -189,15 +196,14 @@ Partial Public Class FrmExams
                 Dim examDate = CDate(exR.Item("ExamDate")).ToString("dd MMMM yyy, dddd ")
 
                 Dim aRows() As DataRow
-                aRows = dTable.Select("ExamRoom ='" & examRoom & "' AND StartTime='" & exR.Item("StartTime") & "' AND ExamDate='" & exR.Item("ExamDate") & "'")
+                aRows = dTable.Select("ExamRoom ='" & examRoom.Replace("'", "''") & "' AND StartTime='" & exR.Item("StartTime") & "' AND ExamDate='" & exR.Item("ExamDate") & "'")
 
                 ' Several subjects in the same room, time and date print as one row, using exR's
                 ' room, time and date.
                 If aRows.Count > 1 Then
-                    ' Together with the c + 1 at the end of the loop, this steps past the whole
-                    ' merged group. That only works if rows sharing room, time and date sit next
-                    ' to each other after the current row.
-                    c = c + (aRows.Count - 1)
+                    ' The other rows of the merged group are remembered and skipped when the
+                    ' loop reaches them.
+                    mergedRows.AddRange(aRows)
                     examSubject = ""
                     For Each rw As DataRow In aRows
                         examSubject += getFixedExamSubject(CStr(rw.Item("ExamsSubject"))) & " - "
@@ -288,6 +294,7 @@ Partial Public Class FrmExams
             Left = e.MarginBounds.Width - 20 + e.PageSettings.Margins.Left
             rect = New RectangleF(Left, Top, 20, 1)
             e.Graphics.DrawLine(penDot, Left, Top, Left + 20, Top)
+            penDot.Dispose()
             ' The next block's school header is drawn 30 above Top, so adding the top margin keeps
             ' it below the cut line. For example, with a page height of 1100 and a margin of 100,
             ' Top becomes 650.
@@ -295,6 +302,9 @@ Partial Public Class FrmExams
 
             PageNo = PageNo + 1
         Loop
+
+        fnt.Dispose() : fnt16B.Dispose() : fnt13BU.Dispose() : fnt7R.Dispose() : fnt10R.Dispose()
+        literal.Dispose()
 
         ' HasMorePages is left false when no students remain, which ends the print job.
         If PageNo < sSelectedAMs.Count Then
