@@ -82,7 +82,8 @@ Partial Public Class FrmExams
             TitlesDictionary("KatalogosAithousas_Title") = ToTitlos
             TitlesDictionary("KatalogosAithousas_Class") = SubtitlodClass
         Else
-            TitlesDictionary("KatalogosAithousas") = ""
+            TitlesDictionary("KatalogosAithousas_Title") = ""
+            TitlesDictionary("KatalogosAithousas_Class") = ""
         End If
 
         If AM = 0 And Subject = "" And CurrentTeacher <> "" Then
@@ -113,7 +114,6 @@ Partial Public Class FrmExams
                 End If
             End If
 
-            Titlos4Alla = ""
             TitlesDictionary("atomikokathigiti") = Titlos4Alla
         Else
             TitlesDictionary("atomikokathigiti") = ""
@@ -223,7 +223,7 @@ Partial Public Class FrmExams
         ' Each pass takes the first remaining row and then removes every row with the same room or
         ' date and time, so dt shrinks until the loop ends.
         Do While dt.Rows.Count > 0
-            If i = 0 Then
+            If tvRooms.Nodes.Count = 0 Then
                 If rbRooms.Checked Then
                     tvRooms.Nodes.Add("Όλες οι Αίθουσες")
                 Else
