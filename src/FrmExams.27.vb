@@ -395,8 +395,11 @@ FROM [tblExams_Students]
         Else
             Dim print_preview_dialog As New PrintPreviewDialog() With {.Document = pd}
             print_preview_dialog.ShowDialog()
+            print_preview_dialog.Dispose()
 
         End If
+        print_dialog.Dispose()
+        pd.Dispose()
     End Sub
 
 End Class
