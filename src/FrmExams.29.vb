@@ -330,7 +330,10 @@ Partial Public Class FrmExams
             Dim oPD As New PrintPreviewDialog
             oPD.Document = pd
             oPD.ShowDialog()
+            oPD.Dispose()
         End If
+        dlg.Dispose()
+        pd.Dispose()
     End Sub
 
 #End Region
