@@ -139,7 +139,7 @@ SELECT TimeTableID, Subject + ' (' + LEFT(Class,1) + ')' AS C
   WHERE TmSynd<>'' AND LEN(OMP)=1) K
   ON tblExams_TeacherTimeTable.TimeTableID=K.TimeTableID"
 
-            RunSqlAccessR(sqlExpression, -10, 0)
+            If tblExams_TeacherTimeTable2.Rows.Count = 0 Then RunSqlAccessR(sqlExpression, -10, 0)
 
             TimeTable2Use = "tblExams_TeacherTimeTable"
         End If
