@@ -33,6 +33,11 @@ Partial Public Class FrmExams
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." &
                    vbCrLf & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε",
                    MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            Font0.Dispose()
+            Font0HEAD.Dispose()
+            Font0u.Dispose()
+            Font1.Dispose()
+            Font2.Dispose()
             Exit Sub
         End If
 
@@ -322,6 +327,7 @@ Partial Public Class FrmExams
             Dim Pen2 As New Drawing.Pen(Color.Black) With {.DashStyle = Drawing2D.DashStyle.Solid}
 
             e.Graphics.DrawLine(Pen2, Left, Top, Left + 160, Top)
+            Pen2.Dispose()
 
             Top += 2
             sFormat.Alignment = StringAlignment.Near
@@ -342,6 +348,12 @@ Partial Public Class FrmExams
         If i < lastSupervisor.Count Then
             e.HasMorePages = True
         End If
+
+        Font0.Dispose()
+        Font0HEAD.Dispose()
+        Font0u.Dispose()
+        Font1.Dispose()
+        Font2.Dispose()
 
     End Sub
 
