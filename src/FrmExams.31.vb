@@ -273,9 +273,9 @@ WHERE ExamDate='" & ExamDate.ToString("yyy/MM/dd") & "' AND tblExams_Subjects.St
             For r As Integer = 0 To dgvTeacherSup.RowCount - 1
                 Dim IsEmpty As Boolean = True
                 For c As Integer = SupidxTot + 1 To dgvTeacherSup.ColumnCount - 1
-                    ' A cell counts as empty only when it is exactly one space. That is the text
-                    ' the room-and-type format writes for a teacher with no duties.
-                    If dgvTeacherSup(c, r).Value <> " " Then
+                    ' A cell counts as empty when it holds no text or only spaces. A single space
+                    ' is the text the room-and-type format writes for a teacher with no duties.
+                    If Trim(dgvTeacherSup(c, r).Value) <> "" Then
                         IsEmpty = False
                         Exit For
                     End If
