@@ -391,6 +391,7 @@ Partial Public Class FrmExams
 
         Dim results As Windows.Forms.DialogResult
         results = pd.ShowDialog()
+        pd.Dispose()
 
         If results = Windows.Forms.DialogResult.OK Then
 
@@ -399,6 +400,7 @@ Partial Public Class FrmExams
             Dim ppvw As New PrintPreviewDialog
             ppvw.Document = doc
             ppvw.ShowDialog()
+            ppvw.Dispose()
 
         End If
 
