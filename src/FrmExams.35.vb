@@ -31,6 +31,7 @@ Partial Public Class FrmExams
 
         Dim br As System.Drawing.Brush = Brushes.Black
         Dim sFormat As New StringFormat(StringFormatFlags.LineLimit) With {.LineAlignment = StringAlignment.Center}
+        Try
         Dim SchoolSettings = From Settings In Settings_ Select SchoolName = Settings("SchoolName"), SchoolYear = Settings("SchoolYear"), SchoolType = Settings("SchoolType")
         Dim UsersAdmin As Integer = (From u In tblUsers_ Where u("userPrivilages") = 3 Select u).Count
         ' Without school settings there is no name or year for the page header, so printing stops.
@@ -59,10 +60,12 @@ Partial Public Class FrmExams
         Dim i As Integer
         Dim Arr() As Date
         ' With the all-dates option, every exam date from the selected start onward is printed.
-        ' The end of the selection and the time filter are ignored when collecting dates.
+        ' The end of the selection is ignored, and a chosen time keeps only dates with an exam at that time.
         If chkDailyReportAll.Checked Then
             Dim StartDate As String = MCDailyReport.SelectionStart.ToString("yyyy/MM/dd")
-            sSQL = "SELECT DISTINCT(ExamDate) FROM tblExams_TimeTable WHERE ExamDate>='" & StartDate & "'  ORDER BY ExamDate"
+            Dim sTimeFilter As String = ""
+            If cbPrintWhat_Time.SelectedIndex <> 0 Then sTimeFilter = " AND StartTime like '%" & cbPrintWhat_Time.Text.Replace("'", "''") & "%'"
+            sSQL = "SELECT DISTINCT(ExamDate) FROM tblExams_TimeTable WHERE ExamDate>='" & StartDate & "'" & sTimeFilter & "  ORDER BY ExamDate"
             DT = RunSqlAccessR(sSQL, -10, 0)
             For Each r As DataRow In DT.Rows
                 ' Arr grows by one per date. The first ReDim gives length 1, and ReDim Preserve
@@ -164,7 +167,7 @@ Partial Public Class FrmExams
                 sLyk = ""
             End If
 
-            Dim TS As String = Trim(Split(SchoolSettings(0).SchoolYear, "-")(1))
+            Dim TS As String = Trim(Split(SchoolSettings(0).SchoolYear, "-").ElementAtOrDefault(1))
 
             sFormat.Alignment = StringAlignment.Center
             cellBounds = New RectangleF(lmAfter, tm, e.MarginBounds.Width, hGap)
@@ -494,9 +497,9 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
 
                             GreatestRowCount = Max(GreatestRowCount, lr)
                             ' A room's block needs 40 units per line. For example, with a margin
-                            ' height of 900 and 3 lines (120), the block must start at tm ≤ 780,
-                            ' or the whole room moves to the next page.
-                            Dim doesNotFit As Boolean = tm > e.MarginBounds.Height - (geomUpperRow * GreatestRowCount)
+                            ' bottom of 900 and 3 lines (120), the block must start at tm ≤ 780,
+                            ' or the whole room moves to the next page, unless it already heads a continued page.
+                            Dim doesNotFit As Boolean = tm > e.MarginBounds.Bottom - (geomUpperRow * GreatestRowCount) AndAlso Not (PageNo > 1 AndAlso LastRoomRec = NoOfRooms - 1)
                             If doesNotFit Then
                                 ' LastRec2 was already advanced past this slot. Restoring
                                 ' startedNumbers makes the next page select the same time group
@@ -802,6 +805,14 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
             End If
         End If
 
+        Finally
+            fontBold.Dispose()
+            fontTopics.Dispose()
+            fontMyriad.Dispose()
+            fontExtraSmall.Dispose()
+            fontSmall.Dispose()
+            sFormat.Dispose()
+        End Try
     End Sub
 
 End Class
