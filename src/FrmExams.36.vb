@@ -42,7 +42,7 @@ Partial Public Class FrmExams
     Private Sub DgvRoomsPerDateTime_RowStateChanged(sender As Object, e As DataGridViewRowStateChangedEventArgs) Handles dgvRoomsPerDateTime.RowStateChanged
         'The event handler below concerns the table showing which rooms should be used for exams on a specific date and time,
         'and is fired while the screen is loading. Check that the selected item indeed changed, not just that the grid is reloading
-        If Not e.StateChanged Then
+        If Not e.Row.Selected Then
             'Check that there are no changes waiting to be saved
             If dgvRoomsForExams_Changed Then
                 If MsgBox("Υπάρχουν αλλαγές που δεν έχετε αποθηκεύσει." & vbNewLine &
