@@ -313,7 +313,10 @@ Partial Public Class FrmExams
             Dim prevDialog As New PrintPreviewDialog
             prevDialog.Document = PrintDoc
             prevDialog.ShowDialog()
+            prevDialog.Dispose()
         End If
+        PrintDialog1.Dispose()
+        PrintDoc.Dispose()
 
     End Sub
 
