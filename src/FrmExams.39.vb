@@ -39,6 +39,7 @@ Partial Public Class FrmExams
         Dim ColFont As New Font(myFont, RowHeight, RegularFontStyle)
         Dim ColBrush As Brush = Brushes.Black
         Dim sf As StringFormat = New StringFormat(System.Drawing.StringFormatFlags.LineLimit)
+        Try
         sf.LineAlignment = StringAlignment.Center
         Dim ExistsData = From Settings In Settings_ Select New With {.SchoolName = Settings!SchoolName, .SchoolYear = Settings!SchoolYear, .SchoolType = Settings!SchoolType}
         Dim noOfSchoolAdmins As Integer = (From u In tblUsers_ Where u!userPrivilages = 3 Select u).Count
@@ -358,6 +359,15 @@ Partial Public Class FrmExams
                 Return
             End If
         End If
+        Finally
+            TitleBlockFont.Dispose()
+            TitleFont.Dispose()
+            ColTitleFont.Dispose()
+            Col2FonT.Dispose()
+            SmallFont.Dispose()
+            ColFont.Dispose()
+            sf.Dispose()
+        End Try
     End Sub
 
     Private Sub dgvExamTimeTable_MouseDown(sender As Object, e As MouseEventArgs) Handles dgvExamTimeTable.MouseDown
