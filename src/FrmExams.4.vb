@@ -142,7 +142,7 @@ Partial Public Class FrmExams
         sql = "INSERT INTO tblExams_Subjects (ExamsSubject, ExamsSubjectOMP, Separate, StartTime, EndTime) VALUES "
         For Each dr As DataGridViewRow In dgvSubjects.Rows
             If Not IsDBNull(dr.Cells("Εξετάσεις").Value) AndAlso dr.Cells("Εξετάσεις").Value Then
-                Dim rows() As Data.DataRow = dtt.Select("ExamsSubject ='" & dr.Cells("Μάθημα").Value & "'")
+                Dim rows() As Data.DataRow = dtt.Select("ExamsSubject ='" & Replace(dr.Cells("Μάθημα").Value, "'", "''") & "'")
                 ' The highest Separate comes from the rows read before the delete, for every
                 ' class, and is then raised to the highest number given so far in this loop.
                 maxsep = dtt.AsEnumerable().[Select](Function(es_) es_("Separate")).Max
@@ -166,7 +166,7 @@ Partial Public Class FrmExams
                     newRow("Separate") = "True"
                     examsT.Rows.Add(newRow)
                 Next
-                Dim rows2() As DataRow = examsT.Select("Subject ='" & ssg & "'")
+                Dim rows2() As DataRow = examsT.Select("Subject ='" & Replace(ssg, "'", "''") & "'")
                 Dim counter2 As Integer = 0
                 If rows2.Count() > 0 Then
                     counter2 = maxsep + 1
@@ -231,7 +231,7 @@ Partial Public Class FrmExams
                 ' index RemovedgvStudentsEmpltyCells uses.
                 If c.ColumnIndex < firstsubjcolumn Then Continue For
 
-                Dim rows() As Data.DataRow = dta.Select("AM ='" & AM & "' AND ExamsSubject='" & c.Value & "'")
+                Dim rows() As Data.DataRow = dta.Select("AM ='" & AM & "' AND ExamsSubject='" & Replace(If(IsDBNull(c.Value), "", c.Value), "'", "''") & "'")
 
                 ' New student-subject pairs start with facilities 1 and an empty room and
                 ' supervisor.
