@@ -19,6 +19,7 @@ Partial Public Class FrmExams
         Dim FontNonFetUnderline As Font = New Font(fontname, fontsize, subtitleunderlinefontstyle)
         Dim FontNonFetSmall As Font = New Font(fontname, fontsize - 3, nonfettfontstyle)
         Dim FontNonFetMedium As Font = New Font(fontname, fontsize, nonfettfontstyle)
+        Try
         Dim FontBrush As Brush = System.Drawing.Brushes.Black
         Dim DrawFormat As StringFormat = New StringFormat(StringFormatFlags.LineLimit) With {.LineAlignment = StringAlignment.Center}
 
@@ -51,9 +52,9 @@ Partial Public Class FrmExams
             e.Graphics.DrawString(CStr("ΣΧΟΛΙΚΗ ΧΡΟΝΙΑ: " & SchoolInfo.ElementAtOrDefault(0).SchoolYear), FontNonFetSmall, System.Drawing.Brushes.Black, bounds, DrawFormat)
 
             startx = e.MarginBounds.Left
-            ' SchoolYear must contain a '-'. Without one, Split returns a single element and index
-            ' (1) throws.
-            scn = Trim(Split(CStr(SchoolInfo.ElementAtOrDefault(0).SchoolYear), "-")(1))
+            ' The part of SchoolYear after the first '-'. Without one, Split returns a single element
+            ' and scn is empty.
+            scn = Trim(Split(CStr(SchoolInfo.ElementAtOrDefault(0).SchoolYear), "-").ElementAtOrDefault(1))
 
             DrawFormat.Alignment = StringAlignment.Center : bounds = New System.Drawing.RectangleF(startx, starty, e.MarginBounds.Width, 22)
             e.Graphics.DrawString("ΠΡΟΓΡΑΜΜΑ ΕΞΕΤΑΣΕΩΝ", FontNonFetUnderline, System.Drawing.Brushes.Black, bounds, DrawFormat)
@@ -93,6 +94,7 @@ Partial Public Class FrmExams
             If ds.Rows.Count > 0 Then
                 Dim groupedSortedRec = (From sr In ds Order By sr("ExamDate") Select CDate(sr.Item("ExamDate"))).Distinct()
                 Dim SRow1 = 0
+                Dim StartRec = LastRec
                 For Each dt In groupedSortedRec
                     ' Pagination runs on two counters: LastRec (kept between PrintPage calls)
                     ' counts subjects already printed, and idx counts subjects passed so far on
@@ -118,7 +120,7 @@ Partial Public Class FrmExams
                                 bounds = New System.Drawing.RectangleF(startx, starty, e.MarginBounds.Width, 22)
                                 e.Graphics.DrawRectangle(Pens.Black, bounds.Left, bounds.Top, bounds.Width, bounds.Height)
 
-                                e.Graphics.DrawString(salutation & " " & dtFrom.Year, FontNonFetUnderline, System.Drawing.Brushes.Black, bounds, DrawFormat)
+                                e.Graphics.DrawString(salutation & " " & dt.Year, FontNonFetUnderline, System.Drawing.Brushes.Black, bounds, DrawFormat)
                                 starty += bounds.Height
 
                                 starty += bounds.Height
@@ -130,7 +132,7 @@ Partial Public Class FrmExams
                         Dim ExamSubject = (From sr In ds Where sr("ExamDate") = dt Select sr.Item("ExamsSubject")).Distinct()
 
                         '++++++++++++++++++++++++++++++ TITLOS ANA MHNA +++++++++++++++++++++++++++++++++++++
-                        If (ExamSubject.Count + 2) * 22 + starty > e.MarginBounds.Height Then
+                        If LastRec > StartRec AndAlso (ExamSubject.Count + 2) * 22 + starty > e.MarginBounds.Bottom Then
                             e.HasMorePages = True
                             Return
                         End If
@@ -203,6 +205,13 @@ Partial Public Class FrmExams
             DrawFormat.Alignment = StringAlignment.Far : bounds = New System.Drawing.RectangleF(startx, starty, e.MarginBounds.Width, 30)
             e.Graphics.DrawString("Ημερομηνία Εκτύπωσης: " & GetDateTimeFromSQLServer().ToString("dddd, dd MMMM yyy"), FontNonFetSmall, System.Drawing.Brushes.Black, bounds, DrawFormat)
         End If
+        Finally
+            FontTitle.Dispose()
+            FontTitleUnderline.Dispose()
+            FontNonFetUnderline.Dispose()
+            FontNonFetSmall.Dispose()
+            FontNonFetMedium.Dispose()
+        End Try
 
     End Sub
 
