@@ -68,6 +68,7 @@ Partial Public Class FrmExams
         If SchoolSettings.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά" & _
                    " και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposePrintResources(HeadingFont, TitleFont, SchoolFont, PPrintFont, SubTitleFont, FooterFont, PStringFormat)
             Exit Sub
         End If
 
@@ -102,7 +103,7 @@ Partial Public Class FrmExams
 
 
         'Print name of class in a separate cell
-        If Not IsNothing(dgvExetazomena.SelectedRows) Then
+        If dgvExetazomena.SelectedRows.Count > 0 Then
             Dim Subj() As String = Nothing
 
             For Each dgv As DataGridViewRow In dgvExetazomena.SelectedRows
@@ -548,7 +549,14 @@ Partial Public Class FrmExams
         Else
         End If
 
+        DisposePrintResources(HeadingFont, TitleFont, SchoolFont, PPrintFont, SubTitleFont, FooterFont, PStringFormat)
 
+    End Sub
+
+    Private Sub DisposePrintResources(ByVal ParamArray items() As IDisposable)
+        For Each item As IDisposable In items
+            If Not IsNothing(item) Then item.Dispose()
+        Next
     End Sub
 #End Region
 End Class
