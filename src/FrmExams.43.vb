@@ -50,7 +50,7 @@ Partial Public Class FrmExams
                     ' with MaxSubjects = 3 the columns are Μάθημα1..Μάθημα3, and a student with
                     ' two subjects gets NULL in Μάθημα3. The alias SetN changes per column so each
                     ' subquery binds to its own copy of the table.
-                    SQLstring &= ",(SELECT ExamsSubject FROM tblExams_Students AS Set" & index & " WHERE Set" & index & ".AM=m_set.AM ORDER BY ExamsSubject OFFSET " & index & " ROWS FETCH NEXT 1 ROWS ONLY) AS Μάθημα" & (index + 1) & " "
+                    SQLstring &= ",(SELECT ExamsSubject FROM tblExams_Students AS Set" & index & " WHERE Set" & index & ".AM=m_set.AM AND Set" & index & ".facilities<>1 ORDER BY ExamsSubject OFFSET " & index & " ROWS FETCH NEXT 1 ROWS ONLY) AS Μάθημα" & (index + 1) & " "
                 Next
                 ' Students whose every row has facilities=1 are left out of the list.
                 SQLstring &= "FROM [tblExams_Students] AS m_set JOIN Students ON m_set.AM=Students.AM WHERE m_set.facilities<>1 ORDER BY Class, LastName, FirstName"
@@ -458,7 +458,7 @@ SELECT distinct userPMP, userSpecialty,[TeacherName]
                 ' and are not. Set6 limits the listed exams to the qualifying student/date pairs.
                 SQLstring = "  SELECT  [tblExams_Students].[AM],LastName AS Επώνυμο,FirstName AS Όνομα,Class AS Τμήμα,[tblExams_Students].[ExamsSubject] AS Μάθημα,[ExamRoom] AS Αίθουσα,[Supervisor] AS Επιτηρητής,tblExams_TimeTable.StartTime AS [Ώρα Έναρξης],tblExams_TimeTable.EndTime AS [Ώρα Λήξης],tblExams_TimeTable.ExamDate AS Ημερομηνία FROM [tblExams_Students]
 JOIN tblExams_TimeTable on tblExams_TimeTable.ExamsSubject=[tblExams_Students].ExamsSubject JOIN Students on [tblExams_Students].AM=Students.AM
-JOIN (SELECT AM FROM (SELECT *, COUNT(*) AS cnt FROM (SELECT  [AM],ExamDate FROM [tblExams_Students] JOIN tblExams_TimeTable on tblExams_TimeTable.ExamsSubject=[tblExams_Students].ExamsSubject GROUP BY AM, ExamDate, StartTime) AS Set01
+JOIN (SELECT DISTINCT AM FROM (SELECT *, COUNT(*) AS cnt FROM (SELECT  [AM],ExamDate FROM [tblExams_Students] JOIN tblExams_TimeTable on tblExams_TimeTable.ExamsSubject=[tblExams_Students].ExamsSubject GROUP BY AM, ExamDate, StartTime) AS Set01
   GROUP BY AM, ExamDate) AS Set02
   WHERE cnt>1) AS Set5 ON Set5.AM=Students.AM
   JOIN (  SELECT ExamDate, AM FROM (SELECT *, COUNT(*) AS cnt FROM (SELECT  [AM],ExamDate FROM [tblExams_Students] JOIN tblExams_TimeTable on tblExams_TimeTable.ExamsSubject=[tblExams_Students].ExamsSubject GROUP BY AM, ExamDate, StartTime) AS Set01
