@@ -541,7 +541,7 @@ ORDER BY ExamDate"
                 Subj = CStr(r.Cells("Μάθημα").Value)
             Else
                 ' Subject names are joined with ";".
-                If Not Subj.Contains(CStr(r.Cells("Μάθημα").Value)) Then
+                If Array.IndexOf(Subj.Split(";"c), CStr(r.Cells("Μάθημα").Value)) < 0 Then
                     Subj += ";" & r.Cells("Μάθημα").Value
                 End If
             End If
