@@ -40,7 +40,10 @@ Partial Public Class FrmExams
             ' Cancelling still opens a preview of the same document.
             Dim PrintPreviewDialog1 As New PrintPreviewDialog With {.Document = docToPrint}
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
+        dlgSettings.Dispose()
+        docToPrint.Dispose()
     End Sub
 
 End Class
