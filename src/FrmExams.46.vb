@@ -302,12 +302,12 @@ Partial Public Class FrmExams
                             Dim res101rows As Integer = yyyy.Distinct.Count
                             'res102 data
                             Dim ssss = From sts In tblExams_FilteredStds.AsEnumerable
-                                       Where sts("ExamsSubject") = RowAM("ExamsSubject") And sts("facilities") = False
+                                       Where sts("ExamsSubject") = RowAM("ExamsSubject") And sts("facilities") <= 1
                                        Select sts("ExamRoom")
                             Dim res102rows As Integer = ssss.Distinct.Count
                             'res103 data
                             Dim tttt = From sts In tblExams_FilteredStds.AsEnumerable
-                                       Where sts("ExamsSubject") = RowAM("ExamsSubject") And sts("facilities") = True
+                                       Where sts("ExamsSubject") = RowAM("ExamsSubject") And sts("facilities") > 1
                                        Select sts("ExamRoom")
                             Dim res103rows As Integer = tttt.Distinct.Count
 
@@ -348,7 +348,7 @@ Partial Public Class FrmExams
                             StrF.Alignment = StringAlignment.Center
                             xRec = New RectangleF(xLeft, yTop, Ar_Rec(y2), RowHeight)
                             e.Graphics.DrawRectangle(Pens.Black, xRec.Left, xRec.Top, xRec.Width, xRec.Height)
-                            e.Graphics.DrawString(res101rows, dFont2, Brushes.Black, xRec, StrF)
+                            e.Graphics.DrawString(res102rows, dFont2, Brushes.Black, xRec, StrF)
                             xLeft = xLeft + xRec.Width
 
                             y2 += 1
@@ -514,7 +514,7 @@ Partial Public Class FrmExams
                                     ' Holds the distinct supervisor values of this room's student
                                     ' rows, so many students under one supervisor give one entry.
                                     Dim SupervisorsList As List(Of Object) = (From sts In tblExams_FilteredStds.AsEnumerable
-                                                                              Order By sts("Supervisor")
+                                                                              Order By sts("Supervisor").ToString
                                                                               Where sts("ExamRoom") = RoomName
                                                                               Select sts("Supervisor")).Distinct.ToList
 
@@ -579,12 +579,12 @@ Partial Public Class FrmExams
 
                                     ' A 20-high row is raised to 40 when a supervisor entry reads
                                     ' "Παγκύπριες".
-                                    For Each Sup In SupervisorsList
+                                    For Each Sup In SupervisorsList.Concat(ExtraSupervisors.Cast(Of Object))
                                         If TypeOf Sup Is String Then
                                             If Sup = "Παγκύπριες" Then
                                                 If rowH = 20 Then rowH += 20
                                             End If
-                                        Else
+                                        ElseIf Not IsDBNull(Sup) Then
                                             If Sup.Comment = "Παγκύπριες" Then
                                                 If rowH = 20 Then rowH += 20
                                             End If
@@ -592,14 +592,14 @@ Partial Public Class FrmExams
                                     Next
 
                                     'Αν η αίθουσα δεν χωράει ούτε σε νέα σελίδα, μειώνω το ύψος της γραμμής (rowH)
-                                    If yTop <= 200 And yTop + (rowH * Max_Rows) > e.MarginBounds.Height Then
-                                        While yTop + (rowH * Max_Rows) > e.MarginBounds.Height And Max_Rows > 1
+                                    If yTop <= 200 And yTop + (rowH * Max_Rows) > e.MarginBounds.Bottom Then
+                                        While yTop + (rowH * Max_Rows) > e.MarginBounds.Bottom And Max_Rows > 1
                                             rowH -= 5
                                         End While
                                     End If
 
                                     'Έλεγχος αν το ύψος της γραμμής που προστίθεται δεν ξεπερνάει το όριο της σελίδας
-                                    If yTop + (rowH * Max_Rows) > e.MarginBounds.Height Then
+                                    If yTop + (rowH * Max_Rows) > e.MarginBounds.Bottom Then
 
                                         StrF.Alignment = StringAlignment.Near
                                         xLeft = e.MarginBounds.Left
@@ -612,6 +612,7 @@ Partial Public Class FrmExams
                                         'Δώσε μου επόμενη σελίδα
                                         PageNo += 1
                                         e.HasMorePages = True
+                                        rTitleFont.Dispose() : rTitleFont2.Dispose() : dTitleName.Dispose() : dFont.Dispose() : dFont2.Dispose() : StrF.Dispose()
                                         Exit Sub
                                     End If
 
@@ -697,7 +698,7 @@ Partial Public Class FrmExams
                                         Dim Comment As String = "Επιτήρηση"
                                         If TypeOf rowgroup Is String Then
                                             Supervisor = rowgroup
-                                        Else
+                                        ElseIf Not IsDBNull(rowgroup) Then
                                             Supervisor = rowgroup.Supervisor
                                             Comment = rowgroup.Comment
                                         End If
@@ -803,6 +804,7 @@ Partial Public Class FrmExams
             End If
 
         End If
+        rTitleFont.Dispose() : rTitleFont2.Dispose() : dTitleName.Dispose() : dFont.Dispose() : dFont2.Dispose() : StrF.Dispose()
     End Sub
 
 End Class
