@@ -21,7 +21,7 @@ Partial Public Class FrmExams
 
         ' The table entry is used only when both code and official name are non-empty. Otherwise
         ' the school-type mappings below are tried. Code X with name Y gives "(X) Y".
-        If DT.Rows.Count > 0 AndAlso DT.Rows(0)("SubjectCode") <> "" AndAlso DT.Rows(0)("SubjectOfficial") <> "" Then
+        If DT.Rows.Count > 0 AndAlso DT.Rows(0)("SubjectCode").ToString() <> "" AndAlso DT.Rows(0)("SubjectOfficial").ToString() <> "" Then
             result = "(" & DT.Rows(0)("SubjectCode") & ") " & DT.Rows(0)("SubjectOfficial")
         Else
             ' GET THE SCHOOL INFO TO DETERMINE SCHOOL TYPE
@@ -130,6 +130,9 @@ Partial Public Class FrmExams
             Dim PrintPreviewDialog1 As New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrDoc
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
+        PrDl.Dispose()
+        PrDoc.Dispose()
     End Sub
 End Class
