@@ -29,6 +29,10 @@ Partial Public Class FrmExams
         Dim UnderlineText As Font = New Font(myPrintFont_FontType, LeftMargin2, FontBoldUnderline)
         Dim qSubtitle3 As Font = New Font(myPrintFont_FontType, LeftMargin2 - 3, FontRegular)
         Dim qSubtitle4 As Font = New Font(myPrintFont_FontType, LeftMargin2, FontRegular)
+        Dim HeaderFontBold As Font = New Font(myPrintFont_FontType, 12, FontBold)
+        Dim HeaderFontRegular As Font = New Font(myPrintFont_FontType, 12, FontRegular)
+        Dim BoxFont As Font = New Font(myPrintFont_FontType, 13, FontBold)
+        Dim PageFonts() As Font = {qSubtitle, qTitle, BoldText, UnderlineText, qSubtitle3, qSubtitle4, HeaderFontBold, HeaderFontRegular, BoxFont}
         Dim PrintBrush As Brush = Brushes.Black
         ' LineLimit draws only whole lines that fit the rectangle, so text longer than a box is
         ' cut at the last full line instead of running into the next box.
@@ -44,6 +48,7 @@ Partial Public Class FrmExams
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." +
                    vbCrLf +
                    "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            Array.ForEach(PageFonts, Sub(f) f.Dispose())
             Exit Sub
         Else
             'Γραφή του Ονόματος του Σχολείου
@@ -120,6 +125,7 @@ Partial Public Class FrmExams
             ' no further pages.
             If IsNothing(Dates) Then
                 MessageBox.Show("Δεν υπάρχουν εξετάσεις για τις ημερομηνίες που επιλέξατε.", "Προειδοποίηση", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Array.ForEach(PageFonts, Sub(f) f.Dispose())
                 Exit Sub
             End If
             Dim X As Integer = 0
@@ -128,14 +134,13 @@ Partial Public Class FrmExams
                 If X >= LastRec Then
                     If cbPrintWhat_Time.SelectedIndex = 0 Then
                         ' The joins only supply Taxi, the first character of the class, for
-                        ' ordering. Because Taxi is in the DISTINCT list, an exam sat by students
-                        ' of several class levels returns one row per level, and each of those
-                        ' rows gets its own page.
-                        sql = "SELECT DISTINCT tblExams_TimeTableID, tblExams_TimeTable.ExamsSubject, ExamDate, StartTime, EndTime, LEFT(Class,1) AS Taxi FROM tblExams_TimeTable LEFT JOIN tblExams_Students on tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject LEFT JOIN Students ON tblExams_Students.AM=Students.AM WHERE ExamDate='" + Dates(X).ToString("yyyy/MM/dd") + "' ORDER BY StartTime, Taxi, ExamsSubject"
+                        ' ordering. The rows are grouped per exam and Taxi is the lowest class
+                        ' level sitting it, so each exam gives one row and one page.
+                        sql = "SELECT tblExams_TimeTableID, tblExams_TimeTable.ExamsSubject, ExamDate, StartTime, EndTime, MIN(LEFT(Class,1)) AS Taxi FROM tblExams_TimeTable LEFT JOIN tblExams_Students on tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject LEFT JOIN Students ON tblExams_Students.AM=Students.AM WHERE ExamDate='" + Dates(X).ToString("yyyy/MM/dd") + "' GROUP BY tblExams_TimeTableID, tblExams_TimeTable.ExamsSubject, ExamDate, StartTime, EndTime ORDER BY StartTime, MIN(LEFT(Class,1)), tblExams_TimeTable.ExamsSubject"
                     Else
                         ' Single quotes in the combo text are doubled so the text stays inside the
                         ' SQL literal.
-                        sql = "SELECT DISTINCT tblExams_TimeTableID, tblExams_TimeTable.ExamsSubject, ExamDate, StartTime, EndTime, LEFT(Class,1) AS Taxi FROM tblExams_TimeTable LEFT JOIN tblExams_Students on tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject LEFT JOIN Students ON tblExams_Students.AM=Students.AM WHERE ExamDate='" + Dates(X).ToString("yyyy/MM/dd") + "' AND StartTime like '%" + cbPrintWhat_Time.Text.Replace("'", "''") + "%' ORDER BY StartTime, Taxi, ExamsSubject"
+                        sql = "SELECT tblExams_TimeTableID, tblExams_TimeTable.ExamsSubject, ExamDate, StartTime, EndTime, MIN(LEFT(Class,1)) AS Taxi FROM tblExams_TimeTable LEFT JOIN tblExams_Students on tblExams_TimeTable.ExamsSubject=tblExams_Students.ExamsSubject LEFT JOIN Students ON tblExams_Students.AM=Students.AM WHERE ExamDate='" + Dates(X).ToString("yyyy/MM/dd") + "' AND StartTime like '%" + cbPrintWhat_Time.Text.Replace("'", "''") + "%' GROUP BY tblExams_TimeTableID, tblExams_TimeTable.ExamsSubject, ExamDate, StartTime, EndTime ORDER BY StartTime, MIN(LEFT(Class,1)), tblExams_TimeTable.ExamsSubject"
                     End If
                     dt = RunSqlAccessR(sql)
                     Dim XX2 As Integer = dt.Rows.Count
@@ -162,7 +167,7 @@ Partial Public Class FrmExams
                                     myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width, myPrintFont_y)
                                     ' The year comes from the clock at print time, not from the
                                     ' school-year setting used by the other heading.
-                                    e.Graphics.DrawString("ΠΑΓΚΥΠΡΙΕΣ ΕΞΕΤΑΣΕΙΣ ΠΡΟΣΒΑΣΗΣ " + Date.Now.ToString("yyyy"), New Drawing.Font("Arial", 12, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                    e.Graphics.DrawString("ΠΑΓΚΥΠΡΙΕΣ ΕΞΕΤΑΣΕΙΣ ΠΡΟΣΒΑΣΗΣ " + Date.Now.ToString("yyyy"), HeaderFontBold, Brushes.Black, myPrintFont_RectF, sf)
                                     myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
                                 Else
 
@@ -177,6 +182,8 @@ Partial Public Class FrmExams
                                     myPrintFont_x = e.PageSettings.PrintableArea.Width / 2 - Logo_X / 2
                                     myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, Logo_X, Logo_X)
                                     e.Graphics.DrawImage(MoecLogo, myPrintFont_RectF)
+                                    MoecLogo.Dispose()
+                                    imgFile.Dispose()
                                     myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
                                     myPrintFont_x = e.MarginBounds.Left
 
@@ -185,13 +192,13 @@ Partial Public Class FrmExams
                                     sf.Alignment = StringAlignment.Center
                                     myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width, myPrintFont_y)
 
-                                    e.Graphics.DrawString("ΥΠΟΥΡΓΕΙΟ ΠΑΙΔΕΙΑΣ, ΑΘΛΗΤΙΣΜΟΥ ΚΑΙ ΝΕΟΛΑΙΑΣ", New Drawing.Font("Arial", 12, FontStyle.Regular), Brushes.Black, myPrintFont_RectF, sf)
+                                    e.Graphics.DrawString("ΥΠΟΥΡΓΕΙΟ ΠΑΙΔΕΙΑΣ, ΑΘΛΗΤΙΣΜΟΥ ΚΑΙ ΝΕΟΛΑΙΑΣ", HeaderFontRegular, Brushes.Black, myPrintFont_RectF, sf)
                                     myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                     Dim SchoolYear As String = SchoolName_SchoolYear(0).SchoolYear
                                     sf.Alignment = StringAlignment.Center
                                     myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width, myPrintFont_y)
-                                    e.Graphics.DrawString("ΕΝΙΑΙΕΣ ΤΕΛΙΚΕΣ ΠΡΟΑΓΩΓΙΚΕΣ ΚΑΙ ΑΠΟΛΥΤΗΡΙΕΣ ΓΡΑΠΤΕΣ ΕΞΕΤΑΣΕΙΣ " + SchoolYear, New Drawing.Font("Arial", 12, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                    e.Graphics.DrawString("ΕΝΙΑΙΕΣ ΤΕΛΙΚΕΣ ΠΡΟΑΓΩΓΙΚΕΣ ΚΑΙ ΑΠΟΛΥΤΗΡΙΕΣ ΓΡΑΠΤΕΣ ΕΞΕΤΑΣΕΙΣ " + SchoolYear, HeaderFontBold, Brushes.Black, myPrintFont_RectF, sf)
                                     myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
                                 End If
                                 myPrintFont_y = 160
@@ -202,9 +209,9 @@ Partial Public Class FrmExams
                                 ' margin of 100 and a width of 650 give x 105 and width 640.
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x + StringLeftMargin / 2, myPrintFont_x2, (e.MarginBounds.Width - StringLeftMargin), myPrintFont_y)
                                 If Not IsModern Then
-                                    e.Graphics.DrawString("Τα πιο κάτω αναγράφονται από τον επιτηρητή στον πίνακα κάθε αίθουσας εξέτασης και η ορθότητά τους ελέγχεται από τα μέλη της Επιτροπής των Ενιαίων Τελικών Προαγωγικών και Απολυτήριων Γραπτών Εξετάσεων του Σχολείου.", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                    e.Graphics.DrawString("Τα πιο κάτω αναγράφονται από τον επιτηρητή στον πίνακα κάθε αίθουσας εξέτασης και η ορθότητά τους ελέγχεται από τα μέλη της Επιτροπής των Ενιαίων Τελικών Προαγωγικών και Απολυτήριων Γραπτών Εξετάσεων του Σχολείου.", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 Else
-                                    e.Graphics.DrawString("Τα πιο κάτω αναγράφονται από τον επιτηρητή στον πίνακα κάθε αίθουσας εξέτασης και η ορθότητά τους ελέγχεται από τα μέλη της Επιτροπής του Εξεταστικού Κέντρου.", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                    e.Graphics.DrawString("Τα πιο κάτω αναγράφονται από τον επιτηρητή στον πίνακα κάθε αίθουσας εξέτασης και η ορθότητά τους ελέγχεται από τα μέλη της Επιτροπής του Εξεταστικού Κέντρου.", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 End If
                                 myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
@@ -216,7 +223,7 @@ Partial Public Class FrmExams
                                 ' the left margin.
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("ΕΞΕΤΑΖΟΜΕΝΟ ΜΑΘΗΜΑ", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("ΕΞΕΤΑΖΟΜΕΝΟ ΜΑΘΗΜΑ", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x = myPrintFont_x + myPrintFont_RectF.Width
 
                                 Dim ExamTypeField As String = ""
@@ -237,53 +244,53 @@ Partial Public Class FrmExams
                                 myPrintFont_y = 90
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString(ExamsSubjectWCode, New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString(ExamsSubjectWCode, BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                 myPrintFont_y = 90
                                 myPrintFont_x = e.MarginBounds.Left
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("ΚΩΔΙΚΟΣ ΜΑΘΗΜΑΤΟΣ", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("ΚΩΔΙΚΟΣ ΜΑΘΗΜΑΤΟΣ", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x = myPrintFont_x + myPrintFont_RectF.Width
 
                                 myPrintFont_y = 90
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString(ExamTypeField, New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString(ExamTypeField, BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                 myPrintFont_y = 90
                                 myPrintFont_x = e.MarginBounds.Left
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("ΑΡΙΘΜΟΣ ΔΑΚΤΥΛΟΓΡΑΦΗΜΕΝΩΝ ΣΕΛΙΔΩΝ ΕΞΕΤΑΣΤΙΚΟΥ ΔΟΚΙΜΙΟΥ", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("ΑΡΙΘΜΟΣ ΔΑΚΤΥΛΟΓΡΑΦΗΜΕΝΩΝ ΣΕΛΙΔΩΝ ΕΞΕΤΑΣΤΙΚΟΥ ΔΟΚΙΜΙΟΥ", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x = myPrintFont_x + myPrintFont_RectF.Width
 
                                 myPrintFont_y = 90
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                 myPrintFont_y = 90
                                 myPrintFont_x = e.MarginBounds.Left
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("ΗΜΕΡΟΜΗΝΙΑ ΕΞΕΤΑΣΗΣ", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("ΗΜΕΡΟΜΗΝΙΑ ΕΞΕΤΑΣΗΣ", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x = myPrintFont_x + myPrintFont_RectF.Width
 
                                 myPrintFont_y = 90
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString(CDate(dr("ExamDate")).ToString("dd/MM/yyyy"), New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString(CDate(dr("ExamDate")).ToString("dd/MM/yyyy"), BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                 myPrintFont_y = 90
                                 myPrintFont_x = e.MarginBounds.Left
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("ΩΡΑ ΕΝΑΡΞΗΣ ΕΞΕΤΑΣΗΣ", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("ΩΡΑ ΕΝΑΡΞΗΣ ΕΞΕΤΑΣΗΣ", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x = myPrintFont_x + myPrintFont_RectF.Width
 
                                 myPrintFont_y = 90
@@ -291,20 +298,20 @@ Partial Public Class FrmExams
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
                                 ' CDate needs StartTime and EndTime to be convertible to dates; a
                                 ' null value throws.
-                                e.Graphics.DrawString(CDate(dr("StartTime")).ToString("HH:mm"), New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString(CDate(dr("StartTime")).ToString("HH:mm"), BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                 myPrintFont_y = 90
                                 myPrintFont_x = e.MarginBounds.Left
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("ΩΡΑ ΛΗΞΗΣ ΕΞΕΤΑΣΗΣ", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("ΩΡΑ ΛΗΞΗΣ ΕΞΕΤΑΣΗΣ", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x = myPrintFont_x + myPrintFont_RectF.Width
 
                                 myPrintFont_y = 90
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width / 2, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString(CDate(dr("EndTime")).ToString("HH:mm"), New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString(CDate(dr("EndTime")).ToString("HH:mm"), BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                 myPrintFont_y = 120
@@ -312,7 +319,7 @@ Partial Public Class FrmExams
                                 myPrintFont_x = e.MarginBounds.Left
                                 myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width, myPrintFont_y)
                                 e.Graphics.DrawRectangle(Pens.Black, myPrintFont_RectF.Left, myPrintFont_RectF.Top, myPrintFont_RectF.Width, myPrintFont_RectF.Height)
-                                e.Graphics.DrawString("ΚΑΤΟΧΗ / ΧΡΗΣΗ ΚΙΝΗΤΟΥ ΤΗΛΕΦΩΝΟΥ Ή ΑΛΛΗΣ ΗΛΕΚΤΡΟΝΙΚΗΣ ΣΥΣΚΕΥΗΣ ΣΤΗΝ ΟΠΟΙΑ ΑΠΟΘΗΚΕΥΟΝΤΑΙ ΠΛΗΡΟΦΟΡΙΕΣ (π.χ. ΗΛΕΚΤΡΟΝΙΚΟ ΡΟΛΟΪ ΧΕΙΡΟΣ) = ΑΠΟΠΕΙΡΑ ΔΟΛΙΕΥΣΗΣ", New Drawing.Font("Arial", 13, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                e.Graphics.DrawString("ΚΑΤΟΧΗ / ΧΡΗΣΗ ΚΙΝΗΤΟΥ ΤΗΛΕΦΩΝΟΥ Ή ΑΛΛΗΣ ΗΛΕΚΤΡΟΝΙΚΗΣ ΣΥΣΚΕΥΗΣ ΣΤΗΝ ΟΠΟΙΑ ΑΠΟΘΗΚΕΥΟΝΤΑΙ ΠΛΗΡΟΦΟΡΙΕΣ (π.χ. ΗΛΕΚΤΡΟΝΙΚΟ ΡΟΛΟΪ ΧΕΙΡΟΣ) = ΑΠΟΠΕΙΡΑ ΔΟΛΙΕΥΣΗΣ", BoxFont, Brushes.Black, myPrintFont_RectF, sf)
                                 myPrintFont_x = myPrintFont_x + myPrintFont_RectF.Width
 
 
@@ -337,13 +344,13 @@ Partial Public Class FrmExams
                                                Select sql_r("ExamRoom")
 
                                     myPrintFont_x = e.MarginBounds.Left
-                                    ' The rooms are placed from the bottom margin, not after the
-                                    ' boxes above. The non-modern boxes end 960 units below
+                                    ' The rooms are placed from the bottom margin, or right after
+                                    ' the boxes above when those reach lower. The non-modern boxes end 960 units below
                                     ' MarginBounds.Top (80 + 30 + 30 + 160 + 6 × 90 + 120).
-                                    myPrintFont_x2 = e.MarginBounds.Top + e.MarginBounds.Height - 66
+                                    myPrintFont_x2 = Math.Max(e.MarginBounds.Top + e.MarginBounds.Height - 66, myPrintFont_RectF.Bottom)
                                     myPrintFont_y = 22
                                     myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width, myPrintFont_y)
-                                    e.Graphics.DrawString("Το μάθημα εξετάζεται σε " + CStr(dt2.Rows.Count) + " αίθουσες:", New Drawing.Font("Arial", 10, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                    e.Graphics.DrawString("Το μάθημα εξετάζεται σε " + CStr(dt2.Rows.Count) + " αίθουσες:", BoldText, Brushes.Black, myPrintFont_RectF, sf)
                                     myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
 
                                     Dim AllRooms As String = ""
@@ -356,7 +363,7 @@ Partial Public Class FrmExams
                                         AllRooms = Strings.Left(AllRooms, AllRooms.Length - 2)
                                     End If
                                     myPrintFont_RectF = New RectangleF(myPrintFont_x, myPrintFont_x2, e.MarginBounds.Width, myPrintFont_y)
-                                    e.Graphics.DrawString(AllRooms, New Drawing.Font("Arial", 10, FontStyle.Bold), Brushes.Black, myPrintFont_RectF, sf)
+                                    e.Graphics.DrawString(AllRooms, BoldText, Brushes.Black, myPrintFont_RectF, sf)
                                     myPrintFont_x2 = myPrintFont_x2 + myPrintFont_RectF.Height
                                 End If
                                 XX += 1
@@ -366,6 +373,7 @@ Partial Public Class FrmExams
                                 If LastRec2 >= XX2 Or LastRec2 = 0 Then
                                 Else
                                     e.HasMorePages = True
+                                    Array.ForEach(PageFonts, Sub(f) f.Dispose())
                                     Exit Sub
                                 End If
                             Else
@@ -381,12 +389,14 @@ Partial Public Class FrmExams
                     Else
                         e.HasMorePages = True
                         LastRec2 = 0 ' Reset Secondary MaxRcords Varable
+                        Array.ForEach(PageFonts, Sub(f) f.Dispose())
                         Exit Sub
                     End If
                 End If
 
             Next
 
+            Array.ForEach(PageFonts, Sub(f) f.Dispose())
         End If
     End Sub
 #Enable Warning BC42105 ' Η συνάρτηση δεν επιστρέφει όλες τις οδούς κώδικα
