@@ -239,7 +239,7 @@ Partial Public Class FrmExams
                     ' value is in the list is replaced by the joined group.
                     If Not IsNothing(aParts) AndAlso aParts.Length > 1 Then
                         For Each dcColumn2 As DataColumn In dtExamTimeTable.Columns
-                            If dcColumn.ColumnName = sColumnToFind Then
+                            If dcColumn2.ColumnName = sColumnToFind Then
                                 For Each drRow As DataRow In dtExamTimeTable.Rows
                                     If Not IsDBNull(drRow(dcColumn2)) Then
                                         If aParts.Contains(drRow(dcColumn2)) Then
@@ -360,7 +360,7 @@ Partial Public Class FrmExams
                     For Each drAllTogetherExamed In dtAllTogetherExamed.Rows
                         For Each drExamSubject As DataRow In dtExamSubjects.Rows
                             If drExamSubject.Item("Μάθημα") = drAllTogetherExamed("Μάθημα") Then
-                                Dim drFoundRow() As DataRow = dtExamSubjectsNew.Select("Μάθημα ='" & drAllTogetherExamed("Μάθημα") & "'")
+                                Dim drFoundRow() As DataRow = dtExamSubjectsNew.Select("Μάθημα ='" & Replace(drAllTogetherExamed("Μάθημα"), "'", "''") & "'")
                                 If drFoundRow.Length > 0 Then
                                     dtExamSubjectsNew.Rows.Remove(drFoundRow.FirstOrDefault)
                                 End If
