@@ -293,8 +293,8 @@ Partial Public Class FrmExams
         Next
 
 
-        ' Availability rows for teachers no longer in TimeTable are removed after all inserts.
-        sql = "DELETE FROM tblExams_AvailableTeachers WHERE TeacherName NOT IN (SELECT DISTINCT TeacherName FROM TimeTable)"
+        ' Availability rows for teachers no longer in the timetable in use are removed after all inserts.
+        sql = "DELETE FROM tblExams_AvailableTeachers WHERE TeacherName NOT IN (SELECT DISTINCT TeacherName FROM " & TimeTable2Use & ")"
         RunSqlAccessR(sql, -10, 0)
 
         Me.Cursor = Cursors.Default
