@@ -50,7 +50,7 @@ Partial Public Class FrmExams
                     Case DataGridViewHitTestType.ColumnHeader
                         'A column header is clicked...
 
-                        Dim sCopyTo = dgvTeacherAvailability(hti.ColumnIndex, 0).OwningColumn.HeaderText 'To
+                        Dim sCopyTo = dgvTeacherAvailability.Columns(hti.ColumnIndex).HeaderText 'To
                         dgvTeacherAvailability.ContextMenuStrip = dgvTeacherAvailabilityContextMenu
                         dgvTeacherAvailabilityContextMenu.Items.Add("Αντιγραφή...")
                         Dim mni As ToolStripItem
@@ -247,7 +247,10 @@ Partial Public Class FrmExams
             Dim prnPreviewDlg As New PrintPreviewDialog
             prnPreviewDlg.Document = printDoc
             prnPreviewDlg.ShowDialog()
+            prnPreviewDlg.Dispose()
         End If
+        pDialog.Dispose()
+        printDoc.Dispose()
 
     End Sub
 
