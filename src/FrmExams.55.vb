@@ -59,6 +59,7 @@ Partial Public Class FrmExams
             Dim ppvw As PrintPreviewDialog = New PrintPreviewDialog
             ppvw.Document = printDoc
             ppvw.ShowDialog()
+            ppvw.Dispose()
         End If
     End Sub
 End Class
