@@ -31,6 +31,7 @@ Partial Public Class FrmExams
         Dim bsh As Brush = Brushes.Black
         Dim sfm As StringFormat = New StringFormat(StringFormatFlags.LineLimit)
         sfm.LineAlignment = StringAlignment.Center
+        Try
 
         Dim schoolinfo = From Settings In Settings_
                          Select SchoolName = Settings("SchoolName"), SchoolYear = Settings("SchoolYear"), SchoolType = Settings("SchoolType")
@@ -349,9 +350,9 @@ Partial Public Class FrmExams
 
         tp += rtf.Height + 2
 
-        ' The legend lists only codes seen on the current page, because the list is recreated on
-        ' every call.
-        listofdiefkolynseistoprint = New List(Of String)
+        ' The legend lists the codes seen on all pages of the current subject, because the list is
+        ' recreated on the subject's first page.
+        If PageNo = 1 Then listofdiefkolynseistoprint = New List(Of String)
 
         Dim nr As Integer = 0
         For Each frw As DataRow In studentsdt.Rows
@@ -429,7 +430,9 @@ Partial Public Class FrmExams
 
                 Do While ms.Height > 22
                     psize = psize - 1
+                    Dim prevfn As Font = fn
                     fn = New Font(fn.Name, psize, fn.Style)
+                    If prevfn IsNot lfo Then prevfn.Dispose()
                     ms = e.Graphics.MeasureString(frm.FirstOrDefault()("diefkolynseis"), fn, w4)
                 Loop
 
@@ -444,6 +447,7 @@ Partial Public Class FrmExams
 
                 ' Restores the row font so the following columns are not drawn in the shrunken
                 ' size.
+                If fn IsNot lfo Then fn.Dispose()
                 fn = lfo
 
                 sfm.Alignment = StringAlignment.Near
@@ -535,7 +539,7 @@ Partial Public Class FrmExams
             ' When the next row would not fit, this requests another page. PageNo above 1 skips
             ' the subject header, LastRec is stepped back to repeat this subject, and LastRec2
             ' resumes at the first row not yet drawn.
-            If tp + rtf.Height > e.MarginBounds.Height Then
+            If tp + rtf.Height > e.MarginBounds.Bottom Then
                 PageNo += 1
                 LastRec -= 1
                 e.HasMorePages = True
@@ -573,7 +577,7 @@ Partial Public Class FrmExams
             Dim sizeRegular As SizeF = e.Graphics.MeasureString(SpecialNeedsParoxesDic.Item(listofdiefkolynseistoprint(i)), fRegular)
             ' Moves the legend to a new line when the bold code plus its description does not fit
             ' in the width remaining from lf.
-            If sizeBold.Width + sizeRegular.Width > e.MarginBounds.Width - lf Then
+            If sizeBold.Width + sizeRegular.Width > e.MarginBounds.Right - lf Then
                 addline = False
                 tp += rtf.Height
                 lf = e.MarginBounds.Left
@@ -596,6 +600,9 @@ Partial Public Class FrmExams
             e.Graphics.DrawString(SpecialNeedsParoxesDic.Item(listofdiefkolynseistoprint.Item(i)), fRegular, Brushes.Black, rtf, sfm)
             lf = lf + rtf.Width
         Next
+        fRegular.Dispose()
+        fBold.Dispose()
+        p.Dispose()
         lf = e.MarginBounds.Left
         ' The footer is drawn at the bottom margin, below the table area.
         tp = e.MarginBounds.Bottom
@@ -615,6 +622,14 @@ Partial Public Class FrmExams
             PageNo = 1
             e.HasMorePages = True
         End If
+        Finally
+            fB.Dispose()
+            fBs.Dispose()
+            fBU.Dispose()
+            fr.Dispose()
+            fn.Dispose()
+            sfm.Dispose()
+        End Try
     End Sub
 
 End Class
