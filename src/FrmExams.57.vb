@@ -53,6 +53,7 @@ Partial Public Class FrmExams
             Dim objPrintPreviewDialog As New PrintPreviewDialog
             objPrintPreviewDialog.Document = objPrintDocument
             objPrintPreviewDialog.ShowDialog()
+            objPrintPreviewDialog.Dispose()
         End If
     End Sub
 #End Region
