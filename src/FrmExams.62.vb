@@ -39,6 +39,7 @@ Partial Public Class FrmExams
         Dim b As Brush = Brushes.Black
         Dim stf As New StringFormat(StringFormatFlags.LineLimit)
         stf.LineAlignment = StringAlignment.Center
+        Try
 
         Dim SchoolSettings = From Settings In mdCopyTablesToPublicVar.Settings_ Select SchoolName = Settings("SchoolName"), SchoolYear = Settings("SchoolYear"), SchoolType = Settings("SchoolType")
         Dim AdminsCount As Integer = (From u In mdCopyTablesToPublicVar.tblUsers_ Where u("userPrivilages") = 3 Select u).Count
@@ -190,8 +191,8 @@ Partial Public Class FrmExams
                         Plithos = RR + 1
                         ' And binds tighter than Or. A new page is asked for only while rows
                         ' remain, either when the page is full of 20 rows or when TopMargin passes
-                        ' the margin height.
-                        If RR < myAbsentStudent.Count - 1 And TopMargin > e.MarginBounds.Height Or RR < myAbsentStudent.Count - 1 And counter >= multiplyBy Then
+                        ' the bottom margin.
+                        If RR < myAbsentStudent.Count - 1 And TopMargin > e.MarginBounds.Bottom Or RR < myAbsentStudent.Count - 1 And counter >= multiplyBy Then
                             LastRec4 = RR + 1
                             e.HasMorePages = True
                             Exit Sub
@@ -243,6 +244,14 @@ Partial Public Class FrmExams
             End If
         Next
 
+        Finally
+            TableTitle_Font.Dispose()
+            gr_SubTitleF.Dispose()
+            gr_SubTitleFSmall.Dispose()
+            gr_SchoolYearF.Dispose()
+            gr_OtherInfoF.Dispose()
+            stf.Dispose()
+        End Try
     End Sub
 
     Sub PrintAbsentsPerSelectedSubject()
