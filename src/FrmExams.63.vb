@@ -34,6 +34,7 @@ Partial Public Class FrmExams
         Dim format As New StringFormat(StringFormatFlags.LineLimit) With {
             .LineAlignment = StringAlignment.Center
         }
+        Try
 
         Dim SchoolNameYear = From Settings In Settings_
             Select SchoolName = Settings("SchoolName"), SchoolYear = Settings("SchoolYear"), SchoolType = Settings("SchoolType")
@@ -72,6 +73,7 @@ Partial Public Class FrmExams
             End If
             ThisWeek(ThisWeek.Length - 1) = row.Cells("Μάθημα").Value
         Next
+        If IsNothing(ThisWeek) Then ThisWeek = New String() {}
 
         ' Sort the subjects ascending so that pages follow subject order. The same selection
         ' always sorts the same way, so LastRec points to the same subject on every call.
@@ -189,9 +191,9 @@ Partial Public Class FrmExams
                     StudentsPerPage += 1
                     CountedStudentsOnPage = StudentIndex + 1
                     ' Break the page only while more absentees remain, and when y has passed the
-                    ' margin height or 20 rows are already printed. LastRec4 records where the
+                    ' bottom margin or 20 rows are already printed. LastRec4 records where the
                     ' next PrintPage call resumes within this subject.
-                    If (StudentIndex < NewsList.Count - 1 And y > e.MarginBounds.Height) Or
+                    If (StudentIndex < NewsList.Count - 1 And y > e.MarginBounds.Bottom) Or
                         (StudentIndex < NewsList.Count - 1 And StudentsPerPage >= students_per_page) Then
                         LastRec4 = StudentIndex + 1
                         e.HasMorePages = True
@@ -220,6 +222,14 @@ Partial Public Class FrmExams
             End If
         Next
 
+        Finally
+            TitleFont.Dispose()
+            TitleUnderlineFont.Dispose()
+            SubjectFont.Dispose()
+            SchoolNameYearFont.Dispose()
+            TextFont.Dispose()
+            format.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -343,6 +353,7 @@ Partial Public Class FrmExams
             e.Graphics.DrawString(Duration,
                                    TitleFont, Brushes.Black, layoutRectangle, format)
         End If
+        x = e.MarginBounds.Left
         ' y moves down a full row even when the duration is not drawn, because layoutRectangle
         ' still has height 22.
         y += layoutRectangle.Height
@@ -351,6 +362,10 @@ Partial Public Class FrmExams
         ' Leave an extra 10-unit gap between the title block and the list.
         y += 10
 
+        TitleFont.Dispose()
+        TitleUnderlineFont.Dispose()
+        SubjectFont.Dispose()
+        format.Dispose()
     End Sub
 
 End Class
