@@ -193,6 +193,10 @@ Partial Public Class FrmExams
 
         y = RectText.Top + RectText.Height
         x = e.MarginBounds.Left
+        pen.Dispose()
+        sf.Dispose()
+        oFont_dynamic.Dispose()
+        oFont.Dispose()
     End Sub
     Private Sub cbPrintWhat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbPrintWhat.SelectedIndexChanged
         cbPrintWhat_Time.Enabled = True
@@ -296,6 +300,10 @@ Partial Public Class FrmExams
         Else
             Dim PrintPview As New PrintPreviewDialog With {.Document = PrintDocument1}
             PrintPview.ShowDialog()
+            PrintPview.Dispose()
         End If
+        RemoveHandler PrintDocument1.PrintPage, AddressOf PrintAbsentsOverview_PrintPage
+        PDialog.Dispose()
+        PrintDocument1.Dispose()
     End Sub
 End Class
