@@ -45,6 +45,7 @@ Partial Public Class FrmExams
         Dim PenDot As New Pen(Color.Gray)
         PenDot.DashStyle = Drawing2D.DashStyle.Dot
         PenDot.Width = 1.0F
+        Try
 
         ' tblExams_Students_ is loaded on first use, so only the first page pays for the copy.
         If IsNothing(tblExams_Students_) Then
@@ -306,7 +307,7 @@ Partial Public Class FrmExams
                         ' A page break happens here only while names for this subject remain.
                         ' After the last name the subject-level check below decides, so a subject
                         ' never ends with an empty continuation.
-                        If Y > e.MarginBounds.Height And LastRec4 < AM.Count Then
+                        If Y > e.MarginBounds.Bottom And LastRec4 < AM.Count Then
                             ' Before leaving the page, the subject, time and date cells are drawn
                             ' from their group tops (ptY3, ptY2, ptY) down to the current Y.
                             ' Groups split across pages then still have their side columns on each
@@ -330,7 +331,7 @@ Partial Public Class FrmExams
 
                     ' Breaks only if more subjects remain in this slot. Before leaving, it closes
                     ' the time and date cells drawn so far on this page.
-                    If Y > e.MarginBounds.Height And LastRec3 < AbscentsSubject.Count Then
+                    If Y > e.MarginBounds.Bottom And LastRec3 < AbscentsSubject.Count Then
                         PrintAbsentsOverviewTime_PrintPage(e, AbscentStart, ptY2, Y, True, IsLastRecBefore, IsLastStartTime)
 
                         PrintAbsentsOverviewDate_PrintPage(e, AbscentDate, ptY, Y, True, IsLastRecBefore, IsLastStartTime)
@@ -347,7 +348,7 @@ Partial Public Class FrmExams
 
                 ' Same check one level up. The date cell is closed before leaving for the next
                 ' page.
-                If Y > e.MarginBounds.Height And LastRec2 < AbscentStarts.Count Then
+                If Y > e.MarginBounds.Bottom And LastRec2 < AbscentStarts.Count Then
                     PrintAbsentsOverviewDate_PrintPage(e, AbscentDate, ptY, Y, True, True, IsLastStartTime)
 
                     e.HasMorePages = True
@@ -363,12 +364,23 @@ Partial Public Class FrmExams
 
             ' Exit For reaches End Sub with HasMorePages set. After the last date it stays False,
             ' which ends the print job.
-            If Y > e.MarginBounds.Height And LastRec < AbscentDates.Count Then
+            If Y > e.MarginBounds.Bottom And LastRec < AbscentDates.Count Then
                 e.HasMorePages = True
                 Exit For
             End If
         Next
 
+        Finally
+            headerfnt.Dispose()
+            headerCoursefnt.Dispose()
+            headerLinefnt.Dispose()
+            CourseLinefnt.Dispose()
+            Itemfnt.Dispose()
+            PenBold.Dispose()
+            PenNormal.Dispose()
+            PenDot.Dispose()
+            stringFormat.Dispose()
+        End Try
     End Sub
 #End Region
 
