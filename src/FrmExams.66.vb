@@ -207,6 +207,16 @@ Partial Public Class FrmExams
         End If
 
         e.Graphics.DrawString(mathima, font_times, Brushes.Black, theRectangle, format_printing)
+
+        font_title.Dispose()
+        font_school_class_title.Dispose()
+        font_subjects_titles.Dispose()
+        font_times.Dispose()
+        font_records.Dispose()
+        format_printing.Dispose()
+        pen_lastline.Dispose()
+        pen_borders.Dispose()
+        pen_grid.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the time cell of a row. y_start_times is its own start, separate from the subject
@@ -287,6 +297,16 @@ Partial Public Class FrmExams
         ' CDate reads stTm using the current culture and throws InvalidCastException if it cannot
         ' parse it. HH gives a 24-hour clock. The ":" is replaced by the culture's time separator.
         e.Graphics.DrawString(CDate(stTm).ToString("HH:mm"), font_times, Brushes.Black, theRectangle, format_printing)
+
+        font_title.Dispose()
+        font_school_class_title.Dispose()
+        font_subjects_titles.Dispose()
+        font_times.Dispose()
+        font_records.Dispose()
+        format_printing.Dispose()
+        pen_lastline.Dispose()
+        pen_borders.Dispose()
+        pen_grid.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the date cell, which is the leftmost column of the row. It has its own start,
@@ -367,6 +387,16 @@ Partial Public Class FrmExams
         ' CDate parses with the current culture and throws if stDt is not a valid date. In this
         ' format "/" is the culture's date separator, so the printed separator may not be a slash.
         e.Graphics.DrawString(CDate(stDt).ToString("dd/MM/yyyy"), font_times, Brushes.Black, theRectangle, format_printing)
+
+        font_title.Dispose()
+        font_school_class_title.Dispose()
+        font_subjects_titles.Dispose()
+        font_times.Dispose()
+        font_records.Dispose()
+        format_printing.Dispose()
+        pen_lastline.Dispose()
+        pen_borders.Dispose()
+        pen_grid.Dispose()
     End Sub
 
 End Class
