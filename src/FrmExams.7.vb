@@ -136,10 +136,10 @@ SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Cla
             If dtStudentsOrdered.Rows.Count > 0 Then
                 datarowsArr = dtStudentsOrdered.Select("AM='" & ROW("AM") & "'")
                 If datarowsArr.Count > 0 Then
-                    If Not datarowsArr(0)("Μάθημα").ToString.Contains(ROW("ExamsSubject")) Then
+                    If Not datarowsArr(0)("Μάθημα").ToString.Split(New String() {" | "}, StringSplitOptions.None).Contains(ROW("ExamsSubject").ToString) Then
                         datarowsArr(0)("Μάθημα") &= " | " & ROW("ExamsSubject")
-                        otherAddedSubject = True
                     End If
+                    otherAddedSubject = True
 
                 End If
             End If
