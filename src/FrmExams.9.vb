@@ -132,8 +132,8 @@ Partial Public Class FrmExams
                     For Each DistinctClass In DistinctClasses
                         ' Students with a nonzero CountPerClass come first. The remaining keys,
                         ' ending with AM, make the seating order repeatable.
-                        Dim ThisClassMembers() As DataRow = NewTable.Select("Τμήμα='" & DistinctClass.Τμήμα &
-                                                                               "' AND Μάθημα='" & MyCountPerMaf.Μάθημα &
+                        Dim ThisClassMembers() As DataRow = NewTable.Select("Τμήμα='" & Replace(DistinctClass.Τμήμα, "'", "''") &
+                                                                               "' AND Μάθημα='" & Replace(MyCountPerMaf.Μάθημα, "'", "''") &
                                                                                "'", "CountPerClass Desc, Τμήμα ASC, Επίθετο ASC, Όνομα ASC, AM ASC")
                         Dim ExitLoopFull As Boolean = False
                         Dim UseExtraRow As Integer
@@ -195,6 +195,12 @@ Partial Public Class FrmExams
                                         Next
                                         If RowToFill = UseExtraRow Then
                                             RowFound = True
+                                            ' Members past the room size were not seated. They go on with the
+                                            ' ordinary leftovers to the next pass.
+                                            If IsNothing(ClassDeleteCriteria) = False Then
+                                                Dim Unseated() As DataRow = ClassDeleteCriteria.Where(Function(r) Array.IndexOf(ThisClassMembers, r) >= RowToFill).ToArray
+                                                If Unseated.Length > 0 Then DeleteCriteria = If(DeleteCriteria, New DataRow() {}).Concat(Unseated).ToArray
+                                            End If
                                             ClassDeleteCriteria = Nothing
                                             Exit For
                                         End If
