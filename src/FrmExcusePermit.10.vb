@@ -37,6 +37,10 @@ Partial Public Class FrmExcusePermit
 
         Dim Document__1 As New PrintDocument
         AddHandler Document__1.PrintPage, AddressOf PrintDocument2_In_PrintPage
+        AddHandler Document__1.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+                                               PageNo = 1
+                                               LastRec = 0
+                                           End Sub
 
         Dim PrintDialog1 As New PrintDialog
         Dim result As DialogResult
@@ -134,6 +138,7 @@ Partial Public Class FrmExcusePermit
         ' empty and no further page is requested.
         If dtprintin.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(fnt_12_Bold, fnt_18_Default, fnt_18_Bold, fnt_18_BoldUnder, fnt_12_Bold_1, fnt_12_BoldUnder_1, fnt_12_Default_1, fnt_14_Default_1, fnt_14_Bold_1, fnt_10_Default_1, fnt_10_Bold_1, fnt_10_BoldItalic_1, fnt_22_BoldUnder, fnt_12_BoldUnder, fnt_12_Default, fnt_9_Default, myStringFormat)
             Exit Sub
         End If
         Dim Status As Integer
@@ -476,6 +481,13 @@ Partial Public Class FrmExcusePermit
             Else
                 iCol = iCol + 1
             End If
+        Next
+        DisposeAll(fnt_12_Bold, fnt_18_Default, fnt_18_Bold, fnt_18_BoldUnder, fnt_12_Bold_1, fnt_12_BoldUnder_1, fnt_12_Default_1, fnt_14_Default_1, fnt_14_Bold_1, fnt_10_Default_1, fnt_10_Bold_1, fnt_10_BoldItalic_1, fnt_22_BoldUnder, fnt_12_BoldUnder, fnt_12_Default, fnt_9_Default, myStringFormat)
+    End Sub
+
+    Private Sub DisposeAll(ParamArray items As IDisposable())
+        For Each item As IDisposable In items
+            item.Dispose()
         Next
     End Sub
 
