@@ -59,7 +59,7 @@ Partial Public Class FrmExcusePermit
             End If
         Else
             ' This branch handles 8 periods and reads rows 0 to 7.
-            Dim t = tn
+            Dim t = CDate(tn.ToString("HH:mm"))
             If t >= CDate(CDate(FrmLogin.orario(0, 0)).ToString("HH:mm")) AndAlso t <= CDate(CDate(FrmLogin.orario(0, 1)).ToString("HH:mm")) Then
                 thisperiod = 1
             ElseIf t >= CDate(CDate(FrmLogin.orario(1, 0)).ToString("HH:mm")) AndAlso t <= CDate(CDate(FrmLogin.orario(1, 1)).ToString("HH:mm")) Then
