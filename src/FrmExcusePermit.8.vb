@@ -144,7 +144,7 @@ Partial Public Class FrmExcusePermit
         End If
 
         If dgvStudents_In_Out.Name = dgvStudents.Name Then
-            If dtpLeaveDateTime_Time_In_Out.Value >= dtpReturnDateTime.Value Then
+            If dtpLeaveDateTime_Time_In_Out.Value.TimeOfDay >= dtpReturnDateTime.Value.TimeOfDay Then
                 rVal = False
             End If
         End If
@@ -234,7 +234,11 @@ Partial Public Class FrmExcusePermit
     End Sub
 
     Private Sub MnuFile_Print_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFile_Print.Click
-        PrintPermit()
+        If dgvStudents_In_Out.Name = dgvStudents.Name Then
+            PrintPermit()
+        Else
+            PrintPermit_In()
+        End If
     End Sub
 
     Private Sub TsbPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbPrint.Click
@@ -259,6 +263,10 @@ Partial Public Class FrmExcusePermit
         Dim pDoc = New PrintDocument()
 
         AddHandler pDoc.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler pDoc.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+                                        PageNo = 1
+                                        LastRec = 0
+                                    End Sub
 
         Dim PrintDialog1 = New PrintDialog()
 
