@@ -40,6 +40,7 @@ Partial Public Class FrmExcusePermit
         ' box holds one line. Alignment and LineAlignment carry over from box to box, so each
         ' block sets the values it needs.
         Dim rFormat As New StringFormat(StringFormatFlags.LineLimit) With {.Trimming = StringTrimming.EllipsisCharacter, .LineAlignment = StringAlignment.Center}
+        Try
         ' The usable width is split into 48 columns, and every row's boxes add up to 48 of them.
         ' CInt rounds, so with a margin width of 650 a column is 14 (650 / 48 = 13.54) and a full
         ' row is 672 wide, slightly past the right margin.
@@ -186,7 +187,7 @@ Partial Public Class FrmExcusePermit
                         mySql = "SELECT TeacherName FROM tblExcusePermit WHERE tblExcusePermitID=" & tblExcusePermitID
                         Dim dtbTeachername As DataTable = RunSqlAccessR(mySql)
                         If dtbTeachername.Rows.Count > 0 Then
-                            Dim strTeacherName As String = dtbTeachername.Rows(0)("TeacherName")
+                            Dim strTeacherName As String = dtbTeachername.Rows(0)("TeacherName").ToString()
                             rpText = New RectangleF(X, Y, 24 * myTab, 22)
                             e.Graphics.DrawString(strTeacherName, f11, Brushes.Black, rpText, rFormat)
                         End If
@@ -384,6 +385,13 @@ Partial Public Class FrmExcusePermit
                         X += rpText.Width
                         rpText = New RectangleF(X, Y, 29 * myTab, 22)
                         e.Graphics.DrawString("Ώρα: " & dtpLeaveDateTime_Time.Value.ToString("HH:mm"), f3, Brushes.Black, rpText, rFormat)
+                        Y += rpText.Height
+                        X = e.MarginBounds.Left
+                        rpText = New RectangleF(X, Y, 19 * myTab, 22)
+                        e.Graphics.DrawString("Δ. ΕΠΙΣΤΡΟΦΗ ΣΤΟ ΣΧΟΛΕΙΟ: ", f3, Brushes.Black, rpText, rFormat)
+                        X += rpText.Width
+                        rpText = New RectangleF(X, Y, 29 * myTab, 22)
+                        e.Graphics.DrawString("Ώρα: " & dtpReturnDateTime.Value.ToString("HH:mm"), f3, Brushes.Black, rpText, rFormat)
 
                         Y += rpText.Height
                         X = e.MarginBounds.Left
@@ -398,7 +406,7 @@ Partial Public Class FrmExcusePermit
                             mySql = "SELECT TeacherName FROM tblExcusePermit WHERE tblExcusePermitID=" & tblExcusePermitID
                             Dim dtbTeachername As DataTable = RunSqlAccessR(mySql)
                             If dtbTeachername.Rows.Count > 0 Then
-                                Dim strTeacherName As String = dtbTeachername.Rows(0)("TeacherName")
+                                Dim strTeacherName As String = dtbTeachername.Rows(0)("TeacherName").ToString()
                                 rpText = New RectangleF(X, Y, 24 * myTab, 22)
                                 e.Graphics.DrawString(strTeacherName, f11, Brushes.Black, rpText, rFormat)
                             End If
@@ -510,5 +518,10 @@ Partial Public Class FrmExcusePermit
                 currentStudentIndex += 1
             Next
         End If
+        Finally
+            For Each d As IDisposable In New IDisposable() {r_schoolName1, f1, f1b, f1bu, f11b, f11bu, f11, f2, f2b, f3, f3b, f3i, rFont17, r_type, r_Font14, rFont12, rFormat}
+                d.Dispose()
+            Next
+        End Try
     End Sub
 End Class
