@@ -265,6 +265,7 @@ Public Class FrmPaidagogikesOmadesOverview
             dtT.Columns.Add(rowC("Subject"), Type.GetType("System.String"))
 
             For Each sTemplevel1 In Fltr
+                If dtT.Select("StudentID = " & sTemplevel1.StudentID).Length > 0 Then Continue For
                 Dim rowF As DataRow = dtT.NewRow
                 rowF.Item("StudentID") = sTemplevel1.StudentID
                 rowF.Item(rowC("Subject")) = sTemplevel1.GradeComment
@@ -272,8 +273,7 @@ Public Class FrmPaidagogikesOmadesOverview
             Next
             ' The key expects one grade text per student for this subject. DtP is DISTINCT over
             ' the text, so two different entries for the same student and subject within the
-            ' window give two rows with the same StudentID, and a key over duplicate values is
-            ' refused.
+            ' window give two rows with the same StudentID; the loop above keeps only the first.
             dtT.PrimaryKey = New DataColumn() {dtT.Columns("StudentID")}
             ' Merge matches rows through the StudentID primary keys of dtS and dtT; without them
             ' the grade rows would be appended as new rows. The subject column is new to dtS and
@@ -523,6 +523,7 @@ Public Class FrmPaidagogikesOmadesOverview
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις " &
                    "διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information _
                    , "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
             Exit Sub
         Else
             'Εκτύπωση header στο πάνω μέρος της σελίδας
@@ -553,6 +554,7 @@ Public Class FrmPaidagogikesOmadesOverview
                     ' Printing needs a selected group; the page ends here and no further pages are
                     ' requested.
                     MsgBox("Δεν υπάρχουν αρκετά δεδομένα για να προχωρήσει η εκτύπωση", MsgBoxStyle.Information, "Αδύνατη εκτύπωση")
+                    DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
                     Exit Sub
                 Else
                     Dim Selection As String = dgvTmSynd.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value
@@ -912,6 +914,7 @@ Public Class FrmPaidagogikesOmadesOverview
 
 
         End If 'ΕΛΕΓΧΟΣ ΟΤΙ ΕΧΟΥΝ ΚΑΤΑΧΩΡΗΘΕΙ SchoolName και SchoolYear
+        DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
 
     End Sub 'sub printdocument_paint
 
@@ -1008,6 +1011,7 @@ Public Class FrmPaidagogikesOmadesOverview
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις " &
                    "διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information _
                    , "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
             Exit Sub
         Else
             'Εκτύπωση header στο πάνω μέρος της σελίδας
@@ -1035,6 +1039,7 @@ Public Class FrmPaidagogikesOmadesOverview
                 ' Κατασκευή τυχόν παραλλαγής ονόματος Τμήματος ή Συνδιδασκαλίας.
                 If IsNothing(dgvTmSynd.CurrentRow) Then
                     MsgBox("Δεν υπάρχουν αρκετά δεδομένα για να προχωρήσει η εκτύπωση", MsgBoxStyle.Information, "Αδύνατη εκτύπωση")
+                    DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
                     Exit Sub
                 Else
                     Dim Selection As String = dgvTmSynd.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value
@@ -1392,8 +1397,18 @@ Public Class FrmPaidagogikesOmadesOverview
 
 
         End If 'ΕΛΕΓΧΟΣ ΟΤΙ ΕΧΟΥΝ ΚΑΤΑΧΩΡΗΘΕΙ SchoolName και SchoolYear
+        DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
 
     End Sub 'sub printdocument_paint
+
+    ''' <summary>
+    ''' Releases the fonts and string format created for one printed page.
+    ''' </summary>
+    Private Sub DisposePrintObjects(ParamArray items As IDisposable())
+        For Each item As IDisposable In items
+            item.Dispose()
+        Next
+    End Sub
 
     Private Sub ChkShowAll_CheckedChanged(sender As Object, e As EventArgs) Handles chkShowAll.CheckedChanged
         ' This reloads the group list; the overview follows through the selection change.
