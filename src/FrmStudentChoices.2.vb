@@ -20,10 +20,20 @@ Partial Public Class FrmStudentChoices
         Next
         If IsNothing(appWorkBook) Then
             MsgBox("Δεν βρέθηκε το φύλλο ""Συνδιδασκαλιών_ανά_Μαθητή"" στο αρχείο με τους μαθητές. Η εφαρμογή θα τερματιστεί.", vbCritical + vbOKOnly, "Κρίσιμο σφάλμα")
+            appWorkBooks.Close(False)
+            appExcel.Quit()
+            NAR(appWorkBooks)
+            NAR(appExcel)
             End
         End If
         Dim usedVertRange As Excel.Range = appWorkBook.UsedRange
         Dim FullnumberOfCoulomns As Integer = usedVertRange.Columns.Count
+        appWorkBooks.Close(False)
+        appExcel.Quit()
+        NAR(usedVertRange)
+        NAR(appWorkBook)
+        NAR(appWorkBooks)
+        NAR(appExcel)
         Dim strSql As String, dt As DataTable
         Dim InsertAllowed As Boolean
         strSql = "Select * from [Συνδιδασκαλιών_ανά_Μαθητή$] "
