@@ -98,8 +98,8 @@ Partial Public Class FrmStudentChoices
             End If
 
             If chkStudentNamesClassesChoices.Checked Then
-                ' Excel is checked again before the student import. Cancelling here returns after
-                ' the teacher loads have already written, and it leaves the _bak tables in place.
+                ' Excel is checked again before the student import. Cancelling here restores the
+                ' tables from the backups taken above and then returns.
                 If Process.GetProcessesByName("excel").GetLength(0) > 0 Then
                     If MsgBox("Η εφαρμογή Excel είναι ανοικτή. Παρακαλώ κλείστε την εφαρμογή και δοκιμάστε ξανά." & vbCrLf & "Αν δεν βλέπετε την εφαρμογή Excel να τρέχει μπορεί να τρέχει στο παρασκήνιο. Βεβαιωθείτε ότι δεν το χρειάζεστε και πατήστε στο ΟΚ για να κλείσει αυτόματα.", MsgBoxStyle.OkCancel, "Κλείστε την εφαρμογή Excel") = MsgBoxResult.Ok Then
                         Try
@@ -110,6 +110,8 @@ Partial Public Class FrmStudentChoices
 
                         End Try
                     Else
+                        RestoreBak()
+                        Cursor = Cursors.Default
                         Exit Sub
                     End If
                 End If
