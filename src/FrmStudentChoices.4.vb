@@ -286,7 +286,7 @@ Partial Public Class FrmStudentChoices
 
         If dtInstancies.Rows.Count > 0 Then
             Dim dtCopy As DataTable = dtInstancies.Copy
-            Dim rw As Integer = 0
+            Dim rw As String = ""
             ' "j" still reaches column J because DataRow lookup by name falls back to a
             ' case-insensitive match. The array allows at most 17 group values per student.
             Dim columns() As String = {"j", "K", "L", "M", "N", "O", "P", "Q", "R", "S", "T", "U", "V", "W", "X", "Y", "Z"}
@@ -295,7 +295,7 @@ Partial Public Class FrmStudentChoices
             ' students are processed, which ends the loop.
             While dtCopy.Rows.Count > 0
                 Dim ra As DataRow = dtCopy.Rows(0)
-                ' rw is an Integer, so the student number must be numeric to convert.
+                ' rw is a String, so the student number keeps any leading zeros.
                 rw = ra.Item("ΑΡ.ΜΗΤ.")
                 Dim ra2() As DataRow = dtInstancies.Select("[ΑΡ.ΜΗΤ.]='" & rw & "'")
                 Dim ra3() As DataRow = dtCopy.Select("[ΑΡ.ΜΗΤ.]='" & rw & "'")
@@ -351,10 +351,6 @@ Partial Public Class FrmStudentChoices
             NoSubs.Add(r1.Item("FullName"), r1.Item("NoSubs"))
         Next
 
-        SQL = "DELETE FROM Teachers;"
-        RunSqlStudentChoices(SQL, 0, 0)
-        SQL = "DBCC CHECKIDENT(Teachers, RESEED, 0);"
-        RunSqlStudentChoices(SQL, 0, 0)
         SQL = "INSERT INTO Teachers (PMP, FullName, TotSub,TPforSub, NoSubs, TPforSub2) VALUES "
 
         ' This takes distinct teacher names sorted ascending, so a name listed twice in the file
@@ -364,8 +360,7 @@ Partial Public Class FrmStudentChoices
         dtTeachers_NoDuplicates = dtTeachers.DefaultView.ToTable(True, "name")
         For Each r1 As DataRow In dtTeachers_NoDuplicates.Rows
             ' Names are concatenated into the INSERT without escaping. An apostrophe would break
-            ' the statement, so the program stops here, leaving Teachers empty after the delete
-            ' above.
+            ' the statement, so the program stops here, before Teachers is deleted below.
             If r1.Item("Name").ToString.Contains("'") Then
                 MsgBox("Το όνομα: " & r1.Item("Name").ToString & " περιέχει το χαρακτήρα ""'"" που δεν είναι αποδεκτός. Παρακαλώ διορθώστε." & vbNewLine & "Η εφαρμογή δεν μπορεί να συνεχίσει και θα τερματιστεί. Η εισαγωγή των δεδομένων δεν έχει ολοκληρωθεί.", MsgBoxStyle.Critical, "Κρίσιμο σφάλμα")
                 End
@@ -383,6 +378,8 @@ Partial Public Class FrmStudentChoices
         ' This drops the trailing ", " left by the last row.
         SQL = VB.Left(SQL, SQL.Length - 2)
         SQL &= ";"
+        RunSqlStudentChoices("DELETE FROM Teachers;", 0, 0)
+        RunSqlStudentChoices("DBCC CHECKIDENT(Teachers, RESEED, 0);", 0, 0)
         RunSqlStudentChoices(SQL, 0, 0)
     End Sub
 
