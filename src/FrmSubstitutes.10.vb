@@ -48,9 +48,9 @@ Partial Public Class FrmSubstitutes
                         Dim Period As Integer
                         Dim T1P1 As String = "", T1P2 As String = "", T2P3 As String = "", T2P4 As String = "", T3P5 As String = "", T3P6 As String = "", T4P7 As String = "", T4P8 As String = ""
                         Dim R1P1 As String = "", R1P2 As String = "", R2P3 As String = "", R2P4 As String = "", R3P5 As String = "", R3P6 As String = "", R4P7 As String = "", R4P8 As String = ""
-                        ' Only the first two timetable rows are read. Periods outside 1 to 7 match
+                        ' Every timetable row is read. Periods outside 1 to 7 match
                         ' no case, and p8/r8 always stay empty.
-                        For i As Integer = 0 To 1 Step 1
+                        For i As Integer = 0 To dt.Rows.Count - 1 Step 1
                             Period = dt.Rows(i).Item("Period")
                             Select Case Period
                                 Case 1
