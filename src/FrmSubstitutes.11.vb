@@ -227,15 +227,19 @@ Partial Public Class FrmSubstitutes
                 If dgvDayProg.RowCount > 0 Then
                     ' Periods are 1-based and rows follow Period order, so period 3 marks row
                     ' index 2. This assumes one row per period starting at period 1.
-                    dgvDayProg(MyDayName, dgvCoChanges((FinalHourColumnHeader), SelectedRow).Value - 1).Style.BackColor = Color.Red
-                    'Paints the text of the column structure
-                    dgvDayProg(MyDayName, dgvCoChanges((FinalHourColumnHeader), SelectedRow).Value - 1).Value = dgvCoChanges(("Τμήμα/Συνδιδασκαλία"), SelectedRow).Value
+                    If dgvCoChanges((FinalHourColumnHeader), SelectedRow).Value - 1 < dgvDayProg.RowCount Then
+                        dgvDayProg(MyDayName, dgvCoChanges((FinalHourColumnHeader), SelectedRow).Value - 1).Style.BackColor = Color.Red
+                        'Paints the text of the column structure
+                        dgvDayProg(MyDayName, dgvCoChanges((FinalHourColumnHeader), SelectedRow).Value - 1).Value = dgvCoChanges(("Τμήμα/Συνδιδασκαλία"), SelectedRow).Value
+                    End If
 
                     Dim OldGridFont As Font
                     OldGridFont = dgvCoChanges.DefaultCellStyle.Font
                     ' The old period is struck through using dgvCoChanges' font, so the moved
                     ' period shows both where it went and where it came from.
-                    dgvDayProg(MyDayName, dgvCoChanges((InitialHourColumnHeader), SelectedRow).Value - 1).Style.Font = New Font(OldGridFont, FontStyle.Strikeout)
+                    If dgvCoChanges((InitialHourColumnHeader), SelectedRow).Value - 1 < dgvDayProg.RowCount Then
+                        dgvDayProg(MyDayName, dgvCoChanges((InitialHourColumnHeader), SelectedRow).Value - 1).Style.Font = New Font(OldGridFont, FontStyle.Strikeout)
+                    End If
 
                 End If
             End If
@@ -307,8 +311,11 @@ Partial Public Class FrmSubstitutes
             Dim PrintPreviewDialog1 As New PrintPreviewDialog()
             PrintPreviewDialog1.Document = pd
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
 
         End If
+        PrintDialog1.Dispose()
+        pd.Dispose()
 
 
     End Sub
