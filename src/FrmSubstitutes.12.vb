@@ -33,6 +33,7 @@ Partial Public Class FrmSubstitutes
         Dim PrintFontB As Font = New Font(FontFamil, FontSize, FontStyle1)
         Dim PrintFontBU As Font = New Font(FontFamil, FontSize, FontStyle1)
         Dim PrintFontBIG As Font = New Font(FontFamil, 14, FontStyle1)
+        Try
         Dim PrintColor As Brush = Brushes.Black
         Dim CurrCell As Integer
         Dim i As Integer = 1
@@ -143,9 +144,8 @@ Partial Public Class FrmSubstitutes
                     str = str.Remove(str.Length - 2)
                     XPosition = e.MarginBounds.Left
                     Sf.Alignment = StringAlignment.Near
-                    ' Allows one 20-unit line per 77 characters. For example, 160 characters gives
-                    ' (2 + 1) * 20 = 60. The label in front is not counted.
-                    Rect = New RectangleF(XPosition, YPosition, e.MarginBounds.Width, ((str.Length \ 77) + 1) * 20)
+                    ' The height is measured from the label and the names together at the page width.
+                    Rect = New RectangleF(XPosition, YPosition, e.MarginBounds.Width, CSng(Math.Ceiling(e.Graphics.MeasureString("Ονόματα Επηρεαζόμενων Καθηγητών: " & str, PrintFont, e.MarginBounds.Width, Sf).Height)))
                     e.Graphics.DrawString("Ονόματα Επηρεαζόμενων Καθηγητών: " & str, PrintFont, PrintColor, Rect, Sf)
                     YPosition += Rect.Height
                     YPosition += 20
@@ -326,13 +326,21 @@ Partial Public Class FrmSubstitutes
                 Sf.Alignment = StringAlignment.Far
             End If
 
-            XPosition += e.MarginBounds.Width / 2 - 20
+            XPosition = e.MarginBounds.Width / 2 - 20 + e.MarginBounds.Left
             YPosition = e.MarginBounds.Bottom + 10
             Sf.Alignment = StringAlignment.Center
             Rect = New RectangleF(XPosition, YPosition, 40, 20)
 
             e.Graphics.DrawString("- " & CurrPage & " -", PrintFont, PrintColor, Rect, Sf)
         End If
+        Finally
+            Sf.Dispose()
+            PrintFont.Dispose()
+            PrintFont10.Dispose()
+            PrintFontB.Dispose()
+            PrintFontBU.Dispose()
+            PrintFontBIG.Dispose()
+        End Try
     End Sub
 
 End Class
