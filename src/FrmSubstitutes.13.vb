@@ -37,6 +37,7 @@ Partial Public Class FrmSubstitutes
         Dim rfont_Title As Font = New Font(FontName, 14, FontStyleBold)
 
         Dim rBrush As Brush = System.Drawing.Brushes.Black
+        Try
 
 
         'Formatting -----------------------------------------------------------------------
@@ -286,10 +287,10 @@ Partial Public Class FrmSubstitutes
 
                         Dim FontSizeTemp As Integer = CInt(rfont_CLS.Size)
                         ' Shrinks the font one point at a time until the wrapped name fits the
-                        ' cell height.
-                        Do While (RectSize.Height > HeightTemp)     'Until the cell can fit the text, loop to fit text
+                        ' cell height or the smallest size is reached.
+                        Do While (RectSize.Height > HeightTemp) AndAlso FontSizeTemp > 1     'Until the cell can fit the text, loop to fit text
                             FontSizeTemp -= 1
-                            rfont_CLS = New Font(rfont_CLS.Name, FontSizeTemp, rfont_CLS.Style)
+                            rfont_CLS = ResizeFont(rfont_CLS, FontSizeTemp)
                             RectSize = e.Graphics.MeasureString(CStr(dgvAbscent.Item(cl.Index, row.Index).Value), rfont_CLS, w_ON)
 
                         Loop
@@ -304,7 +305,7 @@ Partial Public Class FrmSubstitutes
                         e.Graphics.DrawString(CStr(dgvAbscent.Item(cl.Index, row.Index).Value), rfont_CLS, rBrush, rect, sf)
                         ' Restores the base size so the next cell starts measuring from
                         ' FontSizeBig again.
-                        rfont_CLS = New Font(rfont_CLS.Name, FontSizeBig, rfont_CLS.Style)
+                        rfont_CLS = ResizeFont(rfont_CLS, FontSizeBig)
 
                         rect = New RectangleF(e.MarginBounds.Left, yPosT, w_A, FullLine)
                         If IsRowEven Then       'Alternating background every 3 Lines
@@ -332,9 +333,9 @@ Partial Public Class FrmSubstitutes
                         RectSize = e.Graphics.MeasureString(dgvAbscent.Item(cl.Index, row.Index).Value.ToString, rfont_CLS, OfsetT)
 
                         Dim FontSizeTemp As Integer = CInt(rfont_CLS.Size)
-                        Do While (RectSize.Height > HeightTemp)     'Until the cell can fit the text, loop to fit text
+                        Do While (RectSize.Height > HeightTemp) AndAlso FontSizeTemp > 1     'Until the cell can fit the text, loop to fit text
                             FontSizeTemp -= 1
-                            rfont_CLS = New Font(rfont_CLS.Name, FontSizeTemp, rfont_CLS.Style)
+                            rfont_CLS = ResizeFont(rfont_CLS, FontSizeTemp)
                             RectSize = e.Graphics.MeasureString(dgvAbscent.Item(cl.Index, row.Index).Value.ToString, rfont_CLS, OfsetT)
 
                         Loop
@@ -348,7 +349,7 @@ Partial Public Class FrmSubstitutes
 
                         e.Graphics.DrawRectangle(RectColor, rect.X, rect.Y, rect.Width, rect.Height)
                         e.Graphics.DrawString(CStr(dgvAbscent.Item(cl.Index, row.Index).Value.ToString), rfont_CLS, rBrush, rect, sf)
-                        rfont_CLS = New Font(rfont_CLS.Name, FontSizeBig, rfont_CLS.Style)
+                        rfont_CLS = ResizeFont(rfont_CLS, FontSizeBig)
 
                     End If
 
@@ -365,10 +366,26 @@ Partial Public Class FrmSubstitutes
 
         Next      'For each Row
 
+        Finally
+            sf.Dispose()
+            rfont_CLS.Dispose()
+            rfont_head.Dispose()
+            rfont_Subhead.Dispose()
+            rfont_Small.Dispose()
+            rfont_Total.Dispose()
+            rfont_Title.Dispose()
+        End Try
+
 
     End Sub
 
 #End Region
+
+    Private Function ResizeFont(ByVal oldFont As Font, ByVal newSize As Single) As Font
+        Dim newFont As New Font(oldFont.Name, newSize, oldFont.Style)
+        oldFont.Dispose()
+        Return newFont
+    End Function
 
 
 
