@@ -27,7 +27,7 @@ Partial Public Class FrmSubstitutes
         dgvP_R.DataSource = Nothing
         dgvDayProg.DataSource = Nothing
         lblTeacherName.Text = Nothing
-        lblStCount.Text = "'"
+        lblStCount.Text = ""
         lblTS.Text = ""
 
         ' The last row has no row below it, and reading RowIndex + 1 would be out of range.
@@ -246,7 +246,7 @@ Partial Public Class FrmSubstitutes
                                               Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                               From g In Group
                                               Where Group.Count > 1
-                                              Select FullName = g.Teachers.Item("FullName"), Count = Group.Count
+                                              Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count
                                               Distinct).Concat(
                                              From Teachers In Teachers_
                                              Join SC In Substitutes_ On Teachers.Item("FullName") Equals SC.Item("FullName")
@@ -256,7 +256,7 @@ Partial Public Class FrmSubstitutes
                                              Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                              From g In Group
                                              Where Group.Count = 1
-                                             Select FullName = g.Teachers.Item("FullName"), Count = Group.Count).AsEnumerable
+                                             Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count).AsEnumerable
                                    Group By FullName = c.FullName Into Group
                                    From g In Group
                                    Select FullName = g.FullName, Count = Group.Count
@@ -310,7 +310,7 @@ Partial Public Class FrmSubstitutes
                                                   Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                                   From g In Group
                                                   Where Group.Count > 1
-                                                  Select FullName = g.Teachers.Item("FullName"), Count = Group.Count
+                                                  Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count
                                                   Distinct).Concat(
                                                  From Teachers In Teachers_
                                                  Join SC In Substitutes_ On Teachers.Item("FullName") Equals SC.Item("FullName")
@@ -320,7 +320,7 @@ Partial Public Class FrmSubstitutes
                                                  Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                                  From g In Group
                                                  Where Group.Count = 1
-                                                 Select FullName = g.Teachers.Item("FullName"), Count = Group.Count).AsEnumerable
+                                                 Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count).AsEnumerable
                                        Group By FullName = c.FullName Into Group
                                        From g In Group
                                        Select FullName = g.FullName, Count = Group.Count
@@ -392,7 +392,7 @@ Partial Public Class FrmSubstitutes
                                                       Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                                       From g In Group
                                                       Where Group.Count > 1
-                                                      Select FullName = g.Teachers.Item("FullName"), Count = Group.Count
+                                                      Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count
                                                       Distinct).Concat(
                                                      From Teachers In Teachers_
                                                      Join SC In Substitutes_ On Teachers.Item("FullName") Equals SC.Item("FullName")
@@ -402,7 +402,7 @@ Partial Public Class FrmSubstitutes
                                                      Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                                      From g In Group
                                                      Where Group.Count = 1
-                                                     Select FullName = g.Teachers.Item("FullName"), Count = Group.Count).AsEnumerable
+                                                     Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count).AsEnumerable
                                            Group By FullName = c.FullName Into Group
                                            From g In Group
                                            Select FullName = g.FullName, Count = Group.Count
@@ -469,7 +469,7 @@ Partial Public Class FrmSubstitutes
                                           Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                           From g In Group
                                           Where Group.Count > 1
-                                          Select FullName = g.Teachers.Item("FullName"), Count = Group.Count
+                                          Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count
                                           Distinct).Concat(
                                          From Teachers In Teachers_
                                          Join SC In Substitutes_ On Teachers.Item("FullName") Equals SC.Item("FullName")
@@ -479,7 +479,7 @@ Partial Public Class FrmSubstitutes
                                          Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                          From g In Group
                                          Where Group.Count = 1
-                                         Select FullName = g.Teachers.Item("FullName"), Count = Group.Count).AsEnumerable
+                                         Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count).AsEnumerable
                                Group By FullName = c.FullName Into Group
                                From g In Group
                                Select FullName = g.FullName, Count = Group.Count
@@ -524,7 +524,7 @@ Partial Public Class FrmSubstitutes
                                                  Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                                  From g In Group
                                                  Where Group.Count > 1
-                                                 Select FullName = g.Teachers.Item("FullName"), Count = Group.Count
+                                                 Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count
                                                  Distinct).Concat(
                                                 From Teachers In Teachers_
                                                 Join SC In Substitutes_ On Teachers.Item("FullName") Equals SC.Item("FullName")
@@ -532,7 +532,7 @@ Partial Public Class FrmSubstitutes
                                                 Group By FullName = Teachers.Item("FullName"), dte = SC.Item("dte"), Period = SC.Item("Period") Into Group
                                                 From g In Group
                                                 Where Group.Count = 1
-                                                Select FullName = g.Teachers.Item("FullName"), Count = Group.Count).AsEnumerable
+                                                Select FullName = g.Teachers.Item("FullName"), dte = g.SC.Item("dte"), Period = g.SC.Item("Period"), Count = Group.Count).AsEnumerable
                                       Group By FullName = c.FullName Into Group
                                       From g In Group
                                       Select FullName = g.FullName, Count = Group.Count
