@@ -94,9 +94,9 @@ Partial Public Class FrmSubstitutes
 
             If dgvAbscent.Item(mot, RowIndex + 1).Value <> "" Then
 
-                ' Goes ahead unless the name cell holds an empty string; a DBNull name still
-                ' passes.
-                If Not (IsDBNull(dgvAbscent.Item(0, RowIndex).Value) = False AndAlso dgvAbscent.Item(0, RowIndex).Value = "") Then
+                ' Goes ahead only when the name cell holds a non-empty name; a DBNull name does
+                ' not pass.
+                If IsDBNull(dgvAbscent.Item(0, RowIndex).Value) = False AndAlso dgvAbscent.Item(0, RowIndex).Value <> "" Then
                     ''Βάζει τον κενό τον Εκπαιδευτικό που πήγε διαγραφή  
                     dgvAbscent.Item(mot, RowIndex - 1).Value = ""
                     ' Detached so the grid writes below do not raise DgvAbscent_CellValueChanged;
