@@ -276,7 +276,8 @@ Partial Public Class FrmSubstitutes
                 kenaaytonpoyexoyn7h In mepoiatmhmataexoyn_
             Where mepoiatmhmataexoynaytoipoyleipoyn.Item("TmSynd") = poioiexoynmathimathn7meaytatatmhmata.Item("TmSynd") And
                   mepoiatmhmataexoynaytoipoyleipoyn.Item("Period") = kenaaytonpoyexoyn7h.Item("Period") And
-                  poioiexoynmathimathn7meaytatatmhmata.Item("TeacherName") = kenaaytonpoyexoyn7h.Item("TeacherName")
+                  poioiexoynmathimathn7meaytatatmhmata.Item("TeacherName") = kenaaytonpoyexoyn7h.Item("TeacherName") And
+                  poioiexoynmathimathn7meaytatatmhmata.Item("TeacherName") <> mepoiatmhmataexoynaytoipoyleipoyn.Item("FullName")
             Select FullName = mepoiatmhmataexoynaytoipoyleipoyn.Item("FullName"),
                   TmSynd = mepoiatmhmataexoynaytoipoyleipoyn.Item("TmSynd"),
                   TeacherName = poioiexoynmathimathn7meaytatatmhmata.Item("TeacherName"),
@@ -315,7 +316,8 @@ Partial Public Class FrmSubstitutes
                 kenaaytonpoyexoyn7h In mepoiatmhmataexoyn_
             Where mepoiatmhmataexoynaytoipoyleipoyn.Item("TmSynd") = poioiexoynmathimathn7meaytatatmhmata.Item("TmSynd") And
                   mepoiatmhmataexoynaytoipoyleipoyn.Item("Period") = kenaaytonpoyexoyn7h.Item("Period") And
-                  poioiexoynmathimathn7meaytatatmhmata.Item("TeacherName") = kenaaytonpoyexoyn7h.Item("TeacherName")
+                  poioiexoynmathimathn7meaytatatmhmata.Item("TeacherName") = kenaaytonpoyexoyn7h.Item("TeacherName") And
+                  poioiexoynmathimathn7meaytatatmhmata.Item("TeacherName") <> mepoiatmhmataexoynaytoipoyleipoyn.Item("FullName")
             Select mepoiatmhmataexoynaytoipoyleipoyn.Item("TmSynd")).ToList
 
         ' Two-step chain, searched only for classes with no one-step match. A teacher X in
