@@ -144,7 +144,7 @@ Public Class FrmTTStudents
         Dim culture As New System.Globalization.CultureInfo("el-Gr", True)
         Me.DataGridView1.DataSource = Nothing
         Dim day As String = DateTimePicker1.Value.ToShortDateString
-        Dim thedate As Date = Date.ParseExact(day, "d/M/yyyy", culture)
+        Dim thedate As Date = DateTimePicker1.Value.Date
 
         ' Weekday counts Sunday as 1, and DayNames is zero-based from Sunday. For example, Monday
         ' gives 2, which maps to DayNames(1). The timetable's Day column must hold the day names
