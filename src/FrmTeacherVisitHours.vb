@@ -192,13 +192,12 @@ Public Class FrmTeacherVisitHours
                             ' period written to vPeriod.
                             Dim PeriodNo = CInt(Microsoft.VisualBasic.Right(dgc.OwningColumn.Name, 1))
                             Dim sql As String
-                            ' Every cell issues a statement on each save: 5 days × 8 periods = 40
-                            ' statements; a ticked cell inserts and an unticked cell deletes.
+                            ' Every cell deletes its stored row on each save: 5 days × 8 periods;
+                            ' a ticked cell then inserts it again.
+                            sql = "DELETE FROM Teachers_Visits WHERE vTeacherName ='" & Replace(dgvTeachers.CurrentRow.Cells("Καθηγητής").Value & "", "'", "''") & "' AND vDayName ='" & DayName & "' AND vPeriod = " & PeriodNo
+                            RunSqlAccessR(sql, -10, 0)
                             If dgc.Value Then
                                 sql = "INSERT INTO Teachers_Visits (vTeacherName, vDayName, vPeriod) VALUES ('" & Replace(dgvTeachers.CurrentRow.Cells("Καθηγητής").Value & "", "'", "''") & "', '" & DayName & "', " & PeriodNo & ")"
-                                RunSqlAccessR(sql, -10, 0)
-                            Else
-                                sql = "DELETE FROM Teachers_Visits WHERE vTeacherName ='" & Replace(dgvTeachers.CurrentRow.Cells("Καθηγητής").Value & "", "'", "''") & "' AND vDayName ='" & DayName & "' AND vPeriod = " & PeriodNo
                                 RunSqlAccessR(sql, -10, 0)
                             End If
                         Next
