@@ -372,10 +372,17 @@ Public Class FrmViewStudentPunishments
             End If
         Else
             ' preview the document
+            AddHandler pd2.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+                                           CurrPage = 1
+                                           LastRecord = 0
+                                       End Sub
             Dim printPreviewDialog1 As New Windows.Forms.PrintPreviewDialog()
             printPreviewDialog1.Document = pd2
             printPreviewDialog1.ShowDialog()
+            printPreviewDialog1.Dispose()
         End If
+        PrintDialog1.Dispose()
+        pd2.Dispose()
 
     End Sub
 
@@ -418,6 +425,7 @@ Public Class FrmViewStudentPunishments
         Next
         ' Without a settings row nothing is drawn and HasMorePages stays False, so the job ends
         ' with a blank page. Only the first settings row is used.
+        If dtSettings.Rows.Count = 0 Then DisposeAll(pfont, pfont12, pfont12Bold, pfont14Bold, pfont14UnderBold, pfontUnderBold)
         If dtSettings.Rows.Count = 0 Then MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά") : Exit Sub
 
         LeftMargin = e.MarginBounds.Left
@@ -578,27 +586,29 @@ Public Class FrmViewStudentPunishments
             e.Graphics.DrawString(DGVROW.Cells("Καθηγητής που επέβαλε ποινή").Value.ToString, pfont12, sb, r, ptext)
             LeftMargin += r.Width
             yPos += r.Height
-            ' Ends the page when another row of the same height would pass the bottom margin.
+            ' Ends the page when rows remain and another row of the same height would pass the bottom margin.
             ' LastRecord is increased here too, because the row just drawn is done. HasMorePages
             ' makes PrintDocument call this method again for the next page.
-            If (yPos + r.Height) > e.MarginBounds.Bottom Then
+            If (yPos + r.Height) > e.MarginBounds.Bottom AndAlso counter < dgvPunishments.Rows.Count Then
                 LeftMargin = e.MarginBounds.Left
                 ptext.Alignment = StringAlignment.Far
-                r = New RectangleF(LeftMargin, 766 - 11, e.MarginBounds.Width, 22)
+                r = New RectangleF(LeftMargin, e.MarginBounds.Bottom, e.MarginBounds.Width, 22)
                 ' The total page count is not known while pages are produced, so continuing pages
                 ' show "n/..." and the last page shows only its number.
                 e.Graphics.DrawString(CurrPage & "/...", pfont, sb, r, ptext)
                 LastRecord += 1
                 CurrPage += 1
                 e.HasMorePages = True
+                DisposeAll(pfont, pfont12, pfont12Bold, pfont14Bold, pfont14UnderBold, pfontUnderBold, ptext)
                 Return
             End If
             LastRecord += 1
         Next
         LeftMargin = e.MarginBounds.Left
         ptext.Alignment = StringAlignment.Far
-        r = New RectangleF(LeftMargin, 766 - 11, e.MarginBounds.Width, 22)
+        r = New RectangleF(LeftMargin, e.MarginBounds.Bottom, e.MarginBounds.Width, 22)
         e.Graphics.DrawString(CurrPage, pfont, sb, r, ptext)
+        DisposeAll(pfont, pfont12, pfont12Bold, pfont14Bold, pfont14UnderBold, pfontUnderBold, ptext)
 
     End Sub
 
@@ -619,9 +629,16 @@ Public Class FrmViewStudentPunishments
 
         Dim CharsFitted As Integer
         e.Graphics.MeasureString(Text, Font, LayoutSize, SF, CharsFitted, LinesFilled)
+        SF.Dispose()
 
         Return CharsFitted
     End Function
+
+    Private Shared Sub DisposeAll(ParamArray Items() As IDisposable)
+        For Each Item As IDisposable In Items
+            If Item IsNot Nothing Then Item.Dispose()
+        Next
+    End Sub
     'End Formating and Printing
     Private Sub ChkAllClasses_CheckedChanged(sender As Object, e As EventArgs) Handles chkAllClasses.CheckedChanged
         ' Checking all classes implies all students, and unchecking all students clears all
