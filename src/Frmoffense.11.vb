@@ -269,16 +269,16 @@ Partial Public Class Frmoffense
                 rtbContactDetails.AppendText("Ονοματεπώνυμο: ")
                 rtbContactDetails.AppendText(tblRegistration_Students_.Rows(0).Item("GuardianName"))
                 rtbContactDetails.AppendText(" ")
-                rtbContactDetails.AppendText(tblRegistration_Students_.Rows(0).Item("GuardianLastName"))
+                rtbContactDetails.AppendText(tblRegistration_Students_.Rows(0).Item("GuardianLastName").ToString)
                 rtbContactDetails.AppendText(vbNewLine)
                 rtbContactDetails.AppendText(vbTab)
                 rtbContactDetails.AppendText("Ιδιότητα: ")
-                rtbContactDetails.AppendText(tblRegistration_Students_.Rows(0).Item("GuardianProperty"))
+                rtbContactDetails.AppendText(tblRegistration_Students_.Rows(0).Item("GuardianProperty").ToString)
                 rtbContactDetails.AppendText(vbNewLine)
 
                 rtbContactDetails.AppendText(vbTab)
                 rtbContactDetails.AppendText("Τηλέφωνο: ")
-                rtbContactDetails.AppendText(tblRegistration_Students_.Rows(0).Item("GuardianPhoneNumber"))
+                rtbContactDetails.AppendText(tblRegistration_Students_.Rows(0).Item("GuardianPhoneNumber").ToString)
 
             End If
 
@@ -287,7 +287,7 @@ Partial Public Class Frmoffense
         '##################
         'ΆΜΕΣΗ ΑΝΑΓΚΗ
         Dim qryContactPerson = From ot In tblRegistration_OtherInfo_
-                Where ot.Item("ContactPerson") <> ""
+                Where ot.Item("ContactPerson").ToString <> ""
                 Select ContactPerson = ot!ContactPerson, ContactNumber = ot!ContactNumber, ContactRelationship = ot!ContactRelationship
 
         ' Rows with an empty ContactPerson are skipped, and each remaining row adds its own block.
@@ -321,11 +321,11 @@ Partial Public Class Frmoffense
                 rtbContactDetails.AppendText(vbNewLine)
                 rtbContactDetails.AppendText(vbTab)
                 rtbContactDetails.AppendText("Ιδιότητα: ")
-                rtbContactDetails.AppendText(st.ContactRelationship)
+                rtbContactDetails.AppendText(st.ContactRelationship.ToString)
                 rtbContactDetails.AppendText(vbNewLine)
                 rtbContactDetails.AppendText(vbTab)
                 rtbContactDetails.AppendText("Τηλέφωνο: ")
-                rtbContactDetails.AppendText(st.ContactNumber)
+                rtbContactDetails.AppendText(st.ContactNumber.ToString)
 
             Next
 
