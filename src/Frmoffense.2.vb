@@ -232,7 +232,7 @@ Partial Public Class Frmoffense
 
                     ' The query is deferred and runs when Count enumerates it.
                     Dim foo = (From ExtraDuty In tblExtraDuties_
-                               Where ClassString.Contains(ExtraDuty.Item("dtClass"))
+                               Where ClassString.Contains(ExtraDuty.Item("dtClass")) AndAlso ExtraDuty.Item("dtTeacherName").ToString() = TeacherName
                                Select dtClass = ExtraDuty("dtClass"), dtTeacherName = ExtraDuty("dtTeacherName"), dtType = ExtraDuty("dtType"))
 
                     'If Database Has Record then show buttons or else do not.
