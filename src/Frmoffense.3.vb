@@ -187,7 +187,7 @@ Partial Public Class Frmoffense
 
 
             dgvStudents.DataSource = dt
-            dgvStudents.Columns("StudentID").Visible = False
+            If dt IsNot Nothing Then dgvStudents.Columns("StudentID").Visible = False
             dgvStudents.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCellsExceptHeader
             dgvStudents.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
             dgvStudents.AutoResizeColumns()
