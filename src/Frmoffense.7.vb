@@ -281,7 +281,7 @@ Partial Public Class Frmoffense
                 Dim found As Boolean = False
 
                 Dim s1 As String() = Split(i, " ")
-                If IsNumeric(s1(0)) Then
+                If s1.Count >= 3 AndAlso IsNumeric(s1(0)) Then
                     If s1(2) = "αποβολή" Then
                         If s1(1) = "περίοδος" Or s1(1) = "περίοδοι" Or s1(1) = "μέρες" Or s1(1) = "μέρα" Then
                             ' Five words must end in "με αναστολή". Any other word count is
