@@ -8,7 +8,7 @@ Partial Public Class Frmoffense
     Private Sub CbPun_PerDay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbPun_PerDay.SelectedIndexChanged
         If cbPun_PerDay.SelectedIndex = 0 Then
             Dim no As Integer
-            no = cbPun_No.Text
+            no = Val(cbPun_No.Text)
             cbPun_No.Items.Clear()
             For i = 1 To 16
                 cbPun_No.Items.Add(i)
