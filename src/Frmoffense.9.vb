@@ -96,6 +96,7 @@ Partial Public Class Frmoffense
             aFontTitleU = New Font(fontName, fontSize, boldStyle)
             Dim stringFormat As New StringFormat(StringFormatFlags.LineLimit)
             stringFormat.Trimming = StringTrimming.EllipsisWord
+            Try
 
             Dim aBrush As Brush = Brushes.Black
 
@@ -707,7 +708,7 @@ Partial Public Class Frmoffense
                     ' continue as page 4.
                     OffenceDetailsPageNo = Math.Max(OffenceDetailsPageNo, OffenceStudentsPageNo) + 1
                 ElseIf OffencePunishmentHasMorePages Then
-                    OffencePunishmentPageNo = Math.Max(OffenceDetailsPageNo, OffencePunishmentPageNo) + 1
+                    OffencePunishmentPageNo = Math.Max(OffenceStudentsPageNo, Math.Max(OffenceDetailsPageNo, OffencePunishmentPageNo)) + 1
                 End If
                 e.HasMorePages = True
             End If
@@ -768,6 +769,15 @@ Partial Public Class Frmoffense
             ' Only one offence is drawn per call. When none remain, the loop ends with
             ' HasMorePages false, which ends the job.
             If LastRecID < OffenceIDsToPrint.Count Then e.HasMorePages = True : Exit For
+            Finally
+                aFont.Dispose()
+                aFontN.Dispose()
+                aFontB.Dispose()
+                aFontB2.Dispose()
+                aFontBU.Dispose()
+                aFontTitleU.Dispose()
+                stringFormat.Dispose()
+            End Try
         Next I
     End Sub
 
