@@ -340,7 +340,7 @@ Partial Module MyModule
                         (New FileSystemAccessRule(username,
                         FileSystemRights.FullControl,
                         InheritanceFlags.None,
-                        PropagationFlags.InheritOnly,
+                        PropagationFlags.None,
                         AccessControlType.Allow))
                     FileSecurity.AddAccessRule _
                         (New FileSystemAccessRule(username,
@@ -364,7 +364,7 @@ Partial Module MyModule
                         (New FileSystemAccessRule(username,
                     FileSystemRights.Write,
                         InheritanceFlags.None,
-                    PropagationFlags.InheritOnly,
+                    PropagationFlags.None,
                     AccessControlType.Allow))
                     FileSecurity.AddAccessRule _
                         (New FileSystemAccessRule(username,
