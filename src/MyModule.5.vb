@@ -76,7 +76,8 @@ Partial Module MyModule
                     Dim strData As String = System.Text.Encoding.UTF7.GetString(wClient.DownloadData(My.Settings.PublicIPUrl2))
                     ' Keeps the text after the first occurrence of the marker. InStr is 1-based.
                     strData = Right(strData, strData.Length - "ï»¿".Length - InStr(strData, "ï»¿") + 1)
-                    PublicIP = strData
+                    Dim parsedAddress As IPAddress = Nothing
+                    If Net.IPAddress.TryParse(strData, parsedAddress) Then PublicIP = strData
                 End Using
             Catch ex As Exception
                 Exit Try
@@ -147,7 +148,7 @@ Partial Module MyModule
         Finally
             ' Finally runs after the Return in Catch as well, so the connection is closed on every
             ' path.
-            oleDbConnection1.Close()
+            If oleDbConnection1 IsNot Nothing Then oleDbConnection1.Close()
         End Try
         Return dataTable
     End Function
@@ -281,10 +282,14 @@ Partial Module MyModule
                     Next
                 End While
                 sw.Stop()
-                If FindFile = False Then Exit Sub
+                If FindFile = False Then
+                    EndConnectToRemoteServer()
+                    EndConnectToBuckUpServer()
+                    Exit Sub
+                End If
 
                 ' Copies the compressed file into today's folder on the share.
-                client1.DownloadFile(strBas & strDatabaseFileName & ".gz", strDestinationFolder & ".gz")
+                client1.DownloadFile(strEndBas & strDatabaseFileName & ".gz", strDestinationFolder & ".gz")
 
                 For Each f As FileInfo In di1.GetFiles("*.gz")
                     If f.Name = strDatabaseFileName + ".gz" Then
@@ -299,6 +304,14 @@ Partial Module MyModule
                 strSql = "UPDATE tblAutoBackUp SET Succesfull=1 WHERE AutoBackUpID=" & id
                 RunSqlAccessR(strSql)
             Catch ex As Exception
+                Try
+                    EndConnectToRemoteServer()
+                Catch
+                End Try
+                Try
+                    EndConnectToBuckUpServer()
+                Catch
+                End Try
 
                 ' After any failure of the network backup, a local backup is made only from Friday
                 ' 12:00 onward, judged by this machine's clock rather than the server's.
