@@ -346,7 +346,7 @@ Partial Module MyModule
             ' table to the caller.
             If Not My.Computer.Keyboard.ShiftKeyDown Then End
         Finally
-            dest.Close()
+            If dest IsNot Nothing Then dest.Close()
         End Try
         Return dt
     End Function
@@ -374,7 +374,7 @@ Partial Module MyModule
         Catch ex As Exception
             HasError = True
         Finally
-            dest.Close()
+            If dest IsNot Nothing Then dest.Close()
         End Try
         Return dt
     End Function
