@@ -180,6 +180,7 @@ Module MySqlModule
 
     Public Sub BackupTablesToXml(ByVal filePath As String, ByVal backUpWhat As Integer)
         Dim tablesList As New List(Of String)
+        Dim tableSchemas As New Dictionary(Of String, String)
         Dim dataSet As New DataSet("BackupData")
 
         Using connection As New SqlClient.SqlConnection(connectionString)
@@ -189,11 +190,12 @@ Module MySqlModule
             ' file with no tables.
             Select Case backUpWhat
                 Case 0
-                    sqlString = "SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_TYPE = 'BASE TABLE'"
+                    sqlString = "SELECT TABLE_SCHEMA, TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_TYPE = 'BASE TABLE'"
                     Using command As New SqlClient.SqlCommand(sqlString, connection)
                         Using reader As SqlClient.SqlDataReader = command.ExecuteReader()
                             While reader.Read()
                                 tablesList.Add(reader("TABLE_NAME").ToString())
+                                tableSchemas(reader("TABLE_NAME").ToString()) = reader("TABLE_SCHEMA").ToString()
                             End While
                         End Using
                     End Using
@@ -210,7 +212,7 @@ Module MySqlModule
 
             For Each tableName As String In tablesList
                 ' 3. Query the data from the table
-                Dim query As String = String.Format("SELECT * FROM {0}", tableName)
+                Dim query As String = String.Format("SELECT * FROM {0}{1}", If(tableSchemas.ContainsKey(tableName), QuoteName(tableSchemas(tableName)) & ".", ""), QuoteName(tableName))
                 Dim adapter As New SqlClient.SqlDataAdapter(query, connection)
 
                 ' 4. Fill the DataTable with the data
@@ -275,7 +277,7 @@ Module MySqlModule
                 End Using
 
                 ' Use SqlBulkCopy to import data into the table quickly
-                Dim bulkCopy As New SqlClient.SqlBulkCopy(sqlConnection, SqlClient.SqlBulkCopyOptions.KeepIdentity, Nothing)
+                Using bulkCopy As New SqlClient.SqlBulkCopy(sqlConnection, SqlClient.SqlBulkCopyOptions.KeepIdentity, Nothing)
                 bulkCopy.DestinationTableName = QuoteName(dataTable.TableName)
 
                 ' Clear existing column mappings
@@ -294,6 +296,7 @@ Module MySqlModule
                 bulkCopy.BulkCopyTimeout = 300
                 ' Write the data to the table
                 bulkCopy.WriteToServer(dataTable)
+                End Using
             Next
         End Using
     End Sub
