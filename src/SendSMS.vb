@@ -79,7 +79,7 @@ Module SendSMS
         dt_SMSProviders = RunSqlAccessR(SQL, -10, 0)
         If dt_SMSProviders.Rows.Count = 0 Then
             MsgBox("Δεν έχει ρυθμιστεί παροχέας αποστολής μηνυμάτων. παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος." & vbNewLine &
-           "Το μήνυμα δεν έχει σταλεί.", vbYesNo + MsgBoxStyle.Information, "Αποτυχία αποστολής μηνύματος")
+           "Το μήνυμα δεν έχει σταλεί.", vbOKOnly + MsgBoxStyle.Information, "Αποτυχία αποστολής μηνύματος")
             Return 1
         End If
         Dim SMSProvider As String = dt_SMSProviders.Rows(0)("smsProviderName")
@@ -101,32 +101,37 @@ Module SendSMS
 
                 ' The provider name is matched against SMS_Providers by position. The case order
                 ' must stay in step with the array and with each sub's own tblSMS lookup.
+                Dim SendErrors As Boolean = False
                 Select Case SMSProvider
                     '"Cyta", "Microsat", "easysmscy", "GTDIGITAL", "WebSMS", "sendmesms"
                     Case SMS_Providers(0)
-                        SendSMSCyta(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False)
+                        SendSMSCyta(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False, SendErrors)
                     Case SMS_Providers(1)
-                        SendSMSmicrosms(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False)
+                        SendSMSmicrosms(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False, SendErrors)
                     Case SMS_Providers(2)
-                        SendSMSeasysmscy(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False)
+                        SendSMSeasysmscy(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False, SendErrors)
                     Case SMS_Providers(3)
-                        SendSMSgtDigital(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False)
+                        SendSMSgtDigital(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False, SendErrors)
                     Case SMS_Providers(4)
-                        SendSMSWebSMS(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False)
+                        SendSMSWebSMS(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False, SendErrors)
                     Case SMS_Providers(5)
-                        SendSMSsendmesms(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False)
+                        SendSMSsendmesms(tempTeacherPhone, SmsMessage(iter), SelectedPhone, False, SendErrors)
                     Case Else
                         MsgBox("Δεν έχει ρυθμιστεί παροχέας αποστολής μηνυμάτων. παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος." & vbNewLine &
-           "Το μήνυμα δεν έχει σταλεί.", vbYesNo + MsgBoxStyle.Information, "Αποτυχία αποστολής μηνύματος")
+           "Το μήνυμα δεν έχει σταλεί.", vbOKOnly + MsgBoxStyle.Information, "Αποτυχία αποστολής μηνύματος")
                         Return 1 ' "SMSProvider name is not implemented."
                 End Select
                 ' This is shown after every recipient, even when the provider sub has already
                 ' shown an error.
                 MsgBox("Τέλος Αποστολής μηνύματος.", MsgBoxStyle.Information, "Αποστολή SMS")
 
-                ' SmsSent only records that a provider sub was called. The sub's HasErrors is not
-                ' read here, so provider errors do not change the return code.
-                SmsSent = True
+                ' SmsSent records that a provider sub reported no error. A recipient whose send
+                ' reported an error counts as not sent.
+                If SendErrors Then
+                    SomeTelephonesIsntSent = True
+                Else
+                    SmsSent = True
+                End If
 
             Else
                 SomeTelephonesIsntSent = True
@@ -377,7 +382,7 @@ Module SendSMS
                 End If
             End If
             ' elegxo ean periexei gramma
-            If Not IsNumeric(MobilePhone) Then
+            If Not Regex.IsMatch(MobilePhone, "\A[0-9]+\z") Then
                 RetVal = True
                 PossibleUsers = GetTelephoneOwners(MobilePhone, SelectedPhone)
                 If PossibleUsers.Count = 0 Then
@@ -440,9 +445,9 @@ Module SendSMS
         Dim smsSecretKey As String = Decrypt(dt_SMSProviders.Rows(0)("smsSecretKey"), "ENCRYPTION_KEY_PLACEHOLDER")
         'cyta param for send sms
         Dim BatchNumberSMS As Integer = 499
-        ' The batch count is whole batches of 499 plus one. 10 phones give 1 batch, and 1000
+        ' The batch count rounds up to whole batches of 499. 10 phones give 1 batch, and 1000
         ' phones give 3 (499, 499 and 2).
-        Dim BatchNumber As Integer = MobilePhones.Count \ BatchNumberSMS + 1
+        Dim BatchNumber As Integer = (MobilePhones.Count - 1) \ BatchNumberSMS + 1
         For i As Integer = 1 To BatchNumber
 
             Dim strRecipients As String = Nothing
@@ -882,7 +887,7 @@ Module SendSMS
                                  & "&password=" & Password _
                                  & "&recipient=" & strRecipients _
                                 & "&messagetype=SMS:TEXT" _
-                                & "&messagedata=" & Text)
+                                & "&messagedata=" & Uri.EscapeDataString(Text))
 
             Dim byteArray As Byte() = Encoding.UTF8.GetBytes("")
             'prepare post web request.
@@ -975,7 +980,7 @@ Module SendSMS
                                "messageid =" + MessageId, MsgBoxStyle.Information, "Αποστολή μηνύματος")
                     End If
                     ' The stored URL has the password masked. This runs once per successful batch.
-                    ArchiveSMS(MobilePhones, SmsMessage, SelectedPhone, Replace(myUri.ToString, Password, "********"), "easySMS")
+                    ArchiveSMS(MobilePhones.Skip((i - 1) * BatchNumberSMS).Take(BatchNumberSMS).ToArray(), SmsMessage, SelectedPhone, Replace(myUri.ToString, Password, "********"), "easySMS")
                 End If
 
             End Using
@@ -1040,11 +1045,12 @@ Module SendSMS
             Dim Sender As String = ""
 
             ' The originator is fixed to SchoolSMS in this URL.
-            Dim url As String = "https://panel.adex.ws:9503/api?action=sendsms&originator=SchoolSMS&username=" & Username & "&password=" & Password & "&tell=" & strRecipients & "&text=" & Text
+            Dim url As String = "https://panel.adex.ws:9503/api?action=sendsms&originator=SchoolSMS&username=" & Uri.EscapeDataString(Username) & "&password=" & Uri.EscapeDataString(Password) & "&tell=" & strRecipients & "&text=" & Uri.EscapeDataString(Text)
             Dim myWebClient As New System.Net.WebClient()
             Dim myStream As System.IO.Stream = myWebClient.OpenRead(url)
             Dim sr As New System.IO.StreamReader(myStream)
             Dim subkey As String = sr.ReadToEnd()
+            sr.Close()
             ' The JSON reply is flattened by stripping quotes and braces, then split on commas and
             ' colons. {"smsid":"A1","error":null} becomes smsid:A1,error:null, and each pair then
             ' splits at ":". A value that itself holds a comma or colon is cut at that character.
@@ -1069,10 +1075,11 @@ Module SendSMS
             ' A smsid of "null" skips the status call.
             If Sender <> "null" Then
 
-                url = "https://panel.adex.ws:9503/api?action=getstatus&username=" & Username & "&password=" & Password & "&smsid=" & Sender
+                url = "https://panel.adex.ws:9503/api?action=getstatus&username=" & Uri.EscapeDataString(Username) & "&password=" & Uri.EscapeDataString(Password) & "&smsid=" & Sender
                 myStream = myWebClient.OpenRead(url)
                 sr = New System.IO.StreamReader(myStream)
                 subkey = sr.ReadToEnd()
+                sr.Close()
                 subkey = Replace(subkey, """", "").Replace("{", "").Replace("}", "")
                 np = Split(subkey, ",")
                 For Each st In np
@@ -1088,11 +1095,12 @@ Module SendSMS
                                 MsgBox("statusmessage =" + MessageId + vbNewLine +
                                        "messageid =" + Sender, MsgBoxStyle.Information, "Αποστολή μηνύματος")
                             End If
-                            ArchiveSMS(MobilePhones, SmsMessage, SelectedPhone, Replace(url, Password, "********"), "easySMS_NEW")
+                            ArchiveSMS(MobilePhones.Skip((i - 1) * BatchNumberSMS).Take(BatchNumberSMS).ToArray(), SmsMessage, SelectedPhone, Replace(url, Uri.EscapeDataString(Password), "********"), "easySMS_NEW")
                         Case "error"
                     End Select
                 Next
             End If
+            myWebClient.Dispose()
 
 
         Next
@@ -1432,7 +1440,7 @@ Module SendSMS
                     Case 0
                         If Not bAuto Then _
                         MsgBox("Το μήνυμα στάληκε με επιτυχία.", MsgBoxStyle.Information, "Επιτυχημένη Αποστολή")
-                        ArchiveSMS(MobilePhones, SmsMessage, SelectedPhone, Replace(strXML, Password, "********"), "gtDigital")
+                        ArchiveSMS(MobilePhones.Skip((i - 1) * BatchNumberSMS).Take(BatchNumberSMS).ToArray(), SmsMessage, SelectedPhone, Replace(strXML, Password, "********"), "gtDigital")
                     Case 1
                         HasErrors = True
                         If Not bAuto Then _
@@ -1571,7 +1579,7 @@ Module SendSMS
                 End Select
 
             End Using
-            Exit For
+            If HasErrors Then Exit For
 
         Next
 
@@ -1666,7 +1674,7 @@ Module SendSMS
                 If Not bAuto Then _
                     MsgBox("Το μήνυμα στάληκε με επιτυχία.", vbInformation, "Επιτυχημένη Αποστολή")
                 ' Only the provider's message id is archived, so no credentials reach tblMessage.
-                ArchiveSMS(MobilePhones, SmsMessage, SelectedPhone, sendSMStrSmsId, "WebSMS")
+                ArchiveSMS(aStrRecipient, SmsMessage, SelectedPhone, sendSMStrSmsId, "WebSMS")
             Else
                 HasErrors = True
                 'no need to send msg on each batch sms.
@@ -1730,7 +1738,7 @@ Module SendSMS
             'limit to 100 length of field
             strMobilePhone = Left(strMobilePhone, 100)
 
-            If IsNothing(strMobilePhone) Then
+            If strMobilePhone = "" Then
                 strMobilePhone = "Άγνωστο"
             End If
 
