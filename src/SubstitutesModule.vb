@@ -200,14 +200,14 @@ Module SubstitutesModule
             If ((X - 4) Mod 3 = 0) Then
                 For Each mycell As Excel.Range In xlSheet.Range("B" & X & ":" & "I" & X)
                     mycell.Font.Size = 11
-                    mycell.EntireColumn.AutoFit()
+                    mycell.Columns.AutoFit()
 
                     ' Shrinks the font one point at a time until the autofitted column fits within
                     ' 25 and the row fits its limit. The font never goes below size 1.
                     Do While ((mycell.ColumnWidth > RowColourWidth) Or (mycell.RowHeight > RowColourHeight)) And (mycell.Font.Size > 1)
                         mycell.Font.Size = mycell.Font.Size - 1
                         mycell.EntireColumn.ColumnWidth = RowColourWidth
-                        mycell.EntireColumn.AutoFit()
+                        mycell.Columns.AutoFit()
                     Loop
 
                     ' AutoFit leaves a content-based width, so every column is set back to 25 to
@@ -218,12 +218,12 @@ Module SubstitutesModule
             Else
                 For Each mycell As Excel.Range In xlSheet.Range("B" & X & ":" & "I" & X)
                     mycell.Font.Size = 11
-                    mycell.EntireColumn.AutoFit()
+                    mycell.Columns.AutoFit()
 
                     Do While ((mycell.ColumnWidth > RowColourWidth) Or (mycell.RowHeight > 17)) And (mycell.Font.Size > 1)
                         mycell.Font.Size = mycell.Font.Size - 1
                         mycell.EntireColumn.ColumnWidth = RowColourWidth
-                        mycell.EntireColumn.AutoFit()
+                        mycell.Columns.AutoFit()
                     Loop
 
                     mycell.EntireColumn.ColumnWidth = RowColourWidth
