@@ -63,6 +63,7 @@ Public Class frmAbsenceJustify
 
         If IsNothing(dgvWeek.DataSource) Then
             MsgBox("Δεν υπάρχουν αρκετά δεδομένα για να προχωρήσει η αποθήκευση", vbInformation, "Αδύνατη αποθήκευση")
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
 
@@ -81,6 +82,7 @@ Public Class frmAbsenceJustify
             ' save the table holds exactly DayPeriods rows for that student and date. An empty
             ' combo cell is stored as ''. On load, an empty value is shown as "Αχαρακτήριστη".
             For Each dr As DataRow In myTableC.Rows
+                If dr.RowState = DataRowState.Deleted Then Continue For
                 sql = "DELETE FROM tblJustifyAbsence " & _
                 " WHERE StudentID = " & dr("StudentID") & " AND AbDate = '" & DateTimePicker1.Value.ToString("yyyy/MM/dd") & "';"
                 RunSqlAccessR(sql, -10, 0)
@@ -202,12 +204,14 @@ Public Class frmAbsenceJustify
             sql = "SELECT AM FROM Students WHERE Class='" & Replace(ClassName, "'", "''") & "'"
             Dim tStudents As DataTable = RunSqlAccessR(sql, -10, 0)
             Dim s0 As String = String.Join(",", tStudents.AsEnumerable.Select(Function(row) row("AM")).ToArray())
+            If s0 = "" Then s0 = "NULL"
 
             'προσθέτουμε και μαθητές που δεν αποτελούν μέλη του τμήματος αλλά κάνουν μάθημα (αν τους έχουν περάσει παρουσίες)
             sql = "SELECT AM FROM Students WHERE RIGHT(AM," & AM_Length & ") IN (" & s0 & ") " & _
                   " OR AM IN (" & s0 & ")"
             Dim tStudentsAll As DataTable = RunSqlAccessR(sql, -10, 0)
             Dim sall As String = String.Join(",", tStudentsAll.AsEnumerable.Select(Function(row) row("AM")).ToArray())
+            If sall = "" Then sall = "NULL"
 
             ' Only students with a record on this date are kept: those with a delay above the
             ' school threshold, or those with no delay and none of Uniform, Disturb or
@@ -430,6 +434,7 @@ Public Class frmAbsenceJustify
                             If tRowMerge.Cells("AM").Value.ToString = Microsoft.VisualBasic.Right(rStudent.Cells("AM").Value.ToString, AM_Length) Then
                                 For Each tCell As DataGridViewCell In tRowMerge.Cells
                                     If Not IsNothing(rStudent.Cells(tCell.ColumnIndex).Value) _
+                                                AndAlso rStudent.Cells(tCell.ColumnIndex).Value.ToString <> "" _
                                                 And tCell.OwningColumn.Name <> "StudentID" And tCell.OwningColumn.Name <> "AM" Then
                                         tRowMerge.Cells(tCell.ColumnIndex).Value = rStudent.Cells(tCell.ColumnIndex).Value
                                         tRowMerge.Cells(tCell.ColumnIndex).Style.ForeColor = rStudent.Cells(tCell.ColumnIndex).Style.ForeColor
@@ -579,6 +584,7 @@ Public Class frmAbsenceJustify
 
         If Not IsNothing(targetTable) Then
             For Each drAbsent As DataRow In targetTable.Rows
+                If drAbsent.RowState = DataRowState.Deleted Then Continue For
                 Dim isSameAbsence As Boolean = True
                 Dim newValue As String = Nothing
 
@@ -747,7 +753,10 @@ Public Class frmAbsenceJustify
             Dim poo As New PrintPreviewDialog
             poo.Document = pr
             poo.ShowDialog()
+            poo.Dispose()
         End If
+        pdg.Dispose()
+        pr.Dispose()
 
     End Sub
 
@@ -789,6 +798,11 @@ Public Class frmAbsenceJustify
         If footerTable.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & _
                    "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
+            printFontHead.Dispose()
+            printFontTitle.Dispose()
+            printFontFooters.Dispose()
+            printFontBrowseInfo.Dispose()
+            locThickDottedPen.Dispose()
             Exit Sub
         End If
 
@@ -826,5 +840,10 @@ Public Class frmAbsenceJustify
         e.Graphics.DrawString("ΗΜΕΡΟΜΗΝΙΑ", printFontFooters, GreyBr, Rect, strFormat)
         strFormat.LineAlignment = StringAlignment.Center
 
+        printFontHead.Dispose()
+        printFontTitle.Dispose()
+        printFontFooters.Dispose()
+        printFontBrowseInfo.Dispose()
+        locThickDottedPen.Dispose()
     End Sub
 End Class
