@@ -18,8 +18,9 @@ Partial Public Class FrmAbsence_Delay
             Dim Absence_AbsenceDates As List(Of String) = (From a1 In Absence_.AsEnumerable Where a1.Item("StudentID") = CSID And a1.Item("Subject") = sID Select Join({a1.Item("AbDate"), a1.Item("Period")}, " ")).Distinct.ToList
             Dim AbsenceDelay_AbsenceDates As List(Of String) = (From a1 In Absence_Delay_.AsEnumerable Where a1.Item("StudentID") = CSID And a1.Item("Subject") = sID Select Join({a1.Item("AbDate"), a1.Item("Period")}, " ")).Distinct.ToList
             Dim Absences As List(Of String) = Absence_AbsenceDates.Union(AbsenceDelay_AbsenceDates).ToList
-            ' Only absences whose TmSynd is in that combined list are offered, newest first.
-            Dim Classes_Xoreuomenomathima_Absences = (From a In Absence_.AsEnumerable Join j In Classes_Xoreuomenomathima On a.Item("TmSynd") Equals j Where a.Item("StudentID") = CSID Order By a.Item("AbDate") Descending Select New With {.TmSynd = a.Item("TmSynd"), .AbDate = a.Item("AbDate"), .Period = a.Item("Period")}).Distinct.ToList
+            ' Only absences whose TmSynd is in that combined list, and whose date and period are not
+            ' added yet, are offered, newest first.
+            Dim Classes_Xoreuomenomathima_Absences = (From a In Absence_.AsEnumerable Join j In Classes_Xoreuomenomathima On a.Item("TmSynd") Equals j Where a.Item("StudentID") = CSID AndAlso Not AbsenceDelay_AbsenceDates.Contains(Join({a.Item("AbDate"), a.Item("Period")}, " ")) Order By a.Item("AbDate") Descending Select New With {.TmSynd = a.Item("TmSynd"), .AbDate = a.Item("AbDate"), .Period = a.Item("Period")}).Distinct.ToList
             Dim tbl = New DataTable()
             tbl.Columns.Add("Τμ/Συνδ", Type.GetType("System.String"))
             tbl.Columns.Add("Ημερομηνία", Type.GetType("System.DateTime"))
@@ -167,7 +168,8 @@ Partial Public Class FrmAbsence_Delay
     Private Sub dgvStudents_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvStudents.CellDoubleClick
         Me.Cursor = Cursors.WaitCursor
         Dim StudentID As Integer = dgvStudents.CurrentRow.Cells("ID").Value
-        With New frmStudentAbsenceDetails
+        Using dlg As New frmStudentAbsenceDetails
+        With dlg
             ' The details dialog opens with all teachers and with totals shown.
             .chkCurrentTeacherOnly.Checked = False
             .chkShowTotalAbsents.Checked = True
@@ -175,6 +177,7 @@ Partial Public Class FrmAbsence_Delay
             .ShowDialog()
             Me.Cursor = Cursors.Default
         End With
+        End Using
     End Sub
     Private Sub CmdAddPunishment_Click(sender As Object, e As EventArgs) Handles cmdAddPunishment.Click
         Me.Cursor = Cursors.WaitCursor
@@ -183,6 +186,7 @@ Partial Public Class FrmAbsence_Delay
             ' Cells whose text contains "ofID: " are refused here. That text also contains "ID: ",
             ' so the parse below would pick up the wrong number from them.
             If Not IsDBNull(currCell.Value) AndAlso currCell.ColumnIndex > dgvStudents.Columns("Καθυστερήσεις").Index AndAlso currCell.Value <> "" AndAlso currCell.Value.ToString.IndexOf("ofID: ") = -1 Then
+                Dim saving As Boolean = False
                 Try
                     Dim pos = currCell.Value.ToString.IndexOf("ID: ")
                     ' Everything after "ID: " must be a whole number, as in "... ID: 123" giving
@@ -213,6 +217,7 @@ Partial Public Class FrmAbsence_Delay
                         ' rebuilds the grid, so the two loops below pull the indexes back inside
                         ' the new row and column counts.
                         Dim colIndex = currCell.ColumnIndex + 1
+                        saving = True
                         SavePunishment(AM, lst)
                         Do While dgvStudents.RowCount <= rowIndex And dgvStudents.RowCount > 0
                             rowIndex -= 1
@@ -225,7 +230,11 @@ Partial Public Class FrmAbsence_Delay
                         MsgBox("Ο μαθητής έχει ήδη τιμωρηθεί για τις καθυστερήσεις.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Ενημέρωση")
                     End If
                 Catch ex As Exception
-                    MsgBox("Αδύνατη αποθήκευση. Το κελί που επιλέξατε δεν περιέχει καθυστέρηση.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Σφάλμα")
+                    If saving Then
+                        MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Σφάλμα")
+                    Else
+                        MsgBox("Αδύνατη αποθήκευση. Το κελί που επιλέξατε δεν περιέχει καθυστέρηση.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Σφάλμα")
+                    End If
                 End Try
             Else
                 MsgBox("Αδύνατη αποθήκευση. Το κελί που επιλέξατε δεν περιέχει καθυστέρηση.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Σφάλμα")
