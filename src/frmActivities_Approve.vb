@@ -343,9 +343,12 @@ Public Class frmActivities_Approve
         If dgvActivities.Columns(e.ColumnIndex).Name = "Σχόλια" Then
             ' A comment edit is saved together with the approval state the row currently shows.
             Dim Approved As Boolean = CBool(dgvActivities.Rows(e.RowIndex).Cells("Εγκρίθηκε").Value)
+            Dim RowIndex As Integer = e.RowIndex
 
             'update sync table based on the current state of the datagrid:
-            Call UpdateActivities_ddk_Approve(e.RowIndex, Approved)
+            Call UpdateApproval(Approved, dgvActivities.Rows(RowIndex).Cells("Σχόλια").Value.ToString, TeacherName, CInt(dgvActivities.Rows(RowIndex).Cells("ActivityID").Value.ToString), CInt(dgvActivities.Rows(RowIndex).Cells("Activities_ddk_ApproveID").Value))
+            'the grid is reloaded only after the edit has been committed:
+            Me.BeginInvoke(New Action(Sub() LoadActivities(RowIndex)))
         End If
 
     End Sub
@@ -428,6 +431,13 @@ Public Class frmActivities_Approve
         ' The page layout is drawn by FrmActivities. That is why its PageNo and LastRec counters
         ' are reset before each print or preview.
         AddHandler pd.PrintPage, AddressOf myForm.PrintDocument3_PrintPage
+        ' Printing from the preview starts the job again, so the counters are reset at its start.
+        AddHandler pd.BeginPrint, Sub(s As Object, ev As System.Drawing.Printing.PrintEventArgs)
+                                      myForm.PageNo = 1
+                                      myForm.LastRec = 0
+                                      myForm.ActivityToprintIndx = 0
+                                      myForm.StudentToPrintIndx = 0
+                                  End Sub
         Dim dlgPrint As New PrintDialog()
         Dim DresultPrint As Windows.Forms.DialogResult
 
@@ -456,7 +466,10 @@ Public Class frmActivities_Approve
             Dim myPreview As New PrintPreviewDialog()
             myPreview.Document = pd
             myPreview.ShowDialog() 'preview
+            myPreview.Dispose()
         End If
+        dlgPrint.Dispose()
+        pd.Dispose()
 
     End Sub
 
