@@ -11,6 +11,7 @@ Public Class frmAddSpecialDuties
     Dim LabelNamePrefix As String = "lblDutyTitle_"
     Dim LabelText As String = "Καθήκον "
     Dim PreviousSelectedIndex As Integer
+    Dim PreviousSelectedCombo As Object = Nothing
     Dim LftMrg As Integer = 50 ' Left Margin
     Dim Spac As Integer = 20
     Dim X As Integer = LftMrg
@@ -244,8 +245,7 @@ Public Class frmAddSpecialDuties
                         TempTable.Rows.Add(row)
                     End If
                 Next
-            Case 1 'Σύμβουλος Καθηγητών
-            Case 2 'Δόκιμος Σύμβουλος Καθηγητών
+            Case 1, 2 'Σύμβουλος Καθηγητών, Δόκιμος Σύμβουλος Καθηγητών
                 For Each SpecialDuties In SpDt
                     Dim key As Integer = SpecialDuties.key
                     Dim value As String = SpecialDuties.value
@@ -504,9 +504,9 @@ Public Class frmAddSpecialDuties
 
 
         ' Reselecting the same duty, as recorded by Cb1_Click when the list was opened, does
-        ' nothing, so the chosen classes are not wiped. PreviousSelectedIndex is shared by all
-        ' rows.
-        If sender.selectedindex = PreviousSelectedIndex And Mid(sender.Name, sender.Name.IndexOf("__") + Len("__") + 1) = 1 Then Exit Sub
+        ' nothing, so the chosen classes are not wiped. PreviousSelectedIndex is kept together
+        ' with the combo it was recorded from.
+        If sender Is PreviousSelectedCombo AndAlso sender.selectedindex = PreviousSelectedIndex And Mid(sender.Name, sender.Name.IndexOf("__") + Len("__") + 1) = 1 Then Me.Cursor = Cursors.Default : Exit Sub
         Dim CB As ComboBox = CType(sender, ComboBox)
         Dim ComboGroup As Integer = CInt(Mid(CB.Name, CB.Name.IndexOf("_") + Len("_") + 1,
                                   CB.Name.IndexOf("__") - (CB.Name.IndexOf("_") + 1)))
@@ -565,6 +565,7 @@ Public Class frmAddSpecialDuties
                                         Dim ComboName_ As String = DirectCast(ctrlC, ComboBox).Name
                                         If ComboName_ = CtrlNamePrefix & ComboGroup & "__" & OI Then
                                             Controls.Remove(CType(ctrlC, ComboBox))
+                                            ctrlC.Dispose()
                                         End If
                                     End If
                                 Next
@@ -641,8 +642,8 @@ Public Class frmAddSpecialDuties
         Else
             If DirectCast(sender, ComboBox).SelectedValue = 0 Then
                 Dim LastComboCount As Integer = CInt(Mid(CB.Name, CB.Name.IndexOf("__") + Len("__") + 1))
-                ' Clearing a class that has combos after it removes that combo. The last combo
-                ' takes the Left of the nearest existing combo before it. Positions are never
+                ' Clearing a class that has combos after it removes that combo,
+                ' and every later combo takes the Left of the nearest existing combo before it. Positions are never
                 ' renumbered, so gaps remain, which is why later code checks existence with
                 ' Controls.Find instead of assuming 2..n.
                 If LastComboCount <> MinComboItem Then
@@ -654,7 +655,6 @@ Public Class frmAddSpecialDuties
                                     Exit For
                                 End If
                             Next
-                            Exit For
                         End If
                     Next
                     Controls.Remove(CType(sender, ComboBox))
@@ -666,6 +666,7 @@ Public Class frmAddSpecialDuties
                                     Dim ComboName_ As String = DirectCast(ctrlC, ComboBox).Name
                                     If ComboName_ = CtrlNamePrefix & ComboGroup & "__" & OI Then
                                         Controls.Remove(CType(ctrlC, ComboBox))
+                                        ctrlC.Dispose()
                                     End If
                                 End If
                             Next
@@ -722,7 +723,7 @@ Public Class frmAddSpecialDuties
                 If DirectCast(sender, ComboBox).SelectedValue = 0 Then
                     Dim MinComboNum_ As Integer = CInt(Mid(CB.Name, CB.Name.IndexOf("_") + Len("_") + 1,
                                                            CB.Name.IndexOf("__") - (CB.Name.IndexOf("_") + 1)))
-                    ' Removing a row moves only the last row, with its right combos, up to the Top
+                    ' Removing a row moves every later row, with its right combos, up to the Top
                     ' of the nearest existing row above it.
                     For NewVal As Integer = MaxComboNum To (MinComboNum_ + 1) Step -1
                         If Controls.Find(CtrlNamePrefix & NewVal & "__" & 1, True).Count > 0 Then
@@ -737,7 +738,6 @@ Public Class frmAddSpecialDuties
                                     Exit For
                                 End If
                             Next
-                            Exit For
                         End If
                     Next
                     ' The row's right combos were already removed above when its duty was cleared.
@@ -774,8 +774,9 @@ Public Class frmAddSpecialDuties
     End Sub
 
     Private Sub Cb1_Click(ByVal sender As Object, ByVal e As EventArgs)
-        ' Records the index when the list is opened, for the reselect check.
+        ' Records the combo and its index when the list is opened, for the reselect check.
         PreviousSelectedIndex = sender.selectedindex
+        PreviousSelectedCombo = sender
     End Sub
 
     Private Sub CmdSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSave.Click
