@@ -90,15 +90,15 @@ Public Class frmClassTotals
         ' Needed so the Merge calls below join on StudentID.
         dtStudents.PrimaryKey = New DataColumn() {dtStudents.Columns("StudentID")}
 
-        ' Counts, per student in range, only absences with Delay = 0 and none of Uniform, Disturb
-        ' or GoneToActivity set. Any row with Delay > 0 is left out whatever Delay2Count is. Both
+        ' Counts, per student in range, absences with Delay = 0 and none of Uniform, Disturb
+        ' or GoneToActivity set, plus rows with Delay above Delay2Count. Both
         ' date bounds are inclusive. From g In Group repeats each student's row once per absence
         ' and Distinct collapses them back to one: three absences give three (ID, 3) rows and one
         ' survives.
         Dim TotalGroupbyAbsences = (From Absence In Absence_
                                     Where TotalAbsList.Contains(Absence("StudentID")) And
                                     Absence("AbDate") >= dtpFrom.Value.ToString("yyyy/MM/dd") And Absence("AbDate") <= dtpTo.Value.ToString("yyyy/MM/dd") And
-                                    If(Absence("Delay") > Delay2Count, False, If(Absence("Delay") = 0, Not Absence("Uniform") And Not Absence("Disturb") And Not Absence("GoneToActivity"), False))
+                                    If(Absence("Delay") > Delay2Count, True, If(Absence("Delay") = 0, Not Absence("Uniform") And Not Absence("Disturb") And Not Absence("GoneToActivity"), False))
                                     Group By StudentID = Absence("StudentID") Into Group, Count()
                                     From g In Group
                                     Select StudentID, ΣύνολοΑπουσιών = Group.Count
@@ -362,6 +362,7 @@ Public Class frmClassTotals
 
         Form2Show.ShowDialog()
         Me.Cursor = Cursors.Default
+        Form2Show.Dispose()
         Form2Show = Nothing
     End Sub
 
@@ -877,6 +878,7 @@ Public Class frmClassTotals
                     PageNo += 1
                     ' The next PrintPage call resumes after this row.
                     LastRec = currRecord
+                    DisposeAll(fontTitle, fontBoldUnder, fontUnderOnly, fontBodyNotBold, fontfooter, fontfooterBold, StringFormat1)
                     Exit Sub
                 End If
             Next
@@ -901,6 +903,7 @@ Public Class frmClassTotals
             PageRectangle1 = New RectangleF(e.MarginBounds.Right - 40, e.PageBounds.Bottom - 40, 40, NoOfCells * 22)
             e.Graphics.DrawString(PageNo, fontfooter, Brushes.Black, PageRectangle1, StringFormat1)
         End If
+        DisposeAll(fontTitle, fontBoldUnder, fontUnderOnly, fontBodyNotBold, fontfooter, fontfooterBold, StringFormat1)
     End Sub
 
     ''' <summary>
@@ -912,6 +915,7 @@ Public Class frmClassTotals
         LastRec = 0
         Dim docMain As New Drawing.Printing.PrintDocument
         AddHandler docMain.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler docMain.BeginPrint, AddressOf DocMain_BeginPrint
 
         Dim dlgMainPrint As New PrintDialog()
         Dim resultPrinter As DialogResult
@@ -937,7 +941,21 @@ Public Class frmClassTotals
             Dim dlgPre As New PrintPreviewDialog()
             dlgPre.Document = docMain
             dlgPre.ShowDialog()
+            dlgPre.Dispose()
         End If
+        dlgMainPrint.Dispose()
+        docMain.Dispose()
 
+    End Sub
+
+    Private Sub DocMain_BeginPrint(sender As Object, e As Drawing.Printing.PrintEventArgs)
+        PageNo = 1
+        LastRec = 0
+    End Sub
+
+    Private Shared Sub DisposeAll(ParamArray items() As IDisposable)
+        For Each item As IDisposable In items
+            item.Dispose()
+        Next
     End Sub
 End Class
