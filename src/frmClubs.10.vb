@@ -50,6 +50,7 @@ Partial Public Class frmClubs
         ' cut with an ellipsis.
         Format = New StringFormat(StringFormatFlags.LineLimit) With {.Trimming = StringTrimming.EllipsisCharacter, _
                                                                      .LineAlignment = StringAlignment.Center}
+        Try
 
         ' The usable width is split into 48 units: 32 for the school name and 16 for the year.
         ' Assigning to an Integer rounds, so a 650-wide margin gives 13.54, stored as 14, and the
@@ -80,7 +81,7 @@ Partial Public Class frmClubs
         ' page, including club catalogue pages.
         Y = Y + Rec.Height
 
-        Dim SelectedClasses() As String = Nothing
+        Dim SelectedClasses() As String = New String() {}
 
         If PrintStudentCatalogues_Settings(0) = "Choose" Then
             ReDim SelectedClasses(0)
@@ -438,6 +439,26 @@ Partial Public Class frmClubs
             End If
 
         Next CL
+        Finally
+            BoldFont.Dispose()
+            NormalStyle18.Dispose()
+            BoldStyle18.Dispose()
+            UnderliningStyle18.Dispose()
+            BoldStyle12.Dispose()
+            Font_Underline.Dispose()
+            Font_StringRegular.Dispose()
+            NormalStyle14.Dispose()
+            BoldStyle14.Dispose()
+            UnderliningStyle14.Dispose()
+            NormalStyle10.Dispose()
+            BoldStyle10.Dispose()
+            BoldItalicStyle10.Dispose()
+            TitleFont.Dispose()
+            UnderlineFont.Dispose()
+            RegularFont.Dispose()
+            SmallFont.Dispose()
+            Format.Dispose()
+        End Try
     End Sub
 #End Region
 
