@@ -46,6 +46,7 @@ Partial Public Class frmClubs
             Dim printpreview As New PrintPreviewDialog
             printpreview.Document = Print
             printpreview.ShowDialog()
+            printpreview.Dispose()
         End If
     End Sub
 
@@ -93,6 +94,7 @@ Partial Public Class frmClubs
         Dim sf As New StringFormat(StringFormatFlags.LineLimit)
         sf.Trimming = StringTrimming.EllipsisCharacter
         sf.LineAlignment = StringAlignment.Center
+        Try
         ' The page is split into 48 equal units. With A4 (827 wide) and 50 margins,
         ' MarginBounds.Width is 727, and 727/48 rounds to 15 on assignment to Integer. The two
         ' title cells are then 32*15=480 and 16*15=240.
@@ -273,7 +275,7 @@ Partial Public Class frmClubs
                 End If
                 ' A club row that does not fit ends the page. Its index is stored in LastRec, so
                 ' the next page starts with that same club and no row is split across pages.
-                If y + rowheight > e.MarginBounds.Height Then
+                If y + rowheight > e.MarginBounds.Bottom Then
                     '------------------------------------------------------------------------------new page setings
                     e.HasMorePages = True
                     LastRec = icount
@@ -343,6 +345,13 @@ Partial Public Class frmClubs
             End If
             icount = icount + 1
         Next
+        LastRec = 0
+        Finally
+            For Each f As Font In New Font() {fontSchools, font20Plain, font20Bold, font20Underline, font12Bold, font12Underline, font12Plain, font14Plain, font14Bold, font14Underline, font10Plain, font10Bold, font10ItalicBold, fontStudHeaders, fontStudentsStudName, fontStudents, fontStudentsComments}
+                f.Dispose()
+            Next
+            sf.Dispose()
+        End Try
     End Sub
 
     Private Sub MsPrint_Clubs_ClubCountTeachers_Click(sender As Object, e As EventArgs) Handles msPrint_Clubs_ClubCountTeachers.Click
@@ -412,9 +421,9 @@ Partial Public Class frmClubs
         Dim strsql As String
         strsql = "SELECT clubs_doNOTprintAM FROM Settings"
         Dim dt As DataTable = RunSqlAccessR(strsql, -10, 0)
-        ' Rows(0) requires a Settings row. A NULL leaves the field at its previous value, which is
+        ' A missing Settings row or a NULL leaves the field at its previous value, which is
         ' False only until a non-null setting has been read.
-        If Not IsDBNull(dt.Rows(0).Item("clubs_doNOTprintAM")) Then clubs_doNOTprintAM = dt.Rows(0).Item("clubs_doNOTprintAM")       'Empty rows are considered as False
+        If dt.Rows.Count > 0 AndAlso Not IsDBNull(dt.Rows(0).Item("clubs_doNOTprintAM")) Then clubs_doNOTprintAM = dt.Rows(0).Item("clubs_doNOTprintAM")       'Empty rows are considered as False
 
 
         PrintClubCatalogues_Print()
@@ -488,6 +497,7 @@ Partial Public Class frmClubs
             Dim printpreview As New PrintPreviewDialog
             printpreview.Document = Print
             printpreview.ShowDialog()
+            printpreview.Dispose()
         End If
     End Sub
 End Class
