@@ -57,6 +57,8 @@ Partial Public Class frmClubs
         NewLine.Trimming = StringTrimming.EllipsisCharacter
         NewLine.LineAlignment = StringAlignment.Center
 
+        Try
+
         ' For example, a 650 wide margin gives 650 / 48 = 13.54, which CInt rounds to 14. The
         ' header widths are multiples of this value.
         Dim er As Integer = CInt(e.MarginBounds.Width / 48) 'Ena flexible parameter gia to megethos twn stoixeiwn. Eksartatai apo to Width tis Selidas
@@ -124,6 +126,7 @@ Partial Public Class frmClubs
         Dim i As Integer
 
         'Start Print
+        If BigList Is Nothing Then Exit Sub
         i = 0
         For Each itm In BigList
             Dim dgp As String = itm
@@ -396,7 +399,7 @@ Partial Public Class frmClubs
                                 NewLine.LineAlignment = StringAlignment.Center
                                 rectF = New RectangleF(gap, row, Phone1width, 30)
                                 e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
-                                e.Graphics.DrawString(row_("Κινητό Μαθ."),
+                                e.Graphics.DrawString(row_("Κινητό Μαθ.").ToString(),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
 
@@ -405,7 +408,7 @@ Partial Public Class frmClubs
                                 NewLine.LineAlignment = StringAlignment.Center
                                 rectF = New RectangleF(gap, row, Phone2width, 30)
                                 e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
-                                e.Graphics.DrawString(row_("Κινητό Πατ."),
+                                e.Graphics.DrawString(row_("Κινητό Πατ.").ToString(),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
 
@@ -414,7 +417,7 @@ Partial Public Class frmClubs
                                 NewLine.LineAlignment = StringAlignment.Center
                                 rectF = New RectangleF(gap, row, Phone3width, 30)
                                 e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
-                                e.Graphics.DrawString(row_("Κινητό Μητ."),
+                                e.Graphics.DrawString(row_("Κινητό Μητ.").ToString(),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
 
@@ -424,13 +427,13 @@ Partial Public Class frmClubs
 
                         'Check for more pages
                         Const dtRowsPerPage As Integer = 25
-                        ' A page breaks after every 25 rows. In the second test PageNo cancels
-                        ' out, so it only asks whether the list has exactly 25 rows. A list of
-                        ' exactly 25 therefore ends on its page and gets its signatures there. On
+                        ' A page breaks after every 25 rows. The second test asks whether rows
+                        ' remain, so a list that ends on a page boundary ends on its page and
+                        ' gets its signatures there. On
                         ' a continuation page the club title and column titles are drawn again,
                         ' because the club block reruns from the top.
                         If LastRec_ >= dtRowsPerPage * PageNo And
-                        Not (dtStudents.Rows.Count * PageNo = dtRowsPerPage * PageNo) Then
+                        LastRec_ < dtStudents.Rows.Count Then
                             ' Saves the position so the next call resumes after this row. PageNo
                             ' moves the next break to row 50, 75 and so on.
                             LastRec2 = LastRec_
@@ -492,5 +495,26 @@ Partial Public Class frmClubs
                 Exit Sub
             End If
         Next
+        LastRec = 0
+        Finally
+            fontHeaderSchoolname.Dispose()
+            fontHeaderSchoolnameX.Dispose()
+            fontHeaderSchoolnameXb.Dispose()
+            fontHeaderSchoolnameXu.Dispose()
+            fontHeaderCatalogueTitleB.Dispose()
+            fontHeaderCatalogueTitleU.Dispose()
+            fontHeaderTableTitle.Dispose()
+            fontTableHeaderTitle.Dispose()
+            fontTableHeaderTitleB.Dispose()
+            fontTableHeaderTitleU.Dispose()
+            fontTableTitle.Dispose()
+            fontTableTitleB.Dispose()
+            fontTableTitleBi.Dispose()
+            fontDocTitle.Dispose()
+            fontCatalogueTitle.Dispose()
+            fontTableHeaderTitle0.Dispose()
+            fontTableTitle0.Dispose()
+            NewLine.Dispose()
+        End Try
     End Sub
 End Class
