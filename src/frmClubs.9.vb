@@ -46,6 +46,7 @@ Partial Public Class frmClubs
             Dim PrintPreviewDialog1 As New PrintPreviewDialog()
             PrintPreviewDialog1.Document = Doc
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
 
     End Sub
