@@ -85,6 +85,7 @@ Partial Public Class frmClubs_CreateNew
                     sqlSt = "DELETE FROM tblClubs WHERE tblClubsID=" & NewTB
                     RunSqlAccessR(sqlSt, -10, 0)
                     cmdSave_Click(Nothing, Nothing)
+                    Exit Sub
                 End If
 
                 If tblClubsID = -1 Then
