@@ -168,6 +168,31 @@ Public Class ClubTests
         End Try
     End Sub
 
+    ''' <summary>The club's telephone catalogue prints its pupil's mobile, while the parents' mobiles are not stored (NULL).</summary>
+    <Fact>
+    Public Sub TelephoneCatalogue_PrintsWithMobilesNotStored()
+        Seed()
+        AddPupils()
+        Dim club = AddClub("Όμιλος Δοκιμής Φωτογραφίας")
+        TestHost.Sql("INSERT INTO tblClubsStudents (StudentID, Choice1, Choice2, Choice3, club) SELECT StudentID, @p0, N'0', N'0', @p0 FROM Students WHERE AM=6401", CStr(club))
+        TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=N'6401'")
+        TestHost.Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, StMobNo) VALUES (N'6401', N'Καλογήρου', N'Λήδα', N'69006401')")
+        Dim f As New Global.Melvirel.frmClubs
+        Try
+            f.Show()
+            Pump()
+            Dim font As New Drawing.Font("Arial", 12)
+            Dim page = Absences.PreviewPages(Sub() f.msPrint_Students_Clubs_Telephones.DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Όμιλος Δοκιμής Φωτογραφίας").PerformClick()).Single()
+            Assert.True(Absences.Shows(page, "Καλογήρου Λήδα", font))
+            Assert.True(Absences.Shows(page, "69006401", font))
+            FormDriver.NoErrors()
+        Finally
+            TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=N'6401'")
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Club_IsCreated_SetUp_Renamed_AndDeleted()
         Seed()
