@@ -509,6 +509,33 @@ Public Class SubstitutesTests
     End Sub
 
     ''' <summary>
+    ''' A period covered with two entries counts once, and two such periods count twice: in this
+    ''' week's substitutions (ΑΤΕ) and in the hours owed (ΑΠΑ).
+    ''' </summary>
+    <Fact>
+    Public Sub Ranking_EachPeriodCoveredTwiceCountsOnce()
+        LogInAdmin()
+        Dim day As New Date(2026, 12, 2) ' a Wednesday
+        Dim absent = "Ευσταθίου Ερμής", twice = "Ζερβού Ζαφείρα"
+        AddTeacher(absent, "Τετάρτη", {"", "ΣΚ1/Ρ91", "", "", "", "", ""})
+        AddTeacher(twice, "Τετάρτη", {"ΣΚ2/Ρ92", "", "", "", "", "", ""}, tpForSub:=3)
+        AddDone(twice, "2026/11/30 1", "2026/11/30 1", "2026/12/01 2", "2026/12/01 2")
+        FillCaches()
+        Dim f = OpenForm(day)
+        Try
+            DeclareAbsent(f, absent)
+            ClickPeriod(f, absent, 2)
+            Dim weeks = CInt(DateDiff(DateInterval.WeekOfYear, CDate(Global.Melvirel.MyModule.SemestersDic("A_Start")), day))
+            Dim r = CandidateRow(f, twice)
+            Assert.Equal(2, CInt(r.Cells("ΑΤΕ").Value))
+            Assert.Equal(3 * weeks - 2, CInt(r.Cells("ΑΠΑ").Value))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' With TransferSubs on, the weeks are walked one by one: the quota a finished week left unmet
     ''' is not owed later, so a teacher who covered less than the quota owes only the current week.
     ''' A candidate who owes nothing (ΑΠΑ 0) is marked red.
