@@ -178,4 +178,78 @@ Public Class ExamPrintTests
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>Tab 14: report 6 (receipt and return of papers) prints with no subject selected in the grid.</summary>
+    <Fact>
+    Public Sub PrintsReceiveReturnWithNoSubjectSelected()
+        Seed()
+        SeedSeating()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage14)
+            f.MCDailyReport.SelectionRange = New SelectionRange(New Date(2026, 6, 1), New Date(2026, 6, 2))
+            Pump()
+            f.dgvExetazomena.ClearSelection()
+            f.cbPrintWhat.SelectedIndex = 6
+            Pump()
+            Printed(Sub() f.cmdPrintSelectedChoice.PerformClick(), 1)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Tab 14: report 2 for all dates from a day whose only exam is at another time prints one page per date with an exam at the chosen time.</summary>
+    <Fact>
+    Public Sub PrintsAllDatesAtChosenTime()
+        Seed()
+        SeedSeating()
+        Sql("INSERT INTO tblExams_TimeTable (ExamsSubject, ExamDate, StartTime, EndTime) VALUES (@p0, N'2026/05/31', N'10:00', N'12:00')", Religion)
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage14)
+            f.MCDailyReport.SelectionRange = New SelectionRange(New Date(2026, 5, 31), New Date(2026, 6, 2))
+            Pump()
+            f.chkDailyReportAll.Checked = True
+            f.cbPrintWhat.SelectedIndex = 2
+            Pump()
+            f.cbPrintWhat_Time.SelectedIndex = f.cbPrintWhat_Time.FindStringExact("08:00")
+            Printed(Sub() f.cmdPrintSelectedChoice.PerformClick(), 2)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Report 0 (exam timetable): a day with more subjects than a page holds is printed on a page of its own, and the job ends.</summary>
+    <Fact>
+    Public Sub PrintsTimetableWithOverfullDay()
+        Seed()
+        SeedSeating()
+        For n = 1 To 40
+            Sql("INSERT INTO tblExams_TimeTable (ExamsSubject, ExamDate, StartTime, EndTime) VALUES (@p0, N'2026/06/03', N'08:00', N'10:00')", "Πανελλήνιο " & n)
+        Next
+        Dim f = Open()
+        Try
+            f.MCDailyReport.SelectionRange = New SelectionRange(New Date(2026, 6, 1), New Date(2026, 6, 1))
+            Assert.Equal(2, PagesUntilEnd(AddressOf f.PrintDocumentExamTimeTable_PrintPage2, 10))
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Calls a PrintPage handler of the program on A4 landscape pages, as a print job does, until it asks for no more pages or has drawn <paramref name="limit"/>; returns the pages drawn.</summary>
+    Private Shared Function PagesUntilEnd(handler As Drawing.Printing.PrintPageEventHandler, limit As Integer) As Integer
+        Dim pages = 0
+        Using bmp As New Drawing.Bitmap(1169, 827), g = Drawing.Graphics.FromImage(bmp)
+            Dim more = True
+            While more AndAlso pages < limit
+                Dim ev As New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(54, 50, 1061, 737), New Drawing.Rectangle(0, 0, 1169, 827), New Drawing.Printing.PageSettings())
+                handler(Nothing, ev)
+                pages += 1
+                more = ev.HasMorePages
+            End While
+        End Using
+        Return pages
+    End Function
 End Class
