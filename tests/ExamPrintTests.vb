@@ -252,4 +252,29 @@ Public Class ExamPrintTests
         End Using
         Return pages
     End Function
+
+    ''' <summary>Tab 14: the blackboard report gives one page to an exam sat by two class levels, also when its official-name row has no code; the daily report prints a room whose students have no supervisor (NULL).</summary>
+    <Fact>
+    Public Sub PrintsReportsOfMixedLevelsAndMissingValues()
+        Seed()
+        SeedSeating()
+        Sql("UPDATE Students SET Class=N'Β8' WHERE AM=8106")
+        Sql("INSERT INTO tblExams_SubjectOfficialName (ExamsSubject, SubjectOfficial, SubjectCode, SchoolType, ExamType) VALUES (@p0, N'ΝΕΑ ΕΛΛΗΝΙΚΑ', NULL, 3, 8)", Greek)
+        Sql("UPDATE tblExams_Students SET Supervisor=NULL WHERE ExamRoom=N'ΕΞ-101'")
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage14)
+            f.MCDailyReport.SelectionRange = New SelectionRange(New Date(2026, 6, 1), New Date(2026, 6, 1))
+            Pump()
+            f.cbPrintWhat.SelectedIndex = 3
+            Pump()
+            Printed(Sub() f.cmdPrintSelectedChoice.PerformClick(), 1)
+            f.cbPrintWhat.SelectedIndex = 1
+            Pump()
+            Printed(Sub() f.cmdPrintSelectedChoice.PerformClick(), 1)
+        Finally
+            f.Close()
+        End Try
+    End Sub
 End Class
