@@ -158,4 +158,26 @@ Public Class ExamRoomsTests
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>FrmAddRoom: a save refused for a new room without a location writes none of the new rooms, so the next save adds each room once.</summary>
+    <Fact>
+    Public Sub AddRoom_SaveRefusedForAMissingLocation_AddsEachRoomOnce()
+        Seed()
+        Dim f As New Global.Melvirel.FrmAddRoom
+        Try
+            f.Show()
+            Pump()
+            Dim table = CType(f.dgvRooms.DataSource, DataTable)
+            table.Rows.Add(Nothing, "ΕΞ-201", "R201", 1)
+            Dim second = table.Rows.Add(Nothing, "ΕΞ-202", "R202", Nothing)
+            f.btnSave.PerformClick()
+            Assert.Contains(Messages, Function(m) m.Contains("Η στήλη τοποθεσία δεν μπορεί να είναι κενή"))
+            second("Τοποθεσία") = 2
+            f.btnSave.PerformClick()
+            Assert.Equal({"ΕΞ-201", "ΕΞ-202"}, Sql("SELECT RoomName FROM tblExtraRooms WHERE RoomName IN (N'ΕΞ-201', N'ΕΞ-202') ORDER BY RoomName").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
