@@ -186,4 +186,22 @@ Public Class PedagogicGroupTests
         ' Under libgdiplus the text of this print does not reach the PDF: only that a page came out is checked.
         Assert.NotNull(RegistrationHost.WaitForPdf(since, Function(file) RegistrationHost.PdfPages(file) > 0))
     End Sub
+
+    ''' <summary>Two recent entries of a student in one subject with different text still give the overview, with one of them in the cell.</summary>
+    <Fact>
+    Public Sub OverviewIsBuilt_WithTwoRecentEntriesOfAStudentInOneSubject()
+        Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+        Dim add = "INSERT INTO tblPO (POTeacherName, POStudentID, POGrade, POComments, POSubject, PODate) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)"
+        Sql(add, Teacher, StudentId(S1), "Ε2: 17 - 19", Remark1, Subject, today)
+        Sql(add, Teacher, StudentId(S1), "Ε5: 10 - 13", Remark3, Subject, today.AddDays(-3))
+        Dim cell As Object = Nothing
+        ModalScripts.RunFromMain(Of Global.Melvirel.FrmPaidagogikesOmadesOverview)("MsMainMenu_PO_ViewData_Click",
+            Sub(f)
+                f.dgvTmSynd.CurrentCell = f.dgvTmSynd.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells("Τμήμα/Συνδιδασκαλία").Value) = ClassName).Cells(0)
+                Application.DoEvents()
+                cell = f.dgvOverview.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CInt(r.Cells("AM").Value) = S1).Cells(Subject).Value
+            End Sub)
+        Assert.Contains(CStr(cell), {"Ε2 : Π01", "Ε5 : Π03"})
+    End Sub
 End Class
