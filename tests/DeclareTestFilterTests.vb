@@ -173,4 +173,34 @@ Public Class DeclareTestFilterTests
             f.Dispose()
         End Try
     End Sub
+
+    ''' <summary>When every subject of the class has a test, showing only the subjects without a test lists none.</summary>
+    <Fact>
+    Public Sub Head_ListsNoSubjectWithoutATest_WhenEverySubjectHasOne()
+        SeedHead()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+        AddTest(DeclareTestFixture.ClassName, "Μαθηματικά", DeclareTestFixture.Maths, today.AddDays(4), 2)
+        AddTest(DeclareTestFixture.ClassName, "Φυσική", DeclareTestFixture.Physics, today.AddDays(4), 3)
+        AddTest(DeclareTestFixture.ClassName, "Χημεία", DeclareTestFixture.Physics, today.AddDays(5), 2)
+        AddTest("Γαλλικά Α", "Γαλλικά", DeclareTestFixture.Physics, today.AddDays(5), 1)
+
+        Dim f As New Global.Melvirel.FrmEditTests
+        Try
+            f.Show()
+            Pump()
+            f.cbShowTestsByClass.Checked = True
+            Pump()
+            f.dtpTo.Value = today.AddDays(10)
+            f.cmbClasses.SelectedItem = DeclareTestFixture.ClassName
+            Pump()
+            Assert.Equal(4, Ids(f).Length)
+            f.chkShowOnlyNoTest.Checked = True
+            Pump()
+            Assert.Empty(Subjects(f))
+            FormDriver.NoErrors()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
