@@ -100,6 +100,44 @@ Public Class ExamSubjectsTests
             Sql("DELETE FROM TimeTable WHERE Subject=N'Αγγλικά κατ (Γ)' AND TeacherName LIKE N'Εξ %'")
         End Try
     End Sub
+
+    ''' <summary>A subject whose name holds an apostrophe is saved with the group's other subjects and its students; none of them is lost.</summary>
+    <Fact>
+    Public Sub SavesSubjectWithApostrophe()
+        Seed()
+        Const Quoted As String = "Ιστορία Κύπρου Α' κατ (Γ)"
+        For p = 1 To 4
+            Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Παρασκευή', @p1, @p2, N'Γ8', N'ΕΞ-102')", Teachers(2), p, Quoted)
+        Next
+        Dim f = Open()
+        Try
+            SelectOMP(f)
+            f.cmdSave.PerformClick()
+            Dim subjects = Sql("SELECT ExamsSubject FROM tblExams_Subjects WHERE ExamsSubjectOMP=@p0 ORDER BY ExamsSubject", OMP).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
+            Assert.Equal({Quoted, Maths, Greek}, subjects)
+            Assert.Equal({"8104", "8105", "8106"}, Sql("SELECT AM FROM tblExams_Students WHERE ExamsSubject=@p0 ORDER BY AM", Quoted).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+            Assert.Equal(10, Sql("SELECT COUNT(*) FROM tblExams_Students WHERE ExamsSubject<>@p0", Quoted).Rows(0)(0))
+        Finally
+            f.Close()
+            Sql("DELETE FROM TimeTable WHERE Subject=@p0", Quoted)
+        End Try
+    End Sub
+
+    ''' <summary>In a school of type 2 the teachers' timetable copy names a class's subjects by the class letter once, also when a student without a group gets the class letter as group.</summary>
+    <Fact>
+    Public Sub NamesSubjectsByClassLetterOnceInSchoolType2()
+        Seed()
+        Sql("UPDATE Settings SET SchoolType=2")
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8107, N'Ηλιάδης', N'Ηλίας', N'Γ9', N'')")
+        Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Πέμπτη', 1, N'Φυσική', N'Γ9', N'ΕΞ-103')", Teachers(2))
+        Dim f = Open()
+        Try
+            Assert.Equal({"Φυσική (Γ)"}, Sql("SELECT Subject FROM tblExams_TeacherTimeTable WHERE TmSynd=N'Γ9'").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Finally
+            f.Close()
+            Sql("DELETE FROM TimeTable WHERE TmSynd=N'Γ9'")
+        End Try
+    End Sub
 End Class
 
 ''' <summary>TabPage2: placing subjects on dates, the clash filter and day totals, moving, custom subjects, auto-scheduling, saving and deleting.</summary>
