@@ -265,4 +265,25 @@ Public Class ExamParametersTests
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>Tab 5: a subject with students of two classes (Β and Γ) is listed once, and the time typed for it is the one saved.</summary>
+    <Fact>
+    Public Sub SavesTimeOfSubjectOfTwoClasses()
+        Seed()
+        SeedTimeTable()
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (8107, N'Ηλιάδης', N'Ηλίας', N'Β1', @p0)", OMP)
+        Sql("INSERT INTO tblExams_Students (AM, ExamsSubject, facilities, ExamRoom, Supervisor) VALUES (8107, @p0, 1, N'', N'')", Greek)
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage4)
+            Dim grid = f.dgvSubjectProperties
+            RowOf(grid, "Μάθημα", Greek).Cells("Ώρα Λήξης").Value = "11:30"
+            f.cmdSaveProperties.PerformClick()
+            Assert.Equal("11:30", Sql("SELECT EndTime FROM tblExams_Subjects WHERE ExamsSubject=@p0", Greek).Rows(0)(0))
+            Assert.Equal("11:30", Sql("SELECT EndTime FROM tblExams_TimeTable WHERE ExamsSubject=@p0", Greek).Rows(0)(0))
+            Assert.Single(GridRows(grid), Function(r) CStr(r.Cells("Μάθημα").Value) = Greek)
+        Finally
+            f.Close()
+        End Try
+    End Sub
 End Class
