@@ -180,4 +180,24 @@ Public Class ExamRoomsTests
             f.Dispose()
         End Try
     End Sub
+
+    ''' <summary>A student with two subjects of one session, one name inside the other, gets one seat that lists both.</summary>
+    <Fact>
+    Public Sub SeatsStudentOnceForSubjectNamedInsideAnother()
+        Seed()
+        SeedTimeTable()
+        Const Both As String = "Αρχαία και " & Greek
+        Sql("INSERT INTO tblExams_Subjects (ExamsSubject, ExamsSubjectOMP, Separate, StartTime, EndTime) VALUES (@p0, @p1, 1, N'08:00', N'10:00')", Both, OMP)
+        Sql("INSERT INTO tblExams_TimeTable (ExamsSubject, ExamDate, StartTime, EndTime) VALUES (@p0, N'2026/06/01', N'08:00', N'10:00')", Both)
+        Sql("INSERT INTO tblExams_Students (AM, ExamsSubject, facilities, ExamRoom, Supervisor) VALUES (8101, @p0, 1, N'', N'')", Both)
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage3)
+            Dim seats = Seating(f).Where(Function(s) s.Item1 = "8101").ToList()
+            Assert.Single(seats)
+            Assert.Equal(Both & " | " & Greek, seats(0).Item3)
+        Finally
+            f.Close()
+        End Try
+    End Sub
 End Class
