@@ -200,4 +200,21 @@ Public Class ExamRoomsTests
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>Delete with no exam session listed (no timetable yet) ends with its message instead of failing.</summary>
+    <Fact>
+    Public Sub DeletesRoomsWithNoSessionListed()
+        Seed()
+        SeedExamSubjects()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage3)
+            Assert.Null(f.dgvExamDates.CurrentRow)
+            Answers.Enqueue(DialogResult.Yes)
+            f.cmdDeleteRooms.PerformClick()
+            Assert.Contains(Messages, Function(m) m.Contains("Η Διαγραφή ολοκληρώθηκε με επιτυχία"))
+        Finally
+            f.Close()
+        End Try
+    End Sub
 End Class
