@@ -432,6 +432,53 @@ Public Class SmsTests
         End Using
     End Sub
 
+    ''' <summary>A send that WebSMS refuses (a wrong account password) is reported to frmDailyAbsenceReport as not sent.</summary>
+    <Fact>
+    Public Sub FrmDailyAbsenceReport_RefusedSendIsReportedAsNotSent()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider("not-the-password")
+            Dim dayName As String = Global.Melvirel.MyModule.GetDayNameByDate(Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date)
+            Sql("DELETE FROM TimeTable WHERE TeacherName=@p0", TeacherFullName)
+            Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, @p1, 2, N'Φυσική', N'Β3', N'Ε12')", TeacherFullName, dayName)
+            Try
+                Dim f As New Global.Melvirel.frmDailyAbsenceReport
+                f.Show()
+                Application.DoEvents()
+                Answers.Enqueue(DialogResult.Yes)
+                f.cmdSMS.PerformClick()
+                f.Close()
+                f.Dispose()
+                Assert.Empty(ws.Sent())
+                Assert.Contains(Messages, Function(m) m.Contains("Τα μηνύματα δεν έχουν σταλεί."))
+                Assert.DoesNotContain(Messages, Function(m) m.Contains("Τα μυνήματα έχουν σταλει με επιτυχία."))
+            Finally
+                Sql("DELETE FROM TimeTable WHERE TeacherName=@p0", TeacherFullName)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' WebSMS to 500 phones goes in two batches (499 and 1): each phone is archived once, and a
+    ''' phone that no one in the school has is archived as «Άγνωστο».
+    ''' </summary>
+    <Fact>
+    Public Sub WebSms_TwoBatches_ArchiveEachPhoneOnceAsItsOwnerOrUnknown()
+        Using ws As New WebSmsStandIn(1000)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Dim before = LastMessageId()
+            Dim phones = Enumerable.Range(0, 500).Select(Function(n) (96540000 + n).ToString()).ToArray()
+            Dim hasErrors As Boolean = False
+            Global.Melvirel.SendSMS.SendSMSWebSMS(phones, "Δοκιμαστικό μήνυμα", 0, True, hasErrors)
+            Assert.False(hasErrors)
+            Assert.Equal(500, ws.Sent().Count)
+            Dim rcp = Sql("SELECT r.RecepientPhone, r.Recepient FROM tblMessageRecepient r JOIN tblMessage m ON m.MessageID = r.MessageID WHERE m.MessageID > @p0", before).Rows.Cast(Of DataRow).ToList()
+            Assert.Equal(phones, rcp.Select(Function(r) CStr(r("RecepientPhone"))).OrderBy(Function(p) p).ToArray())
+            Assert.All(rcp, Sub(r) Assert.Equal("Άγνωστο", CStr(r("Recepient"))))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub FrmReport_SMS_ListsTodaysAbsentsAndSendsTheDaysAbsenceSms()
         Using ws As New WebSmsStandIn(25)
