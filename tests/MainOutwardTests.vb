@@ -168,6 +168,40 @@ Public Class MainOutwardTests
     End Sub
 
     ''' <summary>
+    ''' With only the mirror answering, the update found there is fetched from there too: the updater
+    ''' comes from the mirror and is started with the mirror's program.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateFoundOnTheMirrorIsFetchedFromTheMirror()
+        TestHost.Prepare()
+        Dim mirror = IO.Path.Combine(NewFolder("mirrorupdate"), "mirror")
+        IO.Directory.CreateDirectory(mirror)
+        IO.File.Copy(MainFixture.UpdaterStandIn(), IO.Path.Combine(mirror, "AutoUpdate.exe"))
+        Dim current = Application.ProductVersion.Split("."c)
+        IO.File.WriteAllText(IO.Path.Combine(mirror, "Update.dat"), String.Join(".", {CStr(CInt(current(0)) + 1)}.Concat(current.Skip(1))) & "|Melvirel.exe")
+        Dim updater = IO.Path.Combine(Application.StartupPath, "autoupdate.exe")
+        Dim log = updater & ".log"
+        If IO.File.Exists(log) Then IO.File.Delete(log)
+        Using web As New LocalWeb(IO.Path.GetDirectoryName(mirror))
+            Melvirel.My.MySettings.Default.UpdateUrl = web.Url & "down/"
+            Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
+            Melvirel.My.MySettings.Default.local = False
+            Try
+                Assert.True(New Melvirel.AutoUpdate().cab(""))
+                Assert.DoesNotContain(TestHost.Messages, Function(m) m.Contains("Παρουσιάστηκε πρόβλημα με την αυτόματη ενημέρωση"))
+                Assert.DoesNotContain("down/autoupdate/AutoUpdate.exe", web.Requests)
+                Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).EndsWith(vbLf), 40))
+                Assert.Equal(web.Url & "mirror/Absence.exe?dl=1", IO.File.ReadAllLines(log)(0).Split("|"c)(1))
+            Finally
+                Melvirel.My.MySettings.Default.local = True
+                If IO.File.Exists(updater) Then IO.File.Delete(updater)
+                If IO.File.Exists(log) Then IO.File.Delete(log)
+                TestHost.Prepare()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' bwChangeBackToLocal, once the web answers: the local server's SQL port decides local or
     ''' remote (here nothing listens on 1433, so remote), the update check runs, and a school that
     ''' still has the same public IP gets its server folder and account refreshed from the central
