@@ -424,4 +424,60 @@ Public Class OffenceTests
         f.Dispose()
         FormDriver.NoErrors()
     End Sub
+
+    ''' <summary>A report on pupils whose class has no approved duty opens again (its grid of duties is empty) and its edits are tracked.</summary>
+    <Fact>
+    Public Sub Offence_OfAClassWithoutDuties_OpensAgain()
+        OffenceFixture.Seed()
+        Dim id = OffenceFixture.FileOffence("Θόρυβος στο διάδρομο", temp:=True)
+        TestHost.Sql("DELETE FROM tblExtraDuties WHERE dtClass=@p0", OffenceFixture.ClassName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblExtraDuties_()
+        Dim f As New Global.Melvirel.Frmoffense(id)
+        f.Show()
+        Pump()
+        Assert.Equal("Θόρυβος στο διάδρομο", f.txtOffenceName.Text)
+        Assert.Equal(0, f.dgvStudents.Rows.Count)
+        ' The whole Load ran: an edit marks the report as changed.
+        f.txtOffenceDetails.Text = "Φώναζαν στο διάλειμμα."
+        Assert.True(f.is_Dirty)
+        f.is_Dirty = False
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>
+    ''' The punishment panel shows a saved "other" measure that starts with a number, and the contact
+    ''' details show a guardian and an emergency contact whose other fields are empty (NULL).
+    ''' </summary>
+    <Fact>
+    Public Sub PunishmentPanel_ShowsOtherMeasure_AndContactsWithEmptyFields()
+        OffenceFixture.Seed()
+        Dim id = OffenceFixture.FileOffence("Ζημιά σε θρανίο", temp:=False)
+        OffenceFixture.Punish(id, 0, 0)
+        TestHost.Sql("UPDATE tblOffences_Students SET ofPun_Punishment=N'2 εργασίες' WHERE of_st_OffenceID=@p0 AND ofStudentID=@p1", id, StudentId(6102))
+        TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=N'6101'")
+        TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=6101")
+        TestHost.Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, GuardianName) VALUES (N'6101', N'Αντωνίου', N'Πέτρος', N'Γεωργίου')")
+        TestHost.Sql("INSERT INTO tblRegistration_OtherInfo (AM, ContactPerson) VALUES (6101, N'Παππούς Νίκος'), (6101, NULL)")
+        Try
+            Dim f As New Global.Melvirel.Frmoffense(id)
+            f.Show()
+            Pump()
+            f.GetDetails("6101")
+            Assert.Contains("Γεωργίου", f.rtbContactDetails.Text)
+            Assert.Contains("Παππούς Νίκος", f.rtbContactDetails.Text)
+            f.cmdPunish.PerformClick()
+            Pump()
+            f.cbPun_Students.SelectedValue = StudentId(6102)
+            Pump()
+            Assert.Equal("2 εργασίες", f.txtPun_Other.Text)
+            f.Close()
+            f.Dispose()
+            FormDriver.NoErrors()
+        Finally
+            TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=N'6101'")
+            TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=6101")
+        End Try
+    End Sub
 End Class
