@@ -338,5 +338,68 @@ Namespace Absences
                 Next
             Next
         End Function
+
+        ''' <summary>
+        ''' On a day of eight periods (Settings.days8 holds it) the permit finds the period of a time of
+        ''' that day: the lesson that holds it, and the next one during a break.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmExcusePermit_FindsThePeriodOnADayOfEightPeriods()
+            Login("Άδειες Οκτάωρο")
+            Dim day = MyModule.GetDateTimeFromSQLServer().Date
+            Using WithSetting("days8", MyModule.GetDayNameByDate(day))
+                Using f As New FrmExcusePermit
+                    Assert.Equal(1, CInt(CallPrivate(f, "CalcPeriod", day.AddHours(7).AddMinutes(45))))
+                    Assert.Equal(3, CInt(CallPrivate(f, "CalcPeriod", day.AddHours(9))))
+                    Assert.Equal(8, CInt(CallPrivate(f, "CalcPeriod", day.AddHours(13))))
+                End Using
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Late entries of two students: the print dialog is cancelled, so the preview opens, and
+        ''' printing from it again gives both students' pages, not only the last one's.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmExcusePermit_LateEntriesPrintedFromThePreview_HaveEveryStudent()
+            Login("Άδειες Προεπισκόπηση")
+            AddStudent(8341, "Κωνσταντίνου", "Κική", "Τ9Φ")
+            AddStudent(8342, "Λαμπράκη", "Λήδα", "Τ9Φ")
+            Sql("DELETE FROM tblExcusePermit_In WHERE AM IN (N'8341', N'8342')")
+            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            LoadTables()
+            Dim pages As New List(Of Integer)
+            Using dlg As New WhenShown(Of FrmExcusePermit)(
+                Sub(d)
+                    d.TabControl1.SelectedIndex = 1
+                    Application.DoEvents()
+                    For Each name In {"8341 Κωνσταντίνου Κική", "8342 Λαμπράκη Λήδα"}
+                        AllNodes(d.tvStudents_In.Nodes).First(Function(n) n.Text = name).Checked = True
+                    Next
+                    d.txtReason_In.Text = "Καθυστέρηση λεωφορείου"
+                    d.txtContacted.Text = "Πατέρας"
+                    d.cbJustify_In.SelectedValue = 1
+                    d.dtpLeaveDateTime_Time_In.Value = today.AddHours(9)
+                    d.tsbSave.PerformClick()
+                    Using preview As New WhenShown(Of PrintPreviewDialog)(
+                        Sub(p)
+                            For i = 1 To 2
+                                Dim pc As New System.Drawing.Printing.PreviewPrintController
+                                p.Document.PrintController = pc
+                                p.Document.Print()
+                                pages.Add(pc.GetPreviewPageInfo().Length)
+                            Next
+                            p.Close()
+                        End Sub)
+                        Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                            d.tsbPrint.PerformClick()
+                        End Using
+                    End Using
+                    d.Close()
+                End Sub)
+                MainMenu("CmdExcusePermit_Click")
+            End Using
+            Assert.Equal({2, 2}, pages.ToArray())
+        End Sub
     End Class
 End Namespace
