@@ -454,4 +454,62 @@ Public Class StudentChoicesTests
         f.Close()
         f.Dispose()
     End Sub
+
+    ''' <summary>
+    ''' aSc's Program.xml with a pupil number that starts with a zero: the seminar groups are gathered
+    ''' per pupil and exported for TimeTable.xlsx with the number as written (the load finishes).
+    ''' </summary>
+    <Fact>
+    Public Sub AscXml_PupilNumberWithLeadingZero_IsExportedAsWritten()
+        RegistrationHost.Seed()
+        Dim days8 = TestHost.Sql("SELECT days8 FROM Settings").Rows(0)(0)
+        Dim xml = "<?xml version=""1.0"" encoding=""UTF-8""?>" &
+            "<timetable ascttversion=""2019"">" &
+            "<daysdefs options=""canadd"" columns=""id,name,short,days""><daysdef id=""D1"" name=""Δευτέρα"" short=""Δε"" days=""10000""/></daysdefs>" &
+            "<termsdefs options=""canadd"" columns=""id,name,short,terms""><termsdef id=""T"" name=""Όλο το έτος"" short=""Ολ"" terms=""1""/></termsdefs>" &
+            "<subjects options=""canadd"" columns=""id,name,short""><subject id=""S1"" name=""Φυσική"" short=""ΦΥΣ""/></subjects>" &
+            "<teachers options=""canadd"" columns=""id,name,short""><teacher id=""T1"" name=""" & RegistrationHost.TeacherFullName & """ short=""ΙΜ""/></teachers>" &
+            "<classrooms options=""canadd"" columns=""id,name,short""><classroom id=""R1"" name=""Εργαστήριο Φυσικής"" short=""ΕΦ""/></classrooms>" &
+            "<classes options=""canadd"" columns=""id,name,short,teacherid""><class id=""C2"" name=""Β86"" short=""Β86"" teacherid=""""/></classes>" &
+            "<groups options=""canadd"" columns=""id,classid,name,entireclass""></groups>" &
+            "<students options=""canadd"" columns=""id,classid,name""><student id=""ST1"" classid=""C2"" name=""Αντωνίου Ελένη"" firstname=""Ελένη"" lastname=""Αντωνίου"" email="""" mobile="""" number=""0861"" partner_id=""""/></students>" &
+            "<studentsubjects options=""canadd"" columns=""studentid,subjectid""><studentsubject studentid=""ST1"" subjectid=""S1"" seminargroup=""1"" importance="""" alternatefor=""""/></studentsubjects>" &
+            "<lessons options=""canadd"" columns=""id,classids,subjectid""><lesson id=""L3"" classids=""C2"" subjectid=""S1"" teacherids=""T1"" classroomids=""R1"" groupids="""" seminargroup=""1""/></lessons>" &
+            "<cards options=""canadd"" columns=""lessonid,period,days""><card lessonid=""L3"" classroomids=""R1"" period=""2"" terms=""1"" days=""10000""/></cards>" &
+            "</timetable>"
+        Backup()
+        Dim files = Place("Program.xml", Sub(p) IO.File.WriteAllText(p, xml, New Text.UTF8Encoding(False)))
+        Dim since = DateTime.Now
+        Dim f As New FrmStudentChoices
+        Try
+            f.Show()
+            Application.DoEvents()
+            f.rbAsc.Checked = True
+            f.chkStudentNamesClassesChoices.Checked = False
+            ' On a thread of its own, so that a load that never ends fails the test instead of the run.
+            Dim failed As Exception = Nothing
+            Dim load As New Threading.Thread(Sub()
+                                                 Try
+                                                     CallPrivate(f, "LoadTeachersIntoDatabaseFromAsc")
+                                                 Catch ex As Exception
+                                                     failed = ex
+                                                 End Try
+                                             End Sub) With {.IsBackground = True}
+            load.Start()
+            Assert.True(load.Join(TimeSpan.FromSeconds(60)), "the load did not finish")
+            Assert.Null(failed)
+            Dim book = RegistrationHost.ShownWorkbook(since, "0861")
+            Assert.NotNull(book)
+            Using book
+                Assert.Equal({"Αντωνίου Ελένη", "0861", "", "", "Β86"}, Enumerable.Range(1, 5).Select(Function(c) book.Worksheet(1).Cell(2, c).GetString()).ToArray())
+                Assert.Equal("Β86_Φυσική_1", book.Worksheet(1).Cell(2, 10).GetString())
+            End Using
+        Finally
+            f.Dispose()
+            Remove(files)
+            TestHost.Sql("UPDATE Settings SET days8=@p0", days8)
+            Restore()
+            RegistrationHost.Seed()
+        End Try
+    End Sub
 End Class
