@@ -470,6 +470,35 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' A wrong mark (the grid's DataError) leaves the row without its ID; its «Διαγραφή» then
+        ''' deletes this student's absence of the period and no other.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmAbsence_DeletesTheRightAbsenceAfterAWrongMark()
+            Const Teacher As String = "Απουσιολόγος Δωδέκατος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8195, "Πετρίδη", "Πέπη", "Τ8Ζ")
+            AddStudent(8196, "Ραφαήλ", "Ρία", "Τ8Ζ")
+            AddLesson(Teacher, Monday, 1, "Τ8Ζ", "Χημεία")
+            AddAbsence(8196, Monday, 1, "Τ8Ζ", "Χημεία", Teacher)
+            AddAbsence(8195, Monday, 1, "Τ8Ζ", "Χημεία", Teacher)
+            LoadTables()
+
+            Dim f As New FrmAbsence
+            f.Show()
+            f.DateTimePicker1.Value = Monday
+            Dim row = RowOf(f.DataGridView1, "AM", 8195)
+            f.DataGridView1.CurrentCell = row.Cells("Καθυστέρηση")
+            Handle(f, "DataGridView1_DataError", f.DataGridView1, New DataGridViewDataErrorEventArgs(New FormatException(), row.Cells("Καθυστέρηση").ColumnIndex, row.Index, DataGridViewDataErrorContexts.Commit))
+            f.DataGridView1.CurrentCell = row.Cells("Επεξεργασία")
+            Handle(f, "DataGridView1_CellContentClick", f.DataGridView1, New DataGridViewCellEventArgs(f.DataGridView1.Columns("Επεξεργασία").Index, row.Index))
+            Assert.Equal({8196}, AbsentAMs(Teacher, Monday, 1))
+            f.Close()
+            f.Dispose()
+        End Sub
+
+        ''' <summary>
         ''' The material typed for a period is saved when its box is left, and a week later the period's
         ''' «Εμφάνιση προηγούμενης ύλης» shows it.
         ''' </summary>
