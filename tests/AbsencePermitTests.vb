@@ -131,6 +131,29 @@ Namespace Absences
             Assert.Equal({"Δευτέρα 3"}, visits)
         End Sub
 
+        ''' <summary>Saving a teacher's stored visiting period again keeps it one row.</summary>
+        <Fact>
+        Public Sub FrmTeacherVisitHours_SavesAStoredPeriodOnce()
+            Const Teacher As String = "Επισκέψεις Δεύτερος"
+            Login(Teacher)
+            Sql("DELETE FROM Teachers WHERE FullName=@p0", Teacher)
+            Sql("DELETE FROM Teachers_Visits WHERE vTeacherName=@p0", Teacher)
+            Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'EP2', @p0)", Teacher)
+            Sql("INSERT INTO Teachers_Visits (vTeacherName, vDayName, vPeriod) VALUES (@p0, N'Τρίτη', 5)", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of FrmTeacherVisitHours)(
+                Sub(d)
+                    d.dgvTeachers.CurrentCell = RowOf(d.dgvTeachers, "Καθηγητής", Teacher).Cells(0)
+                    d.cmdSave.PerformClick()
+                    d.cmdSave.PerformClick()
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Admin_TeachersVisits_Click")
+            End Using
+            Dim visits = Sql("SELECT vDayName, vPeriod FROM Teachers_Visits WHERE vTeacherName=@p0", Teacher).Rows.Cast(Of DataRow).Select(Function(r) r("vDayName") & " " & r("vPeriod")).ToArray()
+            Assert.Equal({"Τρίτη 5"}, visits)
+        End Sub
+
         ''' <summary>
         ''' GetCurrentPeriod: the period whose hours hold the time, the next period during a break, and 0
         ''' before the first and after the last period (Settings.per7).
