@@ -53,6 +53,32 @@ Namespace Absences
             Assert.Equal(0, row("Delay"))
         End Sub
 
+        ''' <summary>A period already recorded as a due absence is not offered again.</summary>
+        <Fact>
+        Public Sub FrmAbsence_Delay_DoesNotOfferARecordedPeriodAgain()
+            Const Teacher As String = "Καθυστερήσεις Τρίτος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8204, "Σαββίδου", "Σοφία", "Τ9Φ")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Τ9Φ-Γαλλικά')", id)
+            AddAbsence(8204, Monday, 1, "Τ9Φ", "Φυσική", Teacher)
+            AddAbsence(8204, Monday.AddDays(1), 3, "Τ9Φ", "Φυσική", Teacher)
+            Sql("UPDATE Absence SET Delay = 50 WHERE StudentID=@p0", id)
+            LoadTables()
+
+            Using dlg As New WhenShown(Of FrmAbsence_Delay)(
+                Sub(d)
+                    d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ9Φ").Cells(0)
+                    d.dgvStudents.CurrentCell = RowOf(d.dgvStudents, "ΑΜ", 8204).Cells("ΑΜ")
+                    d.dgvDatesPeriods.CurrentCell = d.dgvDatesPeriods.Rows(0).Cells(0)
+                    d.btnAddAbsence.PerformClick()
+                    Assert.Equal({Monday}, d.dgvDatesPeriods.Rows.Cast(Of DataGridViewRow).Select(Function(r) CDate(r.Cells("Ημερομηνία").Value)).ToArray())
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_Delay_Click")
+            End Using
+        End Sub
+
         ''' <summary>
         ''' With Settings.DelayManagement 1 the class teacher sees each student's lateness, counted and
         ''' summed, with one column per late arrival (to punish them as an offence).
@@ -233,6 +259,31 @@ Namespace Absences
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_YT_ClassAbsence_Item_Clicked", New ToolStripMenuItem("Τ94"))
+            End Using
+        End Sub
+
+        ''' <summary>With Settings.Delay2Count 10 the total (ΣΑ) counts a lateness of 15 minutes (ΚΑΟ), not one of 5 (ΚΚΟ).</summary>
+        <Fact>
+        Public Sub FrmClassTotals_CountsLatenessAboveTheLimitInTheTotal()
+            Const Teacher As String = "Υπεύθυνος Τμήματος Δεύτερος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8233, "Χατζή", "Χαρά", "Τ9Ξ")
+            AddAbsence(8233, Monday, 1, "Τ9Ξ", "Αρχαία", Teacher)
+            AddAbsence(8233, Monday, 2, "Τ9Ξ", "Αρχαία", Teacher)
+            AddAbsence(8233, Monday, 3, "Τ9Ξ", "Αρχαία", Teacher)
+            Sql("UPDATE Absence SET Delay = CASE WHEN Period = 2 THEN 15 WHEN Period = 3 THEN 5 ELSE 0 END WHERE StudentID=@p0", id)
+            LoadTables()
+            Using WithSetting("Delay2Count", 10)
+                Using dlg As New WhenShown(Of frmClassTotals)(
+                    Sub(d)
+                        d.rbWeek.Checked = True
+                        d.dtpFrom.Value = Monday
+                        Assert.Equal("ΣΑ: 2" & vbCrLf & " ΚΑΟ: 1" & vbCrLf & " ΚΚΟ: 1", CStr(RowOf(d.DataGridView1, "AM", 8233).Cells("Σύνολο" & vbCrLf & "Απουσιών").Value))
+                        d.Close()
+                    End Sub)
+                    MainMenu("MsMainMenu_YT_ClassAbsence_Item_Clicked", New ToolStripMenuItem("Τ9Ξ"))
+                End Using
             End Using
         End Sub
 
