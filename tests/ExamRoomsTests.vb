@@ -158,4 +158,63 @@ Public Class ExamRoomsTests
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>FrmAddRoom: a save refused for a new room without a location writes none of the new rooms, so the next save adds each room once.</summary>
+    <Fact>
+    Public Sub AddRoom_SaveRefusedForAMissingLocation_AddsEachRoomOnce()
+        Seed()
+        Dim f As New Global.Melvirel.FrmAddRoom
+        Try
+            f.Show()
+            Pump()
+            Dim table = CType(f.dgvRooms.DataSource, DataTable)
+            table.Rows.Add(Nothing, "ΕΞ-201", "R201", 1)
+            Dim second = table.Rows.Add(Nothing, "ΕΞ-202", "R202", Nothing)
+            f.btnSave.PerformClick()
+            Assert.Contains(Messages, Function(m) m.Contains("Η στήλη τοποθεσία δεν μπορεί να είναι κενή"))
+            second("Τοποθεσία") = 2
+            f.btnSave.PerformClick()
+            Assert.Equal({"ΕΞ-201", "ΕΞ-202"}, Sql("SELECT RoomName FROM tblExtraRooms WHERE RoomName IN (N'ΕΞ-201', N'ΕΞ-202') ORDER BY RoomName").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>A student with two subjects of one session, one name inside the other, gets one seat that lists both.</summary>
+    <Fact>
+    Public Sub SeatsStudentOnceForSubjectNamedInsideAnother()
+        Seed()
+        SeedTimeTable()
+        Const Both As String = "Αρχαία και " & Greek
+        Sql("INSERT INTO tblExams_Subjects (ExamsSubject, ExamsSubjectOMP, Separate, StartTime, EndTime) VALUES (@p0, @p1, 1, N'08:00', N'10:00')", Both, OMP)
+        Sql("INSERT INTO tblExams_TimeTable (ExamsSubject, ExamDate, StartTime, EndTime) VALUES (@p0, N'2026/06/01', N'08:00', N'10:00')", Both)
+        Sql("INSERT INTO tblExams_Students (AM, ExamsSubject, facilities, ExamRoom, Supervisor) VALUES (8101, @p0, 1, N'', N'')", Both)
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage3)
+            Dim seats = Seating(f).Where(Function(s) s.Item1 = "8101").ToList()
+            Assert.Single(seats)
+            Assert.Equal(Both & " | " & Greek, seats(0).Item3)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Delete with no exam session listed (no timetable yet) ends with its message instead of failing.</summary>
+    <Fact>
+    Public Sub DeletesRoomsWithNoSessionListed()
+        Seed()
+        SeedExamSubjects()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage3)
+            Assert.Null(f.dgvExamDates.CurrentRow)
+            Answers.Enqueue(DialogResult.Yes)
+            f.cmdDeleteRooms.PerformClick()
+            Assert.Contains(Messages, Function(m) m.Contains("Η Διαγραφή ολοκληρώθηκε με επιτυχία"))
+        Finally
+            f.Close()
+        End Try
+    End Sub
 End Class
