@@ -343,21 +343,19 @@ Public Class frmActivities_Approve
         If dgvActivities.Columns(e.ColumnIndex).Name = "Σχόλια" Then
             ' A comment edit is saved together with the approval state the row currently shows.
             Dim Approved As Boolean = CBool(dgvActivities.Rows(e.RowIndex).Cells("Εγκρίθηκε").Value)
-            Dim RowIndex As Integer = e.RowIndex
 
-            'update sync table based on the current state of the datagrid:
-            Call UpdateApproval(Approved, dgvActivities.Rows(RowIndex).Cells("Σχόλια").Value.ToString, TeacherName, CInt(dgvActivities.Rows(RowIndex).Cells("ActivityID").Value.ToString), CInt(dgvActivities.Rows(RowIndex).Cells("Activities_ddk_ApproveID").Value))
-            'the grid is reloaded only after the edit has been committed:
-            Me.BeginInvoke(New Action(Sub() LoadActivities(RowIndex)))
+            'update sync table based on the current state of the datagrid; the grid is reloaded
+            'only after the edit has been committed:
+            Call UpdateActivities_ddk_Approve(e.RowIndex, Approved, True)
         End If
 
     End Sub
 
     ''' <summary>
     ''' Saves the row's approval and comments under the current teacher's name. It then reloads the
-    ''' grid and returns to the same row index.
+    ''' grid and returns to the same row index, after the current event when ReloadLater is set.
     ''' </summary>
-    Private Sub UpdateActivities_ddk_Approve(ByVal RowIndex As Integer, ByVal Approved As Boolean)
+    Private Sub UpdateActivities_ddk_Approve(ByVal RowIndex As Integer, ByVal Approved As Boolean, Optional ByVal ReloadLater As Boolean = False)
 
         Dim ApprovalComments As String = dgvActivities.Rows(RowIndex).Cells("Σχόλια").Value.ToString
         Dim ApprovalTeacher As String = TeacherName
@@ -365,7 +363,11 @@ Public Class frmActivities_Approve
         Dim Activities_ddk_ApproveID As Integer = CInt(dgvActivities.Rows(RowIndex).Cells("Activities_ddk_ApproveID").Value)
 
         Call UpdateApproval(Approved, ApprovalComments, ApprovalTeacher, ActivityID, Activities_ddk_ApproveID)
-        Call LoadActivities(RowIndex)
+        If ReloadLater Then
+            Me.BeginInvoke(New Action(Sub() LoadActivities(RowIndex)))
+        Else
+            Call LoadActivities(RowIndex)
+        End If
 
     End Sub
 
