@@ -135,15 +135,7 @@ Partial Public Class FrmDDK
             Next
         End If
         Finally
-            NormalFont10.Dispose()
-            NormalFont12.Dispose()
-            BoldFont12.Dispose()
-            BoldFont14.Dispose()
-            BoldUnderlineFont14.Dispose()
-            BoldUnderlineFont12.Dispose()
-            BoldUnderlineFont.Dispose()
-            myPen.Dispose()
-            drawFormat.Dispose()
+            DisposeAll(NormalFont10, NormalFont12, BoldFont12, BoldFont14, BoldUnderlineFont14, BoldUnderlineFont12, BoldUnderlineFont, myPen, drawFormat)
         End Try
     End Sub
 
@@ -487,15 +479,7 @@ Partial Public Class FrmDDK
             End If
         Next
         Finally
-            NormalFont10.Dispose()
-            NormalFont12.Dispose()
-            BoldFont12.Dispose()
-            BoldFont14.Dispose()
-            BoldUnderlineFont14.Dispose()
-            BoldUnderlineFont12.Dispose()
-            BoldUnderlineFont.Dispose()
-            myPen.Dispose()
-            drawFormat.Dispose()
+            DisposeAll(NormalFont10, NormalFont12, BoldFont12, BoldFont14, BoldUnderlineFont14, BoldUnderlineFont12, BoldUnderlineFont, myPen, drawFormat)
         End Try
 
 

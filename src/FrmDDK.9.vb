@@ -92,12 +92,6 @@ Partial Public Class FrmDDK
         End Try
     End Sub
 
-    Private Shared Sub DisposeAll(ByVal ParamArray items() As IDisposable)
-        For Each item As IDisposable In items
-            If item IsNot Nothing Then item.Dispose()
-        Next
-    End Sub
-
     Private Sub mnuApprove_Disapprove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuApprove_Disapprove.Click
         With frmActivities_Approve
             .ShowDialog()

@@ -68,7 +68,7 @@ Partial Public Class FrmExams
         If SchoolSettings.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά" & _
                    " και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
-            DisposePrintResources(HeadingFont, TitleFont, SchoolFont, PPrintFont, SubTitleFont, FooterFont, PStringFormat)
+            DisposeAll(HeadingFont, TitleFont, SchoolFont, PPrintFont, SubTitleFont, FooterFont, PStringFormat)
             Exit Sub
         End If
 
@@ -549,14 +549,8 @@ Partial Public Class FrmExams
         Else
         End If
 
-        DisposePrintResources(HeadingFont, TitleFont, SchoolFont, PPrintFont, SubTitleFont, FooterFont, PStringFormat)
+        DisposeAll(HeadingFont, TitleFont, SchoolFont, PPrintFont, SubTitleFont, FooterFont, PStringFormat)
 
-    End Sub
-
-    Private Sub DisposePrintResources(ByVal ParamArray items() As IDisposable)
-        For Each item As IDisposable In items
-            If Not IsNothing(item) Then item.Dispose()
-        Next
     End Sub
 #End Region
 End Class

@@ -208,15 +208,7 @@ Partial Public Class FrmExams
 
         e.Graphics.DrawString(mathima, font_times, Brushes.Black, theRectangle, format_printing)
 
-        font_title.Dispose()
-        font_school_class_title.Dispose()
-        font_subjects_titles.Dispose()
-        font_times.Dispose()
-        font_records.Dispose()
-        format_printing.Dispose()
-        pen_lastline.Dispose()
-        pen_borders.Dispose()
-        pen_grid.Dispose()
+        DisposeAll(font_title, font_school_class_title, font_subjects_titles, font_times, font_records, format_printing, pen_lastline, pen_borders, pen_grid)
     End Sub
     ''' <summary>
     ''' Draws the time cell of a row. y_start_times is its own start, separate from the subject
@@ -298,15 +290,7 @@ Partial Public Class FrmExams
         ' parse it. HH gives a 24-hour clock. The ":" is replaced by the culture's time separator.
         e.Graphics.DrawString(CDate(stTm).ToString("HH:mm"), font_times, Brushes.Black, theRectangle, format_printing)
 
-        font_title.Dispose()
-        font_school_class_title.Dispose()
-        font_subjects_titles.Dispose()
-        font_times.Dispose()
-        font_records.Dispose()
-        format_printing.Dispose()
-        pen_lastline.Dispose()
-        pen_borders.Dispose()
-        pen_grid.Dispose()
+        DisposeAll(font_title, font_school_class_title, font_subjects_titles, font_times, font_records, format_printing, pen_lastline, pen_borders, pen_grid)
     End Sub
     ''' <summary>
     ''' Draws the date cell, which is the leftmost column of the row. It has its own start,
@@ -388,15 +372,7 @@ Partial Public Class FrmExams
         ' format "/" is the culture's date separator, so the printed separator may not be a slash.
         e.Graphics.DrawString(CDate(stDt).ToString("dd/MM/yyyy"), font_times, Brushes.Black, theRectangle, format_printing)
 
-        font_title.Dispose()
-        font_school_class_title.Dispose()
-        font_subjects_titles.Dispose()
-        font_times.Dispose()
-        font_records.Dispose()
-        format_printing.Dispose()
-        pen_lastline.Dispose()
-        pen_borders.Dispose()
-        pen_grid.Dispose()
+        DisposeAll(font_title, font_school_class_title, font_subjects_titles, font_times, font_records, format_printing, pen_lastline, pen_borders, pen_grid)
     End Sub
 
 End Class

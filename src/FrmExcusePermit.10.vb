@@ -485,12 +485,6 @@ Partial Public Class FrmExcusePermit
         DisposeAll(fnt_12_Bold, fnt_18_Default, fnt_18_Bold, fnt_18_BoldUnder, fnt_12_Bold_1, fnt_12_BoldUnder_1, fnt_12_Default_1, fnt_14_Default_1, fnt_14_Bold_1, fnt_10_Default_1, fnt_10_Bold_1, fnt_10_BoldItalic_1, fnt_22_BoldUnder, fnt_12_BoldUnder, fnt_12_Default, fnt_9_Default, myStringFormat)
     End Sub
 
-    Private Sub DisposeAll(ParamArray items As IDisposable())
-        For Each item As IDisposable In items
-            item.Dispose()
-        Next
-    End Sub
-
 
     ''' <summary>
     ''' Any change of the leave or return date and time pickers refreshes the students marked with a

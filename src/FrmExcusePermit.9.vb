@@ -519,9 +519,7 @@ Partial Public Class FrmExcusePermit
             Next
         End If
         Finally
-            For Each d As IDisposable In New IDisposable() {r_schoolName1, f1, f1b, f1bu, f11b, f11bu, f11, f2, f2b, f3, f3b, f3i, rFont17, r_type, r_Font14, rFont12, rFormat}
-                d.Dispose()
-            Next
+            DisposeAll(r_schoolName1, f1, f1b, f1bu, f11b, f11bu, f11, f2, f2b, f3, f3b, f3i, rFont17, r_type, r_Font14, rFont12, rFormat)
         End Try
     End Sub
 End Class

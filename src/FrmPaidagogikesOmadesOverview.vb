@@ -523,7 +523,7 @@ Public Class FrmPaidagogikesOmadesOverview
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις " &
                    "διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information _
                    , "Όνομα Σχολείου και Σχολική χρονιά")
-            DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
+            DisposeAll(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
             Exit Sub
         Else
             'Εκτύπωση header στο πάνω μέρος της σελίδας
@@ -554,7 +554,7 @@ Public Class FrmPaidagogikesOmadesOverview
                     ' Printing needs a selected group; the page ends here and no further pages are
                     ' requested.
                     MsgBox("Δεν υπάρχουν αρκετά δεδομένα για να προχωρήσει η εκτύπωση", MsgBoxStyle.Information, "Αδύνατη εκτύπωση")
-                    DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
+                    DisposeAll(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
                     Exit Sub
                 Else
                     Dim Selection As String = dgvTmSynd.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value
@@ -914,7 +914,7 @@ Public Class FrmPaidagogikesOmadesOverview
 
 
         End If 'ΕΛΕΓΧΟΣ ΟΤΙ ΕΧΟΥΝ ΚΑΤΑΧΩΡΗΘΕΙ SchoolName και SchoolYear
-        DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
+        DisposeAll(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
 
     End Sub 'sub printdocument_paint
 
@@ -1011,7 +1011,7 @@ Public Class FrmPaidagogikesOmadesOverview
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις " &
                    "διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information _
                    , "Όνομα Σχολείου και Σχολική χρονιά")
-            DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
+            DisposeAll(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
             Exit Sub
         Else
             'Εκτύπωση header στο πάνω μέρος της σελίδας
@@ -1039,7 +1039,7 @@ Public Class FrmPaidagogikesOmadesOverview
                 ' Κατασκευή τυχόν παραλλαγής ονόματος Τμήματος ή Συνδιδασκαλίας.
                 If IsNothing(dgvTmSynd.CurrentRow) Then
                     MsgBox("Δεν υπάρχουν αρκετά δεδομένα για να προχωρήσει η εκτύπωση", MsgBoxStyle.Information, "Αδύνατη εκτύπωση")
-                    DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
+                    DisposeAll(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
                     Exit Sub
                 Else
                     Dim Selection As String = dgvTmSynd.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value
@@ -1397,18 +1397,9 @@ Public Class FrmPaidagogikesOmadesOverview
 
 
         End If 'ΕΛΕΓΧΟΣ ΟΤΙ ΕΧΟΥΝ ΚΑΤΑΧΩΡΗΘΕΙ SchoolName και SchoolYear
-        DisposePrintObjects(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
+        DisposeAll(TextFont10, HeaderFont12, TitleFont12, TitleFont14, TitleFontUlBo14, SmallFontUl, sf)
 
     End Sub 'sub printdocument_paint
-
-    ''' <summary>
-    ''' Releases the fonts and string format created for one printed page.
-    ''' </summary>
-    Private Sub DisposePrintObjects(ParamArray items As IDisposable())
-        For Each item As IDisposable In items
-            item.Dispose()
-        Next
-    End Sub
 
     Private Sub ChkShowAll_CheckedChanged(sender As Object, e As EventArgs) Handles chkShowAll.CheckedChanged
         ' This reloads the group list; the overview follows through the selection change.

@@ -634,11 +634,6 @@ Public Class FrmViewStudentPunishments
         Return CharsFitted
     End Function
 
-    Private Shared Sub DisposeAll(ParamArray Items() As IDisposable)
-        For Each Item As IDisposable In Items
-            If Item IsNot Nothing Then Item.Dispose()
-        Next
-    End Sub
     'End Formating and Printing
     Private Sub ChkAllClasses_CheckedChanged(sender As Object, e As EventArgs) Handles chkAllClasses.CheckedChanged
         ' Checking all classes implies all students, and unchecking all students clears all

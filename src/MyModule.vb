@@ -409,4 +409,11 @@ Partial Module MyModule
     End Function
 
 
+    ''' <summary>Disposes the fonts, pens and string formats a print routine created; Nothing is skipped.</summary>
+    Public Sub DisposeAll(ByVal ParamArray items() As IDisposable)
+        For Each item As IDisposable In items
+            If item IsNot Nothing Then item.Dispose()
+        Next
+    End Sub
+
 End Module

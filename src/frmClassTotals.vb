@@ -952,10 +952,4 @@ Public Class frmClassTotals
         PageNo = 1
         LastRec = 0
     End Sub
-
-    Private Shared Sub DisposeAll(ParamArray items() As IDisposable)
-        For Each item As IDisposable In items
-            item.Dispose()
-        Next
-    End Sub
 End Class

@@ -347,9 +347,7 @@ Partial Public Class frmClubs
         Next
         LastRec = 0
         Finally
-            For Each f As Font In New Font() {fontSchools, font20Plain, font20Bold, font20Underline, font12Bold, font12Underline, font12Plain, font14Plain, font14Bold, font14Underline, font10Plain, font10Bold, font10ItalicBold, fontStudHeaders, fontStudentsStudName, fontStudents, fontStudentsComments}
-                f.Dispose()
-            Next
+            DisposeAll(fontSchools, font20Plain, font20Bold, font20Underline, font12Bold, font12Underline, font12Plain, font14Plain, font14Bold, font14Underline, font10Plain, font10Bold, font10ItalicBold, fontStudHeaders, fontStudentsStudName, fontStudents, fontStudentsComments)
             sf.Dispose()
         End Try
     End Sub
