@@ -33,16 +33,11 @@ Public NotInheritable Class WebSmsStandIn
         Port = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
         LogPath = Path.Combine(Path.GetTempPath(), "websms-" & Guid.NewGuid().ToString("N") & ".log")
-        Proc = Process.Start(New ProcessStartInfo("dotnet", $"""{dll}"" --port {Port} --user {User} --password {Password} --credits {credits} --log ""{LogPath}""") With {.UseShellExecute = False})
-        For i = 1 To 100
-            Try
-                Using c As New TcpClient("127.0.0.1", Port)
-                End Using
-                Exit For
-            Catch ex As SocketException
-                Thread.Sleep(100)
-            End Try
-        Next
+        Proc = Process.Start(New ProcessStartInfo("dotnet", $"""{dll}"" --port {Port} --user {User} --password {Password} --credits {credits} --log ""{LogPath}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        ' The stand-in prints its first line once it listens. No probe connects before that: a
+        ' connection that arrives while .NET's HttpListener is still starting can crash it.
+        Proc.StandardOutput.ReadLine()
+        Proc.StandardOutput.ReadToEndAsync()
         Global.Melvirel.My.MySettings.Default("Melvirel_cy_com_websms_www_WebsmsService") = $"http://127.0.0.1:{Port}/webservices/soap.php"
     End Sub
 
