@@ -74,6 +74,11 @@ SELECT DISTINCT Choice AS [Τμήμα/Συνδιδασκαλία], 2 AS Sorting 
 
     Private Sub dgvTmSynd_SelectionChanged(sender As Object, e As EventArgs) Handles dgvTmSynd.SelectionChanged
         '--dgvTmSynd SelectionChanged
+        If IsNothing(dgvTmSynd.CurrentRow) Then
+            Call ShowHidebtnMore("")
+            Call LoadStudents(True)
+            Exit Sub
+        End If
         Dim TmSynd As String = dgvTmSynd.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value
         Dim TeacherClasses As List(Of String) = GetYTClasses()
         Dim Privilages As Integer = UserPrivilages()
@@ -482,6 +487,10 @@ SELECT DISTINCT Choice AS [Τμήμα/Συνδιδασκαλία], 2 AS Sorting 
                     Dts(indexInDts) = ""
                 End If
 
+                If mnuItemText = "Παρουσίαση Test to Stay" Then
+                    Dts(indexInDts) = GetDateTimeFromSQLServer.ToString("yyyy/MM/dd")
+                End If
+
 
                 If IsDate(mnuItemText) Then
                     ' Dates in Dts are kept as yyyy/MM/dd, or "" for deletion. This is the same
@@ -652,6 +661,9 @@ SELECT DISTINCT Choice AS [Τμήμα/Συνδιδασκαλία], 2 AS Sorting 
                                         If MsgBox("Να γίνει το ίδιο και για τις επόμενες περιπτώσεις;", MsgBoxStyle.YesNo, "Προσοχή") = MsgBoxResult.Yes Then
                                             safePassUpdateCounter += 1
                                             safePassNoUpdateCounter += 1
+                                        Else
+                                            safePassUpdateCounter = 0
+                                            safePassNoUpdateCounter = 0
                                         End If
                                     End If
 
@@ -906,6 +918,7 @@ SELECT DISTINCT Choice AS [Τμήμα/Συνδιδασκαλία], 2 AS Sorting 
         '--in case the DBNull => true
         '--in case True => False and vice versa
         Dim AllCheckColumns As String() = {"Άδεια Διεξαγωγής TEST", "1η Δόση", "2η Δόση", "Συμπληρωμένο Εμβολιαστικό Σχήμα", "Επαναληπτική Δόση"}
+        If e.RowIndex < 0 Or e.ColumnIndex < 0 Then Exit Sub
         Dim dtGrid As String = dgvStudents.Columns(e.ColumnIndex).Name 'dgvStudents Column Name
         If AllCheckColumns.Contains(dtGrid) Then
             ' A DBNull check cell becomes True on the first click. Each toggle raises
