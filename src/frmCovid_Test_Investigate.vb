@@ -111,12 +111,12 @@ WHERE RIGHT(Students.AM," & AM_Length & ")='" & stAMLiteral & "' AND Class IN (S
         Cursor = Cursors.Default
     End Sub
     Private Sub dtpExpiryDate_ValueChanged(sender As Object, e As EventArgs) Handles dtpExpiryDate.ValueChanged
-        ' Period 0 keeps Int from failing on non-numeric text. Without the presence filter, the
-        ' period is not used in the query.
-        If Not IsNumeric(txtPeriod.Text) Then
-            txtPeriod.Text = 0
+        ' Non-numeric text gives period 0, leaving the text box as it is. Without the presence
+        ' filter, the period is not used in the query.
+        Dim iPeriod As Integer = 0
+        If IsNumeric(txtPeriod.Text) Then
+            iPeriod = Int(txtPeriod.Text)
         End If
-        Dim iPeriod As Integer = Int(txtPeriod.Text)
         Dim stDte = dtpExpiryDate.Value.ToString("yyyy/MM/dd")
         FilldgvResult(iPeriod, stDte)
     End Sub
