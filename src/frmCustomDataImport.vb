@@ -244,7 +244,10 @@ Public Class frmCustomDataImport
                     rowCopy = -1 'find start of Copy
                     iColCopy = -1
                     Dim iColCopyDataTable As Integer = dt.Columns.Count
-                    Dim iRowCopyDataTable As Integer = dt.Rows.Count
+                    ' Grid rows follow the table's default view, which skips deleted rows and
+                    ' applies any column sort.
+                    Dim viewRows As List(Of DataRow) = dt.DefaultView.Cast(Of DataRowView)().Select(Function(v) v.Row).ToList()
+                    Dim iRowCopyDataTable As Integer = viewRows.Count
 
                     If IsNothing(dgv.CurrentCell) = False Then
                         rowCopy = dgv.CurrentCell.RowIndex
@@ -274,14 +277,14 @@ Public Class frmCustomDataImport
                                 ' Rows past the end are appended, so they become Added rows for
                                 ' the save logic.
                                 If rowCopy >= iRowCopyDataTable Then
-                                    dt.Rows.Add()
+                                    viewRows.Add(dt.Rows.Add())
                                     iRowCopyDataTable += 1
                                 End If
                                 Dim iColPaste As Integer = iColCopy
                                 For Each excelColumn As DataColumn In dtExcel.Columns
                                     ' The grid column index is used as the DataTable column index,
                                     ' so the two orders must match.
-                                    dt.Rows(rowCopy)(iColPaste) = excelRow(excelColumn)
+                                    viewRows(rowCopy)(iColPaste) = excelRow(excelColumn)
                                     iColPaste += 1
                                 Next
                                 rowCopy += 1
@@ -422,8 +425,8 @@ Public Class frmCustomDataImport
                     Day = row("Μέρα").ToString()
                 End If
                 Dim Period As Integer = 0
-                If IsNothing(row("Περίοδος")) = False Then
-                    ' Period text must convert to Integer.
+                If IsNothing(row("Περίοδος")) = False AndAlso row("Περίοδος").ToString() <> "" Then
+                    ' Non-empty period text must convert to Integer.
                     Period = row("Περίοδος").ToString()
                 End If
                 Dim Subject As String = ""
@@ -464,7 +467,7 @@ Public Class frmCustomDataImport
                     Day = row("Μέρα").ToString()
                 End If
                 Dim Period As Integer = 0
-                If IsNothing(row("Περίοδος")) = False Then
+                If IsNothing(row("Περίοδος")) = False AndAlso row("Περίοδος").ToString() <> "" Then
                     Period = row("Περίοδος").ToString()
                 End If
                 Dim Subject As String = ""
