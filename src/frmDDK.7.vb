@@ -5,6 +5,7 @@ Partial Public Class FrmDDK
     Sub PrintDiploma()
         Dim docToPrint As New Printing.PrintDocument
         AddHandler docToPrint.PrintPage, AddressOf Me.PrintDocument5_PrintPage
+        AddHandler docToPrint.BeginPrint, Sub(s, ev) StudentToPrintIndx = 0
         Dim pdi As New PrintDialog()
 
         docToPrint.DefaultPageSettings.Landscape = False
@@ -98,6 +99,7 @@ Partial Public Class FrmDDK
                 End If
             End If
         Next
+        DisposeAll(f10_stFontStyle, f11_stFontStyle, f12_stFontStyle, f12_stFontStyleBold, f14_stFontStyleBold, f14_stFontStyleBoldUndrl, f12_stFontStyleBoldUndrl, f10_stFontStyleUndrl, f13, f14, f16, f16b, f18, f18b, f20b, f22, f22b, f26b, f36, pen, format1)
     End Sub
 
     Private Sub PrintStudentDiploma(e As System.Drawing.Printing.PrintPageEventArgs, stAM As Integer)
@@ -160,6 +162,7 @@ Partial Public Class FrmDDK
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf &
                    "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε",
                   vbOKOnly + MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(f8_stFontStyle, f10_stFontStyle, f11_stFontStyle, f12_stFontStyle, f12_stFontStyleBold, f14_stFontStyleBold, f14_stFontStyleBoldUndrl, f12_stFontStyleBoldUndrl, f10_stFontStyleUndrl, f13, f14, f16, f16b, f18, f18b, f20b, f22, f22b, f26b, f36, pen, format1)
             Exit Sub
         End If
         xpos = e.MarginBounds.Left
@@ -474,6 +477,7 @@ Partial Public Class FrmDDK
         headRect = New RectangleF(xpos, ypos, e.MarginBounds.Width, 30)
         e.Graphics.DrawString(principal, f14, printBrush, headRect, format1)
         ypos = ypos + headRect.Height
+        DisposeAll(f8_stFontStyle, f10_stFontStyle, f11_stFontStyle, f12_stFontStyle, f12_stFontStyleBold, f14_stFontStyleBold, f14_stFontStyleBoldUndrl, f12_stFontStyleBoldUndrl, f10_stFontStyleUndrl, f13, f14, f16, f16b, f18, f18b, f20b, f22, f22b, f26b, f36, pen, format1, newImg1)
     End Sub
 
 End Class
