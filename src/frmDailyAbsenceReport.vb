@@ -483,13 +483,13 @@ END AS Αποβολή
                     ' The messages shown treat 0 as all sent, 1 as none sent and 2 as some not
                     ' sent.
                     Case 0
-                        MsgBox("Τα μυνήματα έχουν σταλει με επιτυχία.", MsgBoxStyle.Information Or MsgBoxStyle.YesNo, "Τέλος αποστολής SMS")
+                        MsgBox("Τα μυνήματα έχουν σταλει με επιτυχία.", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Τέλος αποστολής SMS")
                     Case 1
-                        MsgBox("Τα μηνύματα δεν έχουν σταλεί.", MsgBoxStyle.Information Or MsgBoxStyle.YesNo, "Τέλος αποστολής SMS")
+                        MsgBox("Τα μηνύματα δεν έχουν σταλεί.", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Τέλος αποστολής SMS")
                     Case 2
-                        MsgBox("Κάποια από τα μηνύματα δεν έχουν σταλεί", MsgBoxStyle.Information Or MsgBoxStyle.YesNo, "Τέλος αποστολής SMS")
+                        MsgBox("Κάποια από τα μηνύματα δεν έχουν σταλεί", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Τέλος αποστολής SMS")
                     Case Else
-                        MsgBox("Άγνωστο σφάλμα.", MsgBoxStyle.Information Or MsgBoxStyle.YesNo, "Τέλος αποστολής SMS")
+                        MsgBox("Άγνωστο σφάλμα.", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Τέλος αποστολής SMS")
                 End Select
 
             End If
