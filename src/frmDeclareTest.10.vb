@@ -90,6 +90,7 @@ Partial Public Class frmDeclareTest
         dgvAllOrAvailableDates_SelectionChanged(dgvAllOrAvailableDates, Nothing)
     End Sub
     Private Sub dgvStudentTests_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvStudentTests.SelectionChanged
+        If dgvStudentTests.CurrentRow Is Nothing Then Exit Sub
         Dim TestDate As Date = CType(dgvStudentTests.CurrentRow.Cells("Ημ. Διαγωνίσματος").Value, Date)
         Dim strTestDate As String = TestDate.ToString("yyyy/MM/dd")
         Dim Subject As String = dgvStudentTests.CurrentRow.Cells("Μάθημα").Value.ToString
@@ -167,6 +168,7 @@ Partial Public Class frmDeclareTest
         ' ShowDialog returns only when the editor closes, so the refresh below sees any tests
         ' changed there.
         Preview.ShowDialog()
+        Preview.Dispose()
         Preview = Nothing
         Me.Cursor = Cursors.WaitCursor
         SetColoursToStudentsWhoHaveTest()
@@ -254,7 +256,7 @@ Partial Public Class frmDeclareTest
         Dim SchoolType = Split(AvailableDates2(0), ";")
 
         If SchoolType.Contains(GetDayNameByDate(dtAllOrAvailableDatesDate.Value)) Then
-            cbAllOrAvailableDatesPeriod.Items.Add(8)
+            If Not cbAllOrAvailableDatesPeriod.Items.Contains(8) Then cbAllOrAvailableDatesPeriod.Items.Add(8)
         Else
             cbAllOrAvailableDatesPeriod.Items.Remove(8)
         End If
@@ -263,8 +265,8 @@ Partial Public Class frmDeclareTest
     End Sub
     Private Sub tmrCopytblDeclareTestTable__Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrCopytblDeclareTestTable_.Tick
         ' RunWorkerAsync throws InvalidOperationException while the worker is still busy, so a
-        ' tick that arrives before the previous copy ends fails.
-        frmMain.bwCopytblDeclareTestTable_.RunWorkerAsync()
+        ' tick that arrives before the previous copy ends is skipped.
+        If Not frmMain.bwCopytblDeclareTestTable_.IsBusy Then frmMain.bwCopytblDeclareTestTable_.RunWorkerAsync()
 
     End Sub
 
