@@ -83,10 +83,10 @@ Partial Public Class frmDeclareTest
                 dgvStudentTests.ClearSelection()
                 AddHandler dgvStudentTests.SelectionChanged, AddressOf dgvStudentTests_SelectionChanged
 
-                ' AndAlso binds tighter than OrElse, so rows with ActAM "0" pass on any date,
-                ' while listed students must also match SelectedDate. Each result is that row's
+                ' Rows with ActAM "0" apply to all students, and listed students must be in the
+                ' list; both must also match SelectedDate. Each result is that row's
                 ' comma-separated AM list.
-                Dim ActivitiesInDay = Activities_.AsEnumerable().Where(Function(a) a("ActAM") = "0" OrElse Split(a("ActAM").ToString, ",").Contains(dSelStudentAM.ToString) AndAlso a("ActDate") = SelectedDate).Select(Function(a) Split(a("ActAM"), ","))
+                Dim ActivitiesInDay = Activities_.AsEnumerable().Where(Function(a) (a("ActAM") = "0" OrElse Split(a("ActAM").ToString, ",").Contains(dSelStudentAM.ToString)) AndAlso a("ActDate") = SelectedDate).Select(Function(a) Split(a("ActAM"), ","))
 
                 Dim FlagDeclareActivity As Boolean = False
                 Dim ActCount As Integer = 0
@@ -96,9 +96,9 @@ Partial Public Class frmDeclareTest
                     For Each am As String In itActivities
                         ' Each entry must be numeric, or CInt throws.
                         Dim am_int As Integer = CInt(am)
-                        If dSelStudentAM = am_int Then
+                        If dSelStudentAM = am_int OrElse am_int = 0 Then
                             'Κράτα την δραστηριότητα του συγκεκριμένου ID που τη βρήκες
-                            Dim Acts = (From Activity In Activities_.AsEnumerable() Where Activity("ActAM") = "0" OrElse Split(Activity("ActAM").ToString, ",").Contains(dSelStudentAM.ToString) AndAlso Activity("ActDate") = SelectedDate Select ActName = Activity("ActName"), ActDesc = Activity("ActDesc"), ActPeriod = Activity("ActPeriod"), ActSupervisor = Activity("ActSupervisor"))
+                            Dim Acts = (From Activity In Activities_.AsEnumerable() Where (Activity("ActAM") = "0" OrElse Split(Activity("ActAM").ToString, ",").Contains(dSelStudentAM.ToString)) AndAlso Activity("ActDate") = SelectedDate Select ActName = Activity("ActName"), ActDesc = Activity("ActDesc"), ActPeriod = Activity("ActPeriod"), ActSupervisor = Activity("ActSupervisor"))
                             txtActivityMessage.Visible = True
                             Dim DeclareActivityMessage = ""
                             DeclareActivityMessage += "Μαθητής: " & dgvStudents.CurrentRow.Cells("Επίθετο").Value & " " & dgvStudents.CurrentRow.Cells("Όνομα").Value & vbCrLf
