@@ -74,6 +74,8 @@ Public Class frmEditPhoneNumbers
         Next
 
         If IsNothing(xlWorkSheet) Then
+            xlWorkBook.Close(False)
+            xlApp.Quit()
             'Δε βρήκε το φύλλο, άρα το αρχείο δεν είναι ολοκληρωμένο
             'Ο χρήστης ειδοποιείται και η εφαρμογή τερματίζει
             MsgBox("Δεν βρέθηκε το φύλλο """ + NameToSearch + """ στο αρχείο MobilePhones.xlsx. Η εφαρμογή θα τερματιστεί.", MsgBoxStyle.Critical, "Κρίσιμο σφάλμα")
@@ -82,6 +84,12 @@ Public Class frmEditPhoneNumbers
 
         xlRange = CType(xlWorkSheet.UsedRange, Excel.Range)
         ColumnsCount = xlRange.Columns.Count
+        xlWorkBook.Close(False)
+        xlApp.Quit()
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlRange)
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWorkSheet)
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWorkBook)
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
 
         ' F1 to F6 are positional, so the sheet's columns must appear in this order.
         sql = "SELECT F1 AS AM, F2 AS StudentPhone, F3 AS FatherPhone, F4 AS MotherPhone, F5 AS TeacherPhone, F6 AS PreferredPhone FROM [MobilePhones$]"
@@ -157,7 +165,7 @@ Public Class frmEditPhoneNumbers
             ' Rows are removed from dtPhones while looping over the separate ListOfIncorrectData
             ' array, so the table is not being enumerated during removal.
             For Each rowData As DataRow In ListOfIncorrectData
-                If ShownCount <= 10 Then
+                If ShownCount < 10 Then
                     msg += rowData("AM") & vbNewLine
                     ShownCount += 1
                 End If
@@ -532,10 +540,10 @@ Public Class frmEditPhoneNumbers
         ' student, father, mother, teacher is kept.
         ListOfTelephones = New List(Of String)
         If Not IsNothing(dgvPhones.CurrentRow) Then
-            StudentPhone = dgvPhones.CurrentRow.Cells("Τηλέφωνο Μαθητή").Value
-            FatherPhone = dgvPhones.CurrentRow.Cells("Τηλέφωνο Πατέρα").Value
-            MotherPhone = dgvPhones.CurrentRow.Cells("Τηλέφωνο Μητέρας").Value
-            TeacherPhone = dgvPhones.CurrentRow.Cells("Τηλέφωνο Καθηγητή").Value
+            StudentPhone = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Μαθητή").Value)
+            FatherPhone = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Πατέρα").Value)
+            MotherPhone = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Μητέρας").Value)
+            TeacherPhone = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Καθηγητή").Value)
         End If
 
         ' Code 0 takes every number; 1 to 4 take only the student, father, mother or teacher
@@ -574,6 +582,10 @@ Public Class frmEditPhoneNumbers
         LastRec1 = 0
         Dim prntdoc As Printing.PrintDocument = New Printing.PrintDocument
         AddHandler prntdoc.PrintPage, AddressOf PrintDocumentSentSMS_PrintPage
+        AddHandler prntdoc.BeginPrint, Sub(s As Object, ev As Printing.PrintEventArgs)
+                                           PageNo = 1
+                                           LastRec1 = 0
+                                       End Sub
         Dim prntDlg As PrintDialog = New PrintDialog()
         'Ανοίγει το δίαλογο α θέλει να εκτυπώσει, να διαμορφώσει εκτυπωτή. Εάν ο χρήστης του πει OK, τυπώνει το Document, αλλιώς εμφανίζει PrintPreviewDialog
         Dim ln = prntdoc.DefaultPageSettings.PrinterSettings.PaperSizes.Count
@@ -660,12 +672,12 @@ Public Class frmEditPhoneNumbers
             ' Each number has its quotes doubled, and all are joined into one IN clause. Two
             ' numbers A and B give IN ('A','B').
             Dim StrSentToMessagesId As String = String.Join("','", ListOfTelephones.Select(Function(phone) Replace(phone, "'", "''")))
-            ' Both bounds are the pickers' dates formatted yyyy/MM/dd and compared with
-            ' DateTimeToExpire. The report itself prints DateTimeCreated.
+            ' The lower bound is the From date and the upper bound the day after the To date,
+            ' formatted yyyy/MM/dd and compared with DateTimeToExpire. The report itself prints DateTimeCreated.
             Dim sql As String = "SELECT *
   FROM tblMessage JOIN tblMessageRecepient ON tblMessage.MessageID=tblMessageRecepient.MessageID
   WHERE RecepientPhone IN ('" + StrSentToMessagesId + "')
-AND DateTimeToExpire>='" + dtpFrom.Value.Date.ToString("yyyy/MM/dd") + "' AND DateTimeToExpire<='" + dtpTo.Value.Date.ToString("yyyy/MM/dd") + "'"
+AND DateTimeToExpire>='" + dtpFrom.Value.Date.ToString("yyyy/MM/dd") + "' AND DateTimeToExpire<'" + dtpTo.Value.Date.AddDays(1).ToString("yyyy/MM/dd") + "'"
 
             Dim dt As DataTable = CType(RunSqlAccessR(sql, -10, 0), DataTable)
 
@@ -680,8 +692,8 @@ AND DateTimeToExpire>='" + dtpFrom.Value.Date.ToString("yyyy/MM/dd") + "' AND Da
                 widthREg = 160
             End If
             ' Message text gets what is left of the margin width. For example, a 700-wide area
-            ' with the recipient column gives 700 - 160 - 140 - 40 = 360.
-            Dim widthtEXT As Integer = e.MarginBounds.Width - widthREg - Widthtm - widthID
+            ' with the recipient column gives 700 - 160 - 140 - 40 - 40 = 320.
+            Dim widthtEXT As Integer = e.MarginBounds.Width - widthREg - Widthtm - widthID - widthA
             'Εάν υπάρχουν μηνύματα τότε τυπώνεται η επικεφαλίδα στην πρώτη σελίδα
             If dt.Rows.Count > 0 And PageNo = 1 Then
                 ' The title block is printed only on the first page and only when there are
@@ -774,7 +786,7 @@ AND DateTimeToExpire>='" + dtpFrom.Value.Date.ToString("yyyy/MM/dd") + "' AND Da
                 ' When the row does not fit, LastRec1 is stepped back so the next page's LastRec
                 ' starts on this same row. HasMorePages makes the framework call this handler
                 ' again for that page.
-                If Y + size > e.MarginBounds.Height Then
+                If Y + TmpRect.Height + size > e.MarginBounds.Height Then
                     LastRec1 -= 1
                     PageNo += 1
                     e.HasMorePages = True
@@ -786,20 +798,19 @@ AND DateTimeToExpire>='" + dtpFrom.Value.Date.ToString("yyyy/MM/dd") + "' AND Da
 
                 TmpRect = New RectangleF(X, Y, e.MarginBounds.Width, size)
 
-                ' ListOfTelephones holds only the non-empty numbers, in the order student, father,
-                ' mother, teacher. A position in it names the recipient only when the earlier
-                ' numbers are all present.
+                ' The recipient number is matched against the selected row's student, father,
+                ' mother and teacher numbers.
                 Select Case True
-                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = ListOfTelephones(0)
+                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Μαθητή").Value)
                         'Μαθητής
                         RecepientType = "Μαθητής"
-                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = ListOfTelephones(1)
+                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Πατέρα").Value)
                         'Πατέρας
                         RecepientType = "Πατέρας"
-                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = ListOfTelephones(2)
+                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Μητέρας").Value)
                         'Μητέρα
                         RecepientType = "Μητέρα"
-                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = ListOfTelephones(3)
+                    Case dt.Rows(LastRec1 - 2)("RecepientPhone") = Convert.ToString(dgvPhones.CurrentRow.Cells("Τηλέφωνο Καθηγητή").Value)
                         'Καθηγητής
                         RecepientType = "Καθηγητής"
                 End Select
