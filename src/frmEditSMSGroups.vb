@@ -171,7 +171,7 @@ Public Class frmEditSMSGroups
                         For Each Person As String In sqlResult_1v2_FullNames
                             tvContacts.Nodes(i).Nodes(j).Nodes.Add(Person)
                             ' Για κάθε Person βρίσκω την αντίστοιχη γραμμή στο sqlResult_1 και την διαγράφω
-                            Dim rowsToDelete As DataRow() = sqlResult_1.Select("FullName = '" & Person & "'")
+                            Dim rowsToDelete As DataRow() = sqlResult_1.Select("FullName = '" & Replace(Person, "'", "''") & "'")
                             ' Removing by name drops every row with that FullName, duplicates
                             ' included. The outer While ends only once sqlResult_1 is empty.
                             For Each row As DataRow In rowsToDelete
@@ -215,7 +215,7 @@ Public Class frmEditSMSGroups
                                 TeacherPhoneList = From TeacherPhones In sqlResult_1v2 _
                                     Where TeacherPhones("FullName") = PhoneNumber _
                                     Select TeacherPhones("TeacherPhone")
-                                Dim rowsToDelete As DataRow() = sqlResult_1.Select("FullName = '" & PhoneNumber & "'")
+                                Dim rowsToDelete As DataRow() = sqlResult_1.Select("FullName = '" & Replace(PhoneNumber, "'", "''") & "'")
                                 For Each row As DataRow In rowsToDelete
                                     sqlResult_1.Rows.Remove(row)
                                 Next
@@ -249,7 +249,7 @@ Public Class frmEditSMSGroups
                                             Select classes("dtClass")
             Dim jj As Integer = 0
 
-            For Each kie As String In sqlResult_1v2_Classes
+            For Each kie As String In sqlResult_1v2_Classes.Distinct
 
                 tvContacts.Nodes(i).Nodes(j).Nodes(MK).Nodes.Add(kie)
                 Dim sqlResult_1v2_FullNames As EnumerableRowCollection(Of Object)
@@ -298,7 +298,7 @@ Public Class frmEditSMSGroups
                                             Select classes("dtClass")
             Dim jj As Integer = 0
 
-            For Each kie As String In sqlResult_1v2_Classes
+            For Each kie As String In sqlResult_1v2_Classes.Distinct
 
                 tvContacts.Nodes(i).Nodes(j).Nodes(MK_1).Nodes.Add(kie)
                 Dim sqlResult_1v2_FullNames As EnumerableRowCollection(Of Object)
