@@ -61,12 +61,12 @@ Public Class frmEditStudentsSynd
 
     Private Sub LoadMathitesSyndidaskalias(Optional ByVal ChangeRb = True)
         Me.Cursor = Cursors.WaitCursor
+        Dim n As Integer = 0
+        If Not IsNothing(dgvSyndStudents.CurrentRow) Then
+            n = dgvSyndStudents.CurrentRow.Index
+        End If
         dgvSyndStudents.DataSource = Nothing
         If Not IsNothing(dgvSynd.CurrentRow) Then
-            Dim n As Integer = 0
-            If Not IsNothing(dgvSyndStudents.CurrentRow) Then
-                n = dgvSyndStudents.CurrentRow.Index
-            End If
             Dim sSynd As String = dgvSynd.CurrentRow.Cells("Συνδιδασκαλία").Value
             Dim sTm As String
             ' Members are choices for the group minus pending removals (AddSynd=0), plus students
@@ -95,7 +95,7 @@ Public Class frmEditStudentsSynd
                 dgvSyndStudents.Columns("Όνομα").Width = 120
                 dgvSyndStudents.Columns("Τμήμα").Width = 40
 
-                For Each col As DataGridViewColumn In dgvStudents.Columns
+                For Each col As DataGridViewColumn In dgvSyndStudents.Columns
                     col.SortMode = DataGridViewColumnSortMode.NotSortable
                 Next
 
@@ -343,6 +343,7 @@ Public Class frmEditStudentsSynd
     End Sub
 
     Private Sub AddStudentToSynd()
+        If IsNothing(dgvStudents.CurrentRow) Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         Dim AddSynd As Integer = 0
         ' The combo value is the special code and goes into stCode, while AddSynd in the inserted
@@ -421,6 +422,7 @@ Public Class frmEditStudentsSynd
     End Sub
 
     Private Sub RemoveStudentsFromSynd()
+        If IsNothing(dgvSyndStudents.CurrentRow) Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
 
         Dim sSql As String
