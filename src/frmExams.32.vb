@@ -129,11 +129,12 @@ Partial Public Class FrmExams
         oldRoom = dgvTeacherSup.Rows(e.RowIndex).Cells.Item(e.ColumnIndex).Value
         newRoom = e.FormattedValue
         sups = dgvTeacherSup.Rows(e.RowIndex).Cells("ΟΝΟΜΑΤΕΠΩΝΥΜΟ").Value
-        ' Extra rooms are matched by room name and supervisor only, not by date or time. A
+        ' Extra rooms are matched by room name, date and time. A
         ' supervisor claims the first free extra room of that name only when the cell had no room
         ' before. Changing from one room to another only releases the old extra room.
         If IsNothing(oldRoom) Then
-            strsql = "SELECT TOP 1 tblExams_ExtraRoomsID FROM tblExams_ExtraRooms WHERE ExamRoom='" & Replace(newRoom, "'", "''") & "' AND Supervisor=''"
+            strsql = "SELECT TOP 1 tblExams_ExtraRoomsID FROM tblExams_ExtraRooms WHERE ExamRoom='" & Replace(newRoom, "'", "''") & "' AND Supervisor=''" &
+                " AND StartTime Like '" & tm.ToString("HH:mm") & "%' AND ExamDate='" & dt.ToString("yyyy/MM/dd") & "'"
             Dim oDt As DataTable
             oDt = RunSqlAccessR(strsql, -10, 0)
             If oDt.Rows.Count > 0 Then
@@ -145,7 +146,8 @@ Partial Public Class FrmExams
         Else
             If oldRoom = newRoom Then
             Else
-                strsql = "SELECT TOP 1 tblExams_ExtraRoomsID FROM tblExams_ExtraRooms WHERE ExamRoom='" & Replace(oldRoom, "'", "''") & "' AND Supervisor='" & Replace(sups, "'", "''") & "'"
+                strsql = "SELECT TOP 1 tblExams_ExtraRoomsID FROM tblExams_ExtraRooms WHERE ExamRoom='" & Replace(oldRoom, "'", "''") & "' AND Supervisor='" & Replace(sups, "'", "''") & "'" &
+                    " AND StartTime Like '" & tm.ToString("HH:mm") & "%' AND ExamDate='" & dt.ToString("yyyy/MM/dd") & "'"
                 Dim oDt As DataTable
                 oDt = RunSqlAccessR(strsql, -10, 0)
                 If oDt.Rows.Count > 0 Then
