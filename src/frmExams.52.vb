@@ -73,7 +73,7 @@ ORDER BY TeacherName, ExamDate, StartTime"
 
         Dim tot As Integer = Integer.Parse(noofSessionsInElearning) + Integer.Parse(SupsOnISMnotELearning) + Integer.Parse(SupsOnISMnotELearning_New)
         Dim average As Decimal = 1
-        If dgvTotalSup.Rows.Count > 0 Then average = totalAv2 / (tot + dgvTotalSup("Γρ.", 0).Value / maxpapers)
+        If dgvTotalSup.Rows.Count > 0 AndAlso (tot + dgvTotalSup("Γρ.", 0).Value / maxpapers) > 0 Then average = totalAv2 / (tot + dgvTotalSup("Γρ.", 0).Value / maxpapers)
         Dim totPer As Integer = tot
         If totPer = 0 Then totPer = 1
         Dim factorTotal As Decimal = 1
@@ -263,11 +263,11 @@ AND FullName NOT IN (SELECT [TeacherName] FROM [tblExams_AvailableTeachers] WHER
                     Dim er As String = row4!ExamRoom
 
                     If es = "Εμπορ-Marketing κατ (Β)" Then
-                        sql = "SELECT DISTINCT [TeacherName], '' AS supsleft, '' AS TimesAway FROM " & TimeTable2Use & " WHERE Subject='" & sub2pass.Replace("'", "''") & "' AND TeacherName NOT IN (SELECT [TeacherName] FROM [tblExams_AvailableTeachers] WHERE ExamDate='" & dt0 & "' AND StartTime='" & tm0 & "' AND (available=0 or available=2))
+                        sql = "SELECT DISTINCT [TeacherName], 0.0 AS supsleft, 0 AS TimesAway FROM " & TimeTable2Use & " WHERE Subject='" & sub2pass.Replace("'", "''") & "' AND TeacherName NOT IN (SELECT [TeacherName] FROM [tblExams_AvailableTeachers] WHERE ExamDate='" & dt0 & "' AND StartTime='" & tm0 & "' AND (available=0 or available=2))
                                         AND TeacherName NOT IN (SELECT [Supervisor] FROM [tblExams_ExtraRooms] WHERE ExamDate='" & dt0 & "') AND TeacherName NOT IN (SELECT [Supervisor] FROM [tblExams_Students] JOIN tblExams_TimeTable ON tblExams_Students.ExamsSubject=tblExams_TimeTable.ExamsSubject WHERE ExamDate='" & dt0 & "')"
                         Dim dtX As DataTable = RunSqlAccessR(sql, -10, 0)
                         If dtX.Rows.Count = 0 Then
-                            sql = "SELECT DISTINCT FullName AS [TeacherName], '' AS supsleft, '' AS TimesAway FROM teachers JOIN tblUsers ON userPMP=PMP WHERE userSpecialty = 'Εμπορικών/Οικονομικών'
+                            sql = "SELECT DISTINCT FullName AS [TeacherName], 0.0 AS supsleft, 0 AS TimesAway FROM teachers JOIN tblUsers ON userPMP=PMP WHERE userSpecialty = 'Εμπορικών/Οικονομικών'
                                         AND FullName NOT IN (SELECT [TeacherName] FROM [tblExams_AvailableTeachers] WHERE ExamDate='" & dt0 & "' AND StartTime='" & tm0 & "' AND (available=0 or available=2))
                                         AND FullName NOT IN (SELECT [Supervisor] FROM [tblExams_ExtraRooms] WHERE ExamDate='" & dt0 & "') AND FullName NOT IN (SELECT [Supervisor] FROM [tblExams_Students] JOIN tblExams_TimeTable ON tblExams_Students.ExamsSubject=tblExams_TimeTable.ExamsSubject WHERE ExamDate='" & dt0 & "')"
                             dtX = RunSqlAccessR(sql, -10, 0)
@@ -441,6 +441,7 @@ AND FullName NOT IN (SELECT [TeacherName] FROM [tblExams_AvailableTeachers] WHER
                                     End If
                                     daysNo = 1
                                     daysCount = 0
+                                    examedDate = row9!ExamDate
                                     While daysCount < daysNo
                                         examedDate = examedDate.AddDays(-1)
                                         If examedDate.DayOfWeek <> DayOfWeek.Saturday AndAlso examedDate.DayOfWeek <> DayOfWeek.Sunday Then daysCount += 1
