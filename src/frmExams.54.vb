@@ -81,9 +81,9 @@ Partial Public Class FrmExams
         x = e.MarginBounds.Left
         Dim k As Integer = 0
         Do While i < ExamRoom.Count And i < LastRec
-            ' The legend list is rebuilt on every call, so it only holds codes of students whose
-            ' rows are drawn on this page.
-            listofdiefkolynseistoprint = New List(Of String)
+            ' The legend list is rebuilt when a room starts, so it holds the codes of every
+            ' student of that room, including those whose rows are drawn on earlier pages.
+            If LastRec2 = 0 Then listofdiefkolynseistoprint = New List(Of String)
             Dim ExamRomAction = ExamRoom(i)
             ' The "/" in this pattern becomes the current culture's date separator, so the text
             ' compared with ExamDate follows that culture.
@@ -448,7 +448,7 @@ Partial Public Class FrmExams
                 Dim SomethingWasPrinted As Boolean = True
                 Dim w = e.Graphics.MeasureString(listofdiefkolynseistoprint(u1) & ": ", fontSmallBold)
                 Dim w2 = e.Graphics.MeasureString(SpecialNeedsParoxesDic(listofdiefkolynseistoprint(u1)), fontSmall)
-                If w.Width + w2.Width > e.MarginBounds.Width - x Then 'X is the current X location
+                If w.Width + w2.Width > e.MarginBounds.Right - x Then 'X is the current X location
                     SomethingWasPrinted = False
                     y += rect.Height
                     x = e.MarginBounds.Left
