@@ -163,7 +163,7 @@ Partial Public Class FrmExams
     End Sub
     Private Sub DgvExamTimeTable_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvExamTimeTable.CellClick
         Cursor = Cursors.WaitCursor
-        If e.RowIndex = -1 Then
+        If e.RowIndex = -1 AndAlso e.ColumnIndex <> -1 Then
             Dim n As Integer = 0
             ' Filled cells are counted from the top down to the first empty one, before any of
             ' them are moved.
