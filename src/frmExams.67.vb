@@ -129,10 +129,10 @@ Partial Public Class FrmExams
                         ' 10 student rows.
                         If students_rows < 10 Then
                             ' rows is a Boolean here. Comparing it to 0 below is true only when no
-                            ' student row exists yet for the B series subject in the copy loaded
-                            ' just above.
+                            ' row exists yet for this student and the B series subject in the copy
+                            ' loaded just above.
                             Dim rows = (From es In tblExams_Students_
-                                                            Where es.Field(Of String)("ExamsSubject") = ExamsSubject_added
+                                                            Where es.Field(Of String)("ExamsSubject") = ExamsSubject_added AndAlso es("AM").ToString() = AM
                                                             Select es).Count > 0
                             If rows = 0 Then
                                 ' The new student row gets facilities 1, with the exam room and
@@ -147,10 +147,11 @@ Partial Public Class FrmExams
                                                             Select so).Count > 0
                         ' The B series name row copies the subject's own; with none there is nothing to copy.
                         If rowsSo = 0 AndAlso sql_rows_Official.Count > 0 Then
-                            strSql = "INSERT INTO tblExams_SubjectOfficialName (SchoolType, ExamsSubject, SubjectCode, SubjectOfficial, ExamType) VALUES (" & SchoolType & ",'" & Replace(ExamsSubject_added, "'", "''") & "','" & Replace(SubjectCode, "'", "''") & "','" & Replace(SubjectOfficial, "'", "''") & "'," & ExamType_ToInsert & ")"
+                            strSql = "INSERT INTO tblExams_SubjectOfficialName (SchoolType, ExamsSubject, SubjectCode, SubjectOfficial, ExamType) VALUES (" & If(SchoolType = "", "NULL", SchoolType) & ",'" & Replace(ExamsSubject_added, "'", "''") & "','" & Replace(SubjectCode, "'", "''") & "','" & Replace(SubjectOfficial, "'", "''") & "'," & If(ExamType_ToInsert = "", "NULL", ExamType_ToInsert) & ")"
                             Call RunSqlAccessR(strSql, -10, 0)
                         End If
 
+                        CopyTabletblExams_TimeTable_()
                         Dim rowsTt = (From tt In tblExams_TimeTable_
                                                             Where tt.Field(Of String)("ExamsSubject") = ExamsSubject_added
                                                             Select tt).Count > 0
