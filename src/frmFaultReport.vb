@@ -203,6 +203,10 @@ Public Class FrmFaultReport
 
         For Each currentControl As Control In Me.Controls
             If TypeOf (currentControl) Is ComboBox Then
+                If Me.Controls.ContainsKey("txt" + currentControl.Name) Then
+                    Me.Controls("txt" + currentControl.Name).Text = currentControl.Text
+                    Continue For
+                End If
                 Dim txtNew As New TextBox
                 With txtNew
                     .Name = "txt" + currentControl.Name
@@ -496,6 +500,10 @@ Public Class FrmFaultReport
     Public Sub PrintProblem()
         Dim pd As New PrintDocument
         AddHandler pd.PrintPage, New PrintPageEventHandler(AddressOf PrintDocument2_PrintPage)
+        AddHandler pd.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+                                      sqlResult_Solution_Count = 1
+                                      max_sqlResult_Solution_Count = 5
+                                  End Sub
         Dim printOK As New PrintDialog
         For i As Integer = 0 To pd.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1
             If pd.DefaultPageSettings.PrinterSettings.PaperSizes(i).Kind = PaperKind.A4 Then
@@ -857,6 +865,7 @@ Public Class FrmFaultReport
                 e.HasMorePages = True
             End If
         End If
+        DisposeAll(header1Font, header2Font, normal1Font, normal2Font, normal3Font, pen)
     End Sub
 
     Private Sub MainMenu_Settings_AddRoom_Click(sender As Object, e As EventArgs) Handles MainMenu_Settings_AddRoom.Click
