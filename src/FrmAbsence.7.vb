@@ -46,7 +46,7 @@ Partial Public Class FrmAbsence
         Dim TmSynd As String = ""
         Dim Subject As String = ""
 
-        Dim Selection As String = "Teacher = '" & TeacherName & "' And AbDate = '" & SelectedDte & "' And Period = " & NoOfPer & ""
+        Dim Selection As String = "Teacher = '" & Replace(TeacherName, "'", "''") & "' And AbDate = '" & SelectedDte & "' And Period = " & NoOfPer & ""
         Dim row() As DataRow
         row = Absence_.Select(Selection)
         If row.Length > 0 Then
@@ -278,7 +278,7 @@ Partial Public Class FrmAbsence
 
             ' Only the first matching content row for the day, teacher and period fills the box.
             ' With no match, the box is cleared.
-            Dim Selection As String = "Dte = #" & SelectedDte & "# And Teacher = '" & TeacherName & "' And Period =" & i
+            Dim Selection As String = "Dte = #" & SelectedDte & "# And Teacher = '" & Replace(TeacherName, "'", "''") & "' And Period =" & i
             Dim row() As DataRow
             row = TaughtMaterial_.Select(Selection)
             If row.Length > 0 Then

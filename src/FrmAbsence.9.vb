@@ -266,7 +266,7 @@ Partial Public Class FrmAbsence
 
             'Εισαγωγή στο πίνακα TaughtMaterialT μόνον αν υπάρχει δεδομένα στη TaughtMaterial_
             'Loading data from Access Table To Corresponding Memory Table 
-            Dim CleandataTaughtMaterial_() As DataRow = TaughtMaterial_.Select("Dte = '" + DateTimePicker1.Value.ToString("yyyy/MM/dd") + "' AND Teacher = '" + TeacherName + "'")
+            Dim CleandataTaughtMaterial_() As DataRow = TaughtMaterial_.Select("Dte = '" + DateTimePicker1.Value.ToString("yyyy/MM/dd") + "' AND Teacher = '" + Replace(TeacherName, "'", "''") + "'")
             ' Holds the taught material for the selected day and teacher. Lookups below filter
             ' it by Period.
             Dim TaughtMaterialT As New DataTable

@@ -19,7 +19,7 @@ Public Class frmFaultReport_OpenPrint
             dt.DefaultView.Sort = "Ημ. Αναφοράς DESC"
         Catch ex As Exception
         End Try
-        Dim rowFilter As String = "Καθηγητής='" + TeacherName + "'"
+        Dim rowFilter As String = "Καθηγητής='" + Replace(TeacherName, "'", "''") + "'"
         Dim filtered As DataTable = Nothing
         ' CopyToDataTable throws when no rows match, so filtered stays Nothing, the grid gets no
         ' source and the column hiding below is skipped.
@@ -39,7 +39,7 @@ Public Class frmFaultReport_OpenPrint
         ' Only a teacher with an approved type 8 duty gets the assigned, others, totals and
         ' man-hours tabs and the delete button.
         If dt2.Rows.Count > 0 Then
-            rowFilter = "[Υπεύθυνος Καθηγητής]='" + TeacherName + "'"
+            rowFilter = "[Υπεύθυνος Καθηγητής]='" + Replace(TeacherName, "'", "''") + "'"
             Dim filtered2 As DataTable = Nothing
             Try
                 filtered2 = dt.[Select](rowFilter).CopyToDataTable()
@@ -51,7 +51,7 @@ Public Class frmFaultReport_OpenPrint
                 dgvFaultReports_Me.Columns("Τύπος Συσκευής").Visible = False
                 dgvFaultReports_Me.Columns("Πρόβλημα").Visible = False
             End If
-            rowFilter = "[Υπεύθυνος Καθηγητής]<>'" + TeacherName + "'"
+            rowFilter = "[Υπεύθυνος Καθηγητής]<>'" + Replace(TeacherName, "'", "''") + "'"
             Dim filtered3 As DataTable = Nothing
             Try
                 filtered3 = dt.[Select](rowFilter).CopyToDataTable()
@@ -117,7 +117,7 @@ Public Class frmFaultReport_OpenPrint
             dr.Item("Προβλήματα που έλυσε") = fil.Count
             ' The total label must be filled first because it is the divisor. Int truncates, so 3
             ' of 8 shows 37%.
-            dr.Item("Ποσοστό προβλημάτων που έλυσε") = Int((fil.Count / lblTotProblemsSolved.Text) * 100) & "%"
+            dr.Item("Ποσοστό προβλημάτων που έλυσε") = If(filTot.Count() = 0, 0, Int((fil.Count / lblTotProblemsSolved.Text) * 100)) & "%"
 
             Dim timefilTeach = dt.AsEnumerable().Where(Function(sqlres) sqlres.Item("MarkedAsFinished") And sqlres.Item("RespondedTeacherName") = teacher).[Select](Function(sqlres) sqlres.Item("TimeSpentFormatted"))
             Dim currentMinHr As Integer = 0
@@ -162,7 +162,7 @@ Public Class frmFaultReport_OpenPrint
             End If
             dr.Item("Χρόνος που χρειάστηκε") = reshr & resmin & resmax
 
-            dr.Item("Ποσοστό συνολικού χρόνου") = Int((teacherMin / currentMin) * 100) & "%"
+            dr.Item("Ποσοστό συνολικού χρόνου") = If(currentMin = 0, 0, Int((teacherMin / currentMin) * 100)) & "%"
             ' A period is 45 minutes and the division truncates, so 100 minutes is 2 periods.
             dr.Item("Χρόνος σε περιόδους") = teacherMin \ 45
 
@@ -298,7 +298,7 @@ JOIN tblPCProblems_ReportedProblem ON tblPCProblems_ReportedProblem.tblPCProblem
             Else
                 sortord = System.ComponentModel.ListSortDirection.Descending
             End If
-            sender.Sort(sortedcol, sortord)
+            If sender.Columns.Contains(sortedcol) Then sender.Sort(sortedcol, sortord)
         End If
 
         ' The row with the same ID is selected again after the reload.
@@ -428,7 +428,7 @@ JOIN tblPCProblems_ReportedProblem ON tblPCProblems_ReportedProblem.tblPCProblem
                 Else
                     sortord = System.ComponentModel.ListSortDirection.Descending
                 End If
-                tosort.Sort(sortedcol, sortord)
+                If tosort.Columns.Contains(sortedcol) Then tosort.Sort(sortedcol, sortord)
             End If
 
         Else

@@ -230,7 +230,7 @@ Public Class frmPrintTeacherTimeTable
         For Each TeacherName As String In SelectedTeachersNames
             ' Names before NameIndx were drawn on earlier pages and are skipped. A name with no
             ' TimeTable rows is never drawn and does not advance NameIndx.
-            If LoopCounter >= NameIndx And sqlResult_Teachers.Select("TeacherName= '" & TeacherName & "'").Length > 0 Then
+            If LoopCounter >= NameIndx And sqlResult_Teachers.Select("TeacherName= '" & Replace(TeacherName, "'", "''") & "'").Length > 0 Then
                 'Εάν έχουμε αφήσει κενό πεδίο τότε ο υπολογιστής μας ενημερώνει να εισάγουμε σχολική χρονιά και όνομα Σχολείου
                 Dim vValues = From Settings In Settings_ _
                             Select SchoolName = Settings("SchoolName"), _
@@ -287,7 +287,7 @@ Public Class frmPrintTeacherTimeTable
                     'Τελευταία στήλη έως το τέλος του δικαιου περιθωρίου του χαρτιού 
                     e.Graphics.DrawString("ΣΤΟΙΧΕΙΑ ΚΑΘΗΓΗΤΗ:", fntArial12, CellTextBrush, RectingleCell, drawFormat)
                     LeftMargin += RectingleCell.Width
-                    Dim tblResultteacherName = sqlResult_Teachers.Select("TeacherName= '" & TeacherName & "'")
+                    Dim tblResultteacherName = sqlResult_Teachers.Select("TeacherName= '" & Replace(TeacherName, "'", "''") & "'")
 
                     drawFormat.Alignment = StringAlignment.Near
                     ' The width runs to the right margin: 727 - 200 = 527 on portrait A4.
@@ -329,7 +329,7 @@ Public Class frmPrintTeacherTimeTable
                         ' The eighth row is drawn only if the teacher has a lesson in period 8.
                         ' Periods 1 to 7 are always drawn.
                         If PeriodCounter = 8 Then
-                            Dim iTimeTable = sqlResult_Teachers.Select("Period = " & CStr(PeriodCounter) & " AND TeacherName = " & "'" & TeacherName & "'")
+                            Dim iTimeTable = sqlResult_Teachers.Select("Period = " & CStr(PeriodCounter) & " AND TeacherName = " & "'" & Replace(TeacherName, "'", "''") & "'")
                             If iTimeTable.Length = 0 Then
                                 PaintExtralines = False
                             End If
@@ -345,7 +345,7 @@ Public Class frmPrintTeacherTimeTable
                             LeftMargin += RectingleCell.Width
                             ' CopyToDataTable throws on an empty set. The check at the top of the
                             ' loop ensures this teacher has at least one row.
-                            Dim Table1 As DataTable = sqlResult_Teachers.Select("TeacherName = '" & TeacherName & "'").CopyToDataTable
+                            Dim Table1 As DataTable = sqlResult_Teachers.Select("TeacherName = '" & Replace(TeacherName, "'", "''") & "'").CopyToDataTable
 
                             'Τυπώνουμε την ώρα διδασκαλίας
                             Dim iTimeTable As DataRow()
@@ -354,7 +354,7 @@ Public Class frmPrintTeacherTimeTable
                                 RectingleCell = New RectangleF(LeftMargin, YpositionStart, CellWidthFit, RowHeightFit)
                                 ' Day values must match the DayList strings exactly. Where several
                                 ' rows share a slot, only the first is shown.
-                                iTimeTable = Table1.Select("Day='" & DayList(j) & "' AND Period = " & CStr(PeriodCounter) & "" & " AND TeacherName = " & "'" & TeacherName & "'")
+                                iTimeTable = Table1.Select("Day='" & DayList(j) & "' AND Period = " & CStr(PeriodCounter) & "" & " AND TeacherName = " & "'" & Replace(TeacherName, "'", "''") & "'")
                                 'Τυπώνει τις γωνίες του ορθογωνίου για τη θέση του πλέγματος
                                 e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectingleCell.Width, RectingleCell.Height)
 
