@@ -24,7 +24,6 @@ Public Class frmIncompleteTimeTable
         RemoveHandler dgvIncompletePeriods.SelectionChanged, AddressOf dgvIncompletePeriods_SelectionChanged
         With dgvIncompletePeriods
             .DataSource = dt
-            AddHandler dgvIncompletePeriods.SelectionChanged, AddressOf dgvIncompletePeriods_SelectionChanged
             .Columns("TimeTableID").Visible = False
             .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
             If .RowCount > 0 Then
@@ -50,6 +49,7 @@ Public Class frmIncompleteTimeTable
                 ' With no lessons listed, there is no day or period to match teachers against.
                 dgvAvailableTeavhers.DataSource = Nothing
             End If
+            AddHandler dgvIncompletePeriods.SelectionChanged, AddressOf dgvIncompletePeriods_SelectionChanged
         End With
     End Sub
 #End Region
