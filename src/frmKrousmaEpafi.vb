@@ -86,6 +86,7 @@ Public Class frmKrousmaEpafi
             wrd = Replace(word, "'", "''")
             wt = ""
             If Not IsNothing(munipa) Then
+                If munipa.Rows.Count = 0 Then Exit For
                 Dim mRow As DataRow
                 For Each mRow In munipa.Rows
                     wt = wt & mRow("AM") & ", "
@@ -1065,9 +1066,8 @@ Public Class frmKrousmaEpafi
         If Not IsNothing(modifiedRows) Then
             Dim drtmp As DataTable
             Dim dgrow As DataGridViewRow
-            ' For Each keeps the array it started with. Load_dgvContacts_ViewEdit inside the loop
-            ' sets modifiedRows to Nothing, but the remaining IDs are still visited. Each row is
-            ' found again by ID because a reload changes row positions.
+            ' Each row is found by ID. The grid is reloaded once, after every edited row has been
+            ' written, so edits of later rows are still in the grid when they are saved.
             For Each ar As Integer In modifiedRows
                 dgrow = Nothing
                 For Each dg As DataGridViewRow In dgvContacts_ViewEdit.Rows
@@ -1117,9 +1117,9 @@ Public Class frmKrousmaEpafi
                     Dim StudentAM As String = dgrow.Cells("ΑΜ").Value
                     updateTableCOVID_Test(StudentAM, ZeroDate, Comments, deleteZeroDate)
                     FrmGeneralSettings.UpdateCovidDates(True)
-                    Call Load_dgvContacts_ViewEdit()
                 End If
             Next
+            Call Load_dgvContacts_ViewEdit()
             modifiedRows = Nothing
         End If
         Me.Cursor = Cursors.Default
@@ -1219,6 +1219,7 @@ Public Class frmKrousmaEpafi
         If SettingsData.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." + vbNewLine +
                    "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(Normal_font, Bold_font, BoldUnderline_font)
             Return
         End If
 
@@ -1439,7 +1440,7 @@ Public Class frmKrousmaEpafi
             'Τελική Ημερομηνία Επιστροφής
             rect = New RectangleF(x, y, ii, heighCell)
             e.Graphics.DrawRectangle(Pens.Black, rect.Left, rect.Top, rect.Width, rect.Height)
-            e.Graphics.DrawString(tmp1, Bold_font, Brushes.Black, rect, sf)
+            e.Graphics.DrawString(If(dgrow.Cells("Σχόλια").Value = "Κρούσμα", tmp2, tmp1), Bold_font, Brushes.Black, rect, sf)
             x += rect.Width
             'Δικαίωμα Test to stay 
             rect = New RectangleF(x, y, jj, heighCell)
@@ -1455,10 +1456,12 @@ Public Class frmKrousmaEpafi
             ' it.
             If y + 20 > e.MarginBounds.Height + e.MarginBounds.Top And dgrow.Index <> dgvQuarantine.Rows.Count - 1 Then
                 e.HasMorePages = True
+                DisposeAll(Normal_font, Bold_font, BoldUnderline_font)
                 Return
             End If
 
         Next
+        DisposeAll(Normal_font, Bold_font, BoldUnderline_font)
 
     End Sub
 
