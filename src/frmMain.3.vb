@@ -91,7 +91,7 @@ Partial Public Class frmMain
 
         Dim LocalDataSourcePublicPartName As String = ""
 
-        If LocalDataSourcePublicPartName <> "" Then
+        If ComputerName <> "" Then
 
 
             Try
