@@ -16,6 +16,7 @@ Partial Public Class frmMain
         Me.Cursor = Cursors.WaitCursor
         Dim frmForm As New frmReport
         frmForm.ShowDialog()
+        frmForm.Dispose()
         frmForm = Nothing
         Me.Cursor = Cursors.Default
     End Sub
@@ -97,6 +98,9 @@ Partial Public Class frmMain
                     Dim sds As String = DataSource
                     If InStr(DataSource, "\") > 0 Then sds = Strings.Left(DataSource, InStr(DataSource, "\") - 1)
                     If sds.Contains(",") Then sds = Strings.Left(DataSource, InStr(DataSource, ",") - 1)
+                    If OleDBConnection IsNot Nothing Then
+                        OleDBConnection.Close()
+                    End If
 
                     OleDBConnection = New SqlClient.SqlConnection("Data Source=" & DataSource & ";Initial Catalog=" & InitialCatalog & ";User ID=" & UserID & ";Password=" & Password & ";")
                     OleDBConnection.Open()
@@ -141,6 +145,7 @@ Partial Public Class frmMain
                         End If
                         ' This is reached when the picker made no changes.
                         Me.Close()
+                        End
                     Else
                         ' The first flag starts the central lookup on the first failure. The
                         ' second flag gives one more pass when the lookup by IP matched a single
@@ -268,7 +273,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -280,7 +285,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -335,7 +340,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
 
     End Sub
@@ -348,7 +353,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -360,7 +365,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -372,7 +377,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -384,7 +389,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -396,7 +401,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -408,7 +413,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -420,7 +425,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
@@ -432,7 +437,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             er = ex
             MsgBox("Παρουσιάστηκε σφάλμα διαβάζοντας τη βάση δεδομένων. Το πρόγραμμα θα τερατιστεί." + vbCrLf + er.Message + vbCrLf + "Ξεκινήστε ξανά το πρόγραμμα. Αν το πρόβλημα συνεχιστεί επικοινωνήστε με το διαχειριστή του προγράμματος.", vbOKOnly + vbCritical, "Κρίσιμο Σφάλμα")
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 
