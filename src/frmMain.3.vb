@@ -82,10 +82,9 @@ Partial Public Class frmMain
         UserID = Decrypt(My.Settings.UserID, "ENCRYPTION_KEY_PLACEHOLDER")
         Password = Decrypt(My.Settings.Password, "ENCRYPTION_KEY_PLACEHOLDER")
 
-        ' DataSource must contain a backslash. Otherwise InStr gives 0 and Strings.Left gets
-        ' length -1 and throws. For example, SERVER\INSTANCE gives SERVER, the host name used for
-        ' Ping below.
-        Dim myDataSourcePublicPartName As String = Strings.Left(DataSource, InStr(DataSource, "\") - 1)
+        ' For example, SERVER\INSTANCE gives SERVER, the host name used for Ping below. A
+        ' DataSource with no backslash (a default instance) is used whole.
+        Dim myDataSourcePublicPartName As String = If(InStr(DataSource, "\") > 0, Strings.Left(DataSource, InStr(DataSource, "\") - 1), DataSource)
 
         Dim ComputerName As String = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER")
 

@@ -216,7 +216,7 @@ Partial Public Class frmMain
         Dim a As New AutoUpdate
         If a.CheckForInternetConnection = False Then Exit Sub
         My.Settings.local = True
-        Dim hstnm As String = Strings.Left(DataSource, InStr(DataSource, "\") - 1)
+        Dim hstnm As String = If(InStr(DataSource, "\") > 0, Strings.Left(DataSource, InStr(DataSource, "\") - 1), DataSource)
         Dim errmsg As String = ""
         My.Settings.local = checkport(hstnm, 1433, errmsg)
         My.Settings.Save()
@@ -285,7 +285,7 @@ Partial Public Class frmMain
         If UserPrivilages() = 0 Then
             Dim frmStud As New frmStudents
             frmStud.ShowDialog()
-            frmStud = Nothing
+            frmStud.Dispose()
         Else
             MsgBox("Η επιλογή δίνεται μόνο στο διαχειριστή.", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Δεν δικαιούστε")
         End If
@@ -297,7 +297,7 @@ Partial Public Class frmMain
         If UserPrivilages() = 0 Then
             Dim frmChoices As New FrmStudentChoices
             frmChoices.ShowDialog()
-            frmChoices = Nothing
+            frmChoices.Dispose()
         Else
             MsgBox("Η επιλογή δίνεται μόνο στο διαχειριστή.", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Δεν δικαιούστε")
         End If
@@ -306,7 +306,7 @@ Partial Public Class frmMain
     Private Sub MsMainMenu_Admin_AdminSettings_UsersAndSettings_Click(sender As Object, e As EventArgs) Handles msMainMenu_Admin_AdminSettings_UsersAndSettings.Click
         Dim frmSet As New frmSettings
         frmSet.ShowDialog()
-        frmSet = Nothing
+        frmSet.Dispose()
     End Sub
     Private Sub MsMainMenu_Admin_AdminSettings_ViewEditAbsence_Click(sender As Object, e As EventArgs) Handles msMainMenu_Admin_AdminSettings_ViewEditAbsence.Click
         Me.Cursor = Cursors.WaitCursor
