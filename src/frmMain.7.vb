@@ -38,14 +38,14 @@ Partial Public Class frmMain
 
         Dim SchoolYear As String
         SchoolYear = ""
-        ' With no school year set, one is built from the server year, e.g. "2024" gives
-        ' "2024-2025". Otherwise only the part before the dash is kept, e.g. "2024-2025" gives
+        ' With no school year set, the server year is used, e.g. "2024". Otherwise only the
+        ' part before the dash is kept, e.g. "2024-2025" gives
         ' "2024".
         If IsDBNull(myRes.SchoolYear) Then
             Dim Year1, Year2 As String
             Year1 = GetDateTimeFromSQLServer.ToString("yyyy")
             Year2 = Year1 + 1
-            SchoolYear = Year1 & "-" & Year2
+            SchoolYear = Year1
         Else
             SchoolYear = Split(myRes.SchoolYear, "-")(0)
         End If
@@ -78,17 +78,17 @@ Partial Public Class frmMain
 
                 If dt.Rows.Count > 0 Then
                     ' An existing row still marked 0 means an earlier send did not finish. Once
-                    ' the time is more than 3 minutes past the set time, that row is removed and
-                    ' the worker started again so the day can be claimed anew. A row marked 1, or
+                    ' the time is more than 3 minutes past that row's DateSent time, that row is removed and
+                    ' the handler runs again so the day can be claimed anew. A row marked 1, or
                     ' one found within those 3 minutes, leaves RunTwice True and nothing is sent.
                     If dt.Rows(0)("Succesful") = 0 Then
                         now = SchoolYear & "/" & 9 & "/" & "1" & " " & GetDateTimeFromSQLServer.ToString("HH:mm")
                         whenToSend = SchoolYear & "/" & 9 & "/" & "1" & " " & CDate(dt.Rows(0)("DateSent")).ToString("HH:mm")
 
-                        If st > sst.AddMinutes(3) Then
+                        If now > whenToSend.AddMinutes(3) Then
                             sqlSt = "DELETE FROM tblAutoSMS WHERE tblAutoSMSID =" & dt.Rows(0)("tblAutoSMSID")
                             RunSqlAccessR(sqlSt)
-                            BwAutoSMS.RunWorkerAsync()
+                            BwAutoSMS_DoWork(sender, e)
                             Exit Sub
                         End If
                     End If
@@ -108,14 +108,14 @@ Partial Public Class frmMain
                     RunSqlAccessR(sqlSt, lastID)
 
                     ' Another row for the same day and SMSID means a second run also claimed it.
-                    ' This run withdraws its own row and starts the worker again instead of
+                    ' This run withdraws its own row and runs the handler again instead of
                     ' sending.
                     sqlSt = "SELECT tblAutoSMSID, DateSent, Succesful, SMSID, PCSenderID FROM tblAutoSMS WHERE CONVERT(VARCHAR(10),[DateSent],111)='" & lastSMS & "' AND SMSID = 1 AND tblAutoSMSID<>" & lastID
                     dt = RunSqlAccessR(sqlSt)
                     If dt.Rows.Count > 0 Then
                         sqlSt = "DELETE FROM tblAutoSMS WHERE tblAutoSMSID =" & lastID
                         RunSqlAccessR(sqlSt)
-                        BwAutoSMS.RunWorkerAsync()
+                        BwAutoSMS_DoWork(sender, e)
                         Exit Sub
                     End If
 
@@ -157,10 +157,10 @@ Partial Public Class frmMain
                         now = SchoolYear & "/" & 9 & "/" & "1" & " " & GetDateTimeFromSQLServer.ToString("HH:mm")
                         whenToSend = SchoolYear & "/" & 9 & "/" & "1" & " " & CDate(dt.Rows(0)("DateSent")).ToString("HH:mm")
 
-                        If st > sst.AddMinutes(3) Then
+                        If now > whenToSend.AddMinutes(3) Then
                             sqlSt = "DELETE FROM tblAutoSMS WHERE tblAutoSMSID =" & dt.Rows(0)("tblAutoSMSID")
                             RunSqlAccessR(sqlSt)
-                            BwAutoSMS.RunWorkerAsync()
+                            BwAutoSMS_DoWork(sender, e)
                             Exit Sub
                         End If
                     End If
@@ -181,7 +181,7 @@ Partial Public Class frmMain
                     If dt.Rows.Count > 0 Then
                         sqlSt = "DELETE FROM tblAutoSMS WHERE tblAutoSMSID =" & lastID
                         RunSqlAccessR(sqlSt)
-                        BwAutoSMS.RunWorkerAsync()
+                        BwAutoSMS_DoWork(sender, e)
                         Exit Sub
                     End If
 
@@ -243,10 +243,10 @@ Partial Public Class frmMain
                         now = SchoolYear & "/" & 9 & "/" & "1" & " " & GetDateTimeFromSQLServer.ToString("HH:mm")
                         whenToSend = SchoolYear & "/" & 9 & "/" & "1" & " " & CDate(dt.Rows(0)("DateSent")).ToString("HH:mm")
 
-                        If st > sst.AddMinutes(3) Then
+                        If now > whenToSend.AddMinutes(3) Then
                             sqlSt = "DELETE FROM tblAutoSMS WHERE tblAutoSMSID =" & dt.Rows(0)("tblAutoSMSID")
                             RunSqlAccessR(sqlSt)
-                            BwAutoSMS.RunWorkerAsync()
+                            BwAutoSMS_DoWork(sender, e)
                             Exit Sub
                         End If
                     End If
@@ -269,7 +269,7 @@ Partial Public Class frmMain
                     If dt.Rows.Count > 0 Then
                         sqlSt = "DELETE FROM tblAutoSMS WHERE tblAutoSMSID =" & lastID
                         RunSqlAccessR(sqlSt)
-                        BwAutoSMS.RunWorkerAsync()
+                        BwAutoSMS_DoWork(sender, e)
                         Exit Sub
                     End If
 
@@ -288,6 +288,7 @@ Partial Public Class frmMain
         Me.Cursor = Cursors.WaitCursor
         Dim F As New FrmTeacherVisitHours
         F.ShowDialog()
+        F.Dispose()
         F = Nothing
         Me.Cursor = Cursors.Default
     End Sub
@@ -321,6 +322,7 @@ Partial Public Class frmMain
         If UserPrivilages() = 0 Then
             Dim F As New frmCustomDataImport
             F.ShowDialog()
+            F.Dispose()
             F = Nothing
         Else
             MsgBox("Η επιλογή δίνεται μόνο στο διαχειριστή.", MsgBoxStyle.Information, "Δεν δικαιούστε")
