@@ -141,6 +141,7 @@ Partial Public Class frmOffence_Assign
     ''' </summary>
     Private Sub SetColorsToStudents()
         Dim tblStudents As DataTable
+        Dim redRows As New List(Of DataGridViewRow)
         Dim results As EnumerableRowCollection(Of Object)
         Dim sql As String
         If IsNothing(dgvClasses.CurrentRow) Then Exit Sub
@@ -171,8 +172,8 @@ Partial Public Class frmOffence_Assign
   WHERE Class='" & cClass & "') AND ofPun_SavedTemp=0) AS Set1
   on [Absence_Delay].StudentID=set1.ofStudentID and [Absence_Delay].[tblOffences_StudentsID]=set1.tblOffences_StudentsID"
         tblStudents = RunSqlAccessR(sql, -10, 0)
-        ' Each offence repaints its student's row, so the offence that comes last in tblOffences
-        ' decides that student's final colour.
+        ' Each offence repaints its student's row, but a row once painted red is not repainted
+        ' green by a later offence.
         For Each sRow As DataRow In tblOffences.Rows
             ' This yields the student's ID once for each Absence_Delay row of any of their
             ' offences, so any such row marks this offence as covered too. Count and Contains each
@@ -180,7 +181,7 @@ Partial Public Class frmOffence_Assign
             results = (From sRes In tblStudents Where sRes("StudentID") = sRow("ofStudentID") Select sRes("StudentID"))
             If results.Count > 0 Then
                 For Each dr As DataGridViewRow In dgvStudents.Rows
-                    If results.Contains(dr.Cells("StudentID").Value) Then
+                    If results.Contains(dr.Cells("StudentID").Value) AndAlso Not redRows.Contains(dr) Then
                         For Each dc As DataGridViewCell In dr.Cells
                             dc.Style.BackColor = Color.Green
                         Next
@@ -195,11 +196,12 @@ Partial Public Class frmOffence_Assign
                             For Each dc As DataGridViewCell In dr.Cells
                                 dc.Style.BackColor = Color.Red
                             Next
+                            redRows.Add(dr)
                         End If
                     Next
                 Else
                     For Each dr As DataGridViewRow In dgvStudents.Rows
-                        If sRow("ofStudentID") = dr.Cells("StudentID").Value Then
+                        If sRow("ofStudentID") = dr.Cells("StudentID").Value AndAlso Not redRows.Contains(dr) Then
                             For Each dc As DataGridViewCell In dr.Cells
                                 dc.Style.BackColor = Color.Green
                             Next
