@@ -543,9 +543,9 @@ Partial Public Class frmOffence_Assign
                                         dgvWeek(ColumnName, AbsencePeriod).ToolTipText = StudentAbsence("Delay") & " λεπτά καθυστέρηση."
                                     End If
                                 End If
-                                If StudentAbsence("ExcusePermit") Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
-                                If (StudentAbsence("Uniform") Or StudentAbsence("Disturb")) And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
-                                If StudentAbsence("GoneToActivity") And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
+                                If StudentAbsence.Field(Of Boolean?)("ExcusePermit").GetValueOrDefault() Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
+                                If (StudentAbsence.Field(Of Boolean?)("Uniform").GetValueOrDefault() Or StudentAbsence.Field(Of Boolean?)("Disturb").GetValueOrDefault()) And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
+                                If StudentAbsence.Field(Of Boolean?)("GoneToActivity").GetValueOrDefault() And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
                             Else
                                 IsDayOfWeek = AbsenceDateText = dtpFrom.Value.AddDays(1).ToString("yyyy/MM/dd")
                                 If IsDayOfWeek Then
@@ -560,9 +560,9 @@ Partial Public Class frmOffence_Assign
                                             dgvWeek(ColumnName, AbsencePeriod).ToolTipText = StudentAbsence("Delay") & " λεπτά καθυστέρηση."
                                         End If
                                     End If
-                                    If StudentAbsence("ExcusePermit") Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
-                                    If (StudentAbsence("Uniform") Or StudentAbsence("Disturb")) And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
-                                    If StudentAbsence("GoneToActivity") And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
+                                    If StudentAbsence.Field(Of Boolean?)("ExcusePermit").GetValueOrDefault() Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
+                                    If (StudentAbsence.Field(Of Boolean?)("Uniform").GetValueOrDefault() Or StudentAbsence.Field(Of Boolean?)("Disturb").GetValueOrDefault()) And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
+                                    If StudentAbsence.Field(Of Boolean?)("GoneToActivity").GetValueOrDefault() And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
                                 Else
                                     IsDayOfWeek = AbsenceDateText = dtpFrom.Value.AddDays(2).ToString("yyyy/MM/dd")
                                     If IsDayOfWeek Then
@@ -577,9 +577,9 @@ Partial Public Class frmOffence_Assign
                                                 dgvWeek(ColumnName, AbsencePeriod).ToolTipText = StudentAbsence("Delay") & " λεπτά καθυστέρηση."
                                             End If
                                         End If
-                                        If StudentAbsence("ExcusePermit") Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
-                                        If (StudentAbsence("Uniform") Or StudentAbsence("Disturb")) And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
-                                        If StudentAbsence("GoneToActivity") And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
+                                        If StudentAbsence.Field(Of Boolean?)("ExcusePermit").GetValueOrDefault() Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
+                                        If (StudentAbsence.Field(Of Boolean?)("Uniform").GetValueOrDefault() Or StudentAbsence.Field(Of Boolean?)("Disturb").GetValueOrDefault()) And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
+                                        If StudentAbsence.Field(Of Boolean?)("GoneToActivity").GetValueOrDefault() And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
                                     Else
                                         IsDayOfWeek = AbsenceDateText = dtpFrom.Value.AddDays(3).ToString("yyyy/MM/dd")
                                         If IsDayOfWeek Then
@@ -594,9 +594,9 @@ Partial Public Class frmOffence_Assign
                                                     dgvWeek(ColumnName, AbsencePeriod).ToolTipText = StudentAbsence("Delay") & " λεπτά καθυστέρηση."
                                                 End If
                                             End If
-                                            If StudentAbsence("ExcusePermit") Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
-                                            If (StudentAbsence("Uniform") Or StudentAbsence("Disturb")) And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
-                                            If StudentAbsence("GoneToActivity") And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
+                                            If StudentAbsence.Field(Of Boolean?)("ExcusePermit").GetValueOrDefault() Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
+                                            If (StudentAbsence.Field(Of Boolean?)("Uniform").GetValueOrDefault() Or StudentAbsence.Field(Of Boolean?)("Disturb").GetValueOrDefault()) And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
+                                            If StudentAbsence.Field(Of Boolean?)("GoneToActivity").GetValueOrDefault() And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
                                         Else
                                             IsDayOfWeek = AbsenceDateText = dtpFrom.Value.AddDays(4).ToString("yyyy/MM/dd")
                                             If IsDayOfWeek Then
@@ -611,9 +611,9 @@ Partial Public Class frmOffence_Assign
                                                         dgvWeek(ColumnName, AbsencePeriod).ToolTipText = StudentAbsence("Delay") & " λεπτά καθυστέρηση."
                                                     End If
                                                 End If
-                                                If StudentAbsence("ExcusePermit") Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
-                                                If (StudentAbsence("Uniform") Or StudentAbsence("Disturb")) And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
-                                                If StudentAbsence("GoneToActivity") And StudentAbsence("Delay") = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
+                                                If StudentAbsence.Field(Of Boolean?)("ExcusePermit").GetValueOrDefault() Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.PaleVioletRed
+                                                If (StudentAbsence.Field(Of Boolean?)("Uniform").GetValueOrDefault() Or StudentAbsence.Field(Of Boolean?)("Disturb").GetValueOrDefault()) And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.Yellow
+                                                If StudentAbsence.Field(Of Boolean?)("GoneToActivity").GetValueOrDefault() And StudentAbsence.Field(Of Integer?)("Delay").GetValueOrDefault() = 0 Then dgvWeek(ColumnName, AbsencePeriod).Style.BackColor = Color.DarkGoldenrod
                                             End If
                                         End If
                                     End If

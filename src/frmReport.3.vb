@@ -418,11 +418,11 @@ Partial Public Class frmReport
                     NewAbsenceRow("Subject") = StudentAbsence.Subject
                     NewAbsenceRow("Period") = StudentAbsence.Period
                     NewAbsenceRow("Teacher") = StudentAbsence.Teacher
-                    NewAbsenceRow("Delay") = StudentAbsence.Delay
-                    NewAbsenceRow("ExcusePermit") = StudentAbsence.ExcusePermit
-                    NewAbsenceRow("Uniform") = StudentAbsence.Uniform
-                    NewAbsenceRow("Disturb") = StudentAbsence.Disturb
-                    NewAbsenceRow("GoneToActivity") = StudentAbsence.GoneToActivity
+                    NewAbsenceRow("Delay") = If(IsDBNull(StudentAbsence.Delay), 0, StudentAbsence.Delay)
+                    NewAbsenceRow("ExcusePermit") = If(IsDBNull(StudentAbsence.ExcusePermit), False, StudentAbsence.ExcusePermit)
+                    NewAbsenceRow("Uniform") = If(IsDBNull(StudentAbsence.Uniform), False, StudentAbsence.Uniform)
+                    NewAbsenceRow("Disturb") = If(IsDBNull(StudentAbsence.Disturb), False, StudentAbsence.Disturb)
+                    NewAbsenceRow("GoneToActivity") = If(IsDBNull(StudentAbsence.GoneToActivity), False, StudentAbsence.GoneToActivity)
                     WeekTable.Rows.Add(NewAbsenceRow)
                 Next
 
