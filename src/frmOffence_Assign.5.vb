@@ -103,6 +103,7 @@ Partial Public Class frmOffence_Assign
 
     Private Sub dgvWeek_CellToolTipTextNeeded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellToolTipTextNeededEventArgs) Handles dgvWeek.CellToolTipTextNeeded
         'Calculate total suspension period by reading the astero notes of the punishments datagrid sent to the TotalSuspensionPeriods function
+        If e.ColumnIndex < 0 Then Exit Sub
         Dim stDate As String = dgvWeek.Columns(e.ColumnIndex).Name
         stDate = Split(stDate, " - ")(1) 'get date only
 
@@ -399,11 +400,11 @@ Partial Public Class frmOffence_Assign
             End If
             AddHandler pt1DtpFrom.ValueChanged, AddressOf pt1DtpFrom_ValueChanged
             AddHandler pt1DtpTo.ValueChanged, AddressOf pt1DtpFrom_ValueChanged
-            RemoveHandler pt1Cb.CheckedChanged, AddressOf pt1DtpFrom_ValueChanged
+            AddHandler pt1Cb.CheckedChanged, AddressOf pt1DtpFrom_ValueChanged
 
             AddHandler pt2DtpFrom.ValueChanged, AddressOf pt1DtpFrom_ValueChanged
             AddHandler pt2DtpTo.ValueChanged, AddressOf pt1DtpFrom_ValueChanged
-            RemoveHandler pt2Cb.CheckedChanged, AddressOf pt1DtpFrom_ValueChanged
+            AddHandler pt2Cb.CheckedChanged, AddressOf pt1DtpFrom_ValueChanged
 
             If tempCounterDates < orderedads.Count Then
                 pt += 1
@@ -413,6 +414,7 @@ Partial Public Class frmOffence_Assign
     End Sub
 
     Private Sub dgvWeek_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvWeek.CellClick
+        If e.ColumnIndex < 0 Or e.RowIndex < 0 Then Exit Sub
         If dgvPunishments.RowCount > 0 Then
             If Not IsNothing(dgvPunishments.CurrentRow) Then
                 Dim stDate As String = dgvWeek.Columns(e.ColumnIndex).Name
