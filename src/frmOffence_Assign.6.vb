@@ -47,6 +47,7 @@ Partial Public Class frmOffence_Assign
 
                 'Παράμετρος Ημερομηνία
                 Dim para_column As Date = CDate(dgvWeek.Item(ColumnIndex, RowIndex).OwningColumn.Name.Split(" ")(2))
+                Dim emptyPeriods As Integer = 0
 
                 ' The start date is the third space-separated part of the clicked column's name.
                 Do While NoOfPeriods > 0
@@ -117,8 +118,12 @@ Partial Public Class frmOffence_Assign
                         RunSqlAccessR(sql, -10, 0)
                         ' A period counts toward NoOfPeriods only when a lesson was found for it.
                         ' Empty periods are passed over and the walk moves on until enough lessons
-                        ' are recorded.
+                        ' are recorded, or until a whole week of periods in a row has no lesson.
                         NoOfPeriods -= 1
+                        emptyPeriods = 0
+                    Else
+                        emptyPeriods += 1
+                        If emptyPeriods >= 5 * 8 Then Exit Do
                     End If
                     'ελέγχω αν βρέθηκαν άλλα πεδία πολλαπλών ωρών ίδιου μαθήματος
                     RowIndex += 1
