@@ -55,6 +55,7 @@ Partial Public Class frmOffence_Assign
         ' comments box puts LineAlignment back to Center after using Near.
         Dim format As New StringFormat(StringFormatFlags.LineLimit)
         format.LineAlignment = StringAlignment.Center
+        Try
         Dim SchoolInfoCollection = From Settings In mdCopyTablesToPublicVar.Settings_ Select SchoolName = Settings("SchoolName"), SchoolYear = Settings("SchoolYear")
 
         ' Only the first Settings_ row is used for the school name and year. With no row, nothing
@@ -661,7 +662,7 @@ Partial Public Class frmOffence_Assign
                         format.LineAlignment = StringAlignment.Near
                         rect = New RectangleF(x, NextLinePosition, e.MarginBounds.Width, 330)
                         e.Graphics.DrawRectangle(Pens.Black, rect.Left, rect.Top, rect.Width, rect.Height)
-                        e.Graphics.DrawString(OfStd.Rows(0)("ofPun_Comments"), prFont, Brushes.Black, rect, format)
+                        e.Graphics.DrawString(OfStd.Rows(0)("ofPun_Comments").ToString(), prFont, Brushes.Black, rect, format)
                         format.LineAlignment = StringAlignment.Center 'for the rest of the page
 
                         NextLinePosition = NextLinePosition + rect.Height
@@ -716,14 +717,14 @@ Partial Public Class frmOffence_Assign
 
 
                         x = e.MarginBounds.Left
-                        x = e.MarginBounds.Width / 3
+                        x = e.MarginBounds.Left + e.MarginBounds.Width / 3
                         format.Alignment = StringAlignment.Center
                         rect = New RectangleF(x, NextLinePosition, e.MarginBounds.Width / 3, 22)
                         e.Graphics.DrawString(PrinDirLabel, printfontRegular12, Brushes.Black, rect, format)
                         NextLinePosition = NextLinePosition + rect.Height
 
                         x = e.MarginBounds.Left
-                        x = e.MarginBounds.Width / 3
+                        x = e.MarginBounds.Left + e.MarginBounds.Width / 3
                         format.Alignment = StringAlignment.Center
                         rect = New RectangleF(x, NextLinePosition, e.MarginBounds.Width / 3, 44)
                         If MainPrincims.Count > 0 Then
@@ -737,7 +738,7 @@ Partial Public Class frmOffence_Assign
                         NextLinePosition = NextLinePosition + rect.Height
 
                         x = e.MarginBounds.Left
-                        x = e.MarginBounds.Width / 3
+                        x = e.MarginBounds.Left + e.MarginBounds.Width / 3
                         format.Alignment = StringAlignment.Center
                         rect = New RectangleF(x, NextLinePosition, e.MarginBounds.Width / 3, 22)
                         e.Graphics.DrawString("___________________________________________", printfontRegular12, Brushes.Black, rect, format)
@@ -749,14 +750,14 @@ Partial Public Class frmOffence_Assign
                     End If
 
                     x = e.MarginBounds.Left
-                    x = (2 * e.MarginBounds.Width) / 3
+                    x = e.MarginBounds.Left + (2 * e.MarginBounds.Width) / 3
                     format.Alignment = StringAlignment.Center
                     rect = New RectangleF(x, NextLinePosition, e.MarginBounds.Width / 3, 22)
                     e.Graphics.DrawString("Ο/Η Β.Διευθυντής/ντρια", printfontRegular12, Brushes.Black, rect, format)
                     NextLinePosition = NextLinePosition + rect.Height
 
                     x = e.MarginBounds.Left
-                    x = (2 * e.MarginBounds.Width) / 3
+                    x = e.MarginBounds.Left + (2 * e.MarginBounds.Width) / 3
                     format.Alignment = StringAlignment.Center
                     rect = New RectangleF(x, NextLinePosition, e.MarginBounds.Width / 3, 44)
                     e.Graphics.DrawString(DirectorName, printfontRegular12, Brushes.Black, rect, format)
@@ -765,7 +766,7 @@ Partial Public Class frmOffence_Assign
                     NextLinePosition = NextLinePosition + rect.Height
 
                     x = e.MarginBounds.Left
-                    x = (2 * e.MarginBounds.Width) / 3
+                    x = e.MarginBounds.Left + (2 * e.MarginBounds.Width) / 3
                     format.Alignment = StringAlignment.Center
                     rect = New RectangleF(x, NextLinePosition, e.MarginBounds.Width / 3, 22)
                     e.Graphics.DrawString("___________________________________________", printfontRegular12, Brushes.Black, rect, format)
@@ -815,6 +816,9 @@ Partial Public Class frmOffence_Assign
 
             lptabCnt += 1
         Next
+        Finally
+            DisposeAll(printfont, printfontMukleio14, printfontMukleio24, printfontSmall, printfontRegular12, printfontRegular14, printfontRegular13, printfontBold13, printfontBoldUnderline, format)
+        End Try
     End Sub
 
 
