@@ -24,7 +24,7 @@ Partial Public Class frmOffence_Assign
 
         ' Only the suspension rows of this offence change, and the write happens as soon as the
         ' box changes.
-        SQL = "UPDATE Absence_Delay SET Suspended_home=" & iSuspended_home & "WHERE Suspended=1 AND tblOffences_StudentsID = " & OffID
+        SQL = "UPDATE Absence_Delay SET Suspended_home=" & iSuspended_home & " WHERE Suspended=1 AND tblOffences_StudentsID = " & OffID
         RunSqlAccessR(SQL, -10, 0)
     End Sub
 
@@ -304,6 +304,7 @@ Partial Public Class frmOffence_Assign
                 i += 1
             End While
             pt1DtpTo.Value = pt1DtpTo.Value.AddDays(daystoadd)
+            iTotalDiff = noOfWeekDaysBetweenTwoDates(pt1DtpFrom.Value, pt1DtpTo.Value)
         End If
 
         '--------------------------------------------------
