@@ -98,6 +98,7 @@ Public Class FrmOrphanEntries
 
     Private Sub CmdReplace_Click(sender As Object, e As EventArgs) Handles cmdReplace.Click
         ' The names come from both labels. Only a Yes answer runs the updates.
+        If lbllftTeacher.Text = "" OrElse lblrghtTeacher.Text = "" Then Exit Sub
         If MsgBox("Αντικατάσταση: " & vbNewLine & _
                   "          " & lbllftTeacher.Text & vbNewLine & _
                   "με: " & vbNewLine & _

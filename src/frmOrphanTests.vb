@@ -122,6 +122,7 @@ Public Class frmOrphanTests
     Private Sub cmdReplace_Click(sender As Object, e As EventArgs) Handles cmdReplace.Click
         Dim str As String
 
+        If lbllftTeacher.Text = "" OrElse lblrghtTeacher.Text = "" Then Exit Sub
         If MsgBox("Αντικατάσταση: " & vbCrLf &
                   "          " & lbllftTeacher.Text & vbCrLf &
                   "με: " & vbCrLf &
