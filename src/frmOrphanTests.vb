@@ -180,7 +180,7 @@ Public Class frmOrphanTests
                 Dim [Class] As String = CStr(dr("Class"))
                 ' Of each duplicate group, the row with the highest full AM is the one removed.
                 str = "DELETE FROM Students WHERE StudentID IN " &
-                            "(SELECT TOP (1) StudentID FROM Students WHERE RIGHT(AM," & AM_Length & ")='" & SqlText(AM) & "' AND Class='" & SqlText([Class]) & "' ORDER BY AM desc)"
+                            "(SELECT TOP (1) StudentID FROM Students WHERE RIGHT(AM," & AM_Length & ")='" & SqlText(AM) & "' AND Class='" & SqlText([Class]) & "' ORDER BY AM desc, StudentID desc)"
                 RunSqlAccessR(str)
                 dtFixed = False
                 Exit For
@@ -204,7 +204,7 @@ Public Class frmOrphanTests
                 Dim StudentID As Integer = CInt(dr("StudentID"))
                 Dim Choice As String = CStr(dr("Choice"))
                 str = "DELETE FROM StudentChoices WHERE StudentChoiceID IN " &
-                            "(SELECT TOP (1) StudentChoiceID FROM StudentChoices WHERE StudentID=" & StudentID & " AND Choice='" & SqlText(Choice) & "' ORDER BY StudentID desc)"
+                            "(SELECT TOP (1) StudentChoiceID FROM StudentChoices WHERE StudentID=" & StudentID & " AND Choice='" & SqlText(Choice) & "' ORDER BY StudentChoiceID desc)"
                 RunSqlAccessR(str)
                 dtFixed = False
                 Exit For
