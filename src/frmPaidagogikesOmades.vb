@@ -163,7 +163,7 @@ Public Class frmPaidagogikesOmades
         Dim tbl As DataTable = dgvStGC.DataSource
         ' The filter compares PODate with the server date minus two months, formatted yyyy/MM/dd.
         ' Rows with a null PODate never match.
-        Dim chtFilter = "PODate<'" & GetDateTimeFromSQLServer.AddMonths(-2).ToString("yyyy/MM/dd") & "'"
+        Dim chtFilter = "PODate<'" & GetDateTimeFromSQLServer.AddMonths(-2).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "'"
         lblOldEntries.Visible = tbl.Select(chtFilter).Count > 0
         For Each column As DataGridViewColumn In dgvStGC.Columns
             ' Only the grade and remark columns stay editable.
@@ -253,6 +253,7 @@ Public Class frmPaidagogikesOmades
 
         If IsNothing(dgvStGC.DataSource) Then
             MsgBox("Δεν υπάρχουν αρκετά δεδομένα για να προχωρήσει η αποθήκευση", vbInformation, "Αδύνατη αποθήκευση")
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
         ' GetChanges returns Nothing when nothing was edited. The grid allows no added or deleted
