@@ -112,7 +112,7 @@ Public Class frmPersonalSettings
             Dim NewUsers As DataTable = Nothing
             Dim eRow1() As DataRow
             Try
-                eRow1 = tblExistingUsers.Select("UserName='" & txtUserName.Text & "'")
+                eRow1 = tblExistingUsers.Select("UserName='" & SqlEsc(txtUserName.Text) & "'")
                 NewUsers = eRow1.CopyToDataTable
             Catch ss As Exception
             End Try
@@ -132,7 +132,7 @@ Public Class frmPersonalSettings
             eRow1 = Nothing
             NewUsers = Nothing
             Try
-                eRow1 = tblExistingUsers.Select("StudentUserName='" & txtUserName.Text & "'")
+                eRow1 = tblExistingUsers.Select("StudentUserName='" & SqlEsc(txtUserName.Text) & "'")
                 NewUsers = eRow1.CopyToDataTable
             Catch ss As Exception
             End Try
@@ -236,9 +236,7 @@ Public Class frmPersonalSettings
                 SqlCmdStr = "EXECUTE RegUser N'" & SqlEsc(txtUserName.Text) & "', N'" & SqlEsc(txtUserFirstName.Text) & "', N'" & SqlEsc(txtUserLastName.Text) & "', N'" & SqlEsc(txtUserPMP.Text) & "', N'" & SqlEsc(cmbUserSpecialty.Text) & "', N'" & SqlEsc(Encrypt(txtPassword.Text, txtPassword.Text)) & "', N'" & userPrivilages & "', N'2', N'" & SqlEsc(txtTeMobile.Text) & "', N'" & txtuserEmail.Text & "', N'" & txtYPPANemail.Text & "'"
 
 
-                Dim drx As String = "xGUID='" & My.Settings.xGUID & "'"
                 If Not IsNothing(tblUsers_) Then
-                    For Each dr1 As DataRow In tblUsers_.Select(drx)
                         Dim row1 As DataRow = tblUsers_.NewRow()
 
                         row1("UserName") = txtUserName.Text
@@ -254,7 +252,6 @@ Public Class frmPersonalSettings
                         row1("userEmail") = txtuserEmail.Text
                         row1("YPPANemail") = txtYPPANemail.Text
                         tblUsers_.Rows.Add(row1)
-                    Next
                 End If
             End If
 
