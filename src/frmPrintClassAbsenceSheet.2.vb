@@ -111,10 +111,9 @@ Partial Public Class frmPrintClassAbsenceSheet
 
             '*************** Διαδικασια που βρίσκει την ονομασία της ημερας της εβδομαδας στα Ελληνικά *************
             Dim info As New System.Globalization.CultureInfo("el-Gr", True)
-            ' formatStr follows the machine's short date pattern. ParseExact throws unless that
-            ' pattern matches d/M/yyyy.
+            ' formatStr follows the machine's short date pattern.
             Dim formatStr As String = DateTimePicker1.Value.ToShortDateString
-            Dim d As Date = Date.ParseExact(formatStr, "d/M/yyyy", info)
+            Dim d As Date = DateTimePicker1.Value.Date
             ' Weekday counting from Sunday returns 1 to 7, and DayNames starts at Sunday, hence
             ' the -1. Monday gives 2, which is DayNames(1).
             Dim WeekDayNum As Integer = Weekday(CDate(formatStr), FirstDayOfWeek.Sunday)
@@ -413,9 +412,9 @@ Partial Public Class frmPrintClassAbsenceSheet
                     ' Collapses only when at least mesosomericos are absent and at most ypoloipo
                     ' are not. Because mesosomericos > ypoloipo, passing both tests means Demo is
                     ' more than half the roster. The period must also have a single section, no
-                    ' flagged rows, and a first table row whose subject isn't Γυμναστική.
+                    ' flagged rows, and a first counted absence of this period whose subject isn't Γυμναστική.
                     If (Demo >= mesosomericos) And (ApotelesmaMt <= ypoloipo) _
-                      And Not StudentsAbsence.Rows(0).Item("Subject").ToString.Contains("Γυμναστική") And (numbers <= 1) _
+                      And Not MoreAbsentsTableRows(0).Item("Subject").ToString.Contains("Γυμναστική") And (numbers <= 1) _
                       And (Disturb_forthiDayAbsentTable = False) Then
 
                         Dim MorePercTable As New DataTable
@@ -513,6 +512,7 @@ Partial Public Class frmPrintClassAbsenceSheet
             ' to 42 rows: 7 slots with 7 periods, else 6; 16 high; 10pt. Up to 56: 8/7, 13 high,
             ' 9pt. Above that: 10/9, 11 high, 8pt. For 7 periods of 7 slots at 16, the body is 784
             ' tall.
+            txtFont1.Dispose()
             If StudentsAbsence.Rows.Count <= 42 Then
                 For PersPr = 1 To NoOfPer
                     If NoOfPer = 7 Then
@@ -675,6 +675,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                 If startY + (TotalPerAbsents * LineHeight) > e.MarginBounds.Bottom Then
                     e.HasMorePages = True
                     StartPeriod = ntots
+                    DisposeAll(txtFont1, txtFont2, txtFont3, stringFormat)
                     Exit Sub
                 End If
 
@@ -775,12 +776,16 @@ Partial Public Class frmPrintClassAbsenceSheet
                         If rowStud("Disturb") Then
                             stringword = " (ΕΝΟΧΛΗΣΗ)"
                         End If
-                        txtFont1 = New Font(textFontName, txtFont1.Size, FontStyle.Strikeout)
+                        Dim prevFont As Font = txtFont1
+                        txtFont1 = New Font(textFontName, prevFont.Size, FontStyle.Strikeout)
+                        prevFont.Dispose()
                         rectF1 = New RectangleF(ApousesX, startY, ApousesWidth, LineHeight)
                         stringFormat.Alignment = StringAlignment.Near
                         e.Graphics.DrawString(rowStud("LastName") & stringword, txtFont1, Brushes.Black, rectF1, stringFormat)
                         ' Switches back to Regular so the following cells aren't struck through.
-                        txtFont1 = New Font(textFontName, txtFont1.Size, FontStyle.Regular)
+                        prevFont = txtFont1
+                        txtFont1 = New Font(textFontName, prevFont.Size, FontStyle.Regular)
+                        prevFont.Dispose()
 
                     End If
                     stringFormat.Alignment = StringAlignment.Center
@@ -844,6 +849,8 @@ Partial Public Class frmPrintClassAbsenceSheet
                 startY += rectF1.Height
             Next ntots
 
+            DisposeAll(txtFont1, txtFont2, txtFont3, stringFormat)
+            StartPeriod = 1
             ' Only after all periods are drawn does the next teacher get a new page. For the last
             ' teacher HasMorePages stays False and the job ends.
             If LastRecID < Teachers2Print.Length - 1 Then
