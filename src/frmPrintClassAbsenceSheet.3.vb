@@ -39,6 +39,7 @@ Partial Public Class frmPrintClassAbsenceSheet
             Dim PrintPreviewDialog1Landscap As New PrintPreviewDialog()
             PrintPreviewDialog1Landscap.Document = PrintDocument1Landscape 'just incase we need to have a print preview.
             PrintPreviewDialog1Landscap.ShowDialog()
+            PrintPreviewDialog1Landscap.Dispose()
         End If
 
     End Sub

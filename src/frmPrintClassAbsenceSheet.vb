@@ -330,6 +330,7 @@ Partial Public Class frmPrintClassAbsenceSheet
             Dim prevdlg As PrintPreviewDialog = New PrintPreviewDialog
             prevdlg.Document = prtdoc
             prevdlg.ShowDialog()
+            prevdlg.Dispose()
         End If
     End Sub
 End Class

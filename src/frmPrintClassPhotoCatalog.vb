@@ -110,6 +110,7 @@ Public Class frmPrintClassPhotoCatalog
             Dim PrintPreviewDialog1 As New PrintPreviewDialog
             PrintPreviewDialog1.Document = PrintDocument2
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
 
     End Sub

@@ -92,6 +92,7 @@ Public Class frmPrintRoomTimeTable
             Dim preview As New PrintPreviewDialog()
             preview.Document = PrintDocument2
             preview.ShowDialog()
+            preview.Dispose()
         End If
 
     End Sub

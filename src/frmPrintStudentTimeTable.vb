@@ -284,6 +284,7 @@ GROUP BY CAST(RIGHT(Set01.AM," & AM_Length & ") AS bigint), Students.LastName, S
 
             prtPreview.Document = prtdoc
             prtPreview.ShowDialog()
+            prtPreview.Dispose()
 
         End If
 
