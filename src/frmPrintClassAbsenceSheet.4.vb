@@ -53,6 +53,7 @@ Partial Public Class frmPrintClassAbsenceSheet
         ' after this page.
         If dtSettings.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." + vbCrLf + "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(RegularFontNormal, RegularFontSpecial, RegularFontSmall, RegularFontExtraSmall, sf1, p)
             Exit Sub
         End If
         sf1.Alignment = StringAlignment.Near
@@ -71,9 +72,9 @@ Partial Public Class frmPrintClassAbsenceSheet
         CurClass = cbClass.Text
         Dim GreekCulture As CultureInfo = New CultureInfo("el-Gr", True)
         Dim curSelectedDate As String = DateTimePicker1.Value.ToShortDateString
-        ' ToShortDateString follows the current culture. ParseExact throws FormatException unless
-        ' that short form reads as d/M/yyyy under GreekCulture.
-        Dim ParsedDate As DateTime = DateTime.ParseExact(curSelectedDate, "d/M/yyyy", GreekCulture)
+        ' ToShortDateString follows the current culture. ParsedDate is the picker's date without
+        ' its time of day.
+        Dim ParsedDate As DateTime = DateTimePicker1.Value.Date
         ' Weekday returns 1 for Sunday through 7 for Saturday, while DayNames starts with Sunday
         ' at index 0, hence the − 1: a Monday gives 2 and DayNames(1). The resulting day name is
         ' printed, matched against the TimeTable Day column and passed to GetSubject.
@@ -764,7 +765,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                 ' period 2 and row 25 gives period 7. Since every page has at least 26 rows, rows
                 ' 1 to 25 start the blocks for periods 1 to 7. Period 8 is drawn separately beside
                 ' the totals.
-                If (ctr1 - 1) Mod 4 = 0 Then
+                If (ctr1 - 1) Mod 4 = 0 AndAlso ctr1 <= 25 Then
                     Dim kl As Integer = 1
 
                     Dim t11 As DataTable = Nothing
@@ -784,7 +785,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                     End If
                     ' More than six lessons in one block use a 6-point font. The 8-point font is
                     ' restored when the block is done.
-                    If kl > 6 Then RegularFontSmall = New Font(RegularFontName, 6, RegularFontStyleNormal)
+                    If kl > 6 Then RegularFontSmall.Dispose() : RegularFontSmall = New Font(RegularFontName, 6, RegularFontStyleNormal)
                     LeftMargin += TextBoxRectangle.Width
                     Dim y1 As Integer = TopMargin
                     Dim x1 As Integer = LeftMargin
@@ -874,6 +875,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                     ' reset to a zero-width box 20 high. Left as the last lesson slot, it would
                     ' move the next student row down by 80 / kl instead of 20.
                     TextBoxRectangle = New RectangleF(LeftMargin, TopMargin, 0, 20)
+                    RegularFontSmall.Dispose()
                     RegularFontSmall = New Font(RegularFontName, 8, RegularFontStyleNormal)
                 End If
                 'Τέλος στήλης περίοδος/ώρα
@@ -1230,6 +1232,7 @@ Partial Public Class frmPrintClassAbsenceSheet
         If CurSel.Count > LastRec1 Then
             e.HasMorePages = True
         End If
+        DisposeAll(RegularFontNormal, RegularFontSpecial, RegularFontSmall, RegularFontExtraSmall, sf1, p)
     End Sub
 
 
