@@ -127,7 +127,7 @@ Partial Public Class frmPrintClassAbsenceSheet
 
     Private Sub cbPrintAll_CheckedChanged(sender As Object, e As System.EventArgs) Handles cbPrintAll.CheckedChanged
         cbClass.Enabled = Not cbPrintAll.Checked
-        ' The first-period filter applies only while printing all teachers.
+        ' The seventh-period filter applies only while printing all teachers.
         cbOnly7Period.Enabled = cbPrintAll.Checked
         If _ClassTeacher = 2 Then
             Dim query = From Teachers In Teachers_
@@ -161,13 +161,13 @@ Partial Public Class frmPrintClassAbsenceSheet
         Dim Class_Row As DataRow
         ' This list has no PMP filter and depends on the picker's date, so a date change must
         ' reset it.
-        If cbOnly7Period.Checked Then ' Show teachers only at first period in DateTime Day of DateTimePicker1.Value
+        If cbOnly7Period.Checked Then ' Show teachers only at seventh period in DateTime Day of DateTimePicker1.Value
             Dim stDay As String = GetDayNameByDate(DateTimePicker1.Value)
 
             Dim query = From Teachers In Teachers_
                         Join TimeTable In TimeTable_
                         On Teachers("FullName") Equals TimeTable("TeacherName")
-                        Where TimeTable("Day") = stDay AndAlso TimeTable("Period") = 1
+                        Where TimeTable("Day") = stDay AndAlso TimeTable("Period") = 7
                         Order By Teachers("FullName")
                         Select Teachers("FullName")
             Dim MaxClasses = query.Distinct()
@@ -204,7 +204,7 @@ Partial Public Class frmPrintClassAbsenceSheet
 
 
     Private Sub DateTimePicker1_ValueChanged(sender As Object, e As System.EventArgs) Handles DateTimePicker1.ValueChanged
-        ' Unchecking cbPrintAll also clears cbOnly7Period, so a first-period list built for the
+        ' Unchecking cbPrintAll also clears cbOnly7Period, so a seventh-period list built for the
         ' previous date is not kept.
         cbPrintAll.Checked = False
     End Sub
