@@ -10,6 +10,9 @@ Public Class frmPrintClassPhotoCatalog
     ''' </summary>
     Public PrintCatalogue As Integer = -1
 
+    ' Index of the first student on the page being printed.
+    Private iNextStudent As Integer = 0
+
     ''' <summary>
     ''' The String argument is converted to Integer implicitly, so a non-numeric argument throws
     ''' here.
@@ -70,6 +73,7 @@ Public Class frmPrintClassPhotoCatalog
 
         Dim PrintDocument2 As New Printing.PrintDocument
         AddHandler PrintDocument2.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler PrintDocument2.BeginPrint, Sub(s As Object, ev As Printing.PrintEventArgs) iNextStudent = 0
         Dim PrintDialog2 As New PrintDialog
         PrintDocument2.DefaultPageSettings.Landscape = True
 
@@ -92,12 +96,12 @@ Public Class frmPrintClassPhotoCatalog
 
             ' SelectedIndex is changed before each Print because PrintPage reads cbClass.Text or
             ' cbSynd.Text for both the title and the query. Each item is a separate print job.
-            If chkPrintAllClass.Checked Then
+            If rbClass.Checked And chkPrintAllClass.Checked Then
                 For i = 0 To cbClass.Items.Count - 1
                     cbClass.SelectedIndex = i
                     PrintDocument2.Print()
                 Next
-            ElseIf chkPrintAllSynd.Checked Then
+            ElseIf rbSynd.Checked And chkPrintAllSynd.Checked Then
                 For i = 0 To cbSynd.Items.Count - 1
                     cbSynd.SelectedIndex = i
                     PrintDocument2.Print()
@@ -116,8 +120,8 @@ Public Class frmPrintClassPhotoCatalog
     End Sub
 
     ''' <summary>
-    ''' Draws the whole catalogue on one page. HasMorePages is never set, so each Print yields a
-    ''' single page.
+    ''' Draws the catalogue, continuing on further pages through HasMorePages when the rows do
+    ''' not fit on one page.
     ''' </summary>
     Sub PrintDocument2_PrintPage(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
 
@@ -164,6 +168,7 @@ Public Class frmPrintClassPhotoCatalog
         If dt.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf &
                "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(f10, f12, f12b, f14b, f14bu, fsize, sf)
             Exit Sub
         End If
 
@@ -220,11 +225,17 @@ Public Class frmPrintClassPhotoCatalog
         sf.Alignment = StringAlignment.Near
 
         For Each dr2 As DataRow In dt.Rows
+            If dt.Rows.IndexOf(dr2) < iNextStudent Then Continue For
 
             ' After every ninth student a new row starts 42.5 units below the last text line of
             ' the previous card (20 * 17 / 8). With three 16-high lines, iY is Y + 128 + 48, so
             ' the next row starts at Y + 218.5.
-            If dt.Rows.IndexOf(dr2) Mod 9 = 0 And dt.Rows.IndexOf(dr2) <> 0 Then
+            If dt.Rows.IndexOf(dr2) Mod 9 = 0 And dt.Rows.IndexOf(dr2) <> iNextStudent Then
+                If iY + 20 * 17 / 8 + (iY - Y) > e.MarginBounds.Bottom Then
+                    iNextStudent = dt.Rows.IndexOf(dr2)
+                    e.HasMorePages = True
+                    Exit For
+                End If
                 Y = iY + 20 * 17 / 8
                 X = e.MarginBounds.Left
             End If
@@ -238,7 +249,9 @@ Public Class frmPrintClassPhotoCatalog
                     Using memoryStream As MemoryStream = New System.IO.MemoryStream(rowData, 0, rowData.Length)
                         memoryStream.Write(rowData, 0, rowData.Length)
 
-                        e.Graphics.DrawImage(Image.FromStream(memoryStream, True), DisplayRectangle)
+                        Using img As Image = Image.FromStream(memoryStream, True)
+                            e.Graphics.DrawImage(img, DisplayRectangle)
+                        End Using
 
                         iY = Y + DisplayRectangle.Height
                         Dim iHeight2 As Integer = 16
@@ -282,17 +295,17 @@ Public Class frmPrintClassPhotoCatalog
                     iY += DisplayRectangle.Height
                 End If
             End If
-            ' At this point DisplayRectangle is the text cell (iWidth + 20 = 116), so columns are
-            ' 141 apart.
-            X += DisplayRectangle.Width + 25
+            ' Nine columns share the margin width, so every card of a row stays on the page.
+            X += e.MarginBounds.Width / 9
 
         Next dr2
+
+        DisposeAll(f10, f12, f12b, f14b, f14bu, fsize, sf)
 
     End Sub
 
     Private Sub chkPrintAllClass_CheckedChanged(sender As Object, e As EventArgs) Handles chkPrintAllClass.CheckedChanged
-        ' PrintAbsence checks these boxes before the radio buttons: a checked chkPrintAllClass
-        ' wins even when rbSynd is selected.
+        ' PrintAbsence honours each of these boxes only when its radio button is selected.
         cbClass.Enabled = Not chkPrintAllClass.Checked
     End Sub
 
