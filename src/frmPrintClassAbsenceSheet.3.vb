@@ -7,6 +7,7 @@ Partial Public Class frmPrintClassAbsenceSheet
 
         Dim PrintDocument1Landscape As New Drawing.Printing.PrintDocument()
         AddHandler PrintDocument1Landscape.PrintPage, AddressOf PrintDocument2Landscape_PrintPage
+        AddHandler PrintDocument1Landscape.BeginPrint, Sub(s, ev) LastRec1 = 0
         Dim PrintDialog1Landscape As New PrintDialog()
         PrintDocument1Landscape.DefaultPageSettings.Landscape = True
         Dim showPrintDialog As DialogResult

@@ -261,6 +261,7 @@ Partial Public Class frmPrintClassAbsenceSheet
         'Set up the printing
         Dim prtdoc As PrintDocument = New PrintDocument
         AddHandler prtdoc.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler prtdoc.BeginPrint, Sub(s, ev) LastRecID = 0
 
         'Set Page and margin
         Dim prtdlg As PrintDialog = New PrintDialog

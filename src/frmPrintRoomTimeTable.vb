@@ -57,6 +57,7 @@ Public Class frmPrintRoomTimeTable
 
         Dim PrintDocument2 As New System.Drawing.Printing.PrintDocument
         AddHandler PrintDocument2.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler PrintDocument2.BeginPrint, AddressOf PrintDocument2_BeginPrint
 
         Dim printDlg As New PrintDialog()
         Dim Result As DialogResult
@@ -95,6 +96,10 @@ Public Class frmPrintRoomTimeTable
             preview.Dispose()
         End If
 
+    End Sub
+
+    Private Sub PrintDocument2_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
+        LastRec0 = 0
     End Sub
 
     Public Sub PrintDocument2_PrintPage( _
@@ -143,6 +148,7 @@ Public Class frmPrintRoomTimeTable
         Font10Re = New Font(FontName, 12, StyleRe)
         Font10Bo = New Font(FontName, 12, StyleBo)
         Font12Bold = New Font(FontName, 14, StyleBo Or StyleUl)
+        Try
 
         Dim z As Integer = 0
         For Each Row As String In chckSearchNode
@@ -153,7 +159,7 @@ Public Class frmPrintRoomTimeTable
 
             ' A room is drawn only once z has reached LastRec0, so rooms printed on earlier pages
             ' are skipped, and only when the loaded lessons belong to it.
-            If z >= LastRec0 And dtGetData.Select("Room='" & Row & "'").Length > 0 Then
+            If z >= LastRec0 And dtGetData.Select("Room='" & Row.Replace("'", "''") & "'").Length > 0 Then
 
 
                 Dim query = From Settings In Settings_ Select SchoolName = Settings.Item("SchoolName"), SchoolYear = Settings.Item("SchoolYear")
@@ -214,7 +220,7 @@ Public Class frmPrintRoomTimeTable
                    TextBounds, Format)
                 ColWidth += TextBounds.Width
 
-                Dim DRSyn() As DataRow = dtGetData.Select("Room='" & Row & "'")
+                Dim DRSyn() As DataRow = dtGetData.Select("Room='" & Row.Replace("'", "''") & "'")
                 Format.Alignment = StringAlignment.Near
                 TextBounds = New RectangleF(ColWidth, YPos, e.MarginBounds.Width - ColWidth + e.MarginBounds.Left, 22)
                 e.Graphics.DrawString(DRSyn(0).Item("Room"), Font10Bo, Brush, _
@@ -257,7 +263,7 @@ Public Class frmPrintRoomTimeTable
                     ' Period 8 is drawn only if the room has a lesson then. Periods 1 to 7 are
                     ' always drawn.
                     If i = 8 Then
-                        drPer = dtGetData.Select("Period = " & i & " AND Room='" & Row & "'")
+                        drPer = dtGetData.Select("Period = " & i & " AND Room='" & Row.Replace("'", "''") & "'")
                         If drPer.Length = 0 Then
                             Allowed = False
                         End If
@@ -279,14 +285,14 @@ Public Class frmPrintRoomTimeTable
                            TextBounds, Format)
                         ColWidth += TextBounds.Width
 
-                        Dim tmpDt As DataTable = dtGetData.Select("Room='" & Row & "'").CopyToDataTable
+                        Dim tmpDt As DataTable = dtGetData.Select("Room='" & Row.Replace("'", "''") & "'").CopyToDataTable
 
                         For c As Integer = 0 To 4
                             Format.Alignment = StringAlignment.Center
                             TextBounds = New RectangleF(ColWidth, YPos, CarWidth, RHeight)
                             ' Day is matched against the Greek weekday names in emd, so the stored
                             ' text must be exactly the same.
-                            drPer = tmpDt.Select("Day='" & emd(c) & "' AND Period = " & i & " AND Room='" & Row & "'")
+                            drPer = tmpDt.Select("Day='" & emd(c) & "' AND Period = " & i & " AND Room='" & Row.Replace("'", "''") & "'")
                             e.Graphics.DrawRectangle(Pens.Black, ColWidth, _
                                 YPos, TextBounds.Width, TextBounds.Height)
                             NextBounds = New RectangleF(ColWidth, YPos, CarWidth, RHeight / 3)
@@ -338,6 +344,9 @@ Public Class frmPrintRoomTimeTable
             End If
             z += 1
         Next
+        Finally
+            DisposeAll(Font8Re, Font10Re, Font10Bo, Font12Bold, Format)
+        End Try
     End Sub
 
     Private Sub tvRooms_AfterCheck(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvRooms.AfterCheck
