@@ -249,6 +249,7 @@ GROUP BY CAST(RIGHT(Set01.AM," & AM_Length & ") AS bigint), Students.LastName, S
 
         Dim prtdoc As New PrintDocument()
         AddHandler prtdoc.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler prtdoc.BeginPrint, Sub(s, ev) AmIndx = 0
 
         Dim PrintDlg As New PrintDialog
         ' Picks A4 from the default printer's paper list. If the printer offers no A4, the paper
@@ -552,6 +553,7 @@ GROUP BY CAST(RIGHT(Set01.AM," & AM_Length & ") AS bigint), Students.LastName, S
         strfmt.Trimming = StringTrimming.EllipsisWord
         Dim brush As Brush = Brushes.Black
         Dim counter As Integer = 0
+        Dim pageStart As Integer = AmIndx
 
         For Each checkedNode As String In checkedNodes
 
@@ -584,10 +586,18 @@ GROUP BY CAST(RIGHT(Set01.AM," & AM_Length & ") AS bigint), Students.LastName, S
 
             sqlResult_Students = RunSqlAccessR(sqlQuery_Students, -10, 0)
 
-            ' PrintPage runs once per page and restarts the list from the top. Entries before
-            ' AmIndx were drawn on earlier pages and are passed over here. An entry is drawn only
-            ' if the query returned a row with exactly this AM.
-            If counter >= AmIndx And sqlResult_Students.Select("AM=" & checkedNode).Length > 0 Then
+            ' PrintPage runs once per page and restarts the list from the top. Entries with rows
+            ' before AmIndx were drawn on earlier pages and are passed over here. An entry is drawn
+            ' only if the query returned a row with exactly this AM.
+            Dim hasRows As Boolean = sqlResult_Students.Select("AM=" & checkedNode).Length > 0
+            If counter >= AmIndx And hasRows Then
+
+                ' Two students already fill this page, so this one starts the next page.
+                If AmIndx - pageStart = 2 Then
+                    e.HasMorePages = True
+                    DisposeAll(FontNormal, Font12, fontBold, FontBoldUnderlined, strfmt)
+                    Exit Sub
+                End If
 
                 Dim groupSchoolNameAndYear = Settings_.AsEnumerable.Select(Function(Settings) New With {Key .SchoolName = Settings("SchoolName"), Key .SchoolYear = Settings("SchoolYear")})
                 sqlDs = New DataTable
@@ -604,6 +614,7 @@ GROUP BY CAST(RIGHT(Set01.AM," & AM_Length & ") AS bigint), Students.LastName, S
                 ' Returning here leaves HasMorePages False, so the job ends on this page and the
                 ' message is shown while printing.
                 If sqlDs.Rows.Count = 0 Then
+                    DisposeAll(FontNormal, Font12, fontBold, FontBoldUnderlined, strfmt)
                     MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
                     Exit Sub
                 End If
@@ -764,21 +775,18 @@ GROUP BY CAST(RIGHT(Set01.AM," & AM_Length & ") AS bigint), Students.LastName, S
                 ' second block's date line ends at 1104, inside the 1119 bottom margin.
                 MyPenTop = MyPenTop + 50
 
-                ' AmIndx counts the students drawn so far in this job. After every second one, the
-                ' page is closed and another is requested, unless that student was the last in the
-                ' list. With 3 students: page 1 has 2, page 2 has 1 and ends the job. With 4: at
-                ' AmIndx = 4 the list is done, so no empty third page follows.
+                ' AmIndx counts the students drawn so far in this job. The page is closed and
+                ' another requested only when a third student with rows is reached, so no empty
+                ' page follows the last one.
                 AmIndx += 1
-                If AmIndx Mod 2 = 0 And Not checkedNodes.Length = AmIndx Then 'Check for page 1 or 2 of each student and is not the case to print only 1 page.
-                    e.HasMorePages = True
-                    Exit Sub
-                End If
 
             End If
 
-            counter = counter + 1
+            If hasRows Then counter = counter + 1
 
         Next
+
+        DisposeAll(FontNormal, Font12, fontBold, FontBoldUnderlined, strfmt)
 
     End Sub
 
