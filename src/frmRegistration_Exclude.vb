@@ -45,6 +45,7 @@ Public Class frmRegistration_Exclude
     End Sub
 
     Private Sub dgvOpen_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvOpen.CellDoubleClick
+        If e.RowIndex < 0 OrElse dgvOpen.CurrentRow Is Nothing Then Exit Sub
         Dim sql As String = "UPDATE tblRegistration_Students SET Exclude=1 WHERE tblRegistration_StudentsID = '" & dgvOpen.CurrentRow.Cells.Item("tblRegistration_StudentsID").Value & "'"
         Call RunSqlAccessR(sql, -10, 0)
         Call LoadStudents(txtSearch.Text, False)
@@ -52,6 +53,7 @@ Public Class frmRegistration_Exclude
     End Sub
 
     Private Sub dgvExcluded_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvExcluded.CellDoubleClick
+        If e.RowIndex < 0 OrElse dgvExcluded.CurrentRow Is Nothing Then Exit Sub
         Dim sql As String = "UPDATE tblRegistration_Students SET Exclude=0 WHERE tblRegistration_StudentsID = '" & dgvExcluded.CurrentRow.Cells.Item("tblRegistration_StudentsID").Value & "'"
         Call RunSqlAccessR(sql, -10, 0)
         Call LoadStudents(txtSearch.Text, False)
