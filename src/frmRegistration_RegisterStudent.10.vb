@@ -132,7 +132,10 @@ Partial Public Class frmRegistration_RegisterStudent
             Dim PrintPreviewDialog1 As New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PD
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
+        PrDial.Dispose()
+        PD.Dispose()
     End Sub
 
 #End Region
