@@ -111,8 +111,11 @@ Partial Public Class frmRegistration_RegisterStudent
                     If imageBytes IsNot Nothing Then
                         Using ms As New IO.MemoryStream(imageBytes, 0, imageBytes.Length)
                             ms.Write(imageBytes, 0, imageBytes.Length)
+                            ms.Position = 0
                             'Draw picture setting it into Rectangle
-                            e.Graphics.DrawImage(Image.FromStream(ms, True), PRectangle)
+                            Using img As Image = Image.FromStream(ms, True)
+                                e.Graphics.DrawImage(img, PRectangle)
+                            End Using
                         End Using
                     End If
                 Else
@@ -700,6 +703,8 @@ Partial Public Class frmRegistration_RegisterStudent
             'Draw custom fields
             PrintCustomFieldsPage(e, AM_cf.Rows(0)("AM"), False)
         End If
+
+        DisposeAll(PrintFont, PrintFontMainTitle, PrintFontMainTitleBold, PrintFontMainSubTitles, PrintFontTiny, PrintFontTinyBoldItalic, PrintFontBoldUnderline, PrintFontBoldUnderlineSmall, PrintFontNorm, PrintFontNormSmaller, SF)
 
     End Sub
 
