@@ -90,7 +90,7 @@ Where AM = " & AM & "
         Dim LastRecord As Boolean = If(Not IsNothing(dr) And qdr.Rows.Count > 0, Object.Equals(dr, qdr.Rows(qdr.Rows.Count - 1)), False)
         ' The enrolment part is active only on the latest record, and only while no re-enrolment
         ' receipt is filled in.
-        Dim ShowFirstPart As Boolean = LastRecord And Not IsNothing(dr) AndAlso dr("reReceiptNo") = ""
+        Dim ShowFirstPart As Boolean = LastRecord And Not IsNothing(dr) AndAlso dr("reReceiptNo").ToString() = ""
         ' In a single-line If, both colon-separated assignments are conditional.
         If Not ShowFirstPart Then CurrentBrush = GreekBrush2 : CurrentPen = GreekPen2
 
@@ -236,7 +236,7 @@ Where AM = " & AM & "
 
         ' The re-enrolment part is active only on the latest record once a re-enrolment receipt
         ' exists.
-        Dim ShowSecondPart As Boolean = LastRecord And Not IsNothing(dr) AndAlso dr("reReceiptNo") <> ""
+        Dim ShowSecondPart As Boolean = LastRecord And Not IsNothing(dr) AndAlso dr("reReceiptNo").ToString() <> ""
 
         If Not IsNothing(dr) Then
             CurrentBrush = GreekBrush1 : CurrentPen = GreekPen1
@@ -330,6 +330,8 @@ Where AM = " & AM & "
         e.Graphics.DrawRectangle(CurrentPen, rectF1.Left, rectF1.Top, rectF1.Width, rectF1.Height)
         y = y + rectF1.Height : rectF1 = New RectangleF(x, y, e.MarginBounds.Width, 5)
         y = y + rectF1.Height
+
+        DisposeAll(format1, Font1, Font2, Font3)
 
     End Sub
 

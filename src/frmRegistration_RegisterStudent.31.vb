@@ -128,7 +128,7 @@ Partial Public Class frmRegistration_RegisterStudent
         Dim LastRecForThisRec As Boolean = If(Not IsNothing(rowReg) And dtReg1.Rows.Count > 0, Object.Equals(rowReg, dtReg1.Rows(dtReg1.Rows.Count - 1)), False)
         ' W1 means the latest registration has an empty reReceiptNo. W2 further down means it has
         ' one. At most one of the two can be true, and the signature lines depend on either.
-        Dim LastRecForThisRecW1 As Boolean = (LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo") = "")
+        Dim LastRecForThisRecW1 As Boolean = (LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo").ToString = "")
 
         ' The first-registration part is drawn gray unless this is the latest registration without
         ' a re-enrolment receipt.
@@ -468,7 +468,7 @@ Partial Public Class frmRegistration_RegisterStudent
         y += r.Height
 
 
-        Dim LastRecForThisRecW2 As Boolean = If(LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo") <> "", True, False)
+        Dim LastRecForThisRecW2 As Boolean = If(LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo").ToString <> "", True, False)
 
 
         ' The re-enrolment line is black only when the latest registration carries a re-enrolment
@@ -519,7 +519,7 @@ Partial Public Class frmRegistration_RegisterStudent
 
 
         ' The receipt in brackets is added only when reReceiptNo is not empty.
-        If Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo") <> "" Then
+        If Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo").ToString <> "" Then
             rgResults = "(ΓΛ 273Β: "
             WriteText2p(e, rgResults, TextWidth, SchoolGrFontWidth, 1, BoldFont, TextPosX, y, sf, fFont, -1, RowsPerRec)
             TextPosX += TextWidth

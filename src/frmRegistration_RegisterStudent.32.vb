@@ -137,7 +137,7 @@ Where AM = " & AM & "
         ' SchoolYear, it is true only when the matched registration is the latest one on file.
         Dim isLastRec As Boolean = If(Not (IsNothing(dr2) = True) And ds2.Rows.Count > 0, dr2 Is ds2.Rows(ds2.Rows.Count - 1), False)
 
-        Dim bCanSignReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo") = "") 'May Sign for last registration
+        Dim bCanSignReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo").ToString = "") 'May Sign for last registration
         bCanSignReg1 = True
         If Not bCanSignReg1 Then
             drawBrushLine = drawBrushRef
@@ -492,7 +492,7 @@ Where AM = " & AM & "
         e.Graphics.DrawRectangle(Pens.Black, drawRect.Left, drawRect.Top,
              drawRect.Width, drawRect.Height)
 
-        Dim bCanSignReReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo") <> "")
+        Dim bCanSignReReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo").ToString <> "")
         bCanSignReReg1 = True
 
         Dim printReSign As Boolean = False
