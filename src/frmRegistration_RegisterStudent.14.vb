@@ -514,11 +514,9 @@ Partial Public Class frmRegistration_RegisterStudent
                 Dim senhRange As Range
                 ProgressBar2.Maximum = 0
                 For x = 1 To exWbk.Sheets.Count
-                    If exWbk.Sheets(x).Name = "Sheet1" Then
-                        exWsht = exWbk.Sheets(x)
-                        senhRange = exWsht.UsedRange
-                        ProgressBar2.Maximum += senhRange.Rows.Count
-                    End If
+                    exWsht = exWbk.Sheets(x)
+                    senhRange = exWsht.UsedRange
+                    ProgressBar2.Maximum += senhRange.Rows.Count
                 Next
 
                 Dim ID As Integer
