@@ -15,7 +15,7 @@ Partial Public Class frmRegistration_RegisterStudent
     Private Sub TxtTownVillage_GotFocus(sender As Object, e As EventArgs) Handles txtTownVillage.GotFocus
         ' This runs before txtPostCode.Text is read into the query.
         RemoveInvalidCharacters(Me)
-        If txtPostCode.Text <> "" And txtTownVillage.Text <> "" Then
+        If txtPostCode.Text <> "" And txtTownVillage.Text = "" Then
             ' DISTINCT over post code and town gives one row per spelling of the town for this
             ' post code. Doubling quotes keeps a post code containing "'" from ending the SQL
             ' literal.
@@ -27,10 +27,10 @@ Partial Public Class frmRegistration_RegisterStudent
                                     "PostalCode='" & txtPostCode.Text.Replace("'", "''") & "'"
             With RunSqlAccessR(sql, -10, 0)
                 ' The town is filled only when the post code maps to exactly one town. With
-                ' several matches the typed town is left as it is.
+                ' several matches the town is left as it is.
                 If .Rows.Count = 1 Then
                     txtTownVillage.Text = .Rows(0).Item("TownVillage")
-                ' A post code not found in any student row clears the town the user typed.
+                ' A post code not found in any student row leaves the town empty.
                 ElseIf .Rows.Count = 0 Then
                     txtTownVillage.Text = ""
                 End If
