@@ -469,6 +469,9 @@ Partial Public Class frmRegistration_RegisterStudent
             Dim ppd As System.Windows.Forms.PrintPreviewDialog = New System.Windows.Forms.PrintPreviewDialog()
             ppd.Document = doc
             ppd.ShowDialog()
+            ppd.Dispose()
+            doc.Dispose()
+            dialog.Dispose()
         End If
     End Sub
 
