@@ -90,6 +90,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 .LineAlignment = StringAlignment.Center
             }
 
+        Try
         Dim dtReg As DataTable 'Registration
         Dim dtOtherInfo As DataTable 'Other Info
         Dim dtRegistration As DataTable 'Data Registration
@@ -186,7 +187,9 @@ Partial Public Class frmRegistration_RegisterStudent
                     ' drawn inside the Using block, before the stream is disposed.
                     Using MS As New System.IO.MemoryStream(PhotoByte, 0, PhotoByte.Length)
                         MS.Write(PhotoByte, 0, PhotoByte.Length)
-                        e.Graphics.DrawImage(Image.FromStream(MS, True), ImageArea)
+                        Using Img As Image = Image.FromStream(MS, True)
+                            e.Graphics.DrawImage(Img, ImageArea)
+                        End Using
 
                     End Using 'MemoryStream
 
@@ -249,7 +252,9 @@ Partial Public Class frmRegistration_RegisterStudent
 
                         Using MS As New System.IO.MemoryStream(PhotoByte, 0, PhotoByte.Length)
                             MS.Write(PhotoByte, 0, PhotoByte.Length)
-                            e.Graphics.DrawImage(Image.FromStream(MS, True), ImageArea)
+                            Using Img As Image = Image.FromStream(MS, True)
+                                e.Graphics.DrawImage(Img, ImageArea)
+                            End Using
 
                         End Using 'MemoryStream
 
@@ -1631,7 +1636,7 @@ Partial Public Class frmRegistration_RegisterStudent
             Dim QAsk As String
             ' Gets this student's custom-field answers, limited to enabled fields and sorted by
             ' CustomFieldOrder. Only the row count is used on this page.
-            QAsk = "SELECT tblRegistration_OtherInfo.CustomFieldCode, CustomFieldAns, CustomFieldLongText FROM tblRegistration_OtherInfo JOIN tblRegistration_CustomFields ON tblRegistration_OtherInfo.CustomFieldCode=tblRegistration_CustomFields.CustomFieldCode WHERE CustomFieldEnabled=1 AND AM=" & StAM & " ORDER BY CustomFieldOrder"
+            QAsk = "SELECT tblRegistration_OtherInfo.CustomFieldCode, CustomFieldAns, CustomFieldLongText FROM tblRegistration_OtherInfo JOIN tblRegistration_CustomFields ON tblRegistration_OtherInfo.CustomFieldCode=tblRegistration_CustomFields.CustomFieldCode WHERE CustomFieldEnabled=1 AND AM=" & "'" & Replace(StAM, "'", "''") & "'" & " ORDER BY CustomFieldOrder"
             dtQ = RunSqlAccessR(QAsk)
 
             DiffQ = dtQ.Rows.Count > 0
@@ -1725,6 +1730,9 @@ Partial Public Class frmRegistration_RegisterStudent
             End If
         End If
 
+        Finally
+            DisposeAll(FontDefault, StudentSurnameFont, StudentNameFont, StudentSurnameFontSmall, StudentNameFontSmall, ClassNameFont, BirthPlaceFont, BirthPlaceFontBold, AbsenceLabelFont, LessonNameFont, AbsenceSumFont, AbsenceSignFont, StudentSurnameFontBoldUnderline, StudentSurnameFontUnderline, StudentNameFontNormal, LastUpdateFont, format)
+        End Try
 
     End Sub
 
