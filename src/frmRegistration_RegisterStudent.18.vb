@@ -194,6 +194,8 @@ Partial Public Class frmRegistration_RegisterStudent
 
         End If
 
+        DisposeAll(s, font1b, font1)
+
     End Sub
 
 End Class
