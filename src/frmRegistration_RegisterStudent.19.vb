@@ -134,7 +134,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' because the query orders by SchoolYear. AndAlso keeps reReceiptNo from being read when
         ' no row was found. A current entry with no re-enrolment receipt is drawn in black with
         ' its signature lines; every other entry is drawn in gray.
-        Dim printSignature As Boolean = (DidNotRegister And (Not IsNothing(DR2))) AndAlso (DR2("reReceiptNo") = "")
+        Dim printSignature As Boolean = (DidNotRegister And (Not IsNothing(DR2))) AndAlso (DR2("reReceiptNo").ToString = "")
         If Not printSignature Then
             myBrush = BrushSilver
             myPen = PenSilver
@@ -287,7 +287,7 @@ Partial Public Class frmRegistration_RegisterStudent
         rectF1 = New RectangleF(a, y, 240, 17)
         e.Graphics.DrawString("Αν μεταφέρει μαθήματα διευκρινίστε: ", FontNormal, myBrush, rectF1, strFormat)
         a += rectF1.Width
-        rectF1 = New RectangleF(a, y, e.MarginBounds.Width + e.MarginBounds.Left - 240, 17)
+        rectF1 = New RectangleF(a, y, e.MarginBounds.Width - 240, 17)
         If Not IsNothing(DR2) Then e.Graphics.DrawString(DR2("TransferSubjects"), FontBold, myBrush, rectF1, strFormat)
 
         a = e.MarginBounds.Left
@@ -417,7 +417,7 @@ Partial Public Class frmRegistration_RegisterStudent
         y += rectF1.Height
         'END OF ADDITION 14/06/2023
 
-        Dim DidRegister As Boolean = (DidNotRegister And (Not IsNothing(DR2))) AndAlso (DR2("reReceiptNo") <> "")
+        Dim DidRegister As Boolean = (DidNotRegister And (Not IsNothing(DR2))) AndAlso (DR2("reReceiptNo").ToString <> "")
 
         ' The re-enrolment part is black only when the current entry has a re-enrolment receipt.
         ' The pen is reset to black whenever a row exists, so the bottom rule stays black even for
@@ -556,6 +556,8 @@ Partial Public Class frmRegistration_RegisterStudent
         rectF1 = New RectangleF(a, y, e.MarginBounds.Width, 5)
         y += rectF1.Height
         '----------------------------------------------------------------------------------
+
+        DisposeAll(strFormat, FontGroupHead, FontGroupHead1, FontNormal, FontBold)
 
     End Sub
 
