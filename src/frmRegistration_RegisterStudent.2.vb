@@ -95,9 +95,9 @@ Partial Public Class frmRegistration_RegisterStudent
                 Dim dgv As DataGridView = c
                 For Each row As DataGridViewRow In dgv.Rows ' read each row in grid
                     For Each col As DataGridViewColumn In dgv.Columns ' read each cell in grid
-                        ' Every cell is rewritten with a String result, including cells that held
-                        ' numbers.
-                        dgv(col.Index, row.Index).Value = Replace(dgv(col.Index, row.Index).Value, "'", "") ' check for invalid character
+                        ' Every cell that is not a database null is rewritten with a String result,
+                        ' including cells that held numbers.
+                        If Not IsDBNull(dgv(col.Index, row.Index).Value) Then dgv(col.Index, row.Index).Value = Replace(dgv(col.Index, row.Index).Value, "'", "") ' check for invalid character
                     Next
                 Next
             End If
