@@ -72,6 +72,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 {"Σχολείο Εγγραφής", "OriginatingSchool"}
             }
             For i As Integer = 0 To dtExcl.Rows.Count - 1
+                If IsDBNull(dtExcl.Rows(i)("Μητρώο")) Then Continue For
                 CurrentAM = dtExcl.Rows(i)("Μητρώο")
                 If IsNothing(strAMs) Then
                     ReDim strAMs(0)
@@ -118,13 +119,16 @@ Partial Public Class frmRegistration_RegisterStudent
 
                                 Select Case FieldName
                                     ' Both sides are reformatted to yyyy/MM/dd only when the
-                                    ' spreadsheet cell is filled, so differences in time part or
+                                    ' spreadsheet cell is filled (an empty database value stays
+                                    ' empty), so differences in time part or
                                     ' display format are not reported. An empty cell is compared
                                     ' with the raw database text.
                                     Case "DateOfBirth"
                                         If excelValue <> "" Then
                                             excelValue = CDate(excelValue).ToString("yyyy/MM/dd")
-                                            DBvalue = CDate(DBvalue).ToString("yyyy/MM/dd")
+                                            If DBvalue <> "" Then
+                                                DBvalue = CDate(DBvalue).ToString("yyyy/MM/dd")
+                                            End If
                                         End If
                                     ' Any non-empty cell counts as True and an empty cell as
                                     ' False. The result is compared with the database value's
