@@ -975,15 +975,15 @@ Partial Public Class frmRegistration_RegisterStudent
             ' FatherLivingStatus 1 ticks "lives with the family", 2 ticks "does not live with the
             ' family" and 0 ticks "deceased". Any other value leaves all three boxes empty, and
             ' MotherLivingStatus follows the same rule.
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus") = 1, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus").ToString = "1", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, awC2, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus") = 2, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus").ToString = "2", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, bC, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus") = 0, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus").ToString = "0", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
 
             Px = e.MarginBounds.Left
@@ -998,15 +998,15 @@ Partial Public Class frmRegistration_RegisterStudent
             Px = Px + ImageArea.Width
             format.Alignment = StringAlignment.Center
             ImageArea = New RectangleF(Px, Py, awC1, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus") = 1, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus").ToString = "1", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, awC2, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus") = 2, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus").ToString = "2", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, bC, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus") = 0, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus").ToString = "0", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
 
             'NUMBER OF CHILDREN

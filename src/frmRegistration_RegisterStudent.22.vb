@@ -46,6 +46,7 @@ Partial Public Class frmRegistration_RegisterStudent
         Dim sf As StringFormat = New StringFormat(StringFormatFlags.LineLimit)
         sf.Trimming = StringTrimming.EllipsisCharacter
         sf.LineAlignment = StringAlignment.Center
+        Try
         'Table "Registration_Students"
         Dim ds_Students As DataTable
         'tabl "Registration_OtherInfo"
@@ -222,12 +223,13 @@ Partial Public Class frmRegistration_RegisterStudent
                         Using MStream = New MemoryStream(byt, 0, byt.Length)
                             MStream.Write(byt, 0, byt.Length)
                             'Let rect have the same Width and Height as the original logo
-                            rect = New RectangleF(x, y, Image.FromStream(MStream, True).Width, Image.FromStream(MStream, True).Height)
+                            Using LogoImg As Image = Image.FromStream(MStream, True)
+                            rect = New RectangleF(x, y, LogoImg.Width, LogoImg.Height)
                             Dim h As Double = rect.Height
                             Dim w As Double = rect.Width
-                            '1) Shrink the logo while its height plus y passes PicWidth(1)
+                            '1) Shrink the logo while its height passes PicWidth(1)
                             'and at the end return Picture's W & H to be Integers and Store them
-                            Do While (h + y > PicWidth(1))
+                            Do While (h > PicWidth(1))
                                 h = h * 0.99
                                 w = w * 0.99
                             Loop
@@ -254,7 +256,8 @@ Partial Public Class frmRegistration_RegisterStudent
                             'The School Name text starts next to the picture
                             Logox = CInt(rect.Width + e.MarginBounds.Left)
 
-                            e.Graphics.DrawImage(Image.FromStream(MStream, True), rect)
+                            e.Graphics.DrawImage(LogoImg, rect)
+                            End Using
                         End Using
                     End If
                 End If
@@ -291,7 +294,9 @@ Partial Public Class frmRegistration_RegisterStudent
                     If Not byt Is Nothing Then
                         Using MStream = New MemoryStream(byt, 0, byt.Length)
                             MStream.Write(byt, 0, byt.Length)
-                            e.Graphics.DrawImage(Image.FromStream(MStream, True), rect)
+                            Using PhotoImg As Image = Image.FromStream(MStream, True)
+                                e.Graphics.DrawImage(PhotoImg, rect)
+                            End Using
                         End Using
                     End If
                     'else write "ΦΩΤΟΓΡΑΦΙΑ" in the photo frame
@@ -710,11 +715,11 @@ Partial Public Class frmRegistration_RegisterStudent
                 ' Both living-status notes share one line. SWcase advances y only if at least one
                 ' of them printed text, so the line takes no space when both are blank.
                 Select Case ds_Students.Rows(0)("FatherLivingStatus").ToString
-                    Case 0
+                    Case "0"
                         t1 = "Ο Πατέρας Απεβίωσε."
-                    Case 1
+                    Case "1"
                         t1 = ""
-                    Case 2
+                    Case "2"
                         t1 = "Ο Πατέρας δεν μένει με την οικογένεια."
                     Case Else
                         t1 = ""
@@ -726,11 +731,11 @@ Partial Public Class frmRegistration_RegisterStudent
                 WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, -1, dxy)
                 x += nWidth
                 Select Case ds_Students.Rows(0)("MotherLivingStatus").ToString
-                    Case 0
+                    Case "0"
                         t1 = "Η Μητέρα Απεβίωσε."
-                    Case 1
+                    Case "1"
                         t1 = ""
-                    Case 2
+                    Case "2"
                         t1 = "Η Μητέρα δεν μένει με την οικογένεια."
                     Case Else
                         t1 = ""
@@ -773,7 +778,7 @@ Partial Public Class frmRegistration_RegisterStudent
 
                 ' Every OtherInfo block checks Rows.Count first, because a student may have no
                 ' OtherInfo row.
-                If ds_OtherInfo.Rows.Count > 0 AndAlso ds_OtherInfo.Rows(0)("ChildKeeper") <> "" Then
+                If ds_OtherInfo.Rows.Count > 0 AndAlso ds_OtherInfo.Rows(0)("ChildKeeper").ToString <> "" Then
                     t1 = "Οι γονείς είναι εν διαστάσει ή διαζευγμένοι, και ο γονέας που είναι υπεύθυνος/η για την καθημερινή φύλαξη, φροντίδα και επιμέλεια του παιδιού είναι: "
                     WriteText2p(e, t1, nWidth, add, 2, FontB, x, y, sf, Brush, -1, dxy)
                     x += nWidth
@@ -792,7 +797,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 End If
 
                 If ds_OtherInfo.Rows.Count > 0 AndAlso
-                ds_OtherInfo.Rows(0)("Guardian") <> "" Then
+                ds_OtherInfo.Rows(0)("Guardian").ToString <> "" Then
 
                     t1 = "Η γονική μέριμνα του παιδιού ασκείται αποκλειστικά από τον ένα εκ των δύο γονέων και το όνομά του/της είναι: "
                     WriteText2p(e, t1, nWidth, add, 2, FontB, x, y, sf, Brush, -1, dxy)
@@ -826,19 +831,19 @@ Partial Public Class frmRegistration_RegisterStudent
 
                     x = e.MarginBounds.Left
                     mWidth = CInt(e.MarginBounds.Width - x + e.MarginBounds.Left)
-                    t1 = ds_Students.Rows(0)("GuardianName")
+                    t1 = ds_Students.Rows(0)("GuardianName").ToString
                     WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, mWidth, dxy)
                     x += nWidth
                     mWidth = CInt(e.MarginBounds.Width - x + e.MarginBounds.Left)
-                    t1 = ds_Students.Rows(0)("GuardianLastName")
+                    t1 = ds_Students.Rows(0)("GuardianLastName").ToString
                     WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, mWidth, dxy)
                     x += nWidth
                     mWidth = CInt(e.MarginBounds.Width - x + e.MarginBounds.Left)
-                    t1 = ds_Students.Rows(0)("GuardianProperty")
+                    t1 = ds_Students.Rows(0)("GuardianProperty").ToString
                     WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, mWidth, dxy)
                     x += nWidth
                     mWidth = CInt(e.MarginBounds.Width - x + e.MarginBounds.Left)
-                    t1 = ds_Students.Rows(0)("GuardianPhoneNumber")
+                    t1 = ds_Students.Rows(0)("GuardianPhoneNumber").ToString
                     WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, mWidth, dxy)
 
                     y += add
@@ -848,7 +853,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 End If
 
                 If ds_OtherInfo.Rows.Count > 0 AndAlso
-                 ds_OtherInfo.Rows(0)("StudentHealthProblems") <> "" Then
+                 ds_OtherInfo.Rows(0)("StudentHealthProblems").ToString <> "" Then
                     t1 = "Ο/Η μαθητής/τρια αντιμετωπίζει κάποιο πρόβλημα υγείας; Διευκρινίσεις: "
                     WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, -1, dxy)
                     x += nWidth
@@ -900,7 +905,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 End If
 
                 If ds_OtherInfo.Rows.Count > 0 AndAlso
-                    ds_OtherInfo.Rows(0)("PublicHelp_Any") <> "" Then
+                    ds_OtherInfo.Rows(0)("PublicHelp_Any").ToString <> "" Then
                     t1 = "Η οικογένεια είναι λήπτης επιδόματος/επιδομάτων από Κρατικές Υπηρεσίες όπως αναφέρονται πιο κάτω. "
                     WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, -1, dxy)
                     x += nWidth
@@ -919,7 +924,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 ' A stored "ΟΧΙ" counts as no benefit, the same as an empty value. The same rule
                 ' applies to Help_SocialServices below.
                 If ds_OtherInfo.Rows.Count > 0 AndAlso
-                    ds_OtherInfo.Rows(0)("PublicHelp_EEE") <> "" AndAlso
+                    ds_OtherInfo.Rows(0)("PublicHelp_EEE").ToString <> "" AndAlso
                     ds_OtherInfo.Rows(0)("PublicHelp_EEE") <> "ΟΧΙ" Then
                     t1 = "Η οικογένεια είναι λήπτης του Ελάχιστου Εγγυημένου Εισοδήματος."
 
@@ -943,7 +948,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 End If
 
                 If ds_OtherInfo.Rows.Count > 0 AndAlso
-                    ds_OtherInfo.Rows(0)("Facilities") <> "" Then
+                    ds_OtherInfo.Rows(0)("Facilities").ToString <> "" Then
                     t1 = "Ο/Η μαθητής/τρια έχει εγκριθεί από την Επαρχιακή Επιτροπή Ειδικής Αγωγής και Εκπαίδευσης για διευκολύνσεις /απαλλαγές ή/και στήριξη όπως αναφέρονται πιο κάτω."
                     WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, -1, dxy)
                     x += nWidth
@@ -960,7 +965,7 @@ Partial Public Class frmRegistration_RegisterStudent
                     x = e.MarginBounds.Left
                 End If
                 If ds_OtherInfo.Rows.Count > 0 AndAlso
-                    ds_OtherInfo.Rows(0)("OtherProblems") <> "" Then
+                    ds_OtherInfo.Rows(0)("OtherProblems").ToString <> "" Then
                     t1 = "Άλλου είδους δυσκολίες ή προβλήματα: "
                     WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, -1, dxy)
                     x += nWidth
@@ -1051,7 +1056,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, -1, dxy)
                 x += nWidth
 
-                x = Math.Max(x + e.MarginBounds.Left, 100)
+                x = Math.Max(x, 100 + e.MarginBounds.Left)
                 t1 = "Βαθμός Έτους: "
                 WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, -1, dxy)
                 x += nWidth
@@ -1072,7 +1077,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, -1, dxy)
                 x += nWidth
 
-                x = Math.Max(x + e.MarginBounds.Left, 100)
+                x = Math.Max(x, 100 + e.MarginBounds.Left)
                 t1 = "Αρ. Απόδειξης (ΕΚΔ): "
                 WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, -1, dxy)
                 x += nWidth
@@ -1092,12 +1097,12 @@ Partial Public Class frmRegistration_RegisterStudent
                 ' 484, each limited to 242 wide.
                 WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, 242, dxy)
                 x += nWidth
-                x = Math.Max(x + e.MarginBounds.Left, 300 + e.MarginBounds.Left)
+                x = Math.Max(x, 300 + e.MarginBounds.Left)
 
                 t1 = "Ημερομηνία"
                 WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, 242, dxy)
                 x += nWidth
-                x = Math.Max(x + e.MarginBounds.Left, 484 + e.MarginBounds.Left)
+                x = Math.Max(x, 484 + e.MarginBounds.Left)
 
                 t1 = "Υπογραφή Υπεύθυνου Εγγραφής"
                 WriteText2p(e, t1, nWidth, add, 1, FontB, x, y, sf, Brush, 242, dxy)
@@ -1114,13 +1119,13 @@ Partial Public Class frmRegistration_RegisterStudent
                 t1 = ""
                 WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, -1, dxy)
                 x += nWidth
-                x = Math.Max(x + e.MarginBounds.Left, 270 + e.MarginBounds.Left)
+                x = Math.Max(x, 270 + e.MarginBounds.Left)
 
                 ' dddd and MMMM print the day and month names in the current culture's language.
                 t1 = If(ds_Registration.Rows.Count > 0, CDate(ds_Registration.Rows(0)("RegDate")).ToString("dddd, dd MMMM yyyy"), "")
                 WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, -1, dxy)
                 x += nWidth
-                x = Math.Max(x + e.MarginBounds.Left, 484 + e.MarginBounds.Left)
+                x = Math.Max(x, 484 + e.MarginBounds.Left)
 
                 t1 = CStr(If(ds_Registration.Rows.Count > 0, ds_Registration.Rows(0)("Registrant"), ""))
                 WriteText2p(e, t1, nWidth, add, 1, FontR, x, y, sf, Brush, -1, dxy)
@@ -1149,5 +1154,8 @@ Partial Public Class frmRegistration_RegisterStudent
                 k += 1
             End If
         Next
+        Finally
+            DisposeAll(FontMain, FontVsBig, FontVvBigB, FontVvBig, FontVBig, FontVBigR, FontBig, FontR, FontB, FontSr, FontS, FontBI, FontSS, FontMainUnderline, FontMainBold, FontMainReg, FontHeading, pen, sf)
+        End Try
     End Sub
 End Class

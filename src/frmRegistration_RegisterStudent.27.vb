@@ -143,15 +143,15 @@ Partial Public Class frmRegistration_RegisterStudent
         ' FatherLivingStatus codes map to columns: 1 lives with the family, 2 does not, and 0
         ' deceased. Each cell tests its own code, so a single box is ticked for 0, 1 or 2 and none
         ' for any other value.
-        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus") = 1, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus").ToString = "1", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14b, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus") = 2, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus").ToString = "2", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14c, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus") = 0, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus").ToString = "0", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin = e.MarginBounds.Left
         TopMargin += MyRect.Height
@@ -164,15 +164,15 @@ Partial Public Class frmRegistration_RegisterStudent
         MyStringFormat.Alignment = StringAlignment.Center
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14, 40)
         ' Same code mapping as the father's row.
-        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus") = 1, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus").ToString = "1", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14b, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus") = 2, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus").ToString = "2", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14c, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus") = 0, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus").ToString = "0", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin = e.MarginBounds.Left
         TopMargin += MyRect.Height
