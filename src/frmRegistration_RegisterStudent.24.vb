@@ -95,10 +95,11 @@ Partial Public Class frmRegistration_RegisterStudent
         dtSch = CType(RunSqlAccessR(sqltxt, -10, 0), DataTable)
         ' Nothing has been drawn yet. Leaving without setting HasMorePages ends printing after
         ' this blank page.
-        If dtSch.Rows.Count = 0 Then
+        If dtSch.Rows.Count = 0 OrElse IsDBNull(dtSch.Rows(0).Item("SchoolName")) Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf &
                    "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε",
                    CType(MsgBoxStyle.Information + MsgBoxStyle.OkOnly, MsgBoxStyle), "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(FontMain, FontSchoolName16, FontSchoolName16Bold, FontSchoolName14, FontTitle, FontRP16, FontRPHead, FontRPText, FontRPTextB, FontRPText11, FontRPText11B, FontRPTextSub, FontRPTextSmlB, FontMainR, FontMainBU, FontMainR2, FontMainR3, SF)
             Exit Sub
         End If
 
@@ -135,7 +136,8 @@ Partial Public Class frmRegistration_RegisterStudent
                     stm.Write(PhotoB, 0, PhotoB.Length)
 
                     'Initiate new dimensions for the logo according to the binary stream (logo in this case)
-                    TMPRect = New RectangleF(x, y, Image.FromStream(stm, True).Width, Image.FromStream(stm, True).Height)
+                    Dim logoImg As Image = Image.FromStream(stm, True)
+                    TMPRect = New RectangleF(x, y, logoImg.Width, logoImg.Height)
 
                     'Prepare the photo in order to fit to the page
                     Dim ph As Double = TMPRect.Height
@@ -188,7 +190,8 @@ Partial Public Class frmRegistration_RegisterStudent
                     ' at Left + 100 from the default set above.
                     PhotoRightHead = CInt(TMPRect.Width + e.MarginBounds.Left)
                     'Draw image to the graphic
-                    e.Graphics.DrawImage(Image.FromStream(stm, True), TMPRect)
+                    e.Graphics.DrawImage(logoImg, TMPRect)
+                    logoImg.Dispose()
                 End Using
             End If
         Else
@@ -225,7 +228,9 @@ Partial Public Class frmRegistration_RegisterStudent
                     ' moves Position to the end.
                     stm.Write(PhotoB, 0, PhotoB.Length)
                     ' The photo is stretched to the 138 x 179 box. Its aspect ratio is not kept.
-                    e.Graphics.DrawImage(Image.FromStream(stm, True), TMPRect)
+                    Using photoImg As Image = Image.FromStream(stm, True)
+                        e.Graphics.DrawImage(photoImg, TMPRect)
+                    End Using
                 End Using
             End If
         Else
@@ -258,6 +263,7 @@ Partial Public Class frmRegistration_RegisterStudent
         x = e.MarginBounds.Left
         TMPRect = New RectangleF(x, y, e.MarginBounds.Width, 20)
         e.Graphics.DrawString("ΑΤΟΜΙΚΟ ΔΕΛΤΙΟ ΜΑΘΗΤΗ/ΤΡΙΑΣ", FontRPTextB, System.Drawing.Brushes.Black, TMPRect, SF)
+        y += TMPRect.Height
         SF.Alignment = StringAlignment.Near
         SF.LineAlignment = StringAlignment.Center
         TMPRect = New RectangleF(x, y, e.MarginBounds.Width, 20)
@@ -686,6 +692,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' Every run that gets past the school-name check asks for another page. The early exit is
         ' the only path that ends printing here.
         e.HasMorePages = True
+        DisposeAll(FontMain, FontSchoolName16, FontSchoolName16Bold, FontSchoolName14, FontTitle, FontRP16, FontRPHead, FontRPText, FontRPTextB, FontRPText11, FontRPText11B, FontRPTextSub, FontRPTextSmlB, FontMainR, FontMainBU, FontMainR2, FontMainR3, SF)
     End Sub
 
 End Class
