@@ -80,6 +80,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' unchanged.
         If dtSch.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(MyFont, TitleFont, TitleBoldFont, SchoolNameFont, CaptionFont, CaptionFont2, CaptionFont3, DataFontRegular10, DataFont10, DataFont11, DataBoldFont11, CaptionFont10, CaptionFont8, TitleBoldUnderlineFont, BoldUnderlineFont, NormalFont, SmallerNormalFont, CenterFormat)
             Exit Sub
         End If
 
@@ -109,10 +110,11 @@ Partial Public Class frmRegistration_RegisterStudent
                 ' needs that stream open while it is used; drawing after End Using would fail.
                 Using imageStream As New MemoryStream(imgBuffer, 0, imgBuffer.Length)
                     imageStream.Write(imgBuffer, 0, imgBuffer.Length)
-                    LogoRect = New RectangleF(X, Y, Image.FromStream(imageStream, True).Width, Image.FromStream(imageStream, True).Height)
+                    Using logoImage As Image = Image.FromStream(imageStream, True)
+                    LogoRect = New RectangleF(X, Y, logoImage.Width, logoImage.Height)
                     Dim LogoRectHeigth As Double = LogoRect.Height
                     Dim LogoRectWidth As Double = LogoRect.Width
-                    Do While LogoRectHeigth + Y > MinMaxWidthHeigth_Logo(1)
+                    Do While LogoRectHeigth > MinMaxWidthHeigth_Logo(1)
                         LogoRectHeigth = LogoRectHeigth * 0.99
                         LogoRectWidth = LogoRectWidth * 0.99
                     Loop
@@ -145,7 +147,8 @@ Partial Public Class frmRegistration_RegisterStudent
                     LogoRectWidthToInt = LogoRectWidth
                     LogoRect = New RectangleF(X, Y, LogoRectWidthToInt, LogoRectHeigthToInt)
                     rightLeft = LogoRect.Width + e.MarginBounds.Left
-                    e.Graphics.DrawImage(Image.FromStream(imageStream, True), LogoRect)
+                    e.Graphics.DrawImage(logoImage, LogoRect)
+                    End Using
                 End Using
             End If
         End If
@@ -212,7 +215,9 @@ Partial Public Class frmRegistration_RegisterStudent
                     imageStream.Write(imgBuffer, 0, imgBuffer.Length)
                     ' DrawImage with a rectangle stretches the photo to exactly 138 by 179, so a
                     ' photo with another aspect ratio is distorted rather than cropped.
-                    e.Graphics.DrawImage(Image.FromStream(imageStream, True), CenterRect)
+                    Using photoImage As Image = Image.FromStream(imageStream, True)
+                        e.Graphics.DrawImage(photoImage, CenterRect)
+                    End Using
                 End Using
             End If
         Else
@@ -380,7 +385,7 @@ Partial Public Class frmRegistration_RegisterStudent
         WriteText2p(e, OutStr, LabelWidth, LineStart, 1, DataFont10, CInt(X), CInt(Y), CenterFormat, myBrush, , 20)
         X += LabelWidth
         OutStr = dt.Rows(0).Item("HomeAddress")
-        WriteText2p(e, OutStr, LabelWidth, LineStart, 2, DataFontRegular10, CInt(X), CInt(Y), CenterFormat, myBrush, e.MarginBounds.Width - X, 20)
+        WriteText2p(e, OutStr, LabelWidth, LineStart, 2, DataFontRegular10, CInt(X), CInt(Y), CenterFormat, myBrush, e.MarginBounds.Width - X + e.MarginBounds.Left, 20)
 
         Y += LineStart
 
@@ -741,7 +746,7 @@ Partial Public Class frmRegistration_RegisterStudent
             Case 5
                 OutStr = dt.Rows(0).Item("F_MobPhone") & ", " & dt.Rows(0).Item("M_MobPhone")
         End Select
-        WriteText2p(e, OutStr, LabelWidth, LineStart, 1, DataFontRegular10, CInt(X), CInt(Y), CenterFormat, myBrush, e.MarginBounds.Width - X, nMaxRowHeigth)
+        WriteText2p(e, OutStr, LabelWidth, LineStart, 1, DataFontRegular10, CInt(X), CInt(Y), CenterFormat, myBrush, e.MarginBounds.Width - X + e.MarginBounds.Left, nMaxRowHeigth)
         Y += LineStart
         e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, Y, e.MarginBounds.Left + e.MarginBounds.Width, Y)
 
@@ -767,7 +772,7 @@ Partial Public Class frmRegistration_RegisterStudent
             Case 5
                 OutStr = dt.Rows(0).Item("F_Email") & ", " & dt.Rows(0).Item("M_Email")
         End Select
-        WriteText2p(e, OutStr, LabelWidth, LineStart, 1, DataFontRegular10, CInt(X), CInt(Y), CenterFormat, myBrush, e.MarginBounds.Width - X, nMaxRowHeigth)
+        WriteText2p(e, OutStr, LabelWidth, LineStart, 1, DataFontRegular10, CInt(X), CInt(Y), CenterFormat, myBrush, e.MarginBounds.Width - X + e.MarginBounds.Left, nMaxRowHeigth)
         Y += LineStart
 
         e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, Y, e.MarginBounds.Left + e.MarginBounds.Width, Y)
@@ -794,6 +799,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' page never ends the job itself. PageNo is advanced before that happens.
         PageNo += 1
         e.HasMorePages = True
+        DisposeAll(MyFont, TitleFont, TitleBoldFont, SchoolNameFont, CaptionFont, CaptionFont2, CaptionFont3, DataFontRegular10, DataFont10, DataFont11, DataBoldFont11, CaptionFont10, CaptionFont8, TitleBoldUnderlineFont, BoldUnderlineFont, NormalFont, SmallerNormalFont, CenterFormat)
     End Sub
 
 End Class
