@@ -105,6 +105,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' set to True, so the print job ends on this page.
         If dt3.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(currentFont, TitleFont, TitleFont1, TitleFont2, TitleFont3, FontTitleNormal, TitleFont4, TitleFont5, TitleFont6, TitleFont7, TitleFont8, TitleFont9, TitleFont10, FontSizeBig, FontSizeBoldUnderline, FontSizeNormalStyle, FontSizeNormalStyleBold, AlignMiddleCenter)
             Exit Sub
         End If
         '******************************************************************************************************************************************
@@ -461,19 +462,19 @@ Partial Public Class frmRegistration_RegisterStudent
             e.Graphics.DrawRectangle(Pens.Black, MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, MyRectangle.Height)
             MyMarginLeft = MyMarginLeft + MyRectangle.Width
             MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, A1, 30)
-            ' YearOfBirth and Occupation below are passed straight to DrawString without ToString.
-            ' A DBNull in either fails when converted to String.
+            ' YearOfBirth and Occupation below are converted with ToString, so a DBNull in either
+            ' prints as a blank cell.
             e.Graphics.DrawString(dr("BrotherName"), TitleFont5, Brushes.Black, MyRectangle, AlignMiddleCenter)
             e.Graphics.DrawRectangle(Pens.Black, MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, MyRectangle.Height)
             MyMarginLeft = MyMarginLeft + MyRectangle.Width
             AlignMiddleCenter.Alignment = StringAlignment.Center
             MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, A2, 30)
-            e.Graphics.DrawString(dr("YearOfBirth"), TitleFont5, Brushes.Black, MyRectangle, AlignMiddleCenter)
+            e.Graphics.DrawString(dr("YearOfBirth").ToString, TitleFont5, Brushes.Black, MyRectangle, AlignMiddleCenter)
             e.Graphics.DrawRectangle(Pens.Black, MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, MyRectangle.Height)
             MyMarginLeft = MyMarginLeft + MyRectangle.Width
             AlignMiddleCenter.Alignment = StringAlignment.Near
             MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, A3, 30)
-            e.Graphics.DrawString(dr("Occupation"), TitleFont5, Brushes.Black, MyRectangle, AlignMiddleCenter)
+            e.Graphics.DrawString(dr("Occupation").ToString, TitleFont5, Brushes.Black, MyRectangle, AlignMiddleCenter)
             e.Graphics.DrawRectangle(Pens.Black, MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, MyRectangle.Height)
             ST1 = ST1 + 1
         Next
@@ -558,7 +559,7 @@ Partial Public Class frmRegistration_RegisterStudent
         MyMarginLeft = firstline
         AlignMiddleCenter.Alignment = StringAlignment.Near
         AlignMiddleCenter.LineAlignment = StringAlignment.Center
-        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - firstline, 20)
+        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - firstline + e.MarginBounds.Left, 20)
         e.Graphics.DrawString("(Να επισυναφθεί εκχωρητήριο διάταγμα αρμόδιου δικαστηρίου)", TitleFont6, Brushes.Black, MyRectangle, AlignMiddleCenter)
         MyMarginLeft = e.MarginBounds.Left
         '*******************************
@@ -575,7 +576,7 @@ Partial Public Class frmRegistration_RegisterStudent
         MyMarginLeft = MyMarginLeft + MyRectangle.Width
         ' firstline now marks the left edge beside the Γ3 label column.
         firstline = MyMarginLeft
-        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - MyMarginLeft, 40)
+        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - MyMarginLeft + e.MarginBounds.Left, 40)
         e.Graphics.DrawString("Στην περίπτωση εν διαστάσει ή διαζευγμένων γονέων, δηλώστε το όνομα του γονέα που είναι υπεύθυνος/η για την καθημερινή φύλαξη, φροντίδα και  επιμέλεια του παιδιού: ", TitleFont7, Brushes.Black, MyRectangle, AlignMiddleCenter)
         MyMarginTop = MyMarginTop + MyRectangle.Height
         AlignMiddleCenter.Alignment = StringAlignment.Near
@@ -592,13 +593,13 @@ Partial Public Class frmRegistration_RegisterStudent
         If dr4.Count > 0 Then
             t = Strings.Left(t, t.Length - 2)
         End If
-        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - MyMarginLeft, 20)
+        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - MyMarginLeft + e.MarginBounds.Left, 20)
         e.Graphics.DrawString(t, TitleFont5, Brushes.Black, MyRectangle, AlignMiddleCenter)
 
         MyMarginTop = MyMarginTop + MyRectangle.Height
         AlignMiddleCenter.Alignment = StringAlignment.Near
         AlignMiddleCenter.LineAlignment = StringAlignment.Center
-        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - firstline, 20)
+        MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width - firstline + e.MarginBounds.Left, 20)
         e.Graphics.DrawString("(Να επισυναφθεί εκχωρητήριο διάταγμα αρμόδιου δικαστηρίου)", TitleFont6, Brushes.Black, MyRectangle, AlignMiddleCenter)
 
         ' PageNo is advanced before the event returns. HasMorePages = True makes PrintDocument
@@ -612,6 +613,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' already on the page.
         MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, e.MarginBounds.Width, e.MarginBounds.Height)
         e.Graphics.DrawRectangle(Pens.Black, MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, MyRectangle.Height)
+        DisposeAll(currentFont, TitleFont, TitleFont1, TitleFont2, TitleFont3, FontTitleNormal, TitleFont4, TitleFont5, TitleFont6, TitleFont7, TitleFont8, TitleFont9, TitleFont10, FontSizeBig, FontSizeBoldUnderline, FontSizeNormalStyle, FontSizeNormalStyleBold, AlignMiddleCenter)
         '*******
     End Sub
 End Class
