@@ -86,6 +86,9 @@ Partial Public Class frmRegistration_RegisterStudent
         If dt2.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf &
                        "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(NameFont, TitleFont, TitleBoldFont, TitleBoldFont_16_Bold, LargeFont_14, LargeFont_14_Regular,
+                       MediumFont_12, SmallFont_10, SmallFont_10_Bold, LargeFont_11, LargeFont_11_Bold, SmallFont_10_Italic_Bold,
+                       TinyFont_8_Bold, NameUnderlineBoldFont, NameUnderlineBoldFont_Medium, NameFont_Medium, NameFont_Small, MyStringFormat)
             Exit Sub
         End If
         Dim IndentL As Integer = 0
@@ -302,7 +305,7 @@ Partial Public Class frmRegistration_RegisterStudent
         e.Graphics.DrawString("Γ2.", SmallFont_10_Bold, Brushes.Black, MyRect, MyStringFormat)
         LeftMargin += MyRect.Width
         Dim LM As Integer = LeftMargin
-        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin, 40)
+        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin + e.MarginBounds.Left, 40)
         e.Graphics.DrawString("Στην περίπτωση εν διαστάσει ή διαζευγμένων γονέων, δηλώστε το όνομα του γονέα που είναι υπεύθυνος/η για την καθημερινή φύλαξη, " &
             "φροντίδα και  επιμέλεια του παιδιού: ", LargeFont_11, Brushes.Black, MyRect, MyStringFormat)
         TopMargin += MyRect.Height
@@ -380,7 +383,7 @@ Partial Public Class frmRegistration_RegisterStudent
         If MyDataRows.Count > 0 Then
             Names = Strings.Left(Names, Names.Length - 2)
         End If
-        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin, 20)
+        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin + e.MarginBounds.Left, 20)
         e.Graphics.DrawString(Names, SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         TopMargin += MyRect.Height
         LeftMargin = LM
@@ -655,6 +658,9 @@ Partial Public Class frmRegistration_RegisterStudent
         ' This page always asks for another one after it; PageNo advances to count this page.
         PageNo += 1
         e.HasMorePages = True
+        DisposeAll(NameFont, TitleFont, TitleBoldFont, TitleBoldFont_16_Bold, LargeFont_14, LargeFont_14_Regular,
+                   MediumFont_12, SmallFont_10, SmallFont_10_Bold, LargeFont_11, LargeFont_11_Bold, SmallFont_10_Italic_Bold,
+                   TinyFont_8_Bold, NameUnderlineBoldFont, NameUnderlineBoldFont_Medium, NameFont_Medium, NameFont_Small, MyStringFormat)
     End Sub
 
 #End Region
