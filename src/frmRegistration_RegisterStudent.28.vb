@@ -79,7 +79,7 @@ Partial Public Class frmRegistration_RegisterStudent
         End If
 
         '---------------------------------------------------
-        Dim BoxWidth As Integer = e.MarginBounds.Width / 48
+        Dim BoxWidth As Integer = e.MarginBounds.Width \ 48
 
         '-----Get school name
         Sql = "SELECT SchoolName FROM Settings"
@@ -87,6 +87,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' This returns before anything is drawn, so the page is printed blank.
         If (DT3.Rows.Count = 0) Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(MyBoldFont, MyFont_Reg_29, MyFont_Bold_29, MyFont_Bold_18, MyFont_Bold_14, MyFont_Reg_14, MyFont_Bold_12, MyFont_Reg_10, MyFont_Bold_10, MyFont_Reg_11, MyFont_Bold_11, MyFont_Bold_10_Italic, MyFont_Bold_8, MyTitleFont, MyHeaderFont, MyNormalFont, MyNormalFont_Small, mySF)
             Exit Sub
         End If
 
@@ -246,13 +247,13 @@ Partial Public Class frmRegistration_RegisterStudent
             mySF.Alignment = StringAlignment.Center
 
             myRectF = New RectangleF(myLeft, myTop, myW2, 20)
-            e.Graphics.DrawString(r("ContactNumber"), MyFont_Reg_10, Brushes.Black, myRectF, mySF)
+            e.Graphics.DrawString(r("ContactNumber").ToString, MyFont_Reg_10, Brushes.Black, myRectF, mySF)
             e.Graphics.DrawRectangle(Pens.Black, myRectF.Left, myRectF.Top, myRectF.Width, myRectF.Height)
             myLeft += myRectF.Width
 
             mySF.Alignment = StringAlignment.Near
             myRectF = New RectangleF(myLeft, myTop, myW3, 20)
-            e.Graphics.DrawString(r("ContactRelationship"), MyFont_Reg_10, Brushes.Black, myRectF, mySF)
+            e.Graphics.DrawString(r("ContactRelationship").ToString, MyFont_Reg_10, Brushes.Black, myRectF, mySF)
             e.Graphics.DrawRectangle(Pens.Black, myRectF.Left, myRectF.Top, myRectF.Width, myRectF.Height)
 
             No += 1
@@ -662,6 +663,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' print job by itself. The early Exit Sub above leaves it False and does end the job.
         PageNo += 1
         e.HasMorePages = True
+        DisposeAll(MyBoldFont, MyFont_Reg_29, MyFont_Bold_29, MyFont_Bold_18, MyFont_Bold_14, MyFont_Reg_14, MyFont_Bold_12, MyFont_Reg_10, MyFont_Bold_10, MyFont_Reg_11, MyFont_Bold_11, MyFont_Bold_10_Italic, MyFont_Bold_8, MyTitleFont, MyHeaderFont, MyNormalFont, MyNormalFont_Small, mySF)
 
     End Sub
 
