@@ -41,6 +41,7 @@ Partial Public Class frmRegistration_RegisterStudent
         Dim MyFontBoldUnderline As New Font(fontname, cfont, fontstyleBoldUnderline)
         Dim MyFontPlain As New Font(fontname, cfont, fontstylePlain)
         Dim MyFontPlain9 As New Font(fontname, cfont - 3, fontstylePlain)
+        Try
 
         'End Formats Setup
         '******************************************'
@@ -454,6 +455,10 @@ Partial Public Class frmRegistration_RegisterStudent
         ' page.
         PageNo += 1
         e.HasMorePages = True
+
+        Finally
+            DisposeAll(FBold, MyFont18, MyFont18B, MyFont16B, MyFont14B, MyFont14, MyFont12B, MyFont10, MyFont10B, MyFont11, MyFont11B, MyFont10BI, MyFont8B, MyFontBold14Underline, MyFontBoldUnderline, MyFontPlain, MyFontPlain9)
+        End Try
 
     End Sub
 
