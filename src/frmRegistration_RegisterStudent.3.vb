@@ -187,7 +187,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 If txtRecNo.Text <> "" And txtStYear.Text = SchoolYear1 Then
                     ' Only the first previous-year row is used. An empty OMP there skips the
                     ' comparison.
-                    If dt1.Rows(0).Item("OMP") <> "" Then
+                    If Not IsDBNull(dt1.Rows(0).Item("OMP")) AndAlso dt1.Rows(0).Item("OMP") <> "" Then
                         If myOMP = dt1.Rows(0).Item("OMP") Then
                             Dim d As String = "SELECT CardToPrint FROM Settings"
                             Dim empDT3 As DataTable = RunSqlAccessR(d, -10, 0)

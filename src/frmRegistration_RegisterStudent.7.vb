@@ -545,7 +545,7 @@ Partial Public Class frmRegistration_RegisterStudent
                                 If Not IsDBNull(schoolyear(0)("reOMP")) AndAlso schoolyear(0)("reOMP") <> "" Then
                                     txtOMP.Text = schoolyear(0)("reOMP")
                                 Else
-                                    txtOMP.Text = schoolyear(0)("OMP")
+                                    txtOMP.Text = schoolyear(0)("OMP").ToString
                                 End If
                             End If
                         End If
