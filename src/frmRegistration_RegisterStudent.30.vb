@@ -81,8 +81,9 @@ Partial Public Class frmRegistration_RegisterStudent
         txt_W = e.Graphics.MeasureString(txt2print, MyFont, e.MarginBounds.Width / 2, StringFormat.GenericDefault).Width
 
         txt_H = e.Graphics.MeasureString(txt2print, MyFont, txt_W, StringFormat.GenericDefault).Height
-        ' Widen one unit at a time until the text fits in that height.
-        While txt_H > h
+        ' Widen one unit at a time until the text fits in that height, or until it no longer wraps.
+        Dim full_W As Integer = Math.Ceiling(e.Graphics.MeasureString(txt2print, MyFont).Width)
+        While txt_H > h AndAlso txt_W < full_W
             txt_W += 1
             txt_H = e.Graphics.MeasureString(txt2print, MyFont, txt_W, StringFormat.GenericDefault).Height
         End While
