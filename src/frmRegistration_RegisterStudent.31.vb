@@ -391,8 +391,8 @@ Partial Public Class frmRegistration_RegisterStudent
 
             TextPosX += r.Width
 
-            ' The width is measured from the left edge.
-            r = New RectangleF(TextPosX, y, e.MarginBounds.Width + e.MarginBounds.Left - 240, RowsPerRec)
+            ' The width runs from the current X to the right margin.
+            r = New RectangleF(TextPosX, y, e.MarginBounds.Width - 240, RowsPerRec)
             If Not IsNothing(rowReg) Then
                 e.Graphics.DrawString(rowReg("TransferSubjects"), BoldFont, fFont, r, sf)
             End If
@@ -606,6 +606,8 @@ Partial Public Class frmRegistration_RegisterStudent
 
         ' A full-width rule closes the block.
         e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, y, e.MarginBounds.Left + e.MarginBounds.Width, y)
+
+        DisposeAll(sf, TitleFont, SubTitleFont, RegularFont, BoldFont, CrossOutFont)
 
     End Sub
 
