@@ -408,7 +408,7 @@ Partial Public Class frmRegistration_RegisterStudent
         TextPosX += r.Width
 
         ' The comments field ends at three quarters of the width.
-        r = New RectangleF(TextPosX, y, e.MarginBounds.Width * 3 / 4 - TextPosX, RowsPerRec)
+        r = New RectangleF(TextPosX, y, e.MarginBounds.Width * 3 / 4 + e.MarginBounds.Left - TextPosX, RowsPerRec)
         If Not IsNothing(rowReg) Then
             e.Graphics.DrawString(rowReg("Comments"), BoldFont, fFont, r, sf)
         End If

@@ -415,7 +415,7 @@ Where AM = " & AM & "
             drawRect = New RectangleF(x, y, 240, Hoffset)
             e.Graphics.DrawString("Αν μεταφέρει μαθήματα διευκρινίστε: ", drawFont, drawBrushLine, drawRect, drawStringFormat)
             x = x + drawRect.Width
-            drawRect = New RectangleF(x, y, e.MarginBounds.Width + e.MarginBounds.Left - 240, Hoffset)
+            drawRect = New RectangleF(x, y, e.MarginBounds.Width - 240, Hoffset)
             If Not IsNothing(dr2) Then e.Graphics.DrawString(dr2("TransferSubjects"), drawFontBold, drawBrushLine, drawRect, drawStringFormat)
         End If
 
@@ -429,8 +429,8 @@ Where AM = " & AM & "
         e.Graphics.DrawString("Άλλες παρατηρήσεις: ", drawFont, drawBrushLine, drawRect, drawStringFormat)
         x = x + drawRect.Width
         ' This width ends at three quarters of the margin width. Because x includes the left
-        ' margin, for a left of 100 and width of 650: 487.5 - 240 = 247.5.
-        drawRect = New RectangleF(x, y, 3 * e.MarginBounds.Width / 4 - x, Hoffset)
+        ' margin, the margin is added back: for a left of 100 and width of 650: 487.5 + 100 - 240 = 347.5.
+        drawRect = New RectangleF(x, y, 3 * e.MarginBounds.Width / 4 + e.MarginBounds.Left - x, Hoffset)
         If Not IsNothing(dr2) Then e.Graphics.DrawString(dr2("Comments"), drawFontBold, drawBrushLine, drawRect, drawStringFormat)
 
         drawStringFormat.LineAlignment = StringAlignment.Center
@@ -589,6 +589,8 @@ Where AM = " & AM & "
             y = y + drawRect.Height
             y = y + 5
         End If
+
+        DisposeAll(drawFontBig, drawFontTitle, drawFont, drawFontBold, drawFontStrike, drawStringFormat)
 
 
     End Sub
