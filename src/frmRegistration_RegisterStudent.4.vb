@@ -185,8 +185,10 @@ Partial Public Class frmRegistration_RegisterStudent
         sSQL = "SELECT CardToPrint FROM Settings"
         dtExtra = RunSqlAccessR(sSQL, -10, 0)
         Dim CardToPrint As Integer = 0
-        If Not IsDBNull(dtExtra.Rows(0).Item("CardToPrint")) Then
-            CardToPrint = dtExtra.Rows(0).Item("CardToPrint")
+        If dtExtra.Rows.Count > 0 Then
+            If Not IsDBNull(dtExtra.Rows(0).Item("CardToPrint")) Then
+                CardToPrint = dtExtra.Rows(0).Item("CardToPrint")
+            End If
         End If
         'Find how the school wants the card to be printed
 
