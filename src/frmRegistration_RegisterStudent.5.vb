@@ -15,7 +15,7 @@ Partial Public Class frmRegistration_RegisterStudent
         txtLastName.AutoCompleteCustomSource.Clear()
         txtLastName.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         txtLastName.AutoCompleteSource = AutoCompleteSource.CustomSource
-        txtLastName.AutoCompleteCustomSource.AddRange((From row As DataRow In LastName.Rows Select CStr(row("LastName"))).ToArray)
+        txtLastName.AutoCompleteCustomSource.AddRange((From row As DataRow In LastName.Rows Select Text = row("LastName").ToString).ToArray)
 
 
         SQL = "SELECT Distinct FirstName FROM tblRegistration_Students WHERE Sex Like '%" & cmbSex.Text.Replace("'", "''") & "%'"
