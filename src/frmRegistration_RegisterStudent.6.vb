@@ -32,7 +32,7 @@ Partial Public Class frmRegistration_RegisterStudent
                                 ' widen the match, and an empty selection matches only empty Sex
                                 ' values.
                                 Dim FatherNamesInSex = dt.Rows.Cast(Of DataRow).Where(Function(row) row("Sex").ToString Like cmbSex.Text).Select(Function(row) row("FirstName").ToString)
-                                Dim OtherNames = dt.Rows.Cast(Of DataRow).Where(Function(row) row(FatherColumn).ToString Like "Unknown").Select(Function(row) row(FatherColumn).ToString)
+                                Dim OtherNames = dt.Rows.Cast(Of DataRow).Where(Function(row) row(FatherColumn).ToString Like "Unknown").Select(Function(row) row("FirstName").ToString)
                                 ' Union drops repeated names, so each suggestion appears once.
                                 .AutoCompleteCustomSource.AddRange(FatherNamesInSex.Union(OtherNames).ToArray)
                             End With
