@@ -427,7 +427,6 @@ Partial Public Class frmRegistration_RegisterStudent
                     Dim row30 = sqlAllLevels.Select("RoomMateName<>''")
                     For Each row In row30
                         'dgvRoomMates
-                        dgvRoomMates.Rows.Add()
                         dgvRoomMates.Rows.Add(row("RoomMateName"))
                     Next
                     sql = "SELECT * FROM tblRegistration_Registration WHERE AM=" & AM & " ORDER BY SchoolYear"
