@@ -594,10 +594,8 @@ Partial Public Class frmRegistration_RegisterStudent
                 ' year, or a year with no stored row, takes txtOMP. VB's And evaluates both sides,
                 ' which is harmless here.
                 If rows.Count > 0 And schoolYear <> currentSchoolYear Then
-                    ' omp is also written into the student row at the end. The student's OMP is
-                    ' therefore whatever the last filled registration block left here, which can
-                    ' be a stored past-year value rather than txtOMP.
-                    omp = rows(0)("OMP")
+                    ' The student row at the end takes txtOMP, not this stored past-year value.
+                    omp = rows(0)("OMP").ToString
                 Else
                     omp = txtOMP.Text
                 End If
@@ -686,7 +684,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 Dim rows() As DataRow = registrationTable.Select("AM='" & SqlText(am2) & "' AND SchoolYear='" & SqlText(schoolYear) & "'")
 
                 If rows.Count > 0 And schoolYear <> currentSchoolYear Then
-                    omp = rows(0)("OMP")
+                    omp = rows(0)("OMP").ToString
                 Else
                     omp = txtOMP.Text
                 End If
@@ -706,6 +704,23 @@ Partial Public Class frmRegistration_RegisterStudent
                 finalGrade = If(Val(Replace(txtFinalGrade2.Text, ",", ".")) <> 0, Replace(txtFinalGrade2.Text, ",", "."), 0)
                 stasimos = rbPromoted_No2.Checked
 
+            Else
+                className = ""
+                segment = ""
+                schoolYear = ""
+                registrationNumber = ""
+                schoolOfOrigin = ""
+                promoted = True
+                katetaxthi = False
+                transferSubjects = ""
+                comments = ""
+                receiptNo = ""
+                regDate = GetDateTimeFromSQLServer()
+                registrant = ""
+                excursionReceiptNo = ""
+                finalGrade = ""
+                stasimos = False
+                omp = txtOMP.Text
             End If
 
             ' re-registration exists
@@ -763,7 +778,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 Dim rows() As DataRow = registrationTable.Select("AM='" & SqlText(am2) & "' AND SchoolYear='" & SqlText(schoolYear) & "'")
 
                 If rows.Count > 0 And schoolYear <> currentSchoolYear Then
-                    omp = rows(0)("OMP")
+                    omp = rows(0)("OMP").ToString
                 Else
                     omp = txtOMP.Text
                 End If
@@ -782,6 +797,23 @@ Partial Public Class frmRegistration_RegisterStudent
                 excursionReceiptNo = Me.txtParentReceiptNo3.Text
                 finalGrade = If(Val(Replace(txtFinalGrade3.Text, ",", ".")) <> 0, Replace(txtFinalGrade3.Text, ",", "."), 0)
                 stasimos = rbPromoted_No3.Checked
+            Else
+                className = ""
+                segment = ""
+                schoolYear = ""
+                registrationNumber = ""
+                schoolOfOrigin = ""
+                promoted = True
+                katetaxthi = False
+                transferSubjects = ""
+                comments = ""
+                receiptNo = ""
+                regDate = GetDateTimeFromSQLServer()
+                registrant = ""
+                excursionReceiptNo = ""
+                finalGrade = ""
+                stasimos = False
+                omp = txtOMP.Text
             End If
 
             ' re-registration exists
@@ -827,6 +859,7 @@ Partial Public Class frmRegistration_RegisterStudent
             End If
 
         End If
+        omp = txtOMP.Text
         ' The student row is deleted only after its AM and OriginatingSchool were read at the top.
         ' It is then inserted again with every column.
         A = "DELETE FROM tblRegistration_Students WHERE tblRegistration_StudentsID = '" & StudentID & "'"
