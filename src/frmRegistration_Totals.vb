@@ -105,7 +105,7 @@ Public Class frmRegistration_Totals
       ELSE
 	  [tblRegistration_Registration].OMP
    END   
-    AS [ΟΜΠ], Sex AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Α' AND (SchoolYear='" & SchoolYear & "' OR reSchoolYear='" & SchoolYear & "')   GROUP BY [tblRegistration_Registration].OMP,[tblRegistration_Registration].reOMP, Sex     
+    AS [ΟΜΠ], Sex AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Α' AND (SchoolYear='" & SchoolYear & "' OR reSchoolYear='" & SchoolYear & "')   GROUP BY CASE WHEN [tblRegistration_Registration].reOMP <>'' THEN [tblRegistration_Registration].reOMP ELSE [tblRegistration_Registration].OMP END, Sex     
 	UNION  SELECT ΟΜΠ, Φύλο, SUM([Αρ. Μαθητών]) AS [Αρ. Μαθητών] FROM (
 SELECT CASE   
       WHEN [tblRegistration_Registration].reOMP <>'' THEN [tblRegistration_Registration].reOMP   
@@ -114,7 +114,7 @@ SELECT CASE
    END   
     AS [ΟΜΠ]
 , 'Σύνολο' AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Α' AND (SchoolYear='" & SchoolYear & "' OR reSchoolYear='" & SchoolYear & "')   GROUP BY [tblRegistration_Registration].OMP,[tblRegistration_Registration].reOMP) AS Set2
-GROUP BY ΟΜΠ, Φύλο, [Αρ. Μαθητών]) AS Set1   
+GROUP BY ΟΜΠ, Φύλο) AS Set1   
 ORDER BY ΟΜΠ, CASE WHEN Φύλο = 'Σύνολο' THEN ' 1' ELSE Φύλο END ASC"
         ' The effective track is reOMP when it is non-empty, otherwise OMP. The union adds a
         ' 'Σύνολο' row per track that holds the total over both sexes. In ORDER BY, 'Σύνολο' is
@@ -180,7 +180,7 @@ WHERE tblRegistration_Registration.AM<>0 AND Class='Β' AND (SchoolYear='" & Sch
       ELSE
 	  [tblRegistration_Registration].OMP
    END   
-    AS [Κατεύθυνση], Sex AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Β' AND (SchoolYear='" & SchoolYearA & "' OR reSchoolYear='" & SchoolYearA & "')   GROUP BY [tblRegistration_Registration].OMP,[tblRegistration_Registration].reOMP, Sex     
+    AS [Κατεύθυνση], Sex AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Β' AND (SchoolYear='" & SchoolYearA & "' OR reSchoolYear='" & SchoolYearA & "')   GROUP BY CASE WHEN [tblRegistration_Registration].reOMP <>'' THEN [tblRegistration_Registration].reOMP ELSE [tblRegistration_Registration].OMP END, Sex     
 	UNION  SELECT Κατεύθυνση, Φύλο, SUM([Αρ. Μαθητών]) AS [Αρ. Μαθητών] FROM (
 SELECT CASE   
       WHEN [tblRegistration_Registration].reOMP <>'' THEN [tblRegistration_Registration].reOMP   
@@ -189,7 +189,7 @@ SELECT CASE
    END   
     AS [Κατεύθυνση]
 , 'Σύνολο' AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Β' AND (SchoolYear='" & SchoolYearA & "' OR reSchoolYear='" & SchoolYearA & "')   GROUP BY [tblRegistration_Registration].OMP,[tblRegistration_Registration].reOMP) AS Set2
-GROUP BY Κατεύθυνση, Φύλο, [Αρ. Μαθητών]) AS Set1   
+GROUP BY Κατεύθυνση, Φύλο) AS Set1   
 ORDER BY Κατεύθυνση, CASE WHEN Φύλο = 'Σύνολο' THEN ' 1' ELSE Φύλο END ASC"
         ' The track column is aliased Κατεύθυνση here, and DgvKatB_SelectionChanged reads it by
         ' that name.
@@ -242,7 +242,7 @@ WHERE tblRegistration_Registration.AM<>0 AND Class='Γ' AND (SchoolYear='" & Sch
       ELSE
 	  [tblRegistration_Registration].OMP
    END   
-    AS [Κατεύθυνση], Sex AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Γ' AND (SchoolYear='" & SchoolYearA & "' OR reSchoolYear='" & SchoolYearA & "')   GROUP BY [tblRegistration_Registration].OMP,[tblRegistration_Registration].reOMP, Sex     
+    AS [Κατεύθυνση], Sex AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Γ' AND (SchoolYear='" & SchoolYearA & "' OR reSchoolYear='" & SchoolYearA & "')   GROUP BY CASE WHEN [tblRegistration_Registration].reOMP <>'' THEN [tblRegistration_Registration].reOMP ELSE [tblRegistration_Registration].OMP END, Sex     
 	UNION  SELECT Κατεύθυνση, Φύλο, SUM([Αρ. Μαθητών]) AS [Αρ. Μαθητών] FROM (
 SELECT CASE   
       WHEN [tblRegistration_Registration].reOMP <>'' THEN [tblRegistration_Registration].reOMP   
@@ -251,7 +251,7 @@ SELECT CASE
    END   
     AS [Κατεύθυνση]
 , 'Σύνολο' AS Φύλο, COUNT(Sex) AS [Αρ. Μαθητών]   FROM [tblRegistration_Registration] JOIN tblRegistration_Students ON tblRegistration_Registration.AM=tblRegistration_Students.AM   WHERE Class='Γ' AND (SchoolYear='" & SchoolYearA & "' OR reSchoolYear='" & SchoolYearA & "')   GROUP BY [tblRegistration_Registration].OMP,[tblRegistration_Registration].reOMP) AS Set2
-GROUP BY Κατεύθυνση, Φύλο, [Αρ. Μαθητών]) AS Set1   
+GROUP BY Κατεύθυνση, Φύλο) AS Set1   
 ORDER BY Κατεύθυνση, CASE WHEN Φύλο = 'Σύνολο' THEN ' 1' ELSE Φύλο END ASC"
         dt = RunSqlAccessR(cmd, -10, 0)
         dgvKatC.DefaultCellStyle.Font = New Font("Tahoma", 8)
