@@ -18,6 +18,7 @@ Partial Public Class frmReport
         Dim frm As New frmClassTotals
         frm.lblClass.Text = dgvClasses.CurrentCell.Value
         frm.ShowDialog()
+        frm.Dispose()
         frm = Nothing
         Cursor = Cursors.Default
     End Sub
@@ -90,6 +91,7 @@ Partial Public Class frmReport
         studentForm.ShowDialog()
 
         Cursor = Cursors.Default
+        studentForm.Dispose()
         studentForm = Nothing
     End Sub
 
