@@ -242,8 +242,8 @@ Partial Public Class frmReport
                                   Take 1
                                   Select g.Students("Class")).ToList
 
-                ' Contains below is case-sensitive, so the uppercased choices match only subjects
-                ' stored in upper case in dt.
+                ' The choices and the subjects in dt are both uppercased, so the match below
+                ' ignores case.
                 For i As Integer = 0 To studentChoice.Count - 1
                     studentChoice.Item(i) = UCase(studentChoice.Item(i))
                 Next
@@ -253,7 +253,7 @@ Partial Public Class frmReport
                 ' the count is 3.
                 Dim allAbsences = From Absence In dt
                                   Where (Absence("Period")) >= periodFrom AndAlso (Absence("Period")) <= periodTo _
-                                  AndAlso studentChoice.Contains(Absence("Subject"))
+                                  AndAlso studentChoice.Contains(UCase(Absence("Subject").ToString()))
                                   Group Absence By Period = Absence("Period") Into Group, Count()
                                   From g In Group
                                   Select Period = g("Period"),
@@ -309,9 +309,6 @@ Partial Public Class frmReport
 
                 For Each amList As String() In activityAMs
                     For Each studentAM As String In amList
-                        ' CInt throws on an empty or non-numeric entry, such as the empty item
-                        ' after a trailing comma.
-                        Dim amNumber As Integer = CInt(studentAM)
                         ' Every grid row is scanned for each AM of each period, so the cost grows
                         ' with periods × AMs × rows.
                         For Each row As DataGridViewRow In dgvTotals.Rows
