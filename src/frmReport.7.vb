@@ -49,6 +49,7 @@ Partial Public Class frmReport
             '...Show form...
             frmStudAbsence.ShowDialog()
             Me.Cursor = Cursors.Default
+            frmStudAbsence.Dispose()
             frmStudAbsence = Nothing
 
         End If
