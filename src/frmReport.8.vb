@@ -57,7 +57,7 @@ Partial Public Class frmReport
                 Dim StudentsWithAbsences = From Absence In tempTable.AsEnumerable _
                     Join Students In Students_.AsEnumerable _
                     On Absence.Item("StudentID") Equals Students.Item("StudentID") _
-                    Where Students.Item("Class") Like "Β-Γυμ%" _
+                    Where Students.Item("Class") Like "Β-Γυμ*" _
                     Select AbsenceID = Absence.Item("AbsenceID"), StudentID = Students.Item("StudentID"), AM = Students.Item("AM"), Όνομα = Students.Item("FirstName"), Επίθετο = Students.Item("LastName"), Τμήμα = Students.Item("Class"), Καθυστέρηση = Absence.Item("Delay"), Period = Absence.Item("Period"), Επεξεργασία = "Διαγραφή"
 
                 Dim TempStudentsWithAbsences As New DataTable
@@ -125,7 +125,7 @@ Partial Public Class frmReport
                     Dim Date2Check As String = dtpTotals.Value.ToString("yyyy/MM/dd")
 
                     Dim StudentActivities = From Activity In Activities_ _
-                                    Where Activity("ActAM").ToString.Contains(AM) _
+                                    Where Array.IndexOf(Split(Activity("ActAM").ToString, ","), AM) >= 0 _
                                     AndAlso ShowDate(Activity("ActDate"), Date2Check) = True _
                                     Select ActivityID = Activity.Item("ActivityID"), ActName = Activity.Item("ActName"), ActDesc = Activity("ActDesc"), ActPeriod = Activity("ActPeriod"), ActDate = Activity("ActDate"), ActTmSynd = Activity("ActTmSynd"), ActAM = Activity("ActAM"), ActRpt = Activity("ActRpt"), ActRptText = Activity("ActRptText"), ActRptString = Activity("ActRptString"), ActTeacherName = Activity("ActTeacherName"), ActSupervisor = Activity("ActSupervisor")
                     Dim message As String = ""
@@ -202,6 +202,7 @@ Partial Public Class frmReport
         StudentsDetails.ShowDialog()
 
         Me.Cursor = Cursors.Default
+        StudentsDetails.Dispose()
         StudentsDetails = Nothing
 
     End Sub
@@ -223,6 +224,7 @@ Partial Public Class frmReport
         frm.Date2Display = dtpTotals.Value()
 
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
 
