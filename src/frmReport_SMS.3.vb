@@ -26,8 +26,8 @@ Partial Public Class frmReport_SMS
          Where Trim(Absence("Delay")) > "0" _
          And (AbDate = "" OrElse CDate(Absence("AbDate")) = CDate(AbDate)) _
         And ( _
-         DelPeriods Is Nothing OrElse DelPeriods.Length = 1 OrElse _
-         (DelPeriods.Length > 1 AndAlso Array.IndexOf(DelPeriods, Absence("Period")) > 0) _
+         DelPeriods Is Nothing OrElse _
+         Array.IndexOf(DelPeriods, Absence("Period")) >= 0 _
           ) _
          Select StudentID = Students("StudentID"), AM = Students("AM"), Επίθετο = Students("LastName"), Όνομα = Students("FirstName"), Τάξη = Students("Class"), Περίοδος = Absence("Period"), ΤμήμαΣυνδιδασκαλία = Absence("TmSynd"), Μάθημα = Absence("Subject"), Καθηγητής = Absence("Teacher"), Καθυστέρηση = Absence("Delay")).Distinct().ToList()
 
@@ -54,6 +54,7 @@ Partial Public Class frmReport_SMS
             AbsOnCriteria = (From Absence In Absence_ Join Students In Students_ _
              On Absence("StudentID") Equals Students("StudentID") _
             Where Trim(Absence("Delay")) > "0" _
+            And Array.IndexOf(DelPeriods, Absence("Period")) >= 0 _
             And (AbDate = "" OrElse CDate(Absence("AbDate")) = CDate(AbDate)) _
             Select StudentID = Students("StudentID"), AM = Students("AM"), Επίθετο = Students("LastName"), Όνομα = Students("FirstName"), Τάξη = Students("Class"), Περίοδος = Absence("Period"), ΤμήμαΣυνδιδασκαλία = Absence("TmSynd"), Μάθημα = Absence("Subject"), Καθηγητής = Absence("Teacher"), Καθυστέρηση = Absence("Delay")).Distinct().ToList()
         End If
