@@ -285,6 +285,7 @@ Partial Public Class frmReport_SMS
             ' Ελεγχος για default smsProvider.
             If dt_Provider.Rows.Count = 0 Then
                 ErrMsg = "Δεν έχει ρυθμιστεί παροχέας αποστολής μηνυμάτων. παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος."
+                HasErrors = True
                 Exit Sub
             Else
                 ' Only the first row is read, so exactly one provider is expected to have
@@ -296,10 +297,10 @@ Partial Public Class frmReport_SMS
                 Dim arrNodes() As String = Nothing
 
                 For Each r As DataRow In dt_RS.Rows
-                    ' CInt drops leading zeros here, so an AM ending "0042" gives the key "42
-                    ' Surname Name". The preview and delay paths keep "0042", and GetTelephone
-                    ' receives whichever form is built.
-                    Dim strStudent As String = CInt(Strings.Right(r("AM").ToString, AM_Length)) & " " & r("Επίθετο") & " " & r("Όνομα")
+                    ' Leading zeros are kept, so an AM ending "0042" gives the key "0042
+                    ' Surname Name", as in the preview and delay paths, and GetTelephone
+                    ' receives this form.
+                    Dim strStudent As String = Strings.Right(r("AM").ToString, AM_Length) & " " & r("Επίθετο") & " " & r("Όνομα")
                     If IsNothing(arrNodes) Then
                         ReDim arrNodes(0)
                         arrNodes(arrNodes.Count - 1) = strStudent
@@ -350,6 +351,7 @@ Partial Public Class frmReport_SMS
                         SendSMSsendmesms(DistinctTelMobilePhone, SMSTextBody, 0, True, HasErrors)
                     Case Else
                         ErrMsg = "Δεν έχει ρυθμιστεί παροχέας αποστολής μηνυμάτων. παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος."
+                        HasErrors = True
                         Exit Sub
                 End Select
 
@@ -436,6 +438,7 @@ Partial Public Class frmReport_SMS
             Dim dt_Provider As DataTable = RunSqlAccessR(sCommand, -10, 0)
             If dt_Provider.Rows.Count = 0 Then
                 ErrMsg = "Δεν έχει ρυθμιστεί παροχέας αποστολής μηνυμάτων. παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος."
+                HasErrors = True
                 Exit Sub
             Else
                 ' The first default provider is taken, as in the absence send.
@@ -492,6 +495,7 @@ Partial Public Class frmReport_SMS
                         SendSMSsendmesms(DistinctTelMobilePhone, SMSTextBody, 0, True, HasErrors)
                     Case Else
                         ErrMsg = "Δεν έχει ρυθμιστεί παροχέας αποστολής μηνυμάτων. παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος."
+                        HasErrors = True
                         Exit Sub
                 End Select
 

@@ -118,7 +118,7 @@ Partial Public Class frmReport_SMS
             End If
         Next
         ' The provider is matched by name against the SMS_Providers order. An unknown name exits
-        ' without sending and leaves HasErrors unchanged.
+        ' without sending and sets HasErrors.
         Select Case SMSProvider
             Case SMS_Providers(0) ' Cyta
                 SendSMSCyta(ArgumentTelephoneNumbers, ArgumentMessage, 0, True, HasErrors)
@@ -135,6 +135,7 @@ Partial Public Class frmReport_SMS
 
             Case Else
                 ReturnMsg = "Δεν έχει ρυθμιστεί παροχέας αποστολής μηνυμάτων. παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος."
+                HasErrors = True
                 Exit Sub
         End Select
         ReturnMsg = "Τέλος Αποστολής μηνύματος."
