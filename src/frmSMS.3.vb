@@ -163,12 +163,15 @@ Partial Public Class frmSMS
             'Query https://panel.adex.ws/api?action=getcredit&
             Dim account As String = ""
             Dim response As String
-            Dim QueryURL As String = "https://panel.adex.ws:9503/api?action=getcredit&username=" & xuser & "&password=" & xpass
+            Dim QueryURL As String = "https://panel.adex.ws:9503/api?action=getcredit&username=" & Uri.EscapeDataString(xuser) & "&password=" & Uri.EscapeDataString(xpass)
 
-            Dim wcGetData As New Net.WebClient
-            Dim strmsg As IO.Stream = wcGetData.OpenRead(QueryURL)
-            Dim srmsg As New IO.StreamReader(strmsg)
-            response = srmsg.ReadToEnd()
+            Using wcGetData As New Net.WebClient
+                Using strmsg As IO.Stream = wcGetData.OpenRead(QueryURL)
+                    Using srmsg As New IO.StreamReader(strmsg)
+                        response = srmsg.ReadToEnd()
+                    End Using
+                End Using
+            End Using
             response = Replace(response, Chr(34), "")
             response = response.Replace("{", "")
             response = response.Replace("}", "")
@@ -208,7 +211,7 @@ Partial Public Class frmSMS
 
             '&useraccount=1234     επιλεγμένη υποομάδα ή χρήστης
             'http://www.easysmscy.sms.gr:9501/api?action=getcredits&username=[ζητείται_τιμή_ή_σημαία_Όνομα_Χρήστη]&password=[ζητείται_τιμή_ή_σημαία_Συνθηματικό]&useraccount=[ζητείται_τιμή_ή_σημαία_Επιλεγμένη_υποομάδα_ή_χρήστης]
-            Dim postURL = If("http://145.239.254.193:9501/api?action=getcredits&username=" + xuser + "&password=" + xpass + "&useraccount=" + xuser, "")
+            Dim postURL = If("http://145.239.254.193:9501/api?action=getcredits&username=" + Uri.EscapeDataString(xuser) + "&password=" + Uri.EscapeDataString(xpass) + "&useraccount=" + Uri.EscapeDataString(xuser), "")
             Dim objRequest As System.Net.WebRequest = System.Net.WebRequest.Create(postURL)
             objRequest.Method = "POST"
             objRequest.ContentType = "application/xml; charset=utf-8"
@@ -392,7 +395,7 @@ Partial Public Class frmSMS
                 Dim myString As String
                 Dim sp As String = "BALANCE:"
                 myString = Mid(stringtoparse, stringtoparse.IndexOf(sp) + Len(sp) + 1)
-                If myString.Length > 0 Then somethingWentWrongMessage = myString
+                If stringtoparse.IndexOf(sp) >= 0 AndAlso myString.Length > 0 Then somethingWentWrongMessage = myString
             End Using
         End If
         Return somethingWentWrongMessage
