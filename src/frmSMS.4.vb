@@ -101,6 +101,7 @@ Partial Public Class frmSMS
     End Sub
 
     Private Sub LoadCytaRemainingBalance()
+        If WebBrowser1 IsNot Nothing Then WebBrowser1.Dispose()
         WebBrowser1 = New WebBrowser With {.ScriptErrorsSuppressed = True}
         WebBrowser1.Navigate("https://www.cyta.com.cy/mycyta")
     End Sub
@@ -119,7 +120,7 @@ Partial Public Class frmSMS
             DT = RunSqlAccessR(SQL, -10, 0)
 
             'Εμφανίζω το κόστος ανά SMS, εφόσον υπάρχει τιμή στον πίνακα.
-            If DT.Rows.Count > 0 And Not IsDBNull(DT.Rows(0).Item("cost")) Then
+            If DT.Rows.Count > 0 AndAlso Not IsDBNull(DT.Rows(0).Item("cost")) Then
                 lblMicroSMSCost.Text = CStr(DT.Rows(0).Item("cost"))
             End If
         End If
@@ -138,7 +139,7 @@ Partial Public Class frmSMS
             DT = RunSqlAccessR(SQL, -10, 0)
 
             'Εμφανίζω το κόστος ανά SMS, εφόσον υπάρχει τιμή στον πίνακα.
-            If DT.Rows.Count > 0 And Not IsDBNull(DT.Rows(0).Item("Cost")) Then
+            If DT.Rows.Count > 0 AndAlso Not IsDBNull(DT.Rows(0).Item("Cost")) Then
                 lblCytaCost.Text = CStr(DT.Rows(0).Item("Cost"))
             End If
         End If
@@ -158,7 +159,7 @@ Partial Public Class frmSMS
             DT = RunSqlAccessR(SQL, -10, 0)
 
             'Εμφανίζω το κόστος ανά SMS, εφόσον υπάρχει τιμή στον πίνακα.
-            If DT.Rows.Count > 0 And Not IsDBNull(DT.Rows(0).Item("cost")) Then
+            If DT.Rows.Count > 0 AndAlso Not IsDBNull(DT.Rows(0).Item("cost")) Then
                 lblgtdigitalCost.Text = CStr(DT.Rows(0).Item("cost"))
             End If
         End If
@@ -178,7 +179,7 @@ Partial Public Class frmSMS
             DT = RunSqlAccessR(SQL, -10, 0)
 
             'Εμφανίζω το κόστος ανά SMS, εφόσον υπάρχει τιμή στον πίνακα.
-            If DT.Rows.Count > 0 And Not IsDBNull(DT.Rows(0).Item("cost")) Then
+            If DT.Rows.Count > 0 AndAlso Not IsDBNull(DT.Rows(0).Item("cost")) Then
                 lblWebSMSCost.Text = CStr(DT.Rows(0).Item("cost"))
             End If
         End If
@@ -198,7 +199,7 @@ Partial Public Class frmSMS
             DT = RunSqlAccessR(SQL, -10, 0)
 
             'Εμφανίζω το κόστος ανά SMS, εφόσον υπάρχει τιμή στον πίνακα.
-            If DT.Rows.Count > 0 And Not IsDBNull(DT.Rows(0).Item("cost")) Then
+            If DT.Rows.Count > 0 AndAlso Not IsDBNull(DT.Rows(0).Item("cost")) Then
                 lblsendmesmsCost.Text = CStr(DT.Rows(0).Item("cost"))
             End If
         End If
