@@ -102,9 +102,9 @@ Partial Public Class frmSMSsettings
                 gbeasysmscy.Visible = True
                 chkeasysmscySetAsDefault.Checked = True
                 chkeasysmscyActive.Checked = True
-                ' The originator field is disabled before the row check, so it cannot be typed
-                ' into even when no row exists.
-                txteasymsmcyOriginator.Enabled = False
+                ' The originator field is enabled before the row check, so it can be typed
+                ' into when no row exists.
+                txteasymsmcyOriginator.Enabled = True
                 If db.Rows.Count > 0 Then
                     txteasymsmcyEmail.Text = db.Rows(0)("smsUserName")
                     txteasymsmcyEmail.Enabled = False
