@@ -5,6 +5,8 @@ Imports Melvirel.MyModule
 Partial Public Class frmSMSsettings
     Inherits System.Windows.Forms.Form
 
+    Private cytaLoginTried As Boolean
+
     Private Sub cmdEditProvider_Click(sender As Object, e As EventArgs) Handles cmdEditProvider.Click
         ' The provider list stays locked so the enabled fields keep matching the selected
         ' provider. This handler never re-enables it.
@@ -63,7 +65,7 @@ Partial Public Class frmSMSsettings
                 txtsendmesmsPassword.Enabled = True
                 chksendmesmsSetAsDefault.Enabled = True
                 chksendmesmsActive.Enabled = True
-                txtMicroSMSsender.Enabled = True
+                txtsendmesmssender.Enabled = True
                 txtCostPerSMSsendmesms.Enabled = True
                 cmdSave.Enabled = True
         End Select
@@ -148,7 +150,9 @@ Partial Public Class frmSMSsettings
 
         ' Assigning a new instance to the WithEvents field moves the DocumentCompleted and
         ' Navigated handlers to it.
+        If WebBrowser1 IsNot Nothing Then WebBrowser1.Dispose()
         WebBrowser1 = New WebBrowser
+        cytaLoginTried = False
         ' Navigate returns at once. The login and reading happen in DocumentCompleted, so the
         ' cursor is restored before the page loads.
         WebBrowser1.Navigate("https://www.cyta.com.cy/web-sms-api/en")
@@ -166,10 +170,13 @@ Partial Public Class frmSMSsettings
 
         'Login
         Try
-            WebBrowser1.Document.GetElementById("ctl00$cphContent$CytaMPUsername1$txtUserName").SetAttribute("value", txtCytaSiteUserName.Text)
-            WebBrowser1.Document.GetElementById("ctl00$cphContent$CytaMPPassword1$txtPassword").SetAttribute("value", txtCytaSitePassword.Text)
+            If Not cytaLoginTried Then
+                WebBrowser1.Document.GetElementById("ctl00$cphContent$CytaMPUsername1$txtUserName").SetAttribute("value", txtCytaSiteUserName.Text)
+                WebBrowser1.Document.GetElementById("ctl00$cphContent$CytaMPPassword1$txtPassword").SetAttribute("value", txtCytaSitePassword.Text)
 
-            WebBrowser1.Document.GetElementById("ctl00$cphContent$btnLogin").InvokeMember("click")
+                WebBrowser1.Document.GetElementById("ctl00$cphContent$btnLogin").InvokeMember("click")
+                cytaLoginTried = True
+            End If
         Catch ex As Exception
         End Try
 
