@@ -336,11 +336,13 @@ SELECT Choice FROM StudentChoices WHERE StudentID IN (SELECT [StudentID] FROM [S
                 ' The form is disposed here because ShowDialog does not dispose it.
                 frm.Dispose()
             Else
+                frm.Dispose()
                 MsgBox("Δεν υπάρχει καταχωρημένο τηλέφωνο για κανένα μαθητή/τρια." & vbNewLine &
                            "Η αποστολή του μηνύματος δεν μπορεί να πραγματοποιηθεί.", vbInformation, "Δεν υπάρχει τηλέφωνο.")
             End If
         Else
             MsgBox("Δεν υπάρχουν μαθητές για αποστολή μηνύματος.", vbInformation, "Ακύρωση αποστολής.")
+            frm.Dispose()
         End If
     End Sub
 
