@@ -230,9 +230,11 @@ SELECT DISTINCT [Room] AS Αίθουσα FROM [TimeTable] WHERE TeacherName=@TM 
                 Else
                     MsgBox("Δεν υπάρχει καταχωρημένο τηλέφωνο για κανένα μαθητή/τρια." & vbNewLine &
                            "Η αποστολή του μηνύματος δεν μπορεί να πραγματοποιηθεί.", MsgBoxStyle.Information, "Δεν υπάρχει τηλέφωνο.")
+                    fTVC.Dispose()
                 End If
             Else
                 MsgBox("Δεν υπάρχουν μαθητές για αποστολή μηνύματος.", MsgBoxStyle.Information, "Ακύρωση αποστολής.")
+                fTVC.Dispose()
             End If
 
         End If
