@@ -180,7 +180,7 @@ Partial Public Class frmSelectAbsentStudents
             lnk_lblTmhmaSyndidaskalia.Text = frm.lblSelection.Text
             ' On the auto-select path the handler is reattached only after the new text is set, so
             ' this selection does not reload the grid.
-            If IsNothing(e) Then
+            If IsNothing(e) And Not AddTmSynd Then
                 AddHandler lnk_lblTmhmaSyndidaskalia.TextChanged, AddressOf Lnk_lblTmhmaSyndidaskalia_TextChanged
             End If
 
@@ -223,7 +223,7 @@ Partial Public Class frmSelectAbsentStudents
                                     sSQL = "INSERT INTO tblAlternateWeeks (FirstTeacher, FirstTmSynd, SecondTeacher, SecondTmSynd, DayName, AWPeriod, AWWeekOddEven, AWLocked, AWDate) VALUES ('" & SqlText(TeacherName) & "','" & SqlText(OldTeacherInCharge) & "','" & SqlText(OldTeacher) & "', '" & SqlText(frm.lblSelection.Text) & "', '" & GetDayNameByDate(GetDateTimeFromSQLServer()) & "', " & 99 & ", " & 0 & ", " & 0 & ", '" & GetDateTimeFromSQLServer.ToString("yyyy/MM/dd") & "')"
                                     RunSqlAccessR(sSQL, -10, 0)
                                 Else
-                                    sSQL = "UPDATE tblAlternateWeeks SET AWLocked = " & 1 & ";"
+                                    sSQL = "UPDATE tblAlternateWeeks SET AWLocked = " & 1 & " WHERE AWId=" & Oldid & ";"
                                     RunSqlAccessR(sSQL, -10, 0)
                                 End If
                             Else
