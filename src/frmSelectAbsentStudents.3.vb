@@ -306,7 +306,7 @@ Partial Public Class frmSelectAbsentStudents
                             Dim amstr As String = Microsoft.VisualBasic.Strings.Right(AM_Student, AM_Length)
                             Long.TryParse(amstr, AMActivity)
 
-                            If absentAct("ActAM").ToString.Contains(AMActivity.ToString) Then
+                            If Split(absentAct("ActAM").ToString, ",").Any(Function(a) Val(Microsoft.VisualBasic.Right(a, AM_Length)) = AMActivity) Then
                                 sStr = "UPDATE Absence SET GoneToActivity = 1 WHERE AbsenceID= " & absStudent("AbsenceID")
                                 RunSqlAccessR(sStr, -10, 0)
                             End If
@@ -353,7 +353,7 @@ Partial Public Class frmSelectAbsentStudents
                             sStr = "SELECT AM From Students Where StudentID = " & exs("StudentID")
                             Dim AMR As String = CType(MyModule.RunSqlAccessR(sStr, -10, 0), DataTable).Rows(0)("AM")
 
-                            If listExcPer(i) = AMR Then
+                            If listExcPer(i) = Microsoft.VisualBasic.Right(AMR, MyModule.AM_Length) Then
                                 Dim UpdateExcusePermit As String
                                 UpdateExcusePermit = "UPDATE Absence SET ExcusePermit = 1 WHERE AbsenceID= " & exs("AbsenceID")
                                 MyModule.RunSqlAccessR(UpdateExcusePermit, -10, 0)
