@@ -27,7 +27,7 @@ Partial Public Class frmSelectAbsentStudents
             Dim Absentdtb As New DataTable
             ' AbDate is matched as text in yyyy/MM/dd form, and the period label is inserted
             ' unquoted, so it must hold a bare number.
-            Dim TeacherName As String = "Teacher = '" & MyModule.TeacherName & "' And AbDate = '" & TheDate & "' And Period = " & lblPeriod.Text & ""
+            Dim TeacherName As String = "Teacher = '" & Replace(MyModule.TeacherName, "'", "''") & "' And AbDate = '" & TheDate & "' And Period = " & lblPeriod.Text & ""
             Dim AbsentRows() As DataRow = Absence_.Select(TeacherName)
             ' CopyToDataTable throws on an empty sequence. With no matches Absentdtb stays an
             ' empty table, and the query below then yields no IDs.
@@ -188,10 +188,11 @@ Partial Public Class frmSelectAbsentStudents
             DataGridView2.DataSource = tbl
 
 
-            ' Each ActAM is split on commas, and each part is compared numerically with the
-            ' trimmed AM of every grid row.
+            ' Each ActAM of the activities of this date and period is split on commas, and each
+            ' part is compared numerically with the trimmed AM of every grid row.
             Dim Activities = From Activity In Activities_
-                             Where Activity.Item("ActAM") = MyModule.AM_Kanenas
+                             Where Activity.Item("ActAM").ToString <> CStr(MyModule.AM_Kanenas) _
+                             AndAlso Split(Activity("ActDate"), ";").Contains(TheDate) AndAlso Split(Activity("ActPeriod"), ";").Contains(lblPeriod.Text)
                              Select Split(Activity.Item("ActAM"), ",")
             For Each SelectedClassInSelectedActivities In Activities.ToList
                 For Each item In SelectedClassInSelectedActivities
