@@ -186,6 +186,7 @@ Partial Public Class frmSelectAbsentStudents
             ' The Απών column and the "nobody absent" last row are hidden so that they do not
             ' appear in the print or export. Both are made visible again afterwards.
             DataGridView2.Columns("Απών").Visible = False
+            DataGridView2.CurrentCell = Nothing
             DataGridView2.Rows(DataGridView2.Rows.Count - 1).Visible = False
             ' The branch is chosen by the control's Name, so renaming either button leaves the
             ' click doing nothing.
@@ -236,6 +237,7 @@ Partial Public Class frmSelectAbsentStudents
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf _
                    & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε",
                    MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(MediumFont, TitleFont, HeaderFont, DataFont, smallFont, tinyFont, strFormat)
             Exit Sub
         End If
         '-------------------------------------------------------------------------
@@ -333,10 +335,10 @@ Partial Public Class frmSelectAbsentStudents
 
         Dim NoOfColumns As Integer = 3
         ' xPos is still at the start of the Τμήμα column here, so the three blank columns share
-        ' what is left after a 60-wide Τμήμα column. Worked with A4 (827 wide) and margins of 54:
-        ' MarginBounds.Width = 719 and xPos = 54 + 450 = 504, so (719 - 504) / 3 = 71.67, which
-        ' rounds to 72 on assignment to Integer.
-        Dim ColXwidth As Integer = (e.MarginBounds.Width - xPos) / NoOfColumns
+        ' what is left between the end of the 60-wide Τμήμα column and the right margin. Worked
+        ' with A4 (827 wide) and margins of 54: MarginBounds.Right = 773 and xPos = 54 + 450 = 504,
+        ' so (773 - 504 - 60) / 3 = 69.67, which is floored to 69.
+        Dim ColXwidth As Integer = Math.Floor((e.MarginBounds.Right - xPos - rec.Width) / NoOfColumns)
         For i = 1 To NoOfColumns
             xPos = xPos + rec.Width
 
@@ -354,11 +356,19 @@ Partial Public Class frmSelectAbsentStudents
         rec = New RectangleF(xPos, yPos, 30, lineXofY * 30)
         yPos = yPos + rec.Height
 
-        Dim RecordCounter As Integer = 0
+        Dim RecordCounter As Integer = LastRec
 
         For Each MyRow As DataGridViewRow In DataGridView2.Rows
+            ' Rows already printed on earlier pages are passed over.
+            If MyRow.Index < LastRec Then Continue For
             ' The "nobody absent" row is skipped, so RecordCounter numbers students only.
             If MyRow.Cells("ΑΜ").Value <> AM_Kanenas Then
+                If yPos + lineXofY * 30 > e.MarginBounds.Bottom Then
+                    LastRec = MyRow.Index
+                    PageNo = PageNo + 1
+                    e.HasMorePages = True
+                    Exit For
+                End If
                 RecordCounter = RecordCounter + 1
 
                 rec = New RectangleF(xPos, yPos, 40, lineXofY * 30)
@@ -423,6 +433,14 @@ Partial Public Class frmSelectAbsentStudents
 
         Next
 
+        ' After the last page the state is reset, so a print started from the preview begins at
+        ' the first page again.
+        If Not e.HasMorePages Then
+            PageNo = 1
+            LastRec = 0
+        End If
+        DisposeAll(MediumFont, TitleFont, HeaderFont, DataFont, smallFont, tinyFont, strFormat)
+
     End Sub
     Public Sub PrintStudentCatalog()
 
@@ -472,7 +490,10 @@ Partial Public Class frmSelectAbsentStudents
             ' Call the PrintPreviewDialog.ShowDialog method to display the 
             '  PrintPreviewDialog at run time.
             printPreviewDialog1.ShowDialog()
+            printPreviewDialog1.Dispose()
         End If
+        myPrintDialog.Dispose()
+        printDocument1.Dispose()
 
 
     End Sub
