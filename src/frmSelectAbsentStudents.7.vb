@@ -37,15 +37,18 @@ Partial Public Class frmSelectAbsentStudents
                           Select Strings.Right(st.Item("AM"), AM_Length)).ToList
 
         StudentsKanenasID = (From st In Students_
-                             Where st.Item("AM") = AM_Kanenas
+                             Where st.Item("AM") = AM_Kanenas OrElse
+                                   TotalStudents.Contains(Strings.Right(st.Item("AM"), AM_Length))
                              Select st.Item("StudentID")).ToList
 
         StudentsKanenasID2 = (From st In Students_
-                              Where st.Item("AM") = AM_Kanenas
+                              Where st.Item("AM") = AM_Kanenas OrElse
+                                    TotalStudents2.Contains(Strings.Right(st.Item("AM"), AM_Length))
                               Select st.Item("StudentID")).ToList
 
         ' TotalStudentsID is built with Union, so a student found in both Students_ and
-        ' StudentChoices_ appears once. Rows whose AM equals AM_Kanenas are dropped.
+        ' StudentChoices_ appears once. Rows whose AM equals AM_Kanenas, and students with a
+        ' lesson in the compared period, are dropped.
         TotalStudentsIDΑπόΨυχαγωγία = (From st In TotalStudentsID
                                          Where Not StudentsKanenasID.Contains(st)
                                          Select st).ToList
