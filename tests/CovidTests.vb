@@ -135,6 +135,24 @@ Public Class CovidTests
             End Sub)
     End Sub
 
+    ''' <summary>"Παρουσίαση Test to Stay" for several selected students gives each the server's date.</summary>
+    <Fact>
+    Public Sub TestToStayGivesTheSelectedStudentsTodaysDate()
+        Dim today = Seed()
+        Sql("INSERT INTO COVID_Test (StudentAM, ExpiryDate) VALUES (@p0, @p1)", A2, today.AddDays(-1))
+        ModalScripts.RunFromMain(Of Global.Melvirel.frmCovid_Test)("msMainMenu_COVID_ManageTests_Click",
+            Sub(f)
+                PickClass(f)
+                RightClick(f, RowOf(f.dgvStudents, A2).Cells("Επώνυμο"))
+                f.dgvStudents.ClearSelection()
+                RowOf(f.dgvStudents, A2).Cells("Επώνυμο").Selected = True
+                RowOf(f.dgvStudents, A3).Cells("Επώνυμο").Selected = True
+                ChooseMenuItem(f, "Παρουσίαση Test to Stay")
+                Assert.Equal(today, CDate(Expiry(A2)))
+                Assert.Equal(today, CDate(Expiry(A3)))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub VaccinationAndIllnessDatesGiveTheLatestSafePass()
         Dim today = Seed()
