@@ -153,4 +153,34 @@ Public Class StudentCustomDataImportTests
         f.Close()
         f.Dispose()
     End Sub
+
+    ''' <summary>A paste lands on the rows the grid shows after it was sorted and a row deleted.</summary>
+    <Fact>
+    Public Sub Timetable_PasteFollowsTheSortedGridAfterADelete()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Γ86'")
+        For Each p In {1, 2, 3}
+            TestHost.Sql("INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', @p1, N'Φιλολογία', N'Γ86', N'Α3')", RegistrationHost.TeacherFullName, p)
+        Next
+        Dim f As New frmCustomDataImport
+        f.Show()
+        Application.DoEvents()
+        f.chkAllowNewEntries.Checked = True
+        f.TabControl1.SelectedTab = f.TabPage2
+        Application.DoEvents()
+        f.txtTmSynd.Text = "Γ86"
+        Dim grid = f.dgvTeachers
+        grid.Sort(grid.Columns("Περίοδος"), System.ComponentModel.ListSortDirection.Descending)
+        CType(grid.Rows(0).DataBoundItem, DataRowView).Delete()
+        Application.DoEvents()
+        CopyAsExcel("Χημεία;Β6" & vbCrLf)
+        grid.CurrentCell = grid.Rows(0).Cells("Μάθημα")
+        CallPrivate(f, "dgvTeacherNames_KeyDown", grid, New KeyEventArgs(Keys.Control Or Keys.V))
+        f.cmdSavedgvTeachers.PerformClick()
+        Application.DoEvents()
+        Dim rows = TestHost.Sql("SELECT Period, Subject, Room FROM TimeTable WHERE TmSynd=N'Γ86' ORDER BY Period")
+        Assert.Equal({"1 Φιλολογία Α3", "2 Χημεία Β6"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("Period") & " " & r("Subject") & " " & r("Room")).ToArray())
+        f.Close()
+        f.Dispose()
+    End Sub
 End Class
