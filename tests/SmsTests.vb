@@ -558,4 +558,41 @@ Public Class SmsTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>frmMain's BwAutoSMS run once, as the end of the table copies starts it, on a Greek worker thread.</summary>
+    Private Shared Sub RunAutoSms()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("el-GR")
+        Dim main As New Global.Melvirel.frmMain
+        Try
+            main.BwAutoSMS.RunWorkerAsync()
+            While main.BwAutoSMS.IsBusy
+                Application.DoEvents()
+                Thread.Sleep(20)
+            End While
+        Finally
+            main.Dispose()
+            CultureInfo.DefaultThreadCurrentCulture = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>With no school year in Settings the automatic absence SMS is still sent (on weekdays).</summary>
+    <Fact>
+    Public Sub AutoAbsenceSms_SendsWithNoSchoolYearSet()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Sql("DELETE FROM tblAutoSMS")
+            Dim now = AbsentToday()
+            If now.DayOfWeek = DayOfWeek.Saturday OrElse now.DayOfWeek = DayOfWeek.Sunday Then Return
+            Dim old = MainFixture.SetSettings("SchoolYear", Nothing, "AutoSMS_Absence1", 1, "AutoSMS_Absence1_time", now.AddMinutes(-2), "AutoSMS_Delay1", 0, "AutoSMS_AbsenceDay", 0)
+            Try
+                RunAutoSms()
+                Assert.Equal({FatherPhone, PermanentPhone}, ws.Sent().Select(Function(l) l(3)).OrderBy(Function(p) p).ToArray())
+                Assert.Equal(1, CInt(Sql("SELECT Succesful FROM tblAutoSMS WHERE SMSID=1").Rows.Cast(Of DataRow).Single()("Succesful")))
+            Finally
+                MainFixture.RestoreSettings(old)
+            End Try
+        End Using
+    End Sub
 End Class
