@@ -595,4 +595,33 @@ Public Class SmsTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A day's claim in tblAutoSMS not yet marked sent: under 3 minutes old, another PC may still be
+    ''' sending, so it stays and nothing is sent; older, it is dropped and the SMS go out under a new claim.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoAbsenceSms_RetriesOnlyAStaleClaim()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Sql("DELETE FROM tblAutoSMS")
+            Dim now = AbsentToday()
+            If now.DayOfWeek = DayOfWeek.Saturday OrElse now.DayOfWeek = DayOfWeek.Sunday Then Return
+            Dim old = MainFixture.SetSettings("AutoSMS_Absence1", 1, "AutoSMS_Absence1_time", now.AddMinutes(-10), "AutoSMS_Delay1", 0, "AutoSMS_AbsenceDay", 0)
+            Try
+                Sql("INSERT INTO tblAutoSMS (DateSent, Succesful, SMSID, PCSenderID) VALUES (@p0, 0, 1, N'2468')", now.AddMinutes(-1))
+                RunAutoSms()
+                Assert.Empty(ws.Sent())
+                Assert.Equal(1, Sql("SELECT * FROM tblAutoSMS WHERE Succesful=0").Rows.Count)
+
+                Sql("UPDATE tblAutoSMS SET DateSent=@p0", now.AddMinutes(-5))
+                RunAutoSms()
+                Assert.Equal(2, ws.Sent().Count)
+                Assert.Equal(1, CInt(Sql("SELECT Succesful FROM tblAutoSMS").Rows.Cast(Of DataRow).Single()("Succesful")))
+            Finally
+                MainFixture.RestoreSettings(old)
+            End Try
+        End Using
+    End Sub
 End Class
