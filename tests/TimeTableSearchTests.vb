@@ -265,4 +265,33 @@ Public Class TimeTableSearchTests
             Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The photo catalogue of a class of 28: three rows of nine cards fill the first page, and the
+    ''' 28th student goes on a second.
+    ''' </summary>
+    <Fact>
+    Public Sub PhotoCatalogue_OfALargeClass_RunsOnToASecondPage()
+        LogInAdmin()
+        For am = 9731 To 9758
+            Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (@p0, N'Πολυμελής', N'Πάρις', N'ΤΧ8')", am)
+        Next
+        FillCaches()
+        Const School As String = "PRINTPHOTOS6"
+        Sql("UPDATE Settings SET SchoolName=@p0", School)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+        Try
+            Dim since = DateTime.Now
+            Assert.True(OpenFromMain(Of Global.Melvirel.frmPrintClassPhotoCatalog)(Sub(m) m.msMainMenu_Print_PhotoCatalog.PerformClick(),
+                Sub(f)
+                    Pick(f.cbClass, "ΤΧ8")
+                    OkThePrintDialog()
+                    f.cmdPrint.PerformClick()
+                End Sub))
+            Assert.Equal(2, RegistrationHost.PdfPages(RegistrationHost.WaitForPdf(since, School)))
+        Finally
+            Sql("UPDATE Settings SET SchoolName=N'Σχολείο'")
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+        End Try
+    End Sub
 End Class
