@@ -235,4 +235,19 @@ Public Class TimeTableTests
                     f.cmdPrint.PerformClick()
                 End Sub)))
     End Sub
+
+    ''' <summary>A room whose name has an apostrophe («Β' Εργαστήριο») prints its timetable.</summary>
+    <Fact>
+    Public Sub Prints_ARoomWithAnApostropheInItsName()
+        LogInAdmin()
+        AddTeacher("Κεραίας Κίμων", "Τρίτη", {"ΤΨ1/Β' Εργαστήριο", "", "", "", "", "", ""})
+        FillCaches()
+        PrintsWithSchool("PRINTROOMS6",
+            Sub() Assert.True(OpenFromMain(Of Global.Melvirel.frmPrintRoomTimeTable)(Sub(m) m.msMainMenu_Print_RoomTimeTable.PerformClick(),
+                Sub(f)
+                    FindNode(f.tvRooms.Nodes, "Β' Εργαστήριο").Checked = True
+                    OkThePrintDialog()
+                    f.cmdPrint.PerformClick()
+                End Sub)))
+    End Sub
 End Class
