@@ -250,4 +250,28 @@ Public Class TimeTableTests
                     f.cmdPrint.PerformClick()
                 End Sub)))
     End Sub
+
+    ''' <summary>
+    ''' Three students, two a page, the third of a class without lessons (nothing to print for him):
+    ''' one page, with no empty page after it.
+    ''' </summary>
+    <Fact>
+    Public Sub Prints_StudentsWithoutLessons_AddNoPage()
+        LogInAdmin()
+        Global.Melvirel.MyModule.AM_Length = 4
+        AddTeacher("Σελιδάς Σπύρος", "Τρίτη", {"ΤΨ3/ΡΨ3", "", "", "", "", "", ""})
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9611, N'Άλφα', N'Άννα', N'ΤΨ3'), (9612, N'Βήτα', N'Βάσω', N'ΤΨ3'), (9613, N'Γάμμα', N'Γιώτα', N'ΤΨ4')")
+        FillCaches()
+        Dim since = DateTime.Now
+        PrintsWithSchool("PRINTSTUDENTS7",
+            Sub() Assert.True(OpenFromMain(Of Global.Melvirel.frmPrintStudentTimeTable)(Sub(m) m.msMainMenu_Print_StudentTimeTable.PerformClick(),
+                Sub(f)
+                    FindNode(f.tvStudents.Nodes, "ΤΨ3").Checked = True
+                    FindNode(f.tvStudents.Nodes, "ΤΨ4").Checked = True
+                    Assert.Equal("3", f.lblNumberOfSelectedStudents.Text)
+                    OkThePrintDialog()
+                    f.cmdPrint.PerformClick()
+                End Sub)))
+        Assert.Equal(1, RegistrationHost.PdfPages(RegistrationHost.WaitForPdf(since, "PRINTSTUDENTS7")))
+    End Sub
 End Class
