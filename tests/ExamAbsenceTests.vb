@@ -66,4 +66,32 @@ Public Class ExamAbsenceTests
             f.Close()
         End Try
     End Sub
+
+    ''' <summary>The B series of two absentees of one subject takes both, with one sitting; a subject of another exam type gets its name row with no type.</summary>
+    <Fact>
+    Public Sub BSeriesTakesEveryAbsenteeOfASubject()
+        Seed()
+        SeedSeating()
+        Sql("INSERT INTO tblExams_SubjectOfficialName (ExamsSubject, SubjectOfficial, SubjectCode, SchoolType, ExamType) VALUES (@p0, N'ΝΕΑ ΕΛΛΗΝΙΚΑ', N'Γ001', 3, 8)", Greek)
+        Sql("INSERT INTO tblExams_SubjectOfficialName (ExamsSubject, SubjectOfficial, SubjectCode, SchoolType, ExamType) VALUES (@p0, N'ΜΑΘΗΜΑΤΙΚΑ', N'Γ002', 3, 1)", Maths)
+        For Each a In {8101, 8104}
+            Sql("INSERT INTO tblExams_AbscentStudents (AM, ExamsSubject, AbsenceReason, AbsenceComments) VALUES (@p0, @p1, N'', N'')", a, Greek)
+        Next
+        Sql("INSERT INTO tblExams_AbscentStudents (AM, ExamsSubject, AbsenceReason, AbsenceComments) VALUES (8105, @p0, N'', N'')", Maths)
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage21)
+            f.cbAbscent_ShowAll.Checked = True
+            Pump()
+            f.dgvAbscentAll.SelectAll()
+            Answers.Enqueue(DialogResult.Yes)
+            f.btnAbsentStudentsAddBSeira.PerformClick()
+            Dim b = Greek & " - Β Σειρά"
+            Assert.Equal({"8101", "8104"}, Sql("SELECT AM FROM tblExams_Students WHERE ExamsSubject=@p0 ORDER BY AM", b).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+            Assert.Equal(1, Sql("SELECT COUNT(*) FROM tblExams_TimeTable WHERE ExamsSubject=@p0", b).Rows(0)(0))
+            Assert.True(IsDBNull(Sql("SELECT ExamType FROM tblExams_SubjectOfficialName WHERE ExamsSubject=@p0", Maths & " - Β Σειρά").Rows(0)(0)))
+        Finally
+            f.Close()
+        End Try
+    End Sub
 End Class
