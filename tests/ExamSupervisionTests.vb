@@ -260,6 +260,32 @@ Public Class ExamSupervisionTests
         End Try
     End Sub
 
+    ''' <summary>Tab 13: an extra room picked in a session is claimed, and cleared, in that session only, though a room of that name stands in the other session too.</summary>
+    <Fact>
+    Public Sub PicksExtraRoomOfItsOwnSession()
+        Seed()
+        SeedSeating()
+        Sql("INSERT INTO tblExams_ExtraRooms (ExamRoom, Comment, ExamDate, StartTime, Supervisor, ExamsSubject) VALUES (N'ΕΞ-104', N'Διάδρομος', N'2026/06/01', N'08:00', N'', @p0)", Greek)
+        Sql("INSERT INTO tblExams_ExtraRooms (ExamRoom, Comment, ExamDate, StartTime, Supervisor, ExamsSubject) VALUES (N'ΕΞ-104', N'Διάδρομος', N'2026/06/02', N'08:00', N'', @p0)", Maths)
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage7)
+            ShowTab(f.TabControl4, f.TabPage13)
+            Dim grid = f.dgvTeacherSup
+            Dim day = Function(d As Integer) grid.Columns(New Date(2026, 6, d).ToString("ddd dd/MM/yyyy") & " 08:00").Index
+            Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("ΟΝΟΜΑΤΕΠΩΝΥΜΟ").Value) = Teachers(0)).Index
+            Dim extra = Function() Sql("SELECT ExamDate, Supervisor FROM tblExams_ExtraRooms ORDER BY ExamDate").Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)).ToList()
+            CallPrivate(f, "DgvTeacherSup_CellValidating", grid, Validating(day(2), row, "ΕΞ-104"))
+            Assert.Equal({"2026/06/01 ", "2026/06/02 " & Teachers(0)}, extra())
+            Sql("UPDATE tblExams_ExtraRooms SET Supervisor=@p0", Teachers(0))
+            grid(day(2), row).Value = "ΕΞ-104"
+            CallPrivate(f, "DgvTeacherSup_CellValidating", grid, Validating(day(2), row, ""))
+            Assert.Equal({"2026/06/01 " & Teachers(0), "2026/06/02 "}, extra())
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>The checks' data: supervisors of both sessions (one outside the school, one room of day 2 without), an unavailable supervisor, a parent supervising the child, extra duties.</summary>
     Private Shared Sub SeedChecks()
         SeedSeating()
