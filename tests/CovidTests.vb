@@ -386,6 +386,25 @@ Public Class CovidTests
             End Sub)
     End Sub
 
+    ''' <summary>A search whose first word finds no student lists none; edits of two records saved together are both kept.</summary>
+    <Fact>
+    Public Sub SearchWithoutMatchAndEditsOfTwoRecords()
+        Dim today = Seed()
+        SeedRecords(today, today.AddDays(-2))
+        ModalScripts.RunFromMain(Of Global.Melvirel.frmKrousmaEpafi)("msMainMenu_COVID_KrousmataEpafes_Click",
+            Sub(f)
+                f.txtSearchTerm.Text = "Ωωωω " & A2
+                Application.DoEvents()
+                Assert.Equal(0, f.cbStudents.Items.Count)
+                f.TabControl1.SelectedTab = f.TabPage2
+                Application.DoEvents()
+                RowOf(f.dgvContacts_ViewEdit, A2).Cells("Σχόλια").Value = "Προληπτικά"
+                RowOf(f.dgvContacts_ViewEdit, A4).Cells("Σχόλια").Value = "Προληπτικά"
+                f.btnSaveChanges.PerformClick()
+            End Sub)
+        Assert.Equal({"Προληπτικά", "Προληπτικά"}, Sql("SELECT Comments FROM tblCOVID_KrousmaEpafi WHERE StudentAM IN (@p0, @p1)", A2, A4).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
+    End Sub
+
     ''' <summary>Clicks a button cell of frmKrousmaEpafi's records list in the row of the student.</summary>
     Private Shared Sub ClickRecordCell(f As Global.Melvirel.frmKrousmaEpafi, am As Integer, column As String)
         Dim row = RowOf(f.dgvContacts_ViewEdit, am)
