@@ -398,6 +398,27 @@ Public Class SmsTests
         f.Dispose()
     End Sub
 
+    ''' <summary>The report of the messages sent to a student with no mobile of its own goes to the printer.</summary>
+    <Fact>
+    Public Sub FrmEditPhoneNumbers_PrintsTheReportOfAStudentWithoutAMobile()
+        Seed()
+        Sql("UPDATE tblRegistration_Students SET StMobNo=NULL WHERE AM=@p0", AM)
+        ModalScripts.Reset()
+        Dim f As New Global.Melvirel.frmEditPhoneNumbers
+        f.Show()
+        Application.DoEvents()
+        f.txtSearch.Text = AM.ToString()
+        f.dgvPhones.CurrentCell = f.dgvPhones.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Μαθητής/Καθηγητής").Value).Contains("Σμυρνάκη")).Cells("Τηλέφωνο Πατέρα")
+        ModalScripts.AcceptPrint()
+        Try
+            f.MnuPrint_To_All.PerformClick()
+            ModalScripts.Check()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FrmDailyAbsenceReport_SendsTheTeacherAnSmsForPeriodsWithoutAbsences()
         Using ws As New WebSmsStandIn(25)
