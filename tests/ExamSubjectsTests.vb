@@ -217,6 +217,23 @@ Public Class ExamTimeTableTests
         End Try
     End Sub
 
+    ''' <summary>A click on the timetable's top-left corner leaves the timetable and the cursor as they were.</summary>
+    <Fact>
+    Public Sub CornerClickLeavesTimetable()
+        Seed()
+        SeedTimeTable()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage2)
+            CallPrivate(f, "DgvExamTimeTable_CellClick", f.dgvExamTimeTable, New DataGridViewCellEventArgs(-1, -1))
+            Assert.Equal(Cursors.Default, f.Cursor)
+            f.cmdSaveExamTimeTable.PerformClick()
+            Assert.Equal({Greek & "@2026/06/01", Maths & "@2026/06/02"}, Saved())
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>Auto-scheduling puts subjects that share a student on different days from today on; Delete all empties the timetable.</summary>
     <Fact>
     Public Sub AutoSchedulesWithoutClashesAndDeletesAll()
