@@ -157,6 +157,30 @@ Public Class RegistrationTests
     End Sub
 
     ''' <summary>
+    ''' A pupil with only last year's registration: the track (ΟΜΠ) changed in the form goes into
+    ''' the student row, while last year's registration keeps the track it was stored with.
+    ''' </summary>
+    <Fact>
+    Public Sub Save_PastYearPupil_StoresTheEditedTrack()
+        Seed()
+        Dim id = SeedTwoYears(8110, "Θεοδώρου")
+        TestHost.Sql("DELETE FROM tblRegistration_Registration WHERE AM=8110 AND SchoolYear=@p0", RegistrationHost.SchoolYear())
+        Dim f As New frmRegistration_RegisterStudent With {._StudentID = id}
+        f.Show()
+        Application.DoEvents()
+        Assert.Equal("Κλασική", f.txtOMP.Text)
+        f.txtOMP.Text = "Θετική"
+        TestHost.Messages.Clear()
+        f.mnuFile_Save.PerformClick()
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η αποθήκευση ολοκληρώθηκε με επιτυχία"))
+        Assert.Equal("Θετική", TestHost.Sql("SELECT OMP FROM tblRegistration_Students WHERE AM=8110").Rows(0)(0))
+        Assert.Equal("Κλασική", TestHost.Sql("SELECT OMP FROM tblRegistration_Registration WHERE AM=8110").Rows(0)(0))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' The registration number (AM) rules of ValidateDataBeforeSaving: a number another student
     ''' holds, a number that is not a number, and differing numbers in the three registrations each
     ''' stop the save with the program's message and write nothing.
