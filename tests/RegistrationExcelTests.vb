@@ -265,4 +265,37 @@ Public Class RegistrationExcelTests
             IO.File.Delete(file)
         End Try
     End Sub
+
+    ''' <summary>Settings > Load data > Other school: a workbook of two sheets, the second the longer, has the pupils of both added.</summary>
+    <Fact>
+    Public Sub LoadData_OtherSchool_AddsThePupilsOfEverySheet()
+        RegistrationHost.Seed()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "OtherSchool-8209.xlsx")
+        WriteSheet(file, {"Μητρώο", "Επώνυμο", "Όνομα"}, {"", "Σάββα", "Λουκάς"})
+        Using wb As New XLWorkbook(file)
+            Dim ws = wb.Worksheet("Sheet1").CopyTo("Sheet2")
+            ws.Cell(2, 2).SetValue("Ζαχαρίου")
+            ws.Cell(3, 2).SetValue("Ευθυμίου")
+            ws.Cell(3, 3).SetValue("Ηρώ")
+            wb.Save()
+        End Using
+        Try
+            Dim f As New frmRegistration_RegisterStudent
+            f.Show()
+            Application.DoEvents()
+            TestHost.Answers.Enqueue(DialogResult.OK)
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            TestHost.Answers.Enqueue(DialogResult.OK)
+            RegistrationHost.FileDialogPick(file)
+            f.mnuSettings_LoadData_OtherSchool.PerformClick()
+            Application.DoEvents()
+            Dim names = TestHost.Sql("SELECT LastName FROM tblRegistration_Students WHERE AM=0 ORDER BY LastName").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
+            Assert.Equal({"Ευθυμίου", "Ζαχαρίου", "Σάββα"}, names)
+            f.Close()
+            f.Dispose()
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
 End Class
