@@ -132,6 +132,31 @@ Public Class RegistrationFormsTests
         f.Dispose()
     End Sub
 
+    ''' <summary>Settings > Exclude: a double-click on a column header (to size the column) marks no pupil.</summary>
+    <Fact>
+    Public Sub Exclude_HeaderDoubleClickMarksNoPupil()
+        RegistrationHost.Seed()
+        SeedStudent(8306, "Α", "Ηλιάδη", "Β", RegistrationHost.SchoolYear(-1))
+        Dim f As New frmRegistration_RegisterStudent
+        f.Show()
+        Application.DoEvents()
+        Dim clicked = False
+        RegistrationHost.WhenShown(Of frmRegistration_Exclude)(
+            Sub(x)
+                x.txtSearch.Text = "Ηλιάδη"
+                x.dgvOpen.CurrentCell = x.dgvOpen.Rows(0).Cells("AM")
+                CallPrivate(x, "dgvOpen_CellDoubleClick", x.dgvOpen, New DataGridViewCellEventArgs(1, -1))
+                clicked = True
+                x.Close()
+            End Sub)
+        f.mnuSettings_Exclude.PerformClick()
+        Application.DoEvents()
+        Assert.True(clicked)
+        Assert.False(CBool(TestHost.Sql("SELECT Exclude FROM tblRegistration_Students WHERE AM=8306").Rows(0)(0)))
+        f.Close()
+        f.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Settings > Options opens the general settings on the registration page only (TabPage8);
     ''' what is saved there changes the registration form: «Ειδικότητα» instead of
