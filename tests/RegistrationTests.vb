@@ -352,6 +352,39 @@ Public Class RegistrationTests
     End Sub
 
     ''' <summary>
+    ''' The custom card (8) prints a health answer of two lines, typed in its multi-line box;
+    ''' the card prints the first answer row, so the answer is made the student's only one.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintCard_CustomCardPrintsTwoLineAnswer()
+        Seed()
+        Dim restore = RegistrationHost.PrintSettings("Λύκειο8119", 8)
+        Try
+            Dim f As New frmRegistration_RegisterStudent
+            f.Show()
+            Application.DoEvents()
+            For Each t In {"tblRegistration_Students", "tblRegistration_Registration", "tblRegistration_OtherInfo"}
+                TestHost.Sql("DELETE FROM " & t & " WHERE AM=8119")
+            Next
+            RegistrationHost.FillNewStudent(f, "8119", "Λοΐζου")
+            f.txtStudentHealthProblems.Text = "Άσθμα" & vbCrLf & "Αλλεργία στη γύρη"
+            f.mnuFile_Save.PerformClick()
+            TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=8119 AND StudentHealthProblems=N''")
+            Dim since = DateTime.Now
+            RegistrationHost.PrintDialogOK()
+            f.mnuFile_Print_Default.PerformClick()
+            Application.DoEvents()
+            Dim pdf = RegistrationHost.WaitForPdf(since, "Λύκειο8119")
+            Assert.NotNull(pdf)
+            Assert.Equal(1, RegistrationHost.PdfPages(pdf))
+            f.Close()
+            f.Dispose()
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' File > Print all registrations > Class A > this year: the cards of every pupil registered
     ''' in class A in the year after Settings.SchoolYear, in one job, one card after the other. The
     ''' second pupil is saved when the print asks, and the form keeps the record that save made.
