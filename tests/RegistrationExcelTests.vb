@@ -162,6 +162,41 @@ Public Class RegistrationExcelTests
     End Sub
 
     ''' <summary>
+    ''' Settings > Print changes with a sheet that ends in a row without Μητρώο (a footer) and a
+    ''' pupil whose registration has no birth date: the footer is passed over, and the file's
+    ''' date is listed against the empty one.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintChanges_PassesOverRowsWithoutAMAndListsAMissingBirthDate()
+        RegistrationHost.Seed()
+        SeedStudent(8209, "Κωνσταντίνου", "Άννα")
+        TestHost.Sql("UPDATE tblRegistration_Students SET DateOfBirth=NULL WHERE AM=8209")
+        Dim file = IO.Path.Combine(Environment.CurrentDirectory, "MySchool.xlsx")
+        WriteSheet(file, {"Μητρώο", "Επώνυμο", "Όνομα", "Ημ/νία Γέννησης"},
+                   {"8209", "Κωνσταντίνου", "Άννα", "2011/03/04"},
+                   {"", "Σύνολο μαθητών: 1", "", ""})
+        Try
+            Dim f As New frmRegistration_RegisterStudent
+            f.Show()
+            Application.DoEvents()
+            Dim since = DateTime.Now
+            f.mnuSettings_PrintChanges.PerformClick()
+            Application.DoEvents()
+            Using wb = RegistrationHost.ShownWorkbook(since, "8209")
+                Assert.NotNull(wb)
+                Assert.DoesNotContain(Rows(wb.Worksheet("Sheet1")), Function(r) r.Contains("Σύνολο μαθητών: 1"))
+                Dim changed = Rows(wb.Worksheet("Sheet2"))
+                Assert.Equal({"8209", "Κωνσταντίνου", "Άννα", "Ημ/νία Γέννησης", "2011/03/04", ""}, changed(1))
+                Assert.Equal(2, changed.Count)
+            End Using
+            f.Close()
+            f.Dispose()
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Settings > Load data > MySchool: the pupils of the school's own .xlsx, picked in the file
     ''' dialog, are added or updated, with this year's registration; the contact telephone becomes
     ''' the SMS choice (the mother's mobile gives 3). Pupils missing from the file are kept (No).
