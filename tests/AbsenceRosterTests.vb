@@ -97,6 +97,43 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' The roster marks the students of an activity of its date and period, one of three AMs
+        ''' listed, and not a student whose activity is on another day.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmSelectAbsentStudents_MarksTheStudentsOfTheDaysActivity()
+            Const Teacher As String = "Κατάλογος Δραστηριότητες"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8721, "Ευαγγέλου", "Ελένη", "Τ7Γ")
+            AddStudent(8722, "Ζαχαρίου", "Ζωή", "Τ7Γ")
+            AddLesson(Teacher, Monday, 2, "Τ7Γ", "Βιολογία")
+            Sql("DELETE FROM Activities WHERE ActTeacherName=@p0", Teacher)
+            Sql("INSERT INTO Activities (ActName, ActDesc, ActPeriod, ActDate, ActTmSynd, ActAM, ActRptText, ActTeacherName, ActSupervisor) VALUES (N'Χορωδία', N'', N'2;3', @p0, N'', N'8799,8721,8798', N'', @p1, N'')", Monday.ToString("yyyy/MM/dd"), Teacher)
+            Sql("INSERT INTO Activities (ActName, ActDesc, ActPeriod, ActDate, ActTmSynd, ActAM, ActRptText, ActTeacherName, ActSupervisor) VALUES (N'Θέατρο', N'', N'2', @p0, N'', N'8722,8797', N'', @p1, N'')", Monday.AddDays(1).ToString("yyyy/MM/dd"), Teacher)
+            LoadTables()
+            Dim f As New FrmAbsence
+            f.Show()
+            f.DateTimePicker1.Value = Monday
+            Dim marked As New List(Of Integer)
+            Try
+                Using dlg As New WhenShown(Of frmSelectAbsentStudents)(
+                    Sub(d)
+                        marked.AddRange({8721, 8722}.Where(Function(am) RowOf(d.DataGridView2, "ΑΜ", am).Cells("Επίθετο").Style.BackColor = Color.DarkGoldenrod))
+                        d.Close()
+                    End Sub)
+                    ClickCell(f, "DataGridView1_CellClick", f.DataGridView2, "AM", -1)
+                End Using
+            Finally
+                Sql("DELETE FROM Activities WHERE ActTeacherName=@p0", Teacher)
+                CopyTableActivities_()
+                f.Close()
+                f.Dispose()
+            End Try
+            Assert.Equal({8721}, marked)
+        End Sub
+
+        ''' <summary>
         ''' Puts the mouse over the student's surname in the roster and asks the grid's
         ''' CellToolTipTextNeeded handler for the tooltip, as the grid does when the mouse rests there.
         ''' </summary>
