@@ -527,6 +527,34 @@ Public Class SmsTests
         End Using
     End Sub
 
+    ''' <summary>The first-period lateness SMS leaves out a student late only in a later period and texts one late in the first.</summary>
+    <Fact>
+    Public Sub FrmReport_SMS_FirstPeriodDelaySmsOnlyForTheFirstPeriod()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Dim now = AbsentToday()
+            Dim late = Global.Melvirel.mdCopyTablesToPublicVar.Absence_.Rows(0)
+            late("Delay") = 10
+            late("Period") = 3
+            Dim culture = Thread.CurrentThread.CurrentCulture
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("el-GR")
+            Dim f As New Global.Melvirel.frmReport_SMS With {.Date2Display = now}
+            Try
+                f.SendSMSDelayFirstPeriod(now)
+                Assert.Empty(ws.Sent())
+                late("Period") = 1
+                f.SendSMSDelayFirstPeriod(now)
+            Finally
+                f.Dispose()
+                Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Dim sent = ws.Sent()
+            Assert.Equal({FatherPhone, PermanentPhone}, sent.Select(Function(l) l(3)).OrderBy(Function(p) p).ToArray())
+            Assert.EndsWith("καθυστέρησε να μπεί στην τάξη την 1η περίοδο.", sent(0)(5))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AutoAbsenceSms_SendsOncePerDayAsTblAutoSmsSays()
         Using ws As New WebSmsStandIn(25)
