@@ -162,6 +162,35 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' A roster longer than a page (35 students) prints on two pages, each headed by the school's name.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmSelectAbsentStudents_PrintsALongRosterOnTwoPages()
+            Const Teacher As String = "Εκτυπώσεις Μακρύ Κατάλογο"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            For am = 8561 To 8595
+                AddStudent(am, "Μαθητής" & am, "Όνομα", "Τ5Η")
+            Next
+            AddLesson(Teacher, Monday, 2, "Τ5Η", "Πληροφορική")
+            LoadTables()
+            Dim f As New FrmAbsence
+            f.Show()
+            f.DateTimePicker1.Value = Monday
+            Dim text As String = Nothing
+            Using dlg As New WhenShown(Of frmSelectAbsentStudents)(
+                Sub(d)
+                    text = ActivityFixture.PrintMarked("ABS2LONGROSTER", Sub() d.cmdPrint.PerformClick())
+                    d.Close()
+                End Sub)
+                ClickCell(f, "DataGridView1_CellClick", f.DataGridView2, "AM", -1)
+            End Using
+            f.Close()
+            f.Dispose()
+            Assert.Equal(2, Split(text, "ABS2LONGROSTER").Length - 1)
+        End Sub
+
+        ''' <summary>
         ''' FrmAbsence_Delay's «Συγκεντρωτικής Κατάστασης Τμήματος» prints the selected class landscape:
         ''' a box for AM, surname and name and one for each late arrival, in the header and in each
         ''' student's row (a student without lateness gets empty ones).
