@@ -708,6 +708,51 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' Taking today, instead of the own class, the class that another teacher teaches in the period,
+        ''' where that teacher already took the own class, locks that one swap and no other swap row.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmSelectAbsentStudents_SwappedClassLocksOnlyThatSwap()
+            Const Teacher As String = "Εναλλαγή Πρώτη"
+            Const Other As String = "Εναλλαγή Δεύτερη"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            ClearTeacher(Other)
+            Dim today = MyModule.GetDateTimeFromSQLServer().Date
+            Dim day = MyModule.GetDayNameByDate(today)
+            AddStudent(8181, "Ρήγα", "Ροδάνθη", "ΤΕ1")
+            AddStudent(8182, "Σάββα", "Σοφία", "ΤΕ2")
+            AddLesson(Teacher, today, 3, "ΤΕ1", "Ιστορία")
+            AddLesson(Teacher, today, 5, "ΤΕ2", "Ιστορία")
+            AddLesson(Other, today, 3, "ΤΕ2", "Γεωγραφία")
+            Sql("DELETE FROM tblAlternateWeeks WHERE FirstTeacher IN (@p0, N'Άσχετος Α')", Other)
+            Sql("INSERT INTO tblAlternateWeeks (AWDate, DayName, AWPeriod, FirstTeacher, FirstTmSynd, SecondTeacher, SecondTmSynd, AWWeekOddEven, AWLocked) VALUES (@p0, @p1, 3, @p2, N'ΤΕ2', @p3, N'ΤΕ1', 0, 0)", today, day, Other, Teacher)
+            Sql("INSERT INTO tblAlternateWeeks (AWDate, DayName, AWPeriod, FirstTeacher, FirstTmSynd, SecondTeacher, SecondTmSynd, AWWeekOddEven, AWLocked) VALUES (@p0, @p1, 4, N'Άσχετος Α', N'ΤΕ8', N'Άσχετος Β', N'ΤΕ9', 0, 0)", today, day)
+            LoadTables()
+            Dim f As New FrmAbsence
+            f.Show()
+            f.DateTimePicker1.Value = today
+            Using dlg As New WhenShown(Of frmSelectAbsentStudents)(
+                Sub(d)
+                    Using pick As New WhenShown(Of frmSelectTmhmaSyndidaskalia)(
+                        Sub(p)
+                            p.lblSelection.Text = "ΤΕ2"
+                            p.lblSubject.Text = "Ιστορία"
+                            p.Close()
+                        End Sub)
+                        Handle(d, "Lnk_lblTmhmaSyndidaskalia_LinkClicked", d.lnk_lblTmhmaSyndidaskalia, New LinkLabelLinkClickedEventArgs(Nothing))
+                    End Using
+                    d.Close()
+                End Sub)
+                ClickCell(f, "DataGridView1_CellClick", f.DataGridView3, "AM", -1)
+            End Using
+            f.Close()
+            f.Dispose()
+            Dim locks = Sql("SELECT FirstTeacher, AWLocked FROM tblAlternateWeeks WHERE FirstTeacher IN (@p0, N'Άσχετος Α') ORDER BY AWPeriod", Other).Rows.Cast(Of DataRow).Select(Function(r) r("FirstTeacher") & "=" & CInt(r("AWLocked"))).ToArray()
+            Assert.Equal({Other & "=1", "Άσχετος Α=0"}, locks)
+        End Sub
+
+        ''' <summary>
         ''' The roster of the period exports to Excel without the «Απών» column and the «Κανένας» row.
         ''' </summary>
         <Fact>
