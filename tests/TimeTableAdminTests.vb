@@ -117,6 +117,32 @@ Public Class TimeTableAdminTests
     End Sub
 
     ''' <summary>
+    ''' With every staff name registered the staff list is empty and no new name is chosen: Replace,
+    ''' even confirmed, leaves the unknown name as it is instead of blanking it everywhere.
+    ''' </summary>
+    <Fact>
+    Public Sub OrphanEntries_WithNoStaffNameChosen_ReplacesNothing()
+        LogInAdmin()
+        Dim orphan = "Ξανθάκης Ξ."
+        Sql("INSERT INTO AbscentTeachers (FullName, AbDate) VALUES (@p0, '2026/09/09')", orphan)
+        Sql("UPDATE Teachers SET PMP=N'orph-' + FullName WHERE PMP=N''")
+        Try
+            Assert.True(OpenFromMain(Of Global.Melvirel.FrmOrphanEntries)(Sub(m) m.msMainMenu_Admin_AdminSettings_OrphanEntries.PerformClick(),
+                Sub(f)
+                    Assert.Equal(0, f.dgvNotRegisteredTeachers.Rows.Count)
+                    f.dgvEntryTeacher.CurrentCell = f.dgvEntryTeacher.Item(0, GridRow(f.dgvEntryTeacher, 0, orphan))
+                    Application.DoEvents()
+                    Answers.Enqueue(DialogResult.Yes)
+                    f.cmdReplace.PerformClick()
+                    Answers.Clear()
+                End Sub))
+        Finally
+            Sql("UPDATE Teachers SET PMP=N'' WHERE PMP LIKE N'orph-%'")
+        End Try
+        Assert.Equal(1, Sql("SELECT * FROM AbscentTeachers WHERE FullName=@p0", orphan).Rows.Count)
+    End Sub
+
+    ''' <summary>
     ''' A class name used in records but absent from the timetable is renamed everywhere to a
     ''' timetable class, and the students left twice in that class are removed once.
     ''' </summary>
