@@ -131,6 +131,33 @@ Public Class OffenceAssignTests
         FormDriver.NoErrors()
     End Sub
 
+    ''' <summary>
+    ''' The class's lessons are gone from the database while the week still shows them (another user
+    ''' cleared the timetable): a click saves nothing and returns, instead of walking the calendar on
+    ''' for ever. Were it still walking after 20 s, a lesson comes back and the walk records it.
+    ''' </summary>
+    <Fact>
+    Public Sub Assign_WithNoLessonLeftInTheDatabase_SavesNothingAndReturns()
+        OffenceFixture.Seed()
+        Timetable()
+        Dim id = OffenceFixture.FileOffence("Αντιγραφή στο διαγώνισμα", temp:=False)
+        OffenceFixture.Punish(id, 0, 1)     ' 2 περίοδοι αποβολή
+        Dim f = Open(id, 6101)
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=@p0", OffenceFixture.ClassName)
+        Dim done As New Threading.ManualResetEventSlim
+        Dim lessonBack = Threading.Tasks.Task.Run(Sub()
+                                                      If Not done.Wait(20000) Then TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Δευτέρα', 1, N'Μάθημα', @p1, N'Α1')", OffenceFixture.Reporter, OffenceFixture.ClassName)
+                                                  End Sub)
+        Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 1), 1))
+        Pump()
+        done.Set()
+        lessonBack.Wait()
+        Assert.Equal(0, CInt(TestHost.Sql("SELECT COUNT(*) FROM Absence_Delay WHERE StudentID=@p0", StudentId(6101)).Rows(0)(0)))
+        f.Close()
+        f.Dispose()
+        Timetable()
+    End Sub
+
     ''' <summary>The parent letter, the offence report and the SMS preview of an assigned suspension.</summary>
     <Fact>
     Public Sub Assigned_Suspension_IsPrintedAndPreviewedAsSms()
