@@ -158,6 +158,22 @@ Public Class OffenceAssignTests
         Timetable()
     End Sub
 
+    ''' <summary>A pupil with a suspension still to be placed on the week stays red, though a later offence of theirs needs no periods.</summary>
+    <Fact>
+    Public Sub Pupil_WithASuspensionToPlace_StaysRed_AfterALaterOffence()
+        OffenceFixture.Seed()
+        Timetable()
+        Dim id = OffenceFixture.FileOffence("Ύβρεις σε συμμαθητή", temp:=False)
+        Dim later = OffenceFixture.FileOffence("Ρίψη χαρτιών", temp:=False)
+        OffenceFixture.Punish(id, 0, 1)     ' 2 περίοδοι αποβολή
+        TestHost.Sql("UPDATE tblOffences_Students SET ofPun_Punishment=N'Παιδαγωγικός Διάλογος', ofPun_SavedTemp=0 WHERE of_st_OffenceID=@p0", later)
+        Dim f = Open(id, 6101)
+        Assert.Equal(Color.Red, f.dgvStudents.CurrentRow.Cells("AM").Style.BackColor)
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
+
     ''' <summary>The parent letter, the offence report and the SMS preview of an assigned suspension.</summary>
     <Fact>
     Public Sub Assigned_Suspension_IsPrintedAndPreviewedAsSms()
