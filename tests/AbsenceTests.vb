@@ -287,6 +287,8 @@ Namespace Absences
                 End If
                 Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso Match(x))
                 If f Is Nothing Then Return
+                ' A message box still up (shown by the form's Load, say) is answered first.
+                If Application.OpenForms.Cast(Of Form).Any(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible) Then Return
                 Tm.Stop()
                 Ran = True
                 Shown = f
