@@ -10,6 +10,9 @@ export LD_LIBRARY_PATH="$ROOT/.run/windows${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 # that runs of two checkouts on one machine do not read each other's files.
 export TMPDIR="$ROOT/.run/tmp"
 mkdir -p "$TMPDIR"
+# Mono's file dialog opens in the last folder it kept in ~/.mono/mwf_config; a folder of a removed
+# checkout makes it hang, so each run starts without it.
+rm -f "$HOME/.mono/mwf_config"
 xvfb-run -a dotnet test tests/Melvirel.Tests.vbproj --no-build --blame-hang-timeout 5m ${MELVIREL_TEST_FILTER:+--filter "$MELVIREL_TEST_FILTER"} 2>&1 | tee .run/test.log
 RC=${PIPESTATUS[0]}
 LINE=$(grep -E "Failed:[[:space:]]*[0-9]+, Passed:[[:space:]]*[0-9]+" .run/test.log | tail -1)
