@@ -90,6 +90,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 .LineAlignment = StringAlignment.Center
             }
 
+        Try
         Dim dtReg As DataTable 'Registration
         Dim dtOtherInfo As DataTable 'Other Info
         Dim dtRegistration As DataTable 'Data Registration
@@ -186,7 +187,9 @@ Partial Public Class frmRegistration_RegisterStudent
                     ' drawn inside the Using block, before the stream is disposed.
                     Using MS As New System.IO.MemoryStream(PhotoByte, 0, PhotoByte.Length)
                         MS.Write(PhotoByte, 0, PhotoByte.Length)
-                        e.Graphics.DrawImage(Image.FromStream(MS, True), ImageArea)
+                        Using Img As Image = Image.FromStream(MS, True)
+                            e.Graphics.DrawImage(Img, ImageArea)
+                        End Using
 
                     End Using 'MemoryStream
 
@@ -249,7 +252,9 @@ Partial Public Class frmRegistration_RegisterStudent
 
                         Using MS As New System.IO.MemoryStream(PhotoByte, 0, PhotoByte.Length)
                             MS.Write(PhotoByte, 0, PhotoByte.Length)
-                            e.Graphics.DrawImage(Image.FromStream(MS, True), ImageArea)
+                            Using Img As Image = Image.FromStream(MS, True)
+                                e.Graphics.DrawImage(Img, ImageArea)
+                            End Using
 
                         End Using 'MemoryStream
 
@@ -970,15 +975,15 @@ Partial Public Class frmRegistration_RegisterStudent
             ' FatherLivingStatus 1 ticks "lives with the family", 2 ticks "does not live with the
             ' family" and 0 ticks "deceased". Any other value leaves all three boxes empty, and
             ' MotherLivingStatus follows the same rule.
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus") = 1, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus").ToString = "1", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, awC2, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus") = 2, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus").ToString = "2", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, bC, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus") = 0, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("FatherLivingStatus").ToString = "0", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
 
             Px = e.MarginBounds.Left
@@ -993,15 +998,15 @@ Partial Public Class frmRegistration_RegisterStudent
             Px = Px + ImageArea.Width
             format.Alignment = StringAlignment.Center
             ImageArea = New RectangleF(Px, Py, awC1, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus") = 1, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus").ToString = "1", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, awC2, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus") = 2, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus").ToString = "2", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
             Px = Px + ImageArea.Width
             ImageArea = New RectangleF(Px, Py, bC, 44)
-            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus") = 0, "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
+            e.Graphics.DrawString(If(dtReg.Rows(0).Item("MotherLivingStatus").ToString = "0", "☑", "□"), BirthPlaceFont, Brushes.Black, ImageArea, format)
             e.Graphics.DrawRectangle(Pens.Black, ImageArea.Left, ImageArea.Top, ImageArea.Width, ImageArea.Height)
 
             'NUMBER OF CHILDREN
@@ -1631,7 +1636,7 @@ Partial Public Class frmRegistration_RegisterStudent
             Dim QAsk As String
             ' Gets this student's custom-field answers, limited to enabled fields and sorted by
             ' CustomFieldOrder. Only the row count is used on this page.
-            QAsk = "SELECT tblRegistration_OtherInfo.CustomFieldCode, CustomFieldAns, CustomFieldLongText FROM tblRegistration_OtherInfo JOIN tblRegistration_CustomFields ON tblRegistration_OtherInfo.CustomFieldCode=tblRegistration_CustomFields.CustomFieldCode WHERE CustomFieldEnabled=1 AND AM=" & StAM & " ORDER BY CustomFieldOrder"
+            QAsk = "SELECT tblRegistration_OtherInfo.CustomFieldCode, CustomFieldAns, CustomFieldLongText FROM tblRegistration_OtherInfo JOIN tblRegistration_CustomFields ON tblRegistration_OtherInfo.CustomFieldCode=tblRegistration_CustomFields.CustomFieldCode WHERE CustomFieldEnabled=1 AND AM=" & "'" & Replace(StAM, "'", "''") & "'" & " ORDER BY CustomFieldOrder"
             dtQ = RunSqlAccessR(QAsk)
 
             DiffQ = dtQ.Rows.Count > 0
@@ -1725,6 +1730,9 @@ Partial Public Class frmRegistration_RegisterStudent
             End If
         End If
 
+        Finally
+            DisposeAll(FontDefault, StudentSurnameFont, StudentNameFont, StudentSurnameFontSmall, StudentNameFontSmall, ClassNameFont, BirthPlaceFont, BirthPlaceFontBold, AbsenceLabelFont, LessonNameFont, AbsenceSumFont, AbsenceSignFont, StudentSurnameFontBoldUnderline, StudentSurnameFontUnderline, StudentNameFontNormal, LastUpdateFont, format)
+        End Try
 
     End Sub
 

@@ -86,6 +86,9 @@ Partial Public Class frmRegistration_RegisterStudent
         If dt2.Rows.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf &
                        "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(NameFont, TitleFont, TitleBoldFont, TitleBoldFont_16_Bold, LargeFont_14, LargeFont_14_Regular,
+                       MediumFont_12, SmallFont_10, SmallFont_10_Bold, LargeFont_11, LargeFont_11_Bold, SmallFont_10_Italic_Bold,
+                       TinyFont_8_Bold, NameUnderlineBoldFont, NameUnderlineBoldFont_Medium, NameFont_Medium, NameFont_Small, MyStringFormat)
             Exit Sub
         End If
         Dim IndentL As Integer = 0
@@ -143,15 +146,15 @@ Partial Public Class frmRegistration_RegisterStudent
         ' FatherLivingStatus codes map to columns: 1 lives with the family, 2 does not, and 0
         ' deceased. Each cell tests its own code, so a single box is ticked for 0, 1 or 2 and none
         ' for any other value.
-        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus") = 1, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus").ToString = "1", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14b, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus") = 2, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus").ToString = "2", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14c, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus") = 0, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("FatherLivingStatus").ToString = "0", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin = e.MarginBounds.Left
         TopMargin += MyRect.Height
@@ -164,15 +167,15 @@ Partial Public Class frmRegistration_RegisterStudent
         MyStringFormat.Alignment = StringAlignment.Center
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14, 40)
         ' Same code mapping as the father's row.
-        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus") = 1, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus").ToString = "1", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14b, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus") = 2, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus").ToString = "2", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin += MyRect.Width
         MyRect = New RectangleF(LeftMargin, TopMargin, NameWidth14c, 40)
-        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus") = 0, "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
+        e.Graphics.DrawString(If(dt3.Rows(0)("MotherLivingStatus").ToString = "0", "☑", "□"), SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         e.Graphics.DrawRectangle(Pens.Black, MyRect.Left, MyRect.Top, MyRect.Width, MyRect.Height)
         LeftMargin = e.MarginBounds.Left
         TopMargin += MyRect.Height
@@ -302,7 +305,7 @@ Partial Public Class frmRegistration_RegisterStudent
         e.Graphics.DrawString("Γ2.", SmallFont_10_Bold, Brushes.Black, MyRect, MyStringFormat)
         LeftMargin += MyRect.Width
         Dim LM As Integer = LeftMargin
-        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin, 40)
+        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin + e.MarginBounds.Left, 40)
         e.Graphics.DrawString("Στην περίπτωση εν διαστάσει ή διαζευγμένων γονέων, δηλώστε το όνομα του γονέα που είναι υπεύθυνος/η για την καθημερινή φύλαξη, " &
             "φροντίδα και  επιμέλεια του παιδιού: ", LargeFont_11, Brushes.Black, MyRect, MyStringFormat)
         TopMargin += MyRect.Height
@@ -380,7 +383,7 @@ Partial Public Class frmRegistration_RegisterStudent
         If MyDataRows.Count > 0 Then
             Names = Strings.Left(Names, Names.Length - 2)
         End If
-        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin, 20)
+        MyRect = New RectangleF(LeftMargin, TopMargin, e.MarginBounds.Width - LeftMargin + e.MarginBounds.Left, 20)
         e.Graphics.DrawString(Names, SmallFont_10, Brushes.Black, MyRect, MyStringFormat)
         TopMargin += MyRect.Height
         LeftMargin = LM
@@ -655,6 +658,9 @@ Partial Public Class frmRegistration_RegisterStudent
         ' This page always asks for another one after it; PageNo advances to count this page.
         PageNo += 1
         e.HasMorePages = True
+        DisposeAll(NameFont, TitleFont, TitleBoldFont, TitleBoldFont_16_Bold, LargeFont_14, LargeFont_14_Regular,
+                   MediumFont_12, SmallFont_10, SmallFont_10_Bold, LargeFont_11, LargeFont_11_Bold, SmallFont_10_Italic_Bold,
+                   TinyFont_8_Bold, NameUnderlineBoldFont, NameUnderlineBoldFont_Medium, NameFont_Medium, NameFont_Small, MyStringFormat)
     End Sub
 
 #End Region

@@ -128,7 +128,7 @@ Partial Public Class frmRegistration_RegisterStudent
         Dim LastRecForThisRec As Boolean = If(Not IsNothing(rowReg) And dtReg1.Rows.Count > 0, Object.Equals(rowReg, dtReg1.Rows(dtReg1.Rows.Count - 1)), False)
         ' W1 means the latest registration has an empty reReceiptNo. W2 further down means it has
         ' one. At most one of the two can be true, and the signature lines depend on either.
-        Dim LastRecForThisRecW1 As Boolean = (LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo") = "")
+        Dim LastRecForThisRecW1 As Boolean = (LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo").ToString = "")
 
         ' The first-registration part is drawn gray unless this is the latest registration without
         ' a re-enrolment receipt.
@@ -391,8 +391,8 @@ Partial Public Class frmRegistration_RegisterStudent
 
             TextPosX += r.Width
 
-            ' The width is measured from the left edge.
-            r = New RectangleF(TextPosX, y, e.MarginBounds.Width + e.MarginBounds.Left - 240, RowsPerRec)
+            ' The width runs from the current X to the right margin.
+            r = New RectangleF(TextPosX, y, e.MarginBounds.Width - 240, RowsPerRec)
             If Not IsNothing(rowReg) Then
                 e.Graphics.DrawString(rowReg("TransferSubjects"), BoldFont, fFont, r, sf)
             End If
@@ -408,7 +408,7 @@ Partial Public Class frmRegistration_RegisterStudent
         TextPosX += r.Width
 
         ' The comments field ends at three quarters of the width.
-        r = New RectangleF(TextPosX, y, e.MarginBounds.Width * 3 / 4 - TextPosX, RowsPerRec)
+        r = New RectangleF(TextPosX, y, e.MarginBounds.Width * 3 / 4 + e.MarginBounds.Left - TextPosX, RowsPerRec)
         If Not IsNothing(rowReg) Then
             e.Graphics.DrawString(rowReg("Comments"), BoldFont, fFont, r, sf)
         End If
@@ -468,7 +468,7 @@ Partial Public Class frmRegistration_RegisterStudent
         y += r.Height
 
 
-        Dim LastRecForThisRecW2 As Boolean = If(LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo") <> "", True, False)
+        Dim LastRecForThisRecW2 As Boolean = If(LastRecForThisRec And Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo").ToString <> "", True, False)
 
 
         ' The re-enrolment line is black only when the latest registration carries a re-enrolment
@@ -519,7 +519,7 @@ Partial Public Class frmRegistration_RegisterStudent
 
 
         ' The receipt in brackets is added only when reReceiptNo is not empty.
-        If Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo") <> "" Then
+        If Not IsNothing(rowReg) AndAlso rowReg.Item("reReceiptNo").ToString <> "" Then
             rgResults = "(ΓΛ 273Β: "
             WriteText2p(e, rgResults, TextWidth, SchoolGrFontWidth, 1, BoldFont, TextPosX, y, sf, fFont, -1, RowsPerRec)
             TextPosX += TextWidth
@@ -606,6 +606,8 @@ Partial Public Class frmRegistration_RegisterStudent
 
         ' A full-width rule closes the block.
         e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, y, e.MarginBounds.Left + e.MarginBounds.Width, y)
+
+        DisposeAll(sf, TitleFont, SubTitleFont, RegularFont, BoldFont, CrossOutFont)
 
     End Sub
 

@@ -137,7 +137,7 @@ Where AM = " & AM & "
         ' SchoolYear, it is true only when the matched registration is the latest one on file.
         Dim isLastRec As Boolean = If(Not (IsNothing(dr2) = True) And ds2.Rows.Count > 0, dr2 Is ds2.Rows(ds2.Rows.Count - 1), False)
 
-        Dim bCanSignReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo") = "") 'May Sign for last registration
+        Dim bCanSignReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo").ToString = "") 'May Sign for last registration
         bCanSignReg1 = True
         If Not bCanSignReg1 Then
             drawBrushLine = drawBrushRef
@@ -415,7 +415,7 @@ Where AM = " & AM & "
             drawRect = New RectangleF(x, y, 240, Hoffset)
             e.Graphics.DrawString("Αν μεταφέρει μαθήματα διευκρινίστε: ", drawFont, drawBrushLine, drawRect, drawStringFormat)
             x = x + drawRect.Width
-            drawRect = New RectangleF(x, y, e.MarginBounds.Width + e.MarginBounds.Left - 240, Hoffset)
+            drawRect = New RectangleF(x, y, e.MarginBounds.Width - 240, Hoffset)
             If Not IsNothing(dr2) Then e.Graphics.DrawString(dr2("TransferSubjects"), drawFontBold, drawBrushLine, drawRect, drawStringFormat)
         End If
 
@@ -429,8 +429,8 @@ Where AM = " & AM & "
         e.Graphics.DrawString("Άλλες παρατηρήσεις: ", drawFont, drawBrushLine, drawRect, drawStringFormat)
         x = x + drawRect.Width
         ' This width ends at three quarters of the margin width. Because x includes the left
-        ' margin, for a left of 100 and width of 650: 487.5 - 240 = 247.5.
-        drawRect = New RectangleF(x, y, 3 * e.MarginBounds.Width / 4 - x, Hoffset)
+        ' margin, the margin is added back: for a left of 100 and width of 650: 487.5 + 100 - 240 = 347.5.
+        drawRect = New RectangleF(x, y, 3 * e.MarginBounds.Width / 4 + e.MarginBounds.Left - x, Hoffset)
         If Not IsNothing(dr2) Then e.Graphics.DrawString(dr2("Comments"), drawFontBold, drawBrushLine, drawRect, drawStringFormat)
 
         drawStringFormat.LineAlignment = StringAlignment.Center
@@ -492,7 +492,7 @@ Where AM = " & AM & "
         e.Graphics.DrawRectangle(Pens.Black, drawRect.Left, drawRect.Top,
              drawRect.Width, drawRect.Height)
 
-        Dim bCanSignReReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo") <> "")
+        Dim bCanSignReReg1 As Boolean = (isLastRec And Not IsNothing(dr2) = True AndAlso dr2("reReceiptNo").ToString <> "")
         bCanSignReReg1 = True
 
         Dim printReSign As Boolean = False
@@ -589,6 +589,8 @@ Where AM = " & AM & "
             y = y + drawRect.Height
             y = y + 5
         End If
+
+        DisposeAll(drawFontBig, drawFontTitle, drawFont, drawFontBold, drawFontStrike, drawStringFormat)
 
 
     End Sub

@@ -427,7 +427,6 @@ Partial Public Class frmRegistration_RegisterStudent
                     Dim row30 = sqlAllLevels.Select("RoomMateName<>''")
                     For Each row In row30
                         'dgvRoomMates
-                        dgvRoomMates.Rows.Add()
                         dgvRoomMates.Rows.Add(row("RoomMateName"))
                     Next
                     sql = "SELECT * FROM tblRegistration_Registration WHERE AM=" & AM & " ORDER BY SchoolYear"
@@ -545,7 +544,7 @@ Partial Public Class frmRegistration_RegisterStudent
                                 If Not IsDBNull(schoolyear(0)("reOMP")) AndAlso schoolyear(0)("reOMP") <> "" Then
                                     txtOMP.Text = schoolyear(0)("reOMP")
                                 Else
-                                    txtOMP.Text = schoolyear(0)("OMP")
+                                    txtOMP.Text = schoolyear(0)("OMP").ToString
                                 End If
                             End If
                         End If

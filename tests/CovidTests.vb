@@ -135,6 +135,24 @@ Public Class CovidTests
             End Sub)
     End Sub
 
+    ''' <summary>"Παρουσίαση Test to Stay" for several selected students gives each the server's date.</summary>
+    <Fact>
+    Public Sub TestToStayGivesTheSelectedStudentsTodaysDate()
+        Dim today = Seed()
+        Sql("INSERT INTO COVID_Test (StudentAM, ExpiryDate) VALUES (@p0, @p1)", A2, today.AddDays(-1))
+        ModalScripts.RunFromMain(Of Global.Melvirel.frmCovid_Test)("msMainMenu_COVID_ManageTests_Click",
+            Sub(f)
+                PickClass(f)
+                RightClick(f, RowOf(f.dgvStudents, A2).Cells("Επώνυμο"))
+                f.dgvStudents.ClearSelection()
+                RowOf(f.dgvStudents, A2).Cells("Επώνυμο").Selected = True
+                RowOf(f.dgvStudents, A3).Cells("Επώνυμο").Selected = True
+                ChooseMenuItem(f, "Παρουσίαση Test to Stay")
+                Assert.Equal(today, CDate(Expiry(A2)))
+                Assert.Equal(today, CDate(Expiry(A3)))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub VaccinationAndIllnessDatesGiveTheLatestSafePass()
         Dim today = Seed()
@@ -366,6 +384,25 @@ Public Class CovidTests
                 Application.DoEvents()
                 Assert.Empty(listed())
             End Sub)
+    End Sub
+
+    ''' <summary>A search whose first word finds no student lists none; edits of two records saved together are both kept.</summary>
+    <Fact>
+    Public Sub SearchWithoutMatchAndEditsOfTwoRecords()
+        Dim today = Seed()
+        SeedRecords(today, today.AddDays(-2))
+        ModalScripts.RunFromMain(Of Global.Melvirel.frmKrousmaEpafi)("msMainMenu_COVID_KrousmataEpafes_Click",
+            Sub(f)
+                f.txtSearchTerm.Text = "Ωωωω " & A2
+                Application.DoEvents()
+                Assert.Equal(0, f.cbStudents.Items.Count)
+                f.TabControl1.SelectedTab = f.TabPage2
+                Application.DoEvents()
+                RowOf(f.dgvContacts_ViewEdit, A2).Cells("Σχόλια").Value = "Προληπτικά"
+                RowOf(f.dgvContacts_ViewEdit, A4).Cells("Σχόλια").Value = "Προληπτικά"
+                f.btnSaveChanges.PerformClick()
+            End Sub)
+        Assert.Equal({"Προληπτικά", "Προληπτικά"}, Sql("SELECT Comments FROM tblCOVID_KrousmaEpafi WHERE StudentAM IN (@p0, @p1)", A2, A4).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
     End Sub
 
     ''' <summary>Clicks a button cell of frmKrousmaEpafi's records list in the row of the student.</summary>

@@ -157,6 +157,30 @@ Public Class RegistrationTests
     End Sub
 
     ''' <summary>
+    ''' A pupil with only last year's registration: the track (ΟΜΠ) changed in the form goes into
+    ''' the student row, while last year's registration keeps the track it was stored with.
+    ''' </summary>
+    <Fact>
+    Public Sub Save_PastYearPupil_StoresTheEditedTrack()
+        Seed()
+        Dim id = SeedTwoYears(8110, "Θεοδώρου")
+        TestHost.Sql("DELETE FROM tblRegistration_Registration WHERE AM=8110 AND SchoolYear=@p0", RegistrationHost.SchoolYear())
+        Dim f As New frmRegistration_RegisterStudent With {._StudentID = id}
+        f.Show()
+        Application.DoEvents()
+        Assert.Equal("Κλασική", f.txtOMP.Text)
+        f.txtOMP.Text = "Θετική"
+        TestHost.Messages.Clear()
+        f.mnuFile_Save.PerformClick()
+        Application.DoEvents()
+        Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η αποθήκευση ολοκληρώθηκε με επιτυχία"))
+        Assert.Equal("Θετική", TestHost.Sql("SELECT OMP FROM tblRegistration_Students WHERE AM=8110").Rows(0)(0))
+        Assert.Equal("Κλασική", TestHost.Sql("SELECT OMP FROM tblRegistration_Registration WHERE AM=8110").Rows(0)(0))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' The registration number (AM) rules of ValidateDataBeforeSaving: a number another student
     ''' holds, a number that is not a number, and differing numbers in the three registrations each
     ''' stop the save with the program's message and write nothing.
@@ -320,6 +344,39 @@ Public Class RegistrationTests
             Assert.NotNull(pdf)
             Assert.Equal(pages, RegistrationHost.PdfPages(pdf))
             Assert.Empty(TestHost.Messages)
+            f.Close()
+            f.Dispose()
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The custom card (8) prints a health answer of two lines, typed in its multi-line box;
+    ''' the card prints the first answer row, so the answer is made the student's only one.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintCard_CustomCardPrintsTwoLineAnswer()
+        Seed()
+        Dim restore = RegistrationHost.PrintSettings("Λύκειο8119", 8)
+        Try
+            Dim f As New frmRegistration_RegisterStudent
+            f.Show()
+            Application.DoEvents()
+            For Each t In {"tblRegistration_Students", "tblRegistration_Registration", "tblRegistration_OtherInfo"}
+                TestHost.Sql("DELETE FROM " & t & " WHERE AM=8119")
+            Next
+            RegistrationHost.FillNewStudent(f, "8119", "Λοΐζου")
+            f.txtStudentHealthProblems.Text = "Άσθμα" & vbCrLf & "Αλλεργία στη γύρη"
+            f.mnuFile_Save.PerformClick()
+            TestHost.Sql("DELETE FROM tblRegistration_OtherInfo WHERE AM=8119 AND StudentHealthProblems=N''")
+            Dim since = DateTime.Now
+            RegistrationHost.PrintDialogOK()
+            f.mnuFile_Print_Default.PerformClick()
+            Application.DoEvents()
+            Dim pdf = RegistrationHost.WaitForPdf(since, "Λύκειο8119")
+            Assert.NotNull(pdf)
+            Assert.Equal(1, RegistrationHost.PdfPages(pdf))
             f.Close()
             f.Dispose()
         Finally

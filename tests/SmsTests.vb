@@ -398,6 +398,27 @@ Public Class SmsTests
         f.Dispose()
     End Sub
 
+    ''' <summary>The report of the messages sent to a student with no mobile of its own goes to the printer.</summary>
+    <Fact>
+    Public Sub FrmEditPhoneNumbers_PrintsTheReportOfAStudentWithoutAMobile()
+        Seed()
+        Sql("UPDATE tblRegistration_Students SET StMobNo=NULL WHERE AM=@p0", AM)
+        ModalScripts.Reset()
+        Dim f As New Global.Melvirel.frmEditPhoneNumbers
+        f.Show()
+        Application.DoEvents()
+        f.txtSearch.Text = AM.ToString()
+        f.dgvPhones.CurrentCell = f.dgvPhones.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Μαθητής/Καθηγητής").Value).Contains("Σμυρνάκη")).Cells("Τηλέφωνο Πατέρα")
+        ModalScripts.AcceptPrint()
+        Try
+            f.MnuPrint_To_All.PerformClick()
+            ModalScripts.Check()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FrmDailyAbsenceReport_SendsTheTeacherAnSmsForPeriodsWithoutAbsences()
         Using ws As New WebSmsStandIn(25)
@@ -506,6 +527,34 @@ Public Class SmsTests
         End Using
     End Sub
 
+    ''' <summary>The first-period lateness SMS leaves out a student late only in a later period and texts one late in the first.</summary>
+    <Fact>
+    Public Sub FrmReport_SMS_FirstPeriodDelaySmsOnlyForTheFirstPeriod()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Dim now = AbsentToday()
+            Dim late = Global.Melvirel.mdCopyTablesToPublicVar.Absence_.Rows(0)
+            late("Delay") = 10
+            late("Period") = 3
+            Dim culture = Thread.CurrentThread.CurrentCulture
+            Thread.CurrentThread.CurrentCulture = New CultureInfo("el-GR")
+            Dim f As New Global.Melvirel.frmReport_SMS With {.Date2Display = now}
+            Try
+                f.SendSMSDelayFirstPeriod(now)
+                Assert.Empty(ws.Sent())
+                late("Period") = 1
+                f.SendSMSDelayFirstPeriod(now)
+            Finally
+                f.Dispose()
+                Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Dim sent = ws.Sent()
+            Assert.Equal({FatherPhone, PermanentPhone}, sent.Select(Function(l) l(3)).OrderBy(Function(p) p).ToArray())
+            Assert.EndsWith("καθυστέρησε να μπεί στην τάξη την 1η περίοδο.", sent(0)(5))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AutoAbsenceSms_SendsOncePerDayAsTblAutoSmsSays()
         Using ws As New WebSmsStandIn(25)
@@ -555,6 +604,72 @@ Public Class SmsTests
             Finally
                 CultureInfo.DefaultThreadCurrentCulture = Nothing
                 Sql("UPDATE Settings SET AutoSMS_Absence1=0")
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>frmMain's BwAutoSMS run once, as the end of the table copies starts it, on a Greek worker thread.</summary>
+    Private Shared Sub RunAutoSms()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("el-GR")
+        Dim main As New Global.Melvirel.frmMain
+        Try
+            main.BwAutoSMS.RunWorkerAsync()
+            While main.BwAutoSMS.IsBusy
+                Application.DoEvents()
+                Thread.Sleep(20)
+            End While
+        Finally
+            main.Dispose()
+            CultureInfo.DefaultThreadCurrentCulture = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>With no school year in Settings the automatic absence SMS is still sent (on weekdays).</summary>
+    <Fact>
+    Public Sub AutoAbsenceSms_SendsWithNoSchoolYearSet()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Sql("DELETE FROM tblAutoSMS")
+            Dim now = AbsentToday()
+            If now.DayOfWeek = DayOfWeek.Saturday OrElse now.DayOfWeek = DayOfWeek.Sunday Then Return
+            Dim old = MainFixture.SetSettings("SchoolYear", Nothing, "AutoSMS_Absence1", 1, "AutoSMS_Absence1_time", now.AddMinutes(-2), "AutoSMS_Delay1", 0, "AutoSMS_AbsenceDay", 0)
+            Try
+                RunAutoSms()
+                Assert.Equal({FatherPhone, PermanentPhone}, ws.Sent().Select(Function(l) l(3)).OrderBy(Function(p) p).ToArray())
+                Assert.Equal(1, CInt(Sql("SELECT Succesful FROM tblAutoSMS WHERE SMSID=1").Rows.Cast(Of DataRow).Single()("Succesful")))
+            Finally
+                MainFixture.RestoreSettings(old)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A day's claim in tblAutoSMS not yet marked sent: under 3 minutes old, another PC may still be
+    ''' sending, so it stays and nothing is sent; older, it is dropped and the SMS go out under a new claim.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoAbsenceSms_RetriesOnlyAStaleClaim()
+        Using ws As New WebSmsStandIn(25)
+            Seed()
+            SaveProvider(WebSmsStandIn.Password)
+            Sql("DELETE FROM tblAutoSMS")
+            Dim now = AbsentToday()
+            If now.DayOfWeek = DayOfWeek.Saturday OrElse now.DayOfWeek = DayOfWeek.Sunday Then Return
+            Dim old = MainFixture.SetSettings("AutoSMS_Absence1", 1, "AutoSMS_Absence1_time", now.AddMinutes(-10), "AutoSMS_Delay1", 0, "AutoSMS_AbsenceDay", 0)
+            Try
+                Sql("INSERT INTO tblAutoSMS (DateSent, Succesful, SMSID, PCSenderID) VALUES (@p0, 0, 1, N'2468')", now.AddMinutes(-1))
+                RunAutoSms()
+                Assert.Empty(ws.Sent())
+                Assert.Equal(1, Sql("SELECT * FROM tblAutoSMS WHERE Succesful=0").Rows.Count)
+
+                Sql("UPDATE tblAutoSMS SET DateSent=@p0", now.AddMinutes(-5))
+                RunAutoSms()
+                Assert.Equal(2, ws.Sent().Count)
+                Assert.Equal(1, CInt(Sql("SELECT Succesful FROM tblAutoSMS").Rows.Cast(Of DataRow).Single()("Succesful")))
+            Finally
+                MainFixture.RestoreSettings(old)
             End Try
         End Using
     End Sub
