@@ -142,6 +142,7 @@ Public Class frmSelectStudent
     ''' </summary>
     Private Sub frmSelectStudent_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim aok = False
+        Dim classRow = -1
         If Not IsNothing(_preSelectTmSynd) Then
             rbClasses.Checked = True
             rbClasses_CheckedChanged(rbClasses, Nothing)
@@ -151,9 +152,11 @@ Public Class frmSelectStudent
                     dgvClassesSynd.CurrentCell = dgvClassesSynd.Rows(row).Cells(0)
                     dgvClassesSynd_SelectionChanged(dgvClassesSynd, Nothing)
                     aok = True
+                    classRow = row
                     Exit For
                 End If
             Next
+            aok = False
             rbSynd.Checked = True
             rbSynd_CheckedChanged(rbClasses, Nothing)
             For row = 0 To dgvClassesSynd.RowCount - 1
@@ -165,6 +168,14 @@ Public Class frmSelectStudent
                     Exit For
                 End If
             Next
+            If Not aok AndAlso classRow >= 0 Then
+                rbClasses.Checked = True
+                rbClasses_CheckedChanged(rbClasses, Nothing)
+                dgvClassesSynd.ClearSelection()
+                dgvClassesSynd.CurrentCell = dgvClassesSynd.Rows(classRow).Cells(0)
+                dgvClassesSynd_SelectionChanged(dgvClassesSynd, Nothing)
+                aok = True
+            End If
         End If
         ' With no match and no classes to show, the form falls back to co-taught groups.
         If Not aok Then
@@ -188,7 +199,7 @@ Public Class frmSelectStudent
         Dim aok = True
         ' The AM is the text before the first space, because list items are built as "AM Class
         ' LastName FirstName".
-        Dim aam As String = Microsoft.VisualBasic.Left(chklbStudents.SelectedItem, InStr(chklbStudents.SelectedItem, " ") - 1)
+        Dim aam As String = Microsoft.VisualBasic.Left(chklbStudents.Items(e.Index), InStr(chklbStudents.Items(e.Index), " ") - 1)
         Dim xSQL As String = "SELECT Class From Students Where AM ='" & Replace(aam, "'", "''") & "'"
 
         Dim xTable As DataTable = RunSqlAccessR(xSQL, -10, 0)
@@ -212,7 +223,7 @@ Public Class frmSelectStudent
             ' element, so the first name fills slot 0 instead of growing the array.
             Dim aNames() As String = Split(txtOffenders.Text, ", ")
             txtOffenders.Text = ""
-            Dim [aS] As String = chklbStudents.SelectedItem
+            Dim [aS] As String = chklbStudents.Items(e.Index)
             If e.NewValue = CheckState.Checked Then
                 If Not aNames.Contains([aS]) Then
                     If aNames(0) <> "" Then
