@@ -46,12 +46,17 @@ Public Class frmSelectTeacher
                 "WHERE TeacherID= " & TeacherID & ";"
 
             'SQL Server Update PMP
+            SQLstring = "EXECUTE DeletePMP N'" & Replace(txtUserPMP.Text, "'", "''") & "'"
+            RunSqlAccessR(SQLstring, -10, 0)
             SQLstring = "EXECUTE UpdatePMP N'" & Replace(txtUserPMP.Text, "'", "''") & "', N'" & TeacherID & "'"
             RunSqlAccessR(SQLstring, -10, 0)
 
             'In Public Table
             FltrStr = "TeacherID= " & TeacherID & ""
             If Not IsNothing(Teachers_) Then
+                For Each row As DataRow In Teachers_.Select("PMP= '" & Replace(txtUserPMP.Text, "'", "''") & "'")
+                    row("PMP") = ""
+                Next
                 Dim rows() As DataRow = Teachers_.Select(FltrStr)
                 For Each row As DataRow In rows
                     row("PMP") = txtUserPMP.Text
@@ -171,10 +176,10 @@ Public Class frmSelectTeacher
                 DataGridView1.Rows(i - 1).Cells(0).Value = i
             Next
 
-            If My.Settings.xGUID <> "" Then
+            If My.Settings.xGUID <> "" AndAlso TeacherPMP = "" Then
                 SQLstring = "SELECT FullName FROM Teachers WHERE PMP<>'' AND (((Teachers.PMP) In (SELECT tblUsers.userPMP FROM tblUsers WHERE (((tblUsers.xGUID)='" & Replace(My.Settings.xGUID, "'", "''") & "')))));"
                 dataT1_ = RunSqlAccessR(SQLstring, -10, 0)
-                ' A stored user's name replaces the one shown in the list.
+                ' A stored user's name is used when no name is shown in the list.
                 If dataT1_.Rows.Count > 0 Then TeacherPMP = dataT1_.Rows(0).Item("FullName")
             End If
 
