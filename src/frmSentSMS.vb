@@ -48,7 +48,7 @@ Public Class frmSentSMS
             ' when a row is picked.
             strSQL = "SELECT MessageID, msgSender AS Αποστολέας, LEFT([MessageText],20) AS Κείμενο " & _
                      "FROM tblMessage " & _
-                     "WHERE DateTimeToDeliver='" & CDate(dgvDates.CurrentCell.Value).ToString("yyyy/MM/dd") & "'"
+                     "WHERE DateTimeToDeliver='" & CDate(dgvDates.CurrentCell.Value).ToString("yyyy/MM/dd HH:mm:ss") & "'"
             tblSender = RunSqlAccessR(strSQL, -10, 0)
 
 
