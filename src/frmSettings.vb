@@ -6,6 +6,11 @@ Public Class frmSettings
     Const SchoolNameText As String = "<Όνομα Σχολείου>"
     Dim is_Dirty As Boolean = False
     Dim dgvUsers_DataSource As DataTable
+    Dim lblOwnerToolTip As New ToolTip()
+
+    Private Sub frmSettings_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        lblOwnerToolTip.Dispose()
+    End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         Me.Dispose()
@@ -158,12 +163,14 @@ Public Class frmSettings
         'Load School Logo
         SQL_ = "SELECT SchoolLogo FROM Settings"
         dt = RunSqlAccessR(SQL_, -10, 0)
-        If Not IsDBNull(dt.Rows(0)("SchoolLogo")) Then
+        If dt.Rows.Count > 0 AndAlso Not IsDBNull(dt.Rows(0)("SchoolLogo")) Then
             Dim dataBytes As Byte() = DirectCast(dt.Rows(0)("SchoolLogo"), Byte())
             If Not dataBytes Is Nothing Then
                 Using profileImage = New System.IO.MemoryStream(dataBytes, 0, dataBytes.Length)
                     profileImage.Write(dataBytes, 0, dataBytes.Length)
-                    Me.pbSchoolLogo.BackgroundImage = System.Drawing.Image.FromStream(profileImage, True)
+                    Using streamImage = System.Drawing.Image.FromStream(profileImage, True)
+                        Me.pbSchoolLogo.BackgroundImage = New Bitmap(streamImage)
+                    End Using
                 End Using
             End If
         Else
@@ -316,7 +323,7 @@ Public Class frmSettings
             Dim bFizz As Boolean = False
             Dim InputSplit() As String = Split(Replace(txtSchoolYear.Text, " ", ""), "-")
             If InputSplit.Length = 2 Then
-                If InputSplit(0).Length = 4 And InputSplit(1).Length = 4 And CDbl(InputSplit(0)) = CDbl(InputSplit(1)) - 1 Then bFizz = True
+                If InputSplit(0).Length = 4 And InputSplit(1).Length = 4 AndAlso IsNumeric(InputSplit(0)) AndAlso IsNumeric(InputSplit(1)) AndAlso CDbl(InputSplit(0)) = CDbl(InputSplit(1)) - 1 Then bFizz = True
             End If
             If bFizz = False Then
                 MsgBox("Η ""Σχολική Χρονιά"" πρέπει να είναι στη μορφή ΕΕΕΕ-ΕΕΕΕ με τον πρώτο αριθμό να είναι κατά ένα μικρότερος από το δεύτερο." & vbNewLine & "Παρακαλώ διορθώστε τη Σχολική Χρονιά και ξαναδοκιμάστε.", MsgBoxStyle.Information, "Λάθος Σχολική Χρονιά")
@@ -360,9 +367,9 @@ Public Class frmSettings
                 For Each DataRow_ As DataRow In DataRows
                     Dim found_Empty As Boolean = False
 
-                    'CHECK IF ANY FIELD EXCEPT userApproved AND userPrivilages CONTAINS NULL VALUES
-                    For Each r As Object In DataRow_.ItemArray
-                        If IsDBNull(r) Then
+                    'CHECK IF ANY FIELD EXCEPT userPrivilages CONTAINS NULL VALUES
+                    For Each c As DataColumn In DataRow_.Table.Columns
+                        If c.ColumnName <> "userPrivilages" AndAlso IsDBNull(DataRow_(c)) Then
                             found_Empty = True
                             Exit For
                         End If
@@ -429,7 +436,7 @@ Public Class frmSettings
                         DS = DS_Local
                     End If
                     Dim Sq_ As String = Decrypt(My.Settings.RemoteDataSource, "ENCRYPTION_KEY_PLACEHOLDER")
-                    If Sq_ <> "" Then
+                    If Sq_ <> "" AndAlso InStr(Sq_, ",") > 0 Then
                         PublicIP = Strings.Left(Sq_, InStr(Sq_, ",") - 1)
                     End If
 
@@ -624,8 +631,7 @@ Public Class frmSettings
         Dim ToolTip_Msg As String = CurTeacher & " - " & CurTeacherCount & vbNewLine
         ToolTip_Msg = ToolTip_Msg & CurRoom & " - " & CurRoomCount
 
-        Dim ToolTip_ As New ToolTip()
-        ToolTip_.SetToolTip(lblOwnerOrLocation, ToolTip_Msg)
+        lblOwnerToolTip.SetToolTip(lblOwnerOrLocation, ToolTip_Msg)
 
     End Sub
 
@@ -727,7 +733,7 @@ Public Class frmSettings
             End If
         End Try
 
-        Me.Cursor = Cursors.WaitCursor
+        Me.Cursor = Cursors.Default
         Return Res
     End Function
 
@@ -758,11 +764,15 @@ Public Class frmSettings
         ofd.RestoreDirectory = True
 
         If ofd.ShowDialog() = DialogResult.OK Then
-            pbSchoolLogo.BackgroundImage = Image.FromFile(ofd.FileName)
-            Dim ms As New IO.MemoryStream
-            pbSchoolLogo.BackgroundImage.Save(ms, pbSchoolLogo.BackgroundImage.RawFormat)
-            Dim data_() As Byte = ms.GetBuffer()
-            RunSqlAccessPicture(data_)
+            Dim oldLogo As Image = pbSchoolLogo.BackgroundImage
+            Using fileImage As Image = Image.FromFile(ofd.FileName)
+                pbSchoolLogo.BackgroundImage = New Bitmap(fileImage)
+                Dim ms As New IO.MemoryStream
+                fileImage.Save(ms, fileImage.RawFormat)
+                Dim data_() As Byte = ms.ToArray()
+                RunSqlAccessPicture(data_)
+            End Using
+            If oldLogo IsNot Nothing Then oldLogo.Dispose()
         End If
         Me.Cursor = Cursors.Default
     End Sub
