@@ -62,7 +62,9 @@ Partial Public Class frmStudentAbsenceDetails
                 If Not byteBLOBData Is Nothing Then
                     Using stmBLOBData = New IO.MemoryStream(byteBLOBData, 0, byteBLOBData.Length)
                         stmBLOBData.Write(byteBLOBData, 0, byteBLOBData.Length)
-                        pbStudentImage.BackgroundImage = System.Drawing.Image.FromStream(stmBLOBData, True)
+                        Using img = System.Drawing.Image.FromStream(stmBLOBData, True)
+                            pbStudentImage.BackgroundImage = New System.Drawing.Bitmap(img)
+                        End Using
                     End Using
                     pbStudentImage.Visible = True
                 End If
