@@ -185,9 +185,9 @@ Partial Public Class frmStudentAbsenceDetails
         ' it holds the "all subjects" text, but it is only used when the index is above 0.
         SelectedSubject = cbSubject.Text
 
-        ' The four branches build the same queries and differ only in the subject filter. The
-        ' current-teacher option changes the labels above and decides whether totals are
-        ' recalculated at the end.
+        ' The four branches build the same queries and differ only in the subject and teacher
+        ' filters. The current-teacher option also changes the labels above and decides whether
+        ' totals are recalculated at the end.
         If chkCurrentTeacherOnly.Checked And cbSubject.SelectedIndex > 0 Then
             ' Group Join followed by DefaultIfEmpty acts as a left join. An absence with no
             ' tblJustifyAbsence row gets an empty justification. The key property names must be
@@ -197,7 +197,7 @@ Partial Public Class frmStudentAbsenceDetails
                       On New With {Key .StudnetID = Absence("StudentID"), Key .Period = Absence("Period"), Key .AbDate = Absence("AbDate")} Equals
                       New With {Key .StudnetID = AbsenceJustify("StudentID"), Key .Period = AbsenceJustify("Period"), Key .AbDate = AbsenceJustify("AbDate")} Into Group
                 Join Students In mdCopyTablesToPublicVar.Students_ On Absence("StudentID") Equals Students("StudentID")
-                Where Absence("StudentID") = lblIDonShow And Absence("Subject") = SelectedSubject
+                Where Absence("StudentID") = lblIDonShow And Absence("Subject") = SelectedSubject And Absence("Teacher") = TeacherName
                 Order By Absence("AbDate"), Absence("Period")
                 From g In Group.DefaultIfEmpty
                 Select StudentID = Absence("StudentID"), AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"),
@@ -212,7 +212,7 @@ Partial Public Class frmStudentAbsenceDetails
                            On New With {Key .StudentID = Absence_Delay("StudentID"), Key .Period = Absence_Delay("Period"), Key .AbDate = Absence_Delay("AbDate")} Equals
                            New With {Key .StudentID = AbsenceJustify("StudentID"), Key .Period = AbsenceJustify("Period"), Key .AbDate = AbsenceJustify("AbDate")} Into Group
                      Join Students In mdCopyTablesToPublicVar.Students_ On Absence_Delay("StudentID") Equals Students("StudentID")
-                     Where Absence_Delay("StudentID") = lblIDonShow And Absence_Delay("Subject") = SelectedSubject
+                     Where Absence_Delay("StudentID") = lblIDonShow And Absence_Delay("Subject") = SelectedSubject And Absence_Delay("Teacher") = TeacherName
                      Order By Absence_Delay("AbDate"), Absence_Delay("Period")
                      From g In Group.DefaultIfEmpty
                      Select StudentID = Absence_Delay("StudentID"), AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"),
@@ -235,7 +235,7 @@ Partial Public Class frmStudentAbsenceDetails
                       On New With {Key .StudnetID = Absence("StudentID"), Key .Period = Absence("Period"), Key .AbDate = Absence("AbDate")} Equals
                       New With {Key .StudnetID = AbsenceJustify("StudentID"), Key .Period = AbsenceJustify("Period"), Key .AbDate = AbsenceJustify("AbDate")} Into Group
                 Join Students In mdCopyTablesToPublicVar.Students_ On Absence("StudentID") Equals Students("StudentID")
-                Where Absence("StudentID") = lblIDonShow
+                Where Absence("StudentID") = lblIDonShow And Absence("Teacher") = TeacherName
                 Order By Absence("AbDate"), Absence("Period")
                 From g In Group.DefaultIfEmpty
                 Select StudentID = Absence("StudentID"), AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"),
@@ -248,7 +248,7 @@ Partial Public Class frmStudentAbsenceDetails
                            On New With {Key .StudentID = Absence_Delay("StudentID"), Key .Period = Absence_Delay("Period"), Key .AbDate = Absence_Delay("AbDate")} Equals
                            New With {Key .StudentID = AbsenceJustify("StudentID"), Key .Period = AbsenceJustify("Period"), Key .AbDate = AbsenceJustify("AbDate")} Into Group
                      Join Students In mdCopyTablesToPublicVar.Students_ On Absence_Delay("StudentID") Equals Students("StudentID")
-                     Where Absence_Delay("StudentID") = lblIDonShow
+                     Where Absence_Delay("StudentID") = lblIDonShow And Absence_Delay("Teacher") = TeacherName
                      Order By Absence_Delay("AbDate"), Absence_Delay("Period")
                      From g In Group.DefaultIfEmpty
                      Select StudentID = Absence_Delay("StudentID"), AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"),
