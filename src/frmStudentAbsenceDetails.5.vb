@@ -54,6 +54,7 @@ Partial Class frmStudentAbsenceDetails
         ' page.
         If SchoolNameAndYear.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(BaseFont, TitleFont, HeaderFont, SubHeadingFont, TextFont, BorderText)
             Exit Sub
         Else
             sF.Alignment = StringAlignment.Near
@@ -189,7 +190,7 @@ Partial Class frmStudentAbsenceDetails
                 'Move right
                 MyLeft = MyLeft + MyRectangle.Width
 
-                MyRectangle = New RectangleF(MyLeft, MyTop, e.MarginBounds.Width - MyLeft - e.MarginBounds.Left, 22)
+                MyRectangle = New RectangleF(MyLeft, MyTop, e.MarginBounds.Width - MyLeft + e.MarginBounds.Left, 22)
                 e.Graphics.DrawString(TeacherName, BaseFont, Brushes.Black, MyRectangle, sF)
                 'Move up  
                 MyTop += MyRectangle.Height
@@ -353,6 +354,7 @@ Partial Class frmStudentAbsenceDetails
                 ' next row.
                 PageNo += 1
                 LastRec = rec
+                DisposeAll(BaseFont, TitleFont, HeaderFont, SubHeadingFont, TextFont, BorderText)
                 Exit Sub
             End If
         Next
@@ -363,6 +365,7 @@ Partial Class frmStudentAbsenceDetails
         sF.Alignment = StringAlignment.Far
         MyRectangle = New RectangleF(e.MarginBounds.Right - 40, e.PageBounds.Bottom - 50, 40, RowHeight * 22)
         e.Graphics.DrawString(PageNo, TextFont, Brushes.Black, MyRectangle, sF)
+        DisposeAll(BaseFont, TitleFont, HeaderFont, SubHeadingFont, TextFont, BorderText)
 
 
     End Sub
@@ -377,6 +380,10 @@ Partial Class frmStudentAbsenceDetails
         Dim docToPrint As New Printing.PrintDocument
 
         AddHandler docToPrint.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler docToPrint.BeginPrint, Sub(s As Object, ev As Printing.PrintEventArgs)
+                                              PageNo = 1
+                                              LastRec = 0
+                                          End Sub
 
         'declare PrintDialog      
         Dim dialog As New PrintDialog
@@ -624,6 +631,7 @@ Partial Class frmStudentAbsenceDetails
             frm.ShowDialog()
             frm.Dispose()
         Else
+            frm.Dispose()
             MsgBox("Δεν υπάρχει καταχωρημένο τηλέφωνο για το μαθητή/τρια." & vbCrLf & "Η αποστολή του μηνύματος δεν μπορεί να πραγματοποιηθεί.", MsgBoxStyle.Information, "Δεν υπάρχει τηλέφωνο.")
         End If
     End Sub
