@@ -95,7 +95,7 @@ Private Sub LoadDgvPunishment()
     totalSuspension = 0
     ' The four patterns match a punishment either at the end of the field or followed by ';'.
     SQLstring = "SELECT ofPun_Punishment FROM tblOffences_Students WHERE ofStudentID=" & StudentID _
-    & " AND (ofPun_Punishment Like '%μέρα αποβολή' OR ofPun_Punishment Like '%μέρες αποβολή' OR " _
+    & " AND ofPun_SavedTemp=0 AND (ofPun_Punishment Like '%μέρα αποβολή' OR ofPun_Punishment Like '%μέρες αποβολή' OR " _
     & "ofPun_Punishment Like '%μέρα αποβολή;%' OR ofPun_Punishment Like '%μέρες αποβολή;%')"
 
     temptable = RunSqlAccessR(SQLstring, -10, 0)
@@ -105,7 +105,7 @@ Private Sub LoadDgvPunishment()
             ' The total comes from the number before the first space in each ';'-separated part.
             ' For example, "3 μέρες αποβολή;2 περίοδοι αποβολή" adds 3 here. InStr gives 2, and
             ' Left returns "3 ".
-            If pun.Contains("μέρα αποβολή") Or pun.Contains("μέρες αποβολή") Then
+            If (pun.Contains("μέρα αποβολή") Or pun.Contains("μέρες αποβολή")) AndAlso Not pun.Contains("με αναστολή") Then
                 ' A part whose first word is not a number is skipped instead of stopping the load.
                 Try
                     Dim pos As Integer
@@ -127,14 +127,14 @@ Private Sub LoadDgvPunishment()
     Dim totalSuspensionPeriods As Integer
     totalSuspensionPeriods = 0
     SQLstring = "SELECT ofPun_Punishment FROM tblOffences_Students WHERE ofStudentID=" & StudentID _
-    & " AND (ofPun_Punishment Like '%περίοδος αποβολή' OR ofPun_Punishment Like '%περίοδοι αποβολή' OR " _
+    & " AND ofPun_SavedTemp=0 AND (ofPun_Punishment Like '%περίοδος αποβολή' OR ofPun_Punishment Like '%περίοδοι αποβολή' OR " _
     & "ofPun_Punishment Like '%περίοδος αποβολή;%' OR ofPun_Punishment Like '%περίοδοι αποβολή;%')"
 
     temptable = RunSqlAccessR(SQLstring, -10, 0)
     For Each row As DataRow In temptable.Rows
         Dim punishments() As String = Split(CStr(row("ofPun_Punishment")), ";")
         For Each pun As String In punishments
-            If pun.Contains("περίοδος αποβολή") Or pun.Contains("περίοδοι αποβολή") Then
+            If (pun.Contains("περίοδος αποβολή") Or pun.Contains("περίοδοι αποβολή")) AndAlso Not pun.Contains("με αναστολή") Then
                 Dim pos As Integer
                 pos = InStr(pun, " ")
                 Dim SuspensionDays As Integer = CInt(Strings.Left(pun, pos))
@@ -150,7 +150,7 @@ Private Sub LoadDgvPunishment()
     Dim totalSuspensionAnastolh As Integer
     totalSuspensionAnastolh = 0
     SQLstring = "SELECT ofPun_Punishment FROM tblOffences_Students WHERE ofStudentID=" & StudentID _
-    & " AND (ofPun_Punishment Like '%μέρα αποβολή με αναστολή' OR ofPun_Punishment Like '%μέρες αποβολή με αναστολή' OR " _
+    & " AND ofPun_SavedTemp=0 AND (ofPun_Punishment Like '%μέρα αποβολή με αναστολή' OR ofPun_Punishment Like '%μέρες αποβολή με αναστολή' OR " _
     & "ofPun_Punishment Like '%μέρα αποβολή με αναστολή;%' OR ofPun_Punishment Like '%μέρες αποβολή με αναστολή;%')"
 
     temptable = RunSqlAccessR(SQLstring, -10, 0)
@@ -173,7 +173,7 @@ Private Sub LoadDgvPunishment()
     Dim totalSuspensionPeriodsAnastolh As Integer
     totalSuspensionPeriodsAnastolh = 0
     SQLstring = "SELECT ofPun_Punishment FROM tblOffences_Students WHERE ofStudentID=" & StudentID _
-    & " AND (ofPun_Punishment Like '%περίοδος αποβολή με αναστολή' OR ofPun_Punishment Like '%περίοδοι αποβολή με αναστολή' OR " _
+    & " AND ofPun_SavedTemp=0 AND (ofPun_Punishment Like '%περίοδος αποβολή με αναστολή' OR ofPun_Punishment Like '%περίοδοι αποβολή με αναστολή' OR " _
     & "ofPun_Punishment Like '%περίοδος αποβολή με αναστολή;%' OR ofPun_Punishment Like '%περίοδοι αποβολή με αναστολή;%')"
 
     temptable = RunSqlAccessR(SQLstring, -10, 0)
@@ -297,10 +297,15 @@ Private Sub LoadGrades()
         Dim newRow As DataRow
 
         For Each singleRow In aa
-            newRow = dtOneGrade.NewRow
-            newRow.Item("StudentID") = singleRow.StudentID
-            newRow.Item(row1("Subject")) = singleRow.GradeComment
-            dtOneGrade.Rows.Add(newRow)
+            Dim existing() As DataRow = dtOneGrade.Select("StudentID = " & CInt(singleRow.StudentID))
+            If existing.Length > 0 Then
+                existing(0).Item(row1("Subject")) = Convert.ToString(existing(0).Item(row1("Subject"))) & ", " & Convert.ToString(singleRow.GradeComment)
+            Else
+                newRow = dtOneGrade.NewRow
+                newRow.Item("StudentID") = singleRow.StudentID
+                newRow.Item(row1("Subject")) = singleRow.GradeComment
+                dtOneGrade.Rows.Add(newRow)
+            End If
         Next
 
         ' The key is set after the rows are added. Merge matches rows by primary key, so each
@@ -319,13 +324,13 @@ Private Sub LoadGrades()
 
     ' Stops one short of the end because each row is compared with the row below it.
     While rowCount < dgvOverview.RowCount - 1
-        ' Adjacent rows with the same AM are collapsed into one. Empty cells in the upper row are
+        ' Adjacent rows with the same StudentID are collapsed into one. Empty cells in the upper row are
         ' filled from the lower row, and the lower row is then removed.
-        While dgvOverview.Item("AM", rowCount).Value = dgvOverview.Item("AM", rowCount + 1).Value
+        While dgvOverview.Item("StudentID", rowCount).Value = dgvOverview.Item("StudentID", rowCount + 1).Value
 
-            ' Only the columns after Τμήμα are merged. The identifying columns before it stay as
-            ' they are.
-            For Columns As Integer = dgvOverview.Columns("Τμήμα").Index + 1 To dgvOverview.Columns.Count - 1 ' τα Α.Μ. και Ονοματεπώνυμο είναι σταθερά
+            ' Only the columns after StudentID are merged. The identifying column before them stays as
+            ' it is.
+            For Columns As Integer = dgvOverview.Columns("StudentID").Index + 1 To dgvOverview.Columns.Count - 1 ' τα Α.Μ. και Ονοματεπώνυμο είναι σταθερά
                 If IsDBNull(dgvOverview.Item(Columns, rowCount).Value) OrElse dgvOverview.Item(Columns, rowCount).Value = "" Then
                     dgvOverview.Item(Columns, rowCount).Value = dgvOverview.Item(Columns, rowCount + 1).Value
                 End If
@@ -380,11 +385,12 @@ Private Sub dgvOverview_CellPainting(ByVal sender As System.Object, ByVal e As S
 
         e.Graphics.RotateTransform(270)
 
-        Dim format As StringFormat = New StringFormat(StringFormatFlags.LineLimit)
-        format.Alignment = StringAlignment.Near
-        format.LineAlignment = StringAlignment.Center
+        Using format As StringFormat = New StringFormat(StringFormatFlags.LineLimit)
+            format.Alignment = StringAlignment.Near
+            format.LineAlignment = StringAlignment.Center
 
-        e.Graphics.DrawString(CStr(e.FormattedValue), e.CellStyle.Font, Brushes.Black, out, format)
+            e.Graphics.DrawString(CStr(e.FormattedValue), e.CellStyle.Font, Brushes.Black, out, format)
+        End Using
 
         ' The transform is reset so that later cells are painted unrotated on the same Graphics.
         e.Graphics.ResetTransform()
