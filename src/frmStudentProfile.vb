@@ -115,7 +115,9 @@ Partial Public Class frmStudentProfile
                 If imageByteArray IsNot Nothing Then
                     Using ms = New System.IO.MemoryStream(imageByteArray, 0, imageByteArray.Length)
                         ms.Write(imageByteArray, 0, imageByteArray.Length)
-                        pbStudentImage.BackgroundImage = System.Drawing.Image.FromStream(ms, True)
+                        Using img = System.Drawing.Image.FromStream(ms, True)
+                            pbStudentImage.BackgroundImage = New System.Drawing.Bitmap(img)
+                        End Using
                     End Using
                     pbStudentImage.Visible = True
                 End If
