@@ -518,6 +518,8 @@ Public Class frmStudentSmallLeave
         If dgvSelectedLeaveStudents.Columns(e.ColumnIndex).Name = "Ώρα Επιστροφής" Then
             ' Make changes to the tblSmallLeave_Students
             Dim value As Date = dgvSelectedLeaveStudents(e.ColumnIndex, e.RowIndex).Value
+            Dim leaveDate As Date = dgvLeaveArchive.CurrentRow.Cells("Ημερομηνία").Value
+            value = leaveDate.Date.Add(value.TimeOfDay)
             Dim tblSmallLeave_StudentsID As String = dgvSelectedLeaveStudents("ID", e.RowIndex).Value
             Dim sql As String
 
@@ -533,6 +535,7 @@ Public Class frmStudentSmallLeave
         ' Opens modally, so this form waits until the investigation view is closed.
         Dim InvestigateForm As New frmStudentSmallLeave_Investigate
         InvestigateForm.ShowDialog()
+        InvestigateForm.Dispose()
         InvestigateForm = Nothing
     End Sub
 End Class
