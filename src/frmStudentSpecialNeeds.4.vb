@@ -171,9 +171,9 @@ Partial Public Class frmStudentSpecialNeeds
     SELECT  DISTINCT Students.StudentID,Students.AM,Students.LastName,Students.FirstName,Students.Guardian,Students.Class,Students.OMP,[tblSpecialNeedsStudentsID],[Sex],[ID_No],[Ar_Fak],[problems],[diefkolynseis],[apallages],[category],[magnify],[stirixi],[homeSubjects],[comments] FROM Students 
     JOIN
     (SELECT StudentID, Class FROM Students WHERE Class<>'' UNION SELECT StudentID, Choice FROM StudentChoices) AS SetA ON Students.StudentID=SetA.StudentID
-    JOIN tblSpecialNeedsStudents ON RIGHT(Students.AM,4)=tblSpecialNeedsStudents.AM
+    JOIN tblSpecialNeedsStudents ON CAST(RIGHT(Students.AM, " & AM_Length & ") AS BIGINT)=tblSpecialNeedsStudents.AM
     WHERE category like '%" & WhereClauseCategory & "%'
-    ) AS SetB JOIN Students ON RIGHT(SetB.AM," & AM_Length & ")=Students.AM
+    ) AS SetB JOIN Students ON CAST(RIGHT(SetB.AM, " & AM_Length & ") AS BIGINT)=Students.AM
       ORDER BY Class, LastName, FirstName"
             End Select
             '--------------------------------DECLARATION--------------------------------------
@@ -483,9 +483,10 @@ Partial Public Class frmStudentSpecialNeeds
             'Save the document.
             WordDoc.SaveAs2(savePath)
         Catch ex As Exception
-            ' Errors go only to the console. The caller gets no exception and no message, and the
-            ' file may be missing.
+            ' Errors go to the console and are shown to the user. The caller gets no exception,
+            ' and the file may be missing.
             Console.WriteLine("An error occurred: " & ex.Message)
+            MsgBox("Σφάλμα κατά τη δημιουργία του εγγράφου:" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Σφάλμα")
         Finally
             'Close the document.
             If Not WordDoc Is Nothing Then
