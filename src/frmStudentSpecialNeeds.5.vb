@@ -378,6 +378,7 @@ WHERE category like '%" + Dif_Duoristhriaki_Lektiki + "%'
                         If FieldSelection.Contains(col.ColumnName) Then
                             ' A fresh 10 pt font for each cell keeps one cell's shrinking from
                             ' carrying into the next.
+                            MinimumFont.Dispose()
                             MinimumFont = New Font(DefaultFontName, DefaultFontSize, TeacherFontStyle)
                             Dim ArrayText As String
                             ArrayText = com(col).ToString
@@ -427,14 +428,16 @@ WHERE category like '%" + Dif_Duoristhriaki_Lektiki + "%'
                             End Select
 
                             Dim SizeF As SizeF
-                            SizeF = e.Graphics.MeasureString(com(col).ToString, MinimumFont, RectHeight)
+                            SizeF = e.Graphics.MeasureString(ArrayText, MinimumFont, RectHeight)
 
                             Font_height = CInt(MinimumFont.Size)
                             ' The font drops 1 pt at a time until the text, wrapped to the column
                             ' width, fits the row height. All cells in a row share CellHeight1.
                             While SizeF.Height > CellHeight1
                                 Font_height -= 1
+                                Dim OldFont As Font = MinimumFont
                                 MinimumFont = New Font(MinimumFont.Name, Font_height, MinimumFont.Style)
+                                OldFont.Dispose()
                                 SizeF = e.Graphics.MeasureString(ArrayText, MinimumFont, RectHeight)
                             End While
 
@@ -478,7 +481,7 @@ WHERE category like '%" + Dif_Duoristhriaki_Lektiki + "%'
                     e.Graphics.DrawString("...συνέχεια από προηγούμενη σελίδα.", MinimumFont, BrushColor, rg, SF)
                     SF.Alignment = StringAlignment.Far
                 End If
-                PosX = CSng(e.MarginBounds.Width / 2)
+                PosX = CSng(e.MarginBounds.Left + e.MarginBounds.Width / 2)
                 SF.Alignment = StringAlignment.Far
                 rg = New RectangleF(PosX, s, CSng(e.MarginBounds.Width / 2), 20)
                 e.Graphics.DrawString("...συνέχεια στην επόμενη σελίδα.", MinimumFont, BrushColor, rg, SF)
@@ -492,6 +495,7 @@ WHERE category like '%" + Dif_Duoristhriaki_Lektiki + "%'
             ' CurrPage is always one ahead by this point, so the footer prints CurrPage - 1.
             e.Graphics.DrawString("- " & CStr(CurrPage - 1) & " -", MinimumFont, BrushColor, rg, SF)
         End If
+        DisposeAll(TitleFont, TeacherNameFont, NormalFont, NormalFontHead, MinimumFont, TitleFont2, TitleFont2Underline, Title3Underline, SmallerFont1, SmallerFont1Regular, SmallerFont1Underline, SmallerFont2, SmallerFont2Regular)
     End Sub
 
 End Class
