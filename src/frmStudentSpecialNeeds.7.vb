@@ -101,7 +101,7 @@ Partial Public Class frmStudentSpecialNeeds
             Dim str As String() = Split(SettingsCollection(0).SchoolYear, "-")
 
             'Set the term from the current date
-            If GetDateTimeFromSQLServer > LastDayA_Trimester Then
+            If GetDateTimeFromSQLServer().Date > LastDayA_Trimester.Date Then
                 ' A server date later than A_End means term Β. On or before A_End the term stays
                 ' Α.
                 backgr = "Β"
@@ -315,7 +315,7 @@ ORDER BY Class, SetA.LastName, SetA.FirstName"
             Dim str As String() = Split(SettingsCollection(0).SchoolYear, "-")
 
             'Set the term from the current date
-            If GetDateTimeFromSQLServer > LastDayA_Trimester Then
+            If GetDateTimeFromSQLServer().Date > LastDayA_Trimester.Date Then
                 ' The term is decided from the server date, not the local clock.
                 backgr = "Β"
             Else
