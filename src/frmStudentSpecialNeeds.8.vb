@@ -545,7 +545,7 @@ Partial Public Class frmStudentSpecialNeeds
             ' rechecked after each deletion.
             While (iMaxTotalParagraphs > 2 And paraCount < maxTotalParagraphs)
 
-                paraRun = dynamicRows.Item(paraCount)
+                paraRun = dynamicRows.Item(maxTotalParagraphs - paraCount)
 
                 ' Indices beyond the current paragraph count are skipped rather than deleted.
                 If paraRun <= wordDoc.Paragraphs.Count Then
@@ -560,9 +560,10 @@ Partial Public Class frmStudentSpecialNeeds
             wordDoc.SaveAs2(savePath)
 
         Catch ex As Exception
-            ' Errors are only written to the console. The caller gets no signal, and the file may
-            ' not be saved.
+            ' Errors are written to the console and shown to the user, since the file may not be
+            ' saved.
             Console.WriteLine("An error occurred: " & ex.Message)
+            MsgBox("Σφάλμα κατά τη δημιουργία του εγγράφου:" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Σφάλμα")
         Finally
 
             ' Runs on both success and failure. The document is closed without saving again, so
