@@ -171,11 +171,12 @@ Partial Public Class frmStudentSpecialNeeds
                                     Console.WriteLine("File downloaded successfully to " & blankFilePath)
                                 Catch ex As Exception
                                     Console.WriteLine("An error occurred: " & ex.Message)
+                                    MessageBox.Show(ex.Message, "Εκτύπωση", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                                    Exit Sub
                                 End Try
 
                             End Using
-                            ' This is set even when the download failed, so the template is
-                            ' fetched at most once per run.
+                            ' The template is fetched at most once per run.
                             blnFileDownloaded = True
                         End If
                         '................... Choose File Folder ......................
@@ -205,21 +206,24 @@ Partial Public Class frmStudentSpecialNeeds
                                 ' Each sheet uses its own hidden Word instance, which is quit
                                 ' after saving.
                                 Dim docApp_Start As Object = CreateObject("Word.Application")
-                                Dim doc_Start As Object = docApp_Start.Documents.Add(blankFilePath)
-                                docApp_Start.Visible = False
-                                docApp_Start.ActiveDocument.Bookmarks("School_Name").Range.text = schoolName_
-                                docApp_Start.ActiveDocument.Bookmarks("School_Year").Range.text = schoolYear_
-                                docApp_Start.ActiveDocument.Bookmarks("Class").Range.text = className_
-                                docApp_Start.ActiveDocument.Bookmarks("Student_AM_LastName_FirstName").Range.Text = StudentNameAM
-                                docApp_Start.ActiveDocument.Bookmarks("Subject").Range.Text = subject_
-                                docApp_Start.ActiveDocument.Bookmarks("Teacher_Name").Range.Text = teacherName_
-                                ' The file name has no subject, so two subjects taught by one
-                                ' teacher to this student go to the same path.
-                                docApp_Start.ActiveDocument.SaveAs(destination_folder_path_ & "\" & StudentNameAM & " - " & teacherName_ & ".docx")
-                                ' The document is already saved, so it closes without a prompt.
-                                docApp_Start.ActiveDocument.Close(SaveChanges:=False)
-                                docApp_Start.Quit()
-                                docApp_Start = Nothing
+                                Try
+                                    Dim doc_Start As Object = docApp_Start.Documents.Add(blankFilePath)
+                                    docApp_Start.Visible = False
+                                    docApp_Start.ActiveDocument.Bookmarks("School_Name").Range.text = schoolName_
+                                    docApp_Start.ActiveDocument.Bookmarks("School_Year").Range.text = schoolYear_
+                                    docApp_Start.ActiveDocument.Bookmarks("Class").Range.text = className_
+                                    docApp_Start.ActiveDocument.Bookmarks("Student_AM_LastName_FirstName").Range.Text = StudentNameAM
+                                    docApp_Start.ActiveDocument.Bookmarks("Subject").Range.Text = subject_
+                                    docApp_Start.ActiveDocument.Bookmarks("Teacher_Name").Range.Text = teacherName_
+                                    ' The file name includes the subject, so two subjects taught by one
+                                    ' teacher to this student go to separate paths.
+                                    docApp_Start.ActiveDocument.SaveAs(destination_folder_path_ & "\" & StudentNameAM & " - " & teacherName_ & " - " & CleanFileName(subject_) & ".docx")
+                                    ' The document is already saved, so it closes without a prompt.
+                                    docApp_Start.ActiveDocument.Close(SaveChanges:=False)
+                                Finally
+                                    docApp_Start.Quit(SaveChanges:=False)
+                                    docApp_Start = Nothing
+                                End Try
                             Next
                         End If
 
@@ -245,9 +249,9 @@ Partial Public Class frmStudentSpecialNeeds
             End Try
             ' all_teachers is set once any teacher had matching lessons and the folder prompt was
             ' reached.
-            If all_teachers Then
+            If all_teachers And blnContinueAfterChooseFolder Then
                 MessageBox.Show("Η εκτύπωση ολοκληρώθηκε", "Εκτύπωση", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-            Else
+            ElseIf blnContinueAfterChooseFolder Then
                 MessageBox.Show("Δεν βρέθηκαν δεδομένα για εκτύπωση. Οι καθηγητές/τριες που επιλέξατε δεν διδάσκουν σε τμήματα του προγράμματος στήριξης ή δεν διδάσκουν μάθημα στήριξης στον επιλεγμένο μαθητή.", "Εκτύπωση", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             End If
 

@@ -337,7 +337,7 @@ Public Class SpecialNeedsTests
                 ModalScripts.ChooseFolder(folder)
                 CallPrivate(f, "mnuPrint_AxiologisiMathiti_Mh_Exetazomena_Click", Nothing, EventArgs.Empty)
             End Sub)
-        Dim file = Path.Combine(folder, Pupil & " Παπαδοπούλου Μαρία - " & Admin & ".docx")
+        Dim file = Path.Combine(folder, Pupil & " Παπαδοπούλου Μαρία - " & Admin & " - " & HomeSubject & ".docx")
         Assert.True(System.IO.File.Exists(file), "made: " & String.Join(", ", Directory.GetFiles(folder)))
         Dim text = DocxText(file)
         Dim school = Sql("SELECT SchoolName, SchoolYear FROM Settings").Rows(0)

@@ -41,7 +41,7 @@ Namespace Microsoft.Office.Interop.Word
         End Function
 
         ''' <summary>Closes every document without saving it.</summary>
-        Public Sub Quit()
+        Public Sub Quit(Optional SaveChanges As Object = Nothing)
             For Each d As Document In _documents.Items.ToArray()
                 d.Close(False)
             Next
