@@ -244,8 +244,15 @@ ORDER BY Subject"
 
         ' LoadSubjects also sets cbStirixiSubject's source. Because loadlvStirixiSubjects and
         ' loadlvHomeSubjects call LoadSubjects last, the combo ends up with this list. It omits
-        ' home and support subjects but not exemptions.
-        cbStirixiSubject.DataSource = dt
+        ' home and support subjects, and exemptions are filtered out of it.
+        Dim stirixiFilter As String = "''"
+        For Each apallage As String In apallages_items
+            stirixiFilter &= ", '" & apallage.Replace("'", "''") & "'"
+        Next
+        Dim dvStirixi As New DataView(dt)
+        dvStirixi.RowFilter = "[Μάθημα] NOT IN (" & stirixiFilter & ")"
+        btnAddStirixiSubject.Enabled = dvStirixi.Count > 0
+        cbStirixiSubject.DataSource = dvStirixi
         cbStirixiSubject.DisplayMember = "Μάθημα"
     End Sub
 
@@ -883,6 +890,7 @@ SELECT  [tblSpecialNeedsStudents_HomeTeachersID], CONCAT([LastName],' ', [FirstN
         If tblSpecialNeedsStudentsID <> -1 Then
             Dim sqlQuery As String = "DELETE FROM tblSpecialNeedsStudents WHERE tblSpecialNeedsStudentsID=" & tblSpecialNeedsStudentsID
             RunSqlAccessR(sqlQuery, -10, 0)
+            _tblSpecialNeedsStudentsID = -1
         End If
     End Sub
 
@@ -938,7 +946,7 @@ SELECT  [tblSpecialNeedsStudents_HomeTeachersID], CONCAT([LastName],' ', [FirstN
             loadlvHomeSubjects()
             cbHomeSubject.Text = ""
             txtHomePeriods.Text = ""
-            cbHomeHomeTeacher.Text = -1
+            cbHomeHomeTeacher.SelectedValue = -1
         End If
     End Sub
 
