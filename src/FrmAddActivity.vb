@@ -1352,6 +1352,7 @@ Public Class FrmAddActivity
         Loop
 
         'αλφαβητικά
+        If u = 0 Then tvStudents.Nodes().Add("Όλοι οι Μαθητές")
         tvStudents.Nodes(studentsWithClass).Nodes.Add("Αλφαβητικά")
         sqlstring = "SELECT Students.AM, LastName, FirstName, Class FROM Students WHERE AM<>'" & AM_Kanenas & "' AND len(AM)<=" & AM_Length & " ORDER BY LastName, FirstName, Students.AM"
         dt = RunSqlAccessR(sqlstring)

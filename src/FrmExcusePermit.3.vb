@@ -243,8 +243,6 @@ Partial Public Class FrmExcusePermit
             ' Β1 give "Τάξη Α" (Α1, Α2) at index 0 and "Τάξη Β" (Β1) at index 1, then Αλφαβητικά
             ' at index 2.
             Dim Klasi As String = Microsoft.VisualBasic.Left(RS.Rows(0)("Class"), 1)
-            ' The root node is added only inside the loop, so the Αλφαβητικά lines below need at
-            ' least one class row.
             If j = 0 Then tvStudents_In_Out.Nodes.Add("Όλοι οι Μαθητές")
             tvStudents_In_Out.Nodes(k).Nodes.Add("Τάξη " & Klasi)
             Dim DvClasses As DataTable = RS.Copy
@@ -276,6 +274,7 @@ Partial Public Class FrmExcusePermit
         'Classes
 
         'Alphabetically
+        If j = 0 Then tvStudents_In_Out.Nodes.Add("Όλοι οι Μαθητές")
         tvStudents_In_Out.Nodes(k).Nodes.Add("Αλφαβητικά")
         SQL = "SELECT Students.AM, LastName, FirstName, Class" _
             & " FROM Students" _

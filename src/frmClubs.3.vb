@@ -263,8 +263,6 @@ Partial Public Class frmClubs
         Do Until ClassesTable.Rows.Count = 0
 
             If n = 0 Then
-                ' The root node is added on the first pass only, so it exists only when at least
-                ' one class was found.
                 Me.tvStudents_Active.Nodes.Add("Όλοι οι Μαθητές")
             End If
 
@@ -306,6 +304,7 @@ Partial Public Class frmClubs
 
         Loop
         'Add some non classified
+        If n = 0 Then Me.tvStudents_Active.Nodes.Add("Όλοι οι Μαθητές")
         Me.tvStudents_Active.Nodes(nodeCounter).Nodes.Add("Αλφαβητικά")
 
         sqlQ = "SELECT Students.AM, LastName, FirstName, Class FROM Students WHERE AM<>'" & AM_Kanenas & "' AND len(AM)<=" & AM_Length & " ORDER BY LastName, FirstName, Students.AM"

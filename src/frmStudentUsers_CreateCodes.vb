@@ -156,6 +156,8 @@ Public Class frmStudentUsers_CreateCodes
 
         Loop
 
+        If tvStudents.Nodes.Count = 0 Then tvStudents.Nodes.Add("Όλοι οι Μαθητές")
+
         tvStudents.Nodes(StudentNodeID).Nodes.Add("Αλφαβητικά")
 
         SQL = "SELECT Students.AM, LastName, FirstName, Class " &
@@ -946,6 +948,8 @@ Public Class frmStudentUsers_CreateCodes
 
         AddHandler pd.PrintPage, AddressOf PrintDocument2_PrintPage
 
+        AddHandler pd.BeginPrint, Sub(s, ev) LastRec = 0
+
         Dim ppd As New PrintDialog
 
         pd.DefaultPageSettings.Landscape = False
@@ -1023,6 +1027,8 @@ Public Class frmStudentUsers_CreateCodes
         Dim HeadingFont As Font = New Font(fontname, fontsize, FontStyleBoldUnderline)
         Dim NormalFontRegular As Font = New Font(fontname, fontsize, FontStyleRegular)
         Dim NormalFontRegularSmaller As Font = New Font(fontname, fontsize - 3, FontStyleRegular)
+
+        Try
 
         Dim brush = Brushes.Black
         Dim pen As Pen = Pens.Black
@@ -1194,6 +1200,10 @@ Public Class frmStudentUsers_CreateCodes
 
         Next
 
+        Finally
+            DisposeAll(NormalFont, Arial18Regular, Arial18Bold, Arial18BoldUnderline, Arial12Bold, Arial12BoldUnderline, Arial12Regular, Arial14Regular, Arial14Bold, Arial14BoldUnderline, Arial10Regular, Arial10Bold, Arial10BoldItalic, TitleFont, HeadingFont, NormalFontRegular, NormalFontRegularSmaller)
+        End Try
+
     End Sub
 
     Private Sub BtnSMS_Click(sender As Object, e As EventArgs) Handles btnSMS.Click
@@ -1225,6 +1235,7 @@ Public Class frmStudentUsers_CreateCodes
                 vForm.Dispose()
             Else
                 MsgBox("Δεν υπάρχει καταχωρημένο τηλέφωνο για το μαθητή/τρια." & vbNewLine & "Η αποστολή του μηνύματος δεν μπορεί να πραγματοποιηθεί.", MsgBoxStyle.Information, "Δεν υπάρχει τηλέφωνο.")
+                vForm.Dispose()
                 Exit Sub
             End If
 
