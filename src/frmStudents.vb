@@ -155,9 +155,13 @@ Public Class frmStudents
             Dim foundRows As DataRow()
             Dim row As DataRow
             foundRows = Teachers_.Select(expression)
+            Dim OldPMP As String = DataGridView1.CurrentRow.Cells("PMP").Value & ""
             For Each row In foundRows
+                OldPMP = row("PMP") & ""
                 row("PMP") = DataGridView1.CurrentRow.Cells("PMP").Value
             Next
+            SQL = "UPDATE tblUsers SET userPMP=@p0 WHERE userPMP=@p1"
+            RunSqlParameters(SQL, DataGridView1.CurrentRow.Cells("PMP").Value & "", OldPMP)
 
             SQL = "UPDATE tblUsers SET TeMobile='" & TeMobile & _
                 "' WHERE userPMP='" & PMP & "';"
@@ -205,10 +209,11 @@ Public Class frmStudents
 
             End If
 
-            expression = "userPMP = '" & PMP & "'"
+            expression = "userPMP = '" & Replace(OldPMP, "'", "''") & "'"
 
             Dim foundUserRows = tblUsers_.Select(expression)
             For Each foundUserRow In foundUserRows
+                foundUserRow("userPMP") = DataGridView1.CurrentRow.Cells("PMP").Value
                 foundUserRow("TeMobile") = DataGridView1.CurrentRow.Cells("TeMobile").Value
 
             Next
@@ -270,6 +275,7 @@ Public Class frmStudents
 
 
                 If RunQueryTable.Rows.Count = 0 Then
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
 
@@ -278,7 +284,10 @@ Public Class frmStudents
                     If Not arrImage Is Nothing Then
                         Using ms As New MemoryStream(arrImage, 0, arrImage.Length)
                             ms.Write(arrImage, 0, arrImage.Length)
-                            pbStudentImage.BackgroundImage = Image.FromStream(ms, True)
+                            ms.Position = 0
+                            Using img = Image.FromStream(ms, True)
+                                pbStudentImage.BackgroundImage = New Bitmap(img)
+                            End Using
                         End Using
                     End If
                 Else
@@ -301,7 +310,7 @@ Public Class frmStudents
             pbStudentImage.BackgroundImage = Image.FromFile(CD.FileName)
             Dim MS = New MemoryStream
             pbStudentImage.BackgroundImage.Save(MS, pbStudentImage.BackgroundImage.RawFormat)
-            Dim arrImage As Byte() = MS.GetBuffer()
+            Dim arrImage As Byte() = MS.ToArray()
             Dim StId As Integer
             StId = DataGridView1.CurrentRow.Cells("StudentID").Value
             RunSqlAccessPicture(arrImage, StId)
@@ -383,8 +392,9 @@ Public Class frmStudents
                         pbStudentImage.BackgroundImage = Image.FromFile(Fl.FullName)
                         Dim MS = New MemoryStream
                         pbStudentImage.BackgroundImage.Save(MS, pbStudentImage.BackgroundImage.RawFormat)
-                        Dim arrImage As Byte() = MS.GetBuffer()
+                        Dim arrImage As Byte() = MS.ToArray()
                         Dim StId As Integer
+                        pbStudentImage.BackgroundImage.Dispose()
                         pbStudentImage.BackgroundImage = Nothing
 
                         Dim AM = 0
@@ -413,7 +423,8 @@ Public Class frmStudents
                             pbStudentImage.BackgroundImage = Image.FromFile(Fl.FullName)
                             Dim MS = New MemoryStream
                             pbStudentImage.BackgroundImage.Save(MS, pbStudentImage.BackgroundImage.RawFormat)
-                            Dim arrImage As Byte() = MS.GetBuffer()
+                            Dim arrImage As Byte() = MS.ToArray()
+                            pbStudentImage.BackgroundImage.Dispose()
                             pbStudentImage.BackgroundImage = Nothing
                             RunSqlAccessPicture(arrImage, DR.Item("StudentID"))
                         Next
@@ -530,6 +541,12 @@ Public Class frmStudents
             RunSqlParameters(SQL, LastName, FirstName, Class_, OMP, CDec(AM))
             SQL = "UPDATE Students SET AM = @p0 WHERE AM=@p1"
             RunSqlParameters(SQL, AM_Search, CDec(AM))
+            SQL = "UPDATE tblRegistration_Students SET AM = @p0 WHERE AM=@p1"
+            RunSqlParameters(SQL, AM_Search, CDec(AM))
+            SQL = "UPDATE tblRegistration_Registration SET AM = @p0 WHERE AM=@p1"
+            RunSqlParameters(SQL, AM_Search, CDec(AM))
+            SQL = "UPDATE tblRegistration_OtherInfo SET AM = @p0 WHERE AM=@p1"
+            RunSqlParameters(SQL, AM_Search, CDec(AM))
             MsgAns = "Τα στοιχεία του μαθητή ενημερώθηκαν"
             MsgTitle = "Ενημέρωση στοιχείων"
         Else
@@ -589,10 +606,10 @@ Public Class frmStudents
             SQL = "SELECT AM, LastName, FirstName, Class, OMP FROM Students WHERE AM=@p0"
             RunQueryTable = RunSqlParameters(SQL, CDec(AM_Search))
             If RunQueryTable.Rows.Count > 0 Then
-                txtFirstName.Text = RunQueryTable.Rows(0).Item("FirstName")
-                txtLastName.Text = RunQueryTable.Rows(0).Item("LastName")
-                cbClass.Text = RunQueryTable.Rows(0).Item("Class")
-                cbOMP.Text = RunQueryTable.Rows(0).Item("OMP")
+                txtFirstName.Text = RunQueryTable.Rows(0).Item("FirstName") & ""
+                txtLastName.Text = RunQueryTable.Rows(0).Item("LastName") & ""
+                cbClass.Text = RunQueryTable.Rows(0).Item("Class") & ""
+                cbOMP.Text = RunQueryTable.Rows(0).Item("OMP") & ""
                 CmdAdd.Text = "Ενημέρωση"
                 Label6.Visible = True
                 txtAM_New.Visible = True
