@@ -77,6 +77,12 @@ Public Class frmSubEditTeachers
             dgvEditTeachers.CurrentCell.Value = Old_Name
             AddHandler dgvEditTeachers.CellValueChanged, AddressOf dgvEditTeachers_CellValueChanged
         Else
+            ' A cleared figure is saved as 0, the column's default.
+            If IsDBNull(dgvEditTeachers.CurrentCell.Value) Then
+                RemoveHandler dgvEditTeachers.CellValueChanged, AddressOf dgvEditTeachers_CellValueChanged
+                dgvEditTeachers.CurrentCell.Value = 0
+                AddHandler dgvEditTeachers.CellValueChanged, AddressOf dgvEditTeachers_CellValueChanged
+            End If
 
             ' Any edit in the row rewrites all four figures, and the exemption flag is stored as 1
             ' or 0.
