@@ -109,7 +109,7 @@ Public Class frmSubTotals
         Next
 
         ' Counts date-and-period slots per teacher. Slots that appear in more than one row are
-        ' emitted once per distinct row count because of Distinct, while query2 emits one entry
+        ' emitted once per slot because of Distinct, while query2 emits one entry
         ' per single-row slot. Example: slots A and B once each and slot C twice give (T,2) here
         ' and (T,1),(T,1) in query2, so query3 totals 3.
         Dim query = From Teachers In Teachers_
@@ -118,7 +118,7 @@ Public Class frmSubTotals
                     Group By FullName = Teachers("FullName"), dte = SC("dte"), Period = SC("Period") Into Group
                     From g In Group
                     Where Group.Count > 1
-                    Select FullName = g.Teachers("FullName"), Group.Count
+                    Select FullName = g.Teachers("FullName"), dte, Period, Group.Count
                     Distinct
 
         Dim query2 = From Teachers In Teachers_
@@ -127,7 +127,7 @@ Public Class frmSubTotals
                      Group By FullName = Teachers("FullName"), dte = SC("dte"), Period = SC("Period") Into Group
                      From g In Group
                      Where Group.Count = 1
-                     Select FullName = g.Teachers("FullName"), Group.Count
+                     Select FullName = g.Teachers("FullName"), dte, Period, Group.Count
 
 
         'στην ουσία συνενώνει το query με το query2
