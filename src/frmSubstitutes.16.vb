@@ -79,6 +79,7 @@ Partial Public Class FrmSubstitutes
     End Sub
 
     Private Sub dgvAbscent_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvAbscent.SelectionChanged
+        If dgvAbscent.CurrentCell Is Nothing Then Exit Sub
         Dim iRowIndex = dgvAbscent.CurrentCell.RowIndex
         Dim iColumnIndex = dgvAbscent.CurrentCell.ColumnIndex
         dgvAbscent_Cell_SelectionChanged_Clicked(iRowIndex, iColumnIndex)
@@ -186,6 +187,7 @@ Partial Public Class FrmSubstitutes
         Dim mfrmAbsents As New frmSubstitutes_Reason
         mfrmAbsents.dtpSelectAbsentDate.Value = DateTimePicker1.Value
         mfrmAbsents.ShowDialog()
+        mfrmAbsents.Dispose()
         mfrmAbsents = Nothing
     End Sub
     Private Sub FrmSubstitutes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
