@@ -228,7 +228,7 @@ Public Class frmSubstitutes_Reason
         End If
     End Sub
     Private Sub TabPagex_VisibleChanged(sender As Object, e As EventArgs) Handles TabPage3.VisibleChanged, TabPage2.VisibleChanged, TabPage1.VisibleChanged
-        If is_Dirty Then
+        If is_Dirty AndAlso sender.Visible Then
             checkIfSaveNeeded()
         End If
 
@@ -344,7 +344,6 @@ Public Class frmSubstitutes_Reason
         lblSubsLeft.Text = All_Weekly_Subs + (Weekly_Av_Subs_Per_Week_A * Total_Weeks_A) + (Weekly_Av_Subs_Per_Week_B * Total_Weeks_B) - SubstitutedExoBD.Count
 
         Dim Weeks_Passed_A As Integer = DateDiff("w", A_Start, today) ' Elapsed Weeks of Semester A
-        Dim Remaining_Weeks_A As Integer = Total_Weeks_A + Total_Weeks_B - Weeks_Passed_A
 
         If today > Christmas_End Then
             Weeks_Passed_A -= 2
@@ -354,11 +353,11 @@ Public Class frmSubstitutes_Reason
             Weeks_Passed_A = DateDiff("w", A_Start, Christmas_Start)
         End If
 
-
+        Dim Remaining_Weeks_A As Integer = Total_Weeks_A + Total_Weeks_B - Weeks_Passed_A
         Remaining_Weeks_A -= 4 ' NOT counting the Winter and Spring Vacation, because it doesn't account for exams
 
-        Dim Projection_TotalPeriods As Integer = (absTeachersTotalPeriods.Count / Weeks_Passed_A) * Remaining_Weeks_A
-        Dim Projection_Subs_Assigned As Integer = (SubstitutedExoBD.Count / Weeks_Passed_A) * Remaining_Weeks_A
+        Dim Projection_TotalPeriods As Integer = If(Weeks_Passed_A <> 0, (absTeachersTotalPeriods.Count / Weeks_Passed_A) * Remaining_Weeks_A, 0)
+        Dim Projection_Subs_Assigned As Integer = If(Weeks_Passed_A <> 0, (SubstitutedExoBD.Count / Weeks_Passed_A) * Remaining_Weeks_A, 0)
 
         lblTotalPeriods_Projection.Text = "(" & absTeachersTotalPeriods.Count & ") + " & Projection_TotalPeriods
         lblSubsAssigned_Projection.Text = "(" & SubstitutedExoBD.Count & ") + " & Projection_Subs_Assigned
@@ -512,6 +511,8 @@ Public Class frmSubstitutes_Reason
             Next
 
             Dim firstWeekOfYear As Integer = DateTimeFormatInfo.CurrentInfo.Calendar.GetWeekOfYear(SemestersDic("A_Start"), DateTimeFormatInfo.CurrentInfo.CalendarWeekRule, DayOfWeek.Monday)
+            If IsNothing(sDaysNames) OrElse sDaysNames.Length < firstWeekOfYear Then ReDim Preserve sDaysNames(firstWeekOfYear - 1)
+            If dDaysCount.Length < firstWeekOfYear Then ReDim Preserve dDaysCount(firstWeekOfYear - 1)
             For i As Integer = firstWeekOfYear To sDaysNames.Length - 1
                 If IsNothing(sDaysNames(i)) Then sDaysNames(i) = i + 1
                 If IsNothing(dDaysCount(i)) Then dDaysCount(i) = 0
@@ -545,6 +546,8 @@ Public Class frmSubstitutes_Reason
 
             Next
             Dim firstDayOfYear As Integer = DateTimeFormatInfo.CurrentInfo.Calendar.GetDayOfYear(SemestersDic("A_Start"))
+            If IsNothing(sDaysNames) OrElse sDaysNames.Length < firstDayOfYear Then ReDim Preserve sDaysNames(firstDayOfYear - 1)
+            If dDaysCount.Length < firstDayOfYear Then ReDim Preserve dDaysCount(firstDayOfYear - 1)
             For i As Integer = firstDayOfYear To sDaysNames.Length - 1
                 If IsNothing(sDaysNames(i)) Then sDaysNames(i) = i + 1
                 If IsNothing(dDaysCount(i)) Then dDaysCount(i) = 0
@@ -642,6 +645,7 @@ Public Class frmSubstitutes_Reason
         Dim PrintDocument3 As New Printing.PrintDocument
 
         AddHandler PrintDocument3.PrintPage, AddressOf Me.PrintDocument3_PrintPage
+        AddHandler PrintDocument3.BeginPrint, Sub() CurrRecord = 0
 
         Dim PrintDialog3 As New PrintDialog
         With PrintDocument3
@@ -787,10 +791,18 @@ Public Class frmSubstitutes_Reason
         PosUp += currTableRecord.Height
 
 
+        Dim RowNum As Integer = -1
         For Each dr As DataRow In AbsentsByDateDT.Rows
+            RowNum += 1
+            If RowNum < CurrRecord Then Continue For
             currCellHeight = 20
             AllStrSize = e.Graphics.MeasureString(dr("Σχόλια").ToString, MyCourierNew8, CommentsWidth)
             currCellHeight = Math.Max(20, AllStrSize.Height)
+            If RowNum > CurrRecord AndAlso PosUp + currCellHeight > e.MarginBounds.Bottom Then
+                CurrRecord = RowNum
+                e.HasMorePages = True
+                Exit For
+            End If
 
             PosLeft = e.MarginBounds.Left ' Θετω καινουργια σελιδα επομενως analamvanw to left thw margin sthn katharh e.marginbounds.left
             sFormat.Alignment = StringAlignment.Near ' Καθορίζω την στοίχηση του text Tider
