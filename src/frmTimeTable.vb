@@ -147,6 +147,7 @@ Public Class frmTimeTable
         ' produces that page.
         If LinqSchool.Count = 0 Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbNewLine & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(FontSmallBold, FontTitle, FontNameTitles, FontNamesData, FontSchoolName, myformat)
             Return
         End If
         myformat.Alignment = StringAlignment.Near
@@ -303,6 +304,7 @@ Public Class frmTimeTable
                 yPos += rect.Height
             End If
         Next
+        DisposeAll(FontSmallBold, FontTitle, FontNameTitles, FontNamesData, FontSchoolName, myformat)
     End Sub
 
     Sub PrintTimeTable()
@@ -348,7 +350,10 @@ Public Class frmTimeTable
             Dim PrintPreviewDialog As New Windows.Forms.PrintPreviewDialog
             PrintPreviewDialog.Document = docToPrint
             PrintPreviewDialog.ShowDialog()
+            PrintPreviewDialog.Dispose()
         End If
+        pDialog.Dispose()
+        docToPrint.Dispose()
 
     End Sub
 
