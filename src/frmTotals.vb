@@ -523,6 +523,7 @@ Public Class frmTotals
         ' Without a Settings row nothing is drawn on the page. HasMorePages stays False, so the
         ' job ends after it.
         If School_Year.Count = 0 Then
+            DisposeAll(sFormat, Font12B, Font22BU, Font12BU, Font12, Font9)
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf &
                    "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
             Exit Sub
@@ -729,6 +730,7 @@ Public Class frmTotals
                     PageNo += 1
                     LastRec = Counter
 
+                    DisposeAll(sFormat, Font12B, Font22BU, Font12BU, Font12, Font9)
                     Exit Sub
                 End If
             End If
@@ -754,6 +756,15 @@ Public Class frmTotals
             e.Graphics.DrawString("***Εμφανίζονται πληροφορίες για το μαθητή: " & cbStudent.Text, Font9, Brushes.Black, Rec, sFormat)
         End If
 
+        DisposeAll(sFormat, Font12B, Font22BU, Font12BU, Font12, Font9)
+    End Sub
+    ''' <summary>
+    ''' Resets the page state before each print or preview run of a document.
+    ''' </summary>
+    Private Sub ResetPrintState(ByVal sender As Object, ByVal e As PrintEventArgs)
+        PageNo = 1
+        LastRec = 0
+        AA = 0
     End Sub
     ''' <summary>
     ''' Resets the page state and prints the flat totals report in landscape.
@@ -765,6 +776,7 @@ Public Class frmTotals
 
         Dim ppd2 As New PrintDocument
         AddHandler ppd2.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler ppd2.BeginPrint, AddressOf ResetPrintState
 
         Dim pprint As New PrintDialog
         ppd2.DefaultPageSettings.Landscape = True
@@ -835,6 +847,7 @@ Public Class frmTotals
 
         Dim School_Year = (From Settings In Settings_ Select Settings!SchoolName, Settings!SchoolYear)
         If School_Year.Count = 0 Then
+            DisposeAll(sFormat, Font12B, Font22BU, Font12BU, Font12, Font9)
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf &
                    "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", vbInformation, "Όνομα Σχολείου και Σχολική χρονιά")
             Exit Sub
@@ -935,7 +948,7 @@ Public Class frmTotals
                         ' the grid's RowFilter, which is why the subject condition is repeated
                         ' above: only rows that will print are counted. If the block does not fit
                         ' above Bottom - 40, the page ends without drawing it.
-                        If (drs2.Count + 1) * 22 + TopMargin > e.MarginBounds.Bottom - 40 Then GoTo PageFooter
+                        If (drs2.Count + 1) * 22 + TopMargin > e.MarginBounds.Bottom - 40 Then Counter -= 1 : GoTo PageFooter
 
                         ' AA numbers students, not rows, and continues across pages.
                         AA += 1
@@ -1057,6 +1070,7 @@ PageFooter:
                     PageNo += 1
                     LastRec = Counter
 
+                    DisposeAll(sFormat, Font12B, Font22BU, Font12BU, Font12, Font9)
                     Exit Sub
 
                 Else
@@ -1085,6 +1099,7 @@ PageFooter:
             e.Graphics.DrawString("***Εμφανίζονται πληροφορίες για το μαθητή: " & cbStudent.Text, Font9, Brushes.Black, Rec, sFormat)
         End If
 
+        DisposeAll(sFormat, Font12B, Font22BU, Font12BU, Font12, Font9)
     End Sub
     ''' <summary>
     ''' Same setup as PrintStudentTotals, but the page stays in portrait and AA is reset too.
@@ -1096,6 +1111,7 @@ PageFooter:
 
         Dim ppd2 As New PrintDocument
         AddHandler ppd2.PrintPage, AddressOf PrintDocument3_PrintPage
+        AddHandler ppd2.BeginPrint, AddressOf ResetPrintState
 
         Dim pprint As New PrintDialog
 
