@@ -64,10 +64,10 @@ Public Class frmViewDeleteAbsence
 
         ' School days are the distinct absence dates, so a day with no absences is not counted.
         lblTotDays.Text = DaysAbsence.Count
-        ' With no absences both counts are 0, and the Double division gives NaN instead of raising
-        ' an error. Example: 12 entries over 4 dates shows 3. The values are read back from the
+        ' With no absences both counts are 0, and the average is shown as 0.
+        ' Example: 12 entries over 4 dates shows 3. The values are read back from the
         ' labels, so both must be set before this line.
-        lblMO.Text = CDbl(lblTotalAbs.Text) / CDbl(lblTotDays.Text)
+        If CDbl(lblTotDays.Text) = 0 Then lblMO.Text = 0 Else lblMO.Text = CDbl(lblTotalAbs.Text) / CDbl(lblTotDays.Text)
 
     End Sub
 
