@@ -100,7 +100,7 @@ Public Class frmViewEditOffences
         Dim SearchStringAM = txtSearchAM.Text.Replace("'", "''")
         Dim AMFilter As String = ""
 
-        Dim P1 = "(ofSavedTemp=0 OR (ofSavedTemp=1 AND ofTeacherName=@TN))"
+        Dim P1 = "(ofSavedTemp=0 OR (ofSavedTemp=1 AND ofTeacherName='" & TeacherName.Replace("'", "''") & "'))"
         If Privilages = 0 Then
             P1 = "(ofSavedTemp=0 OR ofSavedTemp=1)"
         End If
@@ -289,7 +289,7 @@ Public Class frmViewEditOffences
         SetColoursToDgv(dgvOtherOffences)
         SetColoursToDgv(dgvAllOffences)
 
-        SelectAppropriateRow(CurrentlySelectedRow, dgvMyOffences)
+        SelectAppropriateRow(CurrentlySelectedRow, dgvOtherOffences)
 
 
         If OffenceID <> -1 Then
@@ -481,11 +481,11 @@ Public Class frmViewEditOffences
                                                             tblOffences_Students("ofStudentID") = StudentDuty.StudentID
                                                       Select tblOffences_Students("ofViewedByBD")
 
-                            AllAccepted = AllAccepted And Not CheckViewdByBDorNRR(0)
+                            AllAccepted = AllAccepted And CheckViewdByBDorNRR(0)
                         End If
                     Next StudentDuty
                     If dgv.Name = "dgvAllOffences" Or dgv.Name = "dgvOtherOffences" Then
-                        If AllAccepted = False Then
+                        If AllAccepted Then
                             For Each cell As DataGridViewCell In row.Cells
                                 cell.Style.BackColor = Color.Orange
                             Next
