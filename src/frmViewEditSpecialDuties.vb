@@ -185,6 +185,7 @@ Public Class FrmViewEditSpecialDuties
         Dim Teacher As String
         Dim Class_ As String
         Dim SQL As String
+        If e.RowIndex < 0 Then Exit Sub
         ' The column that exists tells the mode. Only one of the two blocks can run, because the
         ' left grid holds either "Καθηγητής" or "Τμήμα", never both.
         If dgvTeachersClasses.Columns.Contains("Καθηγητής") Then
@@ -330,6 +331,7 @@ Public Class FrmViewEditSpecialDuties
         Dim Class_ As String
         Dim SQL As String
         Dim Duty As Integer
+        If e.RowIndex < 0 Then Exit Sub
 
         If dgvTeachersClasses.Columns.Contains("Καθηγητής") Then
             Teacher = Nothing
@@ -354,13 +356,14 @@ Public Class FrmViewEditSpecialDuties
                 RbTeachers_CheckedChanged(rbTeachers, Nothing)
             End If
 
-            ' This reselects the teacher after the rebuild. The match is a substring match and the
-            ' loop does not stop, so the last row whose name contains Teacher ends up current. If
-            ' no row matches, the selection stays on row 0.
+            ' This reselects the teacher after the rebuild. The match is exact and the loop stops
+            ' at the first row whose name equals Teacher. If no row matches, the selection stays on
+            ' row 0.
             For Each dgvrTeachers As DataGridViewRow In dgvTeachersClasses.Rows
-                If dgvrTeachers.Cells("Καθηγητής").Value.ToString().Contains(Teacher) Then
+                If dgvrTeachers.Cells("Καθηγητής").Value.ToString() = Teacher Then
                     dgvTeachersClasses.CurrentCell = dgvrTeachers.Cells("Καθηγητής")
                     DgvTeachersClasses_SelectionChanged(dgvTeachersClasses, Nothing)
+                    Exit For
                 End If
             Next
         End If
@@ -383,12 +386,13 @@ Public Class FrmViewEditSpecialDuties
                 RbClasses_CheckedChanged(rbTeachers, Nothing)
             End If
 
-            ' This reselects the class after the rebuild by substring match. The last matching row
+            ' This reselects the class after the rebuild by exact match. The first matching row
             ' wins. If no class is left, the grid has no rows and nothing is reselected.
             For Each dgvrClasses As DataGridViewRow In dgvTeachersClasses.Rows
-                If dgvrClasses.Cells("Τμήμα").Value.ToString().Contains(Class_) Then
+                If dgvrClasses.Cells("Τμήμα").Value.ToString() = Class_ Then
                     dgvTeachersClasses.CurrentCell = dgvrClasses.Cells("Τμήμα")
                     DgvTeachersClasses_SelectionChanged(dgvTeachersClasses, Nothing)
+                    Exit For
                 End If
             Next
 
@@ -488,6 +492,7 @@ Public Class FrmViewEditSpecialDuties
         ' school name, the handler returns before anything is drawn.
         If IsDBNull(ptblData.Rows(0)("SchoolName")) Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." + vbCrLf + "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(FontSmall, FontTiny, FontLittleBold, FontLittleBoldBig, FontBig, stringFormat)
             Exit Sub
         End If
         stringFormat.Alignment = StringAlignment.Near
@@ -620,6 +625,7 @@ Public Class FrmViewEditSpecialDuties
             yPos += rect.Height
             α += 1
         Next
+        DisposeAll(FontSmall, FontTiny, FontLittleBold, FontLittleBoldBig, FontBig, stringFormat)
 
     End Sub
 
@@ -695,6 +701,7 @@ Public Class FrmViewEditSpecialDuties
         ' row, and a missing school name stops before drawing.
         If IsDBNull(ptblData.Rows(0)("SchoolName")) Then
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." + vbCrLf + "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
+            DisposeAll(FontSmall, FontTiny, FontLittleBold, FontLittleBoldBig, FontBig, stringFormat)
             Exit Sub
         End If
         stringFormat.Alignment = StringAlignment.Near
@@ -832,13 +839,13 @@ Public Class FrmViewEditSpecialDuties
             yPos += rect.Height
             α += 1
         Next
+        DisposeAll(FontSmall, FontTiny, FontLittleBold, FontLittleBoldBig, FontBig, stringFormat)
 
     End Sub
 
     ''' <summary>
     ''' The dialog gets the teacher named in cbTeacher. After it closes, the cache is reloaded. The
-    ''' rebuild below only does work while rbTeachers is checked, so in class mode the grids keep
-    ''' their old content.
+    ''' view of the current mode is then rebuilt.
     ''' </summary>
     Private Sub CmdAddSpecialDuties_Click(sender As Object, e As EventArgs) Handles cmdAddSpecialDuties.Click
         Cursor = Cursors.WaitCursor
@@ -849,7 +856,11 @@ Public Class FrmViewEditSpecialDuties
 
         Dim SQL = "SELECT * FROM tblExtraDuties;"
         tblExtraDuties_ = RunSqlAccessR(SQL, -10, 0)
-        RbTeachers_CheckedChanged(rbTeachers, Nothing)
+        If rbTeachers.Checked Then
+            RbTeachers_CheckedChanged(rbTeachers, Nothing)
+        Else
+            RbClasses_CheckedChanged(rbClasses, Nothing)
+        End If
         Cursor = Cursors.Default
     End Sub
 
@@ -860,6 +871,7 @@ Public Class FrmViewEditSpecialDuties
     Private Sub LlblApproveOrNot_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llblApproveOrNot.LinkClicked
         Dim FrmAppOrNot = New frmApproveOrNotSpecialDuties()
         FrmAppOrNot.ShowDialog()
+        FrmAppOrNot.Dispose()
         FrmAppOrNot = Nothing
 
         Dim SQL = "SELECT * FROM tblExtraDuties;"
