@@ -116,6 +116,9 @@ Public Class frmXronodiagramma
 
     Private Sub chkEndDate_CheckedChanged(sender As Object, e As EventArgs) Handles chkEndDate.CheckedChanged
         dtpEnd.Enabled = chkEndDate.Checked
+        If chkEndDate.Checked = False Then
+            dtpEnd.Value = dtpStart.Value
+        End If
     End Sub
 
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
@@ -135,6 +138,7 @@ Public Class frmXronodiagramma
                 Do While dgvCurrentSchedule.RowCount - 1 < selectedRow
                     selectedRow = selectedRow - 1
                 Loop
+                dgvCurrentSchedule.CurrentCell = dgvCurrentSchedule.Rows(selectedRow).Cells("Τετράμηνο")
                 dgvCurrentSchedule.Rows(selectedRow).Selected = True
             End If
 
@@ -142,6 +146,8 @@ Public Class frmXronodiagramma
             If IsNothing(dgvCurrentSchedule.CurrentRow) = True Then
                 ClearScreen()
             End If
+            ' Deleting the row being edited ends the edit.
+            If tblSchooScheduleID <> -1 Then cancelEdit()
         End If
     End Sub
 
