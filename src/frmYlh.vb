@@ -181,6 +181,7 @@ Public Class frmYlh
         Dim regularPrinterFont As Font = New System.Drawing.Font(iFontName, iFontHeight, iPrintFontStyle)
         Dim SmallRegularFont As Font = New Font(iFontName, iFontHeight - 3, iPrintFontStyle)
         Dim SmallBoldFont As Font = New Font(iFontName, iFontHeight - 3, FontStyle.Bold)
+        Try
         Dim TableTitleBrush As Brush
         TableTitleBrush = Brushes.Black
 
@@ -386,13 +387,16 @@ Public Class frmYlh
             End If
             ' The page ends once drawing passes 40 units above the bottom margin. LastRec lets the
             ' next call resume after the last row drawn.
-            If iTopMargin > e.MarginBounds.Bottom - 40 Then
+            If iTopMargin > e.MarginBounds.Bottom - 40 And RowCount < dgvYlh.Rows.Count Then
                 e.HasMorePages = True
                 PageNo += 1
                 LastRec = RowCount
                 Return
             End If
         Next
+        Finally
+            DisposeAll(BoldFont, TitleFont, TableTitleFont, regularPrinterFont, SmallRegularFont, SmallBoldFont)
+        End Try
     End Sub
     Public Sub PrintYlh()
         Dim p As New PrintDocument
@@ -400,6 +404,10 @@ Public Class frmYlh
         PageNo = 1
         LastRec = 0
         AddHandler p.PrintPage, AddressOf PrintDocument2_PrintPage
+        AddHandler p.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+                                     PageNo = 1
+                                     LastRec = 0
+                                 End Sub
         Dim setDialog As New System.Windows.Forms.PrintDialog
         ' Selects A4 when the printer offers it; otherwise the default paper size stays.
         For x As Integer = 0 To p.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1
