@@ -67,11 +67,12 @@ Partial Public Class Frmoffense
         Dim dt As DataTable = RunSqlAccessR(Sql, -10, 0)
         If dt.Rows.Count > 0 Then
             Punishment = dt.Rows(0)("ofPun_Punishment")
-            ' Only an empty punishment text in the first row returns False.
+            ' An empty punishment text in the first row, or one with no suspension periods, returns False.
             If Punishment = "" Then Return False
             Dim SuspensionPeriodTotal As Integer = TotalSuspensionPeriods(Punishment)
+            Return SuspensionPeriodTotal > 0
         End If
-        Return True
+        Return False
     End Function
 
     Private Function TotalSuspensionPeriods(ByVal stPoini As String)
