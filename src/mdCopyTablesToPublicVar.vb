@@ -100,8 +100,8 @@ Module mdCopyTablesToPublicVar
         If Not IsNothing(TmSynd) Then CaseNumber = 2
         If Not IsNothing(Subject) Then CaseNumber = 3
         If Not IsNothing(Teacher) Then CaseNumber = 4
-        If StudentID = 0 Then CaseNumber = 5
-        If AM = 0 Then CaseNumber = 6
+        If StudentID <> 0 Then CaseNumber = 5
+        If AM <> 0 Then CaseNumber = 6
         Select Case CaseNumber
             Case 1
                 strQuery = "SELECT * FROM Absence WHERE AbDate>='2017-09-07 00:00:00.000' AND AbDate<='2017-09-08 00:00:00.000'"
