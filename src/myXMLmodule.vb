@@ -124,8 +124,8 @@ Module myXMLmodule
                 tmp = "firstname="
                 ' When firstname is present it must follow id directly. Without it, the id runs up
                 ' to " name=" instead.
-                If tmp2.IndexOf(tmp) = -1 Then tmp = " name="
-                newrow("teacher id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
+                If tmp2.IndexOf(tmp) = -1 OrElse (tmp2.IndexOf(" name=") <> -1 AndAlso tmp2.IndexOf(" name=") < tmp2.IndexOf(tmp)) Then tmp = " name="
+                newrow("teacher id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - If(tmp = " name=", 0, 1))
                 strfoo = Mid(tmp2, start, count)
                 ' The leading space keeps this from matching inside "firstname=" or "lastname=".
                 tmp = " name="
@@ -360,6 +360,7 @@ Module myXMLmodule
     ''' </summary>
     Public Sub ReadXML(ByRef dtDays As DataTable, ByRef dtterms As DataTable, ByRef dtSubjects As DataTable, ByRef dtTeachers As DataTable, ByRef dtClassRooms As DataTable, ByRef dtClasses As DataTable, ByRef dtGroups As DataTable, ByRef dtLessons As DataTable, ByRef dtCards As DataTable, ByRef dtStudents As DataTable, ByRef dtStudentSubject As DataTable)
         Dim reader As XmlTextReader = New XmlTextReader("Program.xml")
+        Try
         ' With no resolver, external DTDs and entities are not fetched while reading.
         reader.XmlResolver = Nothing
 
@@ -728,6 +729,9 @@ Module myXMLmodule
 
             End Select
         End While
+        Finally
+            reader.Close()
+        End Try
 
     End Sub
 End Module
