@@ -231,6 +231,31 @@ Public Class TimeTableSearchTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' frmSelectStudent opened on a class of the user's timetable (as a short leave opens it) that is
+    ''' no co-taught group shows that class and its students.
+    ''' </summary>
+    <Fact>
+    Public Sub SelectStudent_OpensOnTheGivenClass()
+        LogInAdmin()
+        Dim t = "Θεοχάρους Θέμης"
+        AddTeacher(t, "Τετάρτη", {"ΤΘ1/ΡΘ1", "", "", "", "", "", ""})
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (9981, N'Ιωάννου', N'Ίρις', N'ΤΘ1')")
+        Sql("INSERT INTO StudentChoices (StudentID, Choice) SELECT StudentID, N'ΤΘ-ΑΛΛΟ' FROM Students WHERE AM=9981")
+        FillCaches()
+        Global.Melvirel.MyModule.TeacherName = t
+        Dim f As New Global.Melvirel.frmSelectStudent("ΤΘ1")
+        Try
+            f.Show()
+            Application.DoEvents()
+            Assert.True(f.rbClasses.Checked)
+            Assert.Equal("ΤΘ1", f.dgvClassesSynd.CurrentRow.Cells(0).Value)
+            Assert.Equal({"9981 ΤΘ1 Ιωάννου Ίρις"}, f.chklbStudents.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToArray())
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>Print > Photo catalogue: a class's students with their photos, printed to PDF.</summary>
     <Fact>
     Public Sub PhotoCatalogue_OfAClass_ToPdf()
