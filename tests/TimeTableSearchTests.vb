@@ -178,6 +178,40 @@ Public Class TimeTableSearchTests
     End Sub
 
     ''' <summary>
+    ''' frmSelectTeacher, with the user linked to a teacher: a typed PMP of another listed teacher,
+    ''' given to the teacher then picked, moves to that teacher alone, and the week shown is the
+    ''' picked teacher's.
+    ''' </summary>
+    <Fact>
+    Public Sub SelectTeacher_MovesATypedPmpToThePickedTeacher()
+        LogInAdmin()
+        Dim mine = "Ξανθοπούλου Ξένια", known = "Ονουφρίου Όθων", chosen = "Υψηλάντη Υβόννη"
+        AddTeacher(mine, "Πέμπτη", {"ΤΣ1/ΡΣ1", "", "", "", "", "", ""})
+        AddTeacher(known, "Πέμπτη", {"", "", "", "", "", "", ""})
+        AddTeacher(chosen, "Πέμπτη", {"", "ΤΣ2/ΡΣ2", "", "", "", "", ""})
+        Sql("UPDATE Teachers SET PMP=N'SUB0' WHERE FullName=@p0", mine)
+        Sql("UPDATE Teachers SET PMP=N'SELT-O' WHERE FullName=@p0", known)
+        FillCaches()
+        Dim f As New Global.Melvirel.frmSelectTeacher
+        Try
+            f.LoadcmbSelectTeacher()
+            f.Show()
+            f.txtUserPMP.Text = "SELT-O"
+            Assert.Equal(known, f.cmbSelectTeacher.Text)
+            f.cmbSelectTeacher.SelectedIndex = f.cmbSelectTeacher.FindStringExact(chosen)
+            Application.DoEvents()
+            Assert.Equal("ΤΣ2", f.DataGridView1.Rows(1).Cells("Πέμπτη").Value)
+            f.cmdSave.PerformClick()
+            Assert.Equal("SELT-O", Sql("SELECT PMP FROM Teachers WHERE FullName=@p0", chosen).Rows(0)(0))
+            Assert.Equal("", Sql("SELECT PMP FROM Teachers WHERE FullName=@p0", known).Rows(0)(0))
+            Assert.Equal("", Global.Melvirel.mdCopyTablesToPublicVar.Teachers_.Select("FullName='" & known & "'")(0)("PMP"))
+        Finally
+            f.Dispose()
+            Sql("UPDATE Teachers SET PMP=N'' WHERE PMP=N'SUB0'")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' frmSelectStudent: the students of a class are ticked into the list; a class with no approved
     ''' ΒΔ teacher (duty 3) is refused.
     ''' </summary>
