@@ -304,6 +304,39 @@ Public Class AdminTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' frmSettings, "Αποθήκευση": a school year of letters gets the format message; a user not yet
+    ''' approved and with no position is saved with a new password.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsSaveChecksTheYearAndAPendingUserWithoutPosition()
+        Using TestHost.OwnCatalog()
+            MainFixture.LogIn("mw_pending2", "Διαχεριστής", "Συστήματος", "00000", 0)
+            MainFixture.SetSettings("SchoolName", "Γυμνάσιο Εκκρεμότητας", "SchoolYear", "2025-2026")
+            TestHost.Sql("INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved, Ver, TeMobile, userEmail, YPPANemail) " &
+                         "VALUES (N'mw_nopos', N'Ελένη', N'Νικολάου', N'MW7501', N'Φιλόλογος', N'x', N'', NULL, 0, 2, N'', N'', N'')")
+            MainFixture.LoadTables()
+            Dim frm As New Melvirel.frmSettings
+            Try
+                frm.Show()
+                frm.txtSchoolYear.Text = "ΕΕΕΕ-ΕΕΕΕ"
+                frm.cmdOk.PerformClick()
+                Assert.Contains(TestHost.Messages, Function(m) m.StartsWith("Λάθος Σχολική Χρονιά: "))
+                frm.txtSchoolYear.Text = "2026-2027"
+                Dim row = frm.dgvUsers.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("UserName").Value) = "mw_nopos")
+                frm.dgvUsers.CurrentCell = row.Cells("userPassword")
+                row.Cells("userPassword").Value = "Neos-Kodikos3"
+                frm.dgvUsers.EndEdit()
+                frm.BindingContext(frm.dgvUsers.DataSource).EndCurrentEdit()
+                frm.cmdOk.PerformClick()
+                Assert.Contains("Αποθήκευση: Οι αλλαγές αποθηκεύτηκαν με επιτυχία.", TestHost.Messages)
+                Assert.Equal(Melvirel.MyModule.Encrypt("Neos-Kodikos3", "Neos-Kodikos3"), CStr(TestHost.Sql("SELECT userPassword FROM tblUsers WHERE UserName=N'mw_nopos'").Rows(0)(0)))
+            Finally
+                frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>The school's logo: chosen through the file dialog it is stored in Settings.SchoolLogo; "Διαγραφή" removes it.</summary>
     <Fact>
     Public Sub SettingsSchoolLogo()
