@@ -329,6 +329,38 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' The teacher's view of a student's absences (from the teacher's totals) lists only the
+        ''' absences that teacher recorded, not another teacher's.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentAbsenceDetails_ListsOnlyTheTeachersOwnAbsences()
+            Const Teacher As String = "Λεπτομέρειες Δεύτερος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8242, "Χρήστου", "Χρύσα", "Τ9Χ")
+            AddLesson(Teacher, Monday, 1, "Τ9Χ", "Λατινικά")
+            AddAbsence(8242, Monday, 1, "Τ9Χ", "Λατινικά", Teacher)
+            AddAbsence(8242, Monday.AddDays(1), 2, "Τ9Χ", "Φυσική", "Λεπτομέρειες Άλλος")
+            LoadTables()
+            Using totals As New WhenShown(Of frmTotals)(
+                Sub(t)
+                    Dim row = RowOf(t.DataGridView1, "ΑΜ", 8242)
+                    t.DataGridView1.CurrentCell = row.Cells(0)
+                    Using details As New WhenShown(Of frmStudentAbsenceDetails)(
+                        Sub(d)
+                            Assert.Equal(1, d.DataGridView2.Rows.Count)
+                            Assert.EndsWith(Teacher, CStr(d.DataGridView2.Rows(0).Cells("1η Περ.").Value))
+                            d.Close()
+                        End Sub)
+                        Handle(t, "DataGridView1_CellDoubleClick", t.DataGridView1, New DataGridViewCellEventArgs(0, row.Index))
+                    End Using
+                    t.Close()
+                End Sub)
+                MainMenu("CmdTotals_Click")
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' «Οι αναπληρώσεις μου»: a teacher's count of substitutions (two in one period count once)
         ''' and one column per day with that day's substitutions.
         ''' </summary>
