@@ -110,6 +110,53 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' A student's absences over two pages, printed from the preview that a cancelled print
+        ''' dialog opens, print both pages again from the first row.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentAbsenceDetails_PrintsAllPagesAgainFromThePreview()
+            Const Teacher As String = "Εκτυπώσεις Προεπισκόπησης"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8522, "Ευαγγέλου", "Εύα", "Τ5Ε")
+            AddLesson(Teacher, Monday, 1, "Τ5Ε", "Λατινικά")
+            For i = 0 To 9
+                AddAbsence(8522, Monday.AddDays(i), 1, "Τ5Ε", "Λατινικά", Teacher)
+            Next
+            LoadTables()
+            Dim pages As New List(Of Integer)
+            Using totals As New WhenShown(Of frmTotals)(
+                Sub(t)
+                    Dim row = RowOf(t.DataGridView1, "ΑΜ", 8522)
+                    t.DataGridView1.CurrentCell = row.Cells(0)
+                    Using details As New WhenShown(Of frmStudentAbsenceDetails)(
+                        Sub(d)
+                            Using preview As New WhenShown(Of PrintPreviewDialog)(
+                                Sub(p)
+                                    For n = 1 To 2
+                                        Dim pc As New System.Drawing.Printing.PreviewPrintController
+                                        p.Document.PrintController = pc
+                                        p.Document.Print()
+                                        pages.Add(pc.GetPreviewPageInfo().Length)
+                                    Next
+                                    p.Close()
+                                End Sub)
+                                Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                                    d.cmdPrint.PerformClick()
+                                End Using
+                            End Using
+                            d.Close()
+                        End Sub)
+                        Handle(t, "DataGridView1_CellDoubleClick", t.DataGridView1, New DataGridViewCellEventArgs(0, row.Index))
+                    End Using
+                    t.Close()
+                End Sub)
+                MainMenu("CmdTotals_Click")
+            End Using
+            Assert.Equal({2, 2}, pages.ToArray())
+        End Sub
+
+        ''' <summary>
         ''' frmAbsenceJustify prints the class's sheet landscape: its page draws the heading and the
         ''' date's box (libgdiplus keeps none of its text). «Εκτύπωση» is disabled in the designer,
         ''' so its click handler is called as its click would.
