@@ -77,6 +77,33 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' The expulsion totals count only submitted punishments (the ones the list shows), and days
+        ''' with suspension only in their own total; two grades of one subject both show.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentProfile_TotalsLeaveOutDraftsAndSuspendedDaysAndEveryGradeShows()
+            Const Teacher As String = "Προφίλ Ποινές"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8264, "Ηλία", "Ηώ", "Τ96")
+            Sql("INSERT INTO tblOffences_Students (of_st_OffenceID, ofStudentID, ofPun_Punishment, ofPun_SavedTemp) VALUES (0, @p0, N'2 μέρες αποβολή', 1), (0, @p0, N'1 μέρα αποβολή με αναστολή;3 μέρες αποβολή', 0)", id)
+            AddLesson(Teacher, Monday, 1, "Τ96", "Γεωγραφία")
+            Sql("INSERT INTO tblPO (POTeacherName, POStudentID, POGrade, POComments, POSubject, PODate) VALUES (@p0, @p1, N'15', N'Καλά', N'Γεωγραφία', '2026/01/10'), (@p0, @p1, N'18', N'Πολύ καλά', N'Γεωγραφία', '2026/03/10')", Teacher, id)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmStudentProfile)(
+                Sub(d)
+                    Assert.Equal("3 μέρες αποβολή", d.lblTotalSuspension.Text)
+                    Assert.Equal("1 μέρες αποβολή με αναστολή", d.lblTotalSuspensionAnastolh.Text)
+                    Dim grades = CStr(d.dgvOverview.Rows.Cast(Of DataGridViewRow).Single().Cells("Γεωγραφία").Value)
+                    Assert.Contains("15 - Καλ", grades)
+                    Assert.Contains("18 - Πολ", grades)
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_StudentProfile_Class_Item_Clicked", New ToolStripMenuItem("8264 Ηλία Ηώ") With {.Tag = CStr(id)})
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The class teacher sees the day's absences of the class by period and classifies them; the
         ''' save writes one justification a period (frmAbsenceJustify, from frmMain's class menu).
         ''' </summary>
