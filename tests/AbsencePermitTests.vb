@@ -105,6 +105,33 @@ Namespace Absences
             Assert.Empty(Sql("SELECT * FROM tblSmallLeave_Leave WHERE slTeacherName=@p0", Teacher).Rows)
         End Sub
 
+        ''' <summary>
+        ''' A return time typed for a leave of an earlier day (the cell holds a time, on today's date)
+        ''' is saved on the day of the leave.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentSmallLeave_AReturnTimeOfAnEarlierLeaveStaysOnItsDay()
+            Const Teacher As String = "Αποχωρήσεις Προχθές"
+            Login(Teacher)
+            Sql("DELETE FROM tblSmallLeave_Leave WHERE slTeacherName=@p0", Teacher)
+            Sql("DELETE FROM tblSmallLeave_Students WHERE slAM=8331")
+            AddStudent(8331, "Ιωσήφ", "Ίρις", "Τ9Ρ")
+            Dim leaveTime = Date.Today.AddDays(-2).AddHours(9)
+            Sql("INSERT INTO tblSmallLeave_Leave (slTeacherName, slLeaveDateTime, slReason) VALUES (@p0, @p1, N'1')", Teacher, leaveTime.ToString("yyyy/MM/dd H:mm"))
+            Dim leaveID = Sql("SELECT tblSmallLeave_LeaveID FROM tblSmallLeave_Leave WHERE slTeacherName=@p0", Teacher).Rows(0)(0)
+            Sql("INSERT INTO tblSmallLeave_Students (LeaveID, slAM, slReturnDateTime) VALUES (@p0, 8331, @p1)", leaveID, leaveTime.AddMinutes(5).ToString("yyyy/MM/dd H:mm"))
+            LoadTables()
+            Using dlg As New WhenShown(Of frmStudentSmallLeave)(
+                Sub(d)
+                    d.dgvLeaveArchive.CurrentCell = d.dgvLeaveArchive.Rows(0).Cells("Λόγος Αποχώρησης")
+                    RowOf(d.dgvSelectedLeaveStudents, "ΑΜ", 8331).Cells("Ώρα Επιστροφής").Value = Date.Today.AddHours(9).AddMinutes(20)
+                    d.Close()
+                End Sub)
+                MainMenu("btnStudentSmallLeave_Click")
+            End Using
+            Assert.Equal(leaveTime.AddMinutes(20), CDate(Sql("SELECT slReturnDateTime FROM tblSmallLeave_Students WHERE slAM=8331").Rows(0)(0)))
+        End Sub
+
         ''' <summary>The administrator ticks a teacher's visiting periods per day; they are saved and shown again.</summary>
         <Fact>
         Public Sub FrmTeacherVisitHours_SavesATeachersVisitingPeriods()
