@@ -149,6 +149,33 @@ Public Class StudentTests
     End Sub
 
     ''' <summary>
+    ''' A pupil stored with no track (OMP null) is loaded by typing its AM; given a new AM, its
+    ''' registration follows it.
+    ''' </summary>
+    <Fact>
+    Public Sub Students_APupilWithNoTrackIsLoadedAndGivenANewAMWithItsRegistration()
+        RegistrationHost.Seed()
+        For Each am In {8405, 8406}
+            TestHost.Sql("DELETE FROM Students WHERE AM=@p0", am)
+            TestHost.Sql("DELETE FROM tblRegistration_Students WHERE AM=@p0", am)
+        Next
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (8405, N'Τάλιου', N'Νεφέλη', N'Β84')")
+        TestHost.Sql("INSERT INTO tblRegistration_Students (AM, LastName) VALUES (8405, N'Τάλιου')")
+        RegistrationHost.Reload()
+        Dim f As New frmStudents
+        f.Show()
+        Application.DoEvents()
+        f.txtAM.Text = "8405"
+        Assert.Equal("Νεφέλη", f.txtFirstName.Text)
+        f.txtAM_New.Text = "8406"
+        f.CmdAdd.PerformClick()
+        Application.DoEvents()
+        Assert.Equal("Τάλιου", TestHost.Sql("SELECT LastName FROM tblRegistration_Students WHERE AM=8406").Rows(0)(0))
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' FrmStudentAccessSettings writes each switch as it changes: absences and how many weeks
     ''' back, exams, offences, test grades and the club-choice window; opened again it shows them.
     ''' </summary>
