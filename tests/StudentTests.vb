@@ -176,6 +176,38 @@ Public Class StudentTests
     End Sub
 
     ''' <summary>
+    ''' A teacher's PMP typed in the grid is saved for the teacher and the teacher's user alike, so
+    ''' the mobile typed next is saved to that user.
+    ''' </summary>
+    <Fact>
+    Public Sub Teachers_APMPTypedInTheGridKeepsTheTeachersUser()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM Teachers WHERE PMP IN (N'ST8501', N'ST8502')")
+        TestHost.Sql("DELETE FROM tblUsers WHERE userPMP IN (N'ST8501', N'ST8502')")
+        TestHost.Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'ST8501', N'Ααρών Άλκηστις')")
+        TestHost.Sql("INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved, TeMobile) VALUES (N'st8501', N'Άλκηστις', N'Ααρών', N'ST8501', N'ΦΙΛ', N'x', N'st8501', 2, 1, N'99850001')")
+        RegistrationHost.Reload()
+        Dim f As New frmStudents
+        f.Show()
+        Application.DoEvents()
+        f.rbTeachers.Checked = True
+        Application.DoEvents()
+        Dim grid = f.DataGridView1
+        Dim row = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("PMP").Value) = "ST8501")
+        For Each edit In {({"PMP", "ST8502", "TeMobile"}), ({"TeMobile", "99850002", "userEmail"})}
+            grid.CurrentCell = row.Cells(edit(0))
+            Assert.True(grid.BeginEdit(True))
+            grid.EditingControl.Text = edit(1)
+            grid.CurrentCell = row.Cells(edit(2))
+        Next
+        Assert.Equal("99850002", TestHost.Sql("SELECT TeMobile FROM tblUsers WHERE userPMP=N'ST8502'").Rows(0)(0))
+        f.Close()
+        f.Dispose()
+        TestHost.Sql("DELETE FROM Teachers WHERE PMP=N'ST8502'")
+        TestHost.Sql("DELETE FROM tblUsers WHERE userPMP=N'ST8502'")
+    End Sub
+
+    ''' <summary>
     ''' FrmStudentAccessSettings writes each switch as it changes: absences and how many weeks
     ''' back, exams, offences, test grades and the club-choice window; opened again it shows them.
     ''' </summary>
