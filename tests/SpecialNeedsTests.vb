@@ -19,6 +19,7 @@ Public Class SpecialNeedsTests
     Private Const Pupil As Integer = 8101          ' special-needs student, home tuition and support
     Private Const SupportPupil As Integer = 18101  ' the same student's record in the support group
     Private Const NewPupil As Integer = 8103       ' entered through the record editor
+    Private Const LongPupil As Integer = 28102     ' an AM of five digits
     Private Const ClassName As String = "Γ9"
     Private Const SupportGroup As String = "ΣΤ-Γ9"
     Private Const HomeSubject As String = "Φυσική"
@@ -28,7 +29,7 @@ Public Class SpecialNeedsTests
     Private Shared Function Seed() As Integer
         Prepare()
         ModalScripts.Reset()
-        For Each am In {Pupil, SupportPupil, NewPupil}
+        For Each am In {Pupil, SupportPupil, NewPupil, LongPupil}
             Sql("DELETE FROM tblSpecialNeedsStudents WHERE AM=@p0", am)
             Sql("DELETE FROM StudentChoices WHERE StudentID IN (SELECT StudentID FROM Students WHERE AM=@p0)", am)
             Sql("DELETE FROM Students WHERE AM=@p0", am)
@@ -350,6 +351,27 @@ Public Class SpecialNeedsTests
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εκτύπωση ολοκληρώθηκε"))
         ' Only the home subject gives a form; the support subject and the other teacher's lesson do not.
         Assert.Single(Directory.GetFiles(folder))
+    End Sub
+
+    <Fact>
+    Public Sub CategoryCatalogueMatchesStudentsOnTheSetNumberLength()
+        Seed()
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (@p0, N'Γεωργίου', N'Νίκος', @p1, N'')", LongPupil, ClassName)
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, Sex, ID_No, Ar_Fak, problems, diefkolynseis, apallages, category, magnify, stirixi, homeSubjects, comments) VALUES (@p0, N'Α', N'X281020', N'Φ-82', N'ΑΚΟ', N'3', N'', N'ΑΚ', N'', N'', N'', N'')", LongPupil)
+        Dim file = Path.Combine(NewFolder("sn-akohs"), "Ακοής.docx")
+        Global.Melvirel.MyModule.AM_Length = 5
+        Try
+            OpenFromMain(AdminPassword,
+                Sub(f)
+                    ShowTab(f, f.tpAkohs)
+                    Assert.Equal({LongPupil}, Ams(f.dgvAkohs).ToArray())
+                    ModalScripts.SaveFileAs(file)
+                    CallPrivate(f, "mnuPrint_All_Click", Nothing, EventArgs.Empty)
+                End Sub)
+        Finally
+            Global.Melvirel.MyModule.AM_Length = 4
+        End Try
+        Assert.Contains("Γεωργίου", DocxText(file))
     End Sub
 
     <Fact>
