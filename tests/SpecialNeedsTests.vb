@@ -375,6 +375,35 @@ Public Class SpecialNeedsTests
     End Sub
 
     <Fact>
+    Public Sub SupportEvaluationFormOnTheLastDayOfTermAIsForTermA()
+        Seed()
+        Dim semesters As New Dictionary(Of String, String)(Global.Melvirel.MyModule.SemestersDic)
+        Dim schedule = Global.Melvirel.mdCopyTablesToPublicVar.tblSchooSchedule_
+        Sql("INSERT INTO tblSchooSchedule (tetramino, xr_type, Description, StartDate, EndDate) VALUES (1, 2, N'sn-A', @p0, @p0)", Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblSchooSchedule_()
+        Dim folder = NewFolder("sn-term")
+        Try
+            OpenFromMain(AdminPassword,
+                Sub(f)
+                    ShowTab(f, f.TabPage2)
+                    Dim row = Rows(f.dgvTeachers).Single(Function(r) CStr(r.Cells("Καθηγητής").Value) = Admin)
+                    f.dgvTeachers.CurrentCell = row.Cells(0)
+                    row.Selected = True
+                    Application.DoEvents()
+                    ModalScripts.SaveFileAs(Path.Combine(folder, Admin & ".docx"))
+                    CallPrivate(f, "mnuPrint_Axiologisi_stirixis_Click", Nothing, EventArgs.Empty)
+                End Sub)
+        Finally
+            Sql("DELETE FROM tblSchooSchedule WHERE Description=N'sn-A'")
+            Global.Melvirel.mdCopyTablesToPublicVar.tblSchooSchedule_ = schedule
+            For Each kv In semesters
+                Global.Melvirel.MyModule.SemestersDic(kv.Key) = kv.Value
+            Next
+        End Try
+        Assert.Contains("Τετράμηνο: Α", DocxText(Directory.GetFiles(folder).Single()))
+    End Sub
+
+    <Fact>
     Public Sub SettingsPageSavesTheSpecialNeedsSettings()
         Seed()
         Sql("UPDATE Settings SET AllowUsersToViewSpecialNeeds=0")
