@@ -404,6 +404,27 @@ Public Class SpecialNeedsTests
     End Sub
 
     <Fact>
+    Public Sub HomeTuitionFormsOfOneTeacherAreSavedPerSubject()
+        Dim homeTeacher = Seed()
+        Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Πέμπτη', 4, N'Χημεία', @p1, N'Β12')", Admin, ClassName)
+        Sql("UPDATE tblSpecialNeedsStudents SET homeSubjects=@p1 WHERE AM=@p0", Pupil, HomeSubject & "@2@" & homeTeacher & ", Χημεία@1@" & homeTeacher)
+        LogIn(Admin, AdminGuid)
+        Dim folder = NewFolder("sn-home2")
+        OpenFromMain(AdminPassword,
+            Sub(f)
+                ShowTab(f, f.tpKatoikon)
+                Dim row = Rows(f.dgvKatoikon).Single(Function(r) CInt(r.Cells("ΑΜ").Value) = Pupil)
+                f.dgvKatoikon.ClearSelection()
+                f.dgvKatoikon.CurrentCell = row.Cells("Επώνυμο")
+                ModalScripts.ChooseFolder(folder)
+                CallPrivate(f, "mnuPrint_AxiologisiMathiti_Mh_Exetazomena_Click", Nothing, EventArgs.Empty)
+            End Sub)
+        Dim texts = Directory.GetFiles(folder).Select(Function(file) DocxText(file)).ToList()
+        Assert.Equal(2, texts.Count)
+        Assert.Contains(texts, Function(t) t.Contains("Μάθημα: Χημεία"))
+    End Sub
+
+    <Fact>
     Public Sub SettingsPageSavesTheSpecialNeedsSettings()
         Seed()
         Sql("UPDATE Settings SET AllowUsersToViewSpecialNeeds=0")
