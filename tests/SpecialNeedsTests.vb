@@ -425,6 +425,29 @@ Public Class SpecialNeedsTests
     End Sub
 
     <Fact>
+    Public Sub EditorOffersNoExemptedSubjectForSupport()
+        Seed()
+        OpenFromMain(AdminPassword,
+            Sub(f)
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmStudentSpecialNeedsAddEdit)(
+                    Sub(ed)
+                        ed.txtAM.Text = CStr(NewPupil)
+                        ed.lvApallages.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Νέα Ελληνικά").Checked = True
+                        ed.tcExtraSettings.SelectedTab = ed.tpStirixi
+                        Application.DoEvents()
+                        ed.cbStirixiSubject.Text = HomeSubject
+                        ed.btnAddStirixiSubject.PerformClick()
+                        Application.DoEvents()
+                        Assert.Equal(HomeSubject & "@1", ed.lblStirixiSummary.Text)
+                        Dim offered = ed.cbStirixiSubject.Items.Cast(Of Object).Select(Function(i) ed.cbStirixiSubject.GetItemText(i))
+                        Assert.DoesNotContain("Νέα Ελληνικά", offered)
+                        ed.Close()
+                    End Sub)
+                f.cmdAdd.PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SettingsPageSavesTheSpecialNeedsSettings()
         Seed()
         Sql("UPDATE Settings SET AllowUsersToViewSpecialNeeds=0")
