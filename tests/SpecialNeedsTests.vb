@@ -448,6 +448,35 @@ Public Class SpecialNeedsTests
     End Sub
 
     <Fact>
+    Public Sub HomeSubjectAddedAfterDeselectingARowHasNoTeacher()
+        Dim homeTeacher = Seed()
+        OpenFromMain(AdminPassword,
+            Sub(f)
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmStudentSpecialNeedsAddEdit)(
+                    Sub(ed)
+                        ed.txtAM.Text = CStr(NewPupil)
+                        ed.lvCategory.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "ΚΟ").Checked = True
+                        ed.tcExtraSettings.SelectedTab = ed.tpHome
+                        Application.DoEvents()
+                        ed.cbHomeSubject.Text = HomeSubject
+                        ed.txtHomePeriods.Text = "3"
+                        ed.cbHomeHomeTeacher.SelectedValue = homeTeacher
+                        ed.btnAddHomeSubject.PerformClick()
+                        ed.lvHome.Items(0).Selected = True
+                        Application.DoEvents()
+                        ed.lvHome.Items(0).Selected = False
+                        Application.DoEvents()
+                        ed.cbHomeSubject.Text = "Νέα Ελληνικά"
+                        ed.btnAddHomeSubject.PerformClick()
+                        Application.DoEvents()
+                        Assert.Equal(HomeSubject & "@3@" & homeTeacher & ", Νέα Ελληνικά@1@-1", ed.lblHomeSummary.Text)
+                        ed.Close()
+                    End Sub)
+                f.cmdAdd.PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SettingsPageSavesTheSpecialNeedsSettings()
         Seed()
         Sql("UPDATE Settings SET AllowUsersToViewSpecialNeeds=0")
