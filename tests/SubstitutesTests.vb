@@ -828,6 +828,37 @@ Public Class SubstitutesTests
         End Try
     End Sub
 
+    ''' <summary>A counter cleared in the teachers dialog is saved, and kept in memory, as 0.</summary>
+    <Fact>
+    Public Sub EditTeachers_AClearedCounterIsSavedAsZero()
+        LogInAdmin()
+        Dim teacher = "Φαρμάκης Φίλιππος"
+        AddTeacher(teacher, Monday, {"", "", "", "", "", "", ""}, totSub:=4)
+        FillCaches()
+        Dim f = OpenForm(New Date(2026, 10, 5))
+        Try
+            WhenShown(Function(y) TypeOf y Is Global.Melvirel.frmSubEditTeachers,
+                Sub(y)
+                    Dim t = DirectCast(y, Global.Melvirel.frmSubEditTeachers)
+                    Try
+                        Dim row = GridRow(t.dgvEditTeachers, t.dgvEditTeachers.Columns("Όνομα").Index, teacher)
+                        t.dgvEditTeachers.CurrentCell = t.dgvEditTeachers.Item("Σύνολο Αναπληρώσεων", row)
+                        t.dgvEditTeachers.CurrentCell.Value = DBNull.Value
+                        Application.DoEvents()
+                    Finally
+                        t.Close()
+                    End Try
+                End Sub)
+            f.cmdEditTeachers.PerformClick()
+            Rethrow()
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+        Assert.Equal(0, CInt(Sql("SELECT TotSub FROM Teachers WHERE FullName=@p0", teacher).Rows(0)(0)))
+        Assert.Equal(0, CInt(Global.Melvirel.mdCopyTablesToPublicVar.Teachers_.Select("FullName='" & teacher & "'")(0)("TotSub")))
+    End Sub
+
     ''' <summary>
     ''' The cell menu on a substitute sends them an SMS with the period, class and room through the
     ''' default provider (the WebSMS stand-in); its second item messages every substitute of the day.
