@@ -388,6 +388,27 @@ Namespace Absences
             End Using
         End Sub
 
+        ''' <summary>«Οι αναπληρώσεις μου»: two periods each covered twice count as two.</summary>
+        <Fact>
+        Public Sub FrmSubTotals_TwoPeriodsCoveredTwiceCountTwice()
+            Const Teacher As String = "Αναπληρωτής Δεύτερος"
+            Login(Teacher)
+            Sql("DELETE FROM Teachers WHERE FullName=@p0", Teacher)
+            Sql("DELETE FROM Substitutes WHERE FullName=@p0", Teacher)
+            Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'AN2', @p0)", Teacher)
+            For Each s In {(1, "Τ85"), (1, "Τ86"), (3, "Τ87"), (3, "Τ88")}
+                Sql("INSERT INTO Substitutes (FullName, dte, Period, SubToWho) VALUES (@p0, @p1, @p2, @p3)", Teacher, Monday.ToString("yyyy/MM/dd"), s.Item1, s.Item2)
+            Next
+            LoadTables()
+            Using dlg As New WhenShown(Of frmSubTotals)(
+                Sub(d)
+                    Assert.Equal(2, CInt(d.DataGridView1.Rows.Cast(Of DataGridViewRow).Single().Cells("Σύνολο Αναπληρώσεων").Value))
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_Substitutes_My_Click")
+            End Using
+        End Sub
+
         ''' <summary>
         ''' frmReport: a class's absents of a day with each period's teacher, and the day's totals
         ''' (every absence of the periods, then the count per student).
