@@ -137,4 +137,30 @@ Public Class SubstitutesReasonTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>With no absences recorded yet, the week and day-of-year charts show every bar at zero.</summary>
+    <Fact>
+    Public Sub Chart_ByWeekAndByDay_WithNoAbsencesYet()
+        Using OwnCatalog()
+            LogInAdmin()
+            FillCaches()
+            Dim f = SubstitutesTests.OpenForm(New Date(2026, 10, 6))
+            Try
+                FromTheButton(f,
+                    Sub(r)
+                        r.TabControl1.SelectedTab = r.TabPage2
+                        Application.DoEvents()
+                        For Each rb In {r.rbWeek, r.rbdDay}
+                            rb.Checked = True
+                            Dim bars = r.Chart1.Series("Αρ. Απόντων").Points
+                            Assert.NotEmpty(bars)
+                            Assert.All(bars, Sub(p) Assert.Equal(0.0, p.YValues(0)))
+                        Next
+                    End Sub)
+            Finally
+                f.Close()
+                f.Dispose()
+            End Try
+        End Using
+    End Sub
 End Class
