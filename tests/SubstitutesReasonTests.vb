@@ -163,4 +163,29 @@ Public Class SubstitutesReasonTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>A day's list longer than a page goes on to a second page, its header repeated.</summary>
+    <Fact>
+    Public Sub Reasons_PrintOfALongDay_GoesOnToASecondPage()
+        LogInAdmin()
+        Dim day As New Date(2026, 10, 20)
+        Sql("INSERT INTO AbscentTeachers (FullName, AbDate) VALUES " & String.Join(", ", Enumerable.Range(1, 61).Select(Function(i) $"(N'Απών Σελίδων {i:00}', @p0)")), day)
+        FillCaches()
+        Dim f = SubstitutesTests.OpenForm(day.AddDays(-1))
+        Try
+            FromTheButton(f,
+                Sub(r)
+                    r.dtpSelectAbsentDate.Value = day
+                    Application.DoEvents()
+                    Assert.Equal(61, r.dgvAbsentsReasonsPerDate.Rows.Count)
+                    Dim since = DateTime.Now
+                    OkThePrintDialog()
+                    r.btnPrint.PerformClick()
+                    Assert.NotNull(RegistrationHost.WaitForPdf(since, Function(pdf) RegistrationHost.PdfPages(pdf) = 2 AndAlso TimeTableGridPrintTests.CellBoxes(pdf) = 8 + 61 * 4))
+                End Sub)
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
