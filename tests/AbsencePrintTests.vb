@@ -38,6 +38,45 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' Each student's totals of 20 students run to a second page, which the last student's block
+        ''' starts, as the preview shows it and as printing again from the preview gives it.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmTotals_EachStudentsTotals_GoOnOnTheNextPage_AlsoPrintedFromThePreview()
+            Const Teacher As String = "Εκτυπώσεις Σελίδων Συνόλων"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            For i = 1 To 20
+                AddStudent(8660 + i, "Ζαχαρίου", "Ζωή " & i.ToString("00"), "Τ5Ν")
+                AddAbsence(8660 + i, Monday, 1, "Τ5Ν", "Βιολογία", Teacher)
+            Next
+            AddLesson(Teacher, Monday, 1, "Τ5Ν", "Βιολογία")
+            LoadTables()
+            Dim runs As New List(Of String)
+            Using dlg As New WhenShown(Of frmTotals)(
+                Sub(t)
+                    Using preview As New WhenShown(Of PrintPreviewDialog)(
+                        Sub(p)
+                            For run = 1 To 2
+                                Dim pc As New Drawing.Printing.PreviewPrintController
+                                p.Document.PrintController = pc
+                                p.Document.Print()
+                                runs.Add(String.Join(",", pc.GetPreviewPageInfo().Select(Function(page) Shows(page.Image, "8680 Ζαχαρίου Ζωή 20", New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)))))
+                            Next
+                            p.Close()
+                        End Sub)
+                        Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                            t.cmdPrint2.PerformClick()
+                        End Using
+                    End Using
+                    t.Close()
+                End Sub)
+                MainMenu("CmdTotals_Click")
+            End Using
+            Assert.Equal({"False,True", "False,True"}, runs.ToArray())
+        End Sub
+
+        ''' <summary>
         ''' frmClassTotals prints its grid (landscape, one box per cell and header: libgdiplus keeps
         ''' none of its text) and the class's year totals.
         ''' </summary>
