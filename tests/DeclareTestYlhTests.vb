@@ -44,4 +44,41 @@ Public Class DeclareTestYlhTests
         f.Dispose()
         FormDriver.NoErrors()
     End Sub
+
+    ''' <summary>
+    ''' 45 lessons print on two pages. With the print dialog cancelled the preview opens, and each
+    ''' print from it gives both pages again.
+    ''' </summary>
+    <Fact>
+    Public Sub TaughtMaterial_PrintedFromThePreview_HasEveryPage()
+        DeclareTestFixture.Seed()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
+        TestHost.Sql("DELETE FROM TaughtMaterial WHERE Teacher=@p0", DeclareTestFixture.Maths)
+        For i = 1 To 45
+            TestHost.Sql("INSERT INTO TaughtMaterial (Dte, Period, Content, Teacher, TmSynd, Subject) VALUES (@p0, 2, @p1, @p2, @p3, N'Μαθηματικά')", today.AddDays(-i), "Ενότητα " & i, DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
+        Next
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTaughtMaterial_()
+        Dim f As New Global.Melvirel.frmYlh
+        f.Show()
+        Pump()
+        Assert.Equal(45, f.dgvYlh.Rows.Count)
+        Dim pages As New List(Of Integer)
+        Using preview As New Absences.WhenShown(Of PrintPreviewDialog)(
+            Sub(p)
+                For run = 1 To 2
+                    Dim pc As New Drawing.Printing.PreviewPrintController
+                    p.Document.PrintController = pc
+                    p.Document.Print()
+                    pages.Add(pc.GetPreviewPageInfo().Length)
+                Next
+                p.Close()
+            End Sub)
+            Using print As New Absences.WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                f.cmdPrint.PerformClick()
+            End Using
+        End Using
+        f.Close()
+        f.Dispose()
+        Assert.Equal({2, 2}, pages.ToArray())
+    End Sub
 End Class
