@@ -182,4 +182,27 @@ Public Class OffenceViewTests
             f.Dispose()
         End Try
     End Sub
+
+    ''' <summary>A validator who filters by the class's assistant head still sees his own draft, and not the assistant head's.</summary>
+    <Fact>
+    Public Sub ViewEditOffences_DutyTeacherFilter_ShowsOnlyTheUsersOwnDrafts()
+        OffenceFixture.Seed()
+        LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
+        Dim hisDraft = OffenceFixture.FileOffence("Πρόχειρο του υποδιευθυντή", temp:=True)
+        LogIn(OffenceFixture.Reporter, OffenceFixture.ReporterGuid)
+        Dim myDraft = OffenceFixture.FileOffence("Πρόχειρο του καταγγέλλοντα", temp:=True)
+        TestHost.Sql("UPDATE tblUsers SET userPrivilages=1 WHERE xGUID=@p0", OffenceFixture.ReporterGuid)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopytblUsersTable_()
+
+        Dim f As New Global.Melvirel.frmViewEditOffences(-1)
+        f.Show()
+        Pump()
+        f.cbTeacherBD.SelectedItem = OffenceFixture.BD
+        Pump()
+        Assert.Contains(myDraft, Ids(f.dgvMyOffences))
+        Assert.DoesNotContain(hisDraft, Ids(f.dgvAllOffences))
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
 End Class
