@@ -140,4 +140,41 @@ Public Class TimeTableDutiesTests
                 Assert.Equal(-1, GridRow(f.dgvTeachersClasses, 0, teacher))
             End Sub))
     End Sub
+
+    ''' <summary>By class: deleting a duty of Β1 keeps Β1 (not Β11, whose name holds it) selected, with its duty left.</summary>
+    <Fact>
+    Public Sub SpecialDuties_DeleteADutyOfAClass_KeepsThatClassSelected()
+        LogInAdmin()
+        Dim teacher = "Σταυρίδου Σοφία"
+        Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (@p0, 2, N'Β1', 1), (@p0, 3, N'Β1', 1), (@p0, 2, N'Β11', 1)", teacher)
+        FillCaches()
+        Assert.True(OpenFromMain(Of Global.Melvirel.FrmViewEditSpecialDuties)(Sub(m) m.msMainMenu_Admin_ViewEditSpecialDuties.PerformClick(),
+            Sub(f)
+                f.rbClasses.Checked = True
+                f.dgvTeachersClasses.CurrentCell = f.dgvTeachersClasses.Item(0, GridRow(f.dgvTeachersClasses, 0, "Β1"))
+                Application.DoEvents()
+                Dim r = ColumnValues(f.dgvTeacherClassSpecialDuties, "Επιπρόσθετο Καθήκον").IndexOf("Υπεύθυνος Καθηγητής Τμήματος")
+                f.dgvTeacherClassSpecialDuties.CurrentCell = f.dgvTeacherClassSpecialDuties.Item(0, r)
+                Answers.Enqueue(DialogResult.Yes)
+                Raise(f.dgvTeacherClassSpecialDuties, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, r))
+                Assert.Equal("Β1", f.dgvTeachersClasses.CurrentRow.Cells("Τμήμα").Value)
+                Assert.Equal({"Υπεύθυνος Β.Δ. Τμήματος"}, ColumnValues(f.dgvTeacherClassSpecialDuties, "Επιπρόσθετο Καθήκον").ToArray())
+            End Sub))
+        Assert.Equal({"2|Β11|1", "3|Β1|1"}, Duties(teacher).ToArray())
+    End Sub
+
+    ''' <summary>A school with no approved duty yet: a double-click on the teachers grid's header does nothing.</summary>
+    <Fact>
+    Public Sub SpecialDuties_HeaderDoubleClick_OnAnEmptyList_DoesNothing()
+        Using OwnCatalog()
+            LogInAdmin()
+            FillCaches()
+            Assert.True(OpenFromMain(Of Global.Melvirel.FrmViewEditSpecialDuties)(Sub(m) m.msMainMenu_Admin_ViewEditSpecialDuties.PerformClick(),
+                Sub(f)
+                    Assert.Equal(0, f.dgvTeachersClasses.Rows.Count)
+                    ' Windows raises CellDoubleClick for a header with row index -1.
+                    CallPrivate(f, "DgvTeachersClasses_CellDoubleClick", f.dgvTeachersClasses, New DataGridViewCellEventArgs(0, -1))
+                End Sub))
+        End Using
+    End Sub
 End Class
