@@ -188,4 +188,18 @@ Public Class StudentUsersTests
             Global.Melvirel.My.MySettings.Default.DS_Public = dsPublic
         End Try
     End Sub
+
+    ''' <summary>A school with no pupils yet (a new installation): the window opens with the tree's root and its alphabetical list.</summary>
+    <Fact>
+    Public Sub CreateCodes_OpensOnASchoolWithoutPupils()
+        Using TestHost.OwnCatalog()
+            RegistrationHost.Seed()
+            Dim f As New frmStudentUsers_CreateCodes
+            f.Show()
+            Application.DoEvents()
+            Assert.NotNull(Node(f.tvStudents.Nodes, "Αλφαβητικά"))
+            f.Close()
+            f.Dispose()
+        End Using
+    End Sub
 End Class
