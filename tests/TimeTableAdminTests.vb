@@ -273,4 +273,46 @@ Public Class TimeTableAdminTests
                 Assert.Equal(0, Sql("SELECT * FROM tblSchooSchedule WHERE Description LIKE @p0", description & "%").Rows.Count)
             End Sub))
     End Sub
+
+    ''' <summary>A one-day event (the end date ticked, moved and unticked again) ends on its start date.</summary>
+    <Fact>
+    Public Sub Calendar_UntickedEndDate_EndsOnTheStartDate()
+        LogInAdmin()
+        FillCaches()
+        Dim description = "Ημερίδα ΤΜ-" & DateTime.Now.Ticks
+        Assert.True(OpenFromMain(Of Global.Melvirel.frmXronodiagramma)(Sub(m) m.msMainMenu_Admin_Xronodiagramma.PerformClick(),
+            Sub(f)
+                f.cbTetramino.SelectedValue = 1
+                f.cbXronodiagrammaType.SelectedValue = 6
+                f.txtDescription.Text = description
+                f.dtpStart.Value = New Date(2027, 11, 3)
+                f.chkEndDate.Checked = True
+                f.dtpEnd.Value = New Date(2027, 11, 10)
+                f.chkEndDate.Checked = False
+                f.btnSave.PerformClick()
+            End Sub))
+        Dim saved = Sql("SELECT EndDate FROM tblSchooSchedule WHERE Description=@p0", description).Rows(0)
+        Sql("DELETE FROM tblSchooSchedule WHERE Description=@p0", description)
+        Assert.Equal(New Date(2027, 11, 3), CDate(saved("EndDate")))
+    End Sub
+
+    ''' <summary>After a delete the next row is highlighted, and a second delete takes that row.</summary>
+    <Fact>
+    Public Sub Calendar_SecondDelete_TakesTheHighlightedRow()
+        LogInAdmin()
+        FillCaches()
+        Dim tag = "Διακοπές ΤΜ-" & DateTime.Now.Ticks & "-"
+        For i = 1 To 3
+            Sql("INSERT INTO tblSchooSchedule (tetramino, xr_type, Description, StartDate, EndDate, NoSchoolForStudents) VALUES (1, 6, @p0, @p1, @p1, 0)", tag & i, New Date(2031, 1, i))
+        Next
+        Assert.True(OpenFromMain(Of Global.Melvirel.frmXronodiagramma)(Sub(m) m.msMainMenu_Admin_Xronodiagramma.PerformClick(),
+            Sub(f)
+                f.dgvCurrentSchedule.CurrentCell = f.dgvCurrentSchedule.Item("Περιγραφή", GridRow(f.dgvCurrentSchedule, f.dgvCurrentSchedule.Columns("Περιγραφή").Index, tag & 2))
+                f.btnDelete.PerformClick()
+                f.btnDelete.PerformClick()
+            End Sub))
+        Dim left = Sql("SELECT Description FROM tblSchooSchedule WHERE Description LIKE @p0", tag & "%").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList()
+        Sql("DELETE FROM tblSchooSchedule WHERE Description LIKE @p0", tag & "%")
+        Assert.Equal(tag & 1, Assert.Single(left))
+    End Sub
 End Class
