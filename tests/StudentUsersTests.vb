@@ -202,4 +202,43 @@ Public Class StudentUsersTests
             f.Dispose()
         End Using
     End Sub
+
+    ''' <summary>Print dialog cancelled, the instructions are previewed; printed from the preview, each selected code still gets its page.</summary>
+    <Fact>
+    Public Sub PrintFromPreview_GivesEachSelectedCodeItsPage()
+        RegistrationHost.Seed()
+        TestHost.Sql("DELETE FROM tblStudentUsers_UserMappings WHERE StudentAM IN (8521, 8522)")
+        For Each s In {({"8521", "Ιωαννίδου", "Ελπίδα"}), ({"8522", "Καλλέργη", "Νεφέλη"})}
+            TestHost.Sql("DELETE FROM Students WHERE AM=@p0", s(0))
+            TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (@p0, @p1, @p2, N'Δ85', N'')", s(0), s(1), s(2))
+        Next
+        RegistrationHost.Reload()
+        Dim f As New frmStudentUsers_CreateCodes
+        f.Show()
+        Application.DoEvents()
+        Node(f.tvStudents.Nodes, "Δ85").Checked = True
+        f.btnCreateSingle.PerformClick()
+        Application.DoEvents()
+        Dim rows = f.dgvStudentUserCodes.Rows.Cast(Of DataGridViewRow).Where(Function(r) {"8521", "8522"}.Contains(r.Cells("ΑΜ").Value.ToString())).ToList()
+        f.dgvStudentUserCodes.CurrentCell = rows(0).Cells("ΑΜ")
+        f.dgvStudentUserCodes.ClearSelection()
+        rows.ForEach(Sub(r) r.Selected = True)
+        Dim pages As New List(Of Integer)
+        RegistrationHost.WhenShown(Function(d) d.GetType().Name = "DialogForm" AndAlso d.Text = "Print", Sub(d) CType(d.CancelButton, Button).PerformClick())
+        RegistrationHost.WhenShown(Of PrintPreviewDialog)(
+            Sub(p)
+                For i = 1 To 2
+                    Dim pc As New Drawing.Printing.PreviewPrintController
+                    p.Document.PrintController = pc
+                    p.Document.Print()
+                    pages.Add(pc.GetPreviewPageInfo().Length)
+                Next
+                p.Close()
+            End Sub)
+        f.btnPrint.PerformClick()
+        Application.DoEvents()
+        f.Close()
+        f.Dispose()
+        Assert.Equal({2, 2}, pages.ToArray())
+    End Sub
 End Class
