@@ -38,6 +38,45 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' Each student's totals of 20 students run to a second page, which the last student's block
+        ''' starts, as the preview shows it and as printing again from the preview gives it.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmTotals_EachStudentsTotals_GoOnOnTheNextPage_AlsoPrintedFromThePreview()
+            Const Teacher As String = "Εκτυπώσεις Σελίδων Συνόλων"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            For i = 1 To 20
+                AddStudent(8660 + i, "Ζαχαρίου", "Ζωή " & i.ToString("00"), "Τ5Ν")
+                AddAbsence(8660 + i, Monday, 1, "Τ5Ν", "Βιολογία", Teacher)
+            Next
+            AddLesson(Teacher, Monday, 1, "Τ5Ν", "Βιολογία")
+            LoadTables()
+            Dim runs As New List(Of String)
+            Using dlg As New WhenShown(Of frmTotals)(
+                Sub(t)
+                    Using preview As New WhenShown(Of PrintPreviewDialog)(
+                        Sub(p)
+                            For run = 1 To 2
+                                Dim pc As New Drawing.Printing.PreviewPrintController
+                                p.Document.PrintController = pc
+                                p.Document.Print()
+                                runs.Add(String.Join(",", pc.GetPreviewPageInfo().Select(Function(page) Shows(page.Image, "8680 Ζαχαρίου Ζωή 20", New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)))))
+                            Next
+                            p.Close()
+                        End Sub)
+                        Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                            t.cmdPrint2.PerformClick()
+                        End Using
+                    End Using
+                    t.Close()
+                End Sub)
+                MainMenu("CmdTotals_Click")
+            End Using
+            Assert.Equal({"False,True", "False,True"}, runs.ToArray())
+        End Sub
+
+        ''' <summary>
         ''' frmClassTotals prints its grid (landscape, one box per cell and header: libgdiplus keeps
         ''' none of its text) and the class's year totals.
         ''' </summary>
@@ -107,6 +146,53 @@ Namespace Absences
                 End Sub)
                 MainMenu("CmdTotals_Click")
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' A student's absences over two pages, printed from the preview that a cancelled print
+        ''' dialog opens, print both pages again from the first row.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmStudentAbsenceDetails_PrintsAllPagesAgainFromThePreview()
+            Const Teacher As String = "Εκτυπώσεις Προεπισκόπησης"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8522, "Ευαγγέλου", "Εύα", "Τ5Ε")
+            AddLesson(Teacher, Monday, 1, "Τ5Ε", "Λατινικά")
+            For i = 0 To 9
+                AddAbsence(8522, Monday.AddDays(i), 1, "Τ5Ε", "Λατινικά", Teacher)
+            Next
+            LoadTables()
+            Dim pages As New List(Of Integer)
+            Using totals As New WhenShown(Of frmTotals)(
+                Sub(t)
+                    Dim row = RowOf(t.DataGridView1, "ΑΜ", 8522)
+                    t.DataGridView1.CurrentCell = row.Cells(0)
+                    Using details As New WhenShown(Of frmStudentAbsenceDetails)(
+                        Sub(d)
+                            Using preview As New WhenShown(Of PrintPreviewDialog)(
+                                Sub(p)
+                                    For n = 1 To 2
+                                        Dim pc As New System.Drawing.Printing.PreviewPrintController
+                                        p.Document.PrintController = pc
+                                        p.Document.Print()
+                                        pages.Add(pc.GetPreviewPageInfo().Length)
+                                    Next
+                                    p.Close()
+                                End Sub)
+                                Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                                    d.cmdPrint.PerformClick()
+                                End Using
+                            End Using
+                            d.Close()
+                        End Sub)
+                        Handle(t, "DataGridView1_CellDoubleClick", t.DataGridView1, New DataGridViewCellEventArgs(0, row.Index))
+                    End Using
+                    t.Close()
+                End Sub)
+                MainMenu("CmdTotals_Click")
+            End Using
+            Assert.Equal({2, 2}, pages.ToArray())
         End Sub
 
         ''' <summary>

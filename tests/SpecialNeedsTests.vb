@@ -19,6 +19,7 @@ Public Class SpecialNeedsTests
     Private Const Pupil As Integer = 8101          ' special-needs student, home tuition and support
     Private Const SupportPupil As Integer = 18101  ' the same student's record in the support group
     Private Const NewPupil As Integer = 8103       ' entered through the record editor
+    Private Const LongPupil As Integer = 28102     ' an AM of five digits
     Private Const ClassName As String = "Γ9"
     Private Const SupportGroup As String = "ΣΤ-Γ9"
     Private Const HomeSubject As String = "Φυσική"
@@ -28,7 +29,7 @@ Public Class SpecialNeedsTests
     Private Shared Function Seed() As Integer
         Prepare()
         ModalScripts.Reset()
-        For Each am In {Pupil, SupportPupil, NewPupil}
+        For Each am In {Pupil, SupportPupil, NewPupil, LongPupil}
             Sql("DELETE FROM tblSpecialNeedsStudents WHERE AM=@p0", am)
             Sql("DELETE FROM StudentChoices WHERE StudentID IN (SELECT StudentID FROM Students WHERE AM=@p0)", am)
             Sql("DELETE FROM Students WHERE AM=@p0", am)
@@ -337,7 +338,7 @@ Public Class SpecialNeedsTests
                 ModalScripts.ChooseFolder(folder)
                 CallPrivate(f, "mnuPrint_AxiologisiMathiti_Mh_Exetazomena_Click", Nothing, EventArgs.Empty)
             End Sub)
-        Dim file = Path.Combine(folder, Pupil & " Παπαδοπούλου Μαρία - " & Admin & ".docx")
+        Dim file = Path.Combine(folder, Pupil & " Παπαδοπούλου Μαρία - " & Admin & " - " & HomeSubject & ".docx")
         Assert.True(System.IO.File.Exists(file), "made: " & String.Join(", ", Directory.GetFiles(folder)))
         Dim text = DocxText(file)
         Dim school = Sql("SELECT SchoolName, SchoolYear FROM Settings").Rows(0)
@@ -350,6 +351,129 @@ Public Class SpecialNeedsTests
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εκτύπωση ολοκληρώθηκε"))
         ' Only the home subject gives a form; the support subject and the other teacher's lesson do not.
         Assert.Single(Directory.GetFiles(folder))
+    End Sub
+
+    <Fact>
+    Public Sub CategoryCatalogueMatchesStudentsOnTheSetNumberLength()
+        Seed()
+        Sql("INSERT INTO Students (AM, LastName, FirstName, Class, OMP) VALUES (@p0, N'Γεωργίου', N'Νίκος', @p1, N'')", LongPupil, ClassName)
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, Sex, ID_No, Ar_Fak, problems, diefkolynseis, apallages, category, magnify, stirixi, homeSubjects, comments) VALUES (@p0, N'Α', N'X281020', N'Φ-82', N'ΑΚΟ', N'3', N'', N'ΑΚ', N'', N'', N'', N'')", LongPupil)
+        Dim file = Path.Combine(NewFolder("sn-akohs"), "Ακοής.docx")
+        Global.Melvirel.MyModule.AM_Length = 5
+        Try
+            OpenFromMain(AdminPassword,
+                Sub(f)
+                    ShowTab(f, f.tpAkohs)
+                    Assert.Equal({LongPupil}, Ams(f.dgvAkohs).ToArray())
+                    ModalScripts.SaveFileAs(file)
+                    CallPrivate(f, "mnuPrint_All_Click", Nothing, EventArgs.Empty)
+                End Sub)
+        Finally
+            Global.Melvirel.MyModule.AM_Length = 4
+        End Try
+        Assert.Contains("Γεωργίου", DocxText(file))
+    End Sub
+
+    <Fact>
+    Public Sub SupportEvaluationFormOnTheLastDayOfTermAIsForTermA()
+        Seed()
+        Dim semesters As New Dictionary(Of String, String)(Global.Melvirel.MyModule.SemestersDic)
+        Dim schedule = Global.Melvirel.mdCopyTablesToPublicVar.tblSchooSchedule_
+        Sql("INSERT INTO tblSchooSchedule (tetramino, xr_type, Description, StartDate, EndDate) VALUES (1, 2, N'sn-A', @p0, @p0)", Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblSchooSchedule_()
+        Dim folder = NewFolder("sn-term")
+        Try
+            OpenFromMain(AdminPassword,
+                Sub(f)
+                    ShowTab(f, f.TabPage2)
+                    Dim row = Rows(f.dgvTeachers).Single(Function(r) CStr(r.Cells("Καθηγητής").Value) = Admin)
+                    f.dgvTeachers.CurrentCell = row.Cells(0)
+                    row.Selected = True
+                    Application.DoEvents()
+                    ModalScripts.SaveFileAs(Path.Combine(folder, Admin & ".docx"))
+                    CallPrivate(f, "mnuPrint_Axiologisi_stirixis_Click", Nothing, EventArgs.Empty)
+                End Sub)
+        Finally
+            Sql("DELETE FROM tblSchooSchedule WHERE Description=N'sn-A'")
+            Global.Melvirel.mdCopyTablesToPublicVar.tblSchooSchedule_ = schedule
+            For Each kv In semesters
+                Global.Melvirel.MyModule.SemestersDic(kv.Key) = kv.Value
+            Next
+        End Try
+        Assert.Contains("Τετράμηνο: Α", DocxText(Directory.GetFiles(folder).Single()))
+    End Sub
+
+    <Fact>
+    Public Sub HomeTuitionFormsOfOneTeacherAreSavedPerSubject()
+        Dim homeTeacher = Seed()
+        Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Πέμπτη', 4, N'Χημεία', @p1, N'Β12')", Admin, ClassName)
+        Sql("UPDATE tblSpecialNeedsStudents SET homeSubjects=@p1 WHERE AM=@p0", Pupil, HomeSubject & "@2@" & homeTeacher & ", Χημεία@1@" & homeTeacher)
+        LogIn(Admin, AdminGuid)
+        Dim folder = NewFolder("sn-home2")
+        OpenFromMain(AdminPassword,
+            Sub(f)
+                ShowTab(f, f.tpKatoikon)
+                Dim row = Rows(f.dgvKatoikon).Single(Function(r) CInt(r.Cells("ΑΜ").Value) = Pupil)
+                f.dgvKatoikon.ClearSelection()
+                f.dgvKatoikon.CurrentCell = row.Cells("Επώνυμο")
+                ModalScripts.ChooseFolder(folder)
+                CallPrivate(f, "mnuPrint_AxiologisiMathiti_Mh_Exetazomena_Click", Nothing, EventArgs.Empty)
+            End Sub)
+        Dim texts = Directory.GetFiles(folder).Select(Function(file) DocxText(file)).ToList()
+        Assert.Equal(2, texts.Count)
+        Assert.Contains(texts, Function(t) t.Contains("Μάθημα: Χημεία"))
+    End Sub
+
+    <Fact>
+    Public Sub EditorOffersNoExemptedSubjectForSupport()
+        Seed()
+        OpenFromMain(AdminPassword,
+            Sub(f)
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmStudentSpecialNeedsAddEdit)(
+                    Sub(ed)
+                        ed.txtAM.Text = CStr(NewPupil)
+                        ed.lvApallages.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Νέα Ελληνικά").Checked = True
+                        ed.tcExtraSettings.SelectedTab = ed.tpStirixi
+                        Application.DoEvents()
+                        ed.cbStirixiSubject.Text = HomeSubject
+                        ed.btnAddStirixiSubject.PerformClick()
+                        Application.DoEvents()
+                        Assert.Equal(HomeSubject & "@1", ed.lblStirixiSummary.Text)
+                        Dim offered = ed.cbStirixiSubject.Items.Cast(Of Object).Select(Function(i) ed.cbStirixiSubject.GetItemText(i))
+                        Assert.DoesNotContain("Νέα Ελληνικά", offered)
+                        ed.Close()
+                    End Sub)
+                f.cmdAdd.PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HomeSubjectAddedAfterDeselectingARowHasNoTeacher()
+        Dim homeTeacher = Seed()
+        OpenFromMain(AdminPassword,
+            Sub(f)
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmStudentSpecialNeedsAddEdit)(
+                    Sub(ed)
+                        ed.txtAM.Text = CStr(NewPupil)
+                        ed.lvCategory.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "ΚΟ").Checked = True
+                        ed.tcExtraSettings.SelectedTab = ed.tpHome
+                        Application.DoEvents()
+                        ed.cbHomeSubject.Text = HomeSubject
+                        ed.txtHomePeriods.Text = "3"
+                        ed.cbHomeHomeTeacher.SelectedValue = homeTeacher
+                        ed.btnAddHomeSubject.PerformClick()
+                        ed.lvHome.Items(0).Selected = True
+                        Application.DoEvents()
+                        ed.lvHome.Items(0).Selected = False
+                        Application.DoEvents()
+                        ed.cbHomeSubject.Text = "Νέα Ελληνικά"
+                        ed.btnAddHomeSubject.PerformClick()
+                        Application.DoEvents()
+                        Assert.Equal(HomeSubject & "@3@" & homeTeacher & ", Νέα Ελληνικά@1@-1", ed.lblHomeSummary.Text)
+                        ed.Close()
+                    End Sub)
+                f.cmdAdd.PerformClick()
+            End Sub)
     End Sub
 
     <Fact>

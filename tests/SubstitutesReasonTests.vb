@@ -137,4 +137,55 @@ Public Class SubstitutesReasonTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>With no absences recorded yet, the week and day-of-year charts show every bar at zero.</summary>
+    <Fact>
+    Public Sub Chart_ByWeekAndByDay_WithNoAbsencesYet()
+        Using OwnCatalog()
+            LogInAdmin()
+            FillCaches()
+            Dim f = SubstitutesTests.OpenForm(New Date(2026, 10, 6))
+            Try
+                FromTheButton(f,
+                    Sub(r)
+                        r.TabControl1.SelectedTab = r.TabPage2
+                        Application.DoEvents()
+                        For Each rb In {r.rbWeek, r.rbdDay}
+                            rb.Checked = True
+                            Dim bars = r.Chart1.Series("Αρ. Απόντων").Points
+                            Assert.NotEmpty(bars)
+                            Assert.All(bars, Sub(p) Assert.Equal(0.0, p.YValues(0)))
+                        Next
+                    End Sub)
+            Finally
+                f.Close()
+                f.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>A day's list longer than a page goes on to a second page, its header repeated.</summary>
+    <Fact>
+    Public Sub Reasons_PrintOfALongDay_GoesOnToASecondPage()
+        LogInAdmin()
+        Dim day As New Date(2026, 10, 20)
+        Sql("INSERT INTO AbscentTeachers (FullName, AbDate) VALUES " & String.Join(", ", Enumerable.Range(1, 61).Select(Function(i) $"(N'Απών Σελίδων {i:00}', @p0)")), day)
+        FillCaches()
+        Dim f = SubstitutesTests.OpenForm(day.AddDays(-1))
+        Try
+            FromTheButton(f,
+                Sub(r)
+                    r.dtpSelectAbsentDate.Value = day
+                    Application.DoEvents()
+                    Assert.Equal(61, r.dgvAbsentsReasonsPerDate.Rows.Count)
+                    Dim since = DateTime.Now
+                    OkThePrintDialog()
+                    r.btnPrint.PerformClick()
+                    Assert.NotNull(RegistrationHost.WaitForPdf(since, Function(pdf) RegistrationHost.PdfPages(pdf) = 2 AndAlso TimeTableGridPrintTests.CellBoxes(pdf) = 8 + 61 * 4))
+                End Sub)
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
 End Class
