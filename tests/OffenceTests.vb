@@ -206,17 +206,17 @@ Public Class OffenceTests
         Assert.Equal(New Date(2026, 12, 10), CDate(off("ofDate")))
         Assert.Equal("10:50", off("ofTime"))
         Assert.Equal("Παρακαλώ όπως επιβληθεί αποβολή;Παρακαλώ όπως ενημερωθούν οι γονείς/κηδεμόνες", off("ofSugestions"))
-        Assert.Equal(0, CInt(off("ofSavedTemp")))
+        Assert.False(CBool(off("ofSavedTemp")))
         Dim pupils = TestHost.Sql("SELECT ofStudentID, ofPun_SavedTemp FROM tblOffences_Students WHERE of_st_OffenceID=@p0 ORDER BY ofStudentID", id)
         Assert.Equal({StudentId(6101), StudentId(6102)}, pupils.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray())
-        Assert.All(pupils.Rows.Cast(Of DataRow), Sub(r) Assert.Equal(1, CInt(r("ofPun_SavedTemp"))))
+        Assert.All(pupils.Rows.Cast(Of DataRow), Sub(r) Assert.True(CBool(r("ofPun_SavedTemp"))))
     End Sub
 
     <Fact>
     Public Sub TempSavedOffence_LoadsAgain_IsEditedAndSubmitted()
         OffenceFixture.Seed()
         Dim id = OffenceFixture.FileOffence("Καθυστέρηση στο μάθημα", temp:=True)
-        Assert.Equal(1, CInt(TestHost.Sql("SELECT ofSavedTemp FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)(0)))
+        Assert.True(CBool(TestHost.Sql("SELECT ofSavedTemp FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)(0)))
 
         Dim f As New Global.Melvirel.Frmoffense(id)
         f.Show()
@@ -241,7 +241,7 @@ Public Class OffenceTests
         Dim off = TestHost.Sql("SELECT * FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)
         Assert.Equal("Ήρθε 20 λεπτά αργότερα.", off("OffenceDetails"))
         Assert.Equal("Παρακαλώ όπως ενημερωθούν οι γονείς/κηδεμόνες", off("ofSugestions"))
-        Assert.Equal(0, CInt(off("ofSavedTemp")))
+        Assert.False(CBool(off("ofSavedTemp")))
         Assert.Equal(2, TestHost.Sql("SELECT * FROM tblOffences_Students WHERE of_st_OffenceID=@p0", id).Rows.Count)
 
         ' Submitted, it opens read-only; the assistant head who opens it marks it as seen.
@@ -254,7 +254,7 @@ Public Class OffenceTests
         Assert.True(f.cmdEnableEditing.Visible AndAlso f.cmdPunish.Visible)
         f.Close()
         f.Dispose()
-        Assert.All(TestHost.Sql("SELECT ofViewedByBD FROM tblOffences_Students WHERE of_st_OffenceID=@p0", id).Rows.Cast(Of DataRow), Sub(r) Assert.Equal(1, CInt(r(0))))
+        Assert.All(TestHost.Sql("SELECT ofViewedByBD FROM tblOffences_Students WHERE of_st_OffenceID=@p0", id).Rows.Cast(Of DataRow), Sub(r) Assert.True(CBool(r(0))))
     End Sub
 
     <Fact>
@@ -308,11 +308,11 @@ Public Class OffenceTests
             f.Dispose()
             If attempt = "wrong" Then
                 Assert.Contains(TestHost.Messages, Function(m) m.Contains("δεν έχουν ταυτοποιηθεί"))
-                Assert.Equal(0, CInt(TestHost.Sql("SELECT ofSavedTemp FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)(0)))
+                Assert.False(CBool(TestHost.Sql("SELECT ofSavedTemp FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)(0)))
             End If
         Next
         Assert.Contains(TestHost.Messages, Function(m) m.Contains("Έχει ενεργοποιηθεί η επεξεργασία της καταγγελίας"))
-        Assert.Equal(1, CInt(TestHost.Sql("SELECT ofSavedTemp FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)(0)))
+        Assert.True(CBool(TestHost.Sql("SELECT ofSavedTemp FROM tblOffences WHERE OffenceID=@p0", id).Rows(0)(0)))
     End Sub
 
     ''' <summary>The assistant head imposes a two-day suspension on both pupils and records the call to the parents.</summary>
@@ -354,10 +354,10 @@ Public Class OffenceTests
             Assert.Equal("2 μέρες αποβολή", r("ofPun_Punishment"))
             Assert.Equal("Σοβαρό παράπτωμα.", r("ofPun_Comments"))
             Assert.Equal(OffenceFixture.BD, r("ofPun_TeacherBD"))
-            Assert.Equal(0, CInt(r("ofPun_SavedTemp")))
-            Assert.Equal(1, CInt(r("ofPun_Punished")))
-            Assert.Equal(1, CInt(r("ofViewedByBD")))
-            Assert.Equal(1, CInt(r("ofPun_ContactParents")))
+            Assert.False(CBool(r("ofPun_SavedTemp")))
+            Assert.True(CBool(r("ofPun_Punished")))
+            Assert.True(CBool(r("ofViewedByBD")))
+            Assert.True(CBool(r("ofPun_ContactParents")))
             Assert.Equal("Τηλεφωνικώς", r("ofPun_ContactMeans"))
         Next
     End Sub

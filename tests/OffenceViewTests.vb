@@ -66,7 +66,7 @@ Public Class OffenceViewTests
         f.TabOff.SelectedTab = f.MyClassOff
         Pump()
         Dim row = f.dgvOtherOffences.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("OffenceID").Value) = sent)
-        Assert.Equal(0, CInt(row.Cells("Διαβάστηκε").Value))
+        Assert.False(CBool(row.Cells("Διαβάστηκε").Value))
         f.dgvOtherOffences.CurrentCell = row.Cells("Παράπτωμα")
         Dim opened As String = Nothing
         FormDriver.OnDialog(Of Global.Melvirel.Frmoffense)(
@@ -79,7 +79,7 @@ Public Class OffenceViewTests
         Assert.Equal("Ύβρεις προς καθηγητή", opened)
         ' Opening it marked it as read by the assistant head; the reloaded list shows it.
         row = f.dgvOtherOffences.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("OffenceID").Value) = sent)
-        Assert.Equal(1, CInt(row.Cells("Διαβάστηκε").Value))
+        Assert.True(CBool(row.Cells("Διαβάστηκε").Value))
         f.Close()
         f.Dispose()
         FormDriver.NoErrors()

@@ -484,7 +484,7 @@ CREATE TABLE [dbo].[tblOffences] (
     [OffenceDetails] nvarchar(max) NULL,
     [OffenceAdditionalInfo] nvarchar(max) NULL,
     [ofSugestions] nvarchar(max) NULL,
-    [ofSavedTemp] int NULL DEFAULT 0
+    [ofSavedTemp] bit NULL DEFAULT 0
 )
 GO
 IF OBJECT_ID(N'dbo.tblOffences_Students') IS NULL
@@ -492,15 +492,15 @@ CREATE TABLE [dbo].[tblOffences_Students] (
     [tblOffences_StudentsID] int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [of_st_OffenceID] int NULL,
     [ofStudentID] int NULL,
-    [ofViewedByBD] int NULL DEFAULT 0,
-    [ofViewedByTec] int NULL DEFAULT 0,
-    [ofViewedBySEA] int NULL DEFAULT 0,
+    [ofViewedByBD] bit NULL DEFAULT 0,
+    [ofViewedByTec] bit NULL DEFAULT 0,
+    [ofViewedBySEA] bit NULL DEFAULT 0,
     [ofPun_TeacherBD] nvarchar(255) NULL,
     [ofPun_Comments] nvarchar(max) NULL,
     [ofPun_Punishment] nvarchar(max) NULL,
-    [ofPun_SavedTemp] int NULL DEFAULT 0,
-    [ofPun_Punished] int NULL DEFAULT 0,
-    [ofPun_ContactParents] int NULL DEFAULT 0,
+    [ofPun_SavedTemp] bit NULL DEFAULT 0,
+    [ofPun_Punished] bit NULL DEFAULT 0,
+    [ofPun_ContactParents] bit NULL DEFAULT 0,
     [ofPun_ContactMeans] nvarchar(255) NULL,
     [ofPun_ContactDate] nvarchar(50) NULL,
     [ofPun_ContactTime] nvarchar(50) NULL,
