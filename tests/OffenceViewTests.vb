@@ -205,4 +205,38 @@ Public Class OffenceViewTests
         f.Dispose()
         FormDriver.NoErrors()
     End Sub
+
+    ''' <summary>The assistant head has read his class's report and keeps its punishment as a draft: the report shows orange (seen, not settled), not green.</summary>
+    <Fact>
+    Public Sub ViewEditOffences_ADraftPunishmentIsNotShownAsSettled()
+        OffenceFixture.Seed()
+        Dim sent = OffenceFixture.FileOffence("Θόρυβος στη βιβλιοθήκη", temp:=False)
+        LogIn(OffenceFixture.BD, OffenceFixture.BDGuid)
+        Dim o As New Global.Melvirel.Frmoffense(sent)
+        o.Show()
+        Pump()
+        o.cmdPunish.PerformClick()
+        Pump()
+        o.chklbPunishment.SetItemChecked(0, True)
+        o.cbPun_PerDay.SelectedIndex = 1
+        o.cbPun_No.SelectedIndex = 0
+        o.is_Dirty = True
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        o.cmdPun_TempSave.PerformClick()
+        Pump()
+        o.is_Dirty = False
+        o.Close()
+        o.Dispose()
+        Assert.All(TestHost.Sql("SELECT ofViewedByBD, ofPun_SavedTemp FROM tblOffences_Students WHERE of_st_OffenceID=@p0", sent).Rows.Cast(Of DataRow),
+                   Sub(r) Assert.True(CBool(r("ofViewedByBD")) AndAlso CBool(r("ofPun_SavedTemp"))))
+
+        Dim f As New Global.Melvirel.frmViewEditOffences(-1)
+        f.Show()
+        Pump()
+        Dim row = f.dgvOtherOffences.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("OffenceID").Value) = sent)
+        Assert.Equal(Color.Orange, row.Cells("Παράπτωμα").Style.BackColor)
+        f.Close()
+        f.Dispose()
+        FormDriver.NoErrors()
+    End Sub
 End Class
