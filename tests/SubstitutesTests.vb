@@ -79,6 +79,8 @@ Public NotInheritable Class SubstitutesFixture
             Sub(sender, e)
                 Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso Not Handled.Contains(x) AndAlso match(x))
                 If f Is Nothing Then Return
+                ' A message box still up (shown while the form loads, say) is answered first.
+                If Application.OpenForms.Cast(Of Form).Any(Function(x) x.GetType().Name = "MessageBoxForm" AndAlso x.Visible) Then Return
                 t.Stop()
                 Drivers.Remove(t)
                 Handled.Add(f)
