@@ -1,4 +1,0 @@
-Partial Class FrmExams
-    Inherits System.Windows.Forms.Form
-
-End Class
