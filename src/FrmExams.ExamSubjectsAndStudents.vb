@@ -148,10 +148,10 @@ Partial Public Class FrmExams
                 maxsep = dtt.AsEnumerable().[Select](Function(es_) es_("Separate")).Max
                 maxsep = Math.Max(maxsep, msep)
 
-                Dim et As Date = CDate("00:00")  'ώρα έναρξης
-                Dim een As Date = CDate("00:00") 'ώρα λήξης
+                Dim startT As Date = CDate("00:00")  'ώρα έναρξης
+                Dim endT As Date = CDate("00:00") 'ώρα λήξης
                 thissep = 1
-                Dim ssg As String = dr.Cells("Μάθημα").Value
+                Dim subjectName As String = dr.Cells("Μάθημα").Value
 
                 Dim examsT As New DataTable
                 examsT.Columns.Add("Subject", Type.GetType("System.String"))
@@ -166,7 +166,7 @@ Partial Public Class FrmExams
                     newRow("Separate") = "True"
                     examsT.Rows.Add(newRow)
                 Next
-                Dim rows2() As DataRow = examsT.Select("Subject ='" & Replace(ssg, "'", "''") & "'")
+                Dim rows2() As DataRow = examsT.Select("Subject ='" & Replace(subjectName, "'", "''") & "'")
                 Dim counter2 As Integer = 0
                 If rows2.Count() > 0 Then
                     counter2 = maxsep + 1
@@ -174,8 +174,8 @@ Partial Public Class FrmExams
                 End If
 
                 If Not IsNothing(rows) AndAlso rows.Length > 0 Then
-                    et = If(Not IsDBNull(rows(0)("StartTime")), rows(0)("StartTime"), "00:00") 'ώρα έναρξης
-                    een = If(Not IsDBNull(rows(0)("EndTime")), rows(0)("EndTime"), "00:00") 'ώρα λήξης
+                    startT = If(Not IsDBNull(rows(0)("StartTime")), rows(0)("StartTime"), "00:00") 'ώρα έναρξης
+                    endT = If(Not IsDBNull(rows(0)("EndTime")), rows(0)("EndTime"), "00:00") 'ώρα λήξης
                     thissep = If(Not IsDBNull(rows(0)("Separate")), rows(0)("Separate"), 1)
                     ' A stored Separate of 1 is the default, so a listed subject still receives
                     ' its own number.
@@ -183,7 +183,7 @@ Partial Public Class FrmExams
                 End If
 
                 ' Times are stored as HH:mm text. A missing time is stored as 00:00.
-                sql &= "('" & Replace(ssg, "'", "''") & "', '" & cond & "', " & thissep & ", '" & et.ToString("HH:mm") & "', '" & een.ToString("HH:mm") & "'), "
+                sql &= "('" & Replace(subjectName, "'", "''") & "', '" & cond & "', " & thissep & ", '" & startT.ToString("HH:mm") & "', '" & endT.ToString("HH:mm") & "'), "
                 noprows = True
                 i += 1
                 ' Each INSERT sends at most 999 rows, because SQL Server accepts no more than 1000

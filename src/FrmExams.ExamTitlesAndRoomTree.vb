@@ -57,7 +57,7 @@ Partial Public Class FrmExams
             ' At least one such student is required, because Rows(0) throws on an empty result.
             Dim tmima As String = dt.Rows(0).Item("Class")
             Dim ToTitlos As String = "ΕΝΙΑΙΕΣ ΤΕΛΙΚΕΣ ΠΡΟΑΓΩΓΙΚΕΣ ΚΑΙ ΑΠΟΛΥΤΗΡΙΕΣ ΓΡΑΠΤΕΣ ΕΞΕΤΑΣΕΙΣ "
-            Dim SubtitlodClass As String = " " & TaxiMathimatos
+            Dim SubtitleClass As String = " " & TaxiMathimatos
             Dim tt = Now
             sql = "SELECT ExamDate FROM tblExams_TimeTable WHERE ExamsSubject='" & Replace(Subject, "'", "''") & "'"
             Dim dt1 As DataTable = RunSqlAccessR(sql, -10, 0)
@@ -69,7 +69,7 @@ Partial Public Class FrmExams
 
             ToTitlos = "ΕΝΙΑΙΕΣ ΤΕΛΙΚΕΣ ΓΡΑΠΤΕΣ ΕΞΕΤΑΣΕΙΣ " & Type2Show & " " & ts(0).SchoolYear
             ' For example, class "Β" and a Lyceum subject give "Β΄ ΤΑΞΗΣ ΛΥΚΕΙΟΥ".
-            SubtitlodClass = tmima & "΄ ΤΑΞΗΣ " & TaxiMathimatos
+            SubtitleClass = tmima & "΄ ΤΑΞΗΣ " & TaxiMathimatos
 
             ' Codes 5, 11, 12 and 14 replace the general prefix with "ΕΞΕΤΑΣΕΙΣ", and code 13
             ' shows only the type and year. All other codes keep the title set above.
@@ -80,7 +80,7 @@ Partial Public Class FrmExams
                     ToTitlos = Type2Show & " " & ts(0).SchoolYear
             End Select
             TitlesDictionary("KatalogosAithousas_Title") = ToTitlos
-            TitlesDictionary("KatalogosAithousas_Class") = SubtitlodClass
+            TitlesDictionary("KatalogosAithousas_Class") = SubtitleClass
         Else
             TitlesDictionary("KatalogosAithousas_Title") = ""
             TitlesDictionary("KatalogosAithousas_Class") = ""
@@ -198,7 +198,7 @@ Partial Public Class FrmExams
     Private Sub TreeViewRoomsFill()
         Dim sql As String
         Dim dt As DataTable
-        Dim husksCount As Integer = 0
+        Dim rootIndex As Integer = 0
 
         tvRooms.BeginUpdate()
         tvRooms.Nodes.Clear()
@@ -233,8 +233,8 @@ Partial Public Class FrmExams
 
             If rbRooms.Checked Then
                 Dim iRoom As String = dt.Rows(0).Item("ExamRoom")
-                ' All second-level nodes hang under Nodes(husksCount), which stays 0.
-                tvRooms.Nodes(husksCount).Nodes.Add(iRoom)
+                ' All second-level nodes hang under Nodes(rootIndex), which stays 0.
+                tvRooms.Nodes(rootIndex).Nodes.Add(iRoom)
 
                 sql = "SELECT DISTINCT ExamDate, tblExams_Subjects.StartTime" &
                             " FROM tblExams_TimeTable JOIN tblExams_Subjects ON tblExams_TimeTable.ExamsSubject=tblExams_Subjects.ExamsSubject" &
@@ -247,7 +247,7 @@ Partial Public Class FrmExams
                     Dim iDate As String = CDate(iDateRow.Item("ExamDate")).ToString("ddd dd/MM/yyyy") & " " & CDate(iDateRow.Item("StartTime")).ToString("HH:mm")
                     ' i must equal the index of the child just added under the root, so it is
                     ' increased only when a child was actually added.
-                    tvRooms.Nodes(husksCount).Nodes(i).Nodes.Add(iDate)
+                    tvRooms.Nodes(rootIndex).Nodes(i).Nodes.Add(iDate)
                 Next
 
                 i += 1
@@ -270,11 +270,11 @@ Partial Public Class FrmExams
                 Dim Rooms_dt As DataTable = RunSqlAccessR(sql, -10, 0)
 
                 If Rooms_dt.Rows.Count > 0 Then
-                    tvRooms.Nodes(husksCount).Nodes.Add(iDate.ToString("ddd dd/MM/yyyy") & " " & StartTime.ToString("HH:mm"))
+                    tvRooms.Nodes(rootIndex).Nodes.Add(iDate.ToString("ddd dd/MM/yyyy") & " " & StartTime.ToString("HH:mm"))
 
                     For Each RoomRow As DataRow In Rooms_dt.Rows
                         Dim iRoom As String = RoomRow.Item(0)
-                        tvRooms.Nodes(husksCount).Nodes(i).Nodes.Add(iRoom)
+                        tvRooms.Nodes(rootIndex).Nodes(i).Nodes.Add(iRoom)
                     Next
                     i += 1
                 End If
@@ -333,11 +333,11 @@ Partial Public Class FrmExams
 
             ' The parent is checked only when all its children are checked, and this repeats
             ' upward through each level.
-            Dim iAndofParent As Boolean = True
+            Dim allSiblingsChecked As Boolean = True
             For Each mNode As TreeNode In mParentNode.Parent.Nodes
-                iAndofParent = iAndofParent And mNode.Checked
+                allSiblingsChecked = allSiblingsChecked And mNode.Checked
             Next
-            If iAndofParent = True Then
+            If allSiblingsChecked = True Then
                 RemoveHandler tvRooms.AfterCheck, AddressOf TvRooms_AfterCheck
                 mParentNode.Parent.Checked = True
                 AddHandler tvRooms.AfterCheck, AddressOf TvRooms_AfterCheck

@@ -180,8 +180,8 @@ SELECT TimeTableID, Subject + ' (' + LEFT(Class,1) + ')' AS C
         If nUserPrivilages <> 0 Then
             AdministratorShow = False
             If tblExtraDuties.Rows.Count > 0 Then
-                Dim dub = From dt In tblExtraDuties Select dt("dtType")
-                For Each dutyType As Integer In dub.Distinct
+                Dim dutyTypes = From dt In tblExtraDuties Select dt("dtType")
+                For Each dutyType As Integer In dutyTypes.Distinct
                     If dutyType = 9 Or dutyType = 1 Then AdministratorShow = True 'Αν είναι Διαχειριστής ή Προϊστάμενος ΔΕ
                 Next
             End If

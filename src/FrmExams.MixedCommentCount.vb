@@ -18,7 +18,7 @@ Partial Public Class FrmExams
         End If
 
         Dim startdate = dtpStartCountDate.Value.ToString("yyyy/MM/dd")
-        Dim exroomsinpendence = tblExams_ExtraRooms_.AsEnumerable().ToList()
+        Dim extraRooms = tblExams_ExtraRooms_.AsEnumerable().ToList()
         Dim students = tblExams_Students_.AsEnumerable().ToList()
         Dim ExamTimeTable = tblExams_TimeTable_.AsEnumerable().ToList()
         ' Maps each ExtraSup value back to its key. ToDictionary throws if two entries share a
@@ -26,7 +26,7 @@ Partial Public Class FrmExams
         Dim extraSupReversed = ExtraSup.ToDictionary(Function(kvp) kvp.Value, Function(kvp) kvp.Key)
 
         ' The teacher match is by substring, so any comment containing the name is included.
-        Dim result = (From er In exroomsinpendence
+        Dim result = (From er In extraRooms
                       Where er("Comment").ToString().Contains(teacher)
                       Let c = er("Comment").ToString()
                       Let key = If(extraSupReversed.ContainsKey(c), extraSupReversed(c), c)

@@ -140,8 +140,8 @@ FROM [tblExams_Students]
                                     ' appended for it, so it is left alone. A length of 1 means
                                     ' this was the only entry, so the arrays go back to Nothing
                                     ' for the caller's IsNothing check.
-                                    Dim booklen As Integer = Rooms.Length
-                                    If booklen = 1 Then
+                                    Dim slotCount As Integer = Rooms.Length
+                                    If slotCount = 1 Then
                                         Rooms = Nothing
                                         Dates = Nothing
                                         Times = Nothing
@@ -149,22 +149,22 @@ FROM [tblExams_Students]
                                         ' ReDim takes an upper bound, not a length. For example, a
                                         ' length of 3 gives bound 1, so the length becomes 2 and
                                         ' the last slot is dropped.
-                                        ReDim Preserve Rooms(booklen - 2)
-                                        ReDim Preserve Dates(booklen - 2)
-                                        ReDim Preserve Times(booklen - 2)
+                                        ReDim Preserve Rooms(slotCount - 2)
+                                        ReDim Preserve Dates(slotCount - 2)
+                                        ReDim Preserve Times(slotCount - 2)
                                     End If
                                 End If
                             Else
                                 'If no rows are found we continue the next row.
-                                Dim booklen As Integer = Rooms.Length
-                                If booklen = 1 Then
+                                Dim slotCount As Integer = Rooms.Length
+                                If slotCount = 1 Then
                                     Rooms = Nothing
                                     Dates = Nothing
                                     Times = Nothing
                                 Else
-                                    ReDim Preserve Rooms(booklen - 2)
-                                    ReDim Preserve Dates(booklen - 2)
-                                    ReDim Preserve Times(booklen - 2)
+                                    ReDim Preserve Rooms(slotCount - 2)
+                                    ReDim Preserve Dates(slotCount - 2)
+                                    ReDim Preserve Times(slotCount - 2)
                                 End If
                             End If
                         End If

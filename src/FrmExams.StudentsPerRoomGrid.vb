@@ -95,26 +95,26 @@ FROM
             Next
         Next
         If Not IsNothing(arr) AndAlso arr.Length > 1 Then
-            Dim foo As String = Join((From a In arr Select Replace(a, "'", "''")).ToArray, "', '")
+            Dim quotedSubjects As String = Join((From a In arr Select Replace(a, "'", "''")).ToArray, "', '")
 
-            str = "SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students ON Students.AM=tblExams_Students.AM JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject IN (SELECT DISTINCT(tblExams_TimeTable.ExamsSubject) AS Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject NOT IN ('" & foo & "') AND tblExams_Students.ExamsSubject ='" & Replace(arr(0), "'", "''") & "' AND StartTime='" & startTime & "'  ORDER BY ExamsSubject, Class, LastName, FirstName, AM"
+            str = "SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students ON Students.AM=tblExams_Students.AM JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject IN (SELECT DISTINCT(tblExams_TimeTable.ExamsSubject) AS Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject NOT IN ('" & quotedSubjects & "') AND tblExams_Students.ExamsSubject ='" & Replace(arr(0), "'", "''") & "' AND StartTime='" & startTime & "'  ORDER BY ExamsSubject, Class, LastName, FirstName, AM"
 
 
-            Dim foo2 As String = ""
+            Dim unionSelects As String = ""
             For Each subj In arr
-                foo2 &= " UNION "
-                foo2 &= " Select DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students On Students.AM=tblExams_Students.AM JOIN tblExams_Subjects On tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject In (Select DISTINCT(tblExams_TimeTable.ExamsSubject) As Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject ='" & Replace(subj, "'", "''") & "'  AND StartTime='" & startTime & "' "
+                unionSelects &= " UNION "
+                unionSelects &= " Select DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students On Students.AM=tblExams_Students.AM JOIN tblExams_Subjects On tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject In (Select DISTINCT(tblExams_TimeTable.ExamsSubject) As Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject ='" & Replace(subj, "'", "''") & "'  AND StartTime='" & startTime & "' "
             Next
-            foo2 &= " ORDER BY ExamsSubject, Class, LastName, FirstName, AM"
+            unionSelects &= " ORDER BY ExamsSubject, Class, LastName, FirstName, AM"
 
 
-            str = "SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students ON Students.AM=tblExams_Students.AM JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject IN (SELECT DISTINCT(tblExams_TimeTable.ExamsSubject) AS Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject NOT IN ('" & foo & "') AND StartTime='" & startTime & "' 
+            str = "SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students ON Students.AM=tblExams_Students.AM JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject IN (SELECT DISTINCT(tblExams_TimeTable.ExamsSubject) AS Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject NOT IN ('" & quotedSubjects & "') AND StartTime='" & startTime & "' 
 UNION
 SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students ON Students.AM=tblExams_Students.AM JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject IN (SELECT DISTINCT(tblExams_TimeTable.ExamsSubject) AS Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject ='" & Replace(arr(0), "'", "''") & "'  AND StartTime='" & startTime & "'  ORDER BY ExamsSubject, Class, LastName, FirstName, AM"
 
             ' Subjects with no shared students come from one SELECT, and each overlapping subject
             ' is added by its own UNION. The trailing ORDER BY sorts the whole union.
-            str = "SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students ON Students.AM=tblExams_Students.AM JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject IN (SELECT DISTINCT(tblExams_TimeTable.ExamsSubject) AS Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject NOT IN ('" & foo & "') AND StartTime='" & startTime & "' " & foo2
+            str = "SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Class, tblExams_Students.ExamsSubject, Separate, facilities, ExamRoom FROM tblExams_Students JOIN Students ON Students.AM=tblExams_Students.AM JOIN tblExams_Subjects ON tblExams_Students.ExamsSubject=tblExams_Subjects.ExamsSubject WHERE tblExams_Students.ExamsSubject IN (SELECT DISTINCT(tblExams_TimeTable.ExamsSubject) AS Μάθημα FROM tblExams_TimeTable WHERE ExamDate='" & examDate & "') AND tblExams_Students.ExamsSubject NOT IN ('" & quotedSubjects & "') AND StartTime='" & startTime & "' " & unionSelects
 
             dtStudentsPerSubject = RunSqlAccessR(str, -10, 0)
         End If
@@ -304,8 +304,8 @@ SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Cla
                     dtRoomsAuto.Columns.Add(counterAuto, Type.GetType("System.String"))
                 Next
             Next
-            Dim columner As Integer = 0
-            Dim rowner As Integer = 0
+            Dim roomColumn As Integer = 0
+            Dim seatRow As Integer = 0
             For Each sperok In distinctAllStudents
                 If sperok.Διευκολύνσεις > 1 And sperok.Διευκολύνσεις < 900 Then
                     Room_Vacancies = facilities_Room_Vacancies
@@ -323,7 +323,7 @@ SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Cla
                     dtt = dtStudentsOrdered.Select("Ξεχωριστά=" & speri & " AND Διευκολύνσεις=" & disabl)
                 End If
                 Dim countAllStudents As Integer = 0
-                Dim divitio As Integer = 0
+                Dim placedCount As Integer = 0
                 ' Mode 0 passes the rows through CreateNewRowsForThisGroup. Other modes sort a
                 ' copy with Sort_Students.
                 Select Case sort_mode
@@ -336,7 +336,7 @@ SELECT DISTINCT Students.AM, Students.LastName, Students.FirstName, Students.Cla
                 End Select
 diatiro:
                 Dim cntr As Boolean
-                ' Each pass fills one room. divitio counts students already placed, so a pass
+                ' Each pass fills one room. placedCount counts students already placed, so a pass
                 ' skips them and resumes where the last one stopped. The room ends after
                 ' Room_Vacancies seats or at the group's last student. With 23 students and
                 ' capacity 10, passes place 10, 10 and 3.
@@ -346,24 +346,24 @@ diatiro:
 
                     For Each spr As DataRow In dtt
                         countAllStudents += 1
-                        If countAllStudents > divitio Then
+                        If countAllStudents > placedCount Then
                             ' A Nothing entry still uses a seat, because the counters advance, but
                             ' its cells stay blank.
                             If Not IsNothing(spr) Then
-                                dtRoomsAuto.Rows(rowner)(columner + 1) = spr("AM")
-                                dtRoomsAuto.Rows(rowner)(columner + 2) = spr("Επίθετο")
-                                dtRoomsAuto.Rows(rowner)(columner + 3) = spr("Όνομα")
-                                dtRoomsAuto.Rows(rowner)(columner + 4) = spr("Τμήμα")
-                                dtRoomsAuto.Rows(rowner)(columner + 5) = spr("Μάθημα")
-                                dtRoomsAuto.Rows(rowner)(columner + 6) = ""
+                                dtRoomsAuto.Rows(seatRow)(roomColumn + 1) = spr("AM")
+                                dtRoomsAuto.Rows(seatRow)(roomColumn + 2) = spr("Επίθετο")
+                                dtRoomsAuto.Rows(seatRow)(roomColumn + 3) = spr("Όνομα")
+                                dtRoomsAuto.Rows(seatRow)(roomColumn + 4) = spr("Τμήμα")
+                                dtRoomsAuto.Rows(seatRow)(roomColumn + 5) = spr("Μάθημα")
+                                dtRoomsAuto.Rows(seatRow)(roomColumn + 6) = ""
                             End If
-                            divitio += 1
-                            rowner += 1
-                            ' Resetting rowner and moving six columns makes every room, and every
+                            placedCount += 1
+                            seatRow += 1
+                            ' Resetting seatRow and moving six columns makes every room, and every
                             ' new group, start at seat 1.
-                            If rowner >= Room_Vacancies Or countAllStudents = dtt.Count Then
-                                rowner = 0
-                                columner = columner + 6
+                            If seatRow >= Room_Vacancies Or countAllStudents = dtt.Count Then
+                                seatRow = 0
+                                roomColumn = roomColumn + 6
                                 cntr = False Or countAllStudents = dtt.Count
                                 Exit For
                             End If

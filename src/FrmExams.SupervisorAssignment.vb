@@ -310,21 +310,21 @@ Partial Public Class FrmExams
                                 sqlstring = "SELECT [ExamRoom] FROM [tblExams_ExtraRooms] WHERE ExamDate='" & Edate.ToString("yyyy/MM/dd") & "' AND StartTime Like '" & Stime.ToString("HH:mm") & "%'"
                                 dt = RunSqlAccessR(sqlstring, -10)
                                 EarlierRoom += dt.Rows.Count
-                                Dim fakes As Integer = 0
-                                fakes = CInt(Math.Ceiling(EarlierRoom * 25 / 100))
+                                Dim suggestedQuantity As Integer = 0
+                                suggestedQuantity = CInt(Math.Ceiling(EarlierRoom * 25 / 100))
                                 ' This assignment overrides the line above. Convert.ToInt32 rounds
                                 ' halves to even: 9 rooms gives 2.25 → 2, 10 gives 2.5 → 2, 14
                                 ' gives 3.5 → 4.
-                                fakes = Convert.ToInt32(EarlierRoom / 4)
+                                suggestedQuantity = Convert.ToInt32(EarlierRoom / 4)
                                 ' The result is clamped to 2..5: 1 room gives 0 → 2, and 30 rooms
                                 ' gives 8 → 5.
-                                If fakes = 0 Then
-                                    fakes = 2
+                                If suggestedQuantity = 0 Then
+                                    suggestedQuantity = 2
                                 End If
-                                If fakes > 5 Then
-                                    fakes = 5
+                                If suggestedQuantity > 5 Then
+                                    suggestedQuantity = 5
                                 End If
-                                cbQuantity.Value = fakes
+                                cbQuantity.Value = suggestedQuantity
                             Case Else
                                 cbQuantity.Value = 1
                         End Select

@@ -148,34 +148,34 @@ WHERE ExamDate='" & ExamDate.ToString("yyy/MM/dd") & "' AND tblExams_Subjects.St
 
                     ' Like treats the teacher's name as a pattern, so characters such as *, ?, #
                     ' or [ in a name match more than that name.
-                    Dim RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom")
+                    Dim teacherRooms = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom")
                     If ForPrinting = True Then
 
                         Select Case cbExportSups.Text
                             Case "Αίθουσα - Τύπος Επιτήρησης"
-                                RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom") & " (" & GetKeyOrValue(ExtraSup, rom.Item("Comment")) & ")"
+                                teacherRooms = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom") & " (" & GetKeyOrValue(ExtraSup, rom.Item("Comment")) & ")"
                             Case "Μόνο Αίθουσα"
-                                RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom")
+                                teacherRooms = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom")
                             Case "Μόνο Τύπος Επιτήρησης"
-                                RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select CObj(GetKeyOrValue(ExtraSup, rom.Item("Comment")))
+                                teacherRooms = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select CObj(GetKeyOrValue(ExtraSup, rom.Item("Comment")))
                             Case Else
-                                RooomsTATE = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom") & " (" & GetKeyOrValue(ExtraSup, rom.Item("Comment")) & ")"
+                                teacherRooms = From rom In dtRms.AsEnumerable Where rom.Item("Supervisor") Like Teach Select rom.Item("ExamRoom") & " (" & GetKeyOrValue(ExtraSup, rom.Item("Comment")) & ")"
                         End Select
 
                         ' A combo cell shows only values found in its column's items. The joined
                         ' text is first added as a new Room row in that column's own table, then
                         ' assigned to the cell.
-                        Dim dttYpeSup As DataTable = CType(Column, DataGridViewComboBoxColumn).DataSource
-                        Dim dtr As DataRow = dttYpeSup.NewRow
+                        Dim dtColumnRooms As DataTable = CType(Column, DataGridViewComboBoxColumn).DataSource
+                        Dim dtr As DataRow = dtColumnRooms.NewRow
 
                         Dim lstr As List(Of String) = New List(Of String)
                         ' When nothing matches, FirstOrDefault puts Nothing in the list and the
                         ' join gives "". The query is deferred, so each Count and index below
                         ' scans dtRms again.
-                        lstr.Add(RooomsTATE.FirstOrDefault())
-                        For r As Integer = 2 To RooomsTATE.Count
-                            If Not lstr.Contains(RooomsTATE(r - 1)) Then
-                                lstr.Add(RooomsTATE(r - 1))
+                        lstr.Add(teacherRooms.FirstOrDefault())
+                        For r As Integer = 2 To teacherRooms.Count
+                            If Not lstr.Contains(teacherRooms(r - 1)) Then
+                                lstr.Add(teacherRooms(r - 1))
                             End If
                         Next
 
@@ -213,19 +213,19 @@ WHERE ExamDate='" & ExamDate.ToString("yyy/MM/dd") & "' AND tblExams_Subjects.St
                         ' Added rows use ID 0, like the student-room rows.
                         dtr("tblExams_ExtraRoomsID") = 0
 
-                        dttYpeSup.Rows.Add(dtr)
+                        dtColumnRooms.Rows.Add(dtr)
 
-                        CType(Column, DataGridViewComboBoxColumn).DataSource = dttYpeSup
+                        CType(Column, DataGridViewComboBoxColumn).DataSource = dtColumnRooms
                         CType(Column, DataGridViewComboBoxColumn).DisplayMember = "Room"
                     End If
 
                     If ForPrinting = True Then
 
                         Dim lstr As List(Of String) = New List(Of String)
-                        lstr.Add(RooomsTATE.FirstOrDefault())
-                        For r As Integer = 2 To RooomsTATE.Count
-                            If Not lstr.Contains(RooomsTATE(r - 1)) Then
-                                lstr.Add(RooomsTATE(r - 1))
+                        lstr.Add(teacherRooms.FirstOrDefault())
+                        For r As Integer = 2 To teacherRooms.Count
+                            If Not lstr.Contains(teacherRooms(r - 1)) Then
+                                lstr.Add(teacherRooms(r - 1))
                             End If
                         Next
 
@@ -258,7 +258,7 @@ WHERE ExamDate='" & ExamDate.ToString("yyy/MM/dd") & "' AND tblExams_Subjects.St
                     Else
                         ' On screen only the first matching room is set; it is one of the Room
                         ' items of that column.
-                        rowtea.Cells(Column.Name).Value = RooomsTATE.FirstOrDefault()
+                        rowtea.Cells(Column.Name).Value = teacherRooms.FirstOrDefault()
                     End If
                 Next
             End If

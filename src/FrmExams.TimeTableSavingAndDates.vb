@@ -19,7 +19,7 @@ Partial Public Class FrmExams
         ' inserted below start again from 1 on SQL Server.
         StrSql = "DBCC CHECKIDENT(tblExams_TimeTable, RESEED, 0);"
         RunSqlAccessR(StrSql, -10, 0)
-        Dim nov_found As Boolean = False
+        Dim valuesAdded As Boolean = False
         StrSql = "INSERT INTO tblExams_TimeTable (ExamsSubject, ExamDate, StartTime, EndTime) VALUES "
         If Not IsNothing(DtTimeTable) Then
             For Each column As DataColumn In DtTimeTable.Columns
@@ -69,12 +69,12 @@ Partial Public Class FrmExams
                             Dim strUp As String = "UPDATE tblExams_ExtraRooms SET ExamDate = '" & ExamDate & "' WHERE ExamsSubject = '" & CStr(row(column)).Replace("'", "''") & "'"
                             RunSqlAccessR(strUp, -10, 0)
                         End If
-                        nov_found = True
+                        valuesAdded = True
                     End If
                 Next
             Next
         End If
-        If nov_found = True Then
+        If valuesAdded = True Then
             StrSql = Strings.Left(StrSql, StrSql.Length - 2)
             DtExamsTimeTableSql = CType(RunSqlAccessR(StrSql, -10, 0), DataTable)
         End If
