@@ -320,12 +320,12 @@ Public Class frmSettings
                 Exit Sub
             End If
 
-            Dim bFizz As Boolean = False
+            Dim validSchoolYear As Boolean = False
             Dim InputSplit() As String = Split(Replace(txtSchoolYear.Text, " ", ""), "-")
             If InputSplit.Length = 2 Then
-                If InputSplit(0).Length = 4 And InputSplit(1).Length = 4 AndAlso IsNumeric(InputSplit(0)) AndAlso IsNumeric(InputSplit(1)) AndAlso CDbl(InputSplit(0)) = CDbl(InputSplit(1)) - 1 Then bFizz = True
+                If InputSplit(0).Length = 4 And InputSplit(1).Length = 4 AndAlso IsNumeric(InputSplit(0)) AndAlso IsNumeric(InputSplit(1)) AndAlso CDbl(InputSplit(0)) = CDbl(InputSplit(1)) - 1 Then validSchoolYear = True
             End If
-            If bFizz = False Then
+            If validSchoolYear = False Then
                 MsgBox("Η ""Σχολική Χρονιά"" πρέπει να είναι στη μορφή ΕΕΕΕ-ΕΕΕΕ με τον πρώτο αριθμό να είναι κατά ένα μικρότερος από το δεύτερο." & vbNewLine & "Παρακαλώ διορθώστε τη Σχολική Χρονιά και ξαναδοκιμάστε.", MsgBoxStyle.Information, "Λάθος Σχολική Χρονιά")
                 Me.Cursor = Cursors.Default
                 Exit Sub
