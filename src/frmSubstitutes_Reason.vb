@@ -235,14 +235,14 @@ Public Class frmSubstitutes_Reason
         Select Case sender.Name
             Case "TabPage2"
                 If sender.visible Then
-                    Dim invariablesinola As Boolean = False
+                    Dim anyOptionChecked As Boolean = False
                     For Each con As Control In TabPage2.Controls
                         If TypeOf con Is RadioButton Then
                             Dim r As RadioButton = TryCast(con, RadioButton)
-                            invariablesinola = invariablesinola Or r.Checked
+                            anyOptionChecked = anyOptionChecked Or r.Checked
                         End If
                     Next
-                    If Not invariablesinola Then
+                    If Not anyOptionChecked Then
                         rbDay.Checked = True
                     End If
                     loadGeneralSinola()
