@@ -46,7 +46,7 @@ Public Class frmApproveOrNotSpecialDuties
 
         Dim dutiesList = From tblExtraDuties In tblExtraDuties_ Order By tblExtraDuties("dtApproved"), tblExtraDuties("dtTeacherName"), tblExtraDuties("dtType"), tblExtraDuties("dtClass") Select DutyId = tblExtraDuties("DutyId"), dtTeacherName = tblExtraDuties("dtTeacherName"), dtType = tblExtraDuties("dtType"), dtClass = tblExtraDuties("dtClass"), dtApproved = tblExtraDuties("dtApproved")
         ' Distinct drops rows whose selected values are all equal.
-        Dim utq = dutiesList.Distinct
+        Dim distinctDuties = dutiesList.Distinct
 
         Dim dtDuties = New DataTable
         dtDuties.Columns.Add("DutyId", Type.GetType("System.Int32"))
@@ -56,15 +56,15 @@ Public Class frmApproveOrNotSpecialDuties
         dtDuties.Columns.Add("Εγκρίθηκε", Type.GetType("System.Boolean"))
 
         Dim duty_ As DataRow
-        For Each udq In utq
+        For Each distinctDuty In distinctDuties
             duty_ = dtDuties.NewRow
-            duty_("DutyId") = udq.DutyId
-            duty_("Καθηγητής") = udq.dtTeacherName
+            duty_("DutyId") = distinctDuty.DutyId
+            duty_("Καθηγητής") = distinctDuty.dtTeacherName
             ' SpDt turns the stored dtType into display text, and saving reverses this by text.
             ' Two keys with the same text would save as the first one.
-            duty_("Επιπρόσθετο Καθήκον") = SpDt(udq.dtType)
-            duty_("Τμήμα") = udq.dtClass
-            duty_("Εγκρίθηκε") = udq.dtApproved
+            duty_("Επιπρόσθετο Καθήκον") = SpDt(distinctDuty.dtType)
+            duty_("Τμήμα") = distinctDuty.dtClass
+            duty_("Εγκρίθηκε") = distinctDuty.dtApproved
             dtDuties.Rows.Add(duty_)
         Next
 
