@@ -223,7 +223,7 @@ Public Class frmPrintTeacherTimeTable
         ' With LineLimit only whole lines are drawn, and text that does not fit is cut at a word
         ' with an ellipsis, so long values stay inside their band.
         drawFormat.Trimming = StringTrimming.EllipsisWord
-        Dim RectingleCell As RectangleF
+        Dim RectangleCell As RectangleF
         Dim CellTextBrush = Brushes.Black
 
         LoopCounter = 0
@@ -257,24 +257,24 @@ Public Class frmPrintTeacherTimeTable
                     drawFormat.Alignment = StringAlignment.Near
                     ' The school name fills the left half, left-aligned. The year fills the right
                     ' half, aligned to the far edge.
-                    RectingleCell = New RectangleF(LeftMargin, YpositionStart, CSng(e.MarginBounds.Width / 2), 22)
-                    e.Graphics.DrawString(dtSchooleData.Rows(0)("SchoolName"), fntArial10, CellTextBrush, RectingleCell, drawFormat)
-                    LeftMargin += RectingleCell.Width
+                    RectangleCell = New RectangleF(LeftMargin, YpositionStart, CSng(e.MarginBounds.Width / 2), 22)
+                    e.Graphics.DrawString(dtSchooleData.Rows(0)("SchoolName"), fntArial10, CellTextBrush, RectangleCell, drawFormat)
+                    LeftMargin += RectangleCell.Width
 
                     'Καθορισμός θέσης σχολικής χρονιάς και εμφάνισης
                     drawFormat.Alignment = StringAlignment.Far
-                    RectingleCell = New RectangleF(LeftMargin, YpositionStart, CSng(e.MarginBounds.Width / 2), 22)
-                    e.Graphics.DrawString("ΣΧΟΛΙΚΗ ΧΡΟΝΙΑ: " & dtSchooleData.Rows(0)("SchoolYear"), fntArial10, CellTextBrush, RectingleCell, drawFormat)
-                    LeftMargin += RectingleCell.Width
-                    YpositionStart += RectingleCell.Height
+                    RectangleCell = New RectangleF(LeftMargin, YpositionStart, CSng(e.MarginBounds.Width / 2), 22)
+                    e.Graphics.DrawString("ΣΧΟΛΙΚΗ ΧΡΟΝΙΑ: " & dtSchooleData.Rows(0)("SchoolYear"), fntArial10, CellTextBrush, RectangleCell, drawFormat)
+                    LeftMargin += RectangleCell.Width
+                    YpositionStart += RectangleCell.Height
 
                     'Καθορισμός θέσης τίτλου πίνακα και εμφάνισης
                     LeftMargin = e.MarginBounds.Left
                     drawFormat.Alignment = StringAlignment.Center
-                    RectingleCell = New RectangleF(LeftMargin, YpositionStart, e.MarginBounds.Width, 22)
-                    e.Graphics.DrawString("ΑΤΟΜΙΚΟ ΠΡΟΓΡΑΜΜΑ ΚΑΘΗΓΗΤΗ", fntArial14BoldAndUnderlined, CellTextBrush, RectingleCell, drawFormat)
-                    LeftMargin += RectingleCell.Width
-                    YpositionStart += RectingleCell.Height
+                    RectangleCell = New RectangleF(LeftMargin, YpositionStart, e.MarginBounds.Width, 22)
+                    e.Graphics.DrawString("ΑΤΟΜΙΚΟ ΠΡΟΓΡΑΜΜΑ ΚΑΘΗΓΗΤΗ", fntArial14BoldAndUnderlined, CellTextBrush, RectangleCell, drawFormat)
+                    LeftMargin += RectangleCell.Width
+                    YpositionStart += RectangleCell.Height
 
                     'Πρώτη σειρά του πίνακα
                     YpositionStart += 10
@@ -282,19 +282,19 @@ Public Class frmPrintTeacherTimeTable
                     'Στήλη 1α συγκεκριμένου πλάτους
                     LeftMargin = e.MarginBounds.Left
                     drawFormat.Alignment = StringAlignment.Near
-                    RectingleCell = New RectangleF(LeftMargin, YpositionStart, 200, 22)
+                    RectangleCell = New RectangleF(LeftMargin, YpositionStart, 200, 22)
 
                     'Τελευταία στήλη έως το τέλος του δικαιου περιθωρίου του χαρτιού 
-                    e.Graphics.DrawString("ΣΤΟΙΧΕΙΑ ΚΑΘΗΓΗΤΗ:", fntArial12, CellTextBrush, RectingleCell, drawFormat)
-                    LeftMargin += RectingleCell.Width
+                    e.Graphics.DrawString("ΣΤΟΙΧΕΙΑ ΚΑΘΗΓΗΤΗ:", fntArial12, CellTextBrush, RectangleCell, drawFormat)
+                    LeftMargin += RectangleCell.Width
                     Dim tblResultteacherName = sqlResult_Teachers.Select("TeacherName= '" & Replace(TeacherName, "'", "''") & "'")
 
                     drawFormat.Alignment = StringAlignment.Near
                     ' The width runs to the right margin: 727 - 200 = 527 on portrait A4.
-                    RectingleCell = New RectangleF(LeftMargin, YpositionStart, e.MarginBounds.Width - LeftMargin + e.MarginBounds.Left, 22)
-                    e.Graphics.DrawString(tblResultteacherName(0)("TeacherName"), fntArial12Bold, CellTextBrush, RectingleCell, drawFormat)
-                    LeftMargin += RectingleCell.Width
-                    YpositionStart += RectingleCell.Height
+                    RectangleCell = New RectangleF(LeftMargin, YpositionStart, e.MarginBounds.Width - LeftMargin + e.MarginBounds.Left, 22)
+                    e.Graphics.DrawString(tblResultteacherName(0)("TeacherName"), fntArial12Bold, CellTextBrush, RectangleCell, drawFormat)
+                    LeftMargin += RectangleCell.Width
+                    YpositionStart += RectangleCell.Height
 
                     'Δεύτερη σειρά του πίνακα
                     YpositionStart += 10
@@ -302,9 +302,9 @@ Public Class frmPrintTeacherTimeTable
                     'Στήλη 1α συγκεκριμένου πλάτους
                     LeftMargin = e.MarginBounds.Left
                     drawFormat.Alignment = StringAlignment.Near
-                    RectingleCell = New RectangleF(LeftMargin, YpositionStart, 20, 22)
-                    e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectingleCell.Width, RectingleCell.Height)
-                    LeftMargin += RectingleCell.Width
+                    RectangleCell = New RectangleF(LeftMargin, YpositionStart, 20, 22)
+                    e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectangleCell.Width, RectangleCell.Height)
+                    LeftMargin += RectangleCell.Width
 
                     'Υπολογίζω το πλάτος τσαμπιού ημέρας
                     Dim ColumnWidthDivided = e.MarginBounds.Width - LeftMargin + e.MarginBounds.Left
@@ -312,13 +312,13 @@ Public Class frmPrintTeacherTimeTable
                     Dim DayList() As String = {"Δευτέρα", "Τρίτη", "Τετάρτη", "Πέμπτη", "Παρασκευή"}
                     For DayCounter = 0 To 4
                         drawFormat.Alignment = StringAlignment.Center
-                        RectingleCell = New RectangleF(LeftMargin, YpositionStart, CellWidthFit, 22)
+                        RectangleCell = New RectangleF(LeftMargin, YpositionStart, CellWidthFit, 22)
                         'Τυπώνει τις γωνίες του ορθογωνίου για τη θέση του πλέγματος
-                        e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectingleCell.Width, RectingleCell.Height)
-                        e.Graphics.DrawString(DayList(DayCounter), fntArial12, CellTextBrush, RectingleCell, drawFormat)
-                        LeftMargin += RectingleCell.Width
+                        e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectangleCell.Width, RectangleCell.Height)
+                        e.Graphics.DrawString(DayList(DayCounter), fntArial12, CellTextBrush, RectangleCell, drawFormat)
+                        LeftMargin += RectangleCell.Width
                     Next
-                    YpositionStart += RectingleCell.Height
+                    YpositionStart += RectangleCell.Height
                     'Εάν η όγδοη ώρα του προγράμματος είναι κενή, αφαίρεσε την γραμμή της όγδοης ώρας.
                     Dim PaintExtralines As Boolean = True
 
@@ -339,10 +339,10 @@ Public Class frmPrintTeacherTimeTable
                             Dim RowHeightFit As Integer = 48
                             LeftMargin = e.MarginBounds.Left
                             drawFormat.Alignment = StringAlignment.Near
-                            RectingleCell = New RectangleF(LeftMargin, YpositionStart, 20, RowHeightFit)
-                            e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectingleCell.Width, RectingleCell.Height)
-                            e.Graphics.DrawString(PeriodCounter, fntArial10, CellTextBrush, RectingleCell, drawFormat)
-                            LeftMargin += RectingleCell.Width
+                            RectangleCell = New RectangleF(LeftMargin, YpositionStart, 20, RowHeightFit)
+                            e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectangleCell.Width, RectangleCell.Height)
+                            e.Graphics.DrawString(PeriodCounter, fntArial10, CellTextBrush, RectangleCell, drawFormat)
+                            LeftMargin += RectangleCell.Width
                             ' CopyToDataTable throws on an empty set. The check at the top of the
                             ' loop ensures this teacher has at least one row.
                             Dim Table1 As DataTable = sqlResult_Teachers.Select("TeacherName = '" & Replace(TeacherName, "'", "''") & "'").CopyToDataTable
@@ -351,12 +351,12 @@ Public Class frmPrintTeacherTimeTable
                             Dim iTimeTable As DataRow()
                             For j = 0 To 4
                                 drawFormat.Alignment = StringAlignment.Center
-                                RectingleCell = New RectangleF(LeftMargin, YpositionStart, CellWidthFit, RowHeightFit)
+                                RectangleCell = New RectangleF(LeftMargin, YpositionStart, CellWidthFit, RowHeightFit)
                                 ' Day values must match the DayList strings exactly. Where several
                                 ' rows share a slot, only the first is shown.
                                 iTimeTable = Table1.Select("Day='" & DayList(j) & "' AND Period = " & CStr(PeriodCounter) & "" & " AND TeacherName = " & "'" & Replace(TeacherName, "'", "''") & "'")
                                 'Τυπώνει τις γωνίες του ορθογωνίου για τη θέση του πλέγματος
-                                e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectingleCell.Width, RectingleCell.Height)
+                                e.Graphics.DrawRectangle(Pens.Black, LeftMargin, YpositionStart, RectangleCell.Width, RectangleCell.Height)
 
                                 'Πως θα κατανεμηθεί το ορθογώνιο πλήθος κουτιών μέσα στο κύριο ορθογώνιο.
                                 Dim CellRectComboClass, CellRectComboSubject, CellRectComboClrrom As RectangleF
@@ -381,18 +381,18 @@ Public Class frmPrintTeacherTimeTable
 
                                 'Εμφάνιση της Αίθουσας του μαθήματος
                                 If iTimeTable.Length > 0 Then e.Graphics.DrawString(iTimeTable(0)("Room"), fntArial10, CellTextBrush, CellRectComboClrrom, drawFormat)
-                                LeftMargin += RectingleCell.Width
+                                LeftMargin += RectangleCell.Width
                             Next
-                            YpositionStart += RectingleCell.Height
+                            YpositionStart += RectangleCell.Height
                         End If
                     Next
 
                     'Ημερομηνία εκτύπωσης κάτω από τον πίνακα
                     LeftMargin = e.MarginBounds.Left
                     drawFormat.Alignment = StringAlignment.Near
-                    RectingleCell = New RectangleF(LeftMargin, YpositionStart, e.MarginBounds.Width, 20)
-                    e.Graphics.DrawString("Ημερομηνία Εκτύπωσης: " & GetDateTimeFromSQLServer().ToString("dddd, dd MMMM yyyy"), fntArial10, CellTextBrush, RectingleCell, drawFormat)
-                    LeftMargin += RectingleCell.Width
+                    RectangleCell = New RectangleF(LeftMargin, YpositionStart, e.MarginBounds.Width, 20)
+                    e.Graphics.DrawString("Ημερομηνία Εκτύπωσης: " & GetDateTimeFromSQLServer().ToString("dddd, dd MMMM yyyy"), fntArial10, CellTextBrush, RectangleCell, drawFormat)
+                    LeftMargin += RectangleCell.Width
                 End If
 
                 ' Gap between the two teachers of a page; the print date line sits inside it,
