@@ -137,7 +137,7 @@ Public Class FrmActivities_Categories
                 CType(Me.dgvMain.CurrentRow.DataBoundItem, DataRowView).Delete()
             End If
         Else
-            MsgBox("Η διαγραφή ακυρώθηκε.", CType(MsgBoxStyle.Information, MsgBoxStyle), "Διαγραφή")
+            MsgBox("Η διαγραφή ακυρώθηκε.", MsgBoxStyle.Information, "Διαγραφή")
             Exit Sub
         End If
     End Sub
@@ -195,7 +195,7 @@ Public Class FrmActivities_Categories
                 CType(Me.dgvMain.Rows(0).DataBoundItem, DataRowView).Delete()
             Loop
         Else
-            MsgBox("Η διαγραφή ακυρώθηκε.", CType(MsgBoxStyle.Information, MsgBoxStyle), "Διαγραφή")
+            MsgBox("Η διαγραφή ακυρώθηκε.", MsgBoxStyle.Information, "Διαγραφή")
             Exit Sub
         End If
     End Sub
@@ -212,7 +212,7 @@ Public Class FrmActivities_Categories
             FillActivitiesWithData()
             LoadMain()
         Else
-            MsgBox("Η επαναφορά ακυρώθηκε.", CType(MsgBoxStyle.Information, MsgBoxStyle), "Επαναφορά")
+            MsgBox("Η επαναφορά ακυρώθηκε.", MsgBoxStyle.Information, "Επαναφορά")
             Exit Sub
         End If
     End Sub
