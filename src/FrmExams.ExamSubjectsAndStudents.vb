@@ -359,8 +359,7 @@ Partial Public Class FrmExams
         Dim sql As String = "SELECT DISTINCT(LEFT(Class,1) + ' Τάξη') AS Τάξη, LEFT(Class,1) AS Value FROM Students WHERE LEN(Class)>0 AND LEN(AM)<=" & AM_Length & " 
                     UNION
                 SELECT DISTINCT(LEFT(ExamsSubjectOMP,1) + ' Τάξη') AS Τάξη, LEFT(ExamsSubjectOMP,1) AS Value FROM tblExams_Subjects WHERE LEN(ExamsSubjectOMP)>0 ORDER BY Τάξη"
-        Dim dt As DataTable = RunSqlAccessR(sql, -10, 0)
-        Return dt
+        Return RunSqlAccessR(sql, -10, 0)
     End Function
 
 End Class
