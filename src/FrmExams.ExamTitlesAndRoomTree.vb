@@ -351,11 +351,11 @@ Partial Public Class FrmExams
     Private Sub SetRoomsCountMessage()
         Dim EpilegmenesBare As Integer = CountRooms()
         ' One selection uses the singular " καταχώρηση" and any other count uses the plural.
-        Const Available As String = " καταχώρηση"
+        Const SingularLabel As String = " καταχώρηση"
         If EpilegmenesBare = 0 Then
             lblRoomsDatesSelected.Text = "Δεν έχετε επιλέξει καμία καταχώρηση"
         ElseIf EpilegmenesBare = 1 Then
-            lblRoomsDatesSelected.Text = "Έχετε επιλέξει " & EpilegmenesBare & Available
+            lblRoomsDatesSelected.Text = "Έχετε επιλέξει " & EpilegmenesBare & SingularLabel
         Else
             lblRoomsDatesSelected.Text = "Έχετε επιλέξει " & EpilegmenesBare & " καταχωρήσεις"
         End If
