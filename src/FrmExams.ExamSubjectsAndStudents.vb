@@ -8,7 +8,7 @@ Partial Public Class FrmExams
     ''' "X", "Y", "", "". Every cell from column 6 onwards must hold a value, because ToString is
     ''' called on it.
     ''' </summary>
-    Private Sub RemovedgvStudentsEmpltyCells()
+    Private Sub RemovedgvStudentsEmptyCells()
         Dim firstsubjectcolumn As Integer = 6
         For i = firstsubjectcolumn To dgvStudents.ColumnCount - 1
             For j = 0 To dgvStudents.RowCount - 1
@@ -228,7 +228,7 @@ Partial Public Class FrmExams
             For Each c As DataGridViewCell In row.Cells
 
                 ' The first six columns hold student details. Subjects start at column 6, the same
-                ' index RemovedgvStudentsEmpltyCells uses.
+                ' index RemovedgvStudentsEmptyCells uses.
                 If c.ColumnIndex < firstsubjcolumn Then Continue For
 
                 Dim rows() As Data.DataRow = dta.Select("AM ='" & AM & "' AND ExamsSubject='" & Replace(If(IsDBNull(c.Value), "", c.Value), "'", "''") & "'")

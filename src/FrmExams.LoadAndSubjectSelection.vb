@@ -485,7 +485,7 @@ SELECT TimeTableID, Subject + ' (' + LEFT(Class,1) + ')' AS C
             End If
         Next
 
-        Call RemovedgvStudentsEmpltyCells()
+        Call RemovedgvStudentsEmptyCells()
 
         Dim startColPosition As Integer = 6
         dgvStudents.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
