@@ -277,12 +277,12 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
 
             Dim colWidthGgnam As Integer = 65
             Dim colWidthMatStudyAM As Integer = 45
-            Dim colWidthMatΑnaplirAM As Integer = 45
+            Dim colWidthMatAnaplirAM As Integer = 45
             Dim colWidthMatName As Integer = 163
             Dim colWidthSup As Integer = 164
             Dim colWidthSupSig As Integer = 80
 
-            Dim colWidthMatΜαθημaName As Integer = 163
+            Dim colWidthMatMathimaName As Integer = 163
             Dim colWidthMatTotalWrittenExpected As Integer = 45
             Dim colWidthTeacher As Integer = 164
             Dim colWidthTeacherSigForWritten As Integer = 80
@@ -305,10 +305,10 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                 ' date line. On the first page it is the 42-high signature box, and after the 32
                 ' taken off above, that leaves a gap of 10.
                 tm += cellBounds.Height
-                ' The top band spans all supervisor-side columns. It adds colWidthMatΑnaplirAM,
+                ' The top band spans all supervisor-side columns. It adds colWidthMatAnaplirAM,
                 ' but the body draws the second count column with colWidthMatStudyAM, so these
                 ' widths must stay equal for the band to line up.
-                cellBounds = New RectangleF(lmAfter, tm, colWidthGgnam + colWidthMatName + colWidthMatStudyAM + colWidthMatΑnaplirAM + colWidthSup + colWidthSupSig, geomUpperRow)
+                cellBounds = New RectangleF(lmAfter, tm, colWidthGgnam + colWidthMatName + colWidthMatStudyAM + colWidthMatAnaplirAM + colWidthSup + colWidthSupSig, geomUpperRow)
                 e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                 e.Graphics.DrawString("ΠΑΡΑΔΟΣΗ ΓΡΑΠΤΩΝ ΑΠΟ ΕΠΙΤΗΡΗΤΕΣ", fontBold, System.Drawing.Brushes.Black, cellBounds, sFormat)
                 lmAfter += cellBounds.Width
@@ -319,7 +319,7 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                 If ParalaviEpitropi = False Then
                     ' The second band spans the teacher-side columns. The expected and actual
                     ' paper columns both use colWidthMatTotalWrittenExpected.
-                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatΜαθημaName + colWidthMatTotalWrittenExpected + colWidthMatTotalWrittenExpected + colWidthTeacher + colWidthTeacherSigForWritten, geomUpperRow)
+                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatMathimaName + colWidthMatTotalWrittenExpected + colWidthMatTotalWrittenExpected + colWidthTeacher + colWidthTeacherSigForWritten, geomUpperRow)
                     e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                     e.Graphics.DrawString("ΠΑΡΑΛΑΒΗ ΓΡΑΠΤΩΝ ΑΠΟ ΔΙΔΑΣΚΟΝΤΕΣ", fontBold, System.Drawing.Brushes.Black, cellBounds, sFormat)
                 End If
@@ -377,7 +377,7 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
 
                 If ParalaviEpitropi = False Then
 
-                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatΜαθημaName, geomUpperRow)
+                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatMathimaName, geomUpperRow)
                     e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                     e.Graphics.DrawString("Μάθημα", fontBold, System.Drawing.Brushes.Black, cellBounds, sFormat)
                     lmAfter += cellBounds.Width
@@ -630,7 +630,7 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                                 ww = 0
 
                                 sFormat.Alignment = StringAlignment.Near
-                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatΜαθημaName, geomUpperRow * GreatestRowCount)
+                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatMathimaName, geomUpperRow * GreatestRowCount)
                                 e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
 
                                 Dim lmByTeacher As Integer = lmAfter
@@ -677,7 +677,7 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                                                                  From g In a.Group
                                                                  Select g.TeacherName, Count = a.Group.Count).Distinct
 
-                                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatΜαθημaName, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatMathimaName, geomUpperRow * GreatestRowCount / Plantilies.Count)
                                     e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                     e.Graphics.DrawString(CStr(teach), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                     lmAfter += cellBounds.Width
