@@ -393,7 +393,7 @@ Partial Public Class FrmExams
             Dim dtAbscent As DataTable
             Dim selectedRows As HashSet(Of DataGridViewRow)
             Dim results As DialogResult
-            Dim fcc As Integer
+            Dim absenceID As Integer
 
             Dim SQLstring As String = "SELECT * FROM tblExams_AbscentStudents"
             ' The whole absence table is read once before the loop, and each selected subject is
@@ -414,23 +414,23 @@ Partial Public Class FrmExams
             If results = DialogResult.Yes Then
                 ' Loop through the selected rows and extract the data
                 For Each selectedRow In selectedRows
-                    Dim fts As String = selectedRow.Cells("ΑΜ").Value.ToString()
+                    Dim stAM As String = selectedRow.Cells("ΑΜ").Value.ToString()
                     ' Retrieve the exam subjects
-                    Dim ftt = selectedRow.Cells("ExamsSubject").Value.ToString()
+                    Dim stExamsSubject = selectedRow.Cells("ExamsSubject").Value.ToString()
                     Dim SubjectCode = selectedRow.Cells("Κωδικός Μαθ.").Value.ToString()
                     ' The i-th raw subject key pairs with the i-th code. Codes with no official
                     ' name become empty strings, so both lists have one entry per aggregated
                     ' subject.
-                    Dim SubjectNameList As List(Of String) = ftt.Split(New String() {" | "}, StringSplitOptions.None).ToList()
+                    Dim SubjectNameList As List(Of String) = stExamsSubject.Split(New String() {" | "}, StringSplitOptions.None).ToList()
                     Dim SubjectCodeList As List(Of String) = SubjectCode.Split(New String() {" | "}, StringSplitOptions.None).ToList()
                     For a101 As Integer = 0 To SubjectNameList.Count - 1
-                        ftt = SubjectNameList(a101)
+                        stExamsSubject = SubjectNameList(a101)
                         SubjectCode = SubjectCodeList(a101)
                         ' Only the first matching record for this student and subject is deleted.
-                        Dim ftu = dtAbscent.AsEnumerable().Where(Function(sql) sql("AM") = fts And sql("ExamsSubject") = ftt).Select(Function(sql) sql).ToList()
-                        If ftu.Count > 0 Then
-                            fcc = ftu.FirstOrDefault()("tblExams_AbscentStudentsID")
-                            DeleteSelectedAbscentStudent(fcc)
+                        Dim absenceRows = dtAbscent.AsEnumerable().Where(Function(sql) sql("AM") = stAM And sql("ExamsSubject") = stExamsSubject).Select(Function(sql) sql).ToList()
+                        If absenceRows.Count > 0 Then
+                            absenceID = absenceRows.FirstOrDefault()("tblExams_AbscentStudentsID")
+                            DeleteSelectedAbscentStudent(absenceID)
                         End If
                     Next
                 Next
@@ -458,15 +458,15 @@ Partial Public Class FrmExams
             Dim StudentAM = selectedRow.Cells("ΑΜ").Value.ToString()
 
             ' Retrieve the exam subjects
-            Dim ftt = selectedRow.Cells("ExamsSubject").Value.ToString()
+            Dim stExamsSubject = selectedRow.Cells("ExamsSubject").Value.ToString()
             Dim SubjectCode = selectedRow.Cells("Κωδικός Μαθ.").Value.ToString()
-            Dim SubjectNameList As List(Of String) = ftt.Split(New String() {" | "}, StringSplitOptions.None).ToList()
+            Dim SubjectNameList As List(Of String) = stExamsSubject.Split(New String() {" | "}, StringSplitOptions.None).ToList()
             Dim SubjectCodeList As List(Of String) = SubjectCode.Split(New String() {" | "}, StringSplitOptions.None).ToList()
             For a101 As Integer = 0 To SubjectNameList.Count - 1
-                ftt = SubjectNameList(a101)
+                stExamsSubject = SubjectNameList(a101)
                 SubjectCode = SubjectCodeList(a101)
                 ' One absence record is saved for each subject merged into the double-clicked row.
-                saveAbscentStudent(StudentAM, ftt)
+                saveAbscentStudent(StudentAM, stExamsSubject)
             Next
 
             loaddgvAbscent(dtAbscentDate.Value) ' Load absents data for the selected date
@@ -487,8 +487,8 @@ Partial Public Class FrmExams
     Private Sub colourdgvAbsenceStudentsPerDate()
         Dim dt As Date = dtAbscentDate.Value
         Dim dtAbsentStudents As DataTable = getStudentsPerDate(dt)
-        Dim ftt As String = "SELECT * FROM tblExams_AbscentStudents"
-        Dim dtAbscentS As DataTable = RunSqlAccessR(ftt, -10, 0)
+        Dim SQLstring As String = "SELECT * FROM tblExams_AbscentStudents"
+        Dim dtAbscentS As DataTable = RunSqlAccessR(SQLstring, -10, 0)
 
         ' Loop through each row in the DataGridView and set the original color
         For Each row As DataGridViewRow In dgvAbsenceStudentsPerDate.Rows
@@ -510,8 +510,8 @@ Partial Public Class FrmExams
             For a101 As Integer = 0 To SubjectNameList.Count - 1
                 stExamsSubject = SubjectNameList(a101)
                 stSCode = SubjectCodeList(a101)
-                Dim ftu = dtAbscentS.AsEnumerable().Where(Function(sql) sql("AM") = stAM And sql("ExamsSubject") = stExamsSubject).Select(Function(sql) sql).ToList()
-                If ftu.Count > 0 Then
+                Dim absenceRows = dtAbscentS.AsEnumerable().Where(Function(sql) sql("AM") = stAM And sql("ExamsSubject") = stExamsSubject).Select(Function(sql) sql).ToList()
+                If absenceRows.Count > 0 Then
                     For Each row As DataGridViewRow In dgvAbsenceStudentsPerDate.Rows
                         ' Check if the combination of ΑΜ and ExamsSubject matches
                         If row.Cells("ΑΜ").Value = stAM And row.Cells("Κωδικός Μαθ.").Value = SubjCode Then ' Assuming "ΑΜ" is the column name in DataGridView
