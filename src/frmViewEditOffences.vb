@@ -503,12 +503,12 @@ Public Class frmViewEditOffences
                 End If
             End If
 
-            Dim marsa = From SvdTmp In tblSvdTmp
+            Dim savedTempCounts = From SvdTmp In tblSvdTmp
                         Where SvdTmp.Item("OffenceID") = row.Cells("OffenceID").Value
                         Select SvdTmp.Item("cnt")
-            Dim lastimatsas As List(Of Object) = marsa.ToList
+            Dim savedTempList As List(Of Object) = savedTempCounts.ToList
 
-            If lastimatsas.Count > 0 Then
+            If savedTempList.Count > 0 Then
                 For Each cell As DataGridViewCell In row.Cells
                     cell.Style.BackColor = Color.White
                 Next
