@@ -270,8 +270,7 @@ Partial Public Class FrmExams
                             If ApointeStudent.Count > 0 Then
                                 ' Numbering comes from the position l, so it continues across
                                 ' pages. For example: "3. LastName FirstName Class (AM)".
-                                Dim ΑρτΙτ As String = (l + 1).ToString & ". " & ApointeStudent(0)("LastName") & " " & ApointeStudent(0)("FirstName") & " " & ApointeStudent(0)("Class") & " (" & ApointeStudent(0)("AM") & ")"
-                                AbscentStudent = ΑρτΙτ
+                                AbscentStudent = (l + 1).ToString & ". " & ApointeStudent(0)("LastName") & " " & ApointeStudent(0)("FirstName") & " " & ApointeStudent(0)("Class") & " (" & ApointeStudent(0)("AM") & ")"
                             End If
                         End If
 

@@ -430,8 +430,7 @@ ORDER BY TeacherName, ExamDate, StartTime;"
         "    AND S.ExamRoom IS NULL" & vbCrLf &
         "ORDER BY E.ExamRoom, E.ExamsSubject;" & vbCrLf
 
-        Dim dt As DataTable = RunSqlAccessR(sql_str)
-        Return dt
+        Return RunSqlAccessR(sql_str)
 
     End Function
 
