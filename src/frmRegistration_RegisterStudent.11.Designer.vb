@@ -1,4 +1,0 @@
-Partial Class frmRegistration_RegisterStudent
-    Inherits System.Windows.Forms.Form
-
-End Class
