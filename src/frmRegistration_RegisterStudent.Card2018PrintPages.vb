@@ -163,10 +163,10 @@ ON tblRegistration_Registration.AM=tblRegistration_Students.AM
                         Dim PrintDetails As Boolean = False
                         Dim dbNullFlag As Boolean = True
                         Dim ss1 As String = "SELECT PrintRegSep, PrintAM FROM Settings"
-                        Dim s8r As Object = RunSqlAccessR(ss1, -10, 0)
-                        If s8r.Rows.Count > 0 Then
-                            If Not IsDBNull(s8r.Rows(0).Item("PrintRegSep")) Then
-                                If s8r.Rows(0).Item("PrintRegSep") Then
+                        Dim dtSettings As Object = RunSqlAccessR(ss1, -10, 0)
+                        If dtSettings.Rows.Count > 0 Then
+                            If Not IsDBNull(dtSettings.Rows(0).Item("PrintRegSep")) Then
+                                If dtSettings.Rows(0).Item("PrintRegSep") Then
                                     PrintDetails = True
                                 End If
                             End If
@@ -332,10 +332,10 @@ ON tblRegistration_Registration.AM=tblRegistration_Students.AM
                             Dim PrintDetails As Boolean = False
                             Dim dbNullFlag As Boolean = True
                             Dim ss1 As String = "SELECT PrintRegSep, PrintAM FROM Settings"
-                            Dim s8r As Object = RunSqlAccessR(ss1, -10, 0)
-                            If s8r.Rows.Count > 0 Then
-                                If Not IsDBNull(s8r.Rows(0).Item("PrintRegSep")) Then
-                                    If s8r.Rows(0).Item("PrintRegSep") Then
+                            Dim dtSettings As Object = RunSqlAccessR(ss1, -10, 0)
+                            If dtSettings.Rows.Count > 0 Then
+                                If Not IsDBNull(dtSettings.Rows(0).Item("PrintRegSep")) Then
+                                    If dtSettings.Rows(0).Item("PrintRegSep") Then
                                         PrintDetails = True
                                     End If
                                 End If

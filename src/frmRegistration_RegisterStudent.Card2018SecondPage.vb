@@ -53,7 +53,7 @@ Partial Public Class frmRegistration_RegisterStudent
         Dim A0, A1, A2, A3, A4, A5 As Integer
         Dim width1 As Integer
         Dim i1 As Integer
-        Dim WriteText1 As Integer, WriteText2 As Integer
+        Dim TextWidth As Integer, TextHeight As Integer
         Dim WriteText3 As String
         Dim PrintRegSep, PrintAM, PrintNow As Boolean
         Dim PrintSettings As Object
@@ -109,8 +109,8 @@ Partial Public Class frmRegistration_RegisterStudent
             Exit Sub
         End If
         '******************************************************************************************************************************************
-        WriteText1 = 0
-        WriteText2 = 0
+        TextWidth = 0
+        TextHeight = 0
         WriteText3 = ""
         ReDim dummy(1)
         dummy(0) = 138
@@ -139,14 +139,14 @@ Partial Public Class frmRegistration_RegisterStudent
         e.Graphics.DrawRectangle(Pens.Black, MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, MyRectangle.Height)
         AlignMiddleCenter.Alignment = StringAlignment.Center
         ToWrite = "Πατέρας/Κηδεμόνας"
-        WriteText2p(e, ToWrite, WriteText1, WriteText2, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
+        WriteText2p(e, ToWrite, TextWidth, TextHeight, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
         MyMarginLeft = MyMarginLeft + MyRectangle.Width
 
         MyRectangle = New RectangleF(MyMarginLeft, MyMarginTop, A2, M1) 'a2
         e.Graphics.DrawRectangle(Pens.Black, MyRectangle.Left, MyRectangle.Top, MyRectangle.Width, MyRectangle.Height)
         AlignMiddleCenter.Alignment = StringAlignment.Center
         ToWrite = "Μητέρα/Κηδεμόνας"
-        WriteText2p(e, ToWrite, WriteText1, WriteText2, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
+        WriteText2p(e, ToWrite, TextWidth, TextHeight, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
         ' Top moves down only after all three header cells, so they share one line.
         MyMarginTop = MyMarginTop + MyRectangle.Height
 
@@ -533,11 +533,11 @@ Partial Public Class frmRegistration_RegisterStudent
             AlignMiddleCenter.Alignment = StringAlignment.Near
             AlignMiddleCenter.LineAlignment = StringAlignment.Center
             ToWrite = InfoString(ST1)
-            WriteText2p(e, ToWrite, WriteText1, WriteText2, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
-            MyMarginLeft = MyMarginLeft + WriteText1
+            WriteText2p(e, ToWrite, TextWidth, TextHeight, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
+            MyMarginLeft = MyMarginLeft + TextWidth
             ToWrite = dr("Guardian")
-            WriteText2p(e, ToWrite, WriteText1, WriteText2, 1, TitleFont5, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
-            MyMarginTop = MyMarginTop + WriteText2
+            WriteText2p(e, ToWrite, TextWidth, TextHeight, 1, TitleFont5, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
+            MyMarginTop = MyMarginTop + TextHeight
             ST1 = ST1 + 1
         Next
         '******************************************************************************
@@ -547,12 +547,12 @@ Partial Public Class frmRegistration_RegisterStudent
             AlignMiddleCenter.Alignment = StringAlignment.Near
             AlignMiddleCenter.LineAlignment = StringAlignment.Center
             ToWrite = InfoString(ST1)
-            WriteText2p(e, ToWrite, WriteText1, WriteText2, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
+            WriteText2p(e, ToWrite, TextWidth, TextHeight, 1, TitleFont6, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
 
-            MyMarginLeft = MyMarginLeft + WriteText1
+            MyMarginLeft = MyMarginLeft + TextWidth
             ToWrite = ""
-            WriteText2p(e, ToWrite, WriteText1, WriteText2, 1, TitleFont5, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
-            MyMarginTop = MyMarginTop + WriteText2
+            WriteText2p(e, ToWrite, TextWidth, TextHeight, 1, TitleFont5, MyMarginLeft, MyMarginTop, AlignMiddleCenter, TextBrush, -1, 20)
+            MyMarginTop = MyMarginTop + TextHeight
             ST1 = ST1 + 1
         Next
         '******************************************************************************

@@ -511,12 +511,12 @@ Partial Public Class frmRegistration_RegisterStudent
                     Strsql = "DELETE FROM tblRegistration_Registration WHERE AM =0"
                     MyModule.RunSqlAccessR(Strsql, -10, 0)
                 End If
-                Dim senhRange As Range
+                Dim SheetRange As Range
                 ProgressBar2.Maximum = 0
                 For x = 1 To exWbk.Sheets.Count
                     exWsht = exWbk.Sheets(x)
-                    senhRange = exWsht.UsedRange
-                    ProgressBar2.Maximum += senhRange.Rows.Count
+                    SheetRange = exWsht.UsedRange
+                    ProgressBar2.Maximum += SheetRange.Rows.Count
                 Next
 
                 Dim ID As Integer

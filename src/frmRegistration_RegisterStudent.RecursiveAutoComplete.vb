@@ -77,8 +77,8 @@ Partial Public Class frmRegistration_RegisterStudent
                                     .AutoCompleteMode = AutoCompleteMode.SuggestAppend
                                     .AutoCompleteSource = AutoCompleteSource.CustomSource
                                     ' Unlike the unions above, this list keeps duplicate values.
-                                    Dim AutoientriesLister = (From row As DataRow In dt.Rows Select Entry = row(TextboxnameSuffix).ToString).ToArray
-                                    .AutoCompleteCustomSource.AddRange(AutoientriesLister)
+                                    Dim ColumnEntries = (From row As DataRow In dt.Rows Select Entry = row(TextboxnameSuffix).ToString).ToArray
+                                    .AutoCompleteCustomSource.AddRange(ColumnEntries)
                                 End With
                             End If
                     End Select

@@ -103,20 +103,20 @@ Partial Public Class frmRegistration_RegisterStudent
             Dim HigschoolNextYear As Boolean = False
 
             Dim strSQL0 As String = "SELECT Class FROM tblRegistration_Registration WHERE Class='" & Replace(cmbClass.Text, "'", "''") & "'"
-            Dim simpDT0 As DataTable = RunSqlAccessR(strSQL0, -10, 0)
-            If simpDT0.Rows.Count = 0 Then
+            Dim dtClass As DataTable = RunSqlAccessR(strSQL0, -10, 0)
+            If dtClass.Rows.Count = 0 Then
                 HigschoolNextYear = True
             End If
 
             strSQL0 = "SELECT Class FROM tblRegistration_Registration WHERE Class ='" & Replace(cmbClass2.Text, "'", "''") & "'"
-            simpDT0 = RunSqlAccessR(strSQL0, -10, 0)
-            If simpDT0.Rows.Count = 0 Then
+            dtClass = RunSqlAccessR(strSQL0, -10, 0)
+            If dtClass.Rows.Count = 0 Then
                 HigschoolNextYear = True
             End If
 
             strSQL0 = "SELECT Class FROM tblRegistration_Registration WHERE Class ='" & Replace(cmbClass3.Text, "'", "''") & "'"
-            simpDT0 = RunSqlAccessR(strSQL0, -10, 0)
-            If simpDT0.Rows.Count = 0 Then
+            dtClass = RunSqlAccessR(strSQL0, -10, 0)
+            If dtClass.Rows.Count = 0 Then
                 HigschoolNextYear = True
             End If
         End If
@@ -190,13 +190,13 @@ Partial Public Class frmRegistration_RegisterStudent
                     If Not IsDBNull(dt1.Rows(0).Item("OMP")) AndAlso dt1.Rows(0).Item("OMP") <> "" Then
                         If myOMP = dt1.Rows(0).Item("OMP") Then
                             Dim d As String = "SELECT CardToPrint FROM Settings"
-                            Dim empDT3 As DataTable = RunSqlAccessR(d, -10, 0)
+                            Dim dtCardToPrint As DataTable = RunSqlAccessR(d, -10, 0)
                             ' This default of 3 applies when Settings has no row, and 3 is not one
                             ' of the exempt values.
                             Dim rc As Integer = 3
 
-                            If empDT3.Rows.Count > 0 Then
-                                rc = empDT3.Rows(0).Item("CardToPrint")
+                            If dtCardToPrint.Rows.Count > 0 Then
+                                rc = dtCardToPrint.Rows(0).Item("CardToPrint")
                             End If
 
                             ' With CardToPrint 5, 6 or 7 the same track as last year is allowed.
