@@ -250,8 +250,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' further down. The form has no field for OriginatingSchool, so the value read here is the
         ' only source for the rewritten row.
         A = "SELECT AM, OriginatingSchool FROM tblRegistration_Students WHERE tblRegistration_StudentsID=" & _StudentID
-        Dim AMLen As Integer = -10
-        dtStudent = RunSqlAccessR(A, AMLen, 0)
+        dtStudent = RunSqlAccessR(A, -10, 0)
         ' Assigning 0 to a String gives "0". If no student row is found, am2 stays "0" and the
         ' deletes below target AM '0'.
         Dim am2 As String = 0
@@ -264,8 +263,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' Every OtherInfo row for the pupil is removed. Each section below is then inserted again
         ' from the form, so a section that is not written back is lost.
         A = "DELETE FROM tblRegistration_OtherInfo WHERE AM = '" & SqlText(am2) & "'"
-        AMLen = -10
-        RunSqlAccessR(A, AMLen, 0)
+        RunSqlAccessR(A, -10, 0)
 
         ' Save children details
         For Each row As DataGridViewRow In dgvChildDetails.Rows
@@ -284,8 +282,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos,OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'" & SqlText(BrotherName) & "' ,'" & SqlText(YearOfBirth) & "' ,'" & SqlText(Occupation) & "' ,'' ,'' ," &
                 "'', '', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-                Dim AMLen2 As Integer = -10
-                RunSqlAccessR(A, AMLen2, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
         Next
 
@@ -301,8 +298,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'" & SqlText(Lesson) & "' ,'" & SqlText(Purpose) & "' ," &
                 "'', '', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-                Dim AMLen2 As Integer = -10
-                RunSqlAccessR(A, AMLen2, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
         Next
 
@@ -316,8 +312,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'" & SqlText(RoomMateName) & "', " &
                 "'', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-                Dim AMLen2 As Integer = -10
-                RunSqlAccessR(A, AMLen2, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
         Next
 
@@ -331,8 +326,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', '" & SqlText(Guardian) & "', " &
                 "'', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-                Dim AMLen2 As Integer = -10
-                RunSqlAccessR(A, AMLen2, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
         Next
 
@@ -346,8 +340,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', '', '" & SqlText(ChildKeeper) & "', " &
                 "'', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-                Dim AMLen2 As Integer = -10
-                RunSqlAccessR(A, AMLen2, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
         Next
 
@@ -364,8 +357,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', '', '', '" & SqlText(ContactPerson) & "', '" & SqlText(ContactNumber) & "', '" & SqlText(ContactRelationship) & "', " &
                 "'', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-                Dim AMLen2 As Integer = -10
-                RunSqlAccessR(A, AMLen2, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
         Next
 
@@ -379,8 +371,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
                 "'', '', '', '', '', '', '', '', '', '', '', '" & SqlText(StudentNativeLanguage) & "', " & 0 & ", '" & False & "', '', '', '', '', '')"
-                Dim AMLen2 As Integer = -10
-                RunSqlAccessR(A, AMLen2, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
         Next
 
@@ -394,8 +385,7 @@ Partial Public Class frmRegistration_RegisterStudent
             A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
             " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
             "'', '', '', '', '', '" & SqlText(StudentHealthProblems) & "', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-            Dim AMLen2 As Integer = -10
-            RunSqlAccessR(A, AMLen2, 0)
+            RunSqlAccessR(A, -10, 0)
         End If
 
         Dim StudentHealthProblems_Contact As String = txtStudentHealthProblems_Contact.Text
@@ -404,8 +394,7 @@ Partial Public Class frmRegistration_RegisterStudent
             A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
             " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
             "'', '', '', '', '', '', '" & SqlText(StudentHealthProblems_Contact) & "', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-            Dim AMLen2 As Integer = -10
-            RunSqlAccessR(A, AMLen2, 0)
+            RunSqlAccessR(A, -10, 0)
         End If
 
         Dim PublicHelp_Any As String = txtPublicHelp_Any.Text
@@ -414,8 +403,7 @@ Partial Public Class frmRegistration_RegisterStudent
             A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
             " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
             "'', '', '', '', '', '', '', '" & SqlText(PublicHelp_Any) & "', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-            Dim AMLen2 As Integer = -10
-            RunSqlAccessR(A, AMLen2, 0)
+            RunSqlAccessR(A, -10, 0)
         End If
 
         Dim PublicHelp_EEE As String
@@ -431,8 +419,7 @@ Partial Public Class frmRegistration_RegisterStudent
         A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
         " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
         "'', '', '', '', '', '', '', '', '" & PublicHelp_EEE & "', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-        Dim AMLen3 As Integer = -10
-        RunSqlAccessR(A, AMLen3, 0)
+        RunSqlAccessR(A, -10, 0)
 
         Dim Facilities As String = txtFacilities.Text
 
@@ -441,8 +428,7 @@ Partial Public Class frmRegistration_RegisterStudent
             A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
             " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
             "'', '', '', '', '', '', '', '', '', '" & SqlText(Facilities) & "', '', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-            Dim AMLen2 As Integer = -10
-            RunSqlAccessR(A, AMLen2, 0)
+            RunSqlAccessR(A, -10, 0)
         End If
 
         Dim OtherProblems As String = txtOtherProblems.Text
@@ -451,8 +437,7 @@ Partial Public Class frmRegistration_RegisterStudent
             A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos,OutOfSchoolActivities) " &
             " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
             "'', '', '', '', '', '', '', '', '', '', '" & SqlText(OtherProblems) & "', '', " & 0 & ", '" & False & "', '', '', '', '', '')"
-            Dim AMLen2 As Integer = -10
-            RunSqlAccessR(A, AMLen2, 0)
+            RunSqlAccessR(A, -10, 0)
         End If
 
         Dim Psycho As String = txtPsycho.Text
@@ -464,8 +449,7 @@ Partial Public Class frmRegistration_RegisterStudent
             A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos,OutOfSchoolActivities) " &
             " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
             "'', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '" & SqlText(Psycho) & "', '', '', '', '')"
-            Dim AMLen2 As Integer = -10
-            RunSqlAccessR(A, AMLen2, 0)
+            RunSqlAccessR(A, -10, 0)
         End If
 
         Dim Help_SocialServices As String
@@ -479,8 +463,7 @@ Partial Public Class frmRegistration_RegisterStudent
         A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos,OutOfSchoolActivities) " &
         " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
         "'', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '" & Help_SocialServices & "', '', '', '')"
-        Dim AMLen4 As Integer = -10
-        RunSqlAccessR(A, AMLen4, 0)
+        RunSqlAccessR(A, -10, 0)
 
         Dim LeaveAfter6 As String
 
@@ -493,8 +476,7 @@ Partial Public Class frmRegistration_RegisterStudent
         A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos,OutOfSchoolActivities) " &
                 " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
                 "'', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '" & LeaveAfter6 & "', '', '')"
-        AMLen = -10
-        RunSqlAccessR(A, AMLen, 0)
+        RunSqlAccessR(A, -10, 0)
 
         Dim PublishPhotos As String
 
@@ -507,8 +489,7 @@ Partial Public Class frmRegistration_RegisterStudent
         A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos,OutOfSchoolActivities) " &
         " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
         "'', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '" & PublishPhotos & "', '')"
-        Dim AMLen5 As Integer = -10
-        RunSqlAccessR(A, AMLen5, 0)
+        RunSqlAccessR(A, -10, 0)
 
         Dim OutOfSchoolActivities As String
 
@@ -521,15 +502,13 @@ Partial Public Class frmRegistration_RegisterStudent
         A = "INSERT INTO tblRegistration_OtherInfo (AM, BrotherName, YearOfBirth, Occupation, Lesson, Purpose, RoomMateName, Guardian,ChildKeeper,ContactPerson,ContactNumber,ContactRelationship,StudentHealthProblems,StudentHealthProblems_Contact,PublicHelp_Any,PublicHelp_EEE,Facilities,OtherProblems,StudentNativeLanguage,CustomFieldCode,CustomFieldAns,Psycho,Help_SocialServices,LeaveAfter6,PublishPhotos, OutOfSchoolActivities) " &
         " VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
         "'', '', '', '', '', '', '', '', '', '', '', '', " & 0 & ", '" & False & "', '', '', '', '', '" & OutOfSchoolActivities & "')"
-        Dim AMLen6 As Integer = -10
-        RunSqlAccessR(A, AMLen6, 0)
+        RunSqlAccessR(A, -10, 0)
 
         ' Only enabled fields are read, in CustomFieldOrder. The n-th field in that order is
         ' paired by position with the checkbox chkCustomFieldn_Yes, where n counts from 1, not
         ' with its code.
         Dim sql5 As String = "SELECT * FROM tblRegistration_CustomFields WHERE CustomFieldEnabled=1 ORDER BY CustomFieldOrder"
-        Dim len8 As Integer = -10
-        Dim dtCustomFields As DataTable = RunSqlAccessR(sql5, len8, 0)
+        Dim dtCustomFields As DataTable = RunSqlAccessR(sql5, -10, 0)
         Dim chkCustomField As System.Windows.Forms.CheckBox
 
         If dtCustomFields.Rows.Count > 0 Then
@@ -545,14 +524,12 @@ Partial Public Class frmRegistration_RegisterStudent
                 "  VALUES ('" & SqlText(regNumber) & "' ,'' ,'' ,'' ,'' ,'' ,'', " &
                 "'', '', '', '', '', '', '', '', '', '', '', '', " & dtCustomFields.Rows(cnt)("CustomFieldCode") & ", '" & chkCustomField.Checked & "')"
 
-                Dim AMLen7 As Integer = -10
-                RunSqlAccessR(A, AMLen7, 0)
+                RunSqlAccessR(A, -10, 0)
             Next
         End If
 
         Dim sql6 As String = "SELECT SchoolType FROM Settings"
-        Dim len9 As Integer = -10
-        Dim settingsTable As DataTable = RunSqlAccessR(sql6, len9, 0)
+        Dim settingsTable As DataTable = RunSqlAccessR(sql6, -10, 0)
         Dim schoolType As Integer = 3
 
         If settingsTable.Rows.Count > 0 Then
@@ -568,14 +545,12 @@ Partial Public Class frmRegistration_RegisterStudent
         ' The existing registration rows are read before the delete below. This lets OMP and reOMP
         ' for past school years be taken from the stored rows rather than the form.
         A = "SELECT * FROM tblRegistration_Registration WHERE AM='" & SqlText(am2) & "'"
-        Dim registrationLen As Integer = -10
-        Dim registrationTable As DataTable = RunSqlAccessR(A, registrationLen, 0)
+        Dim registrationTable As DataTable = RunSqlAccessR(A, -10, 0)
 
         ' All registration rows for the pupil are removed. Only the form blocks that have a
         ' receipt number are written back.
         A = "DELETE FROM tblRegistration_Registration WHERE AM = '" & SqlText(am2) & "'"
-        AMLen = -10
-        RunSqlAccessR(A, AMLen, 0)
+        RunSqlAccessR(A, -10, 0)
 
 
         ' if there are registration details
@@ -664,8 +639,7 @@ Partial Public Class frmRegistration_RegisterStudent
                      & "','" & SqlText(comments) & "','" & SqlText(receiptNo) & "','" & regDate & "','" & SqlText(registrant) & "','" & SqlText(reSchoolYear) & "','" & SqlText(reSegment) & "','" & reRegDate & "','" & SqlText(reRegistrant) & "','" & SqlText(reReceiptNo) & "','" & SqlText(excursionReceiptNo) & "','" & SqlText(excursionReReceiptNo) & "', '" & SqlText(omp) & "', '" _
                      & SqlText(finalGrade) & "', '" & stasimos & "', '" & SqlText(reOMP) & "')"
 
-                AMLen = -10
-                RunSqlAccessR(A, AMLen, 0)
+                RunSqlAccessR(A, -10, 0)
 
             End If
 
@@ -762,8 +736,7 @@ Partial Public Class frmRegistration_RegisterStudent
                 A = "INSERT INTO dbo.tblRegistration_Registration (AM, Class, Segment, SchoolYear, RegistrationNumber, SchoolOfOrigin, Promoted, Katetaxthi, TransferSubjects, Comments, ReceiptNo, RegDate, Registrant, reSchoolYear, reSegment, reRegDate, reRegistrant, reReceiptNo, ExcursionReceiptNo, ExcursionreReceiptNo,OMP,FinalGrade,Stasimos, reOMP) " &
                     " VALUES (" & "'" & SqlText(regNumber) & "','" & SqlText(className) & "','" & SqlText(segment) & "','" & SqlText(schoolYear) & "','" & SqlText(registrationNumber) & "','" & SqlText(schoolOfOrigin) & "','" & promoted & "','" & katetaxthi & "','" & SqlText(transferSubjects) _
                      & "','" & SqlText(comments) & "','" & SqlText(receiptNo) & "','" & regDate & "','" & SqlText(registrant) & "','" & SqlText(reSchoolYear) & "','" & SqlText(reSegment) & "','" & reRegDate & "','" & SqlText(reRegistrant) & "','" & SqlText(reReceiptNo) & "','" & SqlText(excursionReceiptNo) & "','" & SqlText(excursionReReceiptNo) & "', '" & SqlText(omp) & "', '" & SqlText(finalGrade) & "', '" & stasimos & "', '" & SqlText(reOMP) & "')"
-                Dim AMLen8 As Integer = -10
-                RunSqlAccessR(A, AMLen8, 0)
+                RunSqlAccessR(A, -10, 0)
             End If
 
         End If
@@ -853,8 +826,7 @@ Partial Public Class frmRegistration_RegisterStudent
                     " VALUES (" & "'" & SqlText(regNumber) & "','" & SqlText(className) & "','" & SqlText(segment) & "','" & SqlText(schoolYear) & "','" & SqlText(registrationNumber) & "','" & SqlText(schoolOfOrigin) & "','" & promoted & "','" & katetaxthi & "','" & SqlText(transferSubjects) _
                      & "','" & SqlText(comments) & "','" & SqlText(receiptNo) & "','" & regDate & "','" & SqlText(registrant) & "','" & SqlText(reSchoolYear) & "','" & SqlText(reSegment) & "','" & reRegDate & "','" & SqlText(reRegistrant) & "','" & SqlText(reReceiptNo) & "','" & SqlText(excursionReceiptNo) & "','" & SqlText(excursionReReceiptNo) & "', '" & SqlText(omp) & "', '" & SqlText(finalGrade) & "', '" _
                      & stasimos & "', '" & SqlText(reOMP) & "')"
-                Dim AMLen9 As Integer = -10
-                RunSqlAccessR(A, AMLen9, 0)
+                RunSqlAccessR(A, -10, 0)
 
             End If
 
@@ -863,8 +835,7 @@ Partial Public Class frmRegistration_RegisterStudent
         ' The student row is deleted only after its AM and OriginatingSchool were read at the top.
         ' It is then inserted again with every column.
         A = "DELETE FROM tblRegistration_Students WHERE tblRegistration_StudentsID = '" & StudentID & "'"
-        Dim len6 As Integer = -10
-        RunSqlAccessR(A, len6, 0)
+        RunSqlAccessR(A, -10, 0)
 
         ' Booleans are written as 'True' or 'False'. ArrivalYear and the two living-status values
         ' are written unquoted, as numbers.
