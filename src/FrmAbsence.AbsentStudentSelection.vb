@@ -40,19 +40,19 @@ Partial Public Class FrmAbsence
             Dim _TimeTable As EnumerableRowCollection(Of DataRow) = TimeTable_.AsEnumerable.Where(Function(TimeTable) TimeTable("TeacherName") = TeacherName And TimeTable("Day") = dDayName And TimeTable("Period") = period)
             Dim _TimeTableColl = (From TimeTable In _TimeTable Select New With {.TmSynd = TimeTable.Item("TmSynd"), .Subject = TimeTable.Item("Subject")}).ToList
 
-            Dim gvqq As New DataTable
-            gvqq.Columns.Add("TmSynd", Type.GetType("System.String"))
-            gvqq.Columns.Add("Subject", Type.GetType("System.String"))
+            Dim dt As New DataTable
+            dt.Columns.Add("TmSynd", Type.GetType("System.String"))
+            dt.Columns.Add("Subject", Type.GetType("System.String"))
 
-            For Each gav In _TimeTableColl
-                Dim dr As DataRow = gvqq.NewRow()
-                dr("TmSynd") = GetRightTmSynd(TeacherName, DateTimePicker1.Value, gav.TmSynd)
-                dr("Subject") = gav.Subject
-                gvqq.Rows.Add(dr)
+            For Each lesson In _TimeTableColl
+                Dim dr As DataRow = dt.NewRow()
+                dr("TmSynd") = GetRightTmSynd(TeacherName, DateTimePicker1.Value, lesson.TmSynd)
+                dr("Subject") = lesson.Subject
+                dt.Rows.Add(dr)
             Next
 
-            If gvqq.Rows.Count > 0 Then
-                If gvqq.Rows(0).Item("TmSynd").ToString = "" Then
+            If dt.Rows.Count > 0 Then
+                If dt.Rows(0).Item("TmSynd").ToString = "" Then
                     Dim SubToList As DataTable
                     Dim dStr As String = "SELECT Substitutes.Period, TmSynd, SubToWho, FullName, Subject FROM " &
                         "[Substitutes] JOIN TimeTable on (TmSynd=SubToWho OR TeacherName=SubToWho) AND TimeTable.Period=Substitutes.Period " &
@@ -65,50 +65,50 @@ Partial Public Class FrmAbsence
                                 dStr = "SELECT [Subject], [TmSynd] FROM [TimeTable] WHERE TeacherName='" & sqlTeacher & "' AND day='" & dDayName & "' AND Period=" & Strings.Right(SubToList.Rows(0).Item("FullName"), 1)
                                 SubToList = RunSqlAccessR(dStr)
                                 If SubToList.Rows.Count > 0 Then
-                                    gvqq.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
-                                    gvqq.Rows(0).Item("Subject") = SubToList.Rows(0).Item("Subject")
+                                    dt.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
+                                    dt.Rows(0).Item("Subject") = SubToList.Rows(0).Item("Subject")
                                 End If
                             Else
                                 Dim _TimeTable_ As EnumerableRowCollection(Of DataRow) = TimeTable_.AsEnumerable.Where(Function(TimeTable) TimeTable("TeacherName") = SubToList.Rows(0).Item("FullName").ToString And TimeTable("Day") = dDayName And TimeTable("Period") = period)
                                 Dim _TimeTableColl_ = (From TimeTable In _TimeTable_ Select TimeTable.Item("Subject")).Distinct.ToList
 
                                 If _TimeTableColl_.Count > 0 Then
-                                    gvqq.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
-                                    gvqq.Rows(0).Item("Subject") = _TimeTableColl_(0)
+                                    dt.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
+                                    dt.Rows(0).Item("Subject") = _TimeTableColl_(0)
                                     If _TimeTableColl_.Count > 1 Then AutoSelect = True
                                 Else
-                                    gvqq.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
-                                    gvqq.Rows(0).Item("Subject") = "Αλλαγή - " & SubToList.Rows(0).Item("Subject") & "(" & SubToList.Rows(0).Item("SubToWho") & ")"
+                                    dt.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
+                                    dt.Rows(0).Item("Subject") = "Αλλαγή - " & SubToList.Rows(0).Item("Subject") & "(" & SubToList.Rows(0).Item("SubToWho") & ")"
                                 End If
                             End If
                         Else
-                            gvqq.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
-                            gvqq.Rows(0).Item("Subject") = "Αναπλήρωση(" & SubToList.Rows(0).Item("SubToWho") & ")"
+                            dt.Rows(0).Item("TmSynd") = SubToList.Rows(0).Item("TmSynd")
+                            dt.Rows(0).Item("Subject") = "Αναπλήρωση(" & SubToList.Rows(0).Item("SubToWho") & ")"
                         End If
                     End If
                 End If
-                If gvqq.Rows(0).Item("TmSynd").ToString <> "" Then
+                If dt.Rows(0).Item("TmSynd").ToString <> "" Then
                     RemoveHandler dialog.lnk_lblTmhmaSyndidaskalia.TextChanged, AddressOf dialog.Lnk_lblTmhmaSyndidaskalia_TextChanged
-                    Dim TmhmaSyndidaskaliaSeClas As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
-                    Dim gvHas As New DataTable
-                    Dim gvqqr As String = "Teacher = '" & sqlTeacher & "' And AbDate = '" & TmhmaSyndidaskaliaSeClas & "' And Period = " & period & ""
-                    Dim gvqqw() As DataRow = Absence_.Select(gvqqr)
-                    If gvqqw.Count > 0 Then gvHas = gvqqw.CopyToDataTable
-                    If gvHas.Rows.Count > 0 Then
+                    Dim strDate As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
+                    Dim periodAbsences As New DataTable
+                    Dim absenceFilter As String = "Teacher = '" & sqlTeacher & "' And AbDate = '" & strDate & "' And Period = " & period & ""
+                    Dim absenceRows() As DataRow = Absence_.Select(absenceFilter)
+                    If absenceRows.Count > 0 Then periodAbsences = absenceRows.CopyToDataTable
+                    If periodAbsences.Rows.Count > 0 Then
                         Dim TmSynd As String = ""
                         Dim Subject As String = ""
                         If Not IsNothing(sender.Currentrow) Then
                             TmSynd = sender.CurrentRow.Cells("TmSynd").Value
                             Subject = sender.CurrentRow.Cells("Subject").Value
                         Else
-                            TmSynd = gvHas.Rows(0).Item("TmSynd")
-                            Subject = gvHas.Rows(0).Item("Subject")
+                            TmSynd = periodAbsences.Rows(0).Item("TmSynd")
+                            Subject = periodAbsences.Rows(0).Item("Subject")
                         End If
                         dialog.lnk_lblTmhmaSyndidaskalia.Text = TmSynd
                         dialog.lblSubject.Text = Subject
                     Else
-                        dialog.lnk_lblTmhmaSyndidaskalia.Text = gvqq.Rows(0).Item("TmSynd").ToString
-                        dialog.lblSubject.Text = gvqq.Rows(0).Item("Subject").ToString
+                        dialog.lnk_lblTmhmaSyndidaskalia.Text = dt.Rows(0).Item("TmSynd").ToString
+                        dialog.lblSubject.Text = dt.Rows(0).Item("Subject").ToString
                     End If
                     AddHandler dialog.lnk_lblTmhmaSyndidaskalia.TextChanged, AddressOf dialog.Lnk_lblTmhmaSyndidaskalia_TextChanged
                 Else
@@ -132,39 +132,39 @@ Partial Public Class FrmAbsence
             LoadAll()
 
             Dim LaterAbsencesDeleted As Boolean = False
-            For Each vegetarianis As DataGridViewRow In sender.Rows
-                If vegetarianis.Index <> -1 Then
-                    vegetarianis.Cells("Καθυστέρηση").Value = If(dSelectedAbsents.ContainsKey(vegetarianis.Cells("AM").Value), dSelectedAbsents(vegetarianis.Cells("AM").Value), "")
-                    If dSelectedAbsents.ContainsKey(vegetarianis.Cells("AM").Value) Then
-                        Dim pey As String = "UPDATE Absence SET Delay = " & dSelectedAbsents(CLng(vegetarianis.Cells("AM").Value)) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
-                        RunSqlAccessR(pey)
+            For Each gridRow As DataGridViewRow In sender.Rows
+                If gridRow.Index <> -1 Then
+                    gridRow.Cells("Καθυστέρηση").Value = If(dSelectedAbsents.ContainsKey(gridRow.Cells("AM").Value), dSelectedAbsents(gridRow.Cells("AM").Value), "")
+                    If dSelectedAbsents.ContainsKey(gridRow.Cells("AM").Value) Then
+                        Dim strSql As String = "UPDATE Absence SET Delay = " & dSelectedAbsents(CLng(gridRow.Cells("AM").Value)) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
+                        RunSqlAccessR(strSql)
 
-                        Dim rows() As DataRow = Absence_.Select("AbDate='" & _Date.ToString("yyyy/MM/dd") & "' " & "AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'")
+                        Dim rows() As DataRow = Absence_.Select("AbDate='" & _Date.ToString("yyyy/MM/dd") & "' " & "AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'")
 
-                        If rows.Count > 0 Then rows(0).Item("Delay") = dSelectedAbsents(CLng(vegetarianis.Cells("AM").Value))
+                        If rows.Count > 0 Then rows(0).Item("Delay") = dSelectedAbsents(CLng(gridRow.Cells("AM").Value))
 
-                        pey = "SELECT [AbsenceID], [StudentID], [AbDate], [Period], [Teacher] FROM [Absence] WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period>" & CStr(period) & " AND Teacher='" & sqlTeacher & "' AND StudentID=" & vegetarianis.Cells("StudentID").Value & ""
+                        strSql = "SELECT [AbsenceID], [StudentID], [AbDate], [Period], [Teacher] FROM [Absence] WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period>" & CStr(period) & " AND Teacher='" & sqlTeacher & "' AND StudentID=" & gridRow.Cells("StudentID").Value & ""
 
-                        gvqq = RunSqlAccessR(pey)
-                        If gvqq.Rows.Count > 0 Then
+                        dt = RunSqlAccessR(strSql)
+                        If dt.Rows.Count > 0 Then
 
-                            Dim gvsd As String
-                            If gvqq.Rows.Count = 1 Then
-                                gvsd = "Έχετε βάλει απουσία στο μαθητή/τρια: " & vegetarianis.Cells("AM").Value & " " & vegetarianis.Cells("Επίθετο").Value & " " & vegetarianis.Cells("Όνομα").Value & " " & vegetarianis.Cells("Τμήμα").Value & " " & " σε επόμενη περίοδο."
-                                gvsd += vbCrLf & "Θέλετε να διαγράψετε την απουσία της επόμενης περιόδου;"
+                            Dim message As String
+                            If dt.Rows.Count = 1 Then
+                                message = "Έχετε βάλει απουσία στο μαθητή/τρια: " & gridRow.Cells("AM").Value & " " & gridRow.Cells("Επίθετο").Value & " " & gridRow.Cells("Όνομα").Value & " " & gridRow.Cells("Τμήμα").Value & " " & " σε επόμενη περίοδο."
+                                message += vbCrLf & "Θέλετε να διαγράψετε την απουσία της επόμενης περιόδου;"
                             Else
-                                gvsd = "Έχετε βάλει απουσίες στο μαθητή/τρια: " & vegetarianis.Cells("AM").Value & " " & vegetarianis.Cells("Επίθετο").Value & " " & vegetarianis.Cells("Όνομα").Value & " " & vegetarianis.Cells("Τμήμα").Value & " " & " σε επόμενες περιόδους."
-                                gvsd += vbCrLf & "Θέλετε να διαγράψετε τις απουσίες των επόμενων περιόδων;"
+                                message = "Έχετε βάλει απουσίες στο μαθητή/τρια: " & gridRow.Cells("AM").Value & " " & gridRow.Cells("Επίθετο").Value & " " & gridRow.Cells("Όνομα").Value & " " & gridRow.Cells("Τμήμα").Value & " " & " σε επόμενες περιόδους."
+                                message += vbCrLf & "Θέλετε να διαγράψετε τις απουσίες των επόμενων περιόδων;"
                             End If
 
-                            If MsgBox(gvsd, vbYesNo + vbInformation, "Διαγραφή") = vbYes Then
-                                For Each itm As DataRow In gvqq.Rows
-                                    pey = "DELETE FROM Absence WHERE (((AbsenceID)=" & itm("AbsenceID") & "));" ' Διαγραφή απουσίας
-                                    RunSqlAccessR(pey)
+                            If MsgBox(message, vbYesNo + vbInformation, "Διαγραφή") = vbYes Then
+                                For Each itm As DataRow In dt.Rows
+                                    strSql = "DELETE FROM Absence WHERE (((AbsenceID)=" & itm("AbsenceID") & "));" ' Διαγραφή απουσίας
+                                    RunSqlAccessR(strSql)
 
-                                    Dim gvwsd As String = "AbDate='" & itm("AbDate") & "' AND Period=" & itm("Period") & " AND StudentID=" & itm("StudentID") & " AND Teacher='" & Replace(itm("Teacher").ToString, "'", "''") & "'"
-                                    Dim gvwsdr() As DataRow = Absence_.Select(gvwsd)
-                                    For Each itt As DataRow In gvwsdr
+                                    Dim laterAbsenceFilter As String = "AbDate='" & itm("AbDate") & "' AND Period=" & itm("Period") & " AND StudentID=" & itm("StudentID") & " AND Teacher='" & Replace(itm("Teacher").ToString, "'", "''") & "'"
+                                    Dim laterAbsenceRows() As DataRow = Absence_.Select(laterAbsenceFilter)
+                                    For Each itt As DataRow In laterAbsenceRows
                                         Absence_.Rows.Remove(itt)
                                     Next
                                 Next
@@ -174,48 +174,48 @@ Partial Public Class FrmAbsence
                         End If
                     End If
 
-                    If vegetarianis.Index <> -1 Then
-                        If dAdixnhCollection.ContainsKey(vegetarianis.Cells("AM").Value) Then
-                            vegetarianis.Cells("Άδ. Εξ.").Value = dAdixnhCollection(vegetarianis.Cells("AM").Value)
-                            Dim gvqA As Object = "UPDATE Absence SET ExcusePermit = " & If(dAdixnhCollection(CLng(vegetarianis.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
-                            RunSqlAccessR(gvqA)
+                    If gridRow.Index <> -1 Then
+                        If dAdixnhCollection.ContainsKey(gridRow.Cells("AM").Value) Then
+                            gridRow.Cells("Άδ. Εξ.").Value = dAdixnhCollection(gridRow.Cells("AM").Value)
+                            Dim excuseSql As Object = "UPDATE Absence SET ExcusePermit = " & If(dAdixnhCollection(CLng(gridRow.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
+                            RunSqlAccessR(excuseSql)
 
-                            Dim gvwr As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
-                            Dim gvwrr() As DataRow = Absence_.Select(gvwr)
-                            If gvwrr.Count > 0 Then gvwrr(0).Item("ExcusePermit") = dAdixnhCollection(CLng(vegetarianis.Cells("AM").Value))
+                            Dim excuseFilter As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
+                            Dim excuseRows() As DataRow = Absence_.Select(excuseFilter)
+                            If excuseRows.Count > 0 Then excuseRows(0).Item("ExcusePermit") = dAdixnhCollection(CLng(gridRow.Cells("AM").Value))
                         End If
                     End If
-                    If vegetarianis.Index <> -1 Then
-                        vegetarianis.Cells("Στολή").Value = If(dSelectedUniform.ContainsKey(vegetarianis.Cells("AM").Value), dSelectedUniform(vegetarianis.Cells("AM").Value), False)
-                        If dSelectedUniform.ContainsKey(vegetarianis.Cells("AM").Value) Then
-                            Dim gvqB As Object = "UPDATE Absence SET Uniform = " & If(dSelectedUniform(CLng(vegetarianis.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
-                            RunSqlAccessR(gvqB)
-                            Dim gvqwr As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
-                            Dim gvqwrr() As DataRow = Absence_.Select(gvqwr)
-                            If gvqwrr.Count > 0 Then gvqwrr(0).Item("Uniform") = dSelectedUniform(CLng(vegetarianis.Cells("AM").Value))
+                    If gridRow.Index <> -1 Then
+                        gridRow.Cells("Στολή").Value = If(dSelectedUniform.ContainsKey(gridRow.Cells("AM").Value), dSelectedUniform(gridRow.Cells("AM").Value), False)
+                        If dSelectedUniform.ContainsKey(gridRow.Cells("AM").Value) Then
+                            Dim uniformSql As Object = "UPDATE Absence SET Uniform = " & If(dSelectedUniform(CLng(gridRow.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
+                            RunSqlAccessR(uniformSql)
+                            Dim uniformFilter As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
+                            Dim uniformRows() As DataRow = Absence_.Select(uniformFilter)
+                            If uniformRows.Count > 0 Then uniformRows(0).Item("Uniform") = dSelectedUniform(CLng(gridRow.Cells("AM").Value))
                         End If
                     End If
-                    If vegetarianis.Index <> -1 Then
-                        vegetarianis.Cells("Ενόχληση").Value = If(cSelectedDisturb.ContainsKey(vegetarianis.Cells("AM").Value), cSelectedDisturb(vegetarianis.Cells("AM").Value), False)
-                        If cSelectedDisturb.ContainsKey(vegetarianis.Cells("AM").Value) Then
-                            Dim gvqc As Object = "UPDATE Absence SET Disturb = " & If(cSelectedDisturb(CLng(vegetarianis.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
-                            RunSqlAccessR(gvqc)
+                    If gridRow.Index <> -1 Then
+                        gridRow.Cells("Ενόχληση").Value = If(cSelectedDisturb.ContainsKey(gridRow.Cells("AM").Value), cSelectedDisturb(gridRow.Cells("AM").Value), False)
+                        If cSelectedDisturb.ContainsKey(gridRow.Cells("AM").Value) Then
+                            Dim disturbSql As Object = "UPDATE Absence SET Disturb = " & If(cSelectedDisturb(CLng(gridRow.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
+                            RunSqlAccessR(disturbSql)
 
-                            Dim gvrq As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
-                            Dim gvrqq() As DataRow = Absence_.Select(gvrq)
-                            If gvrqq.Count > 0 Then gvrqq(0).Item("Disturb") = cSelectedDisturb(CLng(vegetarianis.Cells("AM").Value))
+                            Dim disturbFilter As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
+                            Dim disturbRows() As DataRow = Absence_.Select(disturbFilter)
+                            If disturbRows.Count > 0 Then disturbRows(0).Item("Disturb") = cSelectedDisturb(CLng(gridRow.Cells("AM").Value))
                         End If
                     End If
 
-                    If vegetarianis.Index <> -1 Then
-                        vegetarianis.Cells("Δραστ.").Value = If(dSelectedActivity.ContainsKey(vegetarianis.Cells("AM").Value), dSelectedActivity(vegetarianis.Cells("AM").Value), vegetarianis.Cells("Δραστ.").Value)
-                        If dSelectedActivity.ContainsKey(vegetarianis.Cells("AM").Value) Then
-                            Dim gvqd As Object = "UPDATE Absence SET GoneToActivity = " & If(dSelectedActivity(CLng(vegetarianis.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
-                            RunSqlAccessR(gvqd)
+                    If gridRow.Index <> -1 Then
+                        gridRow.Cells("Δραστ.").Value = If(dSelectedActivity.ContainsKey(gridRow.Cells("AM").Value), dSelectedActivity(gridRow.Cells("AM").Value), gridRow.Cells("Δραστ.").Value)
+                        If dSelectedActivity.ContainsKey(gridRow.Cells("AM").Value) Then
+                            Dim goneToActivitySql As Object = "UPDATE Absence SET GoneToActivity = " & If(dSelectedActivity(CLng(gridRow.Cells("AM").Value)), 1, 0) & " WHERE AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "';"
+                            RunSqlAccessR(goneToActivitySql)
 
-                            Dim gvty As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & vegetarianis.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
-                            Dim gvtyy() As DataRow = Absence_.Select(gvty)
-                            If gvtyy.Count > 0 Then gvtyy(0).Item("GoneToActivity") = dSelectedActivity(CLng(vegetarianis.Cells("AM").Value))
+                            Dim goneToActivityFilter As String = "AbDate='" & _Date.ToString("yyyy/MM/dd") & "' AND Period=" & period & " AND StudentID=" & gridRow.Cells("StudentID").Value & " AND Teacher='" & sqlTeacher & "'"
+                            Dim goneToActivityRows() As DataRow = Absence_.Select(goneToActivityFilter)
+                            If goneToActivityRows.Count > 0 Then goneToActivityRows(0).Item("GoneToActivity") = dSelectedActivity(CLng(gridRow.Cells("AM").Value))
                         End If
                     End If
                 End If
