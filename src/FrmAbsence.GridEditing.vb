@@ -31,16 +31,16 @@ Partial Public Class FrmAbsence
                     tSql = "DELETE FROM Absence WHERE (((AbsenceID)=" & xid & "));"
                 End If
                 MyModule.RunSqlAccessR(tSql, -10, 0)
-                Dim sdf As String
+                Dim rowFilter As String
                 If xid <> 0 Then
-                    sdf = "AbsenceID = " & xid & ""
+                    rowFilter = "AbsenceID = " & xid & ""
                 Else
-                    sdf = "AbDate='" & AbDate & "' AND Period=" & Per & " AND StudentID=" & StudentID & ""
+                    rowFilter = "AbDate='" & AbDate & "' AND Period=" & Per & " AND StudentID=" & StudentID & ""
                 End If
 
                 Dim r As System.Data.DataRow()
                 ' The cached Absence_ table is kept in step with the database.
-                r = mdCopyTablesToPublicVar.Absence_.Select(sdf)
+                r = mdCopyTablesToPublicVar.Absence_.Select(rowFilter)
                 For Each rw As DataRow In r
                     mdCopyTablesToPublicVar.Absence_.Rows.Remove(rw)
                 Next
@@ -66,23 +66,23 @@ Partial Public Class FrmAbsence
                 tSql = "SELECT [AbsenceID], [StudentID], [AbDate], [Period], [Teacher] FROM [Absence] WHERE AbDate='" & AbDate & "' AND Period>" & Per & " AND Teacher='" & Teacher & "' AND StudentID=" & StudentID & " AND StudentID<>1"
                 Dim dtNext As System.Data.DataTable = MyModule.RunSqlAccessR(tSql, -10, 0)
                 If dtNext.Rows.Count > 0 Then
-                    Dim e4d As String
-                    Dim sto As String
+                    Dim message As String
+                    Dim question As String
                     If (dtNext.Rows.Count = 1) Then
-                        e4d = "Έχετε βάλει απουσία στο μαθητή/τρια και σε επόμενη περίοδο."
-                        sto = "Θέλετε να διαγράψετε και την απουσία της επόμενης περιόδου;"
+                        message = "Έχετε βάλει απουσία στο μαθητή/τρια και σε επόμενη περίοδο."
+                        question = "Θέλετε να διαγράψετε και την απουσία της επόμενης περιόδου;"
                     Else
-                        e4d = "Έχετε βάλει απουσίες στο μαθητή/τρια και σε επόμενες περιόδους."
-                        sto = "Θέλετε να διαγράψετε και τις απουσίες των επόμενων περιόδων;"
+                        message = "Έχετε βάλει απουσίες στο μαθητή/τρια και σε επόμενες περιόδους."
+                        question = "Θέλετε να διαγράψετε και τις απουσίες των επόμενων περιόδων;"
                     End If
                     ' Yes deletes every later absence found; No keeps them all.
-                    If MsgBox(e4d & vbNewLine & sto, MsgBoxStyle.Information + vbYesNo, "Διαγραφή") = MsgBoxResult.Yes Then
+                    If MsgBox(message & vbNewLine & question, MsgBoxStyle.Information + vbYesNo, "Διαγραφή") = MsgBoxResult.Yes Then
                         For Each er As DataRow In dtNext.Rows
                             tSql = "DELETE FROM Absence WHERE (((AbsenceID)=" & er("AbsenceID") & "));"
                             MyModule.RunSqlAccessR(tSql, -10, 0)
-                            sdf = "AbsenceID = " & er("AbsenceID") & ""
-                            sdf = "AbDate='" & er("AbDate") & "' AND Period=" & er("Period") & " AND StudentID=" & er("StudentID") & " AND Teacher='" & Replace(er("Teacher").ToString(), "'", "''") & "'"
-                            r = mdCopyTablesToPublicVar.Absence_.Select(sdf)
+                            rowFilter = "AbsenceID = " & er("AbsenceID") & ""
+                            rowFilter = "AbDate='" & er("AbDate") & "' AND Period=" & er("Period") & " AND StudentID=" & er("StudentID") & " AND Teacher='" & Replace(er("Teacher").ToString(), "'", "''") & "'"
+                            r = mdCopyTablesToPublicVar.Absence_.Select(rowFilter)
                             For Each rw As DataRow In r
                                 mdCopyTablesToPublicVar.Absence_.Rows.Remove(rw)
                             Next
@@ -288,8 +288,8 @@ Partial Public Class FrmAbsence
         ' leaves it deleted.
         tSql = "DELETE FROM TaughtMaterial WHERE (Period=" & Per & " AND Dte='" & AbDate & "' AND Teacher = '" & Teacher & "');"
         MyModule.RunSqlAccessR(tSql, -10, 0)
-        Dim sdf As String = "Teacher = '" & Teacher & "' And Dte = '" & AbDate & "' And Period = " & Per & ""
-        rows = mdCopyTablesToPublicVar.TaughtMaterial_.Select(sdf)
+        Dim rowFilter As String = "Teacher = '" & Teacher & "' And Dte = '" & AbDate & "' And Period = " & Per & ""
+        rows = mdCopyTablesToPublicVar.TaughtMaterial_.Select(rowFilter)
         For Each rw As DataRow In rows
             mdCopyTablesToPublicVar.TaughtMaterial_.Rows.Remove(rw)
         Next
@@ -304,9 +304,9 @@ Partial Public Class FrmAbsence
             Dim TmSynd As String = ""
             Dim Subject As String = ""
 
-            sdf = "Teacher = '" & Teacher & "' And AbDate = '" & AbDate & "' And Period = " & Per & ""
+            rowFilter = "Teacher = '" & Teacher & "' And AbDate = '" & AbDate & "' And Period = " & Per & ""
 
-            rows = mdCopyTablesToPublicVar.Absence_.Select(sdf)
+            rows = mdCopyTablesToPublicVar.Absence_.Select(rowFilter)
 
             If rows.Count > 0 Then
                 ' Subject and TmSynd come from the first cached absence for this teacher and

@@ -55,10 +55,10 @@ Partial Public Class FrmAbsence
 
     Private Sub ColourDataGridView()
 
-        Dim gvx As String = GetDayNameByDate(DateTimePicker1.Value)
+        Dim dayName As String = GetDayNameByDate(DateTimePicker1.Value)
 
         Dim TimeTablePeriods = From TimeTable In TimeTable_
-                        Where TimeTable.Field(Of String)("Day") = gvx
+                        Where TimeTable.Field(Of String)("Day") = dayName
                         Order By TimeTable("Period")
                         Select TimeTable("Period")
 

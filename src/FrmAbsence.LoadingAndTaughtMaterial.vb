@@ -55,10 +55,10 @@ Partial Public Class FrmAbsence
             TmSynd = row(0)("TmSynd")
             Subject = row(0)("Subject")
         Else
-            Dim TimeTaReord = From TimeTable In TimeTable_ Where TimeTable("Day") = DayPr And TimeTable("Period") = NoOfPer Select New With {.TmSynd = TimeTable("TmSynd"), .Subject = TimeTable("Subject")}
-            If TimeTaReord.Count > 0 Then
-                TmSynd = TimeTaReord(0).TmSynd
-                Subject = TimeTaReord(0).Subject
+            Dim periodLessons = From TimeTable In TimeTable_ Where TimeTable("Day") = DayPr And TimeTable("Period") = NoOfPer Select New With {.TmSynd = TimeTable("TmSynd"), .Subject = TimeTable("Subject")}
+            If periodLessons.Count > 0 Then
+                TmSynd = periodLessons(0).TmSynd
+                Subject = periodLessons(0).Subject
             Else
                 Return "Δεν υπάρχουν αρκετά δεδομένα για να εμφανιστεί η προηγούμενη ύλη"
             End If
@@ -66,7 +66,7 @@ Partial Public Class FrmAbsence
 
         ' Only content recorded before the picked date counts, for the same teacher, class and
         ' subject. It is ordered newest date first, then by period within a day.
-        Dim TaugMatO_rd = From TaughtMaterial In TaughtMaterial_ Where TaughtMaterial("Dte") < SelectedDte And TaughtMaterial("Teacher") = TeacherName And TaughtMaterial("TmSynd") = TmSynd And TaughtMaterial("Subject") = Subject Order By TaughtMaterial("Dte") Descending, TaughtMaterial("Period") Select Ημερομηνία = TaughtMaterial("Dte"), Περίοδος = TaughtMaterial("Period"), Ύλη = TaughtMaterial("Content")
+        Dim earlierMaterial = From TaughtMaterial In TaughtMaterial_ Where TaughtMaterial("Dte") < SelectedDte And TaughtMaterial("Teacher") = TeacherName And TaughtMaterial("TmSynd") = TmSynd And TaughtMaterial("Subject") = Subject Order By TaughtMaterial("Dte") Descending, TaughtMaterial("Period") Select Ημερομηνία = TaughtMaterial("Dte"), Περίοδος = TaughtMaterial("Period"), Ύλη = TaughtMaterial("Content")
 
         Dim dtForExcel As New DataTable
         dtForExcel.Columns.Add("Ημερομηνία", Type.GetType("System.DateTime"))
@@ -75,13 +75,13 @@ Partial Public Class FrmAbsence
         dtForExcel.Columns.Add("Ύλη", Type.GetType("System.String"))
 
         Dim drExcel As DataRow
-        For Each taug In TaugMatO_rd
+        For Each material In earlierMaterial
             drExcel = dtForExcel.NewRow
-            Dim datum As Date = taug.Ημερομηνία
+            Dim datum As Date = material.Ημερομηνία
             drExcel("Ημερομηνία") = datum
             drExcel("Μέρα") = datum.ToString("dddd")
-            drExcel("Περίοδος") = taug.Περίοδος
-            drExcel("Ύλη") = taug.Ύλη
+            drExcel("Περίοδος") = material.Περίοδος
+            drExcel("Ύλη") = material.Ύλη
             dtForExcel.Rows.Add(drExcel)
         Next
         If dtForExcel.Rows.Count > 0 Then
@@ -91,9 +91,9 @@ Partial Public Class FrmAbsence
             ' This keeps only rows from one month before the picked day up to, but not including,
             ' that day. A pick on the 15th keeps rows from the 15th of the previous month onward.
             ' AddMonths clamps the day, so the 31st maps to the last day of a shorter month.
-            Dim Selectio As String = "Ημερομηνία >= '" & DateFr.AddMonths(-1).ToString("yyyy/MM/dd") & "' And Ημερομηνία < '" & DateTiL.ToString("yyyy/MM/dd") & "'"
+            Dim monthFilter As String = "Ημερομηνία >= '" & DateFr.AddMonths(-1).ToString("yyyy/MM/dd") & "' And Ημερομηνία < '" & DateTiL.ToString("yyyy/MM/dd") & "'"
             Dim row_() As DataRow
-            row_ = dtForExcel.Select(Selectio)
+            row_ = dtForExcel.Select(monthFilter)
             If row_.Length > 0 Then
                 ' CopyToDataTable throws when given no rows, which is why the length is checked
                 ' first.
@@ -152,40 +152,40 @@ Partial Public Class FrmAbsence
         ' logged-in teacher are copied into the typed table below.
         Dim AbsRec = (From Absence In Absence_.AsEnumerable.ToArray Where Absence("AbDate") = SelectedDte And Absence("Teacher") = TeacherName Select AbsenceID = Absence("AbsenceID"), StudentID = Absence("StudentID"), AbDate = Absence("AbDate"), TmSynd = Absence("TmSynd"), Subject = Absence("Subject"), Period = Absence("Period"), Teacher = Absence("Teacher"), Delay = Absence("Delay"), ExcusePermit = Absence("ExcusePermit"), Uniform = Absence("Uniform"), Disturb = Absence("Disturb"), GoneToActivity = Absence("GoneToActivity")).ToList
 
-        Dim datatabel As New DataTable
-        datatabel.Columns.Add("AbsenceID", Type.GetType("System.Int32"))
-        datatabel.Columns.Add("StudentID", Type.GetType("System.Int32"))
-        datatabel.Columns.Add("AbDate", Type.GetType("System.DateTime"))
-        datatabel.Columns.Add("TmSynd", Type.GetType("System.String"))
-        datatabel.Columns.Add("Subject", Type.GetType("System.String"))
-        datatabel.Columns.Add("Period", Type.GetType("System.Int32"))
-        datatabel.Columns.Add("Teacher", Type.GetType("System.String"))
-        datatabel.Columns.Add("Delay", Type.GetType("System.Int32"))
-        datatabel.Columns.Add("ExcusePermit", Type.GetType("System.Boolean"))
-        datatabel.Columns.Add("Uniform", Type.GetType("System.Boolean"))
-        datatabel.Columns.Add("Disturb", Type.GetType("System.Boolean"))
-        datatabel.Columns.Add("GoneToActivity", Type.GetType("System.Boolean"))
+        Dim dayAbsences As New DataTable
+        dayAbsences.Columns.Add("AbsenceID", Type.GetType("System.Int32"))
+        dayAbsences.Columns.Add("StudentID", Type.GetType("System.Int32"))
+        dayAbsences.Columns.Add("AbDate", Type.GetType("System.DateTime"))
+        dayAbsences.Columns.Add("TmSynd", Type.GetType("System.String"))
+        dayAbsences.Columns.Add("Subject", Type.GetType("System.String"))
+        dayAbsences.Columns.Add("Period", Type.GetType("System.Int32"))
+        dayAbsences.Columns.Add("Teacher", Type.GetType("System.String"))
+        dayAbsences.Columns.Add("Delay", Type.GetType("System.Int32"))
+        dayAbsences.Columns.Add("ExcusePermit", Type.GetType("System.Boolean"))
+        dayAbsences.Columns.Add("Uniform", Type.GetType("System.Boolean"))
+        dayAbsences.Columns.Add("Disturb", Type.GetType("System.Boolean"))
+        dayAbsences.Columns.Add("GoneToActivity", Type.GetType("System.Boolean"))
 
 
         Dim NewRow As DataRow
 
-        For sql As Integer = 0 To AbsRec.Count - 1
+        For n As Integer = 0 To AbsRec.Count - 1
 
-            NewRow = datatabel.NewRow
-            NewRow("AbsenceID") = AbsRec(sql).AbsenceID
-            NewRow("StudentID") = AbsRec(sql).StudentID
-            NewRow("AbDate") = AbsRec(sql).AbDate
-            NewRow("TmSynd") = AbsRec(sql).TmSynd
-            NewRow("Subject") = AbsRec(sql).Subject
-            NewRow("Period") = AbsRec(sql).Period
-            NewRow("Teacher") = AbsRec(sql).Teacher
-            NewRow("Delay") = AbsRec(sql).Delay
-            NewRow("ExcusePermit") = AbsRec(sql).ExcusePermit
-            NewRow("Uniform") = AbsRec(sql).Uniform
-            NewRow("Disturb") = AbsRec(sql).Disturb
-            NewRow("GoneToActivity") = AbsRec(sql).GoneToActivity
+            NewRow = dayAbsences.NewRow
+            NewRow("AbsenceID") = AbsRec(n).AbsenceID
+            NewRow("StudentID") = AbsRec(n).StudentID
+            NewRow("AbDate") = AbsRec(n).AbDate
+            NewRow("TmSynd") = AbsRec(n).TmSynd
+            NewRow("Subject") = AbsRec(n).Subject
+            NewRow("Period") = AbsRec(n).Period
+            NewRow("Teacher") = AbsRec(n).Teacher
+            NewRow("Delay") = AbsRec(n).Delay
+            NewRow("ExcusePermit") = AbsRec(n).ExcusePermit
+            NewRow("Uniform") = AbsRec(n).Uniform
+            NewRow("Disturb") = AbsRec(n).Disturb
+            NewRow("GoneToActivity") = AbsRec(n).GoneToActivity
 
-            datatabel.Rows.Add(NewRow)
+            dayAbsences.Rows.Add(NewRow)
         Next
 
         For i As Integer = 1 To NoOfPer
@@ -197,14 +197,14 @@ Partial Public Class FrmAbsence
 
             ' This is an inner join, so an absence whose StudentID has no matching student row
             ' does not appear in the grid. Students are listed by last name, first name, then AM.
-            Dim XfileRecords = From xlsx In datatabel.AsEnumerable
+            Dim periodRecords = From absenceRec In dayAbsences.AsEnumerable
                         Join Stud In Students_.AsEnumerable
-                        On xlsx("StudentID") Equals Stud("StudentID")
-                        Where xlsx("Period") = Indx
+                        On absenceRec("StudentID") Equals Stud("StudentID")
+                        Where absenceRec("Period") = Indx
                         Order By Stud("LastName"), Stud("FirstName"), Stud("AM")
-                        Select Absence = xlsx("Subject"), Synd = xlsx("TmSynd"),
-                            AbsenceID = xlsx("AbsenceID"), StudentID = Stud("StudentID"),
-                            AM = Stud("AM"), FirstName = Stud("FirstName"), LastName = Stud("LastName"), Τμήμα = Stud("Class"), Delay = xlsx("Delay"), Period = xlsx("Period"), Epeval = "Διαγραφή", ExcusePermit = xlsx("ExcusePermit"), Uniform = xlsx("Uniform"), Disturb = xlsx("Disturb"), GoneToActivity = xlsx("GoneToActivity")
+                        Select Absence = absenceRec("Subject"), Synd = absenceRec("TmSynd"),
+                            AbsenceID = absenceRec("AbsenceID"), StudentID = Stud("StudentID"),
+                            AM = Stud("AM"), FirstName = Stud("FirstName"), LastName = Stud("LastName"), Τμήμα = Stud("Class"), Delay = absenceRec("Delay"), Period = absenceRec("Period"), Epeval = "Διαγραφή", ExcusePermit = absenceRec("ExcusePermit"), Uniform = absenceRec("Uniform"), Disturb = absenceRec("Disturb"), GoneToActivity = absenceRec("GoneToActivity")
 
 
             datatable_.Columns.Add("AbsenceID", Type.GetType("System.Int32"))
@@ -224,27 +224,27 @@ Partial Public Class FrmAbsence
             datatable_.Columns.Add("Subject", Type.GetType("System.String"))
 
 
-            Dim DaR As DataRow
+            Dim absenceRow As DataRow
 
-            For Each record In XfileRecords.ToList()
+            For Each record In periodRecords.ToList()
 
-                DaR = datatable_.NewRow
-                DaR("AbsenceID") = record.AbsenceID
-                DaR("StudentID") = record.StudentID
-                DaR("Period") = record.Period
-                DaR("AM") = record.AM
-                DaR("Όνομα") = record.FirstName
-                DaR("Επίθετο") = record.LastName
-                DaR("Τμήμα") = record.Τμήμα
-                DaR("Καθυστέρηση") = record.Delay
-                DaR("Άδ. Εξ.") = record.ExcusePermit
-                DaR("Στολή") = record.Uniform
-                DaR("Ενόχληση") = record.Disturb
-                DaR("Δραστ.") = record.GoneToActivity
-                DaR("Επεξεργασία") = "Διαγραφή"
-                DaR("TmSynd") = record.Synd
-                DaR("Subject") = record.Absence
-                datatable_.Rows.Add(DaR)
+                absenceRow = datatable_.NewRow
+                absenceRow("AbsenceID") = record.AbsenceID
+                absenceRow("StudentID") = record.StudentID
+                absenceRow("Period") = record.Period
+                absenceRow("AM") = record.AM
+                absenceRow("Όνομα") = record.FirstName
+                absenceRow("Επίθετο") = record.LastName
+                absenceRow("Τμήμα") = record.Τμήμα
+                absenceRow("Καθυστέρηση") = record.Delay
+                absenceRow("Άδ. Εξ.") = record.ExcusePermit
+                absenceRow("Στολή") = record.Uniform
+                absenceRow("Ενόχληση") = record.Disturb
+                absenceRow("Δραστ.") = record.GoneToActivity
+                absenceRow("Επεξεργασία") = "Διαγραφή"
+                absenceRow("TmSynd") = record.Synd
+                absenceRow("Subject") = record.Absence
+                datatable_.Rows.Add(absenceRow)
 
             Next
 
@@ -265,10 +265,10 @@ Partial Public Class FrmAbsence
                 dtgrVw.Columns("Στολή").Visible = ShowUniform
                 dtgrVw.Columns("Ενόχληση").Visible = ShowDisturb
                 dtgrVw.Columns("Δραστ.").Visible = ShowGoneToActivity
-                For Each rowse As DataGridViewRow In dtgrVw.Rows
+                For Each gridRow As DataGridViewRow In dtgrVw.Rows
                     ' A delay of zero is shown as an empty cell rather than 0.
-                    If rowse.Cells("Καθυστέρηση").Value = 0 Then
-                        rowse.Cells("Καθυστέρηση").Value = DBNull.Value
+                    If gridRow.Cells("Καθυστέρηση").Value = 0 Then
+                        gridRow.Cells("Καθυστέρηση").Value = DBNull.Value
                     End If
                 Next
             Catch ex As Exception

@@ -109,7 +109,7 @@ Partial Public Class FrmAbsence
             Dim celinfo As New System.Globalization.CultureInfo("el-Gr", True)
             Dim DateSelected As String = DateTimePicker1.Value.ToShortDateString
             ' ParseExact throws unless the short date string has the d/M/yyyy form.
-            Dim xxx As Date = Date.ParseExact(DateSelected, "d/M/yyyy", celinfo)
+            Dim parsedDate As Date = Date.ParseExact(DateSelected, "d/M/yyyy", celinfo)
             Dim weekdayNo As Integer = Weekday(DateSelected)
             ' Weekday returns 1 for Sunday, and DayNames starts at Sunday with index 0, so
             ' subtracting 1 selects the Greek name of the same day.
@@ -346,10 +346,10 @@ Partial Public Class FrmAbsence
             For int As Integer = 1 To NoOfPer
                 ' Only the distinct non-null TmSynd values of this period are counted. A
                 ' period that mixes two groups is never collapsed.
-                Dim xxxx = From row In Students_N_Absence _
+                Dim periodTmSynds = From row In Students_N_Absence _
                       Where row.Field(Of String)("TmSynd") IsNot Nothing And row("Period") = int _
                       Select TmSynd = row.Field(Of String)("TmSynd")
-                Dim distinct = xxxx.Distinct
+                Dim distinct = periodTmSynds.Distinct
                 Dim CountsynPer As Integer = distinct.Count 'gym1.5 count
                 Dim BL1 As Boolean = False
                 ' BL1 becomes true if any row in the period carries a remark flag, and such a
@@ -370,7 +370,7 @@ Partial Public Class FrmAbsence
                 intArray(int) = matchingrows1.Count
 
                 '11.4
-                Dim list11 = From Students In Students_ _
+                Dim classStudents = From Students In Students_ _
                              Where Students("Class").ToString = distinct.FirstOrDefault _
                              Select AM = Students("AM"),
                                     LastName = Students("LastName"),
@@ -378,19 +378,19 @@ Partial Public Class FrmAbsence
                                     [Class] = Students("Class")
                 ' The roster combines the students of the period's class (its one TmSynd) with
                 ' the students whose choice is that TmSynd.
-                Dim list12 = From Students In Students_ Join StudentChoice In StudentChoices_ _
+                Dim choiceStudents = From Students In Students_ Join StudentChoice In StudentChoices_ _
                              On Students("StudentID") Equals StudentChoice("StudentID") _
                              Where StudentChoice("Choice").ToString = distinct.FirstOrDefault _
                              Select AM = Students("AM"),
                                     LastName = Students("LastName"),
                                     FirstName = Students("FirstName"),
                                     [Class] = Students("Class")
-                Dim list13 = list11.Union(list12)
+                Dim periodRoster = classStudents.Union(choiceStudents)
                 'Union combines both lists without duplicates (similar to UNION in SQL)
                 If matchingrows1.Count > 0 Then
                     ' The roster size is taken only when this period has at least one plain
                     ' absence. Otherwise x2 = 0 and no collapse can happen.
-                    intArray1(int) = list13.Count 'Absence
+                    intArray1(int) = periodRoster.Count 'Absence
                 Else
                     intArray1(int) = 0 'All participate no absence
                 End If
@@ -423,30 +423,30 @@ Partial Public Class FrmAbsence
                     If x1 >= a1 And x3 <= b1 And Not (Students_N_Absence.Rows(0).Item("Subject").ToString.Contains("Γυμναστική")) And CountsynPer <= 1 And BL1 = False Then
 
                         '30.3
-                        Dim Studentsll As New DataTable
-                        ' Studentsll is a working copy of the class roster. Rows are removed
-                        ' from it, so list13 itself stays untouched.
-                        Studentsll.Columns.Add("AM", System.Type.GetType("System.String"))
-                        Studentsll.Columns.Add("LastName", System.Type.GetType("System.String"))
-                        Studentsll.Columns.Add("FirstName", System.Type.GetType("System.String"))
-                        Studentsll.Columns.Add("Class", System.Type.GetType("System.String"))
+                        Dim presentStudents As New DataTable
+                        ' presentStudents is a working copy of the class roster. Rows are removed
+                        ' from it, so periodRoster itself stays untouched.
+                        presentStudents.Columns.Add("AM", System.Type.GetType("System.String"))
+                        presentStudents.Columns.Add("LastName", System.Type.GetType("System.String"))
+                        presentStudents.Columns.Add("FirstName", System.Type.GetType("System.String"))
+                        presentStudents.Columns.Add("Class", System.Type.GetType("System.String"))
 
-                        For Each dse In list13
-                            Dim dsNewRow As DataRow = Studentsll.NewRow
+                        For Each dse In periodRoster
+                            Dim dsNewRow As DataRow = presentStudents.NewRow
                             dsNewRow.Item("AM") = dse.AM
                             dsNewRow.Item("LastName") = dse.LastName
                             dsNewRow.Item("FirstName") = dse.FirstName
                             dsNewRow.Item("Class") = dse.[Class]
-                            Studentsll.Rows.Add(dsNewRow)
+                            presentStudents.Rows.Add(dsNewRow)
                         Next
 
                         ' FoundRow1 collects the roster rows whose AM appears among this
-                        ' period's absences. Removing those rows from Studentsll leaves only
+                        ' period's absences. Removing those rows from presentStudents leaves only
                         ' the students who were present, and they are printed after "ΑΠΟΝΤΕΣ
                         ' ΟΛΟΙ ΕΚΤΟΣ ΑΠΟ:".
                         Dim FoundRow1() As DataRow = Nothing
 
-                        For Each row1 As DataRow In Studentsll.Rows
+                        For Each row1 As DataRow In presentStudents.Rows
                             For Each row2 As DataRow In Students_N_Absence.Rows
                                 If row1("AM") = row2("AM") And _
                                    row2("Period") = int Then
@@ -461,16 +461,16 @@ Partial Public Class FrmAbsence
                         Next
 
                         For Each row11 As DataRow In FoundRow1
-                            Dim foundRows As DataRow() = Studentsll.Select("AM='" & row11("AM") & "'")
+                            Dim foundRows As DataRow() = presentStudents.Select("AM='" & row11("AM") & "'")
                             If foundRows.Length > 0 Then
-                                Studentsll.Rows.Remove(row11)
+                                presentStudents.Rows.Remove(row11)
                             End If
                         Next
 
 
                         ' The period's plain absence rows are rewritten in place. Row 0
                         ' becomes the "ΑΠΟΝΤΕΣ ΟΛΟΙ" line with AM set to AM_Kanenas. Rows 1 to
-                        ' Studentsll.Count take the present students, and any remaining rows
+                        ' presentStudents.Count take the present students, and any remaining rows
                         ' are removed from Students_N_Absence. Example: with a roster of 21,
                         ' 18 absent and 3 present, the period prints 4 rows instead of 18.
                         ' Late students are not in matchingrows1, so their rows keep their own
@@ -482,7 +482,7 @@ Partial Public Class FrmAbsence
                                 'Set by authorised teacher
                                 'Current row is zero add logged-in
                                 matchingrows1(k).Item("AM") = CStr(AM_Kanenas)
-                                If Studentsll.Rows.Count > 0 Then
+                                If presentStudents.Rows.Count > 0 Then
                                     matchingrows1(k).Item("LastName") = "ΑΠΟΝΤΕΣ ΟΛΟΙ ΕΚΤΟΣ ΑΠΟ:"
                                 Else
                                     matchingrows1(k).Item("LastName") = "ΑΠΟΝΤΕΣ ΟΛΟΙ"
@@ -492,16 +492,16 @@ Partial Public Class FrmAbsence
                                 matchingrows1(k).Item("Delay") = 0
                                 matchingrows1(k).Item("GoneToActivity") = False
 
-                            ElseIf Studentsll.Rows.Count >= k Then 'Remember to reduce by one the authorised teacher
+                            ElseIf presentStudents.Rows.Count >= k Then 'Remember to reduce by one the authorised teacher
 
                                 '12.3
                                 'Set by authorised teacher
                                 'Current row plus one is equal to absent students + authorized teacher
                                 'Current row is less than absent students + authorised teacher
-                                matchingrows1(k).Item("AM") = Studentsll.Rows(k - 1).Item("AM")
-                                matchingrows1(k).Item("LastName") = Studentsll.Rows(k - 1).Item("LastName") 'newrow 3
-                                matchingrows1(k).Item("FirstName") = Studentsll.Rows(k - 1).Item("FirstName") 'newrow 4
-                                matchingrows1(k).Item("Class") = Studentsll.Rows(k - 1).Item("Class")
+                                matchingrows1(k).Item("AM") = presentStudents.Rows(k - 1).Item("AM")
+                                matchingrows1(k).Item("LastName") = presentStudents.Rows(k - 1).Item("LastName") 'newrow 3
+                                matchingrows1(k).Item("FirstName") = presentStudents.Rows(k - 1).Item("FirstName") 'newrow 4
+                                matchingrows1(k).Item("Class") = presentStudents.Rows(k - 1).Item("Class")
                                 matchingrows1(k).Item("Delay") = 0
                                 matchingrows1(k).Item("GoneToActivity") = False
                             Else

@@ -12,16 +12,16 @@ Partial Public Class FrmAbsence
         RemoveHandler oForm.lnk_lblTmhmaSyndidaskalia.TextChanged, AddressOf oForm.Lnk_lblTmhmaSyndidaskalia_TextChanged
         Dim strmyDate As String
         strmyDate = DateTimePicker1.Value.ToString("yyyy/MM/dd")
-        Dim fmbTab As New DataTable, strSynd As String, strSubject As String
+        Dim periodAbsences As New DataTable, strSynd As String, strSubject As String
         ' Quotes in the name are doubled to keep the Select filter valid; AbDate is compared as
         ' text, so it must use this date format.
         Dim fExpr As String = "Teacher = '" & Replace(TeacherName, "'", "''") & "' And AbDate = '" & strmyDate & "' And Period = " & stPeriod & "" '-because the next day's data are not empty
         Dim ExtractRow() As DataRow = Absence_.Select(fExpr)
         ' CopyToDataTable throws on an empty row set, so call it only when rows matched.
         If ExtractRow.Count > 0 Then
-            fmbTab = ExtractRow.CopyToDataTable
+            periodAbsences = ExtractRow.CopyToDataTable
         End If
-        If fmbTab.Rows.Count > 0 Then
+        If periodAbsences.Rows.Count > 0 Then
             strSynd = CStr(sender.CurrentRow.Cells("TmSynd").Value)
             strSubject = CStr(sender.CurrentRow.Cells("Subject").Value)
             oForm.lnk_lblTmhmaSyndidaskalia.Text = strSynd
