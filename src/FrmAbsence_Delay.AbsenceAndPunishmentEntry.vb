@@ -193,8 +193,8 @@ Partial Public Class FrmAbsence_Delay
                     ' 123. Any other text makes CInt throw, and the Catch shows the "no delay"
                     ' message.
                     Dim AbsenceID = CInt(currCell.Value.ToString.Remove(0, pos + 4))
-                    Dim studentId = CInt(CInt(dgvStudents.Item("ID", currCell.RowIndex).Value))
-                    Dim AM = CInt(CInt(dgvStudents.Item("ΑΜ", currCell.RowIndex).Value))
+                    Dim studentId = CInt(dgvStudents.Item("ID", currCell.RowIndex).Value)
+                    Dim AM = CInt(dgvStudents.Item("ΑΜ", currCell.RowIndex).Value)
                     ' Lists the student's delays that have no punishment link, oldest first. The
                     ' same order drives the cut-off in the loop below.
                     Dim sql = "SELECT AbsenceID, StudentID, AbDate, Subject, Period, Teacher, Delay FROM Absence WHERE AbsenceID NOT IN " &
