@@ -201,17 +201,17 @@ Partial Public Class FrmAbsence_Delay
                     Dim OfencesIDs = (From q1 In dataRows
                                   Select q1("OffenceID")).Distinct.ToList
                     If OfencesIDs.Count = 1 Then
-                        Dim abid = (From adp In Absence_Delay_Punishments_
+                        Dim offenceAbsenceIDs = (From adp In Absence_Delay_Punishments_
                                     Where CStr(adp("OffenceID")) = OfencesIDs.Item(0)
                                     Select adp("AbsenceID")).ToList
-                        Dim abstdt As New List(Of Integer)
-                        abstdt.AddRange(AbsenceIDss)
+                        Dim runAbsenceIDs As New List(Of Integer)
+                        runAbsenceIDs.AddRange(AbsenceIDss)
                         ' This compares the offence's delays with the current run. Run delays left
-                        ' in abstdt have no part in the offence. IsPunished is set when the
+                        ' in runAbsenceIDs have no part in the offence. IsPunished is set when the
                         ' offence also covers a delay that hasn't been reached yet.
-                        For Each abidd In abid
-                            If abstdt.Contains(CInt(abidd)) Then
-                                abstdt.Remove(CInt(abidd))
+                        For Each offenceAbsenceID In offenceAbsenceIDs
+                            If runAbsenceIDs.Contains(CInt(offenceAbsenceID)) Then
+                                runAbsenceIDs.Remove(CInt(offenceAbsenceID))
                             Else
                                 IsPunished = True
                             End If
@@ -219,7 +219,7 @@ Partial Public Class FrmAbsence_Delay
                         ' An unpunished delay lies in the run ahead of this offence's delays, so
                         ' the group is out of order. The offence and its student link are deleted,
                         ' the cache is reloaded, and the build starts over.
-                        If abstdt.Count > 0 Then
+                        If runAbsenceIDs.Count > 0 Then
                             Dim assId As Integer = OfencesIDs(0)
                             ' Rows are deleted in the same order in both places: the punishment
                             ' links first, then the offence, then its student records.
@@ -237,7 +237,7 @@ Partial Public Class FrmAbsence_Delay
                         ' The run matches the offence's delays exactly, so the group is complete.
                         ' The punishment text goes into the next numbered column, and counting
                         ' starts again for the following delays.
-                        If abstdt.Count = 0 And Not IsPunished Then
+                        If runAbsenceIDs.Count = 0 And Not IsPunished Then
                             ' The punishment cell uses the next "Ημ. Nης Καθυστέρησης" column, so
                             ' column numbers count cells, not delays. Example: three delays
                             ' followed by a punishment fill columns 1 to 4, and the next delay

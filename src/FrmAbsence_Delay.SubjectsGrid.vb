@@ -70,7 +70,7 @@ Partial Public Class FrmAbsence_Delay
 
             Absence_Delay_ = RunSqlAccessR("SELECT * FROM Absence_Delay", -10, 0)
 
-            Dim listOfCaftiers = (
+            Dim listOfRecordedAbsences = (
                 From Absence In Absence_Delay_.AsEnumerable
                 Join Students In Students_.AsEnumerable
                     On Absence("StudentID") Equals Students("StudentID")
@@ -89,7 +89,7 @@ Partial Public Class FrmAbsence_Delay
             ' more absences are recorded than computed.
             Dim queryAttendance = (
                 From q1 In listOfAbsences.AsEnumerable
-                Group Join q2 In listOfCaftiers.AsEnumerable
+                Group Join q2 In listOfRecordedAbsences.AsEnumerable
                     On q1.Subject Equals q2.Subject Into Group
                 From g In Group.DefaultIfEmpty()
                 Select q1.Subject,
