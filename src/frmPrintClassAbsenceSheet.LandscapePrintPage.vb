@@ -475,10 +475,10 @@ Partial Public Class frmPrintClassAbsenceSheet
                   Where Students("Class") = CurClass OrElse IsolatedIDs.Contains(Students("StudentID"))
                   Order By Students("LastName"), Students("FirstName"), Students("AM")
                   Select StudentID = Students("StudentID"), AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName") Distinct
-        Dim ct4 = StudentsQuery.ToList
+        Dim studentList = StudentsQuery.ToList
         Dim ctr1 As Integer = 0
 
-        For Each kvp In ct4
+        For Each kvp In studentList
             ' Only regular-length AMs get a row. Linked records appear only inside their base
             ' student's period cells, through LinkedIDs.
             If kvp.AM.ToString.Length <= AM_Length Then
@@ -510,7 +510,7 @@ Partial Public Class frmPrintClassAbsenceSheet
                     Dim Period_ As Integer = Period
                     TextBoxRectangle = New RectangleF(LeftMargin, TopMargin, 40, 20)
                     Dim LinkedIDs As String = Nothing
-                    For Each kvp1 In ct4
+                    For Each kvp1 In studentList
                         ' LinkedIDs collects the StudentIDs of the linked records that end with
                         ' this student's AM, e.g. "57, 90, ". The trailing ", " is cut below to
                         ' give "57, 90", and the string stays Nothing when there are no links.

@@ -390,10 +390,10 @@ Partial Public Class frmPrintClassAbsenceSheet
                 ' test below.
                 If MoreAbsentsTableRows.Count > 0 Then TableOfMeanEntrance(ntots) = entraceStudents.Count Else TableOfMeanEntrance(ntots) = 0
 
-                Dim Demo As Integer
-                Demo = TableOfTotalStudents(ntots)
+                Dim rosterTotal As Integer
+                rosterTotal = TableOfTotalStudents(ntots)
                 StudentsMeanEntrance = TableOfMeanEntrance(ntots)
-                ApotelesmaMt = StudentsMeanEntrance - Demo
+                ApotelesmaMt = StudentsMeanEntrance - rosterTotal
                 ' Splits the roster into a majority threshold and a remainder. For 21 students,
                 ' CInt(12.0) gives 12 and 21 - 12 leaves 9. The rounding never lands on .5,
                 ' because 4n/7 can't end in a half.
@@ -410,10 +410,10 @@ Partial Public Class frmPrintClassAbsenceSheet
 
                 If StudentsMeanEntrance > 0 Then
                     ' Collapses only when at least mesosomericos are absent and at most ypoloipo
-                    ' are not. Because mesosomericos > ypoloipo, passing both tests means Demo is
+                    ' are not. Because mesosomericos > ypoloipo, passing both tests means rosterTotal is
                     ' more than half the roster. The period must also have a single section, no
                     ' flagged rows, and a first counted absence of this period whose subject isn't Γυμναστική.
-                    If (Demo >= mesosomericos) And (ApotelesmaMt <= ypoloipo) _
+                    If (rosterTotal >= mesosomericos) And (ApotelesmaMt <= ypoloipo) _
                       And Not MoreAbsentsTableRows(0).Item("Subject").ToString.Contains("Γυμναστική") And (numbers <= 1) _
                       And (Disturb_forthiDayAbsentTable = False) Then
 
@@ -432,24 +432,24 @@ Partial Public Class frmPrintClassAbsenceSheet
                         Next
                         ' Collects the roster rows that match an absence in this period. The array
                         ' grows by one element per match.
-                        Dim EnterqpsiniArray() As DataRow = Nothing
+                        Dim absentRosterRows() As DataRow = Nothing
                         For Each rowMorePerc As DataRow In MorePercTable.Rows
                             For Each rowAbsent As DataRow In StudentsAbsence.Rows
                                 If rowMorePerc("AM") = rowAbsent("AM") And rowAbsent("Period") = ntots Then
-                                    If IsNothing(EnterqpsiniArray) Then
-                                        ReDim Preserve EnterqpsiniArray(0)
+                                    If IsNothing(absentRosterRows) Then
+                                        ReDim Preserve absentRosterRows(0)
                                     Else
-                                        ReDim Preserve EnterqpsiniArray(EnterqpsiniArray.Count)
+                                        ReDim Preserve absentRosterRows(absentRosterRows.Count)
                                     End If
-                                    EnterqpsiniArray(EnterqpsiniArray.Count - 1) = rowMorePerc
+                                    absentRosterRows(absentRosterRows.Count - 1) = rowMorePerc
                                 End If
                             Next
                         Next
                         ' After this, MorePercTable holds only the roster students with no absence
                         ' row in this period. The Select check means a roster row matched by two
                         ' absence rows is removed only once.
-                        If EnterqpsiniArray IsNot Nothing Then
-                            For Each row In EnterqpsiniArray
+                        If absentRosterRows IsNot Nothing Then
+                            For Each row In absentRosterRows
                                 Dim sqlMorePercTest As String = "AM='" & row.Item("AM") & "'"
                                 Dim TableMorePercTestRows() As DataRow
                                 TableMorePercTestRows = MorePercTable.Select(sqlMorePercTest)
