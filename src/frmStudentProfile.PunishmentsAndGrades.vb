@@ -217,7 +217,7 @@ Private Sub LoadGrades()
     ' παίρνει το Grade Choice του σχολείου στο οποίο είμαστε
     Dim Index As Integer = 2
     Dim dtTemp As DataTable
-    Dim Sekoyritsa As Integer
+    Dim labelIndex As Integer
 
     SQLstring = ("SELECT PO_GradeChoices_Key FROM Settings")
 
@@ -232,16 +232,16 @@ Private Sub LoadGrades()
             For Each aa In TeacherGroup.Value
                 If aa.Value <> "" Then
                     ' There are only six label pairs, so at most six non-empty entries fit.
-                    labels(Sekoyritsa).Text = aa.Key
-                    labelTexts(Sekoyritsa).Text = aa.Value
-                    Sekoyritsa += 1
+                    labels(labelIndex).Text = aa.Key
+                    labelTexts(labelIndex).Text = aa.Value
+                    labelIndex += 1
                 End If
             Next
         End If
     Next
 
     '' empty out the rest
-    For Count As Integer = Sekoyritsa To 5
+    For Count As Integer = labelIndex To 5
         labels(Count).Text = ""
         labelTexts(Count).Text = ""
     Next
