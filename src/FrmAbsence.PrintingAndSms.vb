@@ -97,7 +97,7 @@ Partial Public Class FrmAbsence
                 Dim AM_Students As String()
                 For Each DataGridViewRow As DataGridViewRow In DataGridView1.Rows
                     ' Rows.Count > 0 is already checked, so the array is always created before the
-                    ' loop at 114 reads it.
+                    ' loop below reads it.
                     If IsNothing(AM_Students) Then
                         ReDim AM_Students(0)
                     Else
