@@ -84,15 +84,15 @@ Partial Public Class FrmAbsence_Delay
         End If
 
         If Not IsNothing(dgvClasses.CurrentRow) Then
-            Dim cse As String = dgvClasses.CurrentRow.Cells("Τμήμα").Value
+            Dim selectedClass As String = dgvClasses.CurrentRow.Cells("Τμήμα").Value
             ' This uses the same sort order as the SQL in GetStudentsOptB, and the same column
             ' names, so both layouts hide ID in the same way.
-            Dim sts = From st As DataRow In Students_
+            Dim classStudents = From st As DataRow In Students_
       Order By st("LastName"),
           st("FirstName"), st("AM")
-      Where st("Class") = cse
+      Where st("Class") = selectedClass
 
-            Dim std = From st In sts
+            Dim studentDetails = From st In classStudents
       Select StudentID = st("StudentID"), AM = st("AM"), LastName = st("LastName"), FirstName = st("FirstName")
 
             Dim dtStudents As New DataTable
@@ -100,7 +100,7 @@ Partial Public Class FrmAbsence_Delay
             dtStudents.Columns.Add("ΑΜ", Type.GetType("System.String"))
             dtStudents.Columns.Add("Επίθετο", Type.GetType("System.String"))
             dtStudents.Columns.Add("Όνομα", Type.GetType("System.String"))
-            For Each st In std
+            For Each st In studentDetails
                 Dim RowNew = dtStudents.NewRow
                 RowNew("ID") = st.StudentID
                 RowNew("ΑΜ") = st.AM
