@@ -29,13 +29,13 @@ Partial Public Class FrmSubstitutes
     End Sub
 
     Private Sub DeleteAbsentTeacher(ColumnIndex As Integer, RowIndex As Integer)
-        Dim mot As Integer = ColumnIndex
+        Dim period As Integer = ColumnIndex
         ' RowIndex -1 is the header row.
         If RowIndex = -1 Then Exit Sub
 
-        If mot = 0 Then   ''Για την Ολοήμερη απουσία 
-            If IsDBNull(dgvAbscent.Item(mot, RowIndex).Value) = True Then Exit Sub
-            Dim FullName As String = dgvAbscent.Item(mot, RowIndex).Value
+        If period = 0 Then   ''Για την Ολοήμερη απουσία 
+            If IsDBNull(dgvAbscent.Item(period, RowIndex).Value) = True Then Exit Sub
+            Dim FullName As String = dgvAbscent.Item(period, RowIndex).Value
             ' The "/" here is the current culture's date separator. Every filter in this method
             ' uses this one string, so the database rows and the DataTable rows are matched with
             ' the same text.
@@ -46,11 +46,11 @@ Partial Public Class FrmSubstitutes
             Dim commandt As String = "DELETE FROM Substitutes WHERE dte='" & dte & "' AND SubToWho='" & Replace(FullName, "'", "''") & "';"
             RunSqlAccessR(commandt, -10, 0)   ''Σβήνει όλες τις αντικαταστάσεις απο τον εκπαιδευτικό ΟΛΟΗΜΕΡΗ απουσία 
             UpdateLastDateTimeSaved()
-            Dim Xsele As String = "dte='" & dte & "' AND SubToWho='" & Replace(FullName, "'", "''") & "'"
+            Dim rowFilter As String = "dte='" & dte & "' AND SubToWho='" & Replace(FullName, "'", "''") & "'"
             ' Select returns an array, so removing rows from Rows inside the loop does not disturb
             ' the enumeration.
-            Dim delrowss() As DataRow = Substitutes_.Select(Xsele)  ''Σβήνω απο τον Προσωρινό Πίνακα των αντικαταστάσεων τον εκπαιδευτικό 
-            For Each row In delrowss
+            Dim foundRows() As DataRow = Substitutes_.Select(rowFilter)  ''Σβήνω απο τον Προσωρινό Πίνακα των αντικαταστάσεων τον εκπαιδευτικό 
+            For Each row In foundRows
                 Substitutes_.Rows.Remove(row)
             Next row
 
@@ -58,9 +58,9 @@ Partial Public Class FrmSubstitutes
             commandt = "DELETE FROM AbscentTeachers WHERE FullName='" & Replace(FullName, "'", "''") & "' AND AbDate='" & dte & "';"
             RunSqlAccessR(commandt, -10, 0)  ''Σβήνω απο την Βάση δεδομένων τον εκπαιδευτικό  
             UpdateLastDateTimeSaved()
-            Xsele = "FullName='" & Replace(FullName, "'", "''") & "' AND AbDate='" & dte & "'"
-            delrowss = AbscentTeachers_.Select(Xsele)  ''Σβήνω απο τον Προσωρινό Πίνακα των απόντων τον εκπαιδευτικό 
-            For Each row In delrowss
+            rowFilter = "FullName='" & Replace(FullName, "'", "''") & "' AND AbDate='" & dte & "'"
+            foundRows = AbscentTeachers_.Select(rowFilter)  ''Σβήνω απο τον Προσωρινό Πίνακα των απόντων τον εκπαιδευτικό 
+            For Each row In foundRows
                 AbscentTeachers_.Rows.Remove(row)
             Next row
 
@@ -75,13 +75,13 @@ Partial Public Class FrmSubstitutes
         If RowIndex < dgvAbscent.RowCount - 1 And RowIndex Mod 3 = 0 Then
 
             ' DBNull becomes "" in the grid, so the next line compares strings.
-            If IsDBNull(dgvAbscent.Item(mot, RowIndex + 1).Value) Then dgvAbscent.Item(mot, RowIndex + 1).Value = ""
-            If dgvAbscent.Item(mot, RowIndex + 1).Value <> "" Then
+            If IsDBNull(dgvAbscent.Item(period, RowIndex + 1).Value) Then dgvAbscent.Item(period, RowIndex + 1).Value = ""
+            If dgvAbscent.Item(period, RowIndex + 1).Value <> "" Then
                 If IsDBNull(dgvAbscent.Item(0, RowIndex + 1).Value) = False AndAlso dgvAbscent.Item(0, RowIndex + 1).Value <> "" Then
                     ' Sub_ExoBD is written only to the grid, never to the database.
-                    dgvAbscent.Item(mot, RowIndex).Value = Sub_ExoBD
+                    dgvAbscent.Item(period, RowIndex).Value = Sub_ExoBD
                     ''Βάζει το χρώμα στο κελί που αντικαταστάθηκε 
-                    FilldgvP_RandAddColorCodes(mot, RowIndex)
+                    FilldgvP_RandAddColorCodes(period, RowIndex)
                 End If
             End If
         End If
@@ -90,75 +90,75 @@ Partial Public Class FrmSubstitutes
         ' takes the room, as the writes further down show.
         If RowIndex < dgvAbscent.RowCount - 1 And RowIndex Mod 3 = 1 Then
             ''Θα κάνει οριζόντια ολίσθηση εάν η απουσία ανήκει σε Αναπληρωτή ή έχει διαγράψει την απουσία ο αναπληρωτής.
-            If IsDBNull(dgvAbscent.Item(mot, RowIndex + 1).Value) Then dgvAbscent.Item(mot, RowIndex + 1).Value = ""
+            If IsDBNull(dgvAbscent.Item(period, RowIndex + 1).Value) Then dgvAbscent.Item(period, RowIndex + 1).Value = ""
 
-            If dgvAbscent.Item(mot, RowIndex + 1).Value <> "" Then
+            If dgvAbscent.Item(period, RowIndex + 1).Value <> "" Then
 
                 ' Goes ahead only when the name cell holds a non-empty name; a DBNull name does
                 ' not pass.
                 If IsDBNull(dgvAbscent.Item(0, RowIndex).Value) = False AndAlso dgvAbscent.Item(0, RowIndex).Value <> "" Then
                     ''Βάζει τον κενό τον Εκπαιδευτικό που πήγε διαγραφή  
-                    dgvAbscent.Item(mot, RowIndex - 1).Value = ""
+                    dgvAbscent.Item(period, RowIndex - 1).Value = ""
                     ' Detached so the grid writes below do not raise DgvAbscent_CellValueChanged;
                     ' it is reattached further down, and later edits go unhandled if that is
                     ' skipped.
                     RemoveHandler dgvAbscent.CellValueChanged, AddressOf DgvAbscent_CellValueChanged
 
-                    Dim xxx As String = dgvAbscent.Item(0, RowIndex).Value
-                    Dim OoO As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
+                    Dim absentTeacher As String = dgvAbscent.Item(0, RowIndex).Value
+                    Dim dte As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
 
-                    ' Column names are built from the period; for example, mot = 3 clears p3 and
+                    ' Column names are built from the period; for example, period = 3 clears p3 and
                     ' r3.
-                    Dim commandt As String = "UPDATE AbscentTeachers SET p" & mot & "='', r" & mot & "='' WHERE AbDate='" & OoO & "' AND FullName='" & Replace(xxx, "'", "''") & "';"
+                    Dim commandt As String = "UPDATE AbscentTeachers SET p" & period & "='', r" & period & "='' WHERE AbDate='" & dte & "' AND FullName='" & Replace(absentTeacher, "'", "''") & "';"
                     RunSqlAccessR(commandt, -10, 0)
                     UpdateLastDateTimeSaved()
-                    Dim Xsele As String = "AbDate='" & OoO & "' AND FullName='" & Replace(xxx, "'", "''") & "'"
+                    Dim rowFilter As String = "AbDate='" & dte & "' AND FullName='" & Replace(absentTeacher, "'", "''") & "'"
                     ' The same filter updates the cached AbscentTeachers_ rows, so they match the
                     ' database without a reload.
-                    Dim delrowss() As DataRow = AbscentTeachers_.Select(Xsele)
-                    For Each row As DataRow In delrowss
-                        row("p" & mot) = ""
-                        row("r" & mot) = ""
+                    Dim foundRows() As DataRow = AbscentTeachers_.Select(rowFilter)
+                    For Each row As DataRow In foundRows
+                        row("p" & period) = ""
+                        row("r" & period) = ""
                     Next row
 
-                    dgvAbscent.Item(mot, RowIndex).Value = ""        ''Βάζει την κενή τιμή που σβήθηκε η απουσία στο προηγούμενιο κελί , ώστε να γίνει η ολίσθηση 
-                    dgvAbscent.Item(mot, RowIndex + 1).Value = ""    ''Βάζει την κενή τιμή στο προκάλεσε την ολίσθηση   
+                    dgvAbscent.Item(period, RowIndex).Value = ""        ''Βάζει την κενή τιμή που σβήθηκε η απουσία στο προηγούμενιο κελί , ώστε να γίνει η ολίσθηση 
+                    dgvAbscent.Item(period, RowIndex + 1).Value = ""    ''Βάζει την κενή τιμή στο προκάλεσε την ολίσθηση   
                     AddHandler dgvAbscent.CellValueChanged, AddressOf DgvAbscent_CellValueChanged
                     ''Βάζει το χρώμα στο κελί που αντικαταστάθηκε 
-                    FilldgvP_RandAddColorCodes(mot, RowIndex)
+                    FilldgvP_RandAddColorCodes(period, RowIndex)
                 End If
             Else    ''Αυτό κάνει ολίσθιση για την Αναπληρωτή περίπτωση (ΕΚΤΟΣ ΔΕΔΟΜΕΝΩΝ)
                 '''' Θα βάλει κενό στην θέση του Αναπληρωτή , που έκανε ολίσθηση στην θέση που διαγράφτηκε η απουσία 
-                Dim xxx As String = dgvAbscent.Item(0, RowIndex).Value
-                Dim OoO As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
-                Dim DayStr As String = GetDayNameByDate(OoO)
+                Dim absentTeacher As String = dgvAbscent.Item(0, RowIndex).Value
+                Dim dte As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
+                Dim DayStr As String = GetDayNameByDate(dte)
                 ' Looks up the teacher's timetable entry for this weekday and period; only the
                 ' first match, pp(0), is used.
-                Dim Dbrec = TimeTable_.AsEnumerable().Where(Function(v) v("Day") = DayStr And v("Period") = mot And v("TeacherName") = xxx)
-                Dim pp = Dbrec.Select(Function(TimeTable) New With {Key .Room = TimeTable("Room"), .TmSynd = TimeTable("TmSynd")})
+                Dim timeTableRows = TimeTable_.AsEnumerable().Where(Function(v) v("Day") = DayStr And v("Period") = period And v("TeacherName") = absentTeacher)
+                Dim pp = timeTableRows.Select(Function(TimeTable) New With {Key .Room = TimeTable("Room"), .TmSynd = TimeTable("TmSynd")})
                 ' When no timetable entry matches, nothing is written and the grid is left
                 ' unchanged.
                 If pp.Count > 0 Then
                     Dim abstm As String = pp(0).TmSynd  ''Ο Αντικαθιστών 
                     Dim tmrm As String = pp(0).Room     ''Η αίθουσα που θα πάει ο Αντικαθιστών στην περίοδο που έκανε ολίσθηση  
-                    Dim commandt As String = "UPDATE AbscentTeachers SET p" & mot & "='" & Replace(pp(0).TmSynd, "'", "''") & "', r" & mot & "='" & Replace(pp(0).Room, "'", "''") & "' WHERE AbDate='" & OoO & "' AND FullName='" & Replace(xxx, "'", "''") & "';"
+                    Dim commandt As String = "UPDATE AbscentTeachers SET p" & period & "='" & Replace(pp(0).TmSynd, "'", "''") & "', r" & period & "='" & Replace(pp(0).Room, "'", "''") & "' WHERE AbDate='" & dte & "' AND FullName='" & Replace(absentTeacher, "'", "''") & "';"
                     RunSqlAccessR(commandt, -10, 0)
                     UpdateLastDateTimeSaved()
-                    Dim Xsele As String = "AbDate='" & OoO & "' AND FullName='" & Replace(xxx, "'", "''") & "'"
+                    Dim rowFilter As String = "AbDate='" & dte & "' AND FullName='" & Replace(absentTeacher, "'", "''") & "'"
                     ''Για να βρω και να ενημερώσω απευθείας το ROW που υπάρχει στη DATATABLE  
-                    Dim foundRows() As DataRow = AbscentTeachers_.Select(Xsele)
+                    Dim foundRows() As DataRow = AbscentTeachers_.Select(rowFilter)
                     For Each row As DataRow In foundRows
-                        row("p" & mot) = abstm
-                        row("r" & mot) = tmrm
+                        row("p" & period) = abstm
+                        row("r" & period) = tmrm
                     Next row
 
                     RemoveHandler dgvAbscent.CellValueChanged, AddressOf DgvAbscent_CellValueChanged
                     ''Βάζει τον Αναπληρωτή που έκανε ολίσθηση πριν
-                    dgvAbscent.Item(mot, RowIndex - 1).Value = Sub_ExoBD
+                    dgvAbscent.Item(period, RowIndex - 1).Value = Sub_ExoBD
                     ''Βάζει τον Εκπαιδευτικό που σβήνεται τις απουσίες στην αρχική θέση  
-                    dgvAbscent.Item(mot, RowIndex).Value = abstm
+                    dgvAbscent.Item(period, RowIndex).Value = abstm
                     ''Βαζει τον εκπαιδευτικό που αντικαθιστά τώρα στο τοίχο που σβήνεται η απουσία 
-                    dgvAbscent.Item(mot, RowIndex + 1).Value = tmrm
+                    dgvAbscent.Item(period, RowIndex + 1).Value = tmrm
                     AddHandler dgvAbscent.CellValueChanged, AddressOf DgvAbscent_CellValueChanged
                 End If
             End If

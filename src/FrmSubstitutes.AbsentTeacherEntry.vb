@@ -48,7 +48,7 @@ Partial Public Class FrmSubstitutes
     Private Sub AddTeacherClassToAbscents(stFullName As String, dt As DateTime)
 
         Dim DayOfWeek As String = GetDayNameByDate(dt)
-        Dim SQLiteQuery As String
+        Dim insertQuery As String
         Dim M As Integer
         Dim stDte As String = dt.ToString("yyyy/MM/dd")
         Dim ThereIsRecord = (From TimeTable In TimeTable_ Where TimeTable("TeacherName") = stFullName And TimeTable("Day") = DayOfWeek Order By TimeTable("Period") Select TeacherName = TimeTable("TeacherName"), Day = TimeTable("Day"), Period = TimeTable("Period"), TmSynd = TimeTable("TmSynd"), Room = TimeTable("Room"))
@@ -250,7 +250,7 @@ Partial Public Class FrmSubstitutes
 
                 ' The date takes the same yyyy/MM/dd form as the in-memory row below, so both
                 ' copies match.
-                SQLiteQuery = "INSERT INTO AbscentTeachers (FullName, AbDate, " &
+                insertQuery = "INSERT INTO AbscentTeachers (FullName, AbDate, " &
                                                  "p1, r1, " &
                                                  "p2, r2, " &
                                                  "p3, r3, " &
@@ -270,7 +270,7 @@ Partial Public Class FrmSubstitutes
                                      "'" & Esc(p7) & "' ,'" & Esc(r7) & "' ," &
                                      "'" & Esc(p8) & "' ,'" & Esc(r8) & "';"
 
-                Abs_Tch_final = RunSqlAccessR(SQLiteQuery, -10, 0)
+                Abs_Tch_final = RunSqlAccessR(insertQuery, -10, 0)
                 UpdateLastDateTimeSaved()
 
                 ' The in-memory AbscentTeachers_ gets the same row, so a second double-click on

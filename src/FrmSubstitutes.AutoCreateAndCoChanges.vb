@@ -166,13 +166,13 @@ Partial Public Class FrmSubstitutes
         ' Set for the whole run so PerformCoChange shows no message boxes. It is reset at the end.
         auto = True
 
-        Dim decide4 As Boolean = False
+        Dim noDuplicates As Boolean = False
 
 
         ' Restarts the scan after every removal, because RemoveAt shifts the indexes of the rows
         ' after it. It stops only when no two rows name the same class or co-teaching group.
-        Do Until decide4 = True
-            decide4 = True
+        Do Until noDuplicates = True
+            noDuplicates = True
             'Αν υπάρχουν πολλές γραμμές  που αναφέρονται στις ιδιες Συνδιδασκαλίες. ΚΡΑΤΑΜΕ ΜΟΝΟΝ ΤΗΝ ΜΙΑ 
 
             For i As Integer = 0 To dgvCoChanges.Rows.Count - 1 Step 1
@@ -185,11 +185,11 @@ Partial Public Class FrmSubstitutes
                         Else
                             dgvCoChanges.Rows.RemoveAt(k)
                         End If
-                        decide4 = False
+                        noDuplicates = False
                         Exit For
                     End If
                 Next
-                If decide4 = False Then
+                If noDuplicates = False Then
                     Exit For
                 End If
             Next
@@ -288,11 +288,11 @@ Partial Public Class FrmSubstitutes
     ''' </summary>
     Private Sub CmdClearRep_Click(sender As Object, e As EventArgs) Handles cmdClearRep.Click
         Dim sql2 As String
-        Dim decide3 As Boolean = False
-        If dgvAbscent.Rows.Count = 0 Then decide3 = True
+        Dim finished As Boolean = False
+        If dgvAbscent.Rows.Count = 0 Then finished = True
         ' Loops again only while the last named row examined led to a deletion and rows remain. A
-        ' teacher with no lessons that day sets decide3 to True.
-        Do Until decide3 = True
+        ' teacher with no lessons that day sets finished to True.
+        Do Until finished = True
             ' Έλεγχος για τους απόντες που δεν έχουν περιόδους αυτή την ήμέρα
             For Each AbscentTeacherRow As DataGridViewRow In dgvAbscent.Rows
                 If Not IsDBNull(AbscentTeacherRow.Cells("Όνομα").value) _
@@ -310,14 +310,14 @@ Partial Public Class FrmSubstitutes
                     If dt3.Rows.Count > 0 Then
                         DeleteAbsentTeacher(0, AbscentTeacherRow.Index)
                         If dgvAbscent.Rows.Count = 0 Then
-                            decide3 = True
+                            finished = True
                         Else
-                            decide3 = False
+                            finished = False
                         End If
                         ' The grid was refilled, so the scan starts again on its new rows.
                         Exit For
                     Else
-                        decide3 = True
+                        finished = True
                     End If
                 End If
             Next

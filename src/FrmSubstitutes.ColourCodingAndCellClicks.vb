@@ -225,13 +225,13 @@ Partial Public Class FrmSubstitutes
                 End If
             End If
             If d.Rows.Count = 0 OrElse goahead = True Then
-                Dim az As String = dgvAbscent.Item(0, e.RowIndex + 1).Value
+                Dim absentTeacher As String = dgvAbscent.Item(0, e.RowIndex + 1).Value
                 ' Delete then insert keeps at most one record per date, period and absent teacher.
                 ' Names have quotes doubled for the SQL literal.
-                s = "DELETE FROM Substitutes WHERE dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(az, "'", "''") & "';"
+                s = "DELETE FROM Substitutes WHERE dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(absentTeacher, "'", "''") & "';"
                 RunSqlAccessR(s, -10, 0) : UpdateLastDateTimeSaved()
                 Dim query As String
-                query = "dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(az, "'", "''") & "'"
+                query = "dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(absentTeacher, "'", "''") & "'"
                 ' The in-memory Substitutes_ is kept in step with the database, because the
                 ' duplicate check above reads only Substitutes_.
                 Dim rowsToDelete As DataRow() = Substitutes_.Select(query)
@@ -240,14 +240,14 @@ Partial Public Class FrmSubstitutes
                 Next
                 ' A new assignment always starts as not yet viewed by the teacher.
                 s = "INSERT INTO Substitutes ( FullName, dte, Period, SubToWho, ViewedByTeacher ) " &
-                "SELECT '" & Replace(FullName, "'", "''") & "', '" & dte & "', '" & e.ColumnIndex & "','" & Replace(az, "'", "''") & "'," & 0 & ";"
+                "SELECT '" & Replace(FullName, "'", "''") & "', '" & dte & "', '" & e.ColumnIndex & "','" & Replace(absentTeacher, "'", "''") & "'," & 0 & ";"
                 RunSqlAccessR(s, -10, 0) : UpdateLastDateTimeSaved()
                 Dim t As DataRow
                 t = Substitutes_.NewRow()
                 t("FullName") = FullName
                 t("dte") = dte
                 t("Period") = e.ColumnIndex
-                t("SubToWho") = az
+                t("SubToWho") = absentTeacher
                 Substitutes_.Rows.Add(t)
             Else
                 dgvAbscent.Item(e.ColumnIndex, e.RowIndex).Value = Sub_ExoBD
@@ -257,11 +257,11 @@ Partial Public Class FrmSubstitutes
             End If
         Else
             ' An empty name removes the slot's assignment from both the database and Substitutes_.
-            Dim az As String = dgvAbscent.Item(0, e.RowIndex + 1).Value
-            s = "DELETE FROM Substitutes WHERE dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(az, "'", "''") & "';"
+            Dim absentTeacher As String = dgvAbscent.Item(0, e.RowIndex + 1).Value
+            s = "DELETE FROM Substitutes WHERE dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(absentTeacher, "'", "''") & "';"
             RunSqlAccessR(s, -10, 0) : UpdateLastDateTimeSaved()
             Dim query As String
-            query = "dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(az, "'", "''") & "'"
+            query = "dte='" & dte & "' AND Period=" & e.ColumnIndex & " AND SubToWho='" & Replace(absentTeacher, "'", "''") & "'"
             Dim rowsToDelete As DataRow() = Substitutes_.Select(query)
             For Each row As DataRow In rowsToDelete
                 Substitutes_.Rows.Remove(row)

@@ -219,13 +219,13 @@ Partial Public Class FrmSubstitutes
             stR.Item("TPforSub") = T.TPforSub
             stR.Item("TPforSub2") = T.TPforSub2
 
-            Dim jiJ As Integer = 0
+            Dim unmetQuota As Integer = 0
             Dim PDA As Integer = 0
             Dim ATE As Integer = 0
             Dim KatCheck As Integer = 0
 
             ' With TransferSubs on, owed hours build up week by week and unmet quota is
-            ' carried over. Otherwise the counts come from calendar-week differences and jiJ
+            ' carried over. Otherwise the counts come from calendar-week differences and unmetQuota
             ' stays 0. A DBNull setting takes the second path.
             If Not IsDBNull(dt.Rows(0).Item("TransferSubs")) AndAlso dt.Rows(0).Item("TransferSubs") Then
 
@@ -344,7 +344,7 @@ Partial Public Class FrmSubstitutes
                             ' instead. It is zeroed once the selected date is past
                             ' SchoolYearEnd.
                             If (StartDay).AddDays(7) <= EndDay Then
-                                jiJ += If(T.TPforSub - weekSubsTable.Rows(0).Item("CountOfFullName") < 0, 0, T.TPforSub - weekSubsTable.Rows(0).Item("CountOfFullName"))
+                                unmetQuota += If(T.TPforSub - weekSubsTable.Rows(0).Item("CountOfFullName") < 0, 0, T.TPforSub - weekSubsTable.Rows(0).Item("CountOfFullName"))
                             Else
                                 KatCheck = weekSubsTable.Rows(0).Item("CountOfFullName")
                                 If CDate(StartDate) > SchoolYearEnd Then KatCheck = 0
@@ -352,7 +352,7 @@ Partial Public Class FrmSubstitutes
                         Else
                             ' A finished week with no substitutions owes its full quota.
                             If (StartDay).AddDays(7) <= EndDay Then
-                                jiJ += T.TPforSub
+                                unmetQuota += T.TPforSub
                             End If
                         End If
 
@@ -421,13 +421,13 @@ Partial Public Class FrmSubstitutes
 
                             If weekSubsTable.Rows.Count > 0 Then
                                 If (StartDay).AddDays(7) <= CDate(StartDate) Then
-                                    jiJ += If(T.TPforSub2 - weekSubsTable.Rows(0).Item("CountOfFullName") < 0, 0, T.TPforSub2 - weekSubsTable.Rows(0).Item("CountOfFullName"))
+                                    unmetQuota += If(T.TPforSub2 - weekSubsTable.Rows(0).Item("CountOfFullName") < 0, 0, T.TPforSub2 - weekSubsTable.Rows(0).Item("CountOfFullName"))
                                 Else
                                     KatCheck = weekSubsTable.Rows(0).Item("CountOfFullName")
                                 End If
                             Else
                                 If (StartDay).AddDays(7) <= CDate(StartDate) Then
-                                    jiJ += T.TPforSub2
+                                    unmetQuota += T.TPforSub2
                                 End If
                             End If
 
@@ -508,9 +508,9 @@ Partial Public Class FrmSubstitutes
             stR.Item("WeeksPassed2") = ATE
             ' ExtraSub is the quota owed for the weeks counted, e.g. TPforSub 2 over PDA 10
             ' weeks plus TPforSub2 3 over ATE 4 weeks gives 20 + 12 = 32. FinalSub is then
-            ' TotSub + 32 - jiJ, where jiJ is the quota left unmet in finished weeks.
+            ' TotSub + 32 - unmetQuota, where unmetQuota is the quota left unmet in finished weeks.
             stR.Item("ExtraSub") = (stR.Item("TPforSub") * PDA) + (stR.Item("TPforSub2") * ATE)
-            stR.Item("FinalSub") = stR.Item("TotSub") + stR.Item("ExtraSub") - jiJ
+            stR.Item("FinalSub") = stR.Item("TotSub") + stR.Item("ExtraSub") - unmetQuota
             stR.Item("stTotvsDonecurrWeek") = KatCheck
             stTable.Rows.Add(stR)
 
@@ -575,7 +575,7 @@ Partial Public Class FrmSubstitutes
 
         For Each T In results32
 
-            Dim S_R As Integer = 0
+            Dim hasTpForSub As Integer = 0
             Dim iY1 As Integer = 0
 
             ' ΠΔΑ gets the weekly quota of the semester holding the selected date: TPforSub
@@ -584,7 +584,7 @@ Partial Public Class FrmSubstitutes
             If ((CDate(StartDate) >= Test1 And CDate(StartDate) <= Test2) And T.TPforSub > 0) _
                 Or (CDate(StartDate) > Test2 And T.TPforSub2 > 0) Then
 
-                S_R = 1
+                hasTpForSub = 1
 
                 If (CDate(StartDate) >= Test1 And CDate(StartDate) <= Test2) And T.TPforSub > 0 Then
                     iY1 = T.TPforSub
@@ -600,7 +600,7 @@ Partial Public Class FrmSubstitutes
             ' ΑΠΑ is the hours owed minus those covered to date, e.g. FinalSub 32 and 30 done
             ' leaves 2.
             CustomerRow.Item("ΑΠΑ") = T.FinalSub - T.CountOfFullName
-            CustomerRow.Item("HasTpForSub") = S_R
+            CustomerRow.Item("HasTpForSub") = hasTpForSub
             CustomerRow.Item("ΠΔΑ") = iY1
             CustomerRow.Item("ΑΤΕ") = T.stTotvsDonecurrWeek
             ' This is the quota left this week, e.g. quota 3 with 1 covered gives 2. It goes

@@ -45,10 +45,10 @@ Partial Public Class FrmSubstitutes
             ' Only prompt when the stored date is earlier than the selected day. Answering Yes
             ' sets the picker with the handler attached, which persists the new date.
             If dLastdateToShowSubs < myDateTime Then
-                Dim Str1S_Survey As MsgBoxResult = MsgBox("Έχουν ολοκληρωθεί οι αναπληρώσεις;" & vbCrLf &
+                Dim answer As MsgBoxResult = MsgBox("Έχουν ολοκληρωθεί οι αναπληρώσεις;" & vbCrLf &
                 "Θέλετε να εμφανίζονται στους καθηγητές;", MsgBoxStyle.YesNo, "Εμφάνιση αναπληρώσεων")
 
-                If Str1S_Survey = MsgBoxResult.Yes Then
+                If answer = MsgBoxResult.Yes Then
                     'update max view date
                     Me.dtmaxDateToViewSubstitutes.Value = Me.DateTimePicker1.Value
                 End If
