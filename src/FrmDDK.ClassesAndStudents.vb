@@ -43,7 +43,7 @@ Partial Public Class FrmDDK
 
         End If
 
-        Dim rs1 As String = "IN (SELECT dtClass FROM tblExtraDuties WHERE dtApproved=1 and dtTeacherName='" & Replace(TeacherName, "'", "''") &
+        Dim teacherClassesFilter As String = "IN (SELECT dtClass FROM tblExtraDuties WHERE dtApproved=1 and dtTeacherName='" & Replace(TeacherName, "'", "''") &
                             "' AND (dtType=2 or dtType=3 or dtType=5))"
 
         ' Rows with an empty class, or with an AM longer than AM_Length, never produce a class
@@ -52,7 +52,7 @@ Partial Public Class FrmDDK
 
         ' When show-all is unchecked, only classes in this teacher's approved duties of type 2, 3
         ' or 5 are listed.
-        If chkShowAll.Checked = False Then sql = "SELECT DISTINCT Class AS Τμήμα FROM students WHERE class<>'' AND LEN(AM)<=" & AM_Length & " AND Class " & rs1 & " ORDER BY Class"
+        If chkShowAll.Checked = False Then sql = "SELECT DISTINCT Class AS Τμήμα FROM students WHERE class<>'' AND LEN(AM)<=" & AM_Length & " AND Class " & teacherClassesFilter & " ORDER BY Class"
 
 
         Dim sqlx As String = sql

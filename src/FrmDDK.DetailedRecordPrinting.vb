@@ -16,7 +16,7 @@ Partial Public Class FrmDDK
     ''' </summary>
     Private Sub PrintStudentAnalytikh(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal stAM As Integer, ByRef CurrentStudentToPrintindx As Integer)
 
-        Dim dogAM As Integer = stAM
+        Dim studentAM As Integer = stAM
 
         Dim leftMargin, font_Size As Single
         Dim Current_Y_Position As Single
@@ -141,7 +141,7 @@ Partial Public Class FrmDDK
 
         ' Expects a student with this AM. With none, ElementAtOrDefault returns Nothing and
         ' reading LastName throws.
-        Dim DtSt = From st In Students_ Where st.Item("AM") = dogAM Select st!LastName, st!FirstName, st![Class]
+        Dim DtSt = From st In Students_ Where st.Item("AM") = studentAM Select st!LastName, st!FirstName, st![Class]
 
         StrFrmt.Alignment = StringAlignment.Near
         rectf = New RectangleF(leftMargin, Current_Y_Position, 350, ThisY_Size)
@@ -165,7 +165,7 @@ Partial Public Class FrmDDK
         Current_Y_Position += rectf.Height
 
         ' The ORDER BY must match the heading logic below. A heading is printed only when its name
-        ' differs from the previous row, so unsorted rows would repeat headings. dogAM is an
+        ' differs from the previous row, so unsorted rows would repeat headings. studentAM is an
         ' Integer, so only digits are concatenated.
         Dim Sql As String = "  SELECT [Activities_CategoryID],[Activity_MainName],[Activity_SecondaryName],[Activity_ThirdName],Activities.DDKGrade, ActDesc," &
                                 " [ActTeacherName], ActSupervisor, ActDate" &
@@ -175,7 +175,7 @@ Partial Public Class FrmDDK
                                 " ON Activities.ActivityID=Activities_ActAM.ActivityID" &
                                 " JOIN Activities_ddk_Approve" &
                                 " ON Activities.ActivityID=Activities_ddk_Approve.ActivityID" &
-                                " WHERE IncludeInDDK=1 AND Activities_ActAM.ActAM=" & dogAM & " AND Approved=1" &
+                                " WHERE IncludeInDDK=1 AND Activities_ActAM.ActAM=" & studentAM & " AND Approved=1" &
                                 " ORDER BY Activity_MainName, Activity_SecondaryName, Activity_ThirdName"
 
         Dim Sql_StudentActivities_RecNo As Integer = -10
@@ -332,7 +332,7 @@ Partial Public Class FrmDDK
                             " ON Activities.ActivityID=Activities_ActAM.ActivityID" &
                             " JOIN Activities_ddk_Approve ON Activities_ddk_Approve.ActivityID = Activities.ActivityID " &
                             " WHERE IncludeInDDK=1" &
-                            " AND Activities_ActAM.ActAM=" & dogAM & "  AND Approved=1" &
+                            " AND Activities_ActAM.ActAM=" & studentAM & "  AND Approved=1" &
                             " GROUP BY Activities_ActAM.ActAM"
 
                         Dim Sql_PopulateGrades_RecNo As Integer = -10
