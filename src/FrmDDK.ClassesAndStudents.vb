@@ -55,9 +55,8 @@ Partial Public Class FrmDDK
         If chkShowAll.Checked = False Then sql = "SELECT DISTINCT Class AS Τμήμα FROM students WHERE class<>'' AND LEN(AM)<=" & AM_Length & " AND Class " & teacherClassesFilter & " ORDER BY Class"
 
 
-        Dim sqlx As String = sql
         Dim FunctionReturnValue As Integer = -10
-        dtClasses = RunSqlAccessR(sqlx, FunctionReturnValue, 0)
+        dtClasses = RunSqlAccessR(sql, FunctionReturnValue, 0)
         If dtClasses.Rows.Count > 0 Then
 
             RemoveHandler dgvClasses.SelectionChanged, AddressOf DgvClasses_SelectionChanged
