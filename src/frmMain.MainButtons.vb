@@ -83,11 +83,11 @@ Partial Public Class frmMain
         ' The stored privilege code is matched against these keys through ValueMember, so each
         ' position a user can hold needs an entry here.
         Dim dic As Dictionary(Of Integer, String) = New Dictionary(Of Integer, String)
-        dic.Add(CInt(5), "Καθηγητής")
-        dic.Add(CInt(4), "Βοηθός Διευθυντής")
-        dic.Add(CInt(3), "Βοηθός Διευθυντής Α")
-        dic.Add(CInt(2), "Διευθυντής")
-        dic.Add(CInt(0), "Διαχειριστής")
+        dic.Add(5, "Καθηγητής")
+        dic.Add(4, "Βοηθός Διευθυντής")
+        dic.Add(3, "Βοηθός Διευθυντής Α")
+        dic.Add(2, "Διευθυντής")
+        dic.Add(0, "Διαχειριστής")
         For Each kvp As KeyValuePair(Of Integer, String) In dic
             Dim drPrivilages As DataRow = dtPrivilages.NewRow
             drPrivilages("Θέση") = kvp.Value
