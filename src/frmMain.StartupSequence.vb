@@ -182,10 +182,9 @@ Partial Public Class frmMain
         Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\Nls\CodePage")
             macCodePage = key.GetValue("MACCP")
         End Using
-        Dim Chk13 As Object = macCodePage
         ' Late-bound comparison of the registry value with a string. This check only warns and
         ' startup continues.
-        If Chk13 = "65001" Then
+        If macCodePage = "65001" Then
             MsgBox("Λάθος Ρύθμιση. Η ρύθμιση Beta: Use Unicode UTF-8 for worldwide language support δεν πρέπει να είναι ενεργοποιημένη." + vbNewLine + "Η εφαρμογή δεν μπορεί να συνεχίσει γιατί υπάρχει η πιθανότητα να δημιουργήσει μη αναστρέψιμα προβλήματα στη λειτουργία του προγράμματος.", , " Κρίσιμο Σφάλμα! Λάθος Ρύθμιση")
         End If
 
@@ -194,9 +193,8 @@ Partial Public Class frmMain
             systemLanguage = key.GetValue("Default")
         End Using
 
-        Dim Chk12 As Object = systemLanguage
         ' Unlike the UTF-8 check, a wrong locale ends the application.
-        If Chk12 <> "0408" Then
+        If systemLanguage <> "0408" Then
             MsgBox("Λάθος System Locale. Η ρύθμιση System Locale των Windows πρέπει να είναι Greek." + vbNewLine + "Η εφαρμογή δεν μπορεί να συνεχίσει γιατί υπάρχει η πιθανότητα να δημιουργήσει μη αναστρέψιμα προβλήματα στη λειτουργία του προγράμματος.", , " Κρίσιμο Σφάλμα! Λάθος System Locale")
             End
         End If
