@@ -361,11 +361,11 @@ Partial Public Class frmMain
             If OverseeTestsEnabled And Not IsNothing(TimeTable_) Then
                 Dim dailyPeriods As Int32 = DecideOrario(GetDateTimeFromSQLServer())
                 Dim Location As String = ""
-                Dim bl As Boolean = True
-                GetOwnerOrLocation(Location, bl)
+                Dim showingOwner As Boolean = True
+                GetOwnerOrLocation(Location, showingOwner)
                 Dim hr As Int32 = FrmLogin.CalcPeriod()
                 ' The period must lie strictly between 0 and dailyPeriods.
-                If Not bl And Location <> "" And hr > 0 And hr < dailyPeriods Then
+                If Not showingOwner And Location <> "" And hr > 0 And hr < dailyPeriods Then
                     Dim DayName As String = GetDayNameByDate(GetDateTimeFromSQLServer())
                     ' Rows are filtered only by today's day name. The message shows when there are
                     ' none.

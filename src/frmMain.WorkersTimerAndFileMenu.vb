@@ -194,14 +194,14 @@ Partial Public Class frmMain
         End Select
         sqlText = "SELECT * FROM tblExtraDuties WHERE dtApproved = 1 And dtTeacherName='" & Replace(TeacherName, "'", "''") & "';"
         dt = RunSqlAccessR(sqlText, -10, 0)
-        Dim WeekDeputyMarch As Boolean = False
+        Dim hasActivityDuty As Boolean = False
         If dt.Rows.Count > 0 Then
             Dim distinctValues = dt.AsEnumerable().Select(Function(row) row("dtType")).Distinct()
             If distinctValues.Contains(19) Or distinctValues.Contains(1) Or distinctValues.Contains(16) Then
-                WeekDeputyMarch = True
+                hasActivityDuty = True
             End If
         End If
-        If UserCanEnterActivity Or WeekDeputyMarch Then
+        If UserCanEnterActivity Or hasActivityDuty Then
             Dim frmActs As New FrmActivities(True)
             frmActs.ShowDialog()
             frmActs.Dispose()
@@ -216,9 +216,9 @@ Partial Public Class frmMain
         Dim a As New AutoUpdate
         If a.CheckForInternetConnection = False Then Exit Sub
         My.Settings.local = True
-        Dim hstnm As String = If(InStr(DataSource, "\") > 0, Strings.Left(DataSource, InStr(DataSource, "\") - 1), DataSource)
+        Dim hostName As String = If(InStr(DataSource, "\") > 0, Strings.Left(DataSource, InStr(DataSource, "\") - 1), DataSource)
         Dim errmsg As String = ""
-        My.Settings.local = checkport(hstnm, 1433, errmsg)
+        My.Settings.local = checkport(hostName, 1433, errmsg)
         My.Settings.Save()
         If a.cab(CommandLine) Then
             End
