@@ -45,7 +45,7 @@ Partial Module MyModule
         Dim getStudents = (From Students In Students_
                            Where getClasses.Contains(Students("Class"))).Select(Function(Students) Students("StudentID")).ToList
 
-        Dim gjui = (From Students In Students_ Group Join StudentChoices In StudentChoices_ On Students("StudentID") Equals StudentChoices("StudentID") Into Group From StudentChoice In Group.DefaultIfEmpty() Order By Students("LastName"), Students("FirstName") Select Right(Students("AM"), AM_Length)).Distinct.ToList
+        Dim allStudentAMs = (From Students In Students_ Group Join StudentChoices In StudentChoices_ On Students("StudentID") Equals StudentChoices("StudentID") Into Group From StudentChoice In Group.DefaultIfEmpty() Order By Students("LastName"), Students("FirstName") Select Right(Students("AM"), AM_Length)).Distinct.ToList
         Dim getStudents2 = (From StudentChoices In StudentChoices_
                            Where getClasses.Contains(StudentChoices("Choice"))).Select(Function(StudentChoices) StudentChoices("StudentID")).ToList
         Dim getStudents3 = (From Students In Students_
