@@ -51,8 +51,6 @@ Partial Module MyModule
         Dim getStudents3 = (From Students In Students_
                           Where getStudents.Contains(Students("StudentID")) OrElse getStudents2.Contains(Students("StudentID"))).Select(Function(Students) Right(Students("AM"), AM_Length))
 
-        Dim SelectedStudentsAM = getStudents3
-
         Dim dt As New DataTable
         ' Each string is converted to Int32 when assigned, so a non-numeric AM throws. Leading
         ' zeros are also lost: with AM "000123" and AM_Length 4, Right gives "0123", which is
@@ -60,7 +58,7 @@ Partial Module MyModule
         dt.Columns.Add("AM", System.Type.GetType("System.Int32"))
         ' The query is only evaluated here. It selects students whose class or choice has a test
         ' declared between the two dates and the two periods.
-        For Each itm As String In SelectedStudentsAM
+        For Each itm As String In getStudents3
             Dim row As DataRow = dt.NewRow()
             row("AM") = itm
             dt.Rows.Add(row)
