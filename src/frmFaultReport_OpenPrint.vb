@@ -166,13 +166,13 @@ Public Class frmFaultReport_OpenPrint
             ' A period is 45 minutes and the division truncates, so 100 minutes is 2 periods.
             dr.Item("Χρόνος σε περιόδους") = teacherMin \ 45
 
-            Dim fil5 = Settings_.AsEnumerable().[Select](Function(Settings) Settings.Item("SchoolYear"))
+            Dim schoolYears = Settings_.AsEnumerable().[Select](Function(Settings) Settings.Item("SchoolYear"))
             ' The first four characters of SchoolYear in the first settings row give the year the
             ' weeks count from.
-            Dim rightaway2 As String = Strings.Left(fil5.ElementAtOrDefault(0), 4)
+            Dim schoolStartYear As String = Strings.Left(schoolYears.ElementAtOrDefault(0), 4)
             ' Weeks run from that year's date built with "/9/11" to the server date, and weeks
             ' start on Sunday.
-            Dim totweeks As Integer = DateDiff(DateInterval.WeekOfYear, CDate(rightaway2 & "/9/11"), GetDateTimeFromSQLServer(), vbSunday, vbFirstJan1)
+            Dim totweeks As Integer = DateDiff(DateInterval.WeekOfYear, CDate(schoolStartYear & "/9/11"), GetDateTimeFromSQLServer(), vbSunday, vbFirstJan1)
             ' Zero weeks give 0 instead of a division. Otherwise, for example, 900 minutes over 8
             ' weeks is 20 periods and then 2.
             If totweeks = 0 Then
@@ -398,19 +398,19 @@ JOIN tblPCProblems_ReportedProblem ON tblPCProblems_ReportedProblem.tblPCProblem
                 End If
         End Select
 
-        Dim anx = MsgBox("Σίγουρα θέλετε να διαγράψετε την επιλεγμένη αναφορά;" & vbNewLine &
+        Dim answer = MsgBox("Σίγουρα θέλετε να διαγράψετε την επιλεγμένη αναφορά;" & vbNewLine &
                          "Αν διαγραφεί η αναφορά δεν μποροεί να ανακτηθεί.",
                          MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "Διαγραφή αναφοράς")
 
-        If anx = MsgBoxResult.Yes Then
+        If answer = MsgBoxResult.Yes Then
             ' The sort state is kept before LoadStartScreen rebinds the grid.
             Dim sortedcol As DataGridViewColumn = tosort.SortedColumn
             Dim so As SortOrder = tosort.SortOrder
             ' The report is deleted first, then its solution rows, both by the same ID.
-            Dim sand As String = "DELETE FROM tblPCProblems WHERE PCProblemsID = " & cur
-            RunSqlAccessR(sand, -10, 0)
-            Dim sand1 As String = "DELETE FROM tblPCProblems_Solution WHERE tblPCProblems_ReportedProblemID = " & cur
-            RunSqlAccessR(sand1, -10, 0)
+            Dim deleteReportSql As String = "DELETE FROM tblPCProblems WHERE PCProblemsID = " & cur
+            RunSqlAccessR(deleteReportSql, -10, 0)
+            Dim deleteSolutionsSql As String = "DELETE FROM tblPCProblems_Solution WHERE tblPCProblems_ReportedProblemID = " & cur
+            RunSqlAccessR(deleteSolutionsSql, -10, 0)
             LoadStartScreen()
             MsgBox("Οι αναφορά έχει διαγραφεί με επιτυχία.",
                                              MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Διαγραφή αναφοράς")
