@@ -189,9 +189,9 @@ SELECT DISTINCT [Room] AS Αίθουσα FROM [TimeTable] WHERE TeacherName=@TM 
 
             Dim dt As DataTable = dgvResults.DataSource
 
-            Dim fTVC As New frmSMS
-            fTVC.txtSMS.Text = strSMS
-            fTVC.TreeViewFill()
+            Dim smsForm As New frmSMS
+            smsForm.txtSMS.Text = strSMS
+            smsForm.TreeViewFill()
 
             Dim arrListStudents() As String = Nothing
             For Each row As DataRow In dt.Rows
@@ -215,7 +215,7 @@ SELECT DISTINCT [Room] AS Αίθουσα FROM [TimeTable] WHERE TeacherName=@TM 
                 Dim TelExists As Boolean = False
 
                 For Each StudentToUse In arrListStudents
-                    Dim result As Boolean = CheckNode(fTVC.tvContacts.Nodes, StudentToUse, False)
+                    Dim result As Boolean = CheckNode(smsForm.tvContacts.Nodes, StudentToUse, False)
                     If result = True Then
                         TelExists = True
                     End If
@@ -223,18 +223,18 @@ SELECT DISTINCT [Room] AS Αίθουσα FROM [TimeTable] WHERE TeacherName=@TM 
 
                 ' The dialog opens only when at least one student was found in the contact tree.
                 If TelExists = True Then
-                    fTVC.ShowDialog()
+                    smsForm.ShowDialog()
                     ' A form shown with ShowDialog is not disposed on close, so it is disposed
                     ' here.
-                    fTVC.Dispose()
+                    smsForm.Dispose()
                 Else
                     MsgBox("Δεν υπάρχει καταχωρημένο τηλέφωνο για κανένα μαθητή/τρια." & vbNewLine &
                            "Η αποστολή του μηνύματος δεν μπορεί να πραγματοποιηθεί.", MsgBoxStyle.Information, "Δεν υπάρχει τηλέφωνο.")
-                    fTVC.Dispose()
+                    smsForm.Dispose()
                 End If
             Else
                 MsgBox("Δεν υπάρχουν μαθητές για αποστολή μηνύματος.", MsgBoxStyle.Information, "Ακύρωση αποστολής.")
-                fTVC.Dispose()
+                smsForm.Dispose()
             End If
 
         End If
