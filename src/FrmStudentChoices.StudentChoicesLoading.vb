@@ -347,8 +347,8 @@ NextRow2:
                 TestTable = Students_.Copy
                 For Each row As DataRow In TestTable.Rows
                     If row("AM") <> 0 And row("AM").ToString.Length > AM_Length Then
-                        Dim mamm As Integer = Strings.Right(row("AM").ToString, AM_Length)
-                        strSql = "SELECT * FROM Students WHERE AM=" & mamm
+                        Dim shortAM As Integer = Strings.Right(row("AM").ToString, AM_Length)
+                        strSql = "SELECT * FROM Students WHERE AM=" & shortAM
                         Dim dt11 As DataTable = RunSqlAccessR(strSql, -10, 0)
                         If dt11.Rows.Count = 0 Then
                             strSql = "Delete FROM Students WHERE StudentID=" & row("StudentID") & ";"
