@@ -1,9 +1,9 @@
 Public Class frmTTRooms
-#Region "Decrease Form Size Procedure"
+#Region "Hide Results Procedure"
     ''' <summary>
     ''' Only hides the result grids, labels and the reserve button; no size is changed.
     ''' </summary>
-    Private Sub DecreaseFormSize()
+    Private Sub HideResults()
         dgvFreeRoom.Visible = False
         lblRooms.Visible = False
         dgvFreePeriod.Visible = False
@@ -17,7 +17,7 @@ Public Class frmTTRooms
     ''' Opening any list or the calendar hides all results until a new choice redraws them.
     ''' </summary>
     Private Sub cmbPeriod_DropDown(sender As Object, e As EventArgs) Handles cmbRoom.DropDown, cmbPeriod.DropDown, DateTimePicker1.DropDown
-        DecreaseFormSize()
+        HideResults()
     End Sub
     ''' <summary>
     ''' Focusing the date or the period switches to free-room mode. That runs
@@ -281,7 +281,7 @@ Public Class frmTTRooms
             Cursor = Cursors.WaitCursor
             dgvFreePeriod.Visible = False
             lblPeriodoi.Visible = False
-            DecreaseFormSize()
+            HideResults()
             ' Reruns the period query, so results come back when switching to this mode with a
             ' period already chosen.
             If cmbPeriod.SelectedIndex <> -1 Then
@@ -296,7 +296,7 @@ Public Class frmTTRooms
             Cursor = Cursors.WaitCursor
             dgvFreeRoom.Visible = False
             lblRooms.Visible = False
-            DecreaseFormSize()
+            HideResults()
             If cmbRoom.SelectedIndex <> -1 Then
                 cmbRoom_SelectedIndexChanged(cmbRoom, Nothing)
             End If
@@ -306,7 +306,7 @@ Public Class frmTTRooms
             Cursor = Cursors.WaitCursor
             dgvFreeRoom.Visible = False
             lblRooms.Visible = False
-            DecreaseFormSize()
+            HideResults()
             If cmbRoom.SelectedIndex <> -1 Then
                 cmbRoom_SelectedIndexChanged(cmbRoom, Nothing)
             End If
