@@ -79,8 +79,7 @@ Public Class frmExcusePermit_Open
     End Sub
     Private Sub txtSearch_TextChanged(sender As Object, e As EventArgs) Handles txtSearch.TextChanged
         ' Every keystroke reruns the whole query.
-        Dim _SearchString As String = txtSearch.Text
-        LoadStudents(_SearchString)
+        LoadStudents(txtSearch.Text)
     End Sub
     Private Sub LoadStudents(SearchString As String)
         ' The search text is inserted inside quoted SQL literals, so a quote would end the literal
