@@ -57,42 +57,42 @@ Partial Module MyModule
     Function DecideOrario(dt As Date) As Integer 'to return the right schedule size as the number of periods
         Dim s As String = "EXEC DecideOrario"
         Dim dt1 As DataTable = RunSqlAccessR(s)
-        'Set default values for DT2 and Orario
+        'Set default values for Orario7 and Orario
         Dim x As Integer
         Dim Orario As String(,)
 
-        Dim temp As String(), ds() As String, perSat As String()
+        Dim temp As String(), ds() As String, days8 As String()
         ' This holds 7 periods; each "start-end" entry of per7 fills one row, and an eighth entry
         ' would overflow it.
-        Dim DT2 As String(,) = New String(6, 1) {}
+        Dim Orario7 As String(,) = New String(6, 1) {}
         x = 0 'counter for 7th class
 
         ' Only the first row returned by DecideOrario is read.
         temp = Split(dt1.Rows(0).Item("per7"), ";")
-        For Each business As String In temp
-            ds = Split(business, "-")
-            DT2(x, 0) = ds(0)
-            DT2(x, 1) = ds(1)
+        For Each periodEntry As String In temp
+            ds = Split(periodEntry, "-")
+            Orario7(x, 0) = ds(0)
+            Orario7(x, 1) = ds(1)
             x = x + 1
         Next
 
         Dim Orario8 As String(,) = New String(7, 1) {}
         x = 0
         temp = Split(dt1.Rows(0).Item("per8"), ";")
-        For Each business As String In temp
-            ds = Split(business, "-")
+        For Each periodEntry As String In temp
+            ds = Split(periodEntry, "-")
             Orario8(x, 0) = ds(0)
             Orario8(x, 1) = ds(1)
             x = x + 1
         Next
 
 
-        perSat = Split(dt1.Rows(0).Item("days8"), ";")
+        days8 = Split(dt1.Rows(0).Item("days8"), ";")
         ' The 8-period schedule is used only on days listed in days8.
-        If perSat.Contains(CStr(GetDayNameByDate(dt))) Then
+        If days8.Contains(CStr(GetDayNameByDate(dt))) Then
             Orario = Orario8
         Else
-            Orario = DT2
+            Orario = Orario7
         End If
 
         ' Length counts every cell, so a 7x2 array gives 14/2 = 7, even if per7 has fewer entries.
