@@ -96,8 +96,7 @@ Partial Module MyModule
         End If
 
         ' Length counts every cell, so a 7x2 array gives 14/2 = 7, even if per7 has fewer entries.
-        Dim nper As Integer = Int(Orario.Length / 2) '8 or 7 depending on the day of the week
-        Return nper
+        Return Int(Orario.Length / 2) '8 or 7 depending on the day of the week
     End Function
 
     Public Sub OpenVK()
