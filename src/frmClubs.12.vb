@@ -1,3 +1,0 @@
-Partial Public Class frmClubs
-    Inherits System.Windows.Forms.Form
-End Class
