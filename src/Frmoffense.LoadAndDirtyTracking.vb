@@ -231,12 +231,12 @@ Partial Public Class Frmoffense
                     tblExtraDuties_ = RunSqlAccessR(sql, -10, 0)
 
                     ' The query is deferred and runs when Count enumerates it.
-                    Dim foo = (From ExtraDuty In tblExtraDuties_
+                    Dim TeacherDuties = (From ExtraDuty In tblExtraDuties_
                                Where ClassString.Contains(ExtraDuty.Item("dtClass")) AndAlso ExtraDuty.Item("dtTeacherName").ToString() = TeacherName
                                Select dtClass = ExtraDuty("dtClass"), dtTeacherName = ExtraDuty("dtTeacherName"), dtType = ExtraDuty("dtType"))
 
                     'If Database Has Record then show buttons or else do not.
-                    If foo.Count > 0 Then
+                    If TeacherDuties.Count > 0 Then
                         'Show Buttons and Links.
                         cmdEnableEditing.Visible = True
                         cmdPunish.Visible = True

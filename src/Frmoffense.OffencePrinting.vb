@@ -646,13 +646,13 @@ Partial Public Class Frmoffense
                     leftMargin = e.MarginBounds.Left
                     stringFormat.Alignment = StringAlignment.Near
                     ' The time is appended only when it is not empty.
-                    Dim Abcd As String = "Οι γονείς/κηδεμόνες ενημερώθηκαν " & atbl1Clone.Rows(0).Item("ofPun_ContactMeans") & " για την καταγγελία από τη διεύθυνση του σχολείου στις " & CDate(atbl1Clone.Rows(0).Item("ofPun_ContactDate")).ToString("dd/MM/yyyy") & If(atbl1Clone.Rows(0).Item("ofPun_ContactTime") <> "", " και ώρα " & atbl1Clone.Rows(0).Item("ofPun_ContactTime"), "")
-                    If CBool(atbl1Clone.Rows(0).Item("ofPun_SavedTemp")) Then Abcd = "Επικοινωνία με τους γονείς/κηδεμόνες: Δεν έχει εξεταστεί ακόμα το παράπτωμα"
+                    Dim ParentsContactText As String = "Οι γονείς/κηδεμόνες ενημερώθηκαν " & atbl1Clone.Rows(0).Item("ofPun_ContactMeans") & " για την καταγγελία από τη διεύθυνση του σχολείου στις " & CDate(atbl1Clone.Rows(0).Item("ofPun_ContactDate")).ToString("dd/MM/yyyy") & If(atbl1Clone.Rows(0).Item("ofPun_ContactTime") <> "", " και ώρα " & atbl1Clone.Rows(0).Item("ofPun_ContactTime"), "")
+                    If CBool(atbl1Clone.Rows(0).Item("ofPun_SavedTemp")) Then ParentsContactText = "Επικοινωνία με τους γονείς/κηδεμόνες: Δεν έχει εξεταστεί ακόμα το παράπτωμα"
                     Dim newLines As Integer
-                    GetTextThatFitsLength(e, Abcd, e.MarginBounds.Width - leftMargin + e.MarginBounds.Left, 150, aFontN, newLines)
+                    GetTextThatFitsLength(e, ParentsContactText, e.MarginBounds.Width - leftMargin + e.MarginBounds.Left, 150, aFontN, newLines)
                     ' Gives 20 units of height per line, using the count left in newLines.
                     arect0 = New RectangleF(leftMargin, topMargin, e.MarginBounds.Width - leftMargin + e.MarginBounds.Left, newLines * 20)
-                    e.Graphics.DrawString(Abcd, aFontN, aBrush, arect0, stringFormat)
+                    e.Graphics.DrawString(ParentsContactText, aFontN, aBrush, arect0, stringFormat)
                     leftMargin = leftMargin + arect0.Width
 
                     topMargin = topMargin + arect0.Height
@@ -678,11 +678,11 @@ Partial Public Class Frmoffense
                 Else
                     leftMargin = e.MarginBounds.Left
                     stringFormat.Alignment = StringAlignment.Near
-                    Dim Abcd As String = "Δεν υπήρξε επικοινωνία του σχολείου με τους γονείς/κηδεμόνες"
+                    Dim ParentsContactText As String = "Δεν υπήρξε επικοινωνία του σχολείου με τους γονείς/κηδεμόνες"
                     Dim newLines As Integer
-                    GetTextThatFitsLength(e, Abcd, e.MarginBounds.Width - leftMargin + e.MarginBounds.Left, 150, aFontN, newLines)
+                    GetTextThatFitsLength(e, ParentsContactText, e.MarginBounds.Width - leftMargin + e.MarginBounds.Left, 150, aFontN, newLines)
                     arect0 = New RectangleF(leftMargin, topMargin, e.MarginBounds.Width - leftMargin + e.MarginBounds.Left, newLines * 20)
-                    e.Graphics.DrawString(Abcd, aFontN, aBrush, arect0, stringFormat)
+                    e.Graphics.DrawString(ParentsContactText, aFontN, aBrush, arect0, stringFormat)
                     leftMargin = leftMargin + arect0.Width
                     topMargin = topMargin + arect0.Height
                     topMargin += 22

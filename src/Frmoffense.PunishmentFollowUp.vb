@@ -41,10 +41,10 @@ Partial Public Class Frmoffense
             MsgBox("Το παράθυρο με το ιστορικό των τιμωριών είναι ήδη ανοικτό." & vbCrLf & "Παρακαλώ κλείστε το παράθυρο με την καταγγελία για να το ενεργοποιήσετε.", MsgBoxStyle.OkOnly, "Παράθυρο ήδη ανοικτό")
             Exit Sub
         End If
-        Dim World As New FrmViewStudentPunishments(cbPun_Students.SelectedValue, UserPrivilages <= 3)
-        World.ShowDialog()
+        Dim frmPunishments As New FrmViewStudentPunishments(cbPun_Students.SelectedValue, UserPrivilages <= 3)
+        frmPunishments.ShowDialog()
         ' A form shown with ShowDialog is not disposed on close, so it is disposed here.
-        World.Dispose()
+        frmPunishments.Dispose()
     End Sub
 
     Function IsFormOpen(ByVal frm As String) As Boolean
@@ -141,9 +141,9 @@ Partial Public Class Frmoffense
                 st = cbPun_Students.SelectedValue
                 cbPun_Students.SelectedIndex = 0
             End If
-            Dim World As New frmOffence_Assign(st, OffenceID, UserPrivilages <= 3)
-            World.ShowDialog()
-            World.Dispose()
+            Dim frmAssign As New frmOffence_Assign(st, OffenceID, UserPrivilages <= 3)
+            frmAssign.ShowDialog()
+            frmAssign.Dispose()
             Me.Cursor = Cursors.Default
         Else
             MessageBox.Show("Δεν έχει επιβληθεί ποινή στον μαθητή/τριά ή για την ποινή που επιβλήθηκε δεν χρειάζεται άλλη ενέργεια", "Ποινή", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)

@@ -343,7 +343,7 @@ Partial Public Class Frmoffense
         Dim StudentID As Integer = dgvStudents.CurrentRow.Cells("StudentID").Value
 
         ' The query is deferred and re-evaluated at each FirstOrDefault in the condition below.
-        Dim ΕxtraDutyType_ = From ExtraDuty In tblExtraDuties_
+        Dim ExtraDutyType_ = From ExtraDuty In tblExtraDuties_
                              Where ExtraDuty!dtTeacherName = TeacherName
                              Select ExtraDuty!dtType
 
@@ -352,7 +352,7 @@ Partial Public Class Frmoffense
         ' Contact details are shown only below privilege level 4, or when this teacher's duty type
         ' is 1 or 16. Only the first matching duty row is used. VB's Or evaluates every operand,
         ' so the query runs for each FirstOrDefault.
-        If UserPrivilages() < 4 Or ΕxtraDutyType_.FirstOrDefault = 1 Or ΕxtraDutyType_.FirstOrDefault = 16 Then
+        If UserPrivilages() < 4 Or ExtraDutyType_.FirstOrDefault = 1 Or ExtraDutyType_.FirstOrDefault = 16 Then
 
             GetDetails(AM)
 
