@@ -223,9 +223,9 @@ Partial Public Class Frmoffense
                                                          Where StudentArr.Contains(Students.Item("StudentID"))
                                                          Select Students("Class")).Distinct.ToList
 
-                    'check if teacher is duty teacher, step-5 filter 1
+                    'check if teacher is duty teacher
                     '----------------------------------------------------------------------------------------------------
-                    'Variables used in step-5 Filter 1
+                    'Variables used in this check
                     'class teacher in "dtClass", teachers name in "dtTeacherName", type of duty in "dtType"
                     sql = "SELECT * FROM tblExtraDuties WHERE dtApproved=1;"
                     tblExtraDuties_ = RunSqlAccessR(sql, -10, 0)
