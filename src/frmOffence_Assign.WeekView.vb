@@ -356,13 +356,13 @@ Partial Public Class frmOffence_Assign
                     Next
 
                     Dim tbl As DataTable = Nothing
-                    Dim SQL_Command_Τbl As String = ""
+                    Dim SQL_Command_Tbl As String = ""
 
                     ' The first SELECT finds tests for the student's choices and the second for
                     ' the student's class, both within dtpFrom..dtpTo inclusive. UNION returns
                     ' each test once even if both parts find it. The dates are written as
                     ' yyyy/MM/dd text.
-                    SQL_Command_Τbl =
+                    SQL_Command_Tbl =
 "SELECT [DeclareTestID]
       ,[tstTmSynd]
       ,[tstSubject]
@@ -402,7 +402,7 @@ Partial Public Class frmOffence_Assign
   JOIN Students ON Students.Class=tstTmSynd
   WHERE tstTestDate>='" & dtpFrom.Value.ToString("yyyy/MM/dd") & "' AND tstTestDate<='" & dtpTo.Value.ToString("yyyy/MM/dd") & "' AND AM=" & StudentAM
 
-                    tbl = RunSqlAccessR(SQL_Command_Τbl, -10, 0)
+                    tbl = RunSqlAccessR(SQL_Command_Tbl, -10, 0)
 
                     'Display the dataGridview Columns names
                     '--------Εμφάνιση των ονομάτων στις στήλες του dataGirdView
