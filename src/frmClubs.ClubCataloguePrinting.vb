@@ -46,8 +46,8 @@ Partial Public Class frmClubs
         Dim fontTableHeaderTitle0 = New System.Drawing.Font(font_family, font_size, font_style)
         Dim fontTableTitle0 = New System.Drawing.Font(font_family, font_size - 3, font_style)
 
-        Dim GreekBrush As Brush = Brushes.Black
-        Dim GreekPen As Pen = System.Drawing.Pens.Black
+        Dim BlackBrush As Brush = Brushes.Black
+        Dim BlackPen As Pen = System.Drawing.Pens.Black
 
         Dim NumberOftables As Integer = 1
 
@@ -163,7 +163,7 @@ Partial Public Class frmClubs
                 NewLine.Alignment = StringAlignment.Center
                 NewLine.LineAlignment = StringAlignment.Center
                 rectF = New RectangleF(gap, row, AAwidth, 30)
-                e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                 e.Graphics.DrawString("ΑΑ",
                               fontHeaderTableTitle, Brushes.Black,
                               rectF, NewLine)
@@ -172,7 +172,7 @@ Partial Public Class frmClubs
                 NewLine.Alignment = StringAlignment.Center
                 NewLine.LineAlignment = StringAlignment.Center
                 rectF = New RectangleF(gap, row, Tmimawidth, 30)
-                e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                 e.Graphics.DrawString("Τμήμα",
                               fontHeaderTableTitle, Brushes.Black,
                               rectF, NewLine)
@@ -181,7 +181,7 @@ Partial Public Class frmClubs
                 NewLine.Alignment = StringAlignment.Center
                 NewLine.LineAlignment = StringAlignment.Center
                 rectF = New RectangleF(gap, row, AMwidth, 30)
-                e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                 e.Graphics.DrawString("ΑΜ",
                               fontHeaderTableTitle, Brushes.Black,
                               rectF, NewLine)
@@ -191,7 +191,7 @@ Partial Public Class frmClubs
                 NewLine.Alignment = StringAlignment.Center
                 NewLine.LineAlignment = StringAlignment.Center
                 rectF = New RectangleF(gap, row, Onomwidth, 30)
-                e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                 e.Graphics.DrawString("Ονοματεπώνυμο",
                               fontHeaderTableTitle, Brushes.Black,
                               rectF, NewLine)
@@ -203,7 +203,7 @@ Partial Public Class frmClubs
                     NewLine.Alignment = StringAlignment.Center
                     NewLine.LineAlignment = StringAlignment.Center
                     rectF = New RectangleF(gap, row, Phone1width, 30)
-                    e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                    e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                     e.Graphics.DrawString("",
                                   fontHeaderTableTitle, Brushes.Black,
                                   rectF, NewLine)
@@ -212,7 +212,7 @@ Partial Public Class frmClubs
                     NewLine.Alignment = StringAlignment.Center
                     NewLine.LineAlignment = StringAlignment.Center
                     rectF = New RectangleF(gap, row, Phone2width, 30)
-                    e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                    e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                     e.Graphics.DrawString("",
                                   fontHeaderTableTitle, Brushes.Black,
                                   rectF, NewLine)
@@ -221,7 +221,7 @@ Partial Public Class frmClubs
                     NewLine.Alignment = StringAlignment.Center
                     NewLine.LineAlignment = StringAlignment.Center
                     rectF = New RectangleF(gap, row, Phone3width, 30)
-                    e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                    e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                     e.Graphics.DrawString("",
                                   fontHeaderTableTitle, Brushes.Black,
                                   rectF, NewLine)
@@ -232,7 +232,7 @@ Partial Public Class frmClubs
                         NewLine.Alignment = StringAlignment.Center
                         NewLine.LineAlignment = StringAlignment.Center
                         rectF = New RectangleF(gap, row, Phone1width, 30)
-                        e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                        e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                         e.Graphics.DrawString("Κιν. Μαθ.",
                                       fontHeaderTableTitle, Brushes.Black,
                                       rectF, NewLine)
@@ -241,7 +241,7 @@ Partial Public Class frmClubs
                         NewLine.Alignment = StringAlignment.Center
                         NewLine.LineAlignment = StringAlignment.Center
                         rectF = New RectangleF(gap, row, Phone2width, 30)
-                        e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                        e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                         e.Graphics.DrawString("Κιν. Πατ.",
                                       fontHeaderTableTitle, Brushes.Black,
                                       rectF, NewLine)
@@ -250,7 +250,7 @@ Partial Public Class frmClubs
                         NewLine.Alignment = StringAlignment.Center
                         NewLine.LineAlignment = StringAlignment.Center
                         rectF = New RectangleF(gap, row, Phone3width, 30)
-                        e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                        e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                         e.Graphics.DrawString("Κιν. Μητ.",
                                       fontHeaderTableTitle, Brushes.Black,
                                       rectF, NewLine)
@@ -331,7 +331,7 @@ Partial Public Class frmClubs
                         NewLine.Alignment = StringAlignment.Near
                         NewLine.LineAlignment = StringAlignment.Center
                         rectF = New RectangleF(gap, row, AAwidth, 30)
-                        e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                        e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                         e.Graphics.DrawString(CStr(LastRec_),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -340,7 +340,7 @@ Partial Public Class frmClubs
                         NewLine.Alignment = StringAlignment.Center
                         NewLine.LineAlignment = StringAlignment.Center
                         rectF = New RectangleF(gap, row, Tmimawidth, 30)
-                        e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                        e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                         e.Graphics.DrawString(row_("Τμήμα"),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -349,7 +349,7 @@ Partial Public Class frmClubs
                         NewLine.Alignment = StringAlignment.Near
                         NewLine.LineAlignment = StringAlignment.Center
                         rectF = New RectangleF(gap, row, AMwidth, 30)
-                        e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                        e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                         ' When clubs_doNOTprintAM is set, the ΑΜ box is still drawn but left
                         ' empty, so the column layout does not shift.
                         If Not clubs_doNOTprintAM Then e.Graphics.DrawString(row_("AM"),
@@ -360,7 +360,7 @@ Partial Public Class frmClubs
                         NewLine.Alignment = StringAlignment.Near
                         NewLine.LineAlignment = StringAlignment.Center
                         rectF = New RectangleF(gap, row, Onomwidth, 30)
-                        e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                        e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                         e.Graphics.DrawString(row_("Επώνυμο") & " " & row_("Όνομα"),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -370,7 +370,7 @@ Partial Public Class frmClubs
                             NewLine.Alignment = StringAlignment.Center
                             NewLine.LineAlignment = StringAlignment.Center
                             rectF = New RectangleF(gap, row, Phone1width, 30)
-                            e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                            e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                             e.Graphics.DrawString("",
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -379,7 +379,7 @@ Partial Public Class frmClubs
                             NewLine.Alignment = StringAlignment.Center
                             NewLine.LineAlignment = StringAlignment.Center
                             rectF = New RectangleF(gap, row, Phone2width, 30)
-                            e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                            e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                             e.Graphics.DrawString("",
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -388,7 +388,7 @@ Partial Public Class frmClubs
                             NewLine.Alignment = StringAlignment.Center
                             NewLine.LineAlignment = StringAlignment.Center
                             rectF = New RectangleF(gap, row, Phone3width, 30)
-                            e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                            e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                             e.Graphics.DrawString("",
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -398,7 +398,7 @@ Partial Public Class frmClubs
                                 NewLine.Alignment = StringAlignment.Center
                                 NewLine.LineAlignment = StringAlignment.Center
                                 rectF = New RectangleF(gap, row, Phone1width, 30)
-                                e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                                e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                                 e.Graphics.DrawString(row_("Κινητό Μαθ.").ToString(),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -407,7 +407,7 @@ Partial Public Class frmClubs
                                 NewLine.Alignment = StringAlignment.Center
                                 NewLine.LineAlignment = StringAlignment.Center
                                 rectF = New RectangleF(gap, row, Phone2width, 30)
-                                e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                                e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                                 e.Graphics.DrawString(row_("Κινητό Πατ.").ToString(),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
@@ -416,7 +416,7 @@ Partial Public Class frmClubs
                                 NewLine.Alignment = StringAlignment.Center
                                 NewLine.LineAlignment = StringAlignment.Center
                                 rectF = New RectangleF(gap, row, Phone3width, 30)
-                                e.Graphics.DrawRectangle(GreekPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
+                                e.Graphics.DrawRectangle(BlackPen, rectF.X, rectF.Y, rectF.Width, rectF.Height)
                                 e.Graphics.DrawString(row_("Κινητό Μητ.").ToString(),
                                               fontHeaderTableTitle, Brushes.Black,
                                               rectF, NewLine)
