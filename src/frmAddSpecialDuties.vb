@@ -294,7 +294,7 @@ Public Class frmAddSpecialDuties
         ' CStr of an empty selection gives Nothing, which leads to SelectedValue 0 below. The
         ' value is restored as the Int32 of the Κωδικός column.
         Dim CurValue As String = CStr(CurrentCombo.SelectedValue)
-        Dim CurrComboName As String = CStr(CurrentCombo.Name)
+        Dim CurrComboName As String = CurrentCombo.Name
         Dim CurrComboFirst As Integer = CInt(Mid(CurrComboName,
                                     CurrComboName.IndexOf("_") + Len("_") + 1,
                                     CurrComboName.IndexOf("__") - (CurrComboName.IndexOf("_") + 1)))
@@ -443,7 +443,7 @@ Public Class frmAddSpecialDuties
         ' The current choice is restored by key, so it survives the rebuild only while the list
         ' for this row's duty type keeps the same order.
         Dim CurValue As String = CStr(CurrentCombo.SelectedValue)
-        Dim CurrComboName As String = CStr(CurrentCombo.Name)
+        Dim CurrComboName As String = CurrentCombo.Name
         Dim CurrComboFirst As Integer = CInt(Mid(CurrComboName,
                                                  CurrComboName.IndexOf("_") + Len("_") + 1,
                                                  CurrComboName.IndexOf("__") - (CurrComboName.IndexOf("_") + 1)))
