@@ -66,8 +66,7 @@ Partial Public Class frmClubs
         Dim Cmd As String
         Cmd = "SELECT SchoolName, SchoolYear FROM Settings"
         ' Only the first Settings row is read.
-        Dim obj As Object = RunSqlAccessR(Cmd, -10, 0)
-        Dim dt As DataTable = DirectCast(obj, DataTable)
+        Dim dt As DataTable = RunSqlAccessR(Cmd, -10, 0)
 
         ' Without a settings row the sub exits before drawing anything. HasMorePages stays False,
         ' so the print job ends here.
