@@ -1,4 +1,0 @@
-Partial Public Class FrmExcusePermit
-    Inherits System.Windows.Forms.Form
-
-End Class
