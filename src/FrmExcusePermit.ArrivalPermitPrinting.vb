@@ -35,9 +35,9 @@ Partial Public Class FrmExcusePermit
         PageNo = 1
         LastRec = 0
 
-        Dim Document__1 As New PrintDocument
-        AddHandler Document__1.PrintPage, AddressOf PrintDocument2_In_PrintPage
-        AddHandler Document__1.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
+        Dim pDoc As New PrintDocument
+        AddHandler pDoc.PrintPage, AddressOf PrintDocument2_In_PrintPage
+        AddHandler pDoc.BeginPrint, Sub(s As Object, ev As PrintEventArgs)
                                                PageNo = 1
                                                LastRec = 0
                                            End Sub
@@ -45,44 +45,44 @@ Partial Public Class FrmExcusePermit
         Dim PrintDialog1 As New PrintDialog
         Dim result As DialogResult
         '-----------------
-        Document__1.DefaultPageSettings.Landscape = False        'Orismos prosanatolismou se Portrait
+        pDoc.DefaultPageSettings.Landscape = False        'Orismos prosanatolismou se Portrait
         '-----------------
-        For IndexRecord As Integer = 0 To Document__1.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1                        ' - 1 because external Loop starts from 0
+        For IndexRecord As Integer = 0 To pDoc.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1                        ' - 1 because external Loop starts from 0
             ' Takes the first A4 size the printer offers. If there is none, the printer's default
             ' paper stays in use.
-            If Not (Document__1.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord).Kind = PaperKind.A4) Then
+            If Not (pDoc.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord).Kind = PaperKind.A4) Then
                 Continue For
             Else
-                Document__1.DefaultPageSettings.PaperSize = Document__1.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord)
+                pDoc.DefaultPageSettings.PaperSize = pDoc.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord)
                 Exit For
             End If
         Next
         '-----------------
-        Document__1.DefaultPageSettings.Margins.Left = 50
-        Document__1.DefaultPageSettings.Margins.Right = 50
-        Document__1.DefaultPageSettings.Margins.Top = 50
-        Document__1.DefaultPageSettings.Margins.Bottom = 50
-        PrintDialog1.Document = Document__1
+        pDoc.DefaultPageSettings.Margins.Left = 50
+        pDoc.DefaultPageSettings.Margins.Right = 50
+        pDoc.DefaultPageSettings.Margins.Top = 50
+        pDoc.DefaultPageSettings.Margins.Bottom = 50
+        PrintDialog1.Document = pDoc
         result = PrintDialog1.ShowDialog()
         ' Any result other than OK opens a preview of the same document instead of printing.
         If result = DialogResult.OK Then
             '-----------------
-            For IndexRecord As Integer = 0 To Document__1.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1                        ' - 1 because external Loop starts from 0
+            For IndexRecord As Integer = 0 To pDoc.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1                        ' - 1 because external Loop starts from 0
                 ' The A4 search is repeated because the user may have picked another printer in
                 ' the dialog, and that printer has its own list of paper sizes. If no A4 entry
                 ' exists, the paper size is left as it was.
-                If Not (Document__1.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord).Kind = PaperKind.A4) Then
+                If Not (pDoc.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord).Kind = PaperKind.A4) Then
                     Continue For
                 Else
-                    Document__1.DefaultPageSettings.PaperSize = Document__1.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord)
+                    pDoc.DefaultPageSettings.PaperSize = pDoc.DefaultPageSettings.PrinterSettings.PaperSizes(IndexRecord)
                     Exit For
                 End If
             Next
             '-----------------
-            Document__1.Print()
+            pDoc.Print()
         Else
             Dim PPV As New PrintPreviewDialog
-            PPV.Document = Document__1
+            PPV.Document = pDoc
             PPV.ShowDialog()
         End If
 

@@ -162,24 +162,24 @@ Partial Public Class FrmExcusePermit
 
     Private Sub OpenPermit()
         Me.Cursor = Cursors.WaitCursor
-        Dim frmExcusePermit_Open_1 = New frmExcusePermit_Open
+        Dim openForm = New frmExcusePermit_Open
 
         If dgvStudents_In_Out.Name = dgvStudents.Name Then
-            frmExcusePermit_Open_1._OutPermit = True
+            openForm._OutPermit = True
         Else
-            frmExcusePermit_Open_1._OutPermit = False
+            openForm._OutPermit = False
         End If
 
-        frmExcusePermit_Open_1.ShowDialog()
-        If Not frmExcusePermit_Open_1.tblExcusePermitID = -1 Then
+        openForm.ShowDialog()
+        If Not openForm.tblExcusePermitID = -1 Then
             tblExcusePermitID = -1
             LoadExcusePermit()
 
-            tblExcusePermitID = frmExcusePermit_Open_1.tblExcusePermitID
-            OpenAsGroup = frmExcusePermit_Open_1.OpenAsGroup
+            tblExcusePermitID = openForm.tblExcusePermitID
+            OpenAsGroup = openForm.OpenAsGroup
             LoadExcusePermit()
         End If
-        frmExcusePermit_Open_1.Dispose()
+        openForm.Dispose()
         Me.Cursor = Cursors.Default
     End Sub
 
