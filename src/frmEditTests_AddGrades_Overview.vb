@@ -128,11 +128,11 @@ Public Class frmEditTests_AddGrades_Overview
         For Each test In tstList
             ' Test columns are named by day and month only.
             Dim dtTestDate = CDate(test.tstTestDate).ToString("dd/MM")
-            Dim dtw As Integer = test.DeclareTestID
+            Dim testID As Integer = test.DeclareTestID
             If Not newdt.Columns.Contains(dtTestDate) Then newdt.Columns.Add(dtTestDate, Type.GetType("System.String"))
             For Each row As DataRow In newdt.Rows
-                Dim dtx As Integer = row("StudentID")
-                Dim all = sqldt.AsEnumerable().Where(Function(sql) sql("DeclareTestID") = dtw And sql("StudentID") = dtx)
+                Dim studentID As Integer = row("StudentID")
+                Dim all = sqldt.AsEnumerable().Where(Function(sql) sql("DeclareTestID") = testID And sql("StudentID") = studentID)
                 Dim Result = From sql In all Select Grade = sql.Item("Grade")
                 If Result.Count > 0 Then
                     row(dtTestDate) = Result(0)
@@ -273,7 +273,7 @@ Public Class frmEditTests_AddGrades_Overview
         Dim doctoprint As New System.Drawing.Printing.PrintDocument()
         AddHandler doctoprint.PrintPage, AddressOf PrintDocument2_PrintPage
         ' Εντοπίζω τους εκτυπωτές
-        Dim PirntDialog2 As New PrintDialog()
+        Dim printDlg As New PrintDialog()
         ' Margins are in hundredths of an inch. If the printer lists no A4 size, its default paper
         ' stays.
         doctoprint.DefaultPageSettings.Landscape = True
@@ -289,9 +289,9 @@ Public Class frmEditTests_AddGrades_Overview
         doctoprint.DefaultPageSettings.Margins.Bottom = 80
 
 
-        PirntDialog2.Document = doctoprint
+        printDlg.Document = doctoprint
         ' Αποθηκεύω τον επιλεγμένο εκτυπωτή
-        Dim x = PirntDialog2.ShowDialog()
+        Dim x = printDlg.ShowDialog()
         ' Αν κάνω εκτύπωση
         If x = System.Windows.Forms.DialogResult.OK Then
             doctoprint.Print()
