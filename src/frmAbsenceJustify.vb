@@ -506,13 +506,13 @@ Public Class frmAbsenceJustify
     Private Sub DgvClasses_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvClasses.CellDoubleClick
         Me.Cursor = Cursors.WaitCursor
         ' Opens frmTotals modally in class mode for the selected class.
-        Dim clsa As New frmTotals
-        clsa.chkClass.Checked = True
-        clsa.lblTeacherOrClass.Text = dgvClasses.CurrentCell.Value
-        clsa.ShowDialog()
+        Dim totalsForm As New frmTotals
+        totalsForm.chkClass.Checked = True
+        totalsForm.lblTeacherOrClass.Text = dgvClasses.CurrentCell.Value
+        totalsForm.ShowDialog()
         Me.Cursor = Cursors.Default
 
-        clsa = Nothing
+        totalsForm = Nothing
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -545,14 +545,14 @@ Public Class frmAbsenceJustify
             (From Students In Students_
             Where Students("AM") = dgvWeek.CurrentRow.Cells("AM").Value Select Students("StudentID")).First
 
-            Dim tSDT As New frmStudentAbsenceDetails
-            tSDT.chkCurrentTeacherOnly.Checked = 0 'False
-            tSDT.chkShowTotalAbsents.Checked = 1 'True
-            tSDT.lblID.Text = selectedStudentID
-            tSDT.ShowDialog()
+            Dim detailsForm As New frmStudentAbsenceDetails
+            detailsForm.chkCurrentTeacherOnly.Checked = 0 'False
+            detailsForm.chkShowTotalAbsents.Checked = 1 'True
+            detailsForm.lblID.Text = selectedStudentID
+            detailsForm.ShowDialog()
 
             Me.Cursor = Cursors.Default
-            tSDT = Nothing
+            detailsForm = Nothing
         End If
         Me.Cursor = Cursors.Default
     End Sub
@@ -744,16 +744,16 @@ Public Class frmAbsenceJustify
         pr.DefaultPageSettings.Margins.Top = 50
         pr.DefaultPageSettings.Margins.Bottom = 50
         pdg.Document = pr
-        Dim pzx As DialogResult
-        pzx = pdg.ShowDialog()
+        Dim answer As DialogResult
+        answer = pdg.ShowDialog()
 
-        If pzx = Windows.Forms.DialogResult.OK Then
+        If answer = Windows.Forms.DialogResult.OK Then
             pr.Print()
         Else
-            Dim poo As New PrintPreviewDialog
-            poo.Document = pr
-            poo.ShowDialog()
-            poo.Dispose()
+            Dim previewDialog As New PrintPreviewDialog
+            previewDialog.Document = pr
+            previewDialog.ShowDialog()
+            previewDialog.Dispose()
         End If
         pdg.Dispose()
         pr.Dispose()
