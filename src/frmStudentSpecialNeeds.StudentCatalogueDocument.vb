@@ -221,8 +221,8 @@ Partial Public Class frmStudentSpecialNeeds
                 Dim params As String() = {"ΔΙΕΥΚΟΛΥΝΣΕΙΣ: 1", "2.", "3.", "4.", "5.", "6.", "7.", "8.", "9.", "10.", "11.", "12.", "13.", "14.", "15.", "16."} 'This string will be searched inside the WordCell text
                 Dim pos As Integer = WordCell.Start 'this variable stores the first character Position of our text
                 Dim end_pos As Integer = WordCell.End 'this variable stores the last character Position of our text
-                Dim star As Integer = 0 'this variable will point to the start position of the string to be searched
-                Dim efin As Integer = 0  'this variable will point to the end position of the string to be searched
+                Dim match_start As Integer = 0 'this variable will point to the start position of the string to be searched
+                Dim match_end As Integer = 0  'this variable will point to the end position of the string to be searched
                 ' Each pattern's first occurrence must be its own item number. "2." is found at
                 ' item 2 before the "2." inside "12.", so the order of the legend text matters
                 ' here. The label is fused with "1" so the heading and the first number are bolded
@@ -232,10 +232,10 @@ Partial Public Class frmStudentSpecialNeeds
                     ' the cell's start. This only lands on the right characters while every text
                     ' character maps to one document position. If a pattern is not found, IndexOf
                     ' gives -1 and the bold falls one character before the cell.
-                    star = pos + WordCell.Text.IndexOf(pattern)
-                    efin = star + pattern.Length
-                    WordCell.Start = star
-                    WordCell.End = efin
+                    match_start = pos + WordCell.Text.IndexOf(pattern)
+                    match_end = match_start + pattern.Length
+                    WordCell.Start = match_start
+                    WordCell.End = match_end
                     WordCell.Font.Bold = 1
                     ' The range is reset to the whole cell after each item, so the next IndexOf
                     ' again searches the full legend.
