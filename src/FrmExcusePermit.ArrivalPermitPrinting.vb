@@ -215,7 +215,7 @@ Partial Public Class FrmExcusePermit
                 stClass_Inas = (From st In Students_
                Where st("AM").ToString = dgvData.Cells("AM_In").Value
                Select st("Class")).Union(From sc In StudentChoices_
-                    Where sc("StudentID") = CInt(StudentID_In) _
+                    Where sc("StudentID") = StudentID_In _
                     Select sc("Choice")).ToList
 
                 ' Teachers whose timetable entry has the same day name, the same period and any of
