@@ -106,7 +106,7 @@ Partial Public Class frmDeclareTest
                 ' Whole weeks from now to 30 June bound how many weekly copies are made.
                 DifWeeks = CInt(DateDiff("w", GetDateTimeFromSQLServer(), FirstDayOfNextSchoolYear, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
 
-                Dim NumRows As Integer = CType(dtResults.Rows.Count, Integer)
+                Dim NumRows As Integer = dtResults.Rows.Count
                 ' Appends DifWeeks copies of the original NumRows rows. The table then holds
                 ' NumRows*(DifWeeks+1) rows, one block per week. The inner bound keeps appended
                 ' rows from being copied again.
