@@ -448,7 +448,7 @@ WHERE category like '%" + Dif_Duoristhriaki_Lektiki + "%'
                     Next
                     ' The line is drawn at the top of each row, which separates it from the row
                     ' above.
-                    e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, s, CInt(e.MarginBounds.Width + e.MarginBounds.Left), s)
+                    e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, s, e.MarginBounds.Width + e.MarginBounds.Left, s)
                     ' rg is the last cell drawn, and its height is CellHeight1.
                     s += rg.Height
                 End If
