@@ -409,7 +409,7 @@ Public Class frmEditTests_AddGrades_Overview
                             e.Graphics.FillRectangle(Brushes.LightGray, RectangleF.Left, RectangleF.Top, RectangleF.Width, RectangleF.Height)
                         End If
                         e.Graphics.DrawRectangle(Pens.Black, RectangleF.Left, RectangleF.Top, RectangleF.Width, RectangleF.Height)
-                        e.Graphics.DrawString(CStr(If(IsDBNull(column.ColumnName), "", column.ColumnName)), myFontBold, Brushes.Black, RectangleF, centerStringFormat)
+                        e.Graphics.DrawString(If(IsDBNull(column.ColumnName), "", column.ColumnName), myFontBold, Brushes.Black, RectangleF, centerStringFormat)
                         XPos += RectangleF.Width
                         ' Leaves with HasMorePages unset, so the print job ends on this page and
                         ' the remaining selected classes are not printed.
