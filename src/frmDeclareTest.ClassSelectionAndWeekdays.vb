@@ -40,13 +40,9 @@ Partial Public Class frmDeclareTest
             days.Add(weekDayNames(i - 1), i) ' At sunday = 1
         Next
 
-        Dim retVal As Integer
-
         ' The lookup is case-sensitive, and a name outside the Greek day names throws
         ' KeyNotFoundException.
-        retVal = days.Item(weekName)
-
-        Return retVal
+        Return days.Item(weekName)
     End Function
     Private Sub dgvAllOrAvailableDates_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvAllOrAvailableDates.CellDoubleClick
         SaveTest()
