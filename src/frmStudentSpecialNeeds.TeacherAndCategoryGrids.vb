@@ -77,7 +77,6 @@ Partial Public Class frmStudentSpecialNeeds
     'Load specific teacher's students
     Private Function loadStudentsForTeacher(tn As String) As DataTable
         Dim sql As String
-        Dim dt As DataTable = Nothing
 
         ' Teacher's students, in two passes. SetA merges each student's main class with their
         ' StudentChoices groups, kept only where the teacher teaches that group in TimeTable (''
@@ -93,8 +92,7 @@ Partial Public Class frmStudentSpecialNeeds
       ORDER BY Τμήμα, Επώνυμο, Όνομα"
 
 
-        dt = RunSqlAccessR(sql, -10, 0)
-        Return dt
+        Return RunSqlAccessR(sql, -10, 0)
     End Function
 
 #End Region
@@ -170,7 +168,6 @@ Partial Public Class frmStudentSpecialNeeds
 
     Private Function getStirixiStudentsTaughtByTeacher(tn As String) As DataTable
         Dim sql As String
-        Dim dt As DataTable = Nothing
         ' Only Students rows whose AM is longer than AM_Length and starts with 1 are matched
         ' against the teacher's timetable. Each is then mapped to the Students row whose AM equals
         ' its last AM_Length characters. For example, with AM_Length 4, "12345" maps to "2345".
@@ -181,8 +178,7 @@ JOIN
 Students ON Students.AM=RIGHT(SetA.AM," & AM_Length & ")
 ORDER BY Class, SetA.LastName, SetA.FirstName"
 
-        dt = RunSqlAccessR(sql, -10, 0)
-        Return dt
+        Return RunSqlAccessR(sql, -10, 0)
     End Function
 
     Private Sub TabPage1_VisibleChanged(sender As Object, e As EventArgs) Handles TabPage1.VisibleChanged, TabPage2.VisibleChanged, tpOmadiki.VisibleChanged, tpAtomiki.VisibleChanged, tpAkohs.VisibleChanged, tpOrasis.VisibleChanged, tpMetagrafeis.VisibleChanged, tpMonoApallagesDieykplinseis.VisibleChanged, tpKatoikon.VisibleChanged, tpMyStudents.VisibleChanged, tpOtherCategory.VisibleChanged
