@@ -152,15 +152,15 @@ Partial Public Class frmDeclareTest
             Dim tblDeclareTestListForOralTests As List(Of Object) = qr3.ToList
 
             LoadNewSemestersDic()
-            Dim ΑStartSemester As Date = CDate(SemestersDic("A_Start"))
+            Dim AStartSemester As Date = CDate(SemestersDic("A_Start"))
             Dim AEndSemester As Date = CDate(SemestersDic("A_End"))
             Dim BStartSemester As Date = CDate(SemestersDic("B_Start"))
             Dim BEndSemester As Date = CDate(SemestersDic("B_End"))
 
             Dim SemesterStart As String = ""
             Dim SemesterEnd As String = ""
-            If tstTestDate >= ΑStartSemester And tstTestDate <= AEndSemester Then
-                SemesterStart = ΑStartSemester.ToString("yyyy/MM/dd")
+            If tstTestDate >= AStartSemester And tstTestDate <= AEndSemester Then
+                SemesterStart = AStartSemester.ToString("yyyy/MM/dd")
                 SemesterEnd = AEndSemester.ToString("yyyy/MM/dd")
             Else
                 SemesterStart = BStartSemester.ToString("yyyy/MM/dd")
