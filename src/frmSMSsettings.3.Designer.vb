@@ -1,4 +1,0 @@
-Partial Class frmSMSsettings
-    Inherits System.Windows.Forms.Form
-
-End Class
