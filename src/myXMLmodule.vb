@@ -21,9 +21,9 @@ Module myXMLmodule
         ' order must match the order searched below. Apostrophes are dropped from all values, and
         ' only CRLF pairs are removed, so a lone LF stays in the text.
         myStr = myStr.Replace(Chr(34), "").Replace(vbCrLf, "").Replace("'", "")
-        Dim strfoo As String
+        Dim searchText As String
 
-        strfoo = myStr
+        searchText = myStr
 
         Dim tmp As String
         Dim tmp2 As String
@@ -32,38 +32,38 @@ Module myXMLmodule
         ' Adding Len(tmp) + 1 to the 0-based IndexOf gives the 1-based start of the first
         ' character after the marker. With the 18-character marker at index 10, the start is 29,
         ' which is index 28, just past the marker.
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         Dim start = 1
         ' count is the offset of the closing tag in that remainder, so the first slice holds only
         ' this section. If the closing tag is absent, count is -1, the loop never runs and dtDays
         ' gets no rows.
-        Dim count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</daysdefs>")
+        Dim count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</daysdefs>")
         While count <> -1
             With dtDays
                 Dim newrow As DataRow = .NewRow
-                ' On the first pass start is 1 and count ends at the closing tag, so strfoo is
+                ' On the first pass start is 1 and count ends at the closing tag, so searchText is
                 ' just the section body.
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "name="
                 ' Inside the loop count is always set to a length of zero or more, never -1, so
                 ' the loop ends only here, once the marker is no longer found.
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "short="
                 ' Mid is 1-based and IndexOf is 0-based, so the length IndexOf - 1 stops before
                 ' the space ahead of the next attribute. With tmp2 = "Monday short=Mo",
                 ' IndexOf("short=") is 7 and Mid(tmp2, 1, 6) gives "Monday". If the next marker is
                 ' missing, the length becomes -2 and Mid throws ArgumentException.
                 newrow("name") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "days="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "/>"
                 ' The value runs right up to "/>", so no character is dropped here. A space before
                 ' "/>" stays in the value.
@@ -72,169 +72,169 @@ Module myXMLmodule
             End With
         End While
         'Διάβασμα Αντικειμένων'
-        strfoo = myStr
+        searchText = myStr
         tmp = "<subjects options="
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         start = 1
-        count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</subjects>")
+        count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</subjects>")
         While count <> -1
             With dtSubjects
                 Dim newrow As DataRow = .NewRow
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "<subject id="
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "name="
                 ' The id runs up to the next "name=", so name must be the attribute right after id
                 ' in each subject element.
                 newrow("subject id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
-                ' strfoo begins inside the id value here, so this finds the same "name=" that
+                searchText = Mid(tmp2, start, count)
+                ' searchText begins inside the id value here, so this finds the same "name=" that
                 ' ended the id.
                 tmp = "name="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "short="
                 newrow("name") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
                 dtSubjects.Rows.Add(newrow)
             End With
         End While
         'Διάβασμα Εκπαιδευτικών
-        strfoo = myStr
+        searchText = myStr
         tmp = "<teachers options="
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         start = 1
-        count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</teachers>")
+        count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</teachers>")
         While count <> -1
             With dtSubjects
                 Dim newrow As DataRow = dtTeachers.NewRow
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "<teacher id="
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "firstname="
                 ' When firstname is present it must follow id directly. Without it, the id runs up
                 ' to " name=" instead.
                 If tmp2.IndexOf(tmp) = -1 OrElse (tmp2.IndexOf(" name=") <> -1 AndAlso tmp2.IndexOf(" name=") < tmp2.IndexOf(tmp)) Then tmp = " name="
                 newrow("teacher id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - If(tmp = " name=", 0, 1))
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 ' The leading space keeps this from matching inside "firstname=" or "lastname=".
                 tmp = " name="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "short="
                 newrow("name") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
                 dtTeachers.Rows.Add(newrow)
             End With
         End While
         'Διάβασμα Αιθουσών
-        strfoo = myStr
+        searchText = myStr
         tmp = "<classrooms options="
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         start = 1
-        count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</classrooms>")
+        count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</classrooms>")
         While count <> -1
             With dtSubjects
                 Dim newrow As DataRow = dtClassRooms.NewRow
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "<classroom id="
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "name="
                 newrow("classroom id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "name="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "short="
                 newrow("name") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
                 dtClassRooms.Rows.Add(newrow)
             End With
         End While
         'Διάβασμα Τμημάτων
-        strfoo = myStr
+        searchText = myStr
         tmp = "<classes options="
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         start = 1
-        count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</classes>")
+        count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</classes>")
         While count <> -1
             With dtSubjects
                 Dim newrow As DataRow = dtClasses.NewRow
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "<class id="
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "name="
                 newrow("class id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "name="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "short="
                 newrow("name") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 ' Attributes between short= and teacherid= are passed over. The teacherid value
                 ' ends at "classroomids=", so that attribute must follow it.
                 tmp = "teacherid="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "classroomids="
                 newrow("teacherid") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
                 dtClasses.Rows.Add(newrow)
             End With
         End While
         'Διάβασμα Υποομάδων
-        strfoo = myStr
+        searchText = myStr
         tmp = "<groups options="
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         start = 1
-        count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</groups>")
+        count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</groups>")
         While count <> -1
             With dtSubjects
                 Dim newrow As DataRow = dtGroups.NewRow
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "<group id="
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "name="
                 newrow("group id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "name="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "classid="
                 newrow("name") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "entireclass="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "divisiontag="
                 ' The first = assigns and the second compares. The cut text is converted to a
                 ' number and compared with 1, so "1" stores True and "0" stores False. Empty or
@@ -244,108 +244,108 @@ Module myXMLmodule
             End With
         End While
         'Διάβασμα Μαθημάτων
-        strfoo = myStr
+        searchText = myStr
         tmp = "<lessons options="
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         start = 1
-        count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</lessons>")
+        count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</lessons>")
         While count <> -1
             With dtSubjects
                 Dim newrow As DataRow = dtLessons.NewRow
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "<lesson id="
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 ' Each lesson field ends at the marker of the attribute after it: id, classids,
                 ' subjectid, then periodspercard, and later teacherids, classroomids, groupids and
                 ' capacity. A file with another order cuts the wrong values or throws in Mid.
                 tmp = "classids="
                 newrow("lesson id") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "classids="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "subjectid="
                 newrow("classids") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "subjectid="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 ' subjectid ends at "periodspercard="; the attributes between that and
                 ' "teacherids=" are not read.
                 tmp = "periodspercard="
                 newrow("subjectid") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "teacherids="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "classroomids="
                 newrow("teacherids") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "classroomids="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "groupids="
                 newrow("classroomids") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "groupids="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "capacity="
                 newrow("groupids") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
                 dtLessons.Rows.Add(newrow)
             End With
         End While
         'Διάβασμα Καρτελών
-        strfoo = myStr
+        searchText = myStr
         tmp = "<cards options="
-        tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+        tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
         start = 1
-        count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</cards>")
+        count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).IndexOf("</cards>")
         While count <> -1
             With dtSubjects
                 Dim newrow As DataRow = dtCards.NewRow
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 ' A card is cut as lessonid, classroomids, period, weeks and days, each value
                 ' ending at the next marker. Only lessonid, classroomids, period and days are
                 ' stored.
                 tmp = "<card lessonid="
-                If strfoo.IndexOf(tmp) = -1 Then
+                If searchText.IndexOf(tmp) = -1 Then
                     Exit While
                 End If
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "classroomids="
                 newrow("card lessonid") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "classroomids="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "period="
                 newrow("classroomids") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "period="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "weeks="
                 newrow("period") = Mid(tmp2, 1, tmp2.IndexOf(tmp) - 1)
-                strfoo = Mid(tmp2, start, count)
+                searchText = Mid(tmp2, start, count)
                 tmp = "days="
-                tmp2 = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1)
+                tmp2 = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1)
                 start = 1
-                count = Mid(strfoo, strfoo.IndexOf(tmp) + Len(tmp) + 1).Length
+                count = Mid(searchText, searchText.IndexOf(tmp) + Len(tmp) + 1).Length
                 tmp = "/>"
                 newrow("days") = Mid(tmp2, 1, tmp2.IndexOf(tmp))
                 dtCards.Rows.Add(newrow)
