@@ -70,8 +70,8 @@ Public Class frmKrousmaEpafi
     Private Function SearchTermChanged(TermSearch As String) As DataTable
         Dim words() As String = TermSearch.Split(" "c)
         Dim wrd As String
-        Dim wt As String
-        Dim munipa As DataTable = Nothing
+        Dim FoundAMs As String
+        Dim FoundStudents As DataTable = Nothing
         Dim CmbSource2 As DataTable
         Dim SearchSQL As String
         ' Each word narrows the result of the previous word. From the second word on, the query is
@@ -84,41 +84,41 @@ Public Class frmKrousmaEpafi
             End If
             ' Single quotes are doubled because the word is placed inside SQL string literals.
             wrd = Replace(word, "'", "''")
-            wt = ""
-            If Not IsNothing(munipa) Then
-                If munipa.Rows.Count = 0 Then Exit For
+            FoundAMs = ""
+            If Not IsNothing(FoundStudents) Then
+                If FoundStudents.Rows.Count = 0 Then Exit For
                 Dim mRow As DataRow
-                For Each mRow In munipa.Rows
-                    wt = wt & mRow("AM") & ", "
+                For Each mRow In FoundStudents.Rows
+                    FoundAMs = FoundAMs & mRow("AM") & ", "
                 Next
-                wt = "(" + Strings.Left(wt, wt.Length - 2) + ")"
+                FoundAMs = "(" + Strings.Left(FoundAMs, FoundAMs.Length - 2) + ")"
             End If
             ' A numeric word is matched against AM only, as a text LIKE. Any other word is matched
             ' against Class, LastName or FirstName.
             If IsNumeric(wrd) Then
-                If IsNothing(munipa) Then
+                If IsNothing(FoundStudents) Then
                     ' Rows with AM equal to AM_Kanenas are excluded in every variant of the query.
                     SearchSQL = "SELECT Class, AM, LastName, FirstName FROM Students WHERE AM<>" & AM_Kanenas & " AND AM Like '%" & wrd & "%' ORDER BY Class, LastName, FirstName, AM"
                 Else
-                    SearchSQL = "SELECT Class, AM, LastName, FirstName FROM Students WHERE AM<>" & AM_Kanenas & " AND AM IN " & wt & " AND AM Like '%" & wrd & "%' ORDER BY Class, LastName, FirstName, AM"
+                    SearchSQL = "SELECT Class, AM, LastName, FirstName FROM Students WHERE AM<>" & AM_Kanenas & " AND AM IN " & FoundAMs & " AND AM Like '%" & wrd & "%' ORDER BY Class, LastName, FirstName, AM"
                 End If
             Else
-                If IsNothing(munipa) Then
+                If IsNothing(FoundStudents) Then
                     SearchSQL = "SELECT Class, AM, LastName, FirstName FROM Students WHERE AM<>" & AM_Kanenas & " AND (CLass Like '%" & wrd & "%' OR LastName Like '%" & wrd & "%' OR FirstName Like '%" & wrd & "%') ORDER BY Class, LastName, FirstName, AM"
                 Else
-                    SearchSQL = "SELECT Class, AM, LastName, FirstName FROM Students WHERE AM<>" & AM_Kanenas & " AND AM IN " & wt & " AND (CLass Like '%" & wrd & "%' OR LastName Like '%" & wrd & "%' OR FirstName Like '%" & wrd & "%') ORDER BY Class, LastName, FirstName, AM"
+                    SearchSQL = "SELECT Class, AM, LastName, FirstName FROM Students WHERE AM<>" & AM_Kanenas & " AND AM IN " & FoundAMs & " AND (CLass Like '%" & wrd & "%' OR LastName Like '%" & wrd & "%' OR FirstName Like '%" & wrd & "%') ORDER BY Class, LastName, FirstName, AM"
                 End If
             End If
-            munipa = RunSqlAccessR(SearchSQL, -10)
+            FoundStudents = RunSqlAccessR(SearchSQL, -10)
         Next
 
         CmbSource2 = New DataTable
         CmbSource2.Columns.Add("Όνομα", System.Type.GetType("System.String"))
         CmbSource2.Columns.Add("ΑΜ", System.Type.GetType("System.Int32"))
-        ' When every word is empty, munipa stays Nothing and an empty table is returned, which
+        ' When every word is empty, FoundStudents stays Nothing and an empty table is returned, which
         ' leaves the combo box empty.
-        If Not IsNothing(munipa) Then
-            For Each dd As DataRow In munipa.Rows
+        If Not IsNothing(FoundStudents) Then
+            For Each dd As DataRow In FoundStudents.Rows
                 Dim dr As DataRow = CmbSource2.NewRow
                 ' The displayed text is Class, AM, LastName and FirstName joined with spaces. The
                 ' value kept is the AM.
