@@ -15,7 +15,7 @@ Module SubstitutesModule
         Dim xlSheet As Excel.Worksheet
         Dim misValue As Object = System.Reflection.Missing.Value
         Dim Ultimate_Cell As String
-        Dim Month2_Nums As Integer
+        Dim LastUsedRow As Integer
 
         Dim DelimiterChars As String = "$"
         Dim splitresults As String()
@@ -92,13 +92,13 @@ Module SubstitutesModule
 
         'Σπάσε το Ultimate_Cell με διαχωριστή το $.
         splitresults = Split(Expression:=Ultimate_Cell, Delimiter:=DelimiterChars)
-        'Πάρε την τρίτη τιμή ως Month2_Nums. (Μην ξεχνάς ότι ο πρώτος στοιχείο του πίνακα είναι το 0).
-        Month2_Nums = splitresults(2)
+        'Πάρε την τρίτη τιμή ως LastUsedRow. (Μην ξεχνάς ότι ο πρώτος στοιχείο του πίνακα είναι το 0).
+        LastUsedRow = splitresults(2)
 
         'Πρόσεξε τα περιγράμματα.
         With xlSheet.Range("A4:" & Ultimate_Cell)
             ' Ultimate_Cell is an absolute address such as "$I$22". Split on "$" that gives "",
-            ' "I", "22", so Month2_Nums above holds the last used row, 22.
+            ' "I", "22", so LastUsedRow above holds the last used row, 22.
             .BorderAround2(XlLineStyle.xlContinuous, XlBorderWeight.xlThick, XlColorIndex.xlColorIndexAutomatic)
             .Borders(XlBordersIndex.xlInsideHorizontal).LineStyle = XlLineStyle.xlDot
             .Borders(XlBordersIndex.xlInsideVertical).LineStyle = XlLineStyle.xlDot
@@ -146,7 +146,7 @@ Module SubstitutesModule
         next
 
         ' Set the WorkSheet Colour Columns
-        For X = 7 To Month2_Nums Step 6
+        For X = 7 To LastUsedRow Step 6
             If DGV.ColumnCount = 9 Then
                 ' Shades every other three-row block, starting with rows 7–9. Rows 4–6 and 10–12
                 ' stay unshaded.
@@ -156,7 +156,7 @@ Module SubstitutesModule
             End If
         Next
 
-        For X = 4 To Month2_Nums Step 3
+        For X = 4 To LastUsedRow Step 3
             xlSheet.Range(X & ":" & X).RowHeight = RowColourHeight
             xlSheet.Range(X & ":" & X).Font.Bold = TriState.True
             ' Each absent teacher takes three rows, so the name cell in column A is merged over
@@ -193,7 +193,7 @@ Module SubstitutesModule
         Next
 
         'Να είναι το ίδιο για όλες τις ημερομηνίες, ώστε να παίνει πάνω κάτω στον ίδιο χώρο.
-        For Y = 4 To Month2_Nums
+        For Y = 4 To LastUsedRow
             X = Y
             ' Rows 4, 7, 10… start a teacher's three-row block and may grow to 30 points. The
             ' other two rows of the block are held to 17.
