@@ -4,9 +4,7 @@ Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 Module SubstitutesModule
     Function RunSqlAccess(ByVal strSql As String)
-        Dim MyTable As System.Data.DataTable = RunSqlAccessR(strSql)
-
-        Return MyTable
+        Return RunSqlAccessR(strSql)
     End Function
 
     Sub SubExportDGVtoExcel(DGV As DataGridView, dtpValue As Date)
