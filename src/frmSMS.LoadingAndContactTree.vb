@@ -218,9 +218,8 @@ Partial Public Class frmSMS
         ' long and is dropped.
         For Each s As String In strotel
             If s.Length = 8 Then
-                Dim Sute As String = s
-                If lTelephonesList.Contains(Sute) = False Then
-                    lTelephonesList.Add(Sute)
+                If lTelephonesList.Contains(s) = False Then
+                    lTelephonesList.Add(s)
                 End If
             End If
         Next
