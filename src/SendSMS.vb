@@ -881,7 +881,7 @@ Module SendSMS
                 SecureText += c
             Next
             Text = SecureText
-            Text = frmSendSMSRemoveDiacritics(Text)
+            Text = RemoveDiacritics(Text)
             Dim myUri As New Uri(My.Settings.SmsEasySmsUrl & "?action=sendmessage" _
                                  & "&username=" & Username _
                                  & "&password=" & Password _
@@ -1041,7 +1041,7 @@ Module SendSMS
                 SecureText += c
             Next
             Text = SecureText
-            Text = frmSendSMSRemoveDiacritics(Text)
+            Text = RemoveDiacritics(Text)
             Dim Sender As String = ""
 
             ' The originator is fixed to SchoolSMS in this URL.
@@ -1969,7 +1969,7 @@ Module SendSMS
     ''' <summary>
     ''' Decomposes to FormD and drops the combining marks, so "ά" becomes "α" and "Ή" becomes "Η".
     ''' </summary>
-    Private Function frmSendSMSRemoveDiacritics(ByVal s As String)
+    Private Function RemoveDiacritics(ByVal s As String)
         Dim i As Integer
         Dim sb As New System.Text.StringBuilder
         Dim c As Char
@@ -1983,7 +1983,7 @@ Module SendSMS
                 sb.Append(c)
         Next i
 
-        frmSendSMSRemoveDiacritics = sb.ToString()
+        RemoveDiacritics = sb.ToString()
     End Function
     ''' <summary>
     ''' Returns letters only, taken from the Base64 form of fresh GUIDs until length is reached.
