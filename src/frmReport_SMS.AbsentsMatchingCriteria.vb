@@ -5,12 +5,12 @@ Imports System.Data.DataTableExtensions
 Partial Public Class frmReport_SMS
     Inherits Form
 
-    ' Whether an absence was taken with an exit permit; Names_ is the Absence column that says so.
+    ' Whether an absence was taken with an exit permit; ExcusePermitColumn is the Absence column that says so.
     Private Enum ExcusePermitDateEnum
         NoExcuse
         ExcusePermit
     End Enum
-    Private Const Names_ As String = "ExcusePermit"
+    Private Const ExcusePermitColumn As String = "ExcusePermit"
     Private Function ExcusePermit(Absence As DataRow, ColumnName As String) As ExcusePermitDateEnum
         Return If(Not IsDBNull(Absence(ColumnName)) AndAlso CBool(Absence(ColumnName)), ExcusePermitDateEnum.ExcusePermit, ExcusePermitDateEnum.NoExcuse)
     End Function
@@ -34,7 +34,7 @@ Partial Public Class frmReport_SMS
                           Where If(Not IsNothing(AbPeriods) AndAlso AbPeriods.Length > 1,
                           AbPeriods.Contains(CInt(Absence("Period"))),
                           CInt(Absence("Period")) = AbPeriods(0)) AndAlso If(AbDate <> "",
-                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, Names_) <> If(ShowExcusePermit,
+                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit,
                           ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
         ' Rows match any period of AbPeriods. With a date, only that day is kept and excuses
@@ -66,7 +66,7 @@ Partial Public Class frmReport_SMS
                           Where If(Not IsNothing(AbPeriods) AndAlso AbPeriods.Length > 1,
                           AbPeriods.Contains(CInt(Absence("Period"))),
                           CInt(Absence("Period")) = AbPeriods(0)) AndAlso If(AbDate <> "",
-                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, Names_) <> ExcusePermitDateEnum.NoExcuse)
+                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
 
             GetAbsents = (From a In GetAbsents_
                           Select StudentID = a.Students("StudentID"),
@@ -88,7 +88,7 @@ Partial Public Class frmReport_SMS
                     GetAbsents_ = From Absence In Absence_ Join Students In Students_
                                   On Absence("StudentID") Equals Students("StudentID")
                                   Where CInt(Absence("Period")) = AbPeriods(0) AndAlso If(AbDate <> "",
-                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, Names_) <> ExcusePermitDateEnum.NoExcuse)
+                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
 
                     Dim GetAbsentsStudents = (From a In GetAbsents_
                                               Select StudentID = a.Students("StudentID"),
@@ -110,7 +110,7 @@ Partial Public Class frmReport_SMS
                                            On Absence("StudentID") Equals Students("StudentID")
                                            Where CInt(Absence("Period")) = AbPeriods(p) AndAlso
                                            GetAbsentsNewPeriod.Contains(Absence("StudentID")) AndAlso If(AbDate <> "",
-                                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, Names_) <> ExcusePermitDateEnum.NoExcuse)
+                                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
 
                         GetAbsentsStudents = (From a In GetAbsents__
                                               Select StudentID = a.Students("StudentID"),
@@ -128,7 +128,7 @@ Partial Public Class frmReport_SMS
                                   On Absence("StudentID") Equals Students("StudentID")
                                   Where AbPeriods.Contains(CInt(Absence("Period"))) AndAlso
                                   GetAbsentsNewPeriod.Contains(Absence("StudentID")) AndAlso If(AbDate <> "",
-                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, Names_) <> ExcusePermitDateEnum.NoExcuse)
+                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
 
                     GetAbsents = (From a In GetAbsents_
                                   Select StudentID = a.Students("StudentID"),
