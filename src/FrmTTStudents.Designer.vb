@@ -28,7 +28,7 @@ Partial Class FrmTTStudents
         Me.rbStudent = New System.Windows.Forms.RadioButton
         Me.cmbStudent = New System.Windows.Forms.ComboBox
         Me.rbamstnm = New System.Windows.Forms.RadioButton
-        Me.cmbClassΒ = New System.Windows.Forms.ComboBox
+        Me.cmbClassB = New System.Windows.Forms.ComboBox
         Me.cmbPeriod = New System.Windows.Forms.ComboBox
         Me.txtAM = New System.Windows.Forms.TextBox
         Me.cmbStudentname = New System.Windows.Forms.ComboBox
@@ -106,15 +106,15 @@ Partial Class FrmTTStudents
         Me.rbamstnm.Text = "Αναζήτηση με βάση τον αριθμό μητρώου ή το όνομα"
         Me.rbamstnm.UseVisualStyleBackColor = True
         '
-        'cmbClassΒ
+        'cmbClassB
         '
-        Me.cmbClassΒ.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbClassΒ.FormattingEnabled = True
-        Me.cmbClassΒ.Location = New System.Drawing.Point(426, 56)
-        Me.cmbClassΒ.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
-        Me.cmbClassΒ.Name = "cmbClassΒ"
-        Me.cmbClassΒ.Size = New System.Drawing.Size(84, 28)
-        Me.cmbClassΒ.TabIndex = 8
+        Me.cmbClassB.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbClassB.FormattingEnabled = True
+        Me.cmbClassB.Location = New System.Drawing.Point(426, 56)
+        Me.cmbClassB.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
+        Me.cmbClassB.Name = "cmbClassB"
+        Me.cmbClassB.Size = New System.Drawing.Size(84, 28)
+        Me.cmbClassB.TabIndex = 8
         '
         'cmbPeriod
         '
@@ -202,7 +202,7 @@ Partial Class FrmTTStudents
         Me.Controls.Add(Me.cmbStudentname)
         Me.Controls.Add(Me.txtAM)
         Me.Controls.Add(Me.cmbPeriod)
-        Me.Controls.Add(Me.cmbClassΒ)
+        Me.Controls.Add(Me.cmbClassB)
         Me.Controls.Add(Me.rbamstnm)
         Me.Controls.Add(Me.cmbStudent)
         Me.Controls.Add(Me.rbStudent)
@@ -229,7 +229,7 @@ Partial Class FrmTTStudents
     Friend WithEvents rbStudent As System.Windows.Forms.RadioButton
     Friend WithEvents cmbStudent As System.Windows.Forms.ComboBox
     Friend WithEvents rbamstnm As System.Windows.Forms.RadioButton
-    Friend WithEvents cmbClassΒ As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbClassB As System.Windows.Forms.ComboBox
     Friend WithEvents cmbPeriod As System.Windows.Forms.ComboBox
     Friend WithEvents txtAM As System.Windows.Forms.TextBox
     Friend WithEvents cmbStudentname As System.Windows.Forms.ComboBox

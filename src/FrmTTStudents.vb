@@ -3,7 +3,7 @@ Public Class FrmTTStudents
     Private Sub CmbClass_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbClass.GotFocus
         Me.rbClass.Checked = True
     End Sub
-    Private Sub CmbStudent_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbStudent.GotFocus, cmbClassΒ.GotFocus
+    Private Sub CmbStudent_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbStudent.GotFocus, cmbClassB.GotFocus
         Me.rbStudent.Checked = True
     End Sub
     Private Sub FrmStudents_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -13,7 +13,7 @@ Public Class FrmTTStudents
         ' Detached while the lists are bound so that binding and resetting SelectedIndex do not
         ' start lookups on half-filled lists. They are attached again below.
         RemoveHandler cmbClass.SelectedIndexChanged, AddressOf CmbClass_SelectedIndexChanged
-        RemoveHandler cmbClassΒ.SelectedIndexChanged, AddressOf CmbClassΒ_SelectedIndexChanged
+        RemoveHandler cmbClassB.SelectedIndexChanged, AddressOf CmbClassB_SelectedIndexChanged
         RemoveHandler cmbStudentname.SelectedIndexChanged, AddressOf CmbStudentname_SelectedIndexChanged
         Dim dtClasses As DataTable
         ' Rows with an empty class are left out. The list is distinct and sorted.
@@ -51,7 +51,7 @@ Public Class FrmTTStudents
             drClasses("Class") = clss
             dtClasses.Rows.Add(drClasses)
         Next
-        With Me.cmbClassΒ
+        With Me.cmbClassB
             .DataSource = dtClasses
             .DisplayMember = "Class"
             .ValueMember = "Class"
@@ -107,16 +107,16 @@ Public Class FrmTTStudents
             .SelectedIndex = -1
         End With
         AddHandler Me.cmbClass.SelectedIndexChanged, AddressOf CmbClass_SelectedIndexChanged
-        AddHandler Me.cmbClassΒ.SelectedIndexChanged, AddressOf CmbClassΒ_SelectedIndexChanged
+        AddHandler Me.cmbClassB.SelectedIndexChanged, AddressOf CmbClassB_SelectedIndexChanged
         AddHandler Me.cmbStudentname.SelectedIndexChanged, AddressOf CmbStudentname_SelectedIndexChanged
         ' These run after the handlers are attached again, so the first class fills the grid and
         ' the student list of the second combo.
         If Me.cmbClass.Items.Count > 0 Then Me.cmbClass.SelectedIndex = 0
-        If Me.cmbClassΒ.Items.Count > 0 Then Me.cmbClassΒ.SelectedIndex = 0
+        If Me.cmbClassB.Items.Count > 0 Then Me.cmbClassB.SelectedIndex = 0
         If Me.cmbStudent.Items.Count > 0 Then Me.cmbStudent.SelectedIndex = 0
     End Sub
     Private Sub CmbStudent_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbStudent.SelectedIndexChanged
-        If Me.cmbClassΒ.Text <> "" And Me.cmbStudent.Text <> "" Then
+        If Me.cmbClassB.Text <> "" And Me.cmbStudent.Text <> "" Then
             ' Only reached when both texts are set. With a DropDownList an empty Text means
             ' nothing is selected, so SelectedValue is not read while empty.
             Dim q = (From st In Students_ _
@@ -339,11 +339,11 @@ Public Class FrmTTStudents
     ''' The handler is detached while the student list is rebound, so resetting SelectedIndex to -1
     ''' does not start a lookup. The list stays disabled until a class has been picked once.
     ''' </summary>
-    Private Sub CmbClassΒ_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbClassΒ.SelectedIndexChanged
+    Private Sub CmbClassB_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbClassB.SelectedIndexChanged
         RemoveHandler cmbStudent.SelectedIndexChanged, AddressOf CmbStudent_SelectedIndexChanged
         Dim q = From Students In Students_ _
             Order By Students("Class"), Students("LastName"), Students("FirstName") _
-                  Where Students("Class") = cmbClassΒ.Text _
+                  Where Students("Class") = cmbClassB.Text _
                     Select AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName")
         Dim dtStudents As DataTable
         dtStudents = New DataTable

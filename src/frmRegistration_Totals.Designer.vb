@@ -30,9 +30,9 @@ Partial Class frmRegistration_Totals
         Me.Label20 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.dgvStudents = New System.Windows.Forms.DataGridView()
-        Me.rbCΝοReg = New System.Windows.Forms.RadioButton()
+        Me.rbCNoReg = New System.Windows.Forms.RadioButton()
         Me.RadioButton4 = New System.Windows.Forms.RadioButton()
-        Me.rbBΝοReg = New System.Windows.Forms.RadioButton()
+        Me.rbBNoReg = New System.Windows.Forms.RadioButton()
         Me.rbCReg = New System.Windows.Forms.RadioButton()
         Me.RadioButton3 = New System.Windows.Forms.RadioButton()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
@@ -64,7 +64,7 @@ Partial Class frmRegistration_Totals
         Me.Label11 = New System.Windows.Forms.Label()
         Me.Label12 = New System.Windows.Forms.Label()
         Me.RadioButton1 = New System.Windows.Forms.RadioButton()
-        Me.rbAΝοReg = New System.Windows.Forms.RadioButton()
+        Me.rbANoReg = New System.Windows.Forms.RadioButton()
         Me.rbAReg = New System.Windows.Forms.RadioButton()
         Me.GroupBox4 = New System.Windows.Forms.GroupBox()
         Me.RadioButton2 = New System.Windows.Forms.RadioButton()
@@ -163,16 +163,16 @@ Partial Class frmRegistration_Totals
         Me.dgvStudents.Size = New System.Drawing.Size(952, 110)
         Me.dgvStudents.TabIndex = 20
         '
-        'rbCΝοReg
+        'rbCNoReg
         '
-        Me.rbCΝοReg.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.rbCΝοReg.AutoSize = True
-        Me.rbCΝοReg.Location = New System.Drawing.Point(822, 204)
-        Me.rbCΝοReg.Name = "rbCΝοReg"
-        Me.rbCΝοReg.Size = New System.Drawing.Size(149, 24)
-        Me.rbCΝοReg.TabIndex = 10
-        Me.rbCΝοReg.Text = "ΔΕΝ Γράφτηκαν*"
-        Me.rbCΝοReg.UseVisualStyleBackColor = True
+        Me.rbCNoReg.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.rbCNoReg.AutoSize = True
+        Me.rbCNoReg.Location = New System.Drawing.Point(822, 204)
+        Me.rbCNoReg.Name = "rbCNoReg"
+        Me.rbCNoReg.Size = New System.Drawing.Size(149, 24)
+        Me.rbCNoReg.TabIndex = 10
+        Me.rbCNoReg.Text = "ΔΕΝ Γράφτηκαν*"
+        Me.rbCNoReg.UseVisualStyleBackColor = True
         '
         'RadioButton4
         '
@@ -185,15 +185,15 @@ Partial Class frmRegistration_Totals
         Me.RadioButton4.Text = "ΔΕΝ Γράφτηκαν"
         Me.RadioButton4.UseVisualStyleBackColor = True
         '
-        'rbBΝοReg
+        'rbBNoReg
         '
-        Me.rbBΝοReg.AutoSize = True
-        Me.rbBΝοReg.Location = New System.Drawing.Point(474, 204)
-        Me.rbBΝοReg.Name = "rbBΝοReg"
-        Me.rbBΝοReg.Size = New System.Drawing.Size(149, 24)
-        Me.rbBΝοReg.TabIndex = 12
-        Me.rbBΝοReg.Text = "ΔΕΝ Γράφτηκαν*"
-        Me.rbBΝοReg.UseVisualStyleBackColor = True
+        Me.rbBNoReg.AutoSize = True
+        Me.rbBNoReg.Location = New System.Drawing.Point(474, 204)
+        Me.rbBNoReg.Name = "rbBNoReg"
+        Me.rbBNoReg.Size = New System.Drawing.Size(149, 24)
+        Me.rbBNoReg.TabIndex = 12
+        Me.rbBNoReg.Text = "ΔΕΝ Γράφτηκαν*"
+        Me.rbBNoReg.UseVisualStyleBackColor = True
         '
         'rbCReg
         '
@@ -525,15 +525,15 @@ Partial Class frmRegistration_Totals
         Me.RadioButton1.Text = "Γράφτηκαν"
         Me.RadioButton1.UseVisualStyleBackColor = True
         '
-        'rbAΝοReg
+        'rbANoReg
         '
-        Me.rbAΝοReg.AutoSize = True
-        Me.rbAΝοReg.Location = New System.Drawing.Point(127, 204)
-        Me.rbAΝοReg.Name = "rbAΝοReg"
-        Me.rbAΝοReg.Size = New System.Drawing.Size(149, 24)
-        Me.rbAΝοReg.TabIndex = 16
-        Me.rbAΝοReg.Text = "ΔΕΝ Γράφτηκαν*"
-        Me.rbAΝοReg.UseVisualStyleBackColor = True
+        Me.rbANoReg.AutoSize = True
+        Me.rbANoReg.Location = New System.Drawing.Point(127, 204)
+        Me.rbANoReg.Name = "rbANoReg"
+        Me.rbANoReg.Size = New System.Drawing.Size(149, 24)
+        Me.rbANoReg.TabIndex = 16
+        Me.rbANoReg.Text = "ΔΕΝ Γράφτηκαν*"
+        Me.rbANoReg.UseVisualStyleBackColor = True
         '
         'rbAReg
         '
@@ -624,9 +624,9 @@ Partial Class frmRegistration_Totals
         Me.Controls.Add(Me.dgvKatB)
         Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.dgvStudents)
-        Me.Controls.Add(Me.rbCΝοReg)
+        Me.Controls.Add(Me.rbCNoReg)
         Me.Controls.Add(Me.RadioButton4)
-        Me.Controls.Add(Me.rbBΝοReg)
+        Me.Controls.Add(Me.rbBNoReg)
         Me.Controls.Add(Me.rbCReg)
         Me.Controls.Add(Me.RadioButton3)
         Me.Controls.Add(Me.GroupBox1)
@@ -634,7 +634,7 @@ Partial Class frmRegistration_Totals
         Me.Controls.Add(Me.rbBReg)
         Me.Controls.Add(Me.GroupBox3)
         Me.Controls.Add(Me.RadioButton1)
-        Me.Controls.Add(Me.rbAΝοReg)
+        Me.Controls.Add(Me.rbANoReg)
         Me.Controls.Add(Me.rbAReg)
         Me.Controls.Add(Me.GroupBox4)
         Me.Controls.Add(Me.RadioButton2)
@@ -667,9 +667,9 @@ Partial Class frmRegistration_Totals
     Friend WithEvents Label20 As Label
     Friend WithEvents Label6 As Label
     Friend WithEvents dgvStudents As DataGridView
-    Friend WithEvents rbCΝοReg As RadioButton
+    Friend WithEvents rbCNoReg As RadioButton
     Friend WithEvents RadioButton4 As RadioButton
-    Friend WithEvents rbBΝοReg As RadioButton
+    Friend WithEvents rbBNoReg As RadioButton
     Friend WithEvents rbCReg As RadioButton
     Friend WithEvents RadioButton3 As RadioButton
     Friend WithEvents GroupBox1 As GroupBox
@@ -701,7 +701,7 @@ Partial Class frmRegistration_Totals
     Friend WithEvents Label11 As Label
     Friend WithEvents Label12 As Label
     Friend WithEvents RadioButton1 As RadioButton
-    Friend WithEvents rbAΝοReg As RadioButton
+    Friend WithEvents rbANoReg As RadioButton
     Friend WithEvents rbAReg As RadioButton
     Friend WithEvents GroupBox4 As GroupBox
     Friend WithEvents RadioButton2 As RadioButton

@@ -95,7 +95,7 @@ Public Class frmRegistration_Totals
         'ΔΕΝ Γράφτηκαν
         cmd = "SELECT COUNT(*) AS cnt FROM tblRegistration_Students WHERE AM NOT IN (SELECT AM FROM tblRegistration_Registration)"
         ' Not limited by class or year. It counts students with no registration row at all, the
-        ' same set that RbAΝοReg_CheckedChanged lists.
+        ' same set that RbANoReg_CheckedChanged lists.
         dt = RunSqlAccessR(cmd, -10, 0) 'Παίρνω τιμή πρώτης γραμμής: dt.Rows(0)(0)
         lblANoReg.Text = dt.Rows(0)("cnt")
 
@@ -158,7 +158,7 @@ ORDER BY ΟΜΠ, CASE WHEN Φύλο = 'Σύνολο' THEN ' 1' ELSE Φύλο END
         'ΔΕΝ Γράφτηκαν
         Dim SchoolYearA As String = Year & "-" & Year + 1
         ' In this method SchoolYearA is the current year and SchoolYearB the previous one.
-        ' RbBΝοReg_CheckedChanged uses SchoolYearA for the previous year, so the names do not
+        ' RbBNoReg_CheckedChanged uses SchoolYearA for the previous year, so the names do not
         ' carry over between methods. Example for 2024: SchoolYearB = "2023-2024", SchoolYearA =
         ' "2024-2025".
         Dim SchoolYearB As String = Year - 1 & "-" & Year
@@ -348,7 +348,7 @@ ORDER BY Κατεύθυνση, CASE WHEN Φύλο = 'Σύνολο' THEN ' 1' ELS
         End If
     End Sub
 
-    Private Sub RbAΝοReg_CheckedChanged(sender As Object, e As EventArgs) Handles rbAΝοReg.CheckedChanged
+    Private Sub RbANoReg_CheckedChanged(sender As Object, e As EventArgs) Handles rbANoReg.CheckedChanged
         RemoveHandler dgvKatA.SelectionChanged, AddressOf DgvKatA_SelectionChanged
         RemoveHandler dgvKatB.SelectionChanged, AddressOf DgvKatB_SelectionChanged
         RemoveHandler dgvKatC.SelectionChanged, AddressOf DgvKatC_SelectionChanged
@@ -359,7 +359,7 @@ ORDER BY Κατεύθυνση, CASE WHEN Φύλο = 'Σύνολο' THEN ' 1' ELS
         AddHandler dgvKatB.SelectionChanged, AddressOf DgvKatB_SelectionChanged
         AddHandler dgvKatC.SelectionChanged, AddressOf DgvKatC_SelectionChanged
 
-        If rbAΝοReg.Checked Then
+        If rbANoReg.Checked Then
             Dim cmd As String
             Dim dt As DataTable
 
@@ -373,7 +373,7 @@ ORDER BY Επίθετο, Όνομα, AM"
         End If
     End Sub
 
-    Private Sub RbBΝοReg_CheckedChanged(sender As Object, e As EventArgs) Handles rbBΝοReg.CheckedChanged
+    Private Sub RbBNoReg_CheckedChanged(sender As Object, e As EventArgs) Handles rbBNoReg.CheckedChanged
         RemoveHandler dgvKatA.SelectionChanged, AddressOf DgvKatA_SelectionChanged
         RemoveHandler dgvKatB.SelectionChanged, AddressOf DgvKatB_SelectionChanged
         RemoveHandler dgvKatC.SelectionChanged, AddressOf DgvKatC_SelectionChanged
@@ -384,7 +384,7 @@ ORDER BY Επίθετο, Όνομα, AM"
         AddHandler dgvKatB.SelectionChanged, AddressOf DgvKatB_SelectionChanged
         AddHandler dgvKatC.SelectionChanged, AddressOf DgvKatC_SelectionChanged
 
-        If rbBΝοReg.Checked Then
+        If rbBNoReg.Checked Then
             Dim cmd As String
             Dim dt As DataTable
             Dim Year As Integer = GetDateTimeFromSQLServer.Year
@@ -409,7 +409,7 @@ ORDER BY Επίθετο, Όνομα, AM"
         End If
     End Sub
 
-    Private Sub RbCΝοReg_CheckedChanged(sender As Object, e As EventArgs) Handles rbCΝοReg.CheckedChanged
+    Private Sub RbCNoReg_CheckedChanged(sender As Object, e As EventArgs) Handles rbCNoReg.CheckedChanged
         RemoveHandler dgvKatA.SelectionChanged, AddressOf DgvKatA_SelectionChanged
         RemoveHandler dgvKatB.SelectionChanged, AddressOf DgvKatB_SelectionChanged
         RemoveHandler dgvKatC.SelectionChanged, AddressOf DgvKatC_SelectionChanged
@@ -420,7 +420,7 @@ ORDER BY Επίθετο, Όνομα, AM"
         AddHandler dgvKatB.SelectionChanged, AddressOf DgvKatB_SelectionChanged
         AddHandler dgvKatC.SelectionChanged, AddressOf DgvKatC_SelectionChanged
 
-        If rbCΝοReg.Checked Then
+        If rbCNoReg.Checked Then
             Dim cmd As String
             Dim dt As DataTable
             Dim Year As Integer = GetDateTimeFromSQLServer.Year
@@ -482,25 +482,25 @@ ORDER BY Επίθετο, Όνομα, AM"
             ' replace the filtered list. Detaching them lets the radio buttons show class Α
             ' without a reload.
             RemoveHandler rbAReg.CheckedChanged, AddressOf RbAReg_CheckedChanged
-            RemoveHandler rbAΝοReg.CheckedChanged, AddressOf RbAΝοReg_CheckedChanged
+            RemoveHandler rbANoReg.CheckedChanged, AddressOf RbANoReg_CheckedChanged
             RemoveHandler rbBReg.CheckedChanged, AddressOf RbBReg_CheckedChanged
-            RemoveHandler rbBΝοReg.CheckedChanged, AddressOf RbBΝοReg_CheckedChanged
+            RemoveHandler rbBNoReg.CheckedChanged, AddressOf RbBNoReg_CheckedChanged
             RemoveHandler rbCReg.CheckedChanged, AddressOf RbCReg_CheckedChanged
-            RemoveHandler rbCΝοReg.CheckedChanged, AddressOf RbCΝοReg_CheckedChanged
+            RemoveHandler rbCNoReg.CheckedChanged, AddressOf RbCNoReg_CheckedChanged
             ' The buttons share one group, so checking rbAReg alone already unchecks the rest. The
             ' False lines keep every state explicit.
             rbAReg.Checked = True
-            rbAΝοReg.Checked = False
+            rbANoReg.Checked = False
             rbBReg.Checked = False
-            rbBΝοReg.Checked = False
+            rbBNoReg.Checked = False
             rbCReg.Checked = False
-            rbCΝοReg.Checked = False
+            rbCNoReg.Checked = False
             AddHandler rbAReg.CheckedChanged, AddressOf RbAReg_CheckedChanged
-            AddHandler rbAΝοReg.CheckedChanged, AddressOf RbAΝοReg_CheckedChanged
+            AddHandler rbANoReg.CheckedChanged, AddressOf RbANoReg_CheckedChanged
             AddHandler rbBReg.CheckedChanged, AddressOf RbBReg_CheckedChanged
-            AddHandler rbBΝοReg.CheckedChanged, AddressOf RbBΝοReg_CheckedChanged
+            AddHandler rbBNoReg.CheckedChanged, AddressOf RbBNoReg_CheckedChanged
             AddHandler rbCReg.CheckedChanged, AddressOf RbCReg_CheckedChanged
-            AddHandler rbCΝοReg.CheckedChanged, AddressOf RbCΝοReg_CheckedChanged
+            AddHandler rbCNoReg.CheckedChanged, AddressOf RbCNoReg_CheckedChanged
 
             Dim cmd As String
             Dim dt As DataTable
@@ -531,23 +531,23 @@ ORDER BY Επίθετο, Όνομα, AM"
             ' Detached for the same reason as in DgvKatA_SelectionChanged: the radio handlers
             ' would clear this selection and reload the list.
             RemoveHandler rbAReg.CheckedChanged, AddressOf RbAReg_CheckedChanged
-            RemoveHandler rbAΝοReg.CheckedChanged, AddressOf RbAΝοReg_CheckedChanged
+            RemoveHandler rbANoReg.CheckedChanged, AddressOf RbANoReg_CheckedChanged
             RemoveHandler rbBReg.CheckedChanged, AddressOf RbBReg_CheckedChanged
-            RemoveHandler rbBΝοReg.CheckedChanged, AddressOf RbBΝοReg_CheckedChanged
+            RemoveHandler rbBNoReg.CheckedChanged, AddressOf RbBNoReg_CheckedChanged
             RemoveHandler rbCReg.CheckedChanged, AddressOf RbCReg_CheckedChanged
-            RemoveHandler rbCΝοReg.CheckedChanged, AddressOf RbCΝοReg_CheckedChanged
+            RemoveHandler rbCNoReg.CheckedChanged, AddressOf RbCNoReg_CheckedChanged
             rbAReg.Checked = False
-            rbAΝοReg.Checked = False
+            rbANoReg.Checked = False
             rbBReg.Checked = True
-            rbBΝοReg.Checked = False
+            rbBNoReg.Checked = False
             rbCReg.Checked = False
-            rbCΝοReg.Checked = False
+            rbCNoReg.Checked = False
             AddHandler rbAReg.CheckedChanged, AddressOf RbAReg_CheckedChanged
-            AddHandler rbAΝοReg.CheckedChanged, AddressOf RbAΝοReg_CheckedChanged
+            AddHandler rbANoReg.CheckedChanged, AddressOf RbANoReg_CheckedChanged
             AddHandler rbBReg.CheckedChanged, AddressOf RbBReg_CheckedChanged
-            AddHandler rbBΝοReg.CheckedChanged, AddressOf RbBΝοReg_CheckedChanged
+            AddHandler rbBNoReg.CheckedChanged, AddressOf RbBNoReg_CheckedChanged
             AddHandler rbCReg.CheckedChanged, AddressOf RbCReg_CheckedChanged
-            AddHandler rbCΝοReg.CheckedChanged, AddressOf RbCΝοReg_CheckedChanged
+            AddHandler rbCNoReg.CheckedChanged, AddressOf RbCNoReg_CheckedChanged
 
             Dim cmd As String
             Dim dt As DataTable
@@ -577,23 +577,23 @@ ORDER BY Επίθετο, Όνομα, AM"
             ' Detached so that checking rbCReg does not clear this grid's selection or reload the
             ' list.
             RemoveHandler rbAReg.CheckedChanged, AddressOf RbAReg_CheckedChanged
-            RemoveHandler rbAΝοReg.CheckedChanged, AddressOf RbAΝοReg_CheckedChanged
+            RemoveHandler rbANoReg.CheckedChanged, AddressOf RbANoReg_CheckedChanged
             RemoveHandler rbBReg.CheckedChanged, AddressOf RbBReg_CheckedChanged
-            RemoveHandler rbBΝοReg.CheckedChanged, AddressOf RbBΝοReg_CheckedChanged
+            RemoveHandler rbBNoReg.CheckedChanged, AddressOf RbBNoReg_CheckedChanged
             RemoveHandler rbCReg.CheckedChanged, AddressOf RbCReg_CheckedChanged
-            RemoveHandler rbCΝοReg.CheckedChanged, AddressOf RbCΝοReg_CheckedChanged
+            RemoveHandler rbCNoReg.CheckedChanged, AddressOf RbCNoReg_CheckedChanged
             rbAReg.Checked = False
-            rbAΝοReg.Checked = False
+            rbANoReg.Checked = False
             rbBReg.Checked = False
-            rbBΝοReg.Checked = False
+            rbBNoReg.Checked = False
             rbCReg.Checked = True
-            rbCΝοReg.Checked = False
+            rbCNoReg.Checked = False
             AddHandler rbAReg.CheckedChanged, AddressOf RbAReg_CheckedChanged
-            AddHandler rbAΝοReg.CheckedChanged, AddressOf RbAΝοReg_CheckedChanged
+            AddHandler rbANoReg.CheckedChanged, AddressOf RbANoReg_CheckedChanged
             AddHandler rbBReg.CheckedChanged, AddressOf RbBReg_CheckedChanged
-            AddHandler rbBΝοReg.CheckedChanged, AddressOf RbBΝοReg_CheckedChanged
+            AddHandler rbBNoReg.CheckedChanged, AddressOf RbBNoReg_CheckedChanged
             AddHandler rbCReg.CheckedChanged, AddressOf RbCReg_CheckedChanged
-            AddHandler rbCΝοReg.CheckedChanged, AddressOf RbCΝοReg_CheckedChanged
+            AddHandler rbCNoReg.CheckedChanged, AddressOf RbCNoReg_CheckedChanged
 
             Dim cmd As String
             Dim dt As DataTable

@@ -438,7 +438,7 @@ Public Class RegistrationFormsTests
             Sub(t)
                 t.rbBReg.Checked = True
                 registered.AddRange(t.dgvStudents.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("AM").Value)))
-                t.rbBΝοReg.Checked = True
+                t.rbBNoReg.Checked = True
                 notRegistered.AddRange(t.dgvStudents.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("AM").Value)))
                 t.Close()
             End Sub)
