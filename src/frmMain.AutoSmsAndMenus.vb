@@ -382,7 +382,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer_Click(sender As Object, e As EventArgs) Handles msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer.Click
+    Private Sub msMainMenu_Admin_AdminSettings_BackUpToLocalServer_Click(sender As Object, e As EventArgs) Handles msMainMenu_Admin_AdminSettings_BackUpToLocalServer.Click
         ' Holding Shift backs up the exams data instead of the database.
         If My.Computer.Keyboard.ShiftKeyDown = True Then
             FrmExams.BackupExams(0)

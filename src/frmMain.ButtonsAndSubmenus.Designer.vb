@@ -29,7 +29,7 @@ Partial Class frmMain
     Friend WithEvents msMainMenu_Print_DailyAbsenceReport As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MsMainMenu_Print_TmSyndCatalog As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents msMainMenu_Admin_AdminSettings_RestoreFromLocalServer As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents msMainMenu_Admin_AdminSettings_BackUpToLocalServer As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents msMainMenu_Search_StudentTeacher As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents msMainMenu_Search_StudentContacts As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents msMainMenu_Search_TeacherContacts As System.Windows.Forms.ToolStripMenuItem

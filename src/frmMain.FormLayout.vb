@@ -85,7 +85,7 @@ Partial Public Class frmMain
 		Me.msMainMenu_Admin_AdminSettings_EditSyudentUsers = New System.Windows.Forms.ToolStripMenuItem()
 		Me.msMainMenu_Admin_AdminSettings_StudentAccessSettings = New System.Windows.Forms.ToolStripMenuItem()
 		Me.msMainMenu_Admin_AdminSettings_IncompleteTimeTable = New System.Windows.Forms.ToolStripMenuItem()
-		Me.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer = New System.Windows.Forms.ToolStripMenuItem()
+		Me.msMainMenu_Admin_AdminSettings_BackUpToLocalServer = New System.Windows.Forms.ToolStripMenuItem()
 		Me.msMainMenu_Admin_AdminSettings_RestoreFromLocalServer = New System.Windows.Forms.ToolStripMenuItem()
 		Me.msMainMenu_Admin_ViewEditSpecialDuties = New System.Windows.Forms.ToolStripMenuItem()
 		Me.msMainMenu_Admin_ViewAlternateChanges = New System.Windows.Forms.ToolStripMenuItem()
@@ -511,7 +511,7 @@ Partial Public Class frmMain
 		'
 		'msMainMenu_Admin_AdminSettings
 		'
-		Me.msMainMenu_Admin_AdminSettings.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.msMainMenu_Admin_AdminSettings_UsersAndSettings, Me.msMainMenu_Admin_AdminSettings_ViewEditAbsence, Me.msMainMenu_Admin_AdminSettings_OrphanEntries, Me.msMainMenu_Admin_AdminSettings_BackUp, Me.msMainMenu_Admin_AdminSettings_Restore, Me.msMainMenu_Admin_AdminSettings_DeleteNonStudents, Me.msMainMenu_Admin_AdminSettings_EditStudentSynd, Me.msMainMenu_Admin_AdminSettings_ExportSynd2Excel, Me.msMainMenu_Admin_AdminSettings_OrphanTmSynd, Me.msMainMenu_Admin_AdminSettings_GeneralSettings, Me.msMainMenu_Admin_AdminSettings_EditSyudentUsers, Me.msMainMenu_Admin_AdminSettings_StudentAccessSettings, Me.msMainMenu_Admin_AdminSettings_IncompleteTimeTable, Me.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer, Me.msMainMenu_Admin_AdminSettings_RestoreFromLocalServer})
+		Me.msMainMenu_Admin_AdminSettings.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.msMainMenu_Admin_AdminSettings_UsersAndSettings, Me.msMainMenu_Admin_AdminSettings_ViewEditAbsence, Me.msMainMenu_Admin_AdminSettings_OrphanEntries, Me.msMainMenu_Admin_AdminSettings_BackUp, Me.msMainMenu_Admin_AdminSettings_Restore, Me.msMainMenu_Admin_AdminSettings_DeleteNonStudents, Me.msMainMenu_Admin_AdminSettings_EditStudentSynd, Me.msMainMenu_Admin_AdminSettings_ExportSynd2Excel, Me.msMainMenu_Admin_AdminSettings_OrphanTmSynd, Me.msMainMenu_Admin_AdminSettings_GeneralSettings, Me.msMainMenu_Admin_AdminSettings_EditSyudentUsers, Me.msMainMenu_Admin_AdminSettings_StudentAccessSettings, Me.msMainMenu_Admin_AdminSettings_IncompleteTimeTable, Me.msMainMenu_Admin_AdminSettings_BackUpToLocalServer, Me.msMainMenu_Admin_AdminSettings_RestoreFromLocalServer})
 		Me.msMainMenu_Admin_AdminSettings.Image = My.Resources.Resources.SettingsImage_48
 		Me.msMainMenu_Admin_AdminSettings.Name = "msMainMenu_Admin_AdminSettings"
 		Me.msMainMenu_Admin_AdminSettings.Size = New System.Drawing.Size(421, 26)
@@ -601,11 +601,11 @@ Partial Public Class frmMain
 		Me.msMainMenu_Admin_AdminSettings_IncompleteTimeTable.Size = New System.Drawing.Size(453, 26)
 		Me.msMainMenu_Admin_AdminSettings_IncompleteTimeTable.Text = "Έλεγχος Ωρολογίου Καθηγητών"
 		'
-		'msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer
+		'msMainMenu_Admin_AdminSettings_BackUpToLocalServer
 		'
-		Me.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer.Name = "msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer"
-		Me.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer.Size = New System.Drawing.Size(453, 26)
-		Me.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer.Text = "Δημιουργία εσωτερικού αντιγράφου"
+		Me.msMainMenu_Admin_AdminSettings_BackUpToLocalServer.Name = "msMainMenu_Admin_AdminSettings_BackUpToLocalServer"
+		Me.msMainMenu_Admin_AdminSettings_BackUpToLocalServer.Size = New System.Drawing.Size(453, 26)
+		Me.msMainMenu_Admin_AdminSettings_BackUpToLocalServer.Text = "Δημιουργία εσωτερικού αντιγράφου"
 		'
 		'msMainMenu_Admin_AdminSettings_RestoreFromLocalServer
 		'

@@ -156,7 +156,7 @@ Public Class AdminTests
             For Each c In oldCopies.Skip(1)
                 IO.File.Copy(oldCopies(0), c, True)
             Next
-            MainFixture.Click(main.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer)
+            MainFixture.Click(main.msMainMenu_Admin_AdminSettings_BackUpToLocalServer)
             Dim done = TestHost.Messages.Single(Function(m) m.StartsWith("Δημιουργία αντιγράφου: Το αντίγραφο "))
             Dim name = done.Split(" "c)(4)
             Assert.EndsWith("_" & Melvirel.MyModule.InitialCatalog, name)
@@ -602,7 +602,7 @@ Public Class AdminTests
         Dim main As New Melvirel.frmMain
         Try
             TestHost.Answers.Enqueue(DialogResult.Yes)
-            MainFixture.WithKeysHeld(Keys.Shift, Sub() MainFixture.Opened(Sub() MainFixture.Click(main.msMainMenu_Admin_AdminSettings_ΒαψκΘπΤοLocalServer), MainFixture.ChooseFile(file)))
+            MainFixture.WithKeysHeld(Keys.Shift, Sub() MainFixture.Opened(Sub() MainFixture.Click(main.msMainMenu_Admin_AdminSettings_BackUpToLocalServer), MainFixture.ChooseFile(file)))
             Assert.Contains("Επιβεβαίωση: Θέλετε να δημιουργήσετε αντίγραφο ασφαλείας της βάσης δεδομένων;", TestHost.Messages)
             Assert.Contains("Επιτυχία: Το αντίγραφο ασφαλείας δημιουργήθηκε με επιτυχία: " & file, TestHost.Messages)
             Dim ds As New DataSet
