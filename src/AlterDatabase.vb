@@ -5,7 +5,7 @@ Partial Module AlterDatabase
     ''' program's folder one batch at a time (batches end at a GO line; each table and the Settings
     ''' row are created only where missing), then rebuilds the web menu.
     ''' </summary>
-    Public Sub caa()
+    Public Sub UpdateSchema()
         Dim SchemaFile As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "Database", "Schema.sql")
         Dim sql As String = ""
         For Each line As String In IO.File.ReadAllLines(SchemaFile)

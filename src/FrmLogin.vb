@@ -142,7 +142,7 @@ Public Class FrmLogin
             'αλλά και χωρίς την πρόβλεψη χρήστη μπορεί βέβαια να είχε εισαγάγει σωστό κωδικό που αντιστοιχούσε σε άλλο χρήστη! 
             strQuery = "UPDATE tblUsers SET xGUID = '" & My.MySettings.Default.xGUID & "' WHERE ((UserName='" & SqlText(cbUserName.Text) & "') AND (userPassword='" & SqlText(encPassword) & "'));"
             dt1 = RunSqlAccessR(strQuery, -10, 0)
-            AlterDatabase.caa()
+            AlterDatabase.UpdateSchema()
             CreateStoredProcedures.DropStoredProcedure()
             CreateStoredProcedures.CreateStoredProcedure()
 

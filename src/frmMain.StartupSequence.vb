@@ -164,7 +164,7 @@ Partial Public Class frmMain
         ConnectToRemoteServer()
         Dim myInstall As New AutoUpdate()
         ' A True result ends the application here.
-        If myInstall.cab(CommandLine) Then End
+        If myInstall.CheckForUpdate(CommandLine) Then End
 
         If My.Settings.local Then
             myInstall.CopyThisToLocalServer()
@@ -202,7 +202,7 @@ Partial Public Class frmMain
         'έλεγξε αν υπάρχουν ανεπιθύμητες αλλαγές στη βάση δεδομένων
         If UserID <> "DatabaseLogin" Then
             DirectCast(My.Application.SplashScreen, frmSplash).UpdateStatusLabel("Αλλαγές στη βάση Δεδομένων...")
-            Call AlterDatabase.caa()
+            Call AlterDatabase.UpdateSchema()
         End If
 
         If UserID <> "DatabaseLogin" Then

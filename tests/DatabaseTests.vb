@@ -1,7 +1,7 @@
 Imports Xunit
 
 Public Class DatabaseTests
-    ''' <summary>AlterDatabase.caa and CreateStoredProcedures prepare a new catalog as start-up does.</summary>
+    ''' <summary>AlterDatabase.UpdateSchema and CreateStoredProcedures prepare a new catalog as start-up does.</summary>
     <Fact>
     Public Sub PreparesNewCatalog()
         TestHost.Prepare()

@@ -6,7 +6,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Puts the program behind its expiry check as frmMain's Load would: MyModule points at a fresh
-''' catalog on the SQL Server stand-in, the program prepares it (AlterDatabase.caa and
+''' catalog on the SQL Server stand-in, the program prepares it (AlterDatabase.UpdateSchema and
 ''' CreateStoredProcedures) and the in-memory tables are filled as frmMain's workers fill them.
 ''' Message boxes the program shows are answered and recorded by Watch. No test reaches a server
 ''' or URL but 127.0.0.1: Prepare points the program's central server and web addresses at port 1
@@ -113,7 +113,7 @@ Public Module TestHost
         Melvirel.MyModule.InitialCatalog = "master"
         Sql("CREATE DATABASE [" & name & "]")
         Melvirel.MyModule.InitialCatalog = name
-        Melvirel.AlterDatabase.caa()
+        Melvirel.AlterDatabase.UpdateSchema()
         Melvirel.CreateStoredProcedures.DropStoredProcedure()
         Melvirel.CreateStoredProcedures.CreateStoredProcedure()
         Return name

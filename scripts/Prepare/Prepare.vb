@@ -1,14 +1,14 @@
 ' Prepares this machine for Melvirel, run under Mono by scripts/setup.sh and scripts/start.sh; not
 ' part of the program.
-'   Prepare registry  writes a Greek Windows' locale values, as frmMain.3.vb reads them, into Mono's
+'   Prepare registry  writes a Greek Windows' locale values, as frmMain.StartupSequence.vb reads them, into Mono's
 '                     registry store.
 '   Prepare settings  gives the program its settings in Melvirel.exe.config (its user settings'
 '                     defaults; the connection values encrypted with the program's own
 '                     MyModule.Encrypt and key, as it stores them; SpecialNeedsTemplateUrl a
 '                     file URL of the shipped Templates\SpecialNeedsEvaluation.docx) and creates
 '                     the catalog with its schema (src/Database/Schema.sql, batches split at GO as
-'                     AlterDatabase.caa splits them), since LookUpDatabase reads Settings before
-'                     caa runs.
+'                     AlterDatabase.UpdateSchema splits them), since LookUpDatabase reads Settings before
+'                     AlterDatabase.UpdateSchema runs.
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Reflection

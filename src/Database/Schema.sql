@@ -1,6 +1,6 @@
 -- Melvirel: the program's own database schema.
 -- Creates every table and column that the program's SQL uses, each only where it is missing,
--- and the one Settings row that the code reads (Settings.Rows(0)). AlterDatabase.caa runs this
+-- and the one Settings row that the code reads (Settings.Rows(0)). AlterDatabase.UpdateSchema runs this
 -- script batch by batch (batches are separated by GO lines), and the start and test commands run
 -- it on a new catalog before the program first connects.
 -- Tables of the central server (tblSchoolSettings, usgStats, tblUpdateSettings, tblErrorLog) and
