@@ -105,7 +105,7 @@ Public Class AutoUpdate
 
         End Try
     End Sub
-    Public Function cab(ByRef CommandLine As String) As Boolean
+    Public Function CheckForUpdate(ByRef CommandLine As String) As Boolean
         Dim RestartCommand As String = "&**#@!"
         'Check for Local Update
         Dim local_AbsenceUpdatePath = "update.dat"
@@ -206,7 +206,7 @@ endProcess:
                     My.Settings.local = True
                     My.Settings.Save()
                 End If
-                cab = True
+                CheckForUpdate = True
                 MsgBox("Παρουσιάστηκε πρόβλημα με την αυτόματη ενημέρωση." & Chr(13) & "Παρακαλώ επικοινωνήστε με το διαχειριστή του συστήματος" & Chr(13) & ex.Message, MsgBoxStyle.Critical)
                 Dim currentIdentity As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent()
                 Dim securityPrincipal As New System.Security.Principal.WindowsPrincipal(currentIdentity)

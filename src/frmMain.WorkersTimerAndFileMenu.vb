@@ -220,7 +220,7 @@ Partial Public Class frmMain
         Dim errmsg As String = ""
         My.Settings.local = checkport(hostName, 1433, errmsg)
         My.Settings.Save()
-        If a.cab(CommandLine) Then
+        If a.CheckForUpdate(CommandLine) Then
             End
         End If
         Dim dsp As String = ""

@@ -82,7 +82,7 @@ Public Class MainOutwardTests
     End Sub
 
     ''' <summary>
-    ''' AutoUpdate.cab: an Update.dat that names a newer version makes it download the updater
+    ''' AutoUpdate.CheckForUpdate: an Update.dat that names a newer version makes it download the updater
     ''' beside the program, start it with the update's details and answer True (the caller ends);
     ''' the same version answers False and starts nothing.
     ''' </summary>
@@ -107,19 +107,19 @@ Public Class MainOutwardTests
                 IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), Application.ProductVersion & "|Melvirel.exe")
                 Dim commandLine As String = ""
                 Dim sw = Stopwatch.StartNew()
-                Assert.False(New Melvirel.AutoUpdate().cab(commandLine))
+                Assert.False(New Melvirel.AutoUpdate().CheckForUpdate(commandLine))
                 Assert.False(IO.File.Exists(updater))
                 Assert.Contains("absence/Update.dat", web.Requests)
 
                 ' A newer one: the updater comes from the update site and is started.
                 IO.File.WriteAllText(IO.Path.Combine(site, "absence", "Update.dat"), newer & "|Melvirel.exe")
-                Assert.True(New Melvirel.AutoUpdate().cab(commandLine))
+                Assert.True(New Melvirel.AutoUpdate().CheckForUpdate(commandLine))
                 Dim t1 = sw.Elapsed.TotalSeconds
                 Assert.True(IO.File.Exists(updater), "not downloaded to " & updater & "; messages: " & String.Join(" | ", TestHost.Messages))
                 Assert.Equal(IO.File.ReadAllBytes(MainFixture.UpdaterStandIn()), IO.File.ReadAllBytes(updater))
                 ' The updater, once started, writes its request as one line of its log.
                 Dim seen = WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).EndsWith(vbLf), 40)
-                Assert.True(seen, $"no {log} after {sw.Elapsed.TotalSeconds:0.0}s (cab {t1:0.0}s); messages: " & String.Join(" | ", TestHost.Messages))
+                Assert.True(seen, $"no {log} after {sw.Elapsed.TotalSeconds:0.0}s (CheckForUpdate {t1:0.0}s); messages: " & String.Join(" | ", TestHost.Messages))
                 Dim lines = IO.File.ReadAllLines(log)
                 Assert.True(lines.Length = 1, String.Join(" /// ", lines))
                 Dim request = lines(0)
@@ -137,7 +137,7 @@ Public Class MainOutwardTests
 
     ''' <summary>
     ''' An update that cannot be fetched (Update.dat names a newer version, the updater is missing
-    ''' from the site) stops the program: cab says why, answers True so that the caller ends (with
+    ''' from the site) stops the program: CheckForUpdate says why, answers True so that the caller ends (with
     ''' no internet connection it does not end by itself) and goes back to the local server.
     ''' </summary>
     <Fact>
@@ -153,7 +153,7 @@ Public Class MainOutwardTests
             Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
             Melvirel.My.MySettings.Default.local = False
             Try
-                Assert.True(New Melvirel.AutoUpdate().cab(""))
+                Assert.True(New Melvirel.AutoUpdate().CheckForUpdate(""))
                 Assert.Contains("autoupdate/AutoUpdate.exe", web.Requests)
                 Assert.Contains(TestHost.Messages, Function(m) m.Contains("Παρουσιάστηκε πρόβλημα με την αυτόματη ενημέρωση"))
                 Assert.Contains(TestHost.Messages, Function(m) m.Contains("Η εφαρμογή δεν μπορεί να συνεχίσει χωρίς τον έλεγχο για ενημερώσεις"))
@@ -187,7 +187,7 @@ Public Class MainOutwardTests
             Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
             Melvirel.My.MySettings.Default.local = False
             Try
-                Assert.True(New Melvirel.AutoUpdate().cab(""))
+                Assert.True(New Melvirel.AutoUpdate().CheckForUpdate(""))
                 Assert.DoesNotContain(TestHost.Messages, Function(m) m.Contains("Παρουσιάστηκε πρόβλημα με την αυτόματη ενημέρωση"))
                 Assert.DoesNotContain("down/autoupdate/AutoUpdate.exe", web.Requests)
                 Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).EndsWith(vbLf), 40))
@@ -265,7 +265,7 @@ Public Class MainOutwardTests
             Melvirel.My.MySettings.Default.UpdateMirrorUrl = web.Url & "mirror/"
             Try
                 Dim commandLine As String = ""
-                Assert.False(New Melvirel.AutoUpdate().cab(commandLine))
+                Assert.False(New Melvirel.AutoUpdate().CheckForUpdate(commandLine))
                 Assert.Contains(TestHost.Messages, Function(m) m.Contains("Το πρόγραμμα θα συνεχίσει κανονικά"))
                 Assert.Contains("absence/Update.dat", web.Requests)
                 Assert.Contains("mirror/Update.dat", web.Requests)
