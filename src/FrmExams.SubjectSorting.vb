@@ -307,7 +307,7 @@ Partial Public Class FrmExams
 
     End Sub
 
-    Private Sub DgvOverview_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvTeacherSup.CellMouseClick
+    Private Sub DgvTeacherSup_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgvTeacherSup.CellMouseClick
 
         If e.Button = Windows.Forms.MouseButtons.Right And _
             e.RowIndex = -1 And _

@@ -243,7 +243,7 @@ Public Class ExamSupervisionTests
             CallPrivate(f, "DgvTeacherSup_CellValidating", grid, Validating(grid.Columns(day1).Index, row(Teachers(0)).Index, "ΕΞ-103"))
             Assert.Equal({"8105 ΕΞ-103 " & Teachers(0), "8106 ΕΞ-103 " & Teachers(0)}, Supervisors(Greek).Where(Function(s) s.Contains("ΕΞ-103")))
             ' The column chooser: a right click on the corner lists the columns; unticking one hides it.
-            CallPrivate(f, "DgvOverview_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(-1, -1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+            CallPrivate(f, "DgvTeacherSup_CellMouseClick", grid, New DataGridViewCellMouseEventArgs(-1, -1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
             Dim chooser = CType(Field(f, "mCheckedListBox"), CheckedListBox)
             Dim item = chooser.Items.IndexOf(day1)
             chooser.SetItemChecked(item, False)
