@@ -85,7 +85,7 @@ Partial Public Class frmSelectAbsentStudents
         End Function
     End Class
 
-    Friend Class iw(Of TSt, TTt)
+    Friend Class StudentTimeTablePair(Of TSt, TTt)
         Public st As TSt
         Public tt As TTt
     End Class
@@ -110,11 +110,11 @@ Partial Public Class frmSelectAbsentStudents
         Friend Function IsInChoice(sc As DataRow) As Boolean
             Return sc("Choice") = ClassName
         End Function
-        Friend Function IsCurrentPeriodSlot(a As iw(Of DataRow, DataRow)) As Boolean
+        Friend Function IsCurrentPeriodSlot(a As StudentTimeTablePair(Of DataRow, DataRow)) As Boolean
             ' Only students whose AM is longer than AM_Length are kept.
             Return a.st("AM").ToString.Length > AM_Length And a.tt("Day") = DayName And a.tt("Period") = PeriodNumber
         End Function
-        Friend Function IsNextPeriodSlot(a As iw(Of DataRow, DataRow)) As Boolean
+        Friend Function IsNextPeriodSlot(a As StudentTimeTablePair(Of DataRow, DataRow)) As Boolean
             Return a.st("AM").ToString.Length > AM_Length And a.tt("Day") = DayName And a.tt("Period") = PeriodNumber + 1
         End Function
         Friend Function IsInCurrentPeriodAMs(st As DataRow) As Boolean

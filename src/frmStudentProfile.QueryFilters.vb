@@ -4,45 +4,45 @@ Imports Microsoft
 Partial Public Class frmStudentProfile
     Inherits System.Windows.Forms.Form
 
-    Partial Friend NotInheritable Class abj
-        Public lgc As DataRow
+    Partial Friend NotInheritable Class SubjectMatch
+        Public Subject As DataRow
 
-        Friend Function lgd(sTemp As DataRow) As Boolean
-            Return sTemp("POSubject") = lgc("Subject")
+        Friend Function MatchesSubject(sTemp As DataRow) As Boolean
+            Return sTemp("POSubject") = Subject("Subject")
         End Function
     End Class
 
-    Friend NotInheritable Class abk
-        Public lge As DataRow
+    Friend NotInheritable Class ActivityMatch
+        Public Activity As DataRow
 
-        Public Sub New(other As abk)
-            If other IsNot Nothing Then lge = other.lge
+        Public Sub New(other As ActivityMatch)
+            If other IsNot Nothing Then Activity = other.Activity
         End Sub
 
-        Friend Function lgg(sqlRes As DataRow) As Boolean
-            ' And evaluates both sides, so lgf must be set even for rows whose ActivityID differs.
-            Return sqlRes("ActivityID") = lge("ActivityID") And sqlRes("ActTmSynd").ToString.Contains(lgf.lgh)
+        Friend Function MatchesActivityAndTmSynd(sqlRes As DataRow) As Boolean
+            ' And evaluates both sides, so Filter must be set even for rows whose ActivityID differs.
+            Return sqlRes("ActivityID") = Activity("ActivityID") And sqlRes("ActTmSynd").ToString.Contains(Filter.TmSynd)
         End Function
 
-        Public lgf As abl
+        Public Filter As ActivityFilter
     End Class
 
-    Friend NotInheritable Class abl
-        Public lgh As String
-        Public lgi() As Integer
+    Friend NotInheritable Class ActivityFilter
+        Public TmSynd As String
+        Public ExcludedActivityIDs() As Integer
 
-        Public Sub New(other As abl)
+        Public Sub New(other As ActivityFilter)
             If other IsNot Nothing Then
-                lgh = other.lgh
+                TmSynd = other.TmSynd
                 ' Both instances now share one array.
-                lgi = other.lgi
+                ExcludedActivityIDs = other.ExcludedActivityIDs
             End If
         End Sub
 
-        Friend Function lgj(sqlRes As DataRow) As Boolean
-            ' Keeps rows with IncludeInDDK true whose ActivityID is not in lgi; lgi must not be
-            ' Nothing.
-            Return Not lgi.Contains(CInt(sqlRes("ActivityID"))) And sqlRes("IncludeInDDK")
+        Friend Function IsIncludedAndNotExcluded(sqlRes As DataRow) As Boolean
+            ' Keeps rows with IncludeInDDK true whose ActivityID is not in ExcludedActivityIDs, which
+            ' must not be Nothing.
+            Return Not ExcludedActivityIDs.Contains(CInt(sqlRes("ActivityID"))) And sqlRes("IncludeInDDK")
         End Function
     End Class
 End Class
