@@ -37,7 +37,7 @@ dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -o .run/sqlserver -v q 
 dotnet build stubs/WebSms/WebSms.vbproj -c Release -o .run/websms -v q -nologo
 dotnet build stubs/Windows/AutoUpdate/AutoUpdate.vbproj -o .run/windows -v q -nologo
 dotnet build scripts/Prepare/Prepare.vbproj -o .run/prepare -v q -nologo
-# A Greek Windows' locale values, as frmMain.3.vb reads them.
+# A Greek Windows' locale values, as frmMain.StartupSequence.vb reads them.
 mono .run/prepare/Prepare.exe registry
 test -f /etc/mono/registry/LocalMachine/system/currentcontrolset/control/nls/language/values.xml
 # user32.dll (frmMain's idle timer) → stubs/Windows/user32.c; scripts/test.sh puts its folder on
