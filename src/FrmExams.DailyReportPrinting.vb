@@ -288,28 +288,28 @@ Partial Public Class FrmExams
                             Dim RowAM As DataRow = drr
 
                             'res100 data
-                            Dim xxxx = From sts In tblExams_FilteredStds.AsEnumerable
+                            Dim subjectStudentAMs = From sts In tblExams_FilteredStds.AsEnumerable
                                        Where sts("ExamsSubject") = RowAM("ExamsSubject")
                                        Select sts("AM")
                             ' Counts distinct students taking this subject at this start time. The
                             ' queries below count distinct rooms, then distinct rooms with
                             ' facilities off and on.
-                            Dim res100rows As Integer = xxxx.Distinct.Count
+                            Dim res100rows As Integer = subjectStudentAMs.Distinct.Count
                             'res101 data
-                            Dim yyyy = From sts In tblExams_FilteredStds.AsEnumerable
+                            Dim subjectRooms = From sts In tblExams_FilteredStds.AsEnumerable
                                        Where sts("ExamsSubject") = RowAM("ExamsSubject")
                                        Select sts("ExamRoom")
-                            Dim res101rows As Integer = yyyy.Distinct.Count
+                            Dim res101rows As Integer = subjectRooms.Distinct.Count
                             'res102 data
-                            Dim ssss = From sts In tblExams_FilteredStds.AsEnumerable
+                            Dim roomsWithoutFacilities = From sts In tblExams_FilteredStds.AsEnumerable
                                        Where sts("ExamsSubject") = RowAM("ExamsSubject") And sts("facilities") <= 1
                                        Select sts("ExamRoom")
-                            Dim res102rows As Integer = ssss.Distinct.Count
+                            Dim res102rows As Integer = roomsWithoutFacilities.Distinct.Count
                             'res103 data
-                            Dim tttt = From sts In tblExams_FilteredStds.AsEnumerable
+                            Dim roomsWithFacilities = From sts In tblExams_FilteredStds.AsEnumerable
                                        Where sts("ExamsSubject") = RowAM("ExamsSubject") And sts("facilities") > 1
                                        Select sts("ExamRoom")
-                            Dim res103rows As Integer = tttt.Distinct.Count
+                            Dim res103rows As Integer = roomsWithFacilities.Distinct.Count
 
                             ' One paper per student, one per room, plus two for each room with
                             ' facilities. Example: 25 students in 3 rooms, 1 with facilities,
@@ -542,7 +542,7 @@ Partial Public Class FrmExams
                                         rowH = MaxLines * RowHeight
                                     End If
 
-                                    Dim olaperiergo1 As Integer = (From sts In tblExams_FilteredStds.AsEnumerable
+                                    Dim roomStudentCount As Integer = (From sts In tblExams_FilteredStds.AsEnumerable
                                                                    Where sts("ExamRoom") = RoomName
                                                                    Select sts("AM")).Distinct.Count
 
@@ -656,11 +656,11 @@ Partial Public Class FrmExams
                                     xRec = New RectangleF(xLeft, yTop, Supervisor_Param, rowH * Max_Rows)
                                     e.Graphics.DrawRectangle(sPen, xRec.Left, xRec.Top, xRec.Width, xRec.Height)
                                     For Each rowpart In ParticrsList
-                                        Dim yyyyy = From stc In SubjectCounts Where stc.ExamsSubject = rowpart
+                                        Dim countsForSubject = From stc In SubjectCounts Where stc.ExamsSubject = rowpart
                                                     Select stc.Count
                                         StrF.Alignment = StringAlignment.Center
                                         xRec = New RectangleF(xLeft, yTop, Supervisor_Param, ((rowH * Max_Rows) / ParticrsList.Count))
-                                        e.Graphics.DrawString(yyyyy(0), dFont2, Brushes.Black, xRec, StrF)
+                                        e.Graphics.DrawString(countsForSubject(0), dFont2, Brushes.Black, xRec, StrF)
                                         yTop += xRec.Height
                                     Next
                                     yTop = yTop - (xRec.Height * (ParticrsList.Count))
@@ -760,14 +760,14 @@ Partial Public Class FrmExams
                                     ' block.
                                     yTop = yTop + xRec.Height
                                     'Πλαίσιο γύρω από τη γραμμή της αίθουσας
-                                    Dim wall As Integer = AA_Num_Param + Lessons_Param + Supervisor_Param + facilities_Param + Rooms_Param + Stnds_Param
+                                    Dim frameWidth As Integer = AA_Num_Param + Lessons_Param + Supervisor_Param + facilities_Param + Rooms_Param + Stnds_Param
                                     If chkSupervisorSign.Checked Then
-                                        wall = wall + SpecialColumn_width
+                                        frameWidth = frameWidth + SpecialColumn_width
                                     End If
                                     ' The black frame surrounds the whole room block and, unlike
                                     ' the grey fill, includes the signature column when it is
                                     ' shown.
-                                    xRec = New RectangleF(e.MarginBounds.Left, yTop - (rowH * Max_Rows), wall, rowH * Max_Rows)
+                                    xRec = New RectangleF(e.MarginBounds.Left, yTop - (rowH * Max_Rows), frameWidth, rowH * Max_Rows)
                                     e.Graphics.DrawRectangle(Pens.Black, xRec.Left, xRec.Top, xRec.Width, xRec.Height)
                                     '_______________________________________________________________________________________________________________
                                 End If
