@@ -416,11 +416,11 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
 
                 ' Rooms holding students come first. They are ordered by the leading number from
                 ' Val, then by text, so "Lab", "2", "10" sort as Lab (Val 0), 2, 10.
-                Dim tpms = (From sts In dtSupervisors Order By Val(sts("ExamRoom")), sts("ExamRoom") Select sts("ExamRoom")).Distinct.ToList
+                Dim RoomsList = (From sts In dtSupervisors Order By Val(sts("ExamRoom")), sts("ExamRoom") Select sts("ExamRoom")).Distinct.ToList
                 ' Print Extra Rooms
-                tpms = tpms.Concat((From sts In dtExtraRooms Where Not tpms.Contains(sts("ExamRoom")) Order By sts("ExamRoom") Select sts("ExamRoom")).Distinct).ToList
+                RoomsList = RoomsList.Concat((From sts In dtExtraRooms Where Not RoomsList.Contains(sts("ExamRoom")) Order By sts("ExamRoom") Select sts("ExamRoom")).Distinct).ToList
 
-                If tpms.Count = 0 Then
+                If RoomsList.Count = 0 Then
                     sFormat.Alignment = StringAlignment.Near
                     lmAfter = e.MarginBounds.Left
                     cellBounds = New RectangleF(lmAfter, tm, e.MarginBounds.Width, geomUpperRow)
@@ -433,7 +433,7 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
 
                     Dim NoOfRooms As Integer = 0
 
-                    For Each TmS As String In tpms
+                    For Each TmS As String In RoomsList
 
                         sFormat.LineAlignment = StringAlignment.Center
                         NoOfRooms += 1
@@ -443,8 +443,8 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                         If LastRoomRec < NoOfRooms Then
                             ' Subjects taken by the room's students come first. Subjects listed
                             ' only for the room in the extra rooms table follow.
-                            Dim Plantilies = (From sts In dtSupervisors Order By sts("ExamsSubject") Where sts("ExamRoom") = TmS Select sts("ExamsSubject")).Distinct.ToList
-                            Plantilies = Plantilies.Concat((From sts In dtExtraRooms Order By sts("ExamsSubject") Where sts("ExamRoom") = TmS AndAlso Not Plantilies.Contains(sts("ExamsSubject")) Select sts("ExamsSubject")).Distinct).ToList
+                            Dim RoomSubjects = (From sts In dtSupervisors Order By sts("ExamsSubject") Where sts("ExamRoom") = TmS Select sts("ExamsSubject")).Distinct.ToList
+                            RoomSubjects = RoomSubjects.Concat((From sts In dtExtraRooms Order By sts("ExamsSubject") Where sts("ExamRoom") = TmS AndAlso Not RoomSubjects.Contains(sts("ExamsSubject")) Select sts("ExamsSubject")).Distinct).ToList
 
                             Dim SupervisorsList = (From sts In dtSupervisors Order By sts("Supervisor") Where sts("ExamRoom") = TmS Select sts("Supervisor")).Distinct.ToList
                             ' Supervisors assigned through students come first, then any
@@ -461,15 +461,15 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                             Dim AbscentGroups = (From sts In dtAbscentStudents Where sts("ExamRoom") = TmS).GroupBy(Function(sts) sts("ExamsSubject"), Function(ExamsSubject, a) New With {ExamsSubject, .Group = a})
                             ' Same grouping over this room's absentees. It gives the number absent
                             ' per subject.
-                            Dim tcpmsAbscent = (From a In AbscentGroups From g In a.Group Select ExamsSubject = g("ExamsSubject"), Count = a.Group.Count).Distinct
-                            Dim soleTcpms As Boolean = (From sts In dtSupervisors Where sts("ExamRoom") = TmS Select sts("ExamRoom")).Distinct.Count > 0
+                            Dim AbscentCounts = (From a In AbscentGroups From g In a.Group Select ExamsSubject = g("ExamsSubject"), Count = a.Group.Count).Distinct
+                            Dim RoomHasStudents As Boolean = (From sts In dtSupervisors Where sts("ExamRoom") = TmS Select sts("ExamRoom")).Distinct.Count > 0
                             ' The room block is as tall as its longest list: subjects, supervisors
                             ' or teacher lines. The other columns share that same height.
-                            Dim GreatestRowCount As Integer = Max(Plantilies.Count, SupervisorsList.Count)
+                            Dim GreatestRowCount As Integer = Max(RoomSubjects.Count, SupervisorsList.Count)
                             Dim lr As Integer = 0
                             If ParalaviEpitropi = False Then
 
-                                For Each ConstraintMatTeacher In Plantilies
+                                For Each ConstraintMatTeacher In RoomSubjects
                                     Dim studentClasses = (From st In Students_ Join sts In dtSupervisors On st("AM").ToString Equals sts("AM").ToString
                                                           Where sts("ExamRoom") = TmS
                                                           Select AM = st("AM"), stClass = st("Class")).Distinct.ToList
@@ -528,10 +528,10 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                             sFormat.Alignment = StringAlignment.Near
                             cellBounds = New RectangleF(lmAfter, tm, colWidthMatName, geomUpperRow * GreatestRowCount)
                             e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
-                            For Each m In Plantilies
+                            For Each m In RoomSubjects
                                 ' Each subject gets an equal share of the block height. For
                                 ' example, 40 × 3 lines / 2 subjects = 60 per subject.
-                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatName, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatName, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                 e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                 e.Graphics.DrawString(getFixedExamSubject(CStr(m)), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                 tm += cellBounds.Height
@@ -550,15 +550,15 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                             e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                             w = lmAfter
 
-                            For Each xyz In Plantilies
+                            For Each roomSubject In RoomSubjects
 
                                 lmAfter = w
 
-                                Dim ty = From stc In TimeTableRow Where stc.ExamsSubject = xyz Select stc.Count
-                                Dim xx = From stc In tcpmsAbscent Where stc.ExamsSubject = xyz Select stc.Count
+                                Dim ty = From stc In TimeTableRow Where stc.ExamsSubject = roomSubject Select stc.Count
+                                Dim xx = From stc In AbscentCounts Where stc.ExamsSubject = roomSubject Select stc.Count
 
                                 sFormat.Alignment = StringAlignment.Center
-                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatStudyAM, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatStudyAM, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                 e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                 ' Indexing a query result with (0) gives its first element, or the
                                 ' default when empty. A subject in this room yields its student
@@ -567,7 +567,7 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
 
                                 lmAfter += cellBounds.Width
                                 sFormat.Alignment = StringAlignment.Center
-                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatStudyAM, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                cellBounds = New RectangleF(lmAfter, tm, colWidthMatStudyAM, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                 e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                 ' A checked box leaves the actual count blank, to be filled in by
                                 ' hand.
@@ -635,7 +635,7 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
 
                                 Dim lmByTeacher As Integer = lmAfter
 
-                                For Each teach In Plantilies
+                                For Each roomSubject In RoomSubjects
 
                                     lmAfter = lmByTeacher
 
@@ -655,14 +655,14 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                                     ' room, and their Subject matches the exam subject.
                                     Dim teachersForWrittens = (From tt In dtSecondTable Join st In studentClassesChoiceAndClasses On tt("TmSynd") Equals st.stClass
                                                                Join sts In dtSupervisors On st.AM.ToString Equals sts("AM").ToString And tt("Subject") Equals sts("ExamsSubject")
-                                                               Where sts("ExamsSubject") = teach
+                                                               Where sts("ExamsSubject") = roomSubject
                                                                Select TeacherName = tt("TeacherName"), st.AM).Distinct.ToList
 
                                     ' Same match against the slot's absentees. It gives how many
                                     ' of each teacher's students are missing.
                                     Dim teachersAbscent = (From tt In dtSecondTable Join st In studentClassesChoiceAndClasses On tt("TmSynd") Equals st.stClass
                                                            Join sts In dtAbscentStudents On st.AM.ToString Equals sts("AM").ToString And tt("Subject") Equals sts("ExamsSubject")
-                                                           Where sts("ExamsSubject") = teach
+                                                           Where sts("ExamsSubject") = roomSubject
                                                            Select TeacherName = tt("TeacherName"), st.AM).Distinct.ToList
 
                                     Dim TeacherWrGrouping = teachersForWrittens.GroupBy(Function(D) D.TeacherName, Function(TeacherName, a) New With {TeacherName, .Group = a})
@@ -677,39 +677,39 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                                                                  From g In a.Group
                                                                  Select g.TeacherName, Count = a.Group.Count).Distinct
 
-                                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatMathimaName, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                    cellBounds = New RectangleF(lmAfter, tm, colWidthMatMathimaName, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                     e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
-                                    e.Graphics.DrawString(CStr(teach), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
+                                    e.Graphics.DrawString(CStr(roomSubject), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                     lmAfter += cellBounds.Width
 
                                     ' When no teacher matches, the subject still gets one line
                                     ' with its counts and blank teacher and signature boxes.
                                     If TeacherTold.Count = 0 Then
 
-                                        Dim tpix = From stc In TimeTableRow Where stc.ExamsSubject = teach Select stc.Count
-                                        Dim xx = From stc In tcpmsAbscent Where stc.ExamsSubject = teach Select stc.Count
+                                        Dim subjectStudentCounts = From stc In TimeTableRow Where stc.ExamsSubject = roomSubject Select stc.Count
+                                        Dim xx = From stc In AbscentCounts Where stc.ExamsSubject = roomSubject Select stc.Count
                                         sFormat.Alignment = StringAlignment.Center
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
-                                        e.Graphics.DrawString(CStr(tpix(0)), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
+                                        e.Graphics.DrawString(CStr(subjectStudentCounts(0)), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                         lmAfter += cellBounds.Width
 
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                         If chkDoNotPrintAbsenceNo.Checked Then
                                             e.Graphics.DrawString("", fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                         Else
-                                            e.Graphics.DrawString(CStr(tpix(0) - xx(0)), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
+                                            e.Graphics.DrawString(CStr(subjectStudentCounts(0) - xx(0)), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                         End If
                                         lmAfter += cellBounds.Width
 
                                         sFormat.Alignment = StringAlignment.Near
 
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacher, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacher, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                         e.Graphics.DrawString("", fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                         lmAfter += cellBounds.Width
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacherSigForWritten, geomUpperRow * GreatestRowCount / Plantilies.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacherSigForWritten, geomUpperRow * GreatestRowCount / RoomSubjects.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                         e.Graphics.DrawString("", fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
 
@@ -729,12 +729,12 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                                         ' Each teacher line gets an equal share of its subject's
                                         ' height. For example, 40 × 4 lines / 2 subjects / 2
                                         ' teachers = 40.
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / Plantilies.Count / TeacherTold.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / RoomSubjects.Count / TeacherTold.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                         e.Graphics.DrawString(CStr(teacherItem.Count), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                         lmAfter += cellBounds.Width
 
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / Plantilies.Count / TeacherTold.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthMatTotalWrittenExpected, geomUpperRow * GreatestRowCount / RoomSubjects.Count / TeacherTold.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                         If chkDoNotPrintAbsenceNo.Checked Then
                                             e.Graphics.DrawString("", fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
@@ -746,12 +746,12 @@ ORDER BY CASE WHEN ExamRoom = '" & sSkouliPou_trecoun_Exetaseis.Replace("'", "''
                                         lmAfter += cellBounds.Width
 
                                         sFormat.Alignment = StringAlignment.Near
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacher, geomUpperRow * GreatestRowCount / Plantilies.Count / TeacherTold.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacher, geomUpperRow * GreatestRowCount / RoomSubjects.Count / TeacherTold.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                         e.Graphics.DrawString(CStr(teacherItem.TeacherName), fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
                                         lmAfter += cellBounds.Width
 
-                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacherSigForWritten, geomUpperRow * GreatestRowCount / Plantilies.Count / TeacherTold.Count)
+                                        cellBounds = New RectangleF(lmAfter, tm, colWidthTeacherSigForWritten, geomUpperRow * GreatestRowCount / RoomSubjects.Count / TeacherTold.Count)
                                         e.Graphics.DrawRectangle(Pens.Black, cellBounds.Left, cellBounds.Top, cellBounds.Width, cellBounds.Height)
                                         e.Graphics.DrawString("", fontSmall, System.Drawing.Brushes.Black, cellBounds, sFormat)
 
