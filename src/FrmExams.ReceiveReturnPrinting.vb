@@ -204,14 +204,14 @@ Partial Public Class FrmExams
 
             ' Teacher names in the order the query returned them, which is alphabetical by
             ' TeacherName.
-            Dim olita() As String = Nothing
+            Dim subjectTeachers() As String = Nothing
             For Each row As DataRow In RecordsFound.Rows
-                If IsNothing(olita) Then
-                    ReDim olita(0)
+                If IsNothing(subjectTeachers) Then
+                    ReDim subjectTeachers(0)
                 Else
-                    ReDim Preserve olita(olita.Length)
+                    ReDim Preserve subjectTeachers(subjectTeachers.Length)
                 End If
-                olita(olita.Length - 1) = row("TeacherName")
+                subjectTeachers(subjectTeachers.Length - 1) = row("TeacherName")
             Next
 
             Dim TotalColMargin As Integer = 50
@@ -337,11 +337,11 @@ Partial Public Class FrmExams
             ' to the next.
             Do
                 Dim tLastRec2 As String = ""
-                ' With no teacher found for the subject, olita stays Nothing. The loop then runs
+                ' With no teacher found for the subject, subjectTeachers stays Nothing. The loop then runs
                 ' once with an empty teacher name, and that row counts every exam student of the
                 ' subject.
-                If Not IsNothing(olita) Then
-                    tLastRec2 = olita(LastRec2)
+                If Not IsNothing(subjectTeachers) Then
+                    tLastRec2 = subjectTeachers(LastRec2)
                     LastRec2 += 1
                 End If
 
@@ -534,7 +534,7 @@ Partial Public Class FrmExams
                     TopMargin += myRectF.Height
 
                 End If
-            Loop While Not IsNothing(olita) AndAlso olita.Length > LastRec2
+            Loop While Not IsNothing(subjectTeachers) AndAlso subjectTeachers.Length > LastRec2
 
             ' Resets the teacher index so the next page's subject starts from its first teacher.
             LastRec2 = 0
