@@ -257,10 +257,10 @@ Partial Public Class FrmExams
         Dim SchoolNameYear = From Settings In Settings_
                               Select SchoolName = Settings("SchoolName"), SchoolYear = Settings("SchoolYear"), SchoolType = Settings("SchoolType")
 
-        Dim M12 = GetTitles(0, Subject, "")
+        Dim subjectTitles = GetTitles(0, Subject, "")
 
-        Dim aithousa_title As String = M12("KatalogosAithousas_Title")
-        Dim aithousa_stoixeio As String = M12("KatalogosAithousas_Class")
+        Dim aithousa_title As String = subjectTitles("KatalogosAithousas_Title")
+        Dim aithousa_stoixeio As String = subjectTitles("KatalogosAithousas_Class")
         ' SchoolYear must contain a hyphen. The second part is taken, except for December exams,
         ' which take the first part.
         Dim ExamSchoolYear As String = Trim(Split(SchoolNameYear(0).SchoolYear, "-")(1))

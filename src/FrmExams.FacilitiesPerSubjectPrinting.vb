@@ -150,9 +150,9 @@ Partial Public Class FrmExams
 
         '=======================================================================================================
         If PageNo = 1 Then
-            Dim lhl As Dictionary(Of String, String) = GetTitles(0, combinedsubject, "")
-            Dim KatalogosAithousas_Title As String = lhl("KatalogosAithousas_Title")
-            Dim KatalogosAithousas_Class As String = lhl("KatalogosAithousas_Class")
+            Dim subjectTitles As Dictionary(Of String, String) = GetTitles(0, combinedsubject, "")
+            Dim KatalogosAithousas_Title As String = subjectTitles("KatalogosAithousas_Title")
+            Dim KatalogosAithousas_Class As String = subjectTitles("KatalogosAithousas_Class")
             ' With SchoolYear written as two parts joined by "-", this takes the trimmed part
             ' after the hyphen. An exam in December takes the part before it.
             Dim KatalogosAithousas_Hmeromhnia As String =
