@@ -234,28 +234,28 @@ Partial Public Class FrmExams
                 End If
 
                 ' An existing row with the same code is kept. A row with a different code is
-                ' deleted and rdtn goes back to False, so a fresh row is inserted.
+                ' deleted and rowKept goes back to False, so a fresh row is inserted.
                 If selValue = 0 Then 'Missing
 
-                    Dim rdtn As Boolean = False
+                    Dim rowKept As Boolean = False
                     If Not IsNothing(notAvail) Then
                         For Each row2 As DataRow In notAvail.Rows
                             Dim myDateTime2 As String = CDate(row2("ExamDate")).ToString("ddd - dd/MM") & " " & CDate(row2("StartTime")).ToString("HH:mm")
                             If myDateTime = myDateTime2 Then
-                                rdtn = True
-                                ' A stored 2 is replaced by 0. A stored 0 leaves rdtn True, so no
+                                rowKept = True
+                                ' A stored 2 is replaced by 0. A stored 0 leaves rowKept True, so no
                                 ' duplicate row is inserted.
                                 If row2("available") <> 0 Then
                                     sql = "DELETE FROM tblExams_AvailableTeachers WHERE TeacherName='" & Replace(tName, "'", "''") & "' AND ExamDate='" & row("ExamDate") & "' AND StartTime='" & row("StartTime") & "'"
                                     RunSqlAccessR(sql, -10, 0)
-                                    rdtn = False
+                                    rowKept = False
                                 End If
                             End If
                         Next
 
                     End If
 
-                    If rdtn = False Then
+                    If rowKept = False Then
                         sql = "INSERT INTO tblExams_AvailableTeachers (TeacherName, ExamDate, StartTime, available) VALUES ('" & Replace(tName, "'", "''") & "', '" & row("ExamDate") & "', '" & row("StartTime") & "', 0)"
                         RunSqlAccessR(sql, -10, 0)
                     End If
@@ -263,18 +263,18 @@ Partial Public Class FrmExams
                 End If
 
                 If selValue = 2 Then    'available covering 2nd supervisor
-                    Dim rdtn As Boolean = False
+                    Dim rowKept As Boolean = False
                     If Not IsNothing(notAvail) Then
                         For Each row2 As DataRow In notAvail.Rows
                             Dim myDateTime2 As String = CDate(row2("ExamDate")).ToString("ddd - dd/MM") & " " & CDate(row2("StartTime")).ToString("HH:mm")
                             If myDateTime = myDateTime2 Then
-                                rdtn = True
+                                rowKept = True
                                 ' Same rule as for 0: only a row with a different code is deleted
                                 ' and replaced.
                                 If row2("available") <> 2 Then
                                     sql = "DELETE FROM tblExams_AvailableTeachers WHERE TeacherName='" & Replace(tName, "'", "''") & "' AND ExamDate='" & row("ExamDate") & "' AND StartTime='" & row("StartTime") & "'"
                                     RunSqlAccessR(sql, -10, 0)
-                                    rdtn = False
+                                    rowKept = False
                                 End If
 
                             End If
@@ -282,7 +282,7 @@ Partial Public Class FrmExams
 
                     End If
 
-                    If rdtn = False Then
+                    If rowKept = False Then
                         sql = "INSERT INTO tblExams_AvailableTeachers (TeacherName, ExamDate, StartTime, available) VALUES ('" & Replace(tName, "'", "''") & "', '" & row("ExamDate") & "', '" & row("StartTime") & "', 2)"
                         RunSqlAccessR(sql, -10, 0)
                     End If
