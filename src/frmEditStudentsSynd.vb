@@ -600,9 +600,9 @@ Public Class frmEditStudentsSynd
         If Not IsDBNull(dt.Rows(0).Item("days8")) Then
 
             If dt.Rows(0).Item("days8") <> "" Then
-                Dim Delins() As String
-                Delins = Split(dt.Rows(0).Item("days8"), ";")
-                MustHaveHours += Delins.Count
+                Dim days8Entries() As String
+                days8Entries = Split(dt.Rows(0).Item("days8"), ";")
+                MustHaveHours += days8Entries.Count
             End If
         End If
 
@@ -676,9 +676,9 @@ SELECT  StudentID, COUNT(*) AS cnt
         If Not IsDBNull(dt.Rows(0).Item("days8")) Then
 
             If dt.Rows(0).Item("days8") <> "" Then
-                Dim Delins() As String
-                Delins = Split(dt.Rows(0).Item("days8"), ";")
-                MustHaveHours += Delins.Count
+                Dim days8Entries() As String
+                days8Entries = Split(dt.Rows(0).Item("days8"), ";")
+                MustHaveHours += days8Entries.Count
             End If
         End If
 
