@@ -165,13 +165,13 @@ Partial Public Class FrmExams
 
         'astheneis/atomo Dysktine Atomikoxarakthres kathfer me oris kosh epikentrosh
 
-        Dim art(2) As String
-        art(0) = "ΑΚ"
-        art(1) = "ΜΕ"
-        art(2) = "ΚΟ"
+        Dim categoryCodes(2) As String
+        categoryCodes(0) = "ΑΚ"
+        categoryCodes(1) = "ΜΕ"
+        categoryCodes(2) = "ΚΟ"
 
         Dim skt As String 'skt = sql kathorismos tmimatos 2 = "ΜΕ" 4= δικαίο
-        For Each skt In art
+        For Each skt In categoryCodes
             Dim cat_students As New List(Of String) 'List για να βάλει τους μαθητές με την ίδια κατηγορία
             For Each student_row As DataRow In dt.Rows
 
