@@ -202,11 +202,9 @@ Public Class frmTotals
                 & "JOIN TimeTable ON Choice=TmSynd " _
                 & "GROUP BY B.AM,B.Επίθετο,B.Επίθετο,B.Όνομα,B.Τμήμα,B.Μάθημα,B.[Σύνολο Απουσιών],Choice, Subject"
 
-        Dim strsql2 As String = strsql
-
         Dim dt As DataTable
         Dim Delay2Count As Integer = -10
-        dt = RunSqlAccessR(strsql2, Delay2Count, 0)
+        dt = RunSqlAccessR(strsql, Delay2Count, 0)
 
         Return dt
 
@@ -220,11 +218,10 @@ Public Class frmTotals
         Dim Delay2Count As Integer = 0
 
         strsql = "SELECT Delay2Count FROM Settings"
-        Dim strsql2 As String = strsql
 
         Dim dt As DataTable
         Dim Delay2CountTemp As Integer = -10
-        dt = RunSqlAccessR(strsql2, Delay2CountTemp, 0)
+        dt = RunSqlAccessR(strsql, Delay2CountTemp, 0)
 
         ' Settings must return at least one row. NULL or 0 leaves the threshold at 0, so every
         ' positive delay counts.
