@@ -29,47 +29,47 @@ Partial Public Class FrmExams
         Dim LastOne As Int32
         Dim MetritisY As Int32
         Dim ipt(,) As Int32         'Ενημερμμένος πίνακας
-        Dim coco() As Int32        'Πίνακας με τον αριθμό 1 εκει όπου υπάρχει εγγραφή στον κρησάβκι (στη ουσία δείχνει εκει όπου ταυτιζονται
+        Dim matchedSubjectCounts() As Int32        'Πίνακας με τον αριθμό 1 εκει όπου υπάρχει εγγραφή στον κρησάβκι (στη ουσία δείχνει εκει όπου ταυτιζονται
         Dim cacb() As Int32         'Πίνακας που δείχνει την τελική σειρά (εναλλάσει συνεχώς το Α με το Β έτσι ώστε να περαστούν όλα τα μαθήματα με βάση τον αριθμό των ταυτίσεων 1 με 1)
         Dim counti As Int32
-        Dim pinta As Int32          'Πόσα ζευγάρια έχει ο πίνακας
+        Dim lastSubjectIndex As Int32          'Πόσα ζευγάρια έχει ο πίνακας
         Dim temp_ipt(,) As Int32    'Προσωρινός πίνακας ενημέρωσης ταυτίσεων
         Dim sa() As String
-        Dim sos As Boolean          'Αν είναι true ψάχνουμε για ταυτίσεις
+        Dim searchMatches As Boolean          'Αν είναι true ψάχνουμε για ταυτίσεις
         Dim temp_deltio() As Int32  'Προσωρινός πίνακας με τους αριθμούς όπου εντοπιστηκαν οι μέγιστες ταυτίσεις
         Dim is_temp_deltio() As Int32     'Ο αριθμοί του πίνακα deltio σύμφωνα με την αρχική σειρά
         Dim proto As Boolean
 
-        Dim gas() As String = Nothing         'Συνολικός πίνακας όλων των μαθημάτων
+        Dim subjectNames() As String = Nothing         'Συνολικός πίνακας όλων των μαθημάτων
         For Each rowSubject As DataRow In dtKePS.Rows
-            If IsNothing(gas) Then
-                ReDim gas(0)
-                gas(0) = rowSubject!Μάθημα
+            If IsNothing(subjectNames) Then
+                ReDim subjectNames(0)
+                subjectNames(0) = rowSubject!Μάθημα
             Else
-                ReDim Preserve gas(gas.Length)
-                gas(gas.Length - 1) = rowSubject!Μάθημα
+                ReDim Preserve subjectNames(subjectNames.Length)
+                subjectNames(subjectNames.Length - 1) = rowSubject!Μάθημα
             End If
         Next
 
         GetSortedExamsUbjects = Nothing
 
-        If Not IsNothing(gas) Then
+        If Not IsNothing(subjectNames) Then
 
-            pinta = gas.Length - 1
-            ReDim ipt(pinta, pinta)
-            For counter = 0 To pinta - 1
+            lastSubjectIndex = subjectNames.Length - 1
+            ReDim ipt(lastSubjectIndex, lastSubjectIndex)
+            For counter = 0 To lastSubjectIndex - 1
                 ipt(counter, counter) = 0
 
-                Dim omp1 = (From sq In dtAllSubjects Where sq!ExamsSubject = gas(counter) Select sq!ExamsSubjectOMP).ToList()
-                Dim tmimata1 = (From tt In mdCopyTablesToPublicVar.TimeTable_ Where tt!Subject = gas(counter) Select tt!TmSynd).Distinct.ToList()
+                Dim omp1 = (From sq In dtAllSubjects Where sq!ExamsSubject = subjectNames(counter) Select sq!ExamsSubjectOMP).ToList()
+                Dim tmimata1 = (From tt In mdCopyTablesToPublicVar.TimeTable_ Where tt!Subject = subjectNames(counter) Select tt!TmSynd).Distinct.ToList()
                 Dim mathites1 = (From st In mdCopyTablesToPublicVar.Students_ Where tmimata1.Contains(st!Class) Select st!StudentID).Union( _
                                 (From sc In mdCopyTablesToPublicVar.StudentChoices_ Where tmimata1.Contains(sc!Choice) Select sc!StudentID)).ToList()
                 Dim am1 = (From st In mdCopyTablesToPublicVar.Students_ Where mathites1.Contains(st!StudentID) Select st!AM).Distinct.ToList()
 
-                For counte = counter + 1 To pinta
+                For counte = counter + 1 To lastSubjectIndex
 
-                    Dim omp2 = (From sq In dtAllSubjects Where sq!ExamsSubject = gas(counte) Select sq!ExamsSubjectOMP).ToList()
-                    Dim tmimata2 = (From tt In mdCopyTablesToPublicVar.TimeTable_ Where tt!Subject = gas(counte) Select tt!TmSynd).Distinct.ToList()
+                    Dim omp2 = (From sq In dtAllSubjects Where sq!ExamsSubject = subjectNames(counte) Select sq!ExamsSubjectOMP).ToList()
+                    Dim tmimata2 = (From tt In mdCopyTablesToPublicVar.TimeTable_ Where tt!Subject = subjectNames(counte) Select tt!TmSynd).Distinct.ToList()
                     Dim mathites2 = (From st In mdCopyTablesToPublicVar.Students_ Where tmimata2.Contains(st!Class) Select st!StudentID).Union( _
                                     (From sc In mdCopyTablesToPublicVar.StudentChoices_ Where tmimata2.Contains(sc!Choice) Select sc!StudentID)).ToList()
                     Dim ypo_stud = (From st In mdCopyTablesToPublicVar.Students_ Where mathites2.Contains(st!StudentID) AndAlso am1.Contains(st!AM) Select st!AM).Distinct.ToList()
@@ -79,27 +79,27 @@ Partial Public Class FrmExams
                 Next
             Next
 
-            ReDim cacb(pinta)
-            ReDim coco(pinta)
-            For counter = 0 To pinta
+            ReDim cacb(lastSubjectIndex)
+            ReDim matchedSubjectCounts(lastSubjectIndex)
+            For counter = 0 To lastSubjectIndex
                 counti = 0
                 MetritisY = 0
-                For counte = 0 To pinta
+                For counte = 0 To lastSubjectIndex
                     If ipt(counte, counter) <> 0 Then counti += 1
                     MetritisY += ipt(counte, counter)
                 Next counte
                 cacb(counter) = counti
-                coco(counter) = MetritisY
+                matchedSubjectCounts(counter) = MetritisY
                 'Αντιμετάθεση του πίνακα ipt(για να ενεργοποιήσυμε τον αλγόριθμο με φθίνουσα σειρά των αρ.υποψηφίων ταυτίσεων)
-                coco(counter) = counti
+                matchedSubjectCounts(counter) = counti
                 cacb(counter) = MetritisY
             Next
 
-            ReDim sa(pinta)
-            ReDim temp_ipt(pinta, pinta)
-            sos = True
+            ReDim sa(lastSubjectIndex)
+            ReDim temp_ipt(lastSubjectIndex, lastSubjectIndex)
+            searchMatches = True
 
-            Do While sos          'Ανίχνευση και αρίθμηση των ταυτίσεων που δεν έχουν ανατεθεί (ξεκινώντας από το μεγαλύτερο αριθμό)
+            Do While searchMatches          'Ανίχνευση και αρίθμηση των ταυτίσεων που δεν έχουν ανατεθεί (ξεκινώντας από το μεγαλύτερο αριθμό)
                 LastOne = cacb(0)
                 For counter = 0 To cacb.Length - 1 Step 1
                     If LastOne < cacb(counter) Then LastOne = cacb(counter)
@@ -132,13 +132,13 @@ Partial Public Class FrmExams
                         End If
                     Next counter
                     For counter = 0 To temp_deltio.Length - 1   'Αρίθμηση μόνο αυτού που υπάρχει
-                        sa(counter + LastOne) = gas(temp_deltio(counter))
+                        sa(counter + LastOne) = subjectNames(temp_deltio(counter))
                     Next counter
                 Else                            '2 ή περισσότερα ζευγάρια με την μέγιστη ταύτιση
                     proto = True
-                    Dim temp_sa2(coco.Length - 1) As Int32       'Αντιγραφή του πίνακα μετάθεσης (με αρνητικούς αριθμούς στις ήδη αντικατασταθείσες)
-                    For counter = 0 To coco.Length - 1 Step 1
-                        If temp_deltio.Contains(counter) = True Then temp_sa2(counter) = coco(counter) Else temp_sa2(counter) = -1
+                    Dim temp_sa2(matchedSubjectCounts.Length - 1) As Int32       'Αντιγραφή του πίνακα μετάθεσης (με αρνητικούς αριθμούς στις ήδη αντικατασταθείσες)
+                    For counter = 0 To matchedSubjectCounts.Length - 1 Step 1
+                        If temp_deltio.Contains(counter) = True Then temp_sa2(counter) = matchedSubjectCounts(counter) Else temp_sa2(counter) = -1
 
                     Next counter
 
@@ -174,7 +174,7 @@ Partial Public Class FrmExams
                             End If
                         Next counter
                         For counter = 0 To temp_deltio.Length - 1   'Αρίθμηση μόνο αυτού που υπάρχει
-                            sa(counter + LastOne) = gas(temp_deltio(counter))
+                            sa(counter + LastOne) = subjectNames(temp_deltio(counter))
                         Next counter
 
                         proto = False
@@ -189,28 +189,28 @@ Partial Public Class FrmExams
 
                 End If
 
-                sos = False
+                searchMatches = False
                 For counter = 0 To cacb.Length - 1 Step 1   'Έλεγχος αν έχει τελειώσει η αντιμετάθεση όλων των στοιχείων
                     If cacb(counter) <> -1 Then
-                        sos = True
+                        searchMatches = True
                         Exit For
                     End If
                 Next counter
 
             Loop
 
-            ReDim is_temp_deltio(pinta)          'Κατάταξη με τη σωστή σειρά
-            For counter = 0 To pinta Step 1
-                For counte = 0 To pinta Step 1
+            ReDim is_temp_deltio(lastSubjectIndex)          'Κατάταξη με τη σωστή σειρά
+            For counter = 0 To lastSubjectIndex Step 1
+                For counte = 0 To lastSubjectIndex Step 1
 
-                    If gas(counte) = sa(counter) Then is_temp_deltio(counter) = counte
+                    If subjectNames(counte) = sa(counter) Then is_temp_deltio(counter) = counte
 
                 Next counte
             Next counter
 
-            For counter = 0 To pinta Step 1
+            For counter = 0 To lastSubjectIndex Step 1
                 temp_ipt(counter, counter) = 0
-                For counte = counter + 1 To pinta Step 1
+                For counte = counter + 1 To lastSubjectIndex Step 1
 
                     temp_ipt(counter, counte) = ipt(is_temp_deltio(counter), is_temp_deltio(counte))
                     temp_ipt(counte, counter) = ipt(is_temp_deltio(counter), is_temp_deltio(counte))
