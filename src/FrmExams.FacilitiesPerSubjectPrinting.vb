@@ -124,15 +124,15 @@ Partial Public Class FrmExams
 
         ' Date and start time come from the first row only, so all rows of one subject share them.
         If studentsdt.Rows.Count > 0 Then
-            Dim rer As DataRow = studentsdt.Rows(0)
-            einaisthmera = CDate(rer("ExamDate")).ToString("yyyy/MM/dd")
-            einaiwra = CDate(rer("StartTime")).ToString("HH:mm")
+            Dim firstStudentRow As DataRow = studentsdt.Rows(0)
+            einaisthmera = CDate(firstStudentRow("ExamDate")).ToString("yyyy/MM/dd")
+            einaiwra = CDate(firstStudentRow("StartTime")).ToString("HH:mm")
         Else
             Dim sqld As String = "SELECT DISTINCT ExamDate, StartTime, EndTime FROM tblExams_TimeTable WHERE ExamsSubject='" & Replace(combinedsubject, "'", "''") & "'"
             Dim dtd As DataTable = RunSqlAccessR(sqld, -10, 0)
-            Dim reddd As DataRow = dtd.Rows(0)
-            einaisthmera = CDate(reddd("ExamDate")).ToString("yyyy/MM/dd")
-            einaiwra = CDate(reddd("StartTime")).ToString("HH:mm")
+            Dim examTimeRow As DataRow = dtd.Rows(0)
+            einaisthmera = CDate(examTimeRow("ExamDate")).ToString("yyyy/MM/dd")
+            einaiwra = CDate(examTimeRow("StartTime")).ToString("HH:mm")
         End If
 
         Dim w1 As Integer = 40 'AA
