@@ -265,7 +265,7 @@ Partial Public Class FrmExams
                 y = y + rect.Height + 2
             End If
 
-            Dim nnn As Integer = 1
+            Dim rowNo As Integer = 1
 
             Dim TimeTableDataTable As DataTable = Nothing
 
@@ -408,7 +408,7 @@ Partial Public Class FrmExams
                     e.Graphics.DrawRectangle(Pens.Black, rect.Left, rect.Top, rect.Width, rect.Height)
 
                     x += rect.Width
-                    nnn += 1
+                    rowNo += 1
 
                     y = y + rect.Height
                     ' After 25 rows on this page, LastRec is stepped back to undo the increment at
