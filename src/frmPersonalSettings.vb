@@ -76,17 +76,17 @@ Public Class frmPersonalSettings
                 End If
                 If TypeOf ctrl Is GroupBox Then
                     Dim grpbox As GroupBox = DirectCast(ctrl, GroupBox)
-                    For Each xxx As Control In grpbox.Controls
-                        If TypeOf xxx Is TextBox Then
-                            Dim ctrltxt As TextBox = DirectCast(xxx, TextBox)
+                    For Each groupCtrl As Control In grpbox.Controls
+                        If TypeOf groupCtrl Is TextBox Then
+                            Dim ctrltxt As TextBox = DirectCast(groupCtrl, TextBox)
                             If ctrltxt.Text = "" And Not (ctrltxt.Name = "txtTeMobile" Or ctrltxt.Name = "txtuserEmail" Or ctrltxt.Name = "txtYPPANemail") Then
                                 MsgBox("Όλα τα πεδία είναι υποχρεωτικά. Παρακαλώ συμπληρώστε όλα τα πεδία.", MsgBoxStyle.Critical + vbOKOnly, "Λείπουν δεδομένα")
                                 ctrltxt.Focus()
                                 Exit Sub
                             End If
                         End If
-                        If TypeOf xxx Is ComboBox Then
-                            Dim ctrlcmb As ComboBox = DirectCast(xxx, ComboBox)
+                        If TypeOf groupCtrl Is ComboBox Then
+                            Dim ctrlcmb As ComboBox = DirectCast(groupCtrl, ComboBox)
                             If ctrlcmb.Text = "" Then
                                 MsgBox("Όλα τα πεδία είναι υποχρεωτικά. Παρακαλώ συμπληρώστε όλα τα πεδία.", MsgBoxStyle.Critical + vbOKOnly, "Λείπουν δεδομένα")
                                 ctrlcmb.Focus()
