@@ -133,15 +133,15 @@ Partial Public Class FrmExams
 
         For j As Integer = LastRec To ThisWeek.Count - 1 Step 1
             Dim Subject = ThisWeek(j)
-            Dim Teacherr = From sql In tblExams_ExamScheduleFinal_
+            Dim SubjectSchedule = From sql In tblExams_ExamScheduleFinal_
                            Where sql("ExamsSubject") = Subject
                            Select sql Distinct
 
             ' A subject with no schedule row prints nothing but still ends its page below.
-            If Teacherr.Count > 0 Then
-                Dim PrintDate As Date = Teacherr(0)("ExamDate")
-                Dim PrintStartTime As String = Teacherr(0)("StartTime")
-                Dim PrintEndTime As String = Teacherr(0)("EndTime")
+            If SubjectSchedule.Count > 0 Then
+                Dim PrintDate As Date = SubjectSchedule(0)("ExamDate")
+                Dim PrintStartTime As String = SubjectSchedule(0)("StartTime")
+                Dim PrintEndTime As String = SubjectSchedule(0)("EndTime")
 
                 Dim thisPageTitle As String = "ΑΠΟΥΣΙΕΣ ΜΑΘΗΤΩΝ"
                 PrintPageTitle_PrintPage(e, Subject, PrintDate, PrintStartTime, PrintEndTime, thisPageTitle, x, y)
