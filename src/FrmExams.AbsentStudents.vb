@@ -423,9 +423,9 @@ Partial Public Class FrmExams
                     ' subject.
                     Dim SubjectNameList As List(Of String) = stExamsSubject.Split(New String() {" | "}, StringSplitOptions.None).ToList()
                     Dim SubjectCodeList As List(Of String) = SubjectCode.Split(New String() {" | "}, StringSplitOptions.None).ToList()
-                    For a101 As Integer = 0 To SubjectNameList.Count - 1
-                        stExamsSubject = SubjectNameList(a101)
-                        SubjectCode = SubjectCodeList(a101)
+                    For subjectIndex As Integer = 0 To SubjectNameList.Count - 1
+                        stExamsSubject = SubjectNameList(subjectIndex)
+                        SubjectCode = SubjectCodeList(subjectIndex)
                         ' Only the first matching record for this student and subject is deleted.
                         Dim absenceRows = dtAbscent.AsEnumerable().Where(Function(sql) sql("AM") = stAM And sql("ExamsSubject") = stExamsSubject).Select(Function(sql) sql).ToList()
                         If absenceRows.Count > 0 Then
@@ -462,9 +462,9 @@ Partial Public Class FrmExams
             Dim SubjectCode = selectedRow.Cells("Κωδικός Μαθ.").Value.ToString()
             Dim SubjectNameList As List(Of String) = stExamsSubject.Split(New String() {" | "}, StringSplitOptions.None).ToList()
             Dim SubjectCodeList As List(Of String) = SubjectCode.Split(New String() {" | "}, StringSplitOptions.None).ToList()
-            For a101 As Integer = 0 To SubjectNameList.Count - 1
-                stExamsSubject = SubjectNameList(a101)
-                SubjectCode = SubjectCodeList(a101)
+            For subjectIndex As Integer = 0 To SubjectNameList.Count - 1
+                stExamsSubject = SubjectNameList(subjectIndex)
+                SubjectCode = SubjectCodeList(subjectIndex)
                 ' One absence record is saved for each subject merged into the double-clicked row.
                 saveAbscentStudent(StudentAM, stExamsSubject)
             Next
@@ -507,9 +507,9 @@ Partial Public Class FrmExams
 
             Dim SubjectNameList As List(Of String) = stExamsSubject.Split(New String() {" | "}, StringSplitOptions.None).ToList()
             Dim SubjectCodeList As List(Of String) = stSCode.Split(New String() {" | "}, StringSplitOptions.None).ToList()
-            For a101 As Integer = 0 To SubjectNameList.Count - 1
-                stExamsSubject = SubjectNameList(a101)
-                stSCode = SubjectCodeList(a101)
+            For subjectIndex As Integer = 0 To SubjectNameList.Count - 1
+                stExamsSubject = SubjectNameList(subjectIndex)
+                stSCode = SubjectCodeList(subjectIndex)
                 Dim absenceRows = dtAbscentS.AsEnumerable().Where(Function(sql) sql("AM") = stAM And sql("ExamsSubject") = stExamsSubject).Select(Function(sql) sql).ToList()
                 If absenceRows.Count > 0 Then
                     For Each row As DataGridViewRow In dgvAbsenceStudentsPerDate.Rows
