@@ -361,9 +361,9 @@ Partial Public Class FrmExams
         ' Picking a comment gives the quantity a default of 1. The ColumnCount check ensures
         ' column 2 exists.
         If e.ColumnIndex = 1 And dgvExtraSup.ColumnCount > 2 Then 'new comment
-            Dim aaaa As DataGridViewComboBoxCell = dgvExtraSup(2, e.RowIndex)
-            If IsNothing(aaaa.Value) Then
-                aaaa.Value = 1
+            Dim quantityCell As DataGridViewComboBoxCell = dgvExtraSup(2, e.RowIndex)
+            If IsNothing(quantityCell.Value) Then
+                quantityCell.Value = 1
             End If
         End If
     End Sub
