@@ -244,8 +244,8 @@ Partial Public Class frmOffence_Assign
                             ' minus one. A Tuesday gives 3, then DayNames(2), then "Τρίτη". This
                             ' text must equal the timetable's Day value for the join to match.
                             Dim culture_ As New CultureInfo("el-Gr", True) 'Initial class with ελληνική υποστήριξη
-                            Dim ανακτηθηκεΣαβ = Weekday(IncrementAbsenceCounterPlusOne1.Day, FirstDayOfWeek.Sunday)
-                            newrow("Day") = culture_.DateTimeFormat.DayNames(ανακτηθηκεΣαβ - 1)
+                            Dim weekdayIndex = Weekday(IncrementAbsenceCounterPlusOne1.Day, FirstDayOfWeek.Sunday)
+                            newrow("Day") = culture_.DateTimeFormat.DayNames(weekdayIndex - 1)
                             'Επέστρεφε στο Customizing DatagridView τον συγκεκριμένο εκπαιδευτικό που έλειπε. Εισάγαμε έτσι την απουσία.
                             'Returns to Customizing DatagridView the teacher who was missing. We insert the absence.
                             newrow("Teacher") = IncrementAbsenceCounterPlusOne1.Teacher
