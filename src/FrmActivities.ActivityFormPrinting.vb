@@ -90,10 +90,10 @@ Partial Public Class FrmActivities
                 Dim ActDesc = CStr(gralist(0).Activity("ActDesc"))
                 Dim ActPeriodStr = CStr(gralist(0).Activity("ActPeriod"))
 
-                Dim vac = Split(ActPeriodStr, ";")
+                Dim ActPeriodParts = Split(ActPeriodStr, ";")
 
-                Dim ActPeriodfrom As Integer = CInt(vac(0))
-                Dim ActPeriodto As Integer = CInt(vac(vac.Length - 1))
+                Dim ActPeriodfrom As Integer = CInt(ActPeriodParts(0))
+                Dim ActPeriodto As Integer = CInt(ActPeriodParts(ActPeriodParts.Length - 1))
 
                 Dim ActDateStr = CStr(gralist(0).Activity("ActDate"))
                 Dim astr = Split(ActDateStr, ";")
@@ -129,12 +129,12 @@ Partial Public Class FrmActivities
                 ' the first activity's pages.
                 sf1.Trimming = StringTrimming.EllipsisCharacter
 
-                Dim qanum As Integer = 40
+                Dim serial_size As Integer = 40
                 Dim class_size As Integer = 80
                 Dim result_size As Integer = 100
                 ' The student column takes the width left after the fixed columns. For example, a
                 ' 650-unit margin width gives 650 - 40 - 80 - 100 = 430.
-                Dim AM_size As Integer = CInt((e.MarginBounds.Width - qanum - class_size - result_size))
+                Dim AM_size As Integer = CInt((e.MarginBounds.Width - serial_size - class_size - result_size))
 
                 ' The full activity details appear only on the first page of each activity.
                 ' Continuation pages start straight at the table header.
@@ -213,7 +213,7 @@ Partial Public Class FrmActivities
                 ' The column header row is repeated on every page of the activity.
                 XPosition = e.MarginBounds.Left
                 sf1.Alignment = StringAlignment.Center
-                AreaRect = New RectangleF(XPosition, YPosition, qanum, 22)
+                AreaRect = New RectangleF(XPosition, YPosition, serial_size, 22)
                 e.Graphics.DrawRectangle(Pens.Black,
                                              AreaRect.X,
                                              AreaRect.Y,
@@ -277,7 +277,7 @@ Partial Public Class FrmActivities
                         sf1.Alignment = StringAlignment.Center
 
 
-                        AreaRect = New RectangleF(XPosition, YPosition, qanum, 22)
+                        AreaRect = New RectangleF(XPosition, YPosition, serial_size, 22)
                         e.Graphics.DrawRectangle(Pens.Black,
                                                      AreaRect.X,
                                                      AreaRect.Y,

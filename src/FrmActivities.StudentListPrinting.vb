@@ -352,8 +352,8 @@ Partial Public Class FrmActivities
                     If i = 1 Then
                         ' The X comes from the first Activities_ActAM row of this activity with
                         ' the same AM.
-                        Dim keris = (From res In Student_AMs Where res.Item("ActAM") = myrow.AM Select res.Item("actAbscent"))
-                        If keris(0) Then
+                        Dim absentFlags = (From res In Student_AMs Where res.Item("ActAM") = myrow.AM Select res.Item("actAbscent"))
+                        If absentFlags(0) Then
                             SF.Alignment = StringAlignment.Center
                             e.Graphics.DrawString("X", F10Bold, Brushes.Black, RectF, SF)
                             SF.Alignment = StringAlignment.Near
