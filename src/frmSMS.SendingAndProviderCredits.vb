@@ -179,15 +179,15 @@ Partial Public Class frmSMS
             Parts = Split(response, ",")
 
             For Each Part In Parts
-                Dim depart() As String = Split(Part, ":")
-                Select Case depart(0)
+                Dim keyValue() As String = Split(Part, ":")
+                Select Case keyValue(0)
                     Case "Credit"
-                        If Not depart(1) = "null" Then
-                            somethingWentWrongMessage = depart(1)
+                        If Not keyValue(1) = "null" Then
+                            somethingWentWrongMessage = keyValue(1)
                         End If
                     Case "error"
-                        If Not depart(1) = "null" Then
-                            somethingWentWrongMessage += " (" + depart(1) + ")"
+                        If Not keyValue(1) = "null" Then
+                            somethingWentWrongMessage += " (" + keyValue(1) + ")"
                         End If
                     Case Else
                 End Select
