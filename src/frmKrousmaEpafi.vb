@@ -34,12 +34,12 @@ Public Class frmKrousmaEpafi
     End Sub
 
     Private Sub SearchTerm_TextChanged(sender As Object)
-        Dim DtgB As ComboBox = cbStudents
+        Dim StudentsCombo As ComboBox = cbStudents
         Dim TermSearch As String = txtSearchTerm.Text
         ' One handler serves both search boxes. The sender's name picks which text box is read and
         ' which combo box is filled.
         If CType(sender, TextBox).Name = "txtSearchTerm1" Then
-            DtgB = cbStudents1
+            StudentsCombo = cbStudents1
             TermSearch = txtSearchTerm1.Text
         End If
         Dim CmbSource As DataTable
@@ -61,9 +61,9 @@ Public Class frmKrousmaEpafi
 
         ' DataSource is set before ValueMember, so binding raises SelectedIndexChanged while
         ' SelectedValue is still the row object rather than an AM value.
-        DtgB.DataSource = DrPup
-        DtgB.ValueMember = "ΑΜ"
-        DtgB.DisplayMember = "Όνομα"
+        StudentsCombo.DataSource = DrPup
+        StudentsCombo.ValueMember = "ΑΜ"
+        StudentsCombo.DisplayMember = "Όνομα"
 
 
     End Sub
