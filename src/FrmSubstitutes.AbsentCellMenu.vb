@@ -144,12 +144,12 @@ Partial Public Class FrmSubstitutes
                                                                     Where TimeTable!Day = Subsdate
                                                                     Order By TimeTable!Room
                                                                     Select TimeTable!Room).Distinct.ToList
-                                For Each aaa In AbscentRoomsNew
-                                    mnuCell.Items.Add(aaa & ExtraRoom)
+                                For Each room In AbscentRoomsNew
+                                    mnuCell.Items.Add(room & ExtraRoom)
                                 Next
 
-                                For Each bbb In ExtraRooms
-                                    mnuCell.Items.Add(bbb & ExtraRoom)
+                                For Each room In ExtraRooms
+                                    mnuCell.Items.Add(room & ExtraRoom)
                                 Next
 
 
@@ -162,16 +162,16 @@ Partial Public Class FrmSubstitutes
                                                                       Order By tblExtraRooms!RoomCode
                                                                       Where tblExtraRooms!RoomLocation = 1
                                                                       Select tblExtraRooms!RoomCode).Distinct.ToList
-                                For Each ccc In ExtraRooms2
-                                    mnuCell.Items.Add(ccc & ExtraRoom)
+                                For Each room In ExtraRooms2
+                                    mnuCell.Items.Add(room & ExtraRoom)
                                 Next
                                 ' Οι Ολες Αιθουσες ΔΙΑΦΟΡΕΤΙΚΟ
                                 Dim ExtraRooms3 As List(Of Object) = (From TimeTable In TimeTable_
                                                                       Where TimeTable!Room <> ""
                                                                       Order By TimeTable!Room
                                                                       Select TimeTable!Room).Distinct.ToList
-                                For Each ddd In ExtraRooms3
-                                    mnuCell.Items.Add(ddd & ExtraRoom)
+                                For Each room In ExtraRooms3
+                                    mnuCell.Items.Add(room & ExtraRoom)
                                 Next
                             End If
                         End If

@@ -149,11 +149,11 @@ Partial Public Class FrmSubstitutes
             j = j + 1
         Next
 
-        Dim CommonAns As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
+        Dim dte As String = DateTimePicker1.Value.ToString("yyyy/MM/dd")
 
         'Φορτωμα λιστας αναπληρωσεων
         Dim subs = From Substitutes In Substitutes_ Where
-        Substitutes.Field(Of String)("dte") = CommonAns Select
+        Substitutes.Field(Of String)("dte") = dte Select
         FullName = Substitutes("FullName"), SubPeriod = Substitutes("Period"), SubToWho = Substitutes("SubToWho")
 
         SorteddgvAbscent = New DataTable
@@ -234,11 +234,11 @@ Partial Public Class FrmSubstitutes
                         ' The old row is deleted before the insert, so each period of an absent
                         ' teacher keeps at most one substitute, both in the database and in
                         ' Substitutes_.
-                        sqlstr = "DELETE FROM Substitutes WHERE dte='" & CommonAns & "' AND Period=" & count2 & " AND SubToWho='" & safeAbscent & "';"
+                        sqlstr = "DELETE FROM Substitutes WHERE dte='" & dte & "' AND Period=" & count2 & " AND SubToWho='" & safeAbscent & "';"
                         RunSqlAccessR(sqlstr)
                         UpdateLastDateTimeSaved()
                         'Delete to local table too...
-                        Dim seltoDelete As String = "dte='" & CommonAns & "' AND Period=" & count2 & " AND SubToWho='" & safeAbscent & "'"
+                        Dim seltoDelete As String = "dte='" & dte & "' AND Period=" & count2 & " AND SubToWho='" & safeAbscent & "'"
                         Dim RowsToDelete() As DataRow
                         RowsToDelete = Substitutes_.Select(seltoDelete)
                         For Each rowtoDelete As DataRow In RowsToDelete
@@ -246,13 +246,13 @@ Partial Public Class FrmSubstitutes
                         Next
 
                         ' ViewedByTeacher starts at 0 for the new default entry.
-                        sqlstr = "INSERT INTO Substitutes ( FullName, dte, Period, SubToWho, ViewedByTeacher ) SELECT '" & Replace(Sub_ExoBD, "'", "''") & "', '" & CommonAns & "', '" & count2 & "','" & safeAbscent & "'," & 0 & ";"
+                        sqlstr = "INSERT INTO Substitutes ( FullName, dte, Period, SubToWho, ViewedByTeacher ) SELECT '" & Replace(Sub_ExoBD, "'", "''") & "', '" & dte & "', '" & count2 & "','" & safeAbscent & "'," & 0 & ";"
                         RunSqlAccessR(sqlstr)
                         UpdateLastDateTimeSaved()
 
                         Dim drSubs As DataRow = Substitutes_.NewRow
                         drSubs("FullName") = Sub_ExoBD
-                        drSubs("dte") = CommonAns
+                        drSubs("dte") = dte
                         drSubs("Period") = count2
                         drSubs("SubToWho") = abscent
                         Substitutes_.Rows.Add(drSubs)
@@ -281,7 +281,7 @@ Partial Public Class FrmSubstitutes
         AddColourCodesToReplacements()
 
         'add count to lblSumAbscent
-        Dim gender = From AbscentTeachers In AbscentTeachers_ Where AbscentTeachers("AbDate") = CommonAns _
+        Dim gender = From AbscentTeachers In AbscentTeachers_ Where AbscentTeachers("AbDate") = dte _
         Group By AbDate = AbscentTeachers("AbDate") Into Group _
         From grp In Group Select Group.Count
 

@@ -220,8 +220,8 @@ Partial Public Class FrmSubstitutes
             stR.Item("TPforSub2") = T.TPforSub2
 
             Dim unmetQuota As Integer = 0
-            Dim PDA As Integer = 0
-            Dim ATE As Integer = 0
+            Dim weeksPassed As Integer = 0
+            Dim weeksPassed2 As Integer = 0
             Dim KatCheck As Integer = 0
 
             ' With TransferSubs on, owed hours build up week by week and unmet quota is
@@ -230,7 +230,7 @@ Partial Public Class FrmSubstitutes
             If Not IsDBNull(dt.Rows(0).Item("TransferSubs")) AndAlso dt.Rows(0).Item("TransferSubs") Then
 
                 ' A semester with a zero quota skips its loop below, so this block only fills
-                ' KatCheck with the current week's count and counts one week in PDA.
+                ' KatCheck with the current week's count and counts one week in weeksPassed.
                 If (T.TPforSub = 0 And DateTimePicker1.Value <= SchoolYearEnd) Or (T.TPforSub2 = 0 And DateTimePicker1.Value >= SecondSemesterStart) Then
 
                     ' This walks back to the Monday of the selected week; a Monday stays where
@@ -285,7 +285,7 @@ Partial Public Class FrmSubstitutes
                     End If
 
                     StartDay = StartDay.AddDays(7)
-                    PDA += 1
+                    weeksPassed += 1
 
                 End If
 
@@ -357,11 +357,11 @@ Partial Public Class FrmSubstitutes
                         End If
 
                         StartDay = StartDay.AddDays(7)
-                        ' PDA counts every week visited, including the unfinished last one,
-                        ' while ATE below counts only finished weeks. Do...Loop Until runs at
-                        ' least once, so PDA is at least 1 even when the selected date is
+                        ' weeksPassed counts every week visited, including the unfinished last one,
+                        ' while weeksPassed2 below counts only finished weeks. Do...Loop Until runs at
+                        ' least once, so weeksPassed is at least 1 even when the selected date is
                         ' before SchoolYearStart.
-                        PDA += 1
+                        weeksPassed += 1
 
                     Loop Until StartDay > EndDay
 
@@ -431,8 +431,8 @@ Partial Public Class FrmSubstitutes
                                 End If
                             End If
 
-                            ' ATE counts only weeks that end on or before the selected date.
-                            If (StartDay).AddDays(7) <= CDate(StartDate) Then ATE += 1
+                            ' weeksPassed2 counts only weeks that end on or before the selected date.
+                            If (StartDay).AddDays(7) <= CDate(StartDate) Then weeksPassed2 += 1
                             StartDay = StartDay.AddDays(7)
 
                         Loop Until StartDay > CDate(StartDate)
@@ -456,8 +456,8 @@ Partial Public Class FrmSubstitutes
                     stR.Item("WeeksPassed2") = 0
                 End If
 
-                PDA = stR.Item("WeeksPassed")
-                ATE = stR.Item("WeeksPassed2")
+                weeksPassed = stR.Item("WeeksPassed")
+                weeksPassed2 = stR.Item("WeeksPassed2")
 
                 Dim StartofWeek2 As Date = DateTimePicker1.Value : Do Until (StartofWeek2).DayOfWeek = DayOfWeek.Monday : StartofWeek2 = StartofWeek2.AddDays(-1) : Loop
 
@@ -504,12 +504,12 @@ Partial Public Class FrmSubstitutes
 
             End If
 
-            stR.Item("WeeksPassed") = PDA
-            stR.Item("WeeksPassed2") = ATE
-            ' ExtraSub is the quota owed for the weeks counted, e.g. TPforSub 2 over PDA 10
-            ' weeks plus TPforSub2 3 over ATE 4 weeks gives 20 + 12 = 32. FinalSub is then
+            stR.Item("WeeksPassed") = weeksPassed
+            stR.Item("WeeksPassed2") = weeksPassed2
+            ' ExtraSub is the quota owed for the weeks counted, e.g. TPforSub 2 over weeksPassed 10
+            ' weeks plus TPforSub2 3 over weeksPassed2 4 weeks gives 20 + 12 = 32. FinalSub is then
             ' TotSub + 32 - unmetQuota, where unmetQuota is the quota left unmet in finished weeks.
-            stR.Item("ExtraSub") = (stR.Item("TPforSub") * PDA) + (stR.Item("TPforSub2") * ATE)
+            stR.Item("ExtraSub") = (stR.Item("TPforSub") * weeksPassed) + (stR.Item("TPforSub2") * weeksPassed2)
             stR.Item("FinalSub") = stR.Item("TotSub") + stR.Item("ExtraSub") - unmetQuota
             stR.Item("stTotvsDonecurrWeek") = KatCheck
             stTable.Rows.Add(stR)
@@ -576,7 +576,7 @@ Partial Public Class FrmSubstitutes
         For Each T In results32
 
             Dim hasTpForSub As Integer = 0
-            Dim iY1 As Integer = 0
+            Dim weeklyQuota As Integer = 0
 
             ' ΠΔΑ gets the weekly quota of the semester holding the selected date: TPforSub
             ' from SchoolYearStart to SchoolYearEnd, and TPforSub2 after SchoolYearEnd. It is
@@ -587,27 +587,27 @@ Partial Public Class FrmSubstitutes
                 hasTpForSub = 1
 
                 If (CDate(StartDate) >= Test1 And CDate(StartDate) <= Test2) And T.TPforSub > 0 Then
-                    iY1 = T.TPforSub
+                    weeklyQuota = T.TPforSub
                 Else
-                    iY1 = T.TPforSub2
+                    weeklyQuota = T.TPforSub2
                 End If
 
             End If
 
-            Dim CustomerRow As DataRow = stTable.NewRow
+            Dim rankingRow As DataRow = stTable.NewRow
 
-            CustomerRow.Item("Όνομα") = T.TeacherName
+            rankingRow.Item("Όνομα") = T.TeacherName
             ' ΑΠΑ is the hours owed minus those covered to date, e.g. FinalSub 32 and 30 done
             ' leaves 2.
-            CustomerRow.Item("ΑΠΑ") = T.FinalSub - T.CountOfFullName
-            CustomerRow.Item("HasTpForSub") = hasTpForSub
-            CustomerRow.Item("ΠΔΑ") = iY1
-            CustomerRow.Item("ΑΤΕ") = T.stTotvsDonecurrWeek
+            rankingRow.Item("ΑΠΑ") = T.FinalSub - T.CountOfFullName
+            rankingRow.Item("HasTpForSub") = hasTpForSub
+            rankingRow.Item("ΠΔΑ") = weeklyQuota
+            rankingRow.Item("ΑΤΕ") = T.stTotvsDonecurrWeek
             ' This is the quota left this week, e.g. quota 3 with 1 covered gives 2. It goes
             ' negative when a teacher covers more than the quota.
-            CustomerRow.Item("DothikaMinusEvdomada") = iY1 - T.stTotvsDonecurrWeek
+            rankingRow.Item("DothikaMinusEvdomada") = weeklyQuota - T.stTotvsDonecurrWeek
 
-            stTable.Rows.Add(CustomerRow)
+            stTable.Rows.Add(rankingRow)
 
         Next
 

@@ -50,10 +50,10 @@ Partial Public Class FrmSubstitutes
         dtSchool.Columns.Add("SchoolName", Type.GetType("System.String"))
         dtSchool.Columns.Add("SchoolYear", Type.GetType("System.String"))
 
-        For Each zz In query
+        For Each schoolInfo In query
             Dim dr As DataRow = dtSchool.NewRow()
-            dr("SchoolName") = zz.SchoolName
-            dr("SchoolYear") = zz.SchoolYear
+            dr("SchoolName") = schoolInfo.SchoolName
+            dr("SchoolYear") = schoolInfo.SchoolYear
             dtSchool.Rows.Add(dr)
         Next
 
