@@ -69,28 +69,28 @@ Public Class frmStudentSpecialNeedsAddEdit
 
             Dim stirixis As String() = dt.Rows(0)("stirixi").ToString.Split(New String() {", "}, StringSplitOptions.None)
             For Each stirixi As String In stirixis
-                Dim sedits As String() = stirixi.ToString.Split(New String() {"@"}, StringSplitOptions.None)
-                If sedits.Length > 1 Then
+                Dim subjectParts As String() = stirixi.ToString.Split(New String() {"@"}, StringSplitOptions.None)
+                If subjectParts.Length > 1 Then
                     Dim exists As Boolean = True
                     For Each itm2 As ListViewItem In lvStirixi.Items
                         ' The exists flag stays True only when no row already has this subject, so
                         ' a stored duplicate is added once.
-                        If itm2.Text = sedits(0) Then exists = False
+                        If itm2.Text = subjectParts(0) Then exists = False
                     Next
-                    If exists = True Then addStirixiSubject(sedits(0), sedits(1))
+                    If exists = True Then addStirixiSubject(subjectParts(0), subjectParts(1))
                 End If
             Next
 
             Dim homes As String() = dt.Rows(0)("homeSubjects").ToString.Split(New String() {", "}, StringSplitOptions.None)
             For Each home As String In homes
-                Dim sedits As String() = home.ToString.Split(New String() {"@"}, StringSplitOptions.None)
-                If sedits.Length > 1 Then
+                Dim subjectParts As String() = home.ToString.Split(New String() {"@"}, StringSplitOptions.None)
+                If subjectParts.Length > 1 Then
                     Dim exists As Boolean = True
                     For Each itm2 As ListViewItem In lvHome.Items
-                        If itm2.Text = sedits(0) Then exists = False
+                        If itm2.Text = subjectParts(0) Then exists = False
                     Next
                     ' A missing or empty third part gives teacher ID -1.
-                    If exists = True Then addHomeSubject(sedits(0), sedits(1), If(sedits.Length = 3, If(sedits(2) = "", -1, sedits(2)), -1))
+                    If exists = True Then addHomeSubject(subjectParts(0), subjectParts(1), If(subjectParts.Length = 3, If(subjectParts(2) = "", -1, subjectParts(2)), -1))
                 End If
             Next
 
@@ -978,12 +978,12 @@ SELECT  [tblSpecialNeedsStudents_HomeTeachersID], CONCAT([LastName],' ', [FirstN
     ''' </summary>
     Public Function ret_ListOfStirixiSubjects(stirixi_subjects As String) As List(Of String)
         Dim lst As New List(Of String)
-        Dim sedits As String() = stirixi_subjects.Split(New String() {", "}, StringSplitOptions.None)
-        For Each sedit As String In sedits
-            Dim sed As String() = sedit.ToString.Split(New String() {"@"}, StringSplitOptions.None)
-            If sed.Length > 1 Then
-                If Not lst.Contains(sed(0)) Then
-                    lst.Add(sed(0))
+        Dim stirixis As String() = stirixi_subjects.Split(New String() {", "}, StringSplitOptions.None)
+        For Each stirixi As String In stirixis
+            Dim subjectParts As String() = stirixi.ToString.Split(New String() {"@"}, StringSplitOptions.None)
+            If subjectParts.Length > 1 Then
+                If Not lst.Contains(subjectParts(0)) Then
+                    lst.Add(subjectParts(0))
                 End If
             End If
         Next
@@ -994,10 +994,10 @@ SELECT  [tblSpecialNeedsStudents_HomeTeachersID], CONCAT([LastName],' ', [FirstN
         Dim lst As New List(Of String)
         Dim homes As String() = home_subjects.ToString.Split(New String() {", "}, StringSplitOptions.None)
         For Each home As String In homes
-            Dim sedits As String() = home.ToString.Split(New String() {"@"}, StringSplitOptions.None)
-            If sedits.Length > 1 Then
-                If Not lst.Contains(sedits(0)) Then
-                    lst.Add(sedits(0))
+            Dim subjectParts As String() = home.ToString.Split(New String() {"@"}, StringSplitOptions.None)
+            If subjectParts.Length > 1 Then
+                If Not lst.Contains(subjectParts(0)) Then
+                    lst.Add(subjectParts(0))
                 End If
             End If
         Next
@@ -1009,18 +1009,18 @@ SELECT  [tblSpecialNeedsStudents_HomeTeachersID], CONCAT([LastName],' ', [FirstN
     ''' </summary>
     Public Function ret_ListOfApallagesSubjects(apallages_subjects As String) As List(Of String)
         Dim lst As New List(Of String)
-        Dim homes As String() = apallages_subjects.ToString.Split(New String() {", "}, StringSplitOptions.None)
-        For Each home As String In homes
-            If Not lst.Contains(home) And Not home = "" Then lst.Add(home)
+        Dim apallages As String() = apallages_subjects.ToString.Split(New String() {", "}, StringSplitOptions.None)
+        For Each apallagi As String In apallages
+            If Not lst.Contains(apallagi) And Not apallagi = "" Then lst.Add(apallagi)
         Next
         Return lst
     End Function
 
     Public Function ret_ListOfDiefkolynseis(diefkolynseis_ As String) As List(Of String)
         Dim lst As New List(Of String)
-        Dim stirixis As String() = diefkolynseis_.ToString.Split(New String() {", "}, StringSplitOptions.None)
-        For Each stirixi As String In stirixis
-            If Not lst.Contains(stirixi) And Not stirixi = "" Then lst.Add(stirixi)
+        Dim diefkolynseis As String() = diefkolynseis_.ToString.Split(New String() {", "}, StringSplitOptions.None)
+        For Each diefkolynsi As String In diefkolynseis
+            If Not lst.Contains(diefkolynsi) And Not diefkolynsi = "" Then lst.Add(diefkolynsi)
         Next
         Return lst
     End Function
