@@ -142,17 +142,17 @@ Partial Public Class FrmStudentChoices
             i = 0
             sqlstr = "INSERT INTO TimeTable (TeacherName, [Day], Period, Subject, TmSynd, Room) VALUES "
 
-            ' Dayy iterates teacher names. The loops add one row with an empty subject, TmSynd and
+            ' teacherToAdd iterates teacher names. The loops add one row with an empty subject, TmSynd and
             ' room for every missing teacher/day/period slot. For example, 30 teachers × 5 days ×
             ' 7 periods gives 1050 slots; with 1000 present, 50 rows are inserted.
-            For Each Dayy In TeachersToAdd
+            For Each teacherToAdd In TeachersToAdd
                 For Each Period In Periods
                     For Each Day In Days
                         Dim ValuesExist = (From TimeTable In TimeTable_
-                                        Where TimeTable("TeacherName") = Dayy And TimeTable("Day") = Day And TimeTable("Period") = Period
+                                        Where TimeTable("TeacherName") = teacherToAdd And TimeTable("Day") = Day And TimeTable("Period") = Period
                                         Select TimeTable("TeacherName")).Distinct.ToList
                         If ValuesExist.Count = 0 Then
-                            sqlstr &= "('" & Replace(Dayy.ToString, "'", "''") & "', '" & Replace(Day.ToString, "'", "''") & "', '" & Replace(Period.ToString, "'", "''") & "', '" & "" & "', '" & "" & "', '" & "" & "'), "
+                            sqlstr &= "('" & Replace(teacherToAdd.ToString, "'", "''") & "', '" & Replace(Day.ToString, "'", "''") & "', '" & Replace(Period.ToString, "'", "''") & "', '" & "" & "', '" & "" & "', '" & "" & "'), "
                             i += 1
                             ' SQL Server accepts at most 1000 rows in one VALUES list, so the
                             ' statement is sent and restarted at that count.

@@ -15,16 +15,16 @@ Partial Public Class FrmStudentChoices
         sSql = "DELETE FROM tblExtraDuties WHERE dtType = 2;"
         RunSqlStudentChoices(sSql, 0, 0)
 
-        Dim TsangiLine As Object
+        Dim classRow As Object
 
-        For Each TsangiLine In dtClasses.Rows
-            If Not IsDBNull(TsangiLine("teacherid")) Then
-                If TsangiLine("teacherid") <> "" Then
-                    Dim sTeacherId As String = TsangiLine("teacherid")
+        For Each classRow In dtClasses.Rows
+            If Not IsDBNull(classRow("teacherid")) Then
+                If classRow("teacherid") <> "" Then
+                    Dim sTeacherId As String = classRow("teacherid")
                     ' Every teacherid in dtClasses must exist in dtTeachers, since (0) throws on
                     ' an empty match.
                     Dim sTeacherName As String = (From Teacher In dtTeachers Where Teacher.Field(Of String)("teacher id") = sTeacherId).Select(Function(Teacher) Teacher("name"))(0)
-                    Dim sClassId As String = TsangiLine("class id")
+                    Dim sClassId As String = classRow("class id")
                     ' Takes the first dtClasses row with this class id, which is the current row
                     ' unless ids repeat.
                     Dim sClass As String = (From Classes In dtClasses Where Classes.Field(Of String)("class id") = sClassId).Select(Function(Classes) Classes("name"))(0)
