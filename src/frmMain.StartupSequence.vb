@@ -404,14 +404,14 @@ Partial Public Class frmMain
                 ' Quotes in the teacher name are doubled for the SQL literal.
                 Command = "SELECT * FROM tblExtraDuties WHERE dtApproved = 1 And dtTeacherName='" & Replace(TeacherName, "'", "''") & "';"
                 ds = RunSqlAccessR(Command, -10, 0)
-                Dim mybl As Boolean = False
+                Dim isDayCounsel As Boolean = False
                 If ds.Rows.Count > 0 Then
                     Dim tasks As IEnumerable(Of Object) = From dt In ds Select dt("dtType") Distinct
                     If tasks.Contains(15) Then
-                        mybl = True
+                        isDayCounsel = True
                     End If
                 End If
-                If mybl Then isvisible = True
+                If isDayCounsel Then isvisible = True
             End If
             '11/1/2021
             If isvisible Then
