@@ -534,10 +534,10 @@ Public Class frmCustomDataImport
             arrTeacherIDs(i) = TeacherID
         Next
 
-        Dim sample As String = String.Join("', '", arrTeacherIDs.Select(Function(x) x.ToString()).ToArray())
+        Dim teacherIDList As String = String.Join("', '", arrTeacherIDs.Select(Function(x) x.ToString()).ToArray())
 
         ' Any teacher whose ID is not in the grid is deleted.
-        a = "DELETE FROM Teachers WHERE TeacherID NOT IN ('" & sample & "')"
+        a = "DELETE FROM Teachers WHERE TeacherID NOT IN ('" & teacherIDList & "')"
         RunSqlAccessR(a, -10, 0)
         ' Removes timetable rows whose teacher name no longer exists in Teachers.
         a = "DELETE FROM TimeTable WHERE TeacherName NOT IN (SELECT FullName FROM Teachers)"
