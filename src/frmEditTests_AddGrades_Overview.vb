@@ -421,9 +421,9 @@ Public Class frmEditTests_AddGrades_Overview
                     End If
                 Next
                 YPos += RectangleF.Height
-                Dim IntcounterFormatau As Integer = 0
+                Dim runningNumber As Integer = 0
                 For Each row As DataRow In dt.Rows
-                    IntcounterFormatau += 1
+                    runningNumber += 1
                     XPos = e.MarginBounds.Left
                     centerStringFormat.Alignment = StringAlignment.Center
                     RectangleF = New RectangleF(XPos, YPos, colAATwidth, 20)
@@ -433,7 +433,7 @@ Public Class frmEditTests_AddGrades_Overview
                         e.Graphics.FillRectangle(Brushes.LightGray, RectangleF.Left, RectangleF.Top, RectangleF.Width, RectangleF.Height)
                     End If
                     e.Graphics.DrawRectangle(Pens.Black, RectangleF.Left, RectangleF.Top, RectangleF.Width, RectangleF.Height)
-                    e.Graphics.DrawString(CStr(If(Not dt.Rows.IndexOf(row) >= dt.Rows.Count - 2, IntcounterFormatau, "")), myFontBold, Brushes.Black, RectangleF, centerStringFormat)
+                    e.Graphics.DrawString(CStr(If(Not dt.Rows.IndexOf(row) >= dt.Rows.Count - 2, runningNumber, "")), myFontBold, Brushes.Black, RectangleF, centerStringFormat)
                     XPos += RectangleF.Width
                     For Each column As DataColumn In row.Table.Columns
                         If Not takeOutColumns.Contains(column.ColumnName) Then
