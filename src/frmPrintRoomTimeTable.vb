@@ -242,14 +242,14 @@ Public Class frmPrintRoomTimeTable
                 ' 50-unit margins that is (727 - 70 + 50) / 5 = 141.4, giving 141.
                 CarWidth = CInt((e.MarginBounds.Width - ColWidth + e.MarginBounds.Left) / 5)
 
-                Dim emd() As String = {"Δευτέρα", "Τρίτη", "Τετάρτη", "Πέμπτη", "Παρασκευή"}
+                Dim DayList() As String = {"Δευτέρα", "Τρίτη", "Τετάρτη", "Πέμπτη", "Παρασκευή"}
                 For c As Integer = 0 To 4
                     Format.Alignment = StringAlignment.Center
                     TextBounds = New RectangleF(ColWidth, YPos, CarWidth, 22)
                     e.Graphics.DrawRectangle(Pens.Black, ColWidth, _
                        YPos, TextBounds.Width, TextBounds.Height)
 
-                    e.Graphics.DrawString(emd(c), Font10Re, Brush, _
+                    e.Graphics.DrawString(DayList(c), Font10Re, Brush, _
                         TextBounds, Format)
                     ColWidth += TextBounds.Width
                 Next
@@ -290,9 +290,9 @@ Public Class frmPrintRoomTimeTable
                         For c As Integer = 0 To 4
                             Format.Alignment = StringAlignment.Center
                             TextBounds = New RectangleF(ColWidth, YPos, CarWidth, RHeight)
-                            ' Day is matched against the Greek weekday names in emd, so the stored
+                            ' Day is matched against the Greek weekday names in DayList, so the stored
                             ' text must be exactly the same.
-                            drPer = tmpDt.Select("Day='" & emd(c) & "' AND Period = " & i & " AND Room='" & Row.Replace("'", "''") & "'")
+                            drPer = tmpDt.Select("Day='" & DayList(c) & "' AND Period = " & i & " AND Room='" & Row.Replace("'", "''") & "'")
                             e.Graphics.DrawRectangle(Pens.Black, ColWidth, _
                                 YPos, TextBounds.Width, TextBounds.Height)
                             NextBounds = New RectangleF(ColWidth, YPos, CarWidth, RHeight / 3)
