@@ -269,26 +269,26 @@ Partial Public Class FrmExcusePermit
                     e.Graphics.DrawString("ΔΗΛΩΣΗ ΓΟΝΕΑ / ΚΗΔΕΜΟΝΑ", f11bu, Brushes.Black, rpText, rFormat)
 
                     Y += rpText.Height
-                    Dim strPier As String = "Κύριε Διευθυντή,"
-                    Dim dtbPier As DataTable = getPrincipalName()
-                    If dtbPier.Rows.Count > 0 Then
-                        Dim dtClass As Object = dtbPier.Rows(0)("dtClass")
+                    Dim strSalutation As String = "Κύριε Διευθυντή,"
+                    Dim dtbPrincipal As DataTable = getPrincipalName()
+                    If dtbPrincipal.Rows.Count > 0 Then
+                        Dim dtClass As Object = dtbPrincipal.Rows(0)("dtClass")
                         ' The salutation follows the value in dtClass. Any other value, or no row
-                        ' at all, gives the "Κύριε Διευθυντή," form. strPier is reused by the
+                        ' at all, gives the "Κύριε Διευθυντή," form. strSalutation is reused by the
                         ' lower copy.
                         Select Case dtClass
                             Case "Άνδρας"
-                                strPier = "Κύριε Διευθυντή,"
+                                strSalutation = "Κύριε Διευθυντή,"
                             Case "Γυναίκα"
-                                strPier = "Κυρία Διευθύντρια,"
+                                strSalutation = "Κυρία Διευθύντρια,"
                             Case Else
-                                strPier = "Κύριε Διευθυντή,"
+                                strSalutation = "Κύριε Διευθυντή,"
                         End Select
                     End If
                     X = e.MarginBounds.Left
                     rFormat.Alignment = StringAlignment.Near
                     rpText = New RectangleF(X, Y, 48 * myTab, 22)
-                    e.Graphics.DrawString(strPier, f3, Brushes.Black, rpText, rFormat)
+                    e.Graphics.DrawString(strSalutation, f3, Brushes.Black, rpText, rFormat)
 
                     Y += rpText.Height
                     ' Indents the statement by two columns under the salutation.
@@ -482,7 +482,7 @@ Partial Public Class FrmExcusePermit
                         rFormat.Alignment = StringAlignment.Near
                         X = e.MarginBounds.Left
                         rpText = New RectangleF(X, Y, 48 * myTab, 22)
-                        e.Graphics.DrawString(strPier, f3, Brushes.Black, rpText, rFormat)
+                        e.Graphics.DrawString(strSalutation, f3, Brushes.Black, rpText, rFormat)
 
                         Y += rpText.Height
                         rpText = New RectangleF(X, Y, 2 * myTab, 22)

@@ -37,17 +37,17 @@ Partial Public Class FrmExcusePermit
 
         ' arrStud_Sel(): Επιλέχθηκαν από το tvStudents ή "ψήφισαν" υπέρ τους
         If IsNothing(arrStud_Sel) = False Then
-            For Each ggk As String In arrStud_Sel
+            For Each selectedAM As String In arrStud_Sel
                 ' An AM missing from Students_ yields ID 0.
-                Dim ID_Dar As Integer = (From st In mdCopyTablesToPublicVar.Students_ Where st("AM").ToString = ggk
+                Dim selectedID As Integer = (From st In mdCopyTablesToPublicVar.Students_ Where st("AM").ToString = selectedAM
                                                          Select st("StudentID")).FirstOrDefault
 
                 If IsNothing(arrID_Sel) = True Then
                     ReDim arrID_Sel(0)
-                    arrID_Sel(0) = ID_Dar
+                    arrID_Sel(0) = selectedID
                 Else
                     ReDim Preserve arrID_Sel(UBound(arrID_Sel) + 1)
-                    arrID_Sel(UBound(arrID_Sel)) = ID_Dar
+                    arrID_Sel(UBound(arrID_Sel)) = selectedID
                 End If
             Next
         End If
