@@ -108,7 +108,7 @@ Partial Public Class frmDeclareTest
         Dim StudentsArray = (From Students In Students_
                              Where Students.Field(Of String)("Class") = ClassOrSyndi _
                              Select Students("StudentID")).ToList
-        Dim ABC = (From Students In Students_
+        Dim StudentAMsWithChoices = (From Students In Students_
                    Join StudentChoices In StudentChoices_
                    On Students("StudentID") Equals StudentChoices("StudentID")
                    Group By AM = Students("AM") _
