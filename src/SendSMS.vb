@@ -18,7 +18,7 @@ Module SendSMS
     ''' This reads tblUsers, Teachers and tblRegistration_Students from the database instead of the
     ''' in-memory tables used by GetTelephone. It has no both-parents option.
     ''' </summary>
-    Function GetTelephone1111(ItemText As String, SelectedPhone As Integer) As String
+    Function GetTelephoneFromDatabase(ItemText As String, SelectedPhone As Integer) As String
         Dim RetVal As String = ""
 
 
