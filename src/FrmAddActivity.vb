@@ -832,7 +832,7 @@ Public Class FrmAddActivity
 
                             If IsNothing(tblExtraDuties_) Then CopyTabletblExtraDuties_()
                             Dim q = From Duties In tblExtraDuties_
-                                 Where Duties("dtTeacherName") = TeacherName And Duties("dtType") = 13
+                                 Where Duties("dtTeacherName") = TeacherName And Duties("dtType") = 13 And Duties("dtApproved") = 1
                                     Select dtType = Duties("dtType"), dtClass = Duties("dtClass"), dtApproved = Duties("dtApproved")
                             Dim qlist = q.ToList
                             Dim teacherPriviligesID As Int32 = teacherPriviligesID
@@ -962,7 +962,7 @@ Public Class FrmAddActivity
                 If studentsFound = True Then
                     If IsNothing(tblExtraDuties_) Then CopyTabletblExtraDuties_()
                     Dim q = From Duties In tblExtraDuties_
-                                 Where Duties("dtTeacherName") = TeacherName And Duties("dtType") = 13
+                                 Where Duties("dtTeacherName") = TeacherName And Duties("dtType") = 13 And Duties("dtApproved") = 1
                                     Select dtType = Duties("dtType"), dtClass = Duties("dtClass"), dtApproved = Duties("dtApproved")
                     Dim qlist = q.ToList
                     Dim teacherPriviligesID As Int32 = teacherPriviligesID
