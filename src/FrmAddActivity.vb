@@ -835,7 +835,7 @@ Public Class FrmAddActivity
                                  Where Duties("dtTeacherName") = TeacherName And Duties("dtType") = 13 And Duties("dtApproved") = 1
                                     Select dtType = Duties("dtType"), dtClass = Duties("dtClass"), dtApproved = Duties("dtApproved")
                             Dim qlist = q.ToList
-                            Dim teacherPriviligesID As Int32 = teacherPriviligesID
+                            Dim teacherPriviligesID As Int32 = UserPrivilages()
                             If teacherPriviligesID <= 3 Or qlist.Count > 0 Then
                                 msgTmp = msgTmp & "Για τους πιο πάνω μαθητές " & AbsenceSetByClassTeacherOLD_FullText & vbNewLine & "Η αποθήκευση δεν μπορεί να συνεχίσει."
                                 MsgBox(msgTmp, MsgBoxStyle.OkOnly, "Αδύνατη αποθήκευση")
@@ -965,7 +965,7 @@ Public Class FrmAddActivity
                                  Where Duties("dtTeacherName") = TeacherName And Duties("dtType") = 13 And Duties("dtApproved") = 1
                                     Select dtType = Duties("dtType"), dtClass = Duties("dtClass"), dtApproved = Duties("dtApproved")
                     Dim qlist = q.ToList
-                    Dim teacherPriviligesID As Int32 = teacherPriviligesID
+                    Dim teacherPriviligesID As Int32 = UserPrivilages()
                     If teacherPriviligesID <= 3 Or qlist.Count > 0 Then
                         HasTestsStr = HasTestsStr & "Για τους πιο πάνω μαθητές έχουν ήδη περαστεί απουσίες." & vbNewLine & "Η αποθήκευση δεν μπορεί να συνεχίσει."
                         MsgBox(HasTestsStr, MsgBoxStyle.OkOnly, "Αδύνατη αποθήκευση")

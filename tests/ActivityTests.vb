@@ -311,6 +311,101 @@ Public Class ActivityTests
         FormDriver.NoErrors()
     End Sub
 
+    Private Const Teacher As String = "Καθηγητής Δράσεων"
+    Private Const TeacherGuid As String = "activity-test-teacher"
+
+    ''' <summary>An ordinary teacher (privilege 5, no approved duty) at the keyboard, with absence 3 of 6202 recorded today.</summary>
+    Private Shared Sub TeacherWithAnAbsenceToday()
+        TestHost.Sql("DELETE FROM tblUsers WHERE xGUID=@p0", TeacherGuid)
+        TestHost.Sql("DELETE FROM Teachers WHERE FullName=@p0", Teacher)
+        TestHost.Sql("DELETE FROM tblExtraDuties WHERE dtTeacherName=@p0", Teacher)
+        TestHost.Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'ACT63', @p0)", Teacher)
+        TestHost.Sql("INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved) VALUES (N'act63', N'Δράσεων', N'Καθηγητής', N'ACT63', N'ΦΑ', N'x', @p0, 5, 1)", TeacherGuid)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblExtraDuties_()
+        LogIn(Teacher, TeacherGuid)
+        TestHost.Sql("INSERT INTO Absence (StudentID, AbDate, TmSynd, Subject, Period, Teacher) VALUES (@p0, @p1, @p2, N'Ιστορία', 3, @p3)", StudentId(6202), Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date, ActivityFixture.ClassName, ActivityFixture.Leader)
+    End Sub
+
+    ''' <summary>
+    ''' A teacher without the right to change recorded absences (an ordinary one, or one whose ΔΔΚ
+    ''' duty still awaits approval) cannot save an activity in periods where its pupils already have
+    ''' absences: the save stops, and no offer to change the absences is made.
+    ''' </summary>
+    <Fact>
+    Public Sub Save_IsRefused_WhenAbsencesWereRecorded_ForATeacherWithoutTheRight()
+        ActivityFixture.Seed()
+        TeacherWithAnAbsenceToday()
+        For Each pendingDuty In {False, True}
+            If pendingDuty Then
+                TestHost.Sql("INSERT INTO tblExtraDuties (dtTeacherName, dtType, dtClass, dtApproved) VALUES (@p0, 13, N'', 0)", Teacher)
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTabletblExtraDuties_()
+            End If
+            Dim description = "Επίσκεψη σε εργοστάσιο " & If(pendingDuty, "(καθήκον σε αναμονή)", "")
+            TestHost.Messages.Clear()
+            TestHost.Answers.Clear()
+            TestHost.Answers.Enqueue(DialogResult.OK)
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            Dim f As New Global.Melvirel.FrmActivities(True)
+            f.Show()
+            Pump()
+            FormDriver.OnDialog(Of Global.Melvirel.FrmAddActivity)(
+                Sub(a)
+                    ActivityFixture.Fill(a, description)
+                    a.cbDDKGrade.SelectedItem = "2"
+                    a.cbFromPer.Text = "2"
+                    a.cbToPer.Text = "4"
+                    a.cmdSave.PerformClick()
+                    If a.Visible Then a.Close()
+                End Sub)
+            f.cmdAddActivity.PerformClick()
+            Pump()
+            TestHost.Answers.Clear()
+            f.Close()
+            f.Dispose()
+            Assert.Equal(0, FormDriver.PendingDialogs)
+            Assert.Contains(TestHost.Messages, Function(m) m.StartsWith("Αδύνατη αποθήκευση") AndAlso m.Contains("6202 Δημητρίου Κώστας") AndAlso m.Contains("έχουν ήδη περαστεί απουσίες"))
+            Assert.DoesNotContain(TestHost.Messages, Function(m) m.Contains("έχετε δικαίωμα να αλλάξετε τις απουσίες"))
+            Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM Activities WHERE ActDesc=@p0", description).Rows(0)(0))
+        Next
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>
+    ''' The same teacher cannot change who is responsible for the absences of his activity once
+    ''' absences were recorded in its periods: the activity stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub Edit_OfTheAbsenceResponsibility_IsRefused_WhenAbsencesWereRecorded_ForATeacherWithoutTheRight()
+        ActivityFixture.Seed()
+        TeacherWithAnAbsenceToday()
+        Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("yyyy/MM/dd")
+        Dim id = ActivityFixture.AddActivityRow("Περίπατος στη φύση", today, "2;3;4", teacher:=Teacher)
+        TestHost.Answers.Enqueue(DialogResult.OK)
+        TestHost.Answers.Enqueue(DialogResult.Yes)
+        Dim f As New Global.Melvirel.FrmActivities(True)
+        f.Show()
+        Pump()
+        f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
+        Pump()
+        FormDriver.OnDialog(Of Global.Melvirel.FrmAddActivity)(
+            Sub(a)
+                a.chkAbsenceSetByClassTeacher.Checked = True
+                a.cmdSave.PerformClick()
+                If a.Visible Then a.Close()
+            End Sub)
+        f.cmdEditActivity.PerformClick()
+        Pump()
+        TestHost.Answers.Clear()
+        f.Close()
+        f.Dispose()
+        Assert.Equal(0, FormDriver.PendingDialogs)
+        Assert.Contains(TestHost.Messages, Function(m) m.StartsWith("Αδύνατη αποθήκευση") AndAlso m.Contains("6202 Δημητρίου Κώστας") AndAlso m.Contains("δεν μπορεί να αλλάξει"))
+        Assert.DoesNotContain(TestHost.Messages, Function(m) m.Contains("έχετε δικαίωμα να αλλάξετε τις απουσίες"))
+        Assert.False(CBool(TestHost.Sql("SELECT AbsenceSetByClassTeacher FROM Activities WHERE ActivityID=@p0", id).Rows(0)(0)))
+        FormDriver.NoErrors()
+    End Sub
+
     ''' <summary>The list filtered by date, period, teacher and pupil.</summary>
     <Fact>
     Public Sub List_IsFilteredByDatePeriodTeacherAndPupil()
