@@ -54,7 +54,7 @@ Partial Public Class frmStudentSpecialNeeds
         ' This assumes the teacher has a row in Teachers; Rows(0) throws if none matches.
         stSql = "SELECT userPassword FROM tblUsers WHERE userPMP = '" & Replace(CStr(dt.Rows(0)("PMP")), "'", "''") & "' AND userApproved =" & 1
         dt = RunSqlAccessR(stSql, -10, 0)
-        If dt.Rows.Count > 0 AndAlso dt.Rows(0)("userPassword") <> enteredPassword Then
+        If dt.Rows.Count = 0 OrElse dt.Rows(0)("userPassword") <> enteredPassword Then
             MsgBox("Δεν έχετε πληκρολογήσει σωστά τον κωδικό." & vbNewLine & "Παρακαλώ δοκιμάστε ξανά.", vbOKOnly, "Λάθος Κωδικός")
             Me.Close()
             Return result

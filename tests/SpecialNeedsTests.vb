@@ -152,6 +152,17 @@ Public Class SpecialNeedsTests
             End Sub)
     End Sub
 
+    ''' <summary>A user whose row is no longer approved (approval withdrawn after he logged in) is not let in, whatever he types.</summary>
+    <Fact>
+    Public Sub UserWithoutAnApprovedRowIsRefusedWhateverHeTypes()
+        Seed()
+        Sql("UPDATE tblUsers SET userApproved=0 WHERE userPMP=@p0", TeacherPMP)
+        LogIn(Teacher, TeacherGuid)
+        OpenFromMain("wrong", Nothing)
+        Assert.Contains(TestHost.Messages, Function(m) m.StartsWith("Λάθος Κωδικός"))
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is Global.Melvirel.frmStudentSpecialNeeds)
+    End Sub
+
     <Fact>
     Public Sub RecordIsAddedEditedAndDeleted()
         Dim homeTeacher = Seed()
