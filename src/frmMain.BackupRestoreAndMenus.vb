@@ -259,7 +259,7 @@ Error: " & t & vbNewLine & ex.Message & "
                         RunSqlAccessR(SqlCommand, -10, 0)
                         ' Membership in db_denydatareader and db_denydatawriter denies this user
                         ' direct reads and writes on the tables.
-                        SqlCommand = "If NOT EXISTS(SELECT name FROM master.sys.server_principals WHERE name = 'DatabaseLogin') CREATE LOGIN DatabaseLogin  WITH  Password = 'DatabaseLogin',  DEFAULT_DATABASE = " & SafeCatalog & ", DEFAULT_LANGUAGE = us_english, CHECK_POLICY = OFF, CHECK_EXPIRATION = OFF " &
+                        SqlCommand = "If NOT EXISTS(SELECT name FROM master.sys.server_principals WHERE name = 'DatabaseLogin') CREATE LOGIN DatabaseLogin  WITH  Password = 'DATABASE_LOGIN_PASSWORD_PLACEHOLDER',  DEFAULT_DATABASE = " & SafeCatalog & ", DEFAULT_LANGUAGE = us_english, CHECK_POLICY = OFF, CHECK_EXPIRATION = OFF " &
                                            "If NOT EXISTS(SELECT * FROM sys.database_principals WHERE name = N'DatabaseLogin') create user DatabaseLogin from login DatabaseLogin; exec sp_addrolemember 'db_denydatareader', 'DatabaseLogin'; exec sp_addrolemember 'db_denydatawriter', 'DatabaseLogin';"
                         RunSqlAccessR(SqlCommand, -10, 0)
                         CreateStoredProcedure()

@@ -80,6 +80,23 @@ Public Class AdminTests
         End Using
     End Sub
 
+    ''' <summary>The restore rebuilds DatabaseLogin with the password start-up gives it, so that login opens the catalog afterwards as before.</summary>
+    <Fact>
+    Public Sub RestoreRebuildsDatabaseLoginWithTheProgramsPassword()
+        Using TestHost.OwnCatalog()
+            Dim share As String = Nothing
+            Dim main = AdminWithServerFolder(share)
+            Dim bak = IO.Path.Combine(NewFolder("bak"), "login.bak")
+            TestHost.Sql("BACKUP DATABASE [" & Melvirel.MyModule.InitialCatalog & "] TO DISK = N'" & bak.Replace("'", "''") & "'")
+            TestHost.Answers.Enqueue(DialogResult.Yes)
+            MainFixture.Restarts(Sub() MainFixture.Opened(Sub() MainFixture.Click(main.msMainMenu_Admin_AdminSettings_Restore), MainFixture.ChooseFile(bak)))
+            Assert.Contains("Ανάκτηση αντιγράφου ασφαλείας: Η διαδικασία Ανάκτησης ολοκληρώθηκε." & vbLf & "Η εφαρμογή θα επανεκκινήσει.", TestHost.Messages.Select(Function(m) m.Replace(vbCrLf, vbLf)))
+            Using cn As New Data.SqlClient.SqlConnection($"Data Source={TestHost.Server};Initial Catalog={Melvirel.MyModule.InitialCatalog};User ID=DatabaseLogin;Password=DATABASE_LOGIN_PASSWORD_PLACEHOLDER")
+                cn.Open()
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The daily automatic backup (bwAutoBackUp, on the local server): with a backup folder set, the
     ''' server's .bak goes gzipped into that folder's folder of the day and the day is marked done;
