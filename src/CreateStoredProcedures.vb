@@ -101,116 +101,113 @@ Module CreateStoredProcedures
     End Function
     Private Sub CreateProcedure_SelectSchoolNameAndYearSettings()
         Dim ProcedureName As String = "SelectSchoolNameAndYearSettings"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " AS " &
                                  " SET NOCOUNT ON; " &
                                  " SELECT SchoolName, SchoolYear FROM Settings; " &
-                                 " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_GetDateTime()
         Dim ProcedureName As String = "GetDateTime"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') END " &
                                   " exec(' ALTER PROCEDURE " & ProcedureName & " AS " &
                                   " SET NOCOUNT ON; " &
                                   " SELECT GETDATE() AS CurrentDateTime; " &
-                                  " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                  " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_DecideOrario()
         Dim ProcedureName As String = "DecideOrario"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') END " &
                                  "exec(' ALTER PROCEDURE " & ProcedureName & " AS " &
                                  " SET NOCOUNT ON; " &
                                  " SELECT SchoolType, per7, per8, days8 FROM Settings " &
-                                 " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectAllUsers()
         Dim ProcedureName As String = "SelectAllUsers"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " AS " &
                                  " SET NOCOUNT ON; " &
-                                 " Select UserName, userPMP FROM tblUsers WHERE UserName<>''Admin'' ORDER BY UserName ASC; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') " &
-                                 " END"
+                                 " Select UserName, userPMP FROM tblUsers WHERE UserName<>''Admin'' ORDER BY UserName ASC; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectComputerUsers()
         Dim ProcedureName As String = "SelectComputerUsers"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @PID nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @PID nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PID nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT PID, CurrentRoom, CurrentRoomCount, CurrentTeacher, CurrentTeacherCount FROM tblComputerUsers Where PID=@PID  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " SELECT PID, CurrentRoom, CurrentRoomCount, CurrentTeacher, CurrentTeacherCount FROM tblComputerUsers Where PID=@PID  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectUserNameByTeacherName()
         Dim ProcedureName As String = "SelectUserNameByTeacherName"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @FullName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @FullName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @FullName nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName=@FullName)  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName=@FullName)  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectUserNameByDay_Period_Room()
         Dim ProcedureName As String = "SelectUserNameByDay_Period_Room"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @Day nvarchar(255), @Period int, @Room nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @Day nvarchar(255), @Period int, @Room nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @Day nvarchar(255), @Period int, @Room nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName IN (SELECT TeacherName FROM TimeTable WHERE Day=@Day AND Period=@Period AND Room=@Room))  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') " &
-                                 " END"
+                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName IN (SELECT TeacherName FROM TimeTable WHERE Day=@Day AND Period=@Period AND Room=@Room))  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectApprovedUserByUserName_Password()
         Dim ProcedureName As String = "SelectApprovedUserByUserName_Password"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @UserName nvarchar(255), @userPassword nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT * FROM tblUsers WHERE ((UserName=@UserName) AND (userPassword=@userPassword) AND (userApproved=1));  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') " &
-                                 " END"
+                                 " SELECT * FROM tblUsers WHERE ((UserName=@UserName) AND (userPassword=@userPassword) AND (userApproved=1));  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_GetSqlCredentialsByUserName_Password()
         Dim ProcedureName As String = "GetSqlCredentialsByUserName_Password"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @UserName nvarchar(255), @userPassword nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE ((UserName= @UserName) AND (userPassword=@userPassword) AND (userApproved=1))  ) SELECT enc_key, sqllogin, sqlpassword FROM tblCredentials  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE ((UserName= @UserName) AND (userPassword=@userPassword) AND (userApproved=1))  ) SELECT enc_key, sqllogin, sqlpassword FROM tblCredentials  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_areStudentsInActivity_Date()
         Dim ProcedureName As String = "areStudentsInActivity_Date"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @ActAM varchar(MAX), @ActDate nvarchar(15) AS " &
                                  " SET NOCOUNT ON; " &
                                  " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) " &
                                  "BEGIN " &
                                  "SET @ActDate= ''%'' + @ActDate + ''%'' ; " &
-                                 "Select Activities_ActAM.ActivityID, Activities_ActAM.ActAM FROM Activities_ActAM Join Activities on Activities.ActivityID=Activities_ActAM.ActivityID WHERE(ActDate Like @ActDate) AND Activities_ActAM.ActAM IN (@ActAM) GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END') END"
+                                 "Select Activities_ActAM.ActivityID, Activities_ActAM.ActAM FROM Activities_ActAM Join Activities on Activities.ActivityID=Activities_ActAM.ActivityID WHERE(ActDate Like @ActDate) AND Activities_ActAM.ActAM IN (@ActAM) GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -218,12 +215,12 @@ Module CreateStoredProcedures
     Private Sub CreateProcedure_SavePCProblem()
         Dim ProcedureName As String = "SavePCProblem"
         Dim SQLString As String = "INSERT INTO tblPCProblems ([ReportingTeacherName], [ReportingTeacherSpecialty],[RoomFullName],[RoomCodeName],[DeviceType],[DeviceNameAsReported],[ReportDate],[SeenDate],[ReportedProblem],[ReportedProblemDescription],[ResponsibleTeacherName],[SeenByTeacher],[SeenByTeacherTeacherName],[MarkedAsFinished],[MarkedAsFinishedTeacherName],[MarkedAsFinishedComments], MarkedAsFinishedDate) VALUES (@ReportingTeacherName,@ReportingTeacherSpecialty,@RoomFullName,@RoomCodeName,@DeviceType,@DeviceNameAsReported,@ReportDate,@SeenDate,@ReportedProblem,@ReportedProblemDescription,@ResponsibleTeacherName, @SeenByTeacher,@SeenByTeacherTeacherName,@MarkedAsFinished,@MarkedAsFinishedTeacherName,@MarkedAsFinishedComments,@MarkedAsFinishedDate)"
-        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @ReportingTeacherName varchar(255), @ReportingTeacherSpecialty varchar(255), @RoomFullName varchar(255), @RoomCodeName varchar(255), @DeviceType int, @DeviceNameAsReported varchar(255), @ReportDate datetime, @SeenDate datetime, @ReportedProblem int, @ReportedProblemDescription varchar(MAX), @ResponsibleTeacherName varchar(255), @SeenByTeacher bit, @SeenByTeacherTeacherName varchar(255), @MarkedAsFinished bit, @MarkedAsFinishedTeacherName varchar(255), @MarkedAsFinishedComments varchar(MAX), @MarkedAsFinishedDate datetime " &
                                  " AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END') END"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -236,11 +233,11 @@ Module CreateStoredProcedures
                                   "end else begin " &
                                   "SELECT PCProblemsID AS ID, ReportingTeacherName AS Καθηγητής, ReportingTeacherSpecialty AS Ειδικότητα, RoomFullName AS Αίθουσα, RoomCodeName AS [Κωδ. Αίθουσας], tblPCProblems.DeviceType AS [Τύπος Συσκευής], tblPCProblems_DeviceType.DeviceType As Συσκευή, DeviceNameAsReported AS [Όνομα Συσκευής], ReportDate AS [Ημ. Αναφοράς], SeenDate AS [Ημ. Παραλαβής], tblPCProblems.ReportedProblem AS Πρόβλημα, tblPCProblems_ReportedProblem.ReportedProblem As [Πρόβλημα που Αναφέρθηκε], ReportedProblemDescription AS [Περιγραφή Προβλήματος], ResponsibleTeacherName AS [Υπεύθυνος Καθηγητής], SeenByTeacher AS Παραλήφθηκε, SeenByTeacherTeacherName AS [Παραλήφθηκε από], MarkedAsFinished AS Ολοκληρώθηκε, MarkedAsFinishedTeacherName AS [Ολοκληρώθηκε από], MarkedAsFinishedComments AS [Σχόλια], MarkedAsFinishedDate AS [Ημ. Ολοκλήρωσης] FROM tblPCProblems Join tblPCProblems_DeviceType On tblPCProblems_DeviceTypeID=tblPCProblems.[DeviceType] Join tblPCProblems_ReportedProblem On tblPCProblems_ReportedProblem.tblPCProblems_ReportedProblemID=tblPCProblems.[ReportedProblem];" &
                                   "end"
-        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblemsID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END') END"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -255,11 +252,11 @@ Module CreateStoredProcedures
                                   "end else begin " &
                                   "SELECT [PCProblems_SolutionID] AS ID,tblPCProblems_Solution.[tblPCProblems_ReportedProblemID] AS C_ID,[DeviceTypeAsSolved] AS [Τύπος Συσκευής],tblPCProblems_DeviceType.DeviceType AS Συσκευή,[DeviceNameAsSolved] AS [Όνομα Συσκευής],[DeviceSerialNumber] AS [Σειριακός Αριθμός],[ReportedProblemAsSolved] AS Πρόβλημα,ReportedProblem AS [Πρόβλημα που Αναφέρθηκε],[RespondedTeacherName] AS Καθηγητής,[DiagnosedProblem] AS [Πρόβλημα που εντοπίστηκε],[Solution] AS Λύση,CONVERT (nvarchar,[SolvedDate],103) AS [Ημ. Επίλυσης],CAST([TimeSpent] AS time(0)) AS [Χρόνος Λύσης] FROM tblPCProblems_Solution JOIN tblPCProblems_DeviceType on tblPCProblems_DeviceTypeID=[DeviceTypeAsSolved] JOIN tblPCProblems_ReportedProblem on tblPCProblems_ReportedProblem.tblPCProblems_ReportedProblemID=[ReportedProblemAsSolved];" &
                                   "end"
-        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblems_SolutionID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END') END"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -267,12 +264,12 @@ Module CreateStoredProcedures
     Private Sub CreateProcedure_SavePCSolution()
         Dim ProcedureName As String = "SavePCSolution"
         Dim SQLString As String = "INSERT INTO tblPCProblems_Solution ([tblPCProblems_ReportedProblemID],[DeviceTypeAsSolved],[DeviceNameAsSolved] ,[DeviceSerialNumber] ,[ReportedProblemAsSolved] ,[RespondedTeacherName] ,[DiagnosedProblem] ,[Solution] ,[SolvedDate] ,[TimeSpent] ) VALUES (@tblPCProblems_ReportedProblemID,@DeviceTypeAsSolved,@DeviceNameAsSolved ,@DeviceSerialNumber ,@ReportedProblemAsSolved ,@RespondedTeacherName ,@DiagnosedProblem ,@Solution ,@SolvedDate ,@TimeSpent)"
-        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @tblPCProblems_ReportedProblemID int, @DeviceTypeAsSolved int, @DeviceNameAsSolved varchar(255), @DeviceSerialNumber varchar(255), @ReportedProblemAsSolved int, @RespondedTeacherName varchar(255), @DiagnosedProblem varchar(max), @Solution varchar(max), @SolvedDate date, @TimeSpent datetimeoffset(7) " &
                                  " AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END') END"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_LoadPCProblemPending()
@@ -283,11 +280,11 @@ Module CreateStoredProcedures
                                   "end else begin " &
                                   "SELECT PCProblemsID AS ID, ReportingTeacherName AS Καθηγητής, ReportingTeacherSpecialty AS Ειδικότητα, RoomFullName AS Αίθουσα, RoomCodeName AS [Κωδ. Αίθουσας], tblPCProblems.DeviceType AS [Τύπος Συσκευής], tblPCProblems_DeviceType.DeviceType As Συσκευή, DeviceNameAsReported AS [Όνομα Συσκευής], ReportDate AS [Ημ. Αναφοράς], SeenDate AS [Ημ. Παραλαβής], tblPCProblems.ReportedProblem AS Πρόβλημα, tblPCProblems_ReportedProblem.ReportedProblem As [Πρόβλημα που Αναφέρθηκε], ReportedProblemDescription AS [Περιγραφή Προβλήματος], ResponsibleTeacherName AS [Υπεύθυνος Καθηγητής], SeenByTeacher AS Παραλήφθηκε, SeenByTeacherTeacherName AS [Παραλήφθηκε από], MarkedAsFinished AS Ολοκληρώθηκε, MarkedAsFinishedTeacherName AS [Ολοκληρώθηκε από], MarkedAsFinishedComments AS [Σχόλια], MarkedAsFinishedDate AS [Ημ. Ολοκλήρωσης] FROM tblPCProblems Join tblPCProblems_DeviceType On tblPCProblems_DeviceTypeID=tblPCProblems.[DeviceType] Join tblPCProblems_ReportedProblem On tblPCProblems_ReportedProblem.tblPCProblems_ReportedProblemID=tblPCProblems.[ReportedProblem] WHERE MarkedAsFinished=0;" &
                                   "end"
-        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblemsID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END') END"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_FilltblUserSpecialty()
@@ -360,88 +357,87 @@ Module CreateStoredProcedures
                (''Καθηγητής Αγοράς Υπηρεσιών'',''Τεχνική/Ξενοδοχειακή'',4),
                (''Κομμωτικής'',''Τεχνική/Ξενοδοχειακή'',4)
 		   END"
-        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "If Not EXISTS (Select * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255), @userPassword nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & "  " &
                                  "  " & "AS" &
                                  " SET NOCOUNT ON; " &
-                                 "  " & InnerSQLstring & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 "  " & InnerSQLstring & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_UnregisteredUsers()
         Dim ProcedureName As String = "UnregisteredUsers"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @CurrentUserPMP nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
                                  " SELECT * FROM Teachers WHERE (PMP IS Null) OR (PMP='''') OR (PMP=@CurrentUserPMP) " &
-                                 " OR (PMP NOT IN (SELECT userPMP FROM tblUsers)) ORDER BY FullName; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " OR (PMP NOT IN (SELECT userPMP FROM tblUsers)) ORDER BY FullName; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectTeacherByPMP()
         Dim ProcedureName As String = "SelectTeacherByPMP"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PMP nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT * FROM Teachers WHERE PMP=@PMP; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " SELECT * FROM Teachers WHERE PMP=@PMP; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectTeacherTimeTable()
         Dim ProcedureName As String = "SelectTeacherTimeTable"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @TeacherName nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT * FROM TimeTable WHERE TeacherName = @TeacherName; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " SELECT * FROM TimeTable WHERE TeacherName = @TeacherName; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_DeletePMP()
         Dim ProcedureName As String = "DeletePMP"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PMP nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " UPDATE Teachers SET PMP = '''' WHERE PMP= @PMP; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " UPDATE Teachers SET PMP = '''' WHERE PMP= @PMP; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_UpdatePMP()
         Dim ProcedureName As String = "UpdatePMP"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PMP nvarchar(255), @TeacherID nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " UPDATE Teachers SET PMP = @PMP WHERE TeacherID= @TeacherID; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " UPDATE Teachers SET PMP = @PMP WHERE TeacherID= @TeacherID; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectPMPByID()
         Dim ProcedureName As String = "SelectPMPByID"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @TeacherID nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT PMP FROM Teachers WHERE TeacherID= @TeacherID; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " SELECT PMP FROM Teachers WHERE TeacherID= @TeacherID; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_RegUser()
         Dim ProcedureName As String = "RegUser"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " @UserName nvarchar(255) AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @UserName nvarchar(255), @userFirstName nvarchar(255), @userLastName nvarchar(255), @userPMP nvarchar(255), @userSpecialty nvarchar(255), @userPassword nvarchar(255), @userPrivilages nvarchar(255), @Ver int, @TeMobile varchar(25), @userEmail nvarchar(255), @YPPANemail nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
                                  " INSERT INTO tblUsers ( UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, userPrivilages, xGUID, Ver, TeMobile, userEmail, YPPANemail) SELECT @UserName, " &
-                                 " @userFirstName, @userLastName, @userPMP, @userSpecialty, @userPassword, @userPrivilages, '''', @Ver, @TeMobile, @userEmail, @YPPANemail; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') END"
+                                 " @userFirstName, @userLastName, @userPMP, @userSpecialty, @userPassword, @userPrivilages, '''', @Ver, @TeMobile, @userEmail, @YPPANemail; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectAllStudentUsers()
         Dim ProcedureName As String = "SelectAllStudentUsers"
-        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') " &
+        Dim cnstring As String = "IF NOT EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[" & ProcedureName & "]') AND TYPE IN (N'P')) BEGIN exec('CREATE PROCEDURE " & ProcedureName & " AS BEGIN SET NOCOUNT ON; END') END " &
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " AS " &
                                  " SET NOCOUNT ON; " &
-                                 " Select StudentUserName FROM tblStudentUsers ORDER BY StudentUserName ASC; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') " &
-                                 " END"
+                                 " Select StudentUserName FROM tblStudentUsers ORDER BY StudentUserName ASC; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
