@@ -39,7 +39,9 @@ Partial Public Class FrmExams
 
         Next
         If Not IsNothing(NewArray) Then
-            For Each item In NewArray
+            ' The rooms are removed from the last one back, so the columns of a room still to be
+            ' removed have not shifted yet.
+            For Each item In NewArray.Reverse()
                 For kk = item To item + 5
                     dgvStudentsPerRoom.Columns.RemoveAt(item)
                 Next

@@ -201,6 +201,34 @@ Public Class ExamRoomsTests
         End Try
     End Sub
 
+    ''' <summary>The single students of the first two saved rooms move together into the third room's free seats: both emptied rooms go, and the third keeps all six students and its name.</summary>
+    <Fact>
+    Public Sub MovingTwoRoomsOutRemovesBothEmptyRooms()
+        Seed()
+        SeedTimeTable()
+        Sql("UPDATE Settings SET MaxStPerRoom_Exams=6")
+        Sql("UPDATE tblExams_Students SET ExamRoom=N'ΕΞ-101' WHERE AM=8101")
+        Sql("UPDATE tblExams_Students SET ExamRoom=N'ΕΞ-102' WHERE AM=8102")
+        Sql("UPDATE tblExams_Students SET ExamRoom=N'ΕΞ-103' WHERE AM IN (8103, 8104, 8105, 8106)")
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage3)
+            Assert.Equal("Η ανάθεση αιθουσών έγινε από αποθήκευση (3)", f.Label3.Text)
+            Assert.Equal({"ΕΞ-101", "ΕΞ-102", "ΕΞ-103"}, Seating(f).Select(Function(s) s.Item2).Distinct())
+            f.dgvStudentsPerRoom.ClearSelection()
+            f.dgvStudentsPerRoom.CurrentCell = f.dgvStudentsPerRoom(1, 0)
+            f.dgvStudentsPerRoom(1, 0).Selected = True
+            f.dgvStudentsPerRoom(7, 0).Selected = True
+            CallPrivate(f, "DgvStudentsPerRoomContextMenu_SubItemClicked", New ToolStripMenuItem("ΕΞ-103"), EventArgs.Empty)
+            Dim seats = Seating(f)
+            Assert.Equal(AMs.Select(Function(a) CStr(a)).OrderBy(Function(a) a), seats.Select(Function(s) s.Item1).OrderBy(Function(a) a))
+            Assert.All(seats, Sub(s) Assert.Equal("ΕΞ-103", s.Item2))
+            Assert.Equal(7, f.dgvStudentsPerRoom.ColumnCount)
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>Delete with no exam session listed (no timetable yet) ends with its message instead of failing.</summary>
     <Fact>
     Public Sub DeletesRoomsWithNoSessionListed()
