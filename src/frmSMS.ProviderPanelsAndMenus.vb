@@ -27,7 +27,7 @@ Partial Public Class frmSMS
             Dim Encoding = System.Text.Encoding.UTF8
 
             Dim data() As Byte = Encoding.GetBytes("")
-            Dim AddressString As String = "http://sms.sendmesms.eu/getapilogsinter.asp?usr=" & strUserName & "&psw=" & strPassword & "&msgid=37694"
+            Dim AddressString As String = "http://sms.sendmesms.eu/getapilogsinter.asp?usr=" & Uri.EscapeDataString(strUserName) & "&psw=" & Uri.EscapeDataString(strPassword) & "&msgid=37694"
             Dim send As WebRequest = WebRequest.Create(AddressString)
 
             ' Ορισμός της μεθόδου που θα χρησιμοποιηθεί για την αποστολή (POST)

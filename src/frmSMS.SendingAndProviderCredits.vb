@@ -118,7 +118,7 @@ Partial Public Class frmSMS
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
-            Dim postURL = If("http://api.microsms.net/getapilogsinter.asp?usr=" + xuser + "&psw=" + xpass, "")
+            Dim postURL = If("https://api.microsms.net/getapilogsinter.asp?usr=" + Uri.EscapeDataString(xuser) + "&psw=" + Uri.EscapeDataString(xpass), "")
             Dim objRequest As System.Net.WebRequest = System.Net.WebRequest.Create(postURL)
             objRequest.Method = "POST"
             objRequest.ContentType = "application/xml; charset=utf-8"
@@ -285,7 +285,7 @@ Partial Public Class frmSMS
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
-            Dim postURL = If("http://api.microsms.net/getapilogsinter.asp?batchid=testlog&usr=" + xuser + "&psw=" + xpass, "")
+            Dim postURL = If("https://api.microsms.net/getapilogsinter.asp?batchid=testlog&usr=" + Uri.EscapeDataString(xuser) + "&psw=" + Uri.EscapeDataString(xpass), "")
             Dim objRequest As System.Net.WebRequest = System.Net.WebRequest.Create(postURL)
             objRequest.Method = "POST"
             objRequest.ContentType = "application/xml; charset=utf-8"
@@ -329,7 +329,7 @@ Partial Public Class frmSMS
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
-            Dim postURL = "http://api.microsms.net/getapilogsinter.asp?usr=" + xuser + "&psw=" + xpass + "&msgid=37694"
+            Dim postURL = "https://api.microsms.net/getapilogsinter.asp?usr=" + Uri.EscapeDataString(xuser) + "&psw=" + Uri.EscapeDataString(xpass) + "&msgid=37694"
             Dim objRequest As System.Net.WebRequest = System.Net.WebRequest.Create(postURL)
             objRequest.Method = "POST"
             objRequest.ContentType = "application/xml; charset=utf-8"
@@ -374,7 +374,7 @@ Partial Public Class frmSMS
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
             'https://www.goldentelemedia.com/themmapps/services/sendmultymsgv2.aspx?user=[username]&password=[pass]&status=balance
-            Dim postURL = "https://www.goldentelemedia.com/themmapps/services/sendmultymsgv2.aspx?user=" + xuser + "&password=" + xpass + "&status=balance"
+            Dim postURL = "https://www.goldentelemedia.com/themmapps/services/sendmultymsgv2.aspx?user=" + Uri.EscapeDataString(xuser) + "&password=" + Uri.EscapeDataString(xpass) + "&status=balance"
             Dim objRequest As System.Net.WebRequest = System.Net.WebRequest.Create(postURL)
             objRequest.Method = "POST"
             objRequest.ContentType = "application/xml; charset=utf-8"
@@ -443,7 +443,7 @@ Partial Public Class frmSMS
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
-            Dim postURL = If("http://sms.sendmesms.eu/getapilogsinter.asp?usr=" + xuser + "&psw=" + xpass, "")
+            Dim postURL = If("http://sms.sendmesms.eu/getapilogsinter.asp?usr=" + Uri.EscapeDataString(xuser) + "&psw=" + Uri.EscapeDataString(xpass), "")
             Dim objRequest As System.Net.WebRequest = System.Net.WebRequest.Create(postURL)
             objRequest.Method = "POST"
             objRequest.ContentType = "application/xml; charset=utf-8"
@@ -487,7 +487,7 @@ Partial Public Class frmSMS
 
             Dim postData As Byte() = System.Text.Encoding.UTF8.GetBytes("")
 
-            Dim postURL = If("http://sms.sendmesms.eu/getapilogsinter.asp?batchid=testlog&usr=" + xuser + "&psw=" + xpass, "")
+            Dim postURL = If("http://sms.sendmesms.eu/getapilogsinter.asp?batchid=testlog&usr=" + Uri.EscapeDataString(xuser) + "&psw=" + Uri.EscapeDataString(xpass), "")
             Dim objRequest As System.Net.WebRequest = System.Net.WebRequest.Create(postURL)
             objRequest.Method = "POST"
             objRequest.ContentType = "application/xml; charset=utf-8"

@@ -64,6 +64,83 @@ Public NotInheritable Class WebSmsStandIn
 End Class
 
 ''' <summary>
+''' The HTTP APIs of the SMS providers that have no stand-in (microsms, sendmesms, GTDIGITAL), as the
+''' program's WebRequest.Create reaches them once Register has run: each address asked is kept, and
+''' the reply is the one Answer gives for it. Nothing leaves the machine.
+''' </summary>
+Public NotInheritable Class SmsProviderApis
+    Implements IWebRequestCreate
+    Public Shared ReadOnly Asked As New Collections.Concurrent.ConcurrentQueue(Of Uri)
+    Public Shared Answer As Func(Of Uri, String) = Function(u) ""
+    Private Shared Registered As Boolean
+
+    Public Shared Sub Register()
+        If Registered Then Return
+        Dim creator As New SmsProviderApis
+        For Each host In {"api.microsms.net", "sms.sendmesms.eu", "www.goldentelemedia.com"}
+            WebRequest.RegisterPrefix("http://" & host & "/", creator)
+            WebRequest.RegisterPrefix("https://" & host & "/", creator)
+        Next
+        Registered = True
+    End Sub
+
+    ''' <summary>The values of the address's query, decoded, by name (as a web server reads them).</summary>
+    Public Shared Function Query(uri As Uri) As Dictionary(Of String, String)
+        Dim values As New Dictionary(Of String, String)
+        For Each pair In uri.Query.TrimStart("?"c).Split("&"c)
+            Dim parts = pair.Split({"="c}, 2)
+            values(Uri.UnescapeDataString(parts(0))) = If(parts.Length > 1, Uri.UnescapeDataString(parts(1)), "")
+        Next
+        Return values
+    End Function
+
+    Public Function Create(uri As Uri) As WebRequest Implements IWebRequestCreate.Create
+        Asked.Enqueue(uri)
+        Return New Request(uri, Answer(uri))
+    End Function
+
+    Private NotInheritable Class Request
+        Inherits WebRequest
+        Private ReadOnly Address As Uri
+        Private ReadOnly Reply As String
+        Public Overrides Property Method As String
+        Public Overrides Property ContentType As String
+
+        Public Sub New(address As Uri, reply As String)
+            Me.Address = address
+            Me.Reply = reply
+        End Sub
+
+        Public Overrides ReadOnly Property RequestUri As Uri
+            Get
+                Return Address
+            End Get
+        End Property
+
+        Public Overrides Function GetRequestStream() As Stream
+            Return New MemoryStream()
+        End Function
+
+        Public Overrides Function GetResponse() As WebResponse
+            Return New Response(Reply)
+        End Function
+    End Class
+
+    Private NotInheritable Class Response
+        Inherits WebResponse
+        Private ReadOnly Body As Byte()
+
+        Public Sub New(reply As String)
+            Body = Text.Encoding.UTF8.GetBytes(reply)
+        End Sub
+
+        Public Overrides Function GetResponseStream() As Stream
+            Return New MemoryStream(Body)
+        End Function
+    End Class
+End Class
+
+''' <summary>
 ''' The SMS jobs on the WebSMS stand-in: provider settings, frmSMS (send and credits), frmSentSMS,
 ''' the unattended absence SMS of frmReport_SMS run by frmMain's BwAutoSMS, and a wrong password.
 ''' </summary>
@@ -119,6 +196,41 @@ Public Class SmsTests
         f.txtWebSMScostpersms.Text = "0,05"
         f.chkWebSMSSetAsDefault.Checked = True
         f.chkWebSMSActive.Checked = True
+        f.cmdSave.PerformClick()
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ''' <summary>Saves a provider account through frmSMSsettings: Add, pick the provider, fill it in, Save (the first saved is the default).</summary>
+    Private Shared Sub SaveOtherProvider(provider As String, user As String, password As String)
+        Dim f As New Global.Melvirel.frmSMSsettings
+        f.Show()
+        Application.DoEvents()
+        f.cmdAddProvider.PerformClick()
+        f.cbSMSPROVIDER.SelectedItem = provider
+        Select Case provider
+            Case "Microsat"
+                f.txtMicroSatUserName.Text = user
+                f.txtMicroSatPassword.Text = password
+                f.txtMicroSMSsender.Text = Sender
+                f.txtCostPerSMSMicroSat.Text = "0,05"
+                f.chkMicrosatSetAsDefault.Checked = False
+                f.chkMicrosatActive.Checked = True
+            Case "sendmesms"
+                f.txtsendmesmsUserName.Text = user
+                f.txtsendmesmsPassword.Text = password
+                f.txtsendmesmssender.Text = Sender
+                f.txtCostPerSMSsendmesms.Text = "0,05"
+                f.chksendmesmsSetAsDefault.Checked = False
+                f.chksendmesmsActive.Checked = True
+            Case "GTDIGITAL"
+                f.txtgtdigitalEmail.Text = user
+                f.txtgtdigitalPassword.Text = password
+                f.txtgtdigitalOriginator.Text = Sender
+                f.txtgtdigitalcostpersms.Text = "0,05"
+                f.chkgtdigitalSetAsDefault.Checked = False
+                f.chkgtdigitalActive.Checked = True
+        End Select
         f.cmdSave.PerformClick()
         f.Close()
         f.Dispose()
@@ -337,6 +449,61 @@ Public Class SmsTests
             Assert.Equal(0, Sql("SELECT * FROM tblMessage WHERE MessageText=N'Μήνυμα προς διαγραφή'").Rows.Count)
             Assert.Equal(0, Sql("SELECT * FROM tblMessageRecepient WHERE MessageID NOT IN (SELECT MessageID FROM tblMessage)").Rows.Count)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The credits of the microsms, sendmesms and GTDIGITAL accounts, asked by frmSMS when each is
+    ''' picked (and by its log look-ups), with a password holding characters that mean something in a
+    ''' query string: the provider reads the whole password, and microsms is asked over HTTPS.
+    ''' </summary>
+    <Fact>
+    Public Sub FrmSMS_ProviderCreditsAskWithTheWholePasswordAndMicrosmsOverHttps()
+        Const User As String = "lykeio-sms"
+        Const Pass As String = "Sms&Pass#1+"
+        Seed()
+        For Each provider In {"Microsat", "sendmesms", "GTDIGITAL"}
+            SaveOtherProvider(provider, User, Pass)
+        Next
+        SmsProviderApis.Register()
+        Dim asked As Uri = Nothing
+        While SmsProviderApis.Asked.TryDequeue(asked)
+        End While
+        ' Each provider answers with the account's credits only for its user and password.
+        SmsProviderApis.Answer = Function(u)
+                                     Dim q = SmsProviderApis.Query(u)
+                                     If u.Host = "www.goldentelemedia.com" Then
+                                         Return If(q.ContainsKey("password") AndAlso q("user") = User AndAlso q("password") = Pass, "BALANCE:17", "ERROR")
+                                     End If
+                                     Return If(q.ContainsKey("psw") AndAlso q("usr") = User AndAlso q("psw") = Pass, "<credits>" & If(u.Host = "api.microsms.net", "42", "31") & "</credits>", "Error 12")
+                                 End Function
+        Dim f As New Global.Melvirel.frmSMS
+        Try
+            f.Show()
+            Application.DoEvents()
+            f.cbSMSPROVIDER.Text = "Microsat"
+            Assert.True(WaitFor(Function() Not f.bwRefreshMicrosatCredits.IsBusy, 20))
+            Application.DoEvents()
+            Assert.Equal("42", f.lblMicroSatCredits.Text)
+            f.cbSMSPROVIDER.Text = "sendmesms"
+            Assert.True(WaitFor(Function() Not f.bwRefreshsendmesmsCredits.IsBusy, 20))
+            Application.DoEvents()
+            Assert.Equal("31", f.lblsendmesmsCredits.Text)
+            f.cbSMSPROVIDER.Text = "GTDIGITAL"
+            Assert.Equal("17", f.lblgtdigitalCredits.Text)
+            ' The log look-ups of microsms and sendmesms read the same credits.
+            For Each lookUp In {"GetCreditsAndLogsForBatchFromMicroSMS", "GetCreditsAndLogsForMessageIDFromMicroSMS"}
+                Assert.Equal("42", CallPrivate(f, lookUp))
+            Next
+            For Each lookUp In {"GetCreditsAndLogsForBatchFromsendmesms", "GetCreditsAndLogsForMessageIDFromsendmesms"}
+                Assert.Equal("31", CallPrivate(f, lookUp))
+            Next
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+        Dim microsms = SmsProviderApis.Asked.Where(Function(u) u.Host = "api.microsms.net").ToList()
+        Assert.Equal(3, microsms.Count)
+        Assert.All(microsms, Sub(u) Assert.Equal("https", u.Scheme))
     End Sub
 
     ''' <summary>
