@@ -137,14 +137,14 @@ Public Class frmEditSMSGroups
         ' Θα δημιουργώ διαδικασία δημιουργίας κλαδιού για κάθε εγγραφή του sqlResult_1
         ' και μετά θα διαγράφω (ή όχι) εγγραφές από το sqlResult_1
         ' Διαγραφή εγγραφών
+        If j = 0 Then
+            tvContacts.Nodes.Add("Καθηγητές")
+        End If
         While sqlResult_1.Rows.Count > 0
             ' Δημιουργία νέου κλαδιού για κάθε διαφορετική τιμή του UserPrivilages
-            If j = 0 Then
-                tvContacts.Nodes.Add("Καθηγητές")
-            End If
             Dim privs As Integer
-            ' Every value except 1 adds a heading under node i. j must equal that heading's index
-            ' for Nodes(j) below to reach it.
+            ' Every value except 1 adds a heading under node i; 1 adds its own below, only when a
+            ' user holds it. j must equal that heading's index for Nodes(j) below to reach it.
             For privs = 0 To 5
                 Select Case privs
                     Case 0
@@ -168,6 +168,7 @@ Public Class frmEditSMSGroups
                                        Where FullNames("UserPrivilages") = privs _
                                        Select FullNames("FullName")
                     If sqlResult_1v2_FullNames.Count > 0 Then
+                        If privs = 1 Then tvContacts.Nodes(i).Nodes.Add("Καθηγητής/τρια")
                         For Each Person As String In sqlResult_1v2_FullNames
                             tvContacts.Nodes(i).Nodes(j).Nodes.Add(Person)
                             ' Για κάθε Person βρίσκω την αντίστοιχη γραμμή στο sqlResult_1 και την διαγράφω
@@ -222,8 +223,8 @@ Public Class frmEditSMSGroups
                             Next
                             jj = jj + 1
                         Next
-                        j += 1
                     End If
+                    j += 1
                 End If
             Next
         End While

@@ -540,6 +540,50 @@ Public Class SmsTests
         Assert.Equal(1, CInt(rows(0)("SMSGroupID")))
     End Sub
 
+    ''' <summary>
+    ''' The groups made automatically: a user of privilege 1 with a mobile gets a heading of its own
+    ''' beside the administrators, and with no teacher of privilege 5 with a mobile, or no user with
+    ''' a mobile at all, the tutors' and teachers' headings still hold their own nodes.
+    ''' </summary>
+    <Theory, InlineData(True), InlineData(False)>
+    Public Sub FrmEditSMSGroups_AutoCreatesTheGroupsWhateverPrivilegesHoldAMobile(usersWithMobiles As Boolean)
+        Seed()
+        Sql("DELETE FROM tblUsers WHERE userPMP=N'SMS7302'")
+        Sql("DELETE FROM Teachers WHERE PMP=N'SMS7302'")
+        If usersWithMobiles Then
+            Sql("INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved, TeMobile) VALUES (N'smsone', N'Άννα', N'Λοΐζου', N'SMS7302', N'ΜΑΘ', N'x', N'sms-test-one', 1, 1, N'99730104')")
+            Sql("INSERT INTO Teachers (PMP, FullName) VALUES (N'SMS7302', N'Λοΐζου Άννα')")
+        Else
+            Sql("UPDATE tblUsers SET TeMobile=N'' WHERE userPMP=@p0", TeacherPMP)
+        End If
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentChoices_()
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Dim f As New Global.Melvirel.frmEditSMSGroups
+        Try
+            f.Show()
+            Application.DoEvents()
+            f.cmdAutoCreateGroups.PerformClick()
+            Dim staff = f.tvContacts.Nodes(1)
+            Assert.Equal("Καθηγητές", staff.Text)
+            Dim headings = staff.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+            If usersWithMobiles Then
+                Assert.Equal({"Διαχειριστές", "Καθηγητής/τρια", "Διευθυντής/τρια", "ΒΔΑ", "ΒΔ", "Καθηγητές", "Υπεύθυνοι Καθηγητές Τμήματος", "Υπεύθυνοι ΒΔ Τμήματος", "Διδάσκοντες"}, headings)
+                Assert.Equal({TeacherFullName}, staff.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+                Assert.Equal({"Λοΐζου Άννα"}, staff.Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+            Else
+                Assert.Equal({"Υπεύθυνοι Καθηγητές Τμήματος", "Υπεύθυνοι ΒΔ Τμήματος", "Διδάσκοντες"}, headings)
+            End If
+            ' The class of the student lies under the teachers of each student, and nowhere else among the staff.
+            Dim teaching = staff.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Διδάσκοντες")
+            Assert.Equal({"Τάξη Β"}, teaching.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+            Assert.Equal(StudentNode, teaching.Nodes(0).Nodes(0).Nodes(0).Text)
+            Assert.All(staff.Nodes.Cast(Of TreeNode).Where(Function(n) n.Text <> "Διδάσκοντες"), Sub(n) Assert.Null(FindNode(n.Nodes, "Τάξη Β")))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FrmEditPhoneNumbers_EditsAPhoneAndRemovesAStudentFromTheLists()
         Seed()
