@@ -111,7 +111,9 @@ Module MyPrintModule
         mRow = 0
         If dCol < dgv2Print.Columns.Count - 1 Then
             e.HasMorePages = True
-            mRow = 0
+            ' As in dgvPrint, the header pass of the next set of columns takes one step, so the
+            ' first data row is row 0.
+            mRow = -1
             mCol = dCol + 1
             sCol = mCol
             newpage = True

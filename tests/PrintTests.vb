@@ -34,5 +34,37 @@ Namespace Absences
                 MainMenu("MsMainMenu_Print_DailyAbsenceReport_Click")
             End Using
         End Sub
+
+        ''' <summary>
+        ''' A class's grid made wider than the page (its surname column dragged wide) prints in two
+        ''' sets of columns, a page each (MyPrintModule.dgvPrint); the second set has every student's
+        ''' row too, the first one's included. The preview keeps the text the PDF loses.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmClassTotals_GridWiderThanThePage_PrintsEveryRowInEachSetOfColumns()
+            Const Teacher As String = "Εκτύπωση Φαρδιού Πίνακα"
+            Dim week As New Date(2026, 1, 12)
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8397, "Καλογήρου", "Κατερίνα", "Τ5Π")
+            AddStudent(8398, "Λοΐζου", "Λάμπρος", "Τ5Π")
+            AddAbsence(8397, week, 1, "Τ5Π", "Ιστορία", Teacher)
+            AddAbsence(8398, week.AddDays(1), 2, "Τ5Π", "Ιστορία", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmClassTotals)(
+                Sub(d)
+                    d.rbWeek.Checked = True
+                    d.dtpFrom.Value = week
+                    d.DataGridView1.Columns(2).Width = 700
+                    Dim pages = PreviewPages(Sub() d.cmdPrint.PerformClick(), True)
+                    Assert.Equal(2, pages.Count)
+                    For Each name In {"Κατερίνα", "Λάμπρος"}
+                        Assert.True(Shows(pages(1), name, d.DataGridView1.Font), name)
+                    Next
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_ClassAbsence_Item_Clicked", New ToolStripMenuItem("Τ5Π"))
+            End Using
+        End Sub
     End Class
 End Namespace
