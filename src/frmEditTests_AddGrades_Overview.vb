@@ -126,8 +126,11 @@ Public Class frmEditTests_AddGrades_Overview
         ' τώρα διατρέχω τα παιδιά
         Dim tstList = (From sql In sqldt.AsEnumerable() Order By sql.Item("tstTestDate") Select DeclareTestID = sql.Item("DeclareTestID"), tstTestDate = sql.Item("tstTestDate")).Distinct.ToList()
         For Each test In tstList
-            ' Test columns are named by day and month only.
+            ' Test columns are named by day and month. A test on a day and month that an earlier
+            ' test already holds (another school year) is named with the year too, so that each
+            ' test keeps a column of its own.
             Dim dtTestDate = CDate(test.tstTestDate).ToString("dd/MM")
+            If newdt.Columns.Contains(dtTestDate) Then dtTestDate = CDate(test.tstTestDate).ToString("dd/MM/yy")
             Dim testID As Integer = test.DeclareTestID
             If Not newdt.Columns.Contains(dtTestDate) Then newdt.Columns.Add(dtTestDate, Type.GetType("System.String"))
             For Each row As DataRow In newdt.Rows

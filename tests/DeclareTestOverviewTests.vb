@@ -97,6 +97,39 @@ Public Class DeclareTestOverviewTests
         FormDriver.NoErrors()
     End Sub
 
+    ''' <summary>
+    ''' Two tests of the class on the same day and month a year apart keep a column each, the later
+    ''' one named with its year: neither test's grades are overwritten by the other's missing ones.
+    ''' </summary>
+    <Fact>
+    Public Sub Overview_TestsOnTheSameDayAndMonthOfTwoYears_KeepAColumnEach()
+        DeclareTestFixture.Seed()
+        Dim late = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date.AddDays(-5)
+        Dim early = late.AddYears(-1)
+        Dim first = DeclareTestFixture.AddTest(early, 2)
+        Dim second = DeclareTestFixture.AddTest(late, 2)
+        Grade(first, 6301, 10) : Grade(first, 6302, 14)
+        Grade(second, 6301, 16) : Grade(second, 6303, 12)
+
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        Try
+            f.Show()
+            Pump()
+            Assert.Equal(early, f.dtpFrom.Value.Date)
+            Assert.Equal({"6301;Ζαχαρίου;Ιωάννα;Α6;10;16;13;3",
+                          "6302;Ηλιάδης;Θωμάς;Α6;14;0;14;0",
+                          "6303;Θεοδώρου;Ιάσονας;Α6;0;12;12;0",
+                          ";;;Μ.Ο.;12;14;;",
+                          ";;;Τ.Α.;2;2;;"}, Cells(f))
+            Assert.Equal(early.ToString("dd/MM"), f.dgvGrades.Columns(5).Name)
+            Assert.Equal(late.ToString("dd/MM/yy"), f.dgvGrades.Columns(6).Name)
+            f.Close()
+        Finally
+            f.Dispose()
+        End Try
+        FormDriver.NoErrors()
+    End Sub
+
     ''' <summary>A teacher with no class in the timetable has nothing to print: the message, not the print dialog.</summary>
     <Fact>
     Public Sub Overview_Print_WithNoClass_IsCancelled()
