@@ -89,14 +89,18 @@ Public Class frmFaultReport_AddDeviceType
 
     End Sub
 
-    Private Sub dgvDeviceTypes_KeyPress(sender As Object, e As KeyPressEventArgs) Handles dgvDeviceTypes.KeyPress
+    Private Sub dgvDeviceTypes_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvDeviceTypes.KeyDown
 
         If dgvDeviceTypes.CurrentRow.Selected Then
-            If AscW(e.KeyChar) = 46 Then
-                dgvDeviceTypes.Rows.Remove(dgvDeviceTypes.CurrentRow)
+            If e.KeyCode = Keys.Delete AndAlso Not dgvDeviceTypes.CurrentRow.IsNewRow Then
+                ' Deleted from the bound table as the delete button does, with the new row taken away
+                ' meanwhile; the database follows on Save.
+                dgvDeviceTypes.AllowUserToAddRows = False
+                CType(dgvDeviceTypes.CurrentRow.DataBoundItem, DataRowView).Delete()
+                dgvDeviceTypes.AllowUserToAddRows = True
             End If
             ' Backspace on a selected row blanks the name instead of removing the row.
-            If AscW(e.KeyChar) = 8 Then
+            If e.KeyCode = Keys.Back Then
                 dgvDeviceTypes.Item("Τύπος Συσκευής", dgvDeviceTypes.CurrentRow.Index).Value = ""
             End If
         End If

@@ -122,15 +122,19 @@ Public Class frmFaultReport__ReportedProblem
 
     End Sub
 
-    Private Sub dgvReportedProblem_KeyPress(sender As Object, e As KeyPressEventArgs) Handles dgvReportedProblem.KeyPress
+    Private Sub dgvReportedProblem_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvReportedProblem.KeyDown
         If dgvReportedProblem.CurrentRow.Selected Then
             'DEL key
-            If e.KeyChar = Chr(Keys.Delete) Then
-                dgvReportedProblem.Rows.Remove(dgvReportedProblem.CurrentRow)
+            If e.KeyCode = Keys.Delete AndAlso Not dgvReportedProblem.CurrentRow.IsNewRow Then
+                ' Deleted from the bound table as the delete button does, with the new row taken away
+                ' meanwhile; the database follows on Save.
+                dgvReportedProblem.AllowUserToAddRows = False
+                CType(dgvReportedProblem.CurrentRow.DataBoundItem, DataRowView).Delete()
+                dgvReportedProblem.AllowUserToAddRows = True
             End If
             'BACK key
-            If e.KeyChar = Chr(Keys.Back) Then
-                dgvReportedProblem.Item("Τύπος Συσκευής", dgvReportedProblem.CurrentRow.Index).Value = ""
+            If e.KeyCode = Keys.Back Then
+                dgvReportedProblem.Item("Περιγραφή Προβλήματος", dgvReportedProblem.CurrentRow.Index).Value = ""
             End If
         End If
     End Sub

@@ -424,4 +424,95 @@ Public Class FaultReportTests
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0", speakersId).Rows.Count)
         Assert.Equal(0, Sql("SELECT * FROM tblPCProblems").Rows.Count)
     End Sub
+
+    ''' <summary>A key pressed on a grid as Windows delivers it: WM_KEYDOWN, then WM_CHAR when the key types a character.</summary>
+    Private Shared Sub Press(grid As DataGridView, key As Keys, Optional typed As String = Nothing)
+        Dim wndProc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Try
+            wndProc.Invoke(grid, {Message.Create(grid.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
+            If typed IsNot Nothing Then wndProc.Invoke(grid, {Message.Create(grid.Handle, &H102, New IntPtr(AscW(typed)), IntPtr.Zero)})
+        Catch ex As Reflection.TargetInvocationException
+            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+        End Try
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Makes the row with this text current and selects the whole row, as a click on its row header does.</summary>
+    Private Shared Sub SelectRow(grid As DataGridView, column As String, text As String)
+        Dim row = grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) Not r.IsNewRow AndAlso CStr(r.Cells(column).Value) = text)
+        grid.CurrentCell = row.Cells(column)
+        grid.ClearSelection()
+        row.Selected = True
+    End Sub
+
+    Private Shared Function Texts(grid As DataGridView, column As String) As String()
+        Return grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) If(IsDBNull(r.Cells(column).Value), "(null)", CStr(r.Cells(column).Value))).OrderBy(Function(t) t).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' On a selected row of the device-type and problem lists, a typed period leaves the row where it
+    ''' is, the Delete key removes it (and Save deletes it with its problems; on the empty new row it
+    ''' removes nothing), and Backspace blanks the problem's description.
+    ''' </summary>
+    <Fact>
+    Public Sub DeleteKeyNotAPeriodRemovesDeviceTypesAndProblems()
+        Seed()
+        Sql("INSERT INTO tblPCProblems_DeviceType (DeviceType) VALUES (N'Κάμερα')")
+        Sql("INSERT INTO tblPCProblems_DeviceType (DeviceType) VALUES (N'Ηχεία')")
+        Dim camera = Id("tblPCProblems_DeviceType", "tblPCProblems_DeviceTypeID", "DeviceType", "Κάμερα")
+        Dim speakers = Id("tblPCProblems_DeviceType", "tblPCProblems_DeviceTypeID", "DeviceType", "Ηχεία")
+        Sql("DELETE FROM tblPCProblems_ReportedProblem WHERE DeviceType IN (@p0, @p1)", camera, speakers)
+        Sql("INSERT INTO tblPCProblems_ReportedProblem (DeviceType, ReportedProblem) VALUES (@p0, N'Θολή εικόνα')", camera)
+        Sql("INSERT INTO tblPCProblems_ReportedProblem (DeviceType, ReportedProblem) VALUES (@p0, N'Βουίζει')", speakers)
+        Sql("INSERT INTO tblPCProblems_ReportedProblem (DeviceType, ReportedProblem) VALUES (@p0, N'Δεν ακούγεται')", speakers)
+        LogIn(AdminName, AdminGuid)
+        ModalScripts.RunFromMain(Of Global.Melvirel.FrmFaultReport)("CmdFaultReport_Click",
+            Sub(f)
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport__ReportedProblem)(
+                    Sub(d)
+                        Const Column As String = "Περιγραφή Προβλήματος"
+                        d.cbDeviceType.SelectedValue = speakers
+                        SelectRow(d.dgvReportedProblem, Column, "Βουίζει")
+                        Press(d.dgvReportedProblem, Keys.Back, ChrW(8))
+                        d.dgvReportedProblem.EndEdit()
+                        Assert.Equal({"", "Δεν ακούγεται"}, Texts(d.dgvReportedProblem, Column))
+                        SelectRow(d.dgvReportedProblem, Column, "Δεν ακούγεται")
+                        Press(d.dgvReportedProblem, Keys.OemPeriod, ".")
+                        d.dgvReportedProblem.CancelEdit()
+                        Assert.Equal({"", "Δεν ακούγεται"}, Texts(d.dgvReportedProblem, Column))
+                        SelectRow(d.dgvReportedProblem, Column, "Δεν ακούγεται")
+                        Press(d.dgvReportedProblem, Keys.Delete)
+                        Assert.Equal({""}, Texts(d.dgvReportedProblem, Column))
+                        d.btnSave.PerformClick()
+                        d.Close()
+                    End Sub)
+                CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
+                ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport_AddDeviceType)(
+                    Sub(d)
+                        Const Column As String = "Τύπος Συσκευής"
+                        SelectRow(d.dgvDeviceTypes, Column, "Κάμερα")
+                        Press(d.dgvDeviceTypes, Keys.OemPeriod, ".")
+                        d.dgvDeviceTypes.CancelEdit()
+                        Assert.Contains("Κάμερα", Texts(d.dgvDeviceTypes, Column))
+                        ' Delete on the empty new row removes nothing.
+                        Dim before = Texts(d.dgvDeviceTypes, Column)
+                        d.dgvDeviceTypes.CurrentCell = d.dgvDeviceTypes.Rows(d.dgvDeviceTypes.NewRowIndex).Cells(Column)
+                        d.dgvDeviceTypes.ClearSelection()
+                        d.dgvDeviceTypes.Rows(d.dgvDeviceTypes.NewRowIndex).Selected = True
+                        Press(d.dgvDeviceTypes, Keys.Delete)
+                        Assert.Equal(before, Texts(d.dgvDeviceTypes, Column))
+                        SelectRow(d.dgvDeviceTypes, Column, "Κάμερα")
+                        Press(d.dgvDeviceTypes, Keys.Delete)
+                        Assert.DoesNotContain("Κάμερα", Texts(d.dgvDeviceTypes, Column))
+                        Assert.Contains("Ηχεία", Texts(d.dgvDeviceTypes, Column))
+                        d.btnSave.PerformClick()
+                        d.Close()
+                    End Sub)
+                CallPrivate(f, "MainMenu_Settings_DeviceType_Click", Nothing, EventArgs.Empty)
+            End Sub)
+        Assert.Equal({""}, Sql("SELECT ReportedProblem FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0", speakers).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+        Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_DeviceType WHERE tblPCProblems_DeviceTypeID=@p0", camera).Rows.Count)
+        Assert.Equal(0, Sql("SELECT * FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0", camera).Rows.Count)
+        Assert.Equal(1, Sql("SELECT * FROM tblPCProblems_DeviceType WHERE tblPCProblems_DeviceTypeID=@p0", speakers).Rows.Count)
+    End Sub
 End Class
