@@ -133,6 +133,15 @@ Module MyPrintModule
 
             Dim dgvPrint_PD As New System.Drawing.Printing.PrintDocument()
             AddHandler dgvPrint_PD.PrintPage, AddressOf PrintDocument1_PrintPage
+            ' Also reset at the start of each rendering, so printing from the preview starts again
+            ' with the title, the first set of columns and the first row.
+            AddHandler dgvPrint_PD.BeginPrint, Sub(s, ev)
+                                                   mRow = -1
+                                                   mCol = 0
+                                                   dCol = 0
+                                                   sCol = 0
+                                                   newpage = True
+                                               End Sub
             Dim PD_dialog As New PrintDialog
             Dim dg_results As DialogResult
 

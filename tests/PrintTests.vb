@@ -66,5 +66,52 @@ Namespace Absences
                 MainMenu("MsMainMenu_YT_ClassAbsence_Item_Clicked", New ToolStripMenuItem("Τ5Π"))
             End Using
         End Sub
+
+        ''' <summary>
+        ''' The class's wide grid printed again from its preview (the print dialog cancelled, as the
+        ''' preview's print button does) comes out as the preview shows it: both sets of columns, each
+        ''' with the students' rows.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmClassTotals_PrintedAgainFromThePreview_GivesThePagesOfThePreview()
+            Const Teacher As String = "Εκτύπωση Από Προεπισκόπηση"
+            Dim week As New Date(2026, 1, 12)
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8397, "Καλογήρου", "Κατερίνα", "Τ5Π")
+            AddStudent(8398, "Λοΐζου", "Λάμπρος", "Τ5Π")
+            AddAbsence(8397, week, 1, "Τ5Π", "Ιστορία", Teacher)
+            AddAbsence(8398, week.AddDays(1), 2, "Τ5Π", "Ιστορία", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmClassTotals)(
+                Sub(d)
+                    d.rbWeek.Checked = True
+                    d.dtpFrom.Value = week
+                    d.DataGridView1.Columns(2).Width = 700
+                    Dim shown = 0
+                    Dim again As New List(Of Drawing.Image)
+                    Using preview As New WhenShown(Of PrintPreviewDialog)(
+                        Sub(p)
+                            p.PrintPreviewControl.Refresh()
+                            shown = CType(GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p.PrintPreviewControl), Drawing.Printing.PreviewPageInfo()).Length
+                            Dim pc As New Drawing.Printing.PreviewPrintController
+                            p.Document.PrintController = pc
+                            p.Document.Print()
+                            again.AddRange(pc.GetPreviewPageInfo().Select(Function(page) page.Image))
+                            p.Close()
+                        End Sub)
+                        Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                            d.cmdPrint.PerformClick()
+                        End Using
+                    End Using
+                    Assert.Equal(2, shown)
+                    Assert.Equal(2, again.Count)
+                    Assert.True(Shows(again(0), "Καλογήρου", d.DataGridView1.Font))
+                    Assert.True(Shows(again(1), "Κατερίνα", d.DataGridView1.Font))
+                    d.Close()
+                End Sub)
+                MainMenu("MsMainMenu_YT_ClassAbsence_Item_Clicked", New ToolStripMenuItem("Τ5Π"))
+            End Using
+        End Sub
     End Class
 End Namespace
