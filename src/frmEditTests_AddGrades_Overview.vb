@@ -246,7 +246,7 @@ Public Class frmEditTests_AddGrades_Overview
         If dgvGrades.ColumnCount > 15 Then
             MessageBox.Show("Δεν μπορούν να τυπωθούν όλα τα διαγωνίσματα." & vbCrLf & "Επιλέξτε μικρότερο διάστημα εκτύπωσης και δοκιμάστε ξανά", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         Else
-            Dim ClassesITeachStudents As New Dictionary(Of String, String)
+            Dim ClassesITeachStudents As New List(Of KeyValuePair(Of String, String))
             ClassesITeachStudents = GetSelectedClassesITeach()
             If ClassesITeachStudents.Count > 0 Then
                 PrintStudentProgram()
@@ -256,15 +256,16 @@ Public Class frmEditTests_AddGrades_Overview
         End If
     End Sub
     ''' <summary>
-    ''' Keyed by Τμήμα/Συνδιδασκαλία, so two selected rows with the same value make Add throw.
+    ''' One pair of Τμήμα/Συνδιδασκαλία and subject per selected row, so a class the teacher has
+    ''' two subjects in is listed once for each.
     ''' </summary>
-    Private Function GetSelectedClassesITeach() As Dictionary(Of String, String)
-        Dim StudentIDs As New Generic.Dictionary(Of String, String)
+    Private Function GetSelectedClassesITeach() As List(Of KeyValuePair(Of String, String))
+        Dim StudentIDs As New Generic.List(Of KeyValuePair(Of String, String))
         Dim selectedRowCollection As DataGridViewSelectedRowCollection = dgvClassesITeach.SelectedRows
         For Each row As DataGridViewRow In selectedRowCollection
             Dim TmSynd As String = row.Cells("Τμήμα/Συνδιδασκαλία").Value
             Dim Subject As String = row.Cells("Μάθημα").Value
-            StudentIDs.Add(TmSynd, Subject)
+            StudentIDs.Add(New KeyValuePair(Of String, String)(TmSynd, Subject))
         Next
         Return StudentIDs
     End Function
@@ -332,7 +333,7 @@ Public Class frmEditTests_AddGrades_Overview
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου" & " και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
             Exit Sub
         End If
-        Dim dgvClassesITeachStudents As Dictionary(Of String, String) = GetSelectedClassesITeach()
+        Dim dgvClassesITeachStudents As List(Of KeyValuePair(Of String, String)) = GetSelectedClassesITeach()
         ' Each PrintPage call prints exactly one selected class: LastRec moves one past x, so the
         ' loop body runs at most once. PrintStudentProgram resets LastRec to 0.
         Dim x As Integer = LastRec
@@ -341,11 +342,10 @@ Public Class frmEditTests_AddGrades_Overview
             Dim i As Integer = 0
             Dim TmSynd As String = ""
             Dim Subject As String = ""
-            ' Walks the keys up to the x-th selected class, because a Dictionary cannot be indexed
-            ' by position.
-            For Each item As String In dgvClassesITeachStudents.Keys
-                TmSynd = item
-                Subject = dgvClassesITeachStudents(item)
+            ' Walks the pairs up to the x-th selected class.
+            For Each item As KeyValuePair(Of String, String) In dgvClassesITeachStudents
+                TmSynd = item.Key
+                Subject = item.Value
                 If x = i Then Exit For
                 i += 1
             Next

@@ -130,6 +130,47 @@ Public Class DeclareTestOverviewTests
         FormDriver.NoErrors()
     End Sub
 
+    ''' <summary>
+    ''' A teacher with two subjects in one class has a row for each; both rows selected print a page
+    ''' each, the class repeated, instead of failing on the class listed twice.
+    ''' </summary>
+    <Fact>
+    Public Sub Overview_TwoSubjectsOfOneClass_PrintAPageEach()
+        DeclareTestFixture.Seed()
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 3, N'Γεωμετρία', @p1, N'Α6')", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        Try
+            f.Show()
+            Pump()
+            Assert.Equal({"Α6/Γεωμετρία", "Α6/Μαθηματικά"}, f.dgvClassesITeach.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Τμήμα/Συνδιδασκαλία").Value) & "/" & CStr(r.Cells("Μάθημα").Value)).ToArray())
+            f.dgvClassesITeach.SelectAll()
+            Dim marker = "Γυμνάσιο Δύο Μαθημάτων " & DateTime.Now.Ticks
+            Dim school = TestHost.Sql("SELECT SchoolName FROM Settings").Rows(0)(0)
+            Dim pdf As String
+            Try
+                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+                Dim since = DateTime.Now
+                FormDriver.PrintDialogOK()
+                f.cmdPrint.PerformClick()
+                Pump()
+                Assert.Equal(0, FormDriver.PendingDialogs)
+                pdf = RegistrationHost.WaitForPdf(since, marker)
+            Finally
+                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", school)
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+            End Try
+            Assert.NotNull(pdf)
+            Assert.Equal(2, RegistrationHost.PdfPages(pdf))
+            f.Close()
+        Finally
+            f.Dispose()
+        End Try
+        FormDriver.NoErrors()
+    End Sub
+
     ''' <summary>A teacher with no class in the timetable has nothing to print: the message, not the print dialog.</summary>
     <Fact>
     Public Sub Overview_Print_WithNoClass_IsCancelled()
