@@ -276,6 +276,12 @@ Public Class frmEditTests_AddGrades_Overview
         ' Το PrintDocument που θα εκτυπωθεί
         Dim doctoprint As New System.Drawing.Printing.PrintDocument()
         AddHandler doctoprint.PrintPage, AddressOf PrintDocument2_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts with the
+        ' first selected class.
+        AddHandler doctoprint.BeginPrint, Sub(s, ev)
+                                              PageNo = 1
+                                              LastRec = 0
+                                          End Sub
         ' Εντοπίζω τους εκτυπωτές
         Dim printDlg As New PrintDialog()
         ' Margins are in hundredths of an inch. If the printer lists no A4 size, its default paper
@@ -335,7 +341,8 @@ Public Class frmEditTests_AddGrades_Overview
         End If
         Dim dgvClassesITeachStudents As List(Of KeyValuePair(Of String, String)) = GetSelectedClassesITeach()
         ' Each PrintPage call prints exactly one selected class: LastRec moves one past x, so the
-        ' loop body runs at most once. PrintStudentProgram resets LastRec to 0.
+        ' loop body runs at most once. PrintStudentProgram and the start of each rendering reset
+        ' LastRec to 0.
         Dim x As Integer = LastRec
         LastRec += 1
         While x < dgvClassesITeachStudents.Count And x < LastRec

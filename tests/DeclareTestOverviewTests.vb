@@ -171,6 +171,42 @@ Public Class DeclareTestOverviewTests
         FormDriver.NoErrors()
     End Sub
 
+    ''' <summary>
+    ''' Printed again from the preview (the print dialog cancelled, as the preview's print button
+    ''' does), the two selected rows give their two pages again, not a blank one.
+    ''' </summary>
+    <Fact>
+    Public Sub Overview_PrintedAgainFromThePreview_GivesAPagePerSelectedRow()
+        DeclareTestFixture.Seed()
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 3, N'Γεωμετρία', @p1, N'Α6')", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        f.Show()
+        Pump()
+        f.dgvClassesITeach.SelectAll()
+        Assert.Equal(2, f.dgvClassesITeach.SelectedRows.Count)
+        Dim pages As New List(Of Integer)
+        Using preview As New Absences.WhenShown(Of PrintPreviewDialog)(
+            Sub(p)
+                For run = 1 To 2
+                    Dim pc As New Drawing.Printing.PreviewPrintController
+                    p.Document.PrintController = pc
+                    p.Document.Print()
+                    pages.Add(pc.GetPreviewPageInfo().Length)
+                Next
+                p.Close()
+            End Sub)
+            Using print As New Absences.WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                f.cmdPrint.PerformClick()
+            End Using
+        End Using
+        f.Close()
+        f.Dispose()
+        Assert.Equal({2, 2}, pages.ToArray())
+        FormDriver.NoErrors()
+    End Sub
+
     ''' <summary>A teacher with no class in the timetable has nothing to print: the message, not the print dialog.</summary>
     <Fact>
     Public Sub Overview_Print_WithNoClass_IsCancelled()
