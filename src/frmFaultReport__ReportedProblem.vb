@@ -123,7 +123,7 @@ Public Class frmFaultReport__ReportedProblem
     End Sub
 
     Private Sub dgvReportedProblem_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvReportedProblem.KeyDown
-        If dgvReportedProblem.CurrentRow.Selected Then
+        If dgvReportedProblem.CurrentRow IsNot Nothing AndAlso dgvReportedProblem.CurrentRow.Selected Then
             'DEL key
             If e.KeyCode = Keys.Delete AndAlso Not dgvReportedProblem.CurrentRow.IsNewRow Then
                 ' Deleted from the bound table as the delete button does, with the new row taken away

@@ -471,6 +471,9 @@ Public Class FaultReportTests
                 ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport__ReportedProblem)(
                     Sub(d)
                         Const Column As String = "Περιγραφή Προβλήματος"
+                        ' Before a device type is chosen the list is empty, and a key pressed on it does nothing.
+                        Press(d.dgvReportedProblem, Keys.Delete)
+                        Press(d.dgvReportedProblem, Keys.A, "a")
                         d.cbDeviceType.SelectedValue = speakers
                         SelectRow(d.dgvReportedProblem, Column, "Βουίζει")
                         Press(d.dgvReportedProblem, Keys.Back, ChrW(8))
