@@ -1,6 +1,6 @@
 Module CreateStoredProcedures
     Private ReadOnly dbUserName As String = "DatabaseLogin"
-    Private ReadOnly ProcedureVersion As Integer = 9
+    Private ReadOnly ProcedureVersion As Integer = 10
     Public Function CreateStoredProcedure()
         Try
             Dim CreateSPs As Boolean = True
@@ -204,7 +204,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @ActAM varchar(MAX), @ActDate nvarchar(15) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) " &
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) " &
                                  "BEGIN " &
                                  "SET @ActDate= ''%'' + @ActDate + ''%'' ; " &
                                  "Select Activities_ActAM.ActivityID, Activities_ActAM.ActAM FROM Activities_ActAM Join Activities on Activities.ActivityID=Activities_ActAM.ActivityID WHERE(ActDate Like @ActDate) AND Activities_ActAM.ActAM IN (@ActAM) GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
@@ -220,7 +220,7 @@ Module CreateStoredProcedures
                                  " @xGUID nvarchar(255), @ReportingTeacherName varchar(255), @ReportingTeacherSpecialty varchar(255), @RoomFullName varchar(255), @RoomCodeName varchar(255), @DeviceType int, @DeviceNameAsReported varchar(255), @ReportDate datetime, @SeenDate datetime, @ReportedProblem int, @ReportedProblemDescription varchar(MAX), @ResponsibleTeacherName varchar(255), @SeenByTeacher bit, @SeenByTeacherTeacherName varchar(255), @MarkedAsFinished bit, @MarkedAsFinishedTeacherName varchar(255), @MarkedAsFinishedComments varchar(MAX), @MarkedAsFinishedDate datetime " &
                                  " AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -237,7 +237,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblemsID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -256,7 +256,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblems_SolutionID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -269,7 +269,7 @@ Module CreateStoredProcedures
                                  " @xGUID nvarchar(255), @tblPCProblems_ReportedProblemID int, @DeviceTypeAsSolved int, @DeviceNameAsSolved varchar(255), @DeviceSerialNumber varchar(255), @ReportedProblemAsSolved int, @RespondedTeacherName varchar(255), @DiagnosedProblem varchar(max), @Solution varchar(max), @SolvedDate date, @TimeSpent datetimeoffset(7) " &
                                  " AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_LoadPCProblemPending()
@@ -284,7 +284,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblemsID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID)) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_FilltblUserSpecialty()

@@ -155,6 +155,24 @@ Public Class FaultReportTests
         End If
     End Sub
 
+    ''' <summary>
+    ''' A PC where nobody is logged in (an empty xGUID) reads no reports, even though a user who
+    ''' registered and has not logged in yet (RegUser stores an empty xGUID) is in tblUsers.
+    ''' </summary>
+    <Fact>
+    Public Sub PcWithoutASessionSeesNoReports()
+        Seed()
+        Report("Εκτυπωτής", "Δεν Εκτυπώνει")
+        Sql("DELETE FROM tblUsers WHERE UserName=N'frnew'")
+        Sql("EXEC RegUser N'frnew', N'Άννα', N'Νέα', N'FR8303', N'ΦΙΛ', N'x', N'5', 1, N'', N'', N''")
+        Try
+            LogIn(Reporter, "")
+            MyReports(Sub(op) Assert.Empty(Ids(op.dgvFaultReports_My)))
+        Finally
+            Sql("DELETE FROM tblUsers WHERE UserName=N'frnew'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub TeacherInChargeSolvesTheFaultAndTheStatusesAndHoursFollow()
         Seed()
