@@ -135,6 +135,34 @@ Public Class ClubTests
         End Try
     End Sub
 
+    ''' <summary>A teacher's club typed into the grid as the club's code is saved and shown by name.</summary>
+    <Fact>
+    Public Sub TeacherClub_TypedAsItsCode_IsSavedAndShownByName()
+        Seed()
+        Dim club = AddClub("Όμιλος Δοκιμής Χορού")
+        TestHost.Sql("DELETE FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader)
+        TestHost.Sql("IF NOT EXISTS (SELECT * FROM Teachers WHERE FullName=@p0) INSERT INTO Teachers (PMP, FullName) VALUES (N'ACT62', @p0)", ActivityFixture.Leader)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
+        Dim f As New Global.Melvirel.frmClubs
+        Try
+            f.Show()
+            Pump()
+            f.TabControl1.SelectedTab = f.TabPage6
+            Pump()
+            Dim grid = f.dgvTeachersClubChoices
+            Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Όνομα Καθηγητή").Value) = ActivityFixture.Leader).Index
+            grid.Rows(row).Cells("Όμιλος").Value = CStr(club)
+            Pump()
+            Assert.Equal(club, CInt(TestHost.Sql("SELECT ClubsID FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader).Rows.Cast(Of DataRow).Single()(0)))
+            Assert.Equal("Όμιλος Δοκιμής Χορού", grid.Rows(row).Cells("Όμιλος").Value)
+            FormDriver.NoErrors()
+        Finally
+            TestHost.Sql("DELETE FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader)
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>The club descriptions, a club's presence list (with its pupil) and a class's choice sheet are printed.</summary>
     <Fact>
     Public Sub Prints_DescriptionsClubListAndClassChoiceSheet()
