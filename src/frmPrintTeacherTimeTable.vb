@@ -85,7 +85,7 @@ Public Class frmPrintTeacherTimeTable
             tvTeachers.Nodes(0).Nodes.Add(TreeNodename)
             Dim sqlSearch As String
             If TreeNodename = "Άγνωστη Ειδικότητα" Then
-                sqlSearch = "userSpecialty is Null"
+                sqlSearch = "userSpecialty is Null OR userSpecialty=''"
             Else
                 sqlSearch = "userSpecialty='" & TreeNodename & "'"
             End If

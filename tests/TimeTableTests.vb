@@ -236,6 +236,37 @@ Public Class TimeTableTests
                 End Sub)))
     End Sub
 
+    ''' <summary>
+    ''' The teacher print's specialty view puts a teacher whose specialty is an empty string, like
+    ''' one with none, in the one «Άγνωστη Ειδικότητα» group. The view is loaded under a watchdog,
+    ''' so that a load that never ends fails the test instead of hanging the run.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintTeachers_BySpecialty_GroupsAnEmptySpecialtyAsUnknown()
+        LogInAdmin()
+        Dim teacher = "Κενίδης Κλεάνθης"
+        AddTeacher(teacher, "Δευτέρα", {"ΤΚ1/ΡΚ1", "", "", "", "", "", ""})
+        Sql("INSERT INTO tblUsers (UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, xGUID, userPrivilages, userApproved) SELECT N'kenidis', N'Κλεάνθης', N'Κενίδης', PMP, N'', N'x', N'kenidis-guid', 0, 1 FROM Teachers WHERE FullName=@p0", teacher)
+        FillCaches()
+        Assert.True(OpenFromMain(Of Global.Melvirel.frmPrintTeacherTimeTable)(Sub(m) m.msMainMenu_Print_TeacherTimeTable.PerformClick(),
+            Sub(f)
+                Dim loader = Threading.Thread.CurrentThread
+                Dim loaded = False
+                Using watchdog As New Threading.Timer(Sub(s) If Not Threading.Volatile.Read(loaded) Then loader.Abort(), Nothing, 60000, Threading.Timeout.Infinite)
+                    Try
+                        f.rbSpecialty.Checked = True
+                        Threading.Volatile.Write(loaded, True)
+                    Catch ex As Threading.ThreadAbortException
+                        Threading.Thread.ResetAbort()
+                        Assert.Fail("The specialty view was still loading after a minute.")
+                    End Try
+                End Using
+                Dim unknown = f.tvTeachers.Nodes(0).Nodes.Cast(Of TreeNode).Where(Function(n) n.Text = "Άγνωστη Ειδικότητα").ToList()
+                Assert.Single(unknown)
+                Assert.Contains(teacher, unknown(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+            End Sub))
+    End Sub
+
     ''' <summary>A room whose name has an apostrophe («Β' Εργαστήριο») prints its timetable.</summary>
     <Fact>
     Public Sub Prints_ARoomWithAnApostropheInItsName()
