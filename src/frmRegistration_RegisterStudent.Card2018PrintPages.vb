@@ -19,6 +19,12 @@ Partial Public Class frmRegistration_RegisterStudent
 
         Dim PrintDoc As New System.Drawing.Printing.PrintDocument
         AddHandler PrintDoc.PrintPage, AddressOf PrintCard2018_lim_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again at
+        ' the requested page of the first student.
+        AddHandler PrintDoc.BeginPrint, Sub(s, ev)
+                                            PageNo = PageToPrint
+                                            prevID = -1
+                                        End Sub
 
         Dim PrintDLG As New PrintDialog()
 

@@ -359,6 +359,12 @@ Partial Public Class frmRegistration_RegisterStudent
 
         Dim docToPrint As New Printing.PrintDocument
         AddHandler docToPrint.PrintPage, AddressOf PrintCard2018_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again at
+        ' the requested page of the first student.
+        AddHandler docToPrint.BeginPrint, Sub(s, ev)
+                                              PageNo = PageToPrint
+                                              prevID = -1
+                                          End Sub
         Dim printDialog1 As New PrintDialog
         docToPrint.DefaultPageSettings.Landscape = False
 
@@ -408,6 +414,12 @@ Partial Public Class frmRegistration_RegisterStudent
 
         Dim docToPrint As New Printing.PrintDocument
         AddHandler docToPrint.PrintPage, AddressOf PrintCustom_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again at
+        ' the first student.
+        AddHandler docToPrint.BeginPrint, Sub(s, ev)
+                                              PageNo = PageToPrint
+                                              LastRec = 0
+                                          End Sub
 
         Dim printDialog1 As New PrintDialog
         docToPrint.DefaultPageSettings.Landscape = False

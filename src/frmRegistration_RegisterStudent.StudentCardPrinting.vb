@@ -87,6 +87,12 @@ Partial Public Class frmRegistration_RegisterStudent
         LastRec = 0
         Dim PD As New PrintDocument
         AddHandler PD.PrintPage, AddressOf PrintDocument2_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again at
+        ' page 1.
+        AddHandler PD.BeginPrint, Sub(s, ev)
+                                      PageNo = 1
+                                      LastRec = 0
+                                  End Sub
         Dim PrDial As New PrintDialog
 
         PD.DefaultPageSettings.Landscape = False

@@ -427,6 +427,12 @@ Partial Public Class frmRegistration_RegisterStudent
         LastRec = 0
         Dim doc As Printing.PrintDocument = New Printing.PrintDocument()
         AddHandler doc.PrintPage, AddressOf PrintDocument2_New_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again at
+        ' the requested page.
+        AddHandler doc.BeginPrint, Sub(s, ev)
+                                       PageNo = PageToPrint
+                                       LastRec = 0
+                                   End Sub
         Dim dialog As New PrintDialog()
 
         doc.DefaultPageSettings.Landscape = False

@@ -352,6 +352,60 @@ Public Class RegistrationTests
     End Sub
 
     ''' <summary>
+    ''' Each card layout printed from its preview (the print dialog cancelled, the preview rendered)
+    ''' comes out whole, as a straight print does. Mono's preview print button does nothing, and
+    ''' Mono's preview leaves its own print controller on the document, so the previewed document is
+    ''' printed as the Windows preview's button prints it: Document.Print through the standard
+    ''' controller a straight print uses.
+    ''' </summary>
+    <Theory>
+    <InlineData(3, False, 6)>
+    <InlineData(1, False, 6)>
+    <InlineData(0, False, 2)>
+    <InlineData(0, True, 5)>
+    <InlineData(8, False, 1)>
+    Public Sub PrintCard_FromThePreviewPrintsTheWholeCard(card As Integer, newCard As Boolean, pages As Integer)
+        Seed()
+        Dim school = "Λύκειο8135" & card & If(newCard, "N", "")
+        Dim restore = RegistrationHost.PrintSettings(school, card, newCard)
+        Try
+            Dim f As New frmRegistration_RegisterStudent
+            f.Show()
+            Application.DoEvents()
+            For Each t In {"tblRegistration_Students", "tblRegistration_Registration", "tblRegistration_OtherInfo"}
+                TestHost.Sql("DELETE FROM " & t & " WHERE AM=8135")
+            Next
+            RegistrationHost.FillNewStudent(f, "8135", "Παντελή")
+            f.mnuFile_Save.PerformClick()
+            TestHost.Messages.Clear()
+            Dim previewed = 0
+            RegistrationHost.WhenShown(Function(d) d.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso d.Text = "Print",
+                                       Sub(d) d.DialogResult = DialogResult.Cancel)
+            RegistrationHost.WhenShown(Of PrintPreviewDialog)(
+                Sub(p)
+                    p.PrintPreviewControl.Refresh()
+                    previewed = CType(GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p.PrintPreviewControl), Drawing.Printing.PreviewPageInfo()).Length
+                    p.Document.PrintController = New Drawing.Printing.StandardPrintController
+                    p.Document.Print()
+                    p.Close()
+                End Sub)
+            Dim since = DateTime.Now
+            f.mnuFile_Print_Default.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(pages, previewed)
+            Dim pdf = RegistrationHost.WaitForPdf(since, If(card = 0 And Not newCard, "ΑΤΟΜΙΚΟ ΔΕΛΤΙΟ", school))
+            Assert.NotNull(pdf)
+            Assert.Equal(pages, RegistrationHost.PdfPages(pdf))
+            Assert.Empty(TestHost.Messages)
+            f.Close()
+            f.Dispose()
+        Finally
+            RegistrationHost.ClearDialogs()
+            restore()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The custom card (8) prints a health answer of two lines, typed in its multi-line box;
     ''' the card prints the first answer row, so the answer is made the student's only one.
     ''' </summary>
