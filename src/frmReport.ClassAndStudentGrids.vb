@@ -114,12 +114,12 @@ Partial Public Class frmReport
                 ' Wednesday; on a weekend the cap gives Friday.
                 Dim dateDif As Integer = DateDiff(DateInterval.Day, dtpFrom.Value, GetDateTimeFromSQLServer())
                 Dim dateStr = dtpFrom.Value.AddDays(If(dateDif < 4, dateDif, 4)).ToString("yyyy/MM/dd")
-                ' The week is loaded only when dtpTo already holds that date. Comparing formatted
+                ' dtpTo is put on that date when it holds another, as a Monday in dtpFrom puts it on
+                ' the Friday, and the week is loaded for the new student. Comparing formatted
                 ' strings ignores the time of day.
-                If dateStr = dtpTo.Value.ToString("yyyy/MM/dd") Then
-                    dgvWeek.Enabled = True
-                    ShowWeek()
-                End If
+                If dateStr <> dtpTo.Value.ToString("yyyy/MM/dd") Then dtpTo.Value = dtpFrom.Value.AddDays(If(dateDif < 4, dateDif, 4))
+                dgvWeek.Enabled = True
+                ShowWeek()
             End If
         End If
     End Sub

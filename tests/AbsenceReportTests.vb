@@ -485,6 +485,40 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' frmReport: another student picked while the end date holds a day other than the week's
+        ''' last day shown gets his own week under his name.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmReport_AnotherStudentGetsHisWeekWhateverTheEndDate()
+            Const Teacher As String = "Αναφορές Τρίτος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8327, "Λαμπράκη", "Λήδα", "Τ9Υ")
+            Dim other = AddStudent(8328, "Μαρκάκη", "Μυρτώ", "Τ9Υ")
+            Sql("INSERT INTO StudentChoices (StudentID, Choice) VALUES (@p0, N'Γερμανικά'), (@p1, N'Ισπανικά')", id, other)
+            AddLesson(Teacher, Monday, 1, "Τ9Υ", "Γερμανικά")
+            AddLesson(Teacher, Monday.AddDays(1), 2, "Τ9Υ", "Ισπανικά")
+            AddAbsence(8327, Monday, 1, "Τ9Υ", "Γερμανικά", Teacher)
+            LoadTables()
+            Using dlg As New WhenShown(Of frmReport)(
+                Sub(d)
+                    d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ9Υ").Cells(0)
+                    d.dgvStudents.CurrentCell = RowOf(d.dgvStudents, "AM", 8327).Cells("AM")
+                    d.dtpFrom.Value = Monday
+                    Assert.Equal("1", d.lblTotal.Text)
+                    d.dtpTo.Value = Monday.AddDays(2)
+                    d.dgvStudents.CurrentCell = RowOf(d.dgvStudents, "AM", 8328).Cells("AM")
+                    Assert.StartsWith("8328 ", d.lblStudent.Text)
+                    Assert.Equal("0", d.lblTotal.Text)
+                    Assert.True(IsDBNull(d.dgvWeek.Rows(0).Cells("Δευτέρα - 02/03/2026").Value))
+                    Assert.Equal(Teacher, CStr(d.dgvWeek.Rows(1).Cells("Τρίτη - 03/03/2026").Value))
+                    d.Close()
+                End Sub)
+                MainMenu("CmdReports_Click")
+            End Using
+        End Sub
+
+        ''' <summary>
         ''' The day's absence sheet of a class, printed landscape (frmPrintClassAbsenceSheet from the
         ''' print menu, per class), on a day with taught material; the print preview shows the absent
         ''' student's row (in Arial 8 bold). Mono's preview cuts the landscape sheet to an upright page,
