@@ -144,6 +144,9 @@ Public Class frmPrintTeacherTimeTable
     Public Sub PrintTimeTable()
         Dim PD As New System.Drawing.Printing.PrintDocument
         AddHandler PD.PrintPage, AddressOf PrintDocument2_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again at
+        ' the first selected teacher.
+        AddHandler PD.BeginPrint, Sub(s, ev) NameIndx = 0
 
         'Εδώ συμβαίνει η ερώτηση "Θα εκτυπώσεις;" για να πατήσουμε OK.
         Dim PrintDialog1 As New PrintDialog

@@ -267,6 +267,36 @@ Public Class TimeTableTests
             End Sub))
     End Sub
 
+    ''' <summary>
+    ''' The teacher timetable printed from its preview (the print dialog cancelled, the preview
+    ''' rendered) comes out with the teacher's page, as a straight print does. Mono's preview print
+    ''' button does nothing and leaves its own print controller on the document, so the previewed
+    ''' document is printed as the Windows preview's button prints it: Document.Print through the
+    ''' standard controller a straight print uses.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintTeachers_FromThePreviewPrintsTheTimetable()
+        LogInAdmin()
+        Dim teacher = "Προεπισκόπου Πέτρος"
+        AddTeacher(teacher, "Τετάρτη", {"ΤΠ1/ΡΠ1", "", "", "", "", "", ""})
+        FillCaches()
+        PrintsWithSchool("PRINTTEACHERS8",
+            Sub() Assert.True(OpenFromMain(Of Global.Melvirel.frmPrintTeacherTimeTable)(Sub(m) m.msMainMenu_Print_TeacherTimeTable.PerformClick(),
+                Sub(f)
+                    FindNode(f.tvTeachers.Nodes, teacher).Checked = True
+                    WhenShown(Function(d) d.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso d.Text = "Print", Sub(d) d.DialogResult = DialogResult.Cancel)
+                    WhenShown(Function(d) TypeOf d Is PrintPreviewDialog,
+                        Sub(d)
+                            Dim p = DirectCast(d, PrintPreviewDialog)
+                            p.PrintPreviewControl.Refresh()
+                            p.Document.PrintController = New Drawing.Printing.StandardPrintController
+                            p.Document.Print()
+                            p.Close()
+                        End Sub)
+                    f.cmdPrint.PerformClick()
+                End Sub)))
+    End Sub
+
     ''' <summary>A room whose name has an apostrophe («Β' Εργαστήριο») prints its timetable.</summary>
     <Fact>
     Public Sub Prints_ARoomWithAnApostropheInItsName()
