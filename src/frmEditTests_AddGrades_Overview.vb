@@ -126,8 +126,11 @@ Public Class frmEditTests_AddGrades_Overview
         ' τώρα διατρέχω τα παιδιά
         Dim tstList = (From sql In sqldt.AsEnumerable() Order By sql.Item("tstTestDate") Select DeclareTestID = sql.Item("DeclareTestID"), tstTestDate = sql.Item("tstTestDate")).Distinct.ToList()
         For Each test In tstList
-            ' Test columns are named by day and month only.
+            ' Test columns are named by day and month. A test on a day and month that an earlier
+            ' test already holds (another school year) is named with the year too, so that each
+            ' test keeps a column of its own.
             Dim dtTestDate = CDate(test.tstTestDate).ToString("dd/MM")
+            If newdt.Columns.Contains(dtTestDate) Then dtTestDate = CDate(test.tstTestDate).ToString("dd/MM/yy")
             Dim testID As Integer = test.DeclareTestID
             If Not newdt.Columns.Contains(dtTestDate) Then newdt.Columns.Add(dtTestDate, Type.GetType("System.String"))
             For Each row As DataRow In newdt.Rows
@@ -243,7 +246,7 @@ Public Class frmEditTests_AddGrades_Overview
         If dgvGrades.ColumnCount > 15 Then
             MessageBox.Show("Δεν μπορούν να τυπωθούν όλα τα διαγωνίσματα." & vbCrLf & "Επιλέξτε μικρότερο διάστημα εκτύπωσης και δοκιμάστε ξανά", "Σφάλμα", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         Else
-            Dim ClassesITeachStudents As New Dictionary(Of String, String)
+            Dim ClassesITeachStudents As New List(Of KeyValuePair(Of String, String))
             ClassesITeachStudents = GetSelectedClassesITeach()
             If ClassesITeachStudents.Count > 0 Then
                 PrintStudentProgram()
@@ -253,15 +256,16 @@ Public Class frmEditTests_AddGrades_Overview
         End If
     End Sub
     ''' <summary>
-    ''' Keyed by Τμήμα/Συνδιδασκαλία, so two selected rows with the same value make Add throw.
+    ''' One pair of Τμήμα/Συνδιδασκαλία and subject per selected row, so a class the teacher has
+    ''' two subjects in is listed once for each.
     ''' </summary>
-    Private Function GetSelectedClassesITeach() As Dictionary(Of String, String)
-        Dim StudentIDs As New Generic.Dictionary(Of String, String)
+    Private Function GetSelectedClassesITeach() As List(Of KeyValuePair(Of String, String))
+        Dim StudentIDs As New Generic.List(Of KeyValuePair(Of String, String))
         Dim selectedRowCollection As DataGridViewSelectedRowCollection = dgvClassesITeach.SelectedRows
         For Each row As DataGridViewRow In selectedRowCollection
             Dim TmSynd As String = row.Cells("Τμήμα/Συνδιδασκαλία").Value
             Dim Subject As String = row.Cells("Μάθημα").Value
-            StudentIDs.Add(TmSynd, Subject)
+            StudentIDs.Add(New KeyValuePair(Of String, String)(TmSynd, Subject))
         Next
         Return StudentIDs
     End Function
@@ -272,6 +276,12 @@ Public Class frmEditTests_AddGrades_Overview
         ' Το PrintDocument που θα εκτυπωθεί
         Dim doctoprint As New System.Drawing.Printing.PrintDocument()
         AddHandler doctoprint.PrintPage, AddressOf PrintDocument2_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts with the
+        ' first selected class.
+        AddHandler doctoprint.BeginPrint, Sub(s, ev)
+                                              PageNo = 1
+                                              LastRec = 0
+                                          End Sub
         ' Εντοπίζω τους εκτυπωτές
         Dim printDlg As New PrintDialog()
         ' Margins are in hundredths of an inch. If the printer lists no A4 size, its default paper
@@ -329,20 +339,20 @@ Public Class frmEditTests_AddGrades_Overview
             MsgBox("Δεν έχετε καταχωρήσει όνομα σχολείου και σχολική χρονιά." & vbCrLf & "Από τις ρυθμίσεις διαχειριστή ορίστε όνομα σχολείου" & " και σχολική χρονιά και ξαναδοκιμάστε", MsgBoxStyle.Information, "Όνομα Σχολείου και Σχολική χρονιά")
             Exit Sub
         End If
-        Dim dgvClassesITeachStudents As Dictionary(Of String, String) = GetSelectedClassesITeach()
+        Dim dgvClassesITeachStudents As List(Of KeyValuePair(Of String, String)) = GetSelectedClassesITeach()
         ' Each PrintPage call prints exactly one selected class: LastRec moves one past x, so the
-        ' loop body runs at most once. PrintStudentProgram resets LastRec to 0.
+        ' loop body runs at most once. PrintStudentProgram and the start of each rendering reset
+        ' LastRec to 0.
         Dim x As Integer = LastRec
         LastRec += 1
         While x < dgvClassesITeachStudents.Count And x < LastRec
             Dim i As Integer = 0
             Dim TmSynd As String = ""
             Dim Subject As String = ""
-            ' Walks the keys up to the x-th selected class, because a Dictionary cannot be indexed
-            ' by position.
-            For Each item As String In dgvClassesITeachStudents.Keys
-                TmSynd = item
-                Subject = dgvClassesITeachStudents(item)
+            ' Walks the pairs up to the x-th selected class.
+            For Each item As KeyValuePair(Of String, String) In dgvClassesITeachStudents
+                TmSynd = item.Key
+                Subject = item.Value
                 If x = i Then Exit For
                 i += 1
             Next

@@ -97,6 +97,116 @@ Public Class DeclareTestOverviewTests
         FormDriver.NoErrors()
     End Sub
 
+    ''' <summary>
+    ''' Two tests of the class on the same day and month a year apart keep a column each, the later
+    ''' one named with its year: neither test's grades are overwritten by the other's missing ones.
+    ''' </summary>
+    <Fact>
+    Public Sub Overview_TestsOnTheSameDayAndMonthOfTwoYears_KeepAColumnEach()
+        DeclareTestFixture.Seed()
+        Dim late = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date.AddDays(-5)
+        Dim early = late.AddYears(-1)
+        Dim first = DeclareTestFixture.AddTest(early, 2)
+        Dim second = DeclareTestFixture.AddTest(late, 2)
+        Grade(first, 6301, 10) : Grade(first, 6302, 14)
+        Grade(second, 6301, 16) : Grade(second, 6303, 12)
+
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        Try
+            f.Show()
+            Pump()
+            Assert.Equal(early, f.dtpFrom.Value.Date)
+            Assert.Equal({"6301;Ζαχαρίου;Ιωάννα;Α6;10;16;13;3",
+                          "6302;Ηλιάδης;Θωμάς;Α6;14;0;14;0",
+                          "6303;Θεοδώρου;Ιάσονας;Α6;0;12;12;0",
+                          ";;;Μ.Ο.;12;14;;",
+                          ";;;Τ.Α.;2;2;;"}, Cells(f))
+            Assert.Equal(early.ToString("dd/MM"), f.dgvGrades.Columns(5).Name)
+            Assert.Equal(late.ToString("dd/MM/yy"), f.dgvGrades.Columns(6).Name)
+            f.Close()
+        Finally
+            f.Dispose()
+        End Try
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>
+    ''' A teacher with two subjects in one class has a row for each; both rows selected print a page
+    ''' each, the class repeated, instead of failing on the class listed twice.
+    ''' </summary>
+    <Fact>
+    Public Sub Overview_TwoSubjectsOfOneClass_PrintAPageEach()
+        DeclareTestFixture.Seed()
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 3, N'Γεωμετρία', @p1, N'Α6')", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        Try
+            f.Show()
+            Pump()
+            Assert.Equal({"Α6/Γεωμετρία", "Α6/Μαθηματικά"}, f.dgvClassesITeach.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Τμήμα/Συνδιδασκαλία").Value) & "/" & CStr(r.Cells("Μάθημα").Value)).ToArray())
+            f.dgvClassesITeach.SelectAll()
+            Dim marker = "Γυμνάσιο Δύο Μαθημάτων " & DateTime.Now.Ticks
+            Dim school = TestHost.Sql("SELECT SchoolName FROM Settings").Rows(0)(0)
+            Dim pdf As String
+            Try
+                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+                Dim since = DateTime.Now
+                FormDriver.PrintDialogOK()
+                f.cmdPrint.PerformClick()
+                Pump()
+                Assert.Equal(0, FormDriver.PendingDialogs)
+                pdf = RegistrationHost.WaitForPdf(since, marker)
+            Finally
+                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", school)
+                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+            End Try
+            Assert.NotNull(pdf)
+            Assert.Equal(2, RegistrationHost.PdfPages(pdf))
+            f.Close()
+        Finally
+            f.Dispose()
+        End Try
+        FormDriver.NoErrors()
+    End Sub
+
+    ''' <summary>
+    ''' Printed again from the preview (the print dialog cancelled, as the preview's print button
+    ''' does), the two selected rows give their two pages again, not a blank one.
+    ''' </summary>
+    <Fact>
+    Public Sub Overview_PrintedAgainFromThePreview_GivesAPagePerSelectedRow()
+        DeclareTestFixture.Seed()
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 3, N'Γεωμετρία', @p1, N'Α6')", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
+        f.Show()
+        Pump()
+        f.dgvClassesITeach.SelectAll()
+        Assert.Equal(2, f.dgvClassesITeach.SelectedRows.Count)
+        Dim pages As New List(Of Integer)
+        Using preview As New Absences.WhenShown(Of PrintPreviewDialog)(
+            Sub(p)
+                For run = 1 To 2
+                    Dim pc As New Drawing.Printing.PreviewPrintController
+                    p.Document.PrintController = pc
+                    p.Document.Print()
+                    pages.Add(pc.GetPreviewPageInfo().Length)
+                Next
+                p.Close()
+            End Sub)
+            Using print As New Absences.WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
+                f.cmdPrint.PerformClick()
+            End Using
+        End Using
+        f.Close()
+        f.Dispose()
+        Assert.Equal({2, 2}, pages.ToArray())
+        FormDriver.NoErrors()
+    End Sub
+
     ''' <summary>A teacher with no class in the timetable has nothing to print: the message, not the print dialog.</summary>
     <Fact>
     Public Sub Overview_Print_WithNoClass_IsCancelled()
