@@ -12,6 +12,28 @@ Public Class DeclareTestOverviewTests
         Return f.dgvGrades.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(";", f.dgvGrades.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) CStr(If(r.Cells(c.Index).Value Is Nothing OrElse IsDBNull(r.Cells(c.Index).Value), "", r.Cells(c.Index).Value.ToString()))))).ToArray()
     End Function
 
+    ''' <summary>Prints the selected rows with a marked school name, answering the print dialog OK, and counts the PDF's pages.</summary>
+    Private Shared Function PrintedPages(f As Global.Melvirel.frmEditTests_AddGrades_Overview, school As String) As Integer
+        Dim marker = school & DateTime.Now.Ticks
+        Dim stored = TestHost.Sql("SELECT SchoolName FROM Settings").Rows(0)(0)
+        Dim pdf As String
+        Try
+            TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+            Dim since = DateTime.Now
+            FormDriver.PrintDialogOK()
+            f.cmdPrint.PerformClick()
+            Pump()
+            Assert.Equal(0, FormDriver.PendingDialogs)
+            pdf = RegistrationHost.WaitForPdf(since, marker)
+        Finally
+            TestHost.Sql("UPDATE Settings SET SchoolName=@p0", stored)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
+        End Try
+        Assert.NotNull(pdf)
+        Return RegistrationHost.PdfPages(pdf)
+    End Function
+
     ''' <summary>
     ''' The teacher's two classes are listed; the chosen class gives its pupils' grades per test with
     ''' their means and standard deviations; the dates narrow the tests; both classes print, a page each.
@@ -72,24 +94,7 @@ Public Class DeclareTestOverviewTests
             f.dgvClassesITeach.SelectAll()
             Assert.Equal(2, f.dgvClassesITeach.SelectedRows.Count)
             ' Mono's printing keeps little more than the school's name, so the page count tells the classes apart.
-            Dim marker = "Γυμνάσιο Επισκόπησης " & DateTime.Now.Ticks
-            Dim school = TestHost.Sql("SELECT SchoolName FROM Settings").Rows(0)(0)
-            Dim pdf As String
-            Try
-                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
-                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
-                Dim since = DateTime.Now
-                FormDriver.PrintDialogOK()
-                f.cmdPrint.PerformClick()
-                Pump()
-                Assert.Equal(0, FormDriver.PendingDialogs)
-                pdf = RegistrationHost.WaitForPdf(since, marker)
-            Finally
-                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", school)
-                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
-            End Try
-            Assert.NotNull(pdf)
-            Assert.Equal(2, RegistrationHost.PdfPages(pdf))
+            Assert.Equal(2, PrintedPages(f, "Γυμνάσιο Επισκόπησης "))
             f.Close()
         Finally
             f.Dispose()
@@ -146,24 +151,7 @@ Public Class DeclareTestOverviewTests
             Pump()
             Assert.Equal({"Α6/Γεωμετρία", "Α6/Μαθηματικά"}, f.dgvClassesITeach.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Τμήμα/Συνδιδασκαλία").Value) & "/" & CStr(r.Cells("Μάθημα").Value)).ToArray())
             f.dgvClassesITeach.SelectAll()
-            Dim marker = "Γυμνάσιο Δύο Μαθημάτων " & DateTime.Now.Ticks
-            Dim school = TestHost.Sql("SELECT SchoolName FROM Settings").Rows(0)(0)
-            Dim pdf As String
-            Try
-                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", marker)
-                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
-                Dim since = DateTime.Now
-                FormDriver.PrintDialogOK()
-                f.cmdPrint.PerformClick()
-                Pump()
-                Assert.Equal(0, FormDriver.PendingDialogs)
-                pdf = RegistrationHost.WaitForPdf(since, marker)
-            Finally
-                TestHost.Sql("UPDATE Settings SET SchoolName=@p0", school)
-                Global.Melvirel.mdCopyTablesToPublicVar.CopyTableSettings_()
-            End Try
-            Assert.NotNull(pdf)
-            Assert.Equal(2, RegistrationHost.PdfPages(pdf))
+            Assert.Equal(2, PrintedPages(f, "Γυμνάσιο Δύο Μαθημάτων "))
             f.Close()
         Finally
             f.Dispose()

@@ -43,14 +43,7 @@ Namespace Absences
         <Fact>
         Public Sub FrmClassTotals_GridWiderThanThePage_PrintsEveryRowInEachSetOfColumns()
             Const Teacher As String = "Εκτύπωση Φαρδιού Πίνακα"
-            Dim week As New Date(2026, 1, 12)
-            Login(Teacher)
-            ClearTeacher(Teacher)
-            AddStudent(8397, "Καλογήρου", "Κατερίνα", "Τ5Π")
-            AddStudent(8398, "Λοΐζου", "Λάμπρος", "Τ5Π")
-            AddAbsence(8397, week, 1, "Τ5Π", "Ιστορία", Teacher)
-            AddAbsence(8398, week.AddDays(1), 2, "Τ5Π", "Ιστορία", Teacher)
-            LoadTables()
+            Dim week = SeedWideClass(Teacher)
             Using dlg As New WhenShown(Of frmClassTotals)(
                 Sub(d)
                     d.rbWeek.Checked = True
@@ -75,14 +68,7 @@ Namespace Absences
         <Fact>
         Public Sub FrmClassTotals_PrintedAgainFromThePreview_GivesThePagesOfThePreview()
             Const Teacher As String = "Εκτύπωση Από Προεπισκόπηση"
-            Dim week As New Date(2026, 1, 12)
-            Login(Teacher)
-            ClearTeacher(Teacher)
-            AddStudent(8397, "Καλογήρου", "Κατερίνα", "Τ5Π")
-            AddStudent(8398, "Λοΐζου", "Λάμπρος", "Τ5Π")
-            AddAbsence(8397, week, 1, "Τ5Π", "Ιστορία", Teacher)
-            AddAbsence(8398, week.AddDays(1), 2, "Τ5Π", "Ιστορία", Teacher)
-            LoadTables()
+            Dim week = SeedWideClass(Teacher)
             Using dlg As New WhenShown(Of frmClassTotals)(
                 Sub(d)
                     d.rbWeek.Checked = True
@@ -113,5 +99,18 @@ Namespace Absences
                 MainMenu("MsMainMenu_YT_ClassAbsence_Item_Clicked", New ToolStripMenuItem("Τ5Π"))
             End Using
         End Sub
+
+        ''' <summary>Two students of Τ5Π, each absent once in the week of 12 January 2026, which it returns.</summary>
+        Private Shared Function SeedWideClass(teacher As String) As Date
+            Dim week As New Date(2026, 1, 12)
+            Login(teacher)
+            ClearTeacher(teacher)
+            AddStudent(8397, "Καλογήρου", "Κατερίνα", "Τ5Π")
+            AddStudent(8398, "Λοΐζου", "Λάμπρος", "Τ5Π")
+            AddAbsence(8397, week, 1, "Τ5Π", "Ιστορία", teacher)
+            AddAbsence(8398, week.AddDays(1), 2, "Τ5Π", "Ιστορία", teacher)
+            LoadTables()
+            Return week
+        End Function
     End Class
 End Namespace
