@@ -113,11 +113,12 @@ Partial Public Class frmReport
                 ' dtpFrom on a Monday and the server date on Wednesday, dateDif is 2, giving
                 ' Wednesday; on a weekend the cap gives Friday.
                 Dim dateDif As Integer = DateDiff(DateInterval.Day, dtpFrom.Value, GetDateTimeFromSQLServer())
-                Dim dateStr = dtpFrom.Value.AddDays(If(dateDif < 4, dateDif, 4)).ToString("yyyy/MM/dd")
+                Dim lastDay = dtpFrom.Value.AddDays(If(dateDif < 4, dateDif, 4))
+                Dim dateStr = lastDay.ToString("yyyy/MM/dd")
                 ' dtpTo is put on that date when it holds another, as a Monday in dtpFrom puts it on
                 ' the Friday, and the week is loaded for the new student. Comparing formatted
                 ' strings ignores the time of day.
-                If dateStr <> dtpTo.Value.ToString("yyyy/MM/dd") Then dtpTo.Value = dtpFrom.Value.AddDays(If(dateDif < 4, dateDif, 4))
+                If dateStr <> dtpTo.Value.ToString("yyyy/MM/dd") Then dtpTo.Value = lastDay
                 dgvWeek.Enabled = True
                 ShowWeek()
             End If
