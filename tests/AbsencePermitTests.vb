@@ -431,20 +431,7 @@ Namespace Absences
                     d.cbJustify_In.SelectedValue = 1
                     d.dtpLeaveDateTime_Time_In.Value = today.AddHours(9)
                     d.tsbSave.PerformClick()
-                    Using preview As New WhenShown(Of PrintPreviewDialog)(
-                        Sub(p)
-                            For i = 1 To 2
-                                Dim pc As New System.Drawing.Printing.PreviewPrintController
-                                p.Document.PrintController = pc
-                                p.Document.Print()
-                                pages.Add(pc.GetPreviewPageInfo().Length)
-                            Next
-                            p.Close()
-                        End Sub)
-                        Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
-                            d.tsbPrint.PerformClick()
-                        End Using
-                    End Using
+                    pages.AddRange(PreviewRenderedTwice(Sub() d.tsbPrint.PerformClick()).Select(Function(r) r.Length))
                     d.Close()
                 End Sub)
                 MainMenu("CmdExcusePermit_Click")

@@ -55,20 +55,7 @@ Namespace Absences
             Dim runs As New List(Of String)
             Using dlg As New WhenShown(Of frmTotals)(
                 Sub(t)
-                    Using preview As New WhenShown(Of PrintPreviewDialog)(
-                        Sub(p)
-                            For run = 1 To 2
-                                Dim pc As New Drawing.Printing.PreviewPrintController
-                                p.Document.PrintController = pc
-                                p.Document.Print()
-                                runs.Add(String.Join(",", pc.GetPreviewPageInfo().Select(Function(page) Shows(page.Image, "8680 Ζαχαρίου Ζωή 20", New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)))))
-                            Next
-                            p.Close()
-                        End Sub)
-                        Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
-                            t.cmdPrint2.PerformClick()
-                        End Using
-                    End Using
+                    runs.AddRange(PreviewRenderedTwice(Sub() t.cmdPrint2.PerformClick()).Select(Function(r) String.Join(",", r.Select(Function(page) Shows(page.Image, "8680 Ζαχαρίου Ζωή 20", New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold))))))
                     t.Close()
                 End Sub)
                 MainMenu("CmdTotals_Click")
@@ -170,20 +157,7 @@ Namespace Absences
                     t.DataGridView1.CurrentCell = row.Cells(0)
                     Using details As New WhenShown(Of frmStudentAbsenceDetails)(
                         Sub(d)
-                            Using preview As New WhenShown(Of PrintPreviewDialog)(
-                                Sub(p)
-                                    For n = 1 To 2
-                                        Dim pc As New System.Drawing.Printing.PreviewPrintController
-                                        p.Document.PrintController = pc
-                                        p.Document.Print()
-                                        pages.Add(pc.GetPreviewPageInfo().Length)
-                                    Next
-                                    p.Close()
-                                End Sub)
-                                Using print As New WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
-                                    d.cmdPrint.PerformClick()
-                                End Using
-                            End Using
+                            pages.AddRange(PreviewRenderedTwice(Sub() d.cmdPrint.PerformClick()).Select(Function(r) r.Length))
                             d.Close()
                         End Sub)
                         Handle(t, "DataGridView1_CellDoubleClick", t.DataGridView1, New DataGridViewCellEventArgs(0, row.Index))

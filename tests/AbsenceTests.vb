@@ -181,6 +181,30 @@ Namespace Absences
         End Function
 
         ''' <summary>
+        ''' Runs print and answers the print dialog with Cancel, so the program opens its print preview;
+        ''' renders the previewed document twice more, as printing it again from the preview does, and
+        ''' returns each rendering's pages.
+        ''' </summary>
+        Function PreviewRenderedTwice(print As Action) As List(Of Drawing.Printing.PreviewPageInfo())
+            Dim runs As New List(Of Drawing.Printing.PreviewPageInfo())
+            Using preview As New WhenShown(Of PrintPreviewDialog)(
+                Sub(p)
+                    For run = 1 To 2
+                        Dim pc As New Drawing.Printing.PreviewPrintController
+                        p.Document.PrintController = pc
+                        p.Document.Print()
+                        runs.Add(pc.GetPreviewPageInfo())
+                    Next
+                    p.Close()
+                End Sub)
+                Using dlg As New WhenShown(Of Form)(Sub(d) CType(d.CancelButton, Button).PerformClick(), Function(d) d.GetType().Name = "DialogForm" AndAlso d.CancelButton IsNot Nothing)
+                    print()
+                End Using
+            End Using
+            Return runs
+        End Function
+
+        ''' <summary>
         ''' Whether page shows text as DrawString draws it in font (libgdiplus puts glyphs on whole
         ''' pixels): somewhere on the page the ink of the text drawn alone, and no other ink within
         ''' its bounds.

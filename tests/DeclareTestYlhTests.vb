@@ -63,20 +63,7 @@ Public Class DeclareTestYlhTests
         Pump()
         Assert.Equal(45, f.dgvYlh.Rows.Count)
         Dim pages As New List(Of Integer)
-        Using preview As New Absences.WhenShown(Of PrintPreviewDialog)(
-            Sub(p)
-                For run = 1 To 2
-                    Dim pc As New Drawing.Printing.PreviewPrintController
-                    p.Document.PrintController = pc
-                    p.Document.Print()
-                    pages.Add(pc.GetPreviewPageInfo().Length)
-                Next
-                p.Close()
-            End Sub)
-            Using print As New Absences.WhenShown(Of Form)(Sub(p) CType(p.CancelButton, Button).PerformClick(), Function(p) p.GetType().Name = "DialogForm" AndAlso p.CancelButton IsNot Nothing)
-                f.cmdPrint.PerformClick()
-            End Using
-        End Using
+        pages.AddRange(Absences.PreviewRenderedTwice(Sub() f.cmdPrint.PerformClick()).Select(Function(r) r.Length))
         f.Close()
         f.Dispose()
         Assert.Equal({2, 2}, pages.ToArray())
