@@ -101,11 +101,12 @@ Public Class ClubTests
         End Try
     End Sub
 
-    ''' <summary>A teacher's club is picked from the menu and then made its supervisor; the empty item removes the teacher's row.</summary>
+    ''' <summary>A teacher's club is picked from the menu and then made its supervisor; the empty item removes the teacher's row; a club typed as its code is saved and shown by name.</summary>
     <Fact>
     Public Sub TeacherClub_IsPicked_MadeSupervisor_AndCleared()
         Seed()
         Dim chess = AddClub("Όμιλος Δοκιμής Ρητορικής")
+        Dim club = AddClub("Όμιλος Δοκιμής Χορού")
         TestHost.Sql("DELETE FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader)
         TestHost.Sql("IF NOT EXISTS (SELECT * FROM Teachers WHERE FullName=@p0) INSERT INTO Teachers (PMP, FullName) VALUES (N'ACT62', @p0)", ActivityFixture.Leader)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
@@ -128,29 +129,8 @@ Public Class ClubTests
 
             PickFromMenu(grid, f.cmsTeacherClubs, "Όμιλος", row, "")
             Assert.Equal(0, TestHost.Sql("SELECT COUNT(*) FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader).Rows(0)(0))
-            FormDriver.NoErrors()
-        Finally
-            f.Close()
-            f.Dispose()
-        End Try
-    End Sub
 
-    ''' <summary>A teacher's club typed into the grid as the club's code is saved and shown by name.</summary>
-    <Fact>
-    Public Sub TeacherClub_TypedAsItsCode_IsSavedAndShownByName()
-        Seed()
-        Dim club = AddClub("Όμιλος Δοκιμής Χορού")
-        TestHost.Sql("DELETE FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader)
-        TestHost.Sql("IF NOT EXISTS (SELECT * FROM Teachers WHERE FullName=@p0) INSERT INTO Teachers (PMP, FullName) VALUES (N'ACT62', @p0)", ActivityFixture.Leader)
-        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTeachers_()
-        Dim f As New Global.Melvirel.frmClubs
-        Try
-            f.Show()
-            Pump()
-            f.TabControl1.SelectedTab = f.TabPage6
-            Pump()
-            Dim grid = f.dgvTeachersClubChoices
-            Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("Όνομα Καθηγητή").Value) = ActivityFixture.Leader).Index
+            ' A club typed into the grid as its code is saved and shown by name.
             grid.Rows(row).Cells("Όμιλος").Value = CStr(club)
             Pump()
             Assert.Equal(club, CInt(TestHost.Sql("SELECT ClubsID FROM tblClubsTeachers WHERE TeacherName=@p0", ActivityFixture.Leader).Rows.Cast(Of DataRow).Single()(0)))
