@@ -34,6 +34,14 @@ Public Class DeclareTestOverviewTests
         Return RegistrationHost.PdfPages(pdf)
     End Function
 
+    ''' <summary>The teacher's only class, Α6, taught in two subjects: Μαθηματικά and Γεωμετρία.</summary>
+    Private Shared Sub SeedTwoSubjectsOfOneClass()
+        DeclareTestFixture.Seed()
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 3, N'Γεωμετρία', @p1, N'Α6')", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+    End Sub
+
     ''' <summary>
     ''' The teacher's two classes are listed; the chosen class gives its pupils' grades per test with
     ''' their means and standard deviations; the dates narrow the tests; both classes print, a page each.
@@ -141,10 +149,7 @@ Public Class DeclareTestOverviewTests
     ''' </summary>
     <Fact>
     Public Sub Overview_TwoSubjectsOfOneClass_PrintAPageEach()
-        DeclareTestFixture.Seed()
-        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
-        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 3, N'Γεωμετρία', @p1, N'Α6')", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
-        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        SeedTwoSubjectsOfOneClass()
         Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
         Try
             f.Show()
@@ -165,10 +170,7 @@ Public Class DeclareTestOverviewTests
     ''' </summary>
     <Fact>
     Public Sub Overview_PrintedAgainFromThePreview_GivesAPagePerSelectedRow()
-        DeclareTestFixture.Seed()
-        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
-        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τετάρτη', 3, N'Γεωμετρία', @p1, N'Α6')", DeclareTestFixture.Maths, DeclareTestFixture.ClassName)
-        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        SeedTwoSubjectsOfOneClass()
         Dim f As New Global.Melvirel.frmEditTests_AddGrades_Overview
         f.Show()
         Pump()
