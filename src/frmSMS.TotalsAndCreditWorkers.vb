@@ -214,7 +214,7 @@ Partial Public Class frmSMS
                     End If
                 End If
 
-                lblTotalSMS.Text = Val(lblTotalRecepients.Text) * Val(lblSMSperMessage.Text)
+                lblTotalSMS.Text = Val(lblSingleRecepients.Text) * Val(lblSMSperMessage.Text)
 
             End While
             ' Re-attached only after the loop, so the trimmed text does not start a second pass.

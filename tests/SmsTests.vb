@@ -420,9 +420,12 @@ Public Class SmsTests
             Assert.Equal("2", f.lblSMSperMessage.Text)
             Assert.Equal("2", f.lblTotalSMS.Text)
             Assert.Equal(0.1, CDbl(f.lblCost.Text), 6)
-            ' Past the WebSMS limit of 459 the text is cut back to it.
+            ' Past the WebSMS limit of 459 the text is cut back to it. The father's number typed again
+            ' is one more recipient but the same phone: 3 parts to 1 phone.
+            f.txtExtraNumbers.Text = FatherPhone
             f.txtSMS.Text = New String("β"c, 470)
             Assert.Equal(459, f.txtSMS.Text.Length)
+            Assert.Equal("3", f.lblTotalSMS.Text)
             Assert.Contains(Messages, Function(m) m.Contains("Έχετε φτάσει στο μέγιστο αριθμό χαρακτήρων"))
             f.Close()
             f.Dispose()
