@@ -231,9 +231,9 @@ Partial Public Class frmSMSsettings
             'Method 3
             '<input name="ctl00$cphContent$txtSmsSender" id="ctl00_cphContent_txtSmsSender" tabindex="14" class="large" type="text" value="sms allies" maxlength="11" style="width:446px;" />
             SearchedText = "ctl00$cphContent$txtSmsSender"
-            ' This always runs and, when "maxlength" is found, overwrites any username found
-            ' above. In the sample tag the text between value= and maxlength is the quoted sender
-            ' plus a space, so the quotes are removed and it is trimmed.
+            ' Tried only when no username was found above. In the sample tag the text between
+            ' value= and maxlength is the quoted sender plus a space, so the quotes are removed and
+            ' it is trimmed.
             StartPos = Mid(docString, docString.IndexOf(SearchedText) + Len(SearchedText) + 1)
             ' Cutting docString here makes the next value= search start inside the sender input
             ' rather than at the first value= in the page.
@@ -242,7 +242,7 @@ Partial Public Class frmSMSsettings
             StartPos = Mid(docString, docString.IndexOf(SearchedText) + Len(SearchedText) + 1)
             EndPos = 1
             length = Mid(docString, docString.IndexOf(SearchedText) + Len(SearchedText) + 1).IndexOf("maxlength")
-            If length <> -1 Then txtCytaUserName.Text = Mid(StartPos, EndPos, length).Replace("""", "").Trim()
+            If length <> -1 AndAlso txtCytaUserName.Text = "" Then txtCytaUserName.Text = Mid(StartPos, EndPos, length).Replace("""", "").Trim()
 
             ' Toggling the group raises EnabledChanged each time. If the site save button was
             ' disabled, the group ends up locked and Save becomes available. Otherwise the group
