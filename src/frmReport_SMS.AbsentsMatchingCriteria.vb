@@ -54,8 +54,8 @@ Partial Public Class frmReport_SMS
                           ).Distinct.ToList
 
         ' With AtLeastOneAb set, the any-period list above is returned as it is, and PrPeriods
-        ' and AtLeastOnePr have no effect. Here the list is rebuilt with a fixed excuse
-        ' filter: without a date, NoExcuse rows are dropped whatever ShowExcusePermit says.
+        ' and AtLeastOnePr have no effect. Here the list is rebuilt with the same excuse
+        ' filter as above.
         If Not AtLeastOneAb Then
 
             '----------------------------------------------------------------------------
@@ -66,7 +66,7 @@ Partial Public Class frmReport_SMS
                           Where If(Not IsNothing(AbPeriods) AndAlso AbPeriods.Length > 1,
                           AbPeriods.Contains(CInt(Absence("Period"))),
                           CInt(Absence("Period")) = AbPeriods(0)) AndAlso If(AbDate <> "",
-                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
             GetAbsents = (From a In GetAbsents_
                           Select StudentID = a.Students("StudentID"),
@@ -88,7 +88,7 @@ Partial Public Class frmReport_SMS
                     GetAbsents_ = From Absence In Absence_ Join Students In Students_
                                   On Absence("StudentID") Equals Students("StudentID")
                                   Where CInt(Absence("Period")) = AbPeriods(0) AndAlso If(AbDate <> "",
-                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
                     Dim GetAbsentsStudents = (From a In GetAbsents_
                                               Select StudentID = a.Students("StudentID"),
@@ -110,7 +110,7 @@ Partial Public Class frmReport_SMS
                                            On Absence("StudentID") Equals Students("StudentID")
                                            Where CInt(Absence("Period")) = AbPeriods(p) AndAlso
                                            GetAbsentsNewPeriod.Contains(Absence("StudentID")) AndAlso If(AbDate <> "",
-                                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
                         GetAbsentsStudents = (From a In GetAbsents__
                                               Select StudentID = a.Students("StudentID"),
@@ -128,7 +128,7 @@ Partial Public Class frmReport_SMS
                                   On Absence("StudentID") Equals Students("StudentID")
                                   Where AbPeriods.Contains(CInt(Absence("Period"))) AndAlso
                                   GetAbsentsNewPeriod.Contains(Absence("StudentID")) AndAlso If(AbDate <> "",
-                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
                     GetAbsents = (From a In GetAbsents_
                                   Select StudentID = a.Students("StudentID"),

@@ -729,6 +729,8 @@ Public Class SmsTests
                 Assert.Equal("1", f.lblTotStudents.Text)
                 ' The day's absence SMS, as frmMain's BwAutoSMS sends it (the form's own button is hidden).
                 f.SendSMSDayAbsence(now)
+                ' With no date (no caller gives none yet) and permits not shown, the unexcused absence stays.
+                Assert.Equal(1, CType(CallPrivate(f, "GetAbsentsMatchingCriteria", New Integer() {1}, Nothing, False, False, "", False), DataTable).Rows.Count)
                 f.Close()
                 f.Dispose()
             Finally
