@@ -209,9 +209,9 @@ Partial Public Class frmReport_SMS
 
             End If
 
-            ' This filter runs whether or not AtLeastOnePr is set. It keeps only students
-            ' present in every period of PrPeriods.
-            If Not IsNothing(PrPeriods) Then
+            ' Without AtLeastOnePr, this filter keeps only students present in every period
+            ' of PrPeriods.
+            If Not AtLeastOnePr AndAlso Not IsNothing(PrPeriods) Then
 
                 Dim AbsentsIDs = (From q In GetAbsents Select q.StudentID Distinct).ToList
 

@@ -731,6 +731,17 @@ Public Class SmsTests
                 f.SendSMSDayAbsence(now)
                 ' With no date (no caller gives none yet) and permits not shown, the unexcused absence stays.
                 Assert.Equal(1, CType(CallPrivate(f, "GetAbsentsMatchingCriteria", New Integer() {1}, Nothing, False, False, "", False), DataTable).Rows.Count)
+                ' Also absent in period 3, present in period 2 (when a classmate's absence shows Β3 met):
+                ' dropped for «present in 2,3», kept once «at least one presence» is ticked.
+                Dim abs = Global.Melvirel.mdCopyTablesToPublicVar.Absence_
+                abs.Rows.Add(abs.Rows(0).ItemArray)("Period") = 3
+                Dim mate = abs.Rows.Add(abs.Rows(0).ItemArray)
+                mate("Period") = 2
+                mate("StudentID") = -1
+                f.txtPrForPeriod.Text = "2,3"
+                Assert.Equal("0", f.lblTotStudents.Text)
+                f.chkAtleastOnePr.Checked = True
+                Assert.Equal("1", f.lblTotStudents.Text)
                 f.Close()
                 f.Dispose()
             Finally
