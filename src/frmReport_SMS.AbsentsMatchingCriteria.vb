@@ -16,7 +16,8 @@ Partial Public Class frmReport_SMS
     End Function
 
     ''' <summary>
-    ''' Builds the report of students absent in AbPeriods, which must hold at least one element.
+    ''' Builds the report of students absent in AbPeriods. With AtLeastOneAb, a Nothing AbPeriods
+    ''' means every period.
     ''' An empty AbDate means every date in Absence_. The result is a DataTable whose rows are
     ''' sorted only through its DefaultView.
     ''' </summary>
@@ -31,8 +32,8 @@ Partial Public Class frmReport_SMS
         '----------------------------------------------------------------------------
         Dim GetAbsents_ = From Absence In Absence_ Join Students In Students_
                           On Absence("StudentID") Equals Students("StudentID")
-                          Where If(Not IsNothing(AbPeriods) AndAlso AbPeriods.Length > 1,
-                          AbPeriods.Contains(CInt(Absence("Period"))),
+                          Where If(IsNothing(AbPeriods) OrElse AbPeriods.Length > 1,
+                          IsNothing(AbPeriods) OrElse AbPeriods.Contains(CInt(Absence("Period"))),
                           CInt(Absence("Period")) = AbPeriods(0)) AndAlso If(AbDate <> "",
                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit,
                           ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))

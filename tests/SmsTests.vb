@@ -731,6 +731,8 @@ Public Class SmsTests
                 f.SendSMSDayAbsence(now)
                 ' With no date (no caller gives none yet) and permits not shown, the unexcused absence stays.
                 Assert.Equal(1, CType(CallPrivate(f, "GetAbsentsMatchingCriteria", New Integer() {1}, Nothing, False, False, "", False), DataTable).Rows.Count)
+                ' «Absent 1 or more periods» with the period box left empty, as the SMS preview asks it.
+                Assert.Equal(1, CType(CallPrivate(f, "GetAbsentsMatchingCriteria", Nothing, Nothing, False, True, f.dtpTotals.Value.ToString("yyyy/MM/dd"), True), DataTable).Rows.Count)
                 ' Also absent in period 3, present in period 2 (when a classmate's absence shows Β3 met):
                 ' dropped for «present in 2,3», kept once «at least one presence» is ticked.
                 Dim abs = Global.Melvirel.mdCopyTablesToPublicVar.Absence_
