@@ -13,7 +13,7 @@ Partial Public Class FrmExams
             b = True
 
 
-            'We will check if the 1st seat is empty for all rooms
+            'We will check if every seat is empty for all rooms
 
             For i = 0 To Room_Vacancies - 1
 
@@ -23,7 +23,8 @@ Partial Public Class FrmExams
                     Exit For
                 End If
 
-                If b Then
+                ' Only after the last seat is found empty too is the room empty.
+                If b AndAlso i = Room_Vacancies - 1 Then
                     'ALLIW EINAI MONA KENOI KAI TO 0
                     If IsNothing(NewArray) Then
                         ReDim NewArray(0)

@@ -229,6 +229,27 @@ Public Class ExamRoomsTests
         End Try
     End Sub
 
+    ''' <summary>A room whose first seat the user emptied keeps its other student when a move elsewhere looks for empty rooms.</summary>
+    <Fact>
+    Public Sub KeepsRoomWithEmptiedFirstSeat()
+        Seed()
+        SeedSeating()
+        Dim f = Open()
+        Try
+            ShowTab(f.TabControl1, f.TabPage3)
+            ' ΕΞ-103 takes columns 13-18; its first seat is cleared, its second keeps a student.
+            Dim kept = CStr(f.dgvStudentsPerRoom(13, 1).Value)
+            For c = 13 To 17
+                f.dgvStudentsPerRoom(c, 0).Value = DBNull.Value
+            Next
+            f.dgvStudentsPerRoom.CurrentCell = f.dgvStudentsPerRoom(1, 0)
+            CallPrivate(f, "DgvStudentsPerRoomContextMenu_ItemClicked", f.dgvStudentsPerRoomContextMenu, New ToolStripItemClickedEventArgs(New ToolStripMenuItem("Μετακίνηση σε Νέα Αίθουσα")))
+            Assert.Contains(Seating(f), Function(s) s.Item1 = kept AndAlso s.Item2 = "ΕΞ-103")
+        Finally
+            f.Close()
+        End Try
+    End Sub
+
     ''' <summary>Delete with no exam session listed (no timetable yet) ends with its message instead of failing.</summary>
     <Fact>
     Public Sub DeletesRoomsWithNoSessionListed()
