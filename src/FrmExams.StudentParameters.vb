@@ -118,7 +118,7 @@ Partial Public Class FrmExams
     ''' <summary>
     ''' Replaces Subjects, passed ByRef, with one entry per exam slot, meaning equal ExamDate and
     ''' StartTime. Selected subjects that share a slot are joined with " | ". Slots whose ExamDate
-    ''' is " " are skipped.
+    ''' is " " or that hold none of the selected subjects are skipped.
     ''' </summary>
     Private Sub CheckForConflict(ByRef Subjects() As String)
         Dim SelectedSubjects() As String = Subjects
@@ -142,6 +142,7 @@ Partial Public Class FrmExams
                     End If
                 End If
             Next
+            If IsNothing(aSubject) Then Continue For
             If IsNothing(ConflictSubjects) Then
                 ReDim ConflictSubjects(0)
                 ConflictSubjects(0) = Join(aSubject, " | ")
@@ -196,15 +197,16 @@ Partial Public Class FrmExams
                         ' Len("Μάθημα ") is 7, so Mid starts at the space: "Μάθημα 12" gives "
                         ' 12", which converts to 12 and picks the matching "Δ12" column.
                         Dim Ind As Integer = Mid(col.ColumnName, Len("Μάθημα "))
+                        ' An empty support value is saved as 1, the value of a newly added subject.
                         If Row.Item(col).ToString.Contains(" | ") Then
                             ' Each subject in a group gets its own row with the same support
                             ' value.
                             Dim ExamsSubject() = Split(Row.Item(col), " | ")
                             For Each aSubject As String In ExamsSubject
-                                Sql += "('" & Replace(AM, "'", "''") & "', '" & Replace(aSubject, "'", "''") & "', " & Row.Item("Δ" & Ind) & ", '" & Replace(ExamRoom, "'", "''") & "', '" & Replace(Supervisor, "'", "''") & "' ), "
+                                Sql += "('" & Replace(AM, "'", "''") & "', '" & Replace(aSubject, "'", "''") & "', " & If(IsDBNull(Row.Item("Δ" & Ind)), 1, Row.Item("Δ" & Ind)) & ", '" & Replace(ExamRoom, "'", "''") & "', '" & Replace(Supervisor, "'", "''") & "' ), "
                             Next
                         Else
-                            Sql += "('" & Replace(AM, "'", "''") & "', '" & Replace(Row.Item(col), "'", "''") & "', " & Row.Item("Δ" & Ind) & ", '" & Replace(ExamRoom, "'", "''") & "', '" & Replace(Supervisor, "'", "''") & "' ), "
+                            Sql += "('" & Replace(AM, "'", "''") & "', '" & Replace(Row.Item(col), "'", "''") & "', " & If(IsDBNull(Row.Item("Δ" & Ind)), 1, Row.Item("Δ" & Ind)) & ", '" & Replace(ExamRoom, "'", "''") & "', '" & Replace(Supervisor, "'", "''") & "' ), "
 
                         End If
                     End If

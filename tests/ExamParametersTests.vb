@@ -46,7 +46,7 @@ Public Class ExamParametersTests
         End Try
     End Sub
 
-    ''' <summary>Tab 6: one row per student; an accommodation code typed in and a subject added from the right-click menu are saved for the student.</summary>
+    ''' <summary>Tab 6: one row per student; an accommodation code typed in, one cleared (saved as 1) and a subject added from the right-click menu are saved for the student; the conflict check groups the subjects by session.</summary>
     <Fact>
     Public Sub SavesStudentAccommodations()
         Seed()
@@ -59,12 +59,17 @@ Public Class ExamParametersTests
             Assert.Single(GridRows(grid), Function(r) CStr(r.Cells("AM").Value) = "8101")
             RowOf(grid, "AM", "8103").Cells("Δ1").Value = 3
             Dim zoe = RowOf(grid, "AM", "8106")
+            zoe.Cells("Δ1").Value = DBNull.Value
             RightClick(f, "DgvStudentParameters_MouseDown", grid, grid.Columns("Μάθημα 2").Index, zoe.Index)
             Dim item = f.dgvStudentParametersContextMenu.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = Maths)
             CallPrivate(f, "DgvStudentParametersContextMenu_ItemClicked", f.dgvStudentParametersContextMenu, New ToolStripItemClickedEventArgs(item))
             f.cmdSaveStudentParameters.PerformClick()
             Assert.Equal(3, Sql("SELECT facilities FROM tblExams_Students WHERE AM=8103 AND ExamsSubject=@p0", Greek).Rows(0)(0))
-            Assert.Equal({Maths, Greek}, Sql("SELECT ExamsSubject FROM tblExams_Students WHERE AM=8106 ORDER BY ExamsSubject").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+            Assert.Equal({Maths & " 1", Greek & " 1"}, Sql("SELECT ExamsSubject, facilities FROM tblExams_Students WHERE AM=8106 ORDER BY ExamsSubject").Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)))
+            ' The Μαθηματικά session holds none of the subjects asked for, and adds no group.
+            Dim subjects As Object() = {New String() {Greek}}
+            CallPrivate(f, "CheckForConflict", subjects)
+            Assert.Equal({Greek}, CType(subjects(0), String()))
         Finally
             f.Close()
         End Try
