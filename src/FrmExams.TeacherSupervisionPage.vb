@@ -46,8 +46,8 @@ Partial Public Class FrmExams
         lastSupervisor = GetSelectedTeachers()
 
         ' LastRec keeps the index of the next teacher between PrintPage calls, and it is advanced
-        ' before the loop, so each call prints at most one teacher and each teacher gets exactly
-        ' one page.
+        ' before the loop, so each call prints at most one teacher and each teacher starts a page.
+        ' A teacher whose rows do not fit steps LastRec back, and LastRec2 keeps the rows drawn.
         Dim i As Integer = LastRec
         LastRec += 1
         Do While i < lastSupervisor.Count And i < LastRec
@@ -174,6 +174,14 @@ Partial Public Class FrmExams
                     TableLogistiki.Select("ExamRoom = '" & Replace(TableLogistiki.Rows(0).Item("ExamRoom"), "'", "''") & "' AND Supervisor = '" & Replace(lastSupervisor(i), "'", "''") & "' AND " _
                                       & "ExamDate = '" & CDate(TableLogistiki.Rows(0).Item("ExamDate")).ToString("yyyy/MM/dd") & "' AND " _
                                       & "StartTime = '" & TableLogistiki.Rows(0).Item("StartTime") & "'")
+                ' Rows drawn on the teacher's earlier pages are passed over, keeping their numbers.
+                If RowNumber <= LastRec2 Then
+                    For Each com As DataRow In rowsFound
+                        TableLogistiki.Rows.Remove(com)
+                    Next
+                    RowNumber += 1
+                    Continue Do
+                End If
 
                 Dim ExamsSubject = ""
                 Dim lineHeight As Integer = 30
@@ -271,6 +279,14 @@ Partial Public Class FrmExams
                 ' full four-digit year.
                 Dim ΗΜΕΡΟΜΗΝΙΑ = CDate(rowsFound(0).Item("ExamDate")).ToString("dd MMMM yyy, dddd")
 
+                ' A row that would reach the closing line and print date (31 units) above the
+                ' footer goes on the next page, which repeats the teacher's header.
+                If Top + lineHeight > e.MarginBounds.Height - 46 - 31 Then
+                    LastRec -= 1
+                    LastRec2 = RowNumber - 1
+                    e.HasMorePages = True
+                    Exit Do
+                End If
                 Left = e.MarginBounds.Left
                 sFormat.Alignment = StringAlignment.Far
                 RectHead = New RectangleF(Left, Top, AAwidth, lineHeight)
@@ -309,6 +325,7 @@ Partial Public Class FrmExams
                 Top += RectHead.Height
 
             Loop
+            If TableLogistiki.Rows.Count = 0 Then LastRec2 = 0
 
             Left = e.MarginBounds.Left
             RectHead = New RectangleF(Left, Top, e.MarginBounds.Width, 1)
@@ -343,8 +360,8 @@ Partial Public Class FrmExams
             i += 1
         Loop
 
-        ' Another page is requested only while selected teachers remain; once the last one is
-        ' printed, printing ends.
+        ' Another page is requested while selected teachers remain (or, above, for the rest of a
+        ' teacher's rows); once the last one is printed, printing ends.
         If i < lastSupervisor.Count Then
             e.HasMorePages = True
         End If

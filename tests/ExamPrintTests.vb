@@ -114,7 +114,7 @@ Public Class ExamPrintTests
         End Try
     End Sub
 
-    ''' <summary>Tab 10: the ticked teachers' supervision programme prints, from the tree by name and by specialty.</summary>
+    ''' <summary>Tab 10: the ticked teachers' supervision programme prints, from the tree by name and by specialty; rows past the page's end go on a page of their own.</summary>
     <Fact>
     Public Sub PrintsTeacherProgramme()
         Seed()
@@ -138,6 +138,11 @@ Public Class ExamPrintTests
             node.Checked = True
             Pump()
             Printed(Sub() f.cmdPrintTeacherProgram.PerformClick(), 1)
+            ' With 16 corridor duties more the teacher has 18 rows, and the last ones go on page 2.
+            For n = 1 To 16
+                Sql("INSERT INTO tblExams_ExtraRooms (ExamRoom, Comment, ExamDate, StartTime, Supervisor, ExamsSubject) VALUES (@p0, N'Διάδρομος', N'2026/06/01', N'08:00', @p1, @p2)", "Χ" & n.ToString("00"), Teachers(2), Greek)
+            Next
+            Assert.True(Shows(PrintedPages(Sub() f.cmdPrintTeacherProgram.PerformClick(), 2), "Χ16", 11))
         Finally
             f.Close()
         End Try
