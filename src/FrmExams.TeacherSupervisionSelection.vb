@@ -303,6 +303,12 @@ Partial Public Class FrmExams
         LastRec2 = 0
         Dim pd As New PrintDocument
         AddHandler pd.PrintPage, AddressOf PrintDocumentTeacherSup_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again at
+        ' the first selected teacher.
+        AddHandler pd.BeginPrint, Sub(s, ev)
+                                      LastRec = 0
+                                      LastRec2 = 0
+                                  End Sub
         Dim dlg As New PrintDialog
         Dim result As DialogResult
 

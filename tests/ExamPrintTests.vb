@@ -114,7 +114,7 @@ Public Class ExamPrintTests
         End Try
     End Sub
 
-    ''' <summary>Tab 10: the ticked teachers' supervision programme prints, from the tree by name and by specialty; rows past the page's end go on a page of their own.</summary>
+    ''' <summary>Tab 10: the ticked teachers' supervision programme prints, from the tree by name and by specialty; rows past the page's end go on a page of their own, also when printed from the preview.</summary>
     <Fact>
     Public Sub PrintsTeacherProgramme()
         Seed()
@@ -143,6 +143,8 @@ Public Class ExamPrintTests
                 Sql("INSERT INTO tblExams_ExtraRooms (ExamRoom, Comment, ExamDate, StartTime, Supervisor, ExamsSubject) VALUES (@p0, N'Διάδρομος', N'2026/06/01', N'08:00', @p1, @p2)", "Χ" & n.ToString("00"), Teachers(2), Greek)
             Next
             Assert.True(Shows(PrintedPages(Sub() f.cmdPrintTeacherProgram.PerformClick(), 2), "Χ16", 11))
+            ' Printed again from the preview, the programme has its two pages again.
+            Assert.Equal({2, 2}, Absences.PreviewRenderedTwice(Sub() f.cmdPrintTeacherProgram.PerformClick()).Select(Function(r) r.Length))
         Finally
             f.Close()
         End Try
