@@ -268,6 +268,11 @@ Partial Public Class FrmExams
         ' Declare variables and get user settings.
         Dim prtdoc As New PrintDocument
         AddHandler prtdoc.PrintPage, AddressOf Me.PrintAbsentsPerSelectedSubject_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again
+        ' at the first page and record.
+        AddHandler prtdoc.BeginPrint, Sub(s, ev)
+                                          PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
+                                      End Sub
 
         Dim dlgSettings As New PrintDialog
 

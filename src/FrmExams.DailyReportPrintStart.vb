@@ -15,6 +15,11 @@ Partial Public Class FrmExams
         Dim docToPrint As New System.Drawing.Printing.PrintDocument
 
         AddHandler docToPrint.PrintPage, AddressOf PrintDocumentDailyReport3_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again
+        ' at the first page and record.
+        AddHandler docToPrint.BeginPrint, Sub(s, ev)
+                                              PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
+                                          End Sub
 
         'Find the default A4 paper in printer paper sizes.
         For i As Integer = 0 To docToPrint.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1

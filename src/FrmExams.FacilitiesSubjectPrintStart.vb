@@ -28,6 +28,12 @@ Partial Public Class FrmExams
         stTeaching_All = ""
         Dim printDoc As New PrintDocument
         AddHandler printDoc.PrintPage, AddressOf PrintDiefkolinseisperSubject_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again
+        ' at the first page and record.
+        AddHandler printDoc.BeginPrint, Sub(s, ev)
+                                            PageNo = 1 : LastRec = 0 : LastRec2 = 0
+                                            stTeaching_All = ""
+                                        End Sub
         Dim printDialog As New PrintDialog
         printDoc.DefaultPageSettings.Landscape = True
 

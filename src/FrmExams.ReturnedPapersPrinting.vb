@@ -427,6 +427,11 @@ Partial Public Class FrmExams
         ' A new PrintDocument on each call means the page handler is attached only once.
         AddHandler Print.PrintPage, New _
             PrintPageEventHandler(AddressOf PrintDocumentExamTimeTable_PrintPage2)
+        ' Also reset at the start of each rendering, so printing from the preview starts again
+        ' at the first page and record.
+        AddHandler Print.BeginPrint, Sub(s, ev)
+                                         PageNo = 1 : LastRec = 0
+                                     End Sub
         Dim PrintDlg As New PrintDialog
         Dim DlgResult As DialogResult
 

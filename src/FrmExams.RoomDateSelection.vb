@@ -367,6 +367,12 @@ FROM [tblExams_Students]
         ' The handler is attached to a fresh PrintDocument each time, so handlers do not pile up
         ' across jobs.
         AddHandler pd.PrintPage, AddressOf Me.PrintDocumentRoomDate_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again
+        ' at the first page and record.
+        AddHandler pd.BeginPrint, Sub(s, ev)
+                                      PageNo = 1 : LastRec = 0 : LastRec2 = 0
+                                      stTeaching_All = ""
+                                  End Sub
         ' Display a print dialog.
         Dim print_dialog As New PrintDialog
         pd.DefaultPageSettings.Landscape = False

@@ -26,6 +26,12 @@ Partial Public Class FrmExams
         LastRec2 = 0
         Dim objPrintDocument As New PrintDocument
         AddHandler objPrintDocument.PrintPage, AddressOf PrintDocumentRoomDateMikraDialeimmata_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again
+        ' at the first page and record.
+        AddHandler objPrintDocument.BeginPrint, Sub(s, ev)
+                                                    PageNo = 1 : LastRec = 0 : LastRec2 = 0
+                                                    stTeaching_All = ""
+                                                End Sub
         Dim objPrintDialog As New PrintDialog()
         Dim result As DialogResult
         'Set the printer's settings.

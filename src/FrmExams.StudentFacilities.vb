@@ -217,6 +217,12 @@ Partial Public Class FrmExams
 
         Dim printDoc As New System.Drawing.Printing.PrintDocument()
         AddHandler printDoc.PrintPage, AddressOf PrintDocumentRoomDateDiefkolinseis_PrintPage
+        ' Also reset at the start of each rendering, so printing from the preview starts again
+        ' at the first page and record.
+        AddHandler printDoc.BeginPrint, Sub(s, ev)
+                                            PageNo = 1 : LastRec = 0 : LastRec2 = 0
+                                            stTeaching_All = ""
+                                        End Sub
 
         Dim pDialog As New PrintDialog()
 

@@ -186,6 +186,65 @@ Public Class ExamPrintTests
         End Try
     End Sub
 
+    ''' <summary>The dark dots of a page, every second one in each direction.</summary>
+    Private Shared Function Dots(page As Drawing.Image) As Integer
+        Using b As New Drawing.Bitmap(page)
+            Return (From y In Enumerable.Range(0, b.Height \ 2) From x In Enumerable.Range(0, b.Width \ 2) Where b.GetPixel(2 * x, 2 * y).GetBrightness() < 0.5).Count()
+        End Using
+    End Function
+
+    ''' <summary>Tabs 9, 11 and 14: each print job printed from its preview (the print dialog cancelled) gives the pages the preview shows, not what is left after them.</summary>
+    <Fact>
+    Public Sub PrintsFromThePreviewWhatItShows()
+        Seed()
+        SeedSeating()
+        Sql("UPDATE tblExams_Students SET Supervisor=@p0 WHERE ExamRoom=N'ΕΞ-101'", Teachers(2))
+        Sql("UPDATE tblExams_Students SET facilities=2 WHERE AM=8105")
+        Sql("INSERT INTO tblSpecialNeedsStudents (AM, category, diefkolynseis, comments) VALUES (8105, N'ΚΟ', N'1, 2, 14', N'')")
+        Sql("INSERT INTO tblExams_AbscentStudents (AM, ExamsSubject, AbsenceReason, AbsenceComments) VALUES (8104, @p0, N'Ασθένεια', N'')", Greek)
+        Sql("INSERT INTO tblExams_SubjectOfficialName (ExamsSubject, SubjectOfficial, SubjectCode, SchoolType, ExamType) VALUES (@p0, N'ΝΕΑ ΕΛΛΗΝΙΚΑ', N'Γ001', 3, 8)", Greek)
+        Dim f = Open()
+        Dim unlike As New List(Of String)
+        Dim check = Sub(job As String, print As Action)
+                        Try
+                            Dim shown = Absences.PreviewPages(print).Select(AddressOf Dots).ToList()
+                            Dim again = Absences.PreviewRenderedTwice(print)(0).Select(Function(p) Dots(p.Image)).ToList()
+                            If Not shown.SequenceEqual(again) Then unlike.Add(job & ": " & String.Join(",", shown) & " / " & String.Join(",", again))
+                        Catch ex As Exception
+                            unlike.Add(job & ": " & ex.Message)
+                        End Try
+                    End Sub
+        Try
+            ShowTab(f.TabControl1, f.TabPage8)
+            ShowTab(f.TabControl3, f.TabPage9)
+            f.dtpPrintStudentProgramFrom.Value = New Date(2026, 5, 1)
+            f.tvStudents.Nodes(0).Checked = True
+            Pump()
+            check("student programme", Sub() f.cmdPrintStudentProgram.PerformClick())
+            ShowTab(f.TabControl3, f.TabPage11)
+            f.tvRooms.Nodes(0).Checked = True
+            Pump()
+            check("rooms", Sub() f.cmdPrintRoomDate.PerformClick())
+            check("rooms with supervisors", Sub() f.cmdPrintRoomDateSup.PerformClick())
+            check("accommodations catalogue", Sub() f.btnPrintDiefkolinseisRoomCatalog.PerformClick())
+            check("short breaks catalogue", Sub() f.btnPrintMikraDialeimmataRoomCatalog.PerformClick())
+            ShowTab(f.TabControl3, f.TabPage14)
+            f.MCDailyReport.SelectionRange = New SelectionRange(New Date(2026, 6, 1), New Date(2026, 6, 2))
+            Pump()
+            f.dgvExetazomena.CurrentCell = f.dgvExetazomena(0, 0)
+            For i = 0 To f.cbPrintWhat.Items.Count - 1
+                f.cbPrintWhat.SelectedIndex = i
+                Pump()
+                ' Report 9 has a page for each selected subject.
+                If i = 9 Then f.dgvExetazomena.SelectAll()
+                check("report " & i, Sub() f.cmdPrintSelectedChoice.PerformClick())
+            Next
+        Finally
+            f.Close()
+        End Try
+        Assert.True(unlike.Count = 0, String.Join("; ", unlike))
+    End Sub
+
     ''' <summary>Tab 14: report 6 (receipt and return of papers) prints with no subject selected in the grid.</summary>
     <Fact>
     Public Sub PrintsReceiveReturnWithNoSubjectSelected()
