@@ -460,12 +460,14 @@ Partial Public Class FrmAbsence
                             Next
                         Next
 
-                        For Each row11 As DataRow In FoundRow1
-                            Dim foundRows As DataRow() = presentStudents.Select("AM='" & row11("AM") & "'")
-                            If foundRows.Length > 0 Then
-                                presentStudents.Rows.Remove(row11)
-                            End If
-                        Next
+                        If FoundRow1 IsNot Nothing Then
+                            For Each row11 As DataRow In FoundRow1
+                                Dim foundRows As DataRow() = presentStudents.Select("AM='" & row11("AM") & "'")
+                                If foundRows.Length > 0 Then
+                                    presentStudents.Rows.Remove(row11)
+                                End If
+                            Next
+                        End If
 
 
                         ' The period's plain absence rows are rewritten in place. Row 0

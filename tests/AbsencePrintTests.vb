@@ -278,6 +278,29 @@ Namespace Absences
         End Sub
 
         ''' <summary>
+        ''' A period whose absent students are none of its class's roster (Τ5Ο's pupil absent from a Τ5Ξ
+        ''' lesson), though enough of them to list the class as all absent, still prints the teacher's day.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmAbsence_PrintsAPeriodWhoseAbsentStudentsAreNotInItsClass()
+            Const Teacher As String = "Εκτυπώσεις Ξένου Τμήματος"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            AddStudent(8692, "Νικολάου", "Νεφέλη", "Τ5Ξ")
+            AddStudent(8693, "Ορφανού", "Όλγα", "Τ5Ο")
+            AddLesson(Teacher, Monday, 1, "Τ5Ξ", "Ιστορία")
+            AddAbsence(8693, Monday, 1, "Τ5Ξ", "Ιστορία", Teacher)
+            LoadTables()
+            Dim f As New FrmAbsence
+            f.Show()
+            f.DateTimePicker1.Value = Monday
+            Dim pages = PreviewPages(Sub() f.cmdPrint.PerformClick())
+            f.Close()
+            f.Dispose()
+            Assert.Single(pages)
+        End Sub
+
+        ''' <summary>
         ''' The print menu's per-teacher sheet (frmPrintClassAbsenceSheet, PrintAbsence): the chosen
         ''' teacher's day with the absent student and the taught material, as the print preview shows
         ''' it. The sheet's cells are drawn in Arial 10.
