@@ -1153,7 +1153,7 @@ Module MyPrintModule
                 End If
             Next
             LastRec1 = intIdx + 1
-            If LastRec1 < iPrintList.Count Then e.HasMorePages = True : Exit Sub
+            If LastRec1 < iPrintList.Count Then e.HasMorePages = True : LastRec2 = 0 : Exit Sub
         Next
     End Sub
 
@@ -1709,7 +1709,7 @@ SELECT
                 PageNo = PageNo + 1
             End If
             LastRec1 = iPrint + 1
-            If LastRec1 < stPrintList.Count Then e.HasMorePages = True : Exit Sub
+            If LastRec1 < stPrintList.Count Then e.HasMorePages = True : LastRec2 = 0 : Exit Sub
 
         Next
 

@@ -253,7 +253,8 @@ Namespace Absences
         ''' <summary>
         ''' FrmAbsence_Delay's «Συγκεντρωτικής Κατάστασης Τμήματος» prints the selected class landscape:
         ''' a box for AM, surname and name and one for each late arrival, in the header and in each
-        ''' student's row (a student without lateness gets empty ones).
+        ''' student's row (a student without lateness gets empty ones). Printed after a class whose 25
+        ''' late arrivals run to a second page, the class again starts at its first late arrival, on one page.
         ''' </summary>
         <Fact>
         Public Sub FrmAbsence_Delay_PrintsTheClassOverview()
@@ -266,11 +267,17 @@ Namespace Absences
             AddAbsence(8571, Monday, 1, "Τ5Κ", "Φυσική", Teacher)
             AddAbsence(8571, Monday.AddDays(1), 2, "Τ5Κ", "Χημεία", Teacher)
             Sql("UPDATE Absence SET Delay=10 WHERE StudentID=@p0", id)
+            AddStudent(8691, "Μιχαήλ", "Μαρίνα", "Τ5Φ")
+            For i = 0 To 24
+                AddAbsence(8691, Monday.AddDays(i), 1, "Τ5Φ", "Φυσική", Teacher)
+            Next
+            Sql("UPDATE Absence SET Delay=5 WHERE Teacher=@p0 AND TmSynd=N'Τ5Φ'", Teacher)
             LoadTables()
             Using dlg As New WhenShown(Of FrmAbsence_Delay)(
                 Sub(d)
                     d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ5Κ").Cells(0)
                     RegistrationHost.PrintedPage(Sub() d.mnuPrint_ClassOverview.PerformClick(), "841 x 595", (3 + 2) * 3)
+                    Assert.Equal(3, PreviewPages(Sub() MyPrintModule.PrintAbsenceDelaySummary(New List(Of String) From {"Τ5Φ", "Τ5Κ"}, False)).Count)
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_YT_Delay_Click")

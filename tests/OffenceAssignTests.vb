@@ -224,13 +224,18 @@ Public Class OffenceAssignTests
         FormDriver.NoErrors()
     End Sub
 
-    ''' <summary>The secretary's report of an assigned suspension is printed on portrait A4, with a row for each period.</summary>
+    ''' <summary>
+    ''' The secretary's report of an assigned suspension is printed on portrait A4, with a row for each
+    ''' period. The pupil's two suspensions, selected together, give a page each with its own periods.
+    ''' </summary>
     <Fact>
     Public Sub Assigned_Suspension_IsPrintedForTheSecretary()
         OffenceFixture.Seed()
         Timetable()
         Dim id = OffenceFixture.FileOffence("Κάπνισμα στην τουαλέτα", temp:=False)
+        Dim id2 = OffenceFixture.FileOffence("Ύβρεις στο διάλειμμα", temp:=False)
         OffenceFixture.Punish(id, 0, 1)     ' 2 περίοδοι αποβολή
+        OffenceFixture.Punish(id2, 0, 1)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableAbsence_()
         Dim f = Open(id, 6102)
         Try
@@ -245,6 +250,17 @@ Public Class OffenceAssignTests
             Assert.Equal(0, FormDriver.PendingDialogs)
             ' The text is left out by Mono (see RegistrationHost.PrintedPage): a heading bar, then five cells for the heading and each of the two periods.
             Assert.NotNull(RegistrationHost.PrintedPage(since, "595 x 841", 1 + 5 * (1 + 2)))
+            f.Close()
+            f.Dispose()
+            f = Open(id2, 6102)
+            Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 3), 3))
+            Pump()
+            f.dgvPunishments.SelectAll()
+            Dim pages = Absences.PreviewPages(Sub() f.cmdPrintSecretary.PerformClick())
+            Dim font As New Font("Arial", 8, FontStyle.Bold)
+            Assert.Equal(2, pages.Count)
+            Assert.Contains(pages, Function(p) Absences.Shows(p, "Μάθημα Τετ4", font))
+            Assert.Contains(pages, Function(p) Absences.Shows(p, "Μάθημα Πέμ4", font))
             FormDriver.NoErrors()
         Finally
             f.Close()
