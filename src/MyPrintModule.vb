@@ -821,6 +821,10 @@ Module MyPrintModule
 
         Dim printDocument1 As New System.Drawing.Printing.PrintDocument
         AddHandler printDocument1.PrintPage, AddressOf PrintAbsenceReport_PrintPage
+        ' Also reset when each rendering begins, so printing from the preview starts again at the first date.
+        AddHandler printDocument1.BeginPrint, Sub(s, ev)
+                                                  PageNo = 1 : LastRec1 = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0
+                                              End Sub
 
         Dim printDialog1 As New PrintDialog
 
@@ -1168,6 +1172,10 @@ Module MyPrintModule
 
         Dim printDocument1 As New System.Drawing.Printing.PrintDocument
         AddHandler printDocument1.PrintPage, AddressOf PrintOffenceAssignReportForSecretary_PrintPage
+        ' Also reset when each rendering begins, so printing from the preview starts again at the first record.
+        AddHandler printDocument1.BeginPrint, Sub(s, ev)
+                                                  PageNo = 1 : LastRec1 = 0 : LastRec2 = 0 : LastRec3 = 0
+                                              End Sub
 
         Dim printDialog1 As New PrintDialog
 
@@ -1419,6 +1427,10 @@ SELECT
         LastRec3 = 0
         Dim printDocument1 As New System.Drawing.Printing.PrintDocument
         AddHandler printDocument1.PrintPage, AddressOf PrintStudentCatalogue_PrintPage
+        ' Also reset when each rendering begins, so printing from the preview starts again at the first class.
+        AddHandler printDocument1.BeginPrint, Sub(s, ev)
+                                                  PageNo = 1 : LastRec1 = 0 : LastRec2 = 0 : LastRec3 = 0
+                                              End Sub
 
         Dim printDialog1 As New PrintDialog
 
@@ -1727,6 +1739,10 @@ SELECT
 
         Dim printDocument1 As New System.Drawing.Printing.PrintDocument
         AddHandler printDocument1.PrintPage, AddressOf PrintAbsenceDelaySummary_PrintPage
+        ' Also reset when each rendering begins, so printing from the preview starts again at the first class.
+        AddHandler printDocument1.BeginPrint, Sub(s, ev)
+                                                  PageNo = 1 : LastRec1 = 0 : LastRec2 = 0 : LastRec3 = 0
+                                              End Sub
 
         Dim printDialog1 As New PrintDialog
 
@@ -1957,6 +1973,10 @@ SELECT
         LastRec3 = 0
         Dim printDocument1 As New System.Drawing.Printing.PrintDocument
         AddHandler printDocument1.PrintPage, AddressOf PrintClassPunishmentOverview_PrintPage
+        ' Also reset when each rendering begins, so printing from the preview starts again at the first class.
+        AddHandler printDocument1.BeginPrint, Sub(s, ev)
+                                                  PageNo = 1 : LastRec1 = 0 : LastRec2 = 0 : LastRec3 = 0
+                                              End Sub
 
         Dim printDialog1 As New PrintDialog
 

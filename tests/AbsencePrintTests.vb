@@ -254,7 +254,8 @@ Namespace Absences
         ''' FrmAbsence_Delay's «Συγκεντρωτικής Κατάστασης Τμήματος» prints the selected class landscape:
         ''' a box for AM, surname and name and one for each late arrival, in the header and in each
         ''' student's row (a student without lateness gets empty ones). Printed after a class whose 25
-        ''' late arrivals run to a second page, the class again starts at its first late arrival, on one page.
+        ''' late arrivals run to a second page, the class again starts at its first late arrival, on one page,
+        ''' also when printed again from the preview.
         ''' </summary>
         <Fact>
         Public Sub FrmAbsence_Delay_PrintsTheClassOverview()
@@ -277,7 +278,7 @@ Namespace Absences
                 Sub(d)
                     d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ5Κ").Cells(0)
                     RegistrationHost.PrintedPage(Sub() d.mnuPrint_ClassOverview.PerformClick(), "841 x 595", (3 + 2) * 3)
-                    Assert.Equal(3, PreviewPages(Sub() MyPrintModule.PrintAbsenceDelaySummary(New List(Of String) From {"Τ5Φ", "Τ5Κ"}, False)).Count)
+                    Assert.Equal({3, 3}, PreviewRenderedTwice(Sub() MyPrintModule.PrintAbsenceDelaySummary(New List(Of String) From {"Τ5Φ", "Τ5Κ"}, False)).Select(Function(r) r.Length).ToArray())
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_YT_Delay_Click")

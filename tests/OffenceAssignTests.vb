@@ -226,7 +226,8 @@ Public Class OffenceAssignTests
 
     ''' <summary>
     ''' The secretary's report of an assigned suspension is printed on portrait A4, with a row for each
-    ''' period. The pupil's two suspensions, selected together, give a page each with its own periods.
+    ''' period. The pupil's two suspensions, selected together, give a page each with its own periods,
+    ''' also when printed again from the preview.
     ''' </summary>
     <Fact>
     Public Sub Assigned_Suspension_IsPrintedForTheSecretary()
@@ -256,11 +257,12 @@ Public Class OffenceAssignTests
             Raise(f.dgvWeek, "OnCellClick", New DataGridViewCellEventArgs(Column(f, 3), 3))
             Pump()
             f.dgvPunishments.SelectAll()
-            Dim pages = Absences.PreviewPages(Sub() f.cmdPrintSecretary.PerformClick())
             Dim font As New Font("Arial", 8, FontStyle.Bold)
-            Assert.Equal(2, pages.Count)
-            Assert.Contains(pages, Function(p) Absences.Shows(p, "Μάθημα Τετ4", font))
-            Assert.Contains(pages, Function(p) Absences.Shows(p, "Μάθημα Πέμ4", font))
+            For Each pages In Absences.PreviewRenderedTwice(Sub() f.cmdPrintSecretary.PerformClick())
+                Assert.Equal(2, pages.Length)
+                Assert.Contains(pages, Function(p) Absences.Shows(p.Image, "Μάθημα Τετ4", font))
+                Assert.Contains(pages, Function(p) Absences.Shows(p.Image, "Μάθημα Πέμ4", font))
+            Next
             FormDriver.NoErrors()
         Finally
             f.Close()

@@ -155,6 +155,7 @@ Public Class OffenceViewTests
     ''' The assistant head prints the punishment overview of his class from the menu. Mono's
     ''' libgdiplus leaves out the text this print draws into its boxes, so the printout is found by its
     ''' landscape A4 page without text and its boxes: per pupil a row, and one of six cells per punishment.
+    ''' The preview, printed again, shows the pupils again.
     ''' </summary>
     <Fact>
     Public Sub StudentPunishments_PrintsTheClassOverview()
@@ -176,6 +177,9 @@ Public Class OffenceViewTests
             Pump()
             Assert.Equal(0, FormDriver.PendingDialogs)
             Assert.NotNull(RegistrationHost.PrintedPage(since, "841 x 595", 2 * (1 + 6)))
+            For Each run In Absences.PreviewRenderedTwice(Sub() f.msMainMenu_Print_PrintClassPunishmentOverview.PerformClick())
+                Assert.True(Absences.Shows(run(0).Image, "Αντωνίου Πέτρος", New Font("Arial", 12, FontStyle.Bold)))
+            Next
             FormDriver.NoErrors()
         Finally
             f.Close()

@@ -14,7 +14,7 @@ Namespace Absences
         ''' The day report (frmDailyAbsenceReport, print menu) is printed by «Εκτύπωση»
         ''' (MyPrintModule.PrintAbsenceReport) on landscape A4. Mono's libgdiplus leaves out the text
         ''' the report draws into its boxes, so the printout is recognised by its landscape A4 page
-        ''' without text and the boxes of its tables.
+        ''' without text and the boxes of its tables. Printed again from the preview, it shows the day again.
         ''' </summary>
         <Fact>
         Public Sub FrmDailyAbsenceReport_PrintsOnLandscapeA4()
@@ -29,6 +29,9 @@ Namespace Absences
                 Sub(d)
                     d.dtpAbsenceReportDate.Value = Monday
                     RegistrationHost.PrintedPage(Sub() d.btnPrint.PerformClick(), "841 x 595", 50)
+                    For Each run In PreviewRenderedTwice(Sub() d.btnPrint.PerformClick())
+                        Assert.True(Shows(run(0).Image, "Ημερομηνία: " & Monday.ToLongDateString(), New Drawing.Font("Arial", 12)))
+                    Next
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_Print_DailyAbsenceReport_Click")
