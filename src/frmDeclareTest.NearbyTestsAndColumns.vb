@@ -9,7 +9,7 @@ Partial Public Class frmDeclareTest
 
         Dim lclTmOrSyndForTestDt As Date
 
-        If Not IsNothing(dgvClassesITeach.CurrentRow) Then
+        If Not IsNothing(dgvClassesITeach.CurrentRow) AndAlso (chkCustomDeclaration.Checked OrElse Not IsNothing(dgvAllOrAvailableDates.CurrentRow)) Then
 
             RemoveExtraColumnsFromdgvStudents()
 
@@ -24,8 +24,8 @@ Partial Public Class frmDeclareTest
                 ' Val returns 0 for text that does not start with a number.
                 lclPeriodOfOtherTmOrSynd = Val(cbAllOrAvailableDatesPeriod.Text)
             Else  'i.e. chkCustomDeclaration.Checked=False
-                ' Without a custom declaration, dgvAllOrAvailableDates must have a current row. If
-                ' CurrentRow is Nothing, this line throws.
+                ' Without a custom declaration, the date and period come from the current row of
+                ' dgvAllOrAvailableDates, which the check above requires.
                 lclTmOrSyndForTestDt = dgvAllOrAvailableDates.CurrentRow.Cells("Ημερομηνία").Value
                 lclTmOrSyndForTestSere = dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value
                 lclPeriodOfOtherTmOrSynd = dgvAllOrAvailableDates.CurrentRow.Cells("Περ.").Value
@@ -81,8 +81,8 @@ Partial Public Class frmDeclareTest
 
                 Dim listOfStudents = studentsQuery.Distinct.ToList
 
-                'if user selects a class for which there are no Students with lclTmOrSyndForTestSere, nor with OtherTmsOrSyndLesson, then dgvAllOrAvailableDates is Nothing, and should not be refreshed. Otherwise dgvAllOrAvailableDates is emptied.
-                If Not IsNothing(dgvAllOrAvailableDates.DataSource) Then
+                'if user selects a class for which there are no Students with lclTmOrSyndForTestSere, nor with OtherTmsOrSyndLesson, then dgvStudents.DataSource is Nothing, and should not be refreshed.
+                If Not IsNothing(dgvStudents.DataSource) Then
 
 
                     Dim lclStudentsDt As New DataTable 'DataTable to add students' 'Classes and Subjects on each Test date

@@ -61,7 +61,7 @@ Partial Public Class frmDeclareTest
                     End If
                     If LStudents_For_Day_In_Declare_Test.Count > 0 Then
                         Dim LStudentIDsInTest As List(Of Object) = (From Students In Students_ Where LStudents_For_Day_In_Declare_Test.Contains(Students!StudentID) Select Students("StudentID")).ToList
-                        Dim LStudentsInClassesOfStudentInTest As List(Of Object) = (From Student In Students_ Join tblDeclareTest In tblDeclareTest_ On Student!Class Equals tblDeclareTest!tstTmSynd Where Check_If_Student_In_Declare_Test_Row(tblDeclareTest, LDateAsString, StartDateInColumnInQuery) Select Student("Class")).Distinct.ToList
+                        Dim LStudentsInClassesOfStudentInTest As List(Of Object) = (From Student In Students_ Join tblDeclareTest In tblDeclareTest_ On Student!Class Equals tblDeclareTest!tstTmSynd Where Check_If_Student_In_Declare_Test_Row(tblDeclareTest, LDateAsString, If(i = 1, StartDateInColumnInQuery, EndDateInColumnInQuery)) Select Student("Class")).Distinct.ToList
                         If LStudentsInClassesOfStudentInTest.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) = False Then
                             LStudentIDsInTest = (From Students In Students_ Where LStudentsInClassesOfStudentInTest.Contains(Students!Class) Select Students("StudentID")).ToList
                         End If

@@ -246,6 +246,41 @@ Public Class DeclareTestTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The teacher also teaches the French group on Tuesdays: switching to it in the week view
+    ''' keeps the form working, and the day a test of class Α6 (pupil 6302's class) is returned
+    ''' is olive for the group.
+    ''' </summary>
+    <Fact>
+    Public Sub WeekView_SwitchToTheGroup_MarksTheReturnDayOlive()
+        Seed()
+        Dim tuesday = NextMonday().AddDays(1)
+        ChooseGroup(6302)
+        TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=@p0", Group)
+        TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τρίτη', 1, N'Γαλλικά', @p1, N'Α6')", DeclareTestFixture.Maths, Group)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+        AddTest(DeclareTestFixture.ClassName, "Φυσική", DeclareTestFixture.Physics, tuesday.AddDays(-8), 3)
+        TestHost.Sql("UPDATE tblDeclareTest SET tstRetDate=@p0 WHERE tstTmSynd=@p1", tuesday, DeclareTestFixture.ClassName)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
+        Dim f As New Global.Melvirel.frmDeclareTest
+        Try
+            f.Show()
+            Pump()
+            f.cmdShowWeek.PerformClick()
+            f.dgvClassesITeach.CurrentCell = RowOf(f.dgvClassesITeach, "Τμήμα/Συνδιδασκαλία", Group).Cells(0)
+            Pump()
+            Dim day = f.dgvAllOrAvailableDates.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells("Ημερομηνία").Value) = tuesday)
+            Assert.Equal("Olive", day.Cells(0).Style.BackColor.Name)
+            Assert.Equal(Cursors.Default, f.Cursor)
+            FormDriver.NoErrors()
+        Finally
+            TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=@p0", Group)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>Clicking a test in the pupil's list colours the class's pupils in that row's colour (the second row blue).</summary>
     <Fact>
     Public Sub ListedTest_Click_ColoursTheClasssPupils()
