@@ -51,9 +51,9 @@ Partial Public Class FrmDDK
 
             For Each dr As DataRow In sqlRes.Rows
 
-                hasActivities = (From sqlRes3 In sqlRes
-                                 Where sqlRes3!ActivityID = dr!ActivityID
-                                 Select sqlRes3).Count() > 0
+                hasActivities = (From sqlRes3 In sqlRes2
+                                 Where Not Split(dr!ActAM, ",").Contains(CStr(sqlRes3!AM))
+                                 Select sqlRes3).Count() = 0
 
                 If hasActivities Then
                     ' Grows the array by one slot per hit. On the first hit actIDs is Nothing, so
@@ -64,7 +64,7 @@ Partial Public Class FrmDDK
                 End If
             Next
 
-            ' actIDs stays Nothing only when the query returned no rows.
+            ' actIDs stays Nothing when none of the activities had the whole class taking part.
             If IsNothing(actIDs) = False Then
 
                 Dim oldMainName As String = ""
@@ -107,7 +107,7 @@ Partial Public Class FrmDDK
                 Dim oldMainName As String = ""
                 Dim oldSecName As String = ""
 
-                Dim ActNames = From o In sqlRes Where o!ActTmSynd Like "*" & currClass & "*" Order By o!ActDate _
+                Dim ActNames = From o In sqlRes Where Not actIDs.Contains(CInt(o!ActivityID)) Order By o!ActDate _
                                Group By o!Activity_MainName, o!Activity_SecondaryName Into Group _
                                From g In Group _
                                Select g!ActName, g!ActDesc, g!ActPeriod, g!ActDate, g!ActTmSynd, g!ActAM, g!ActRpt, g!ActRptText, g!ActRptString, g!ActTeacherName, g!ActSupervisor, g!ActCategory, g!NonSchoolTime, g!Activity_MainName, g!Activity_SecondaryName

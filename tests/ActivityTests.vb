@@ -692,6 +692,10 @@ Public Class ActivityTests
         Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("yyyy/MM/dd")
         Dim id = ActivityFixture.AddActivityRow("Παράσταση αποφοίτησης", today, "99;99")
         TestHost.Sql("INSERT INTO Activities_ddk_Approve (ActivityID, Approved, ApprovalTeacher, ApprovalComments, ApprovedDateDate) VALUES (@p0, 1, @p1, N'', GETDATE())", id, ActivityFixture.Leader)
+        ' And one of pupil 6202 alone, outside the ΔΔΚ.
+        Dim own = ActivityFixture.AddActivityRow("Own6202", today, "99;99", False)
+        TestHost.Sql("UPDATE Activities SET ActTmSynd=N'', ActAM=N'6202' WHERE ActivityID=@p0", own)
+        TestHost.Sql("DELETE FROM Activities_ActAM WHERE ActivityID=@p0 AND ActAM<>6202", own)
 
         ' Opened from the activity list.
         Dim list As New Global.Melvirel.FrmActivities(True)
@@ -723,7 +727,10 @@ Public Class ActivityTests
         Assert.Contains("Δημητρίου Κώστας", f.lblStudentName.Text)
         ' Mono's RichTextBox reads the list's RTF (\ansicpg1253 with Greek letters written as they are)
         ' without the code page, so only the date of the activity can be read back.
-        Assert.Contains(Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("dd/MM/yyyy"), f.rtxtActivities.Text)
+        ' The class's activity under the whole-class heading, then the pupil's own under the pupil's.
+        Dim listed = f.rtxtActivities.Text.TrimEnd()
+        Assert.Equal(2, Split(listed, Global.Melvirel.MyModule.GetDateTimeFromSQLServer().ToString("dd/MM/yyyy")).Length - 1)
+        Assert.EndsWith("Own6202", listed)
         Assert.Contains("4.", f.rtxtActivities.Text)
 
         f.dgvStudents.CurrentRow.Selected = True
