@@ -134,7 +134,7 @@ Partial Public Class FrmActivities
                 SF.Alignment = StringAlignment.Near
                 RectF = New RectangleF(Left, Top, 150, 22)
                 e.Graphics.DrawString("Ημερομηνία: ", F12Regular, Brushes.Black, RectF, SF)
-                RectF = New RectangleF(RectF.Width, Top, 300, 22)
+                RectF = New RectangleF(Left + RectF.Width, Top, 300, 22)
                 ' CDate parses the stored text, and the day and month names follow the current
                 ' culture.
                 e.Graphics.DrawString(CDate(ActDate(0)).ToString("dddd, dd MMMM yyyy"), F12BoldUnderline, Brushes.Black, RectF, SF)
@@ -164,7 +164,7 @@ Partial Public Class FrmActivities
             e.Graphics.DrawString("Περίοδος: ", F12Regular, Brushes.Black, RectF, SF)
 
             SF.Alignment = StringAlignment.Near
-            RectF = New RectangleF(RectF.Width, Top, 100, 22)
+            RectF = New RectangleF(Left + RectF.Width, Top, 100, 22)
             e.Graphics.DrawString(ActPeriodFrom & " - " & ActPeriodTo, F12BoldUnderline, Brushes.Black, RectF, SF)
             Top += RectF.Height
 

@@ -609,6 +609,12 @@ Public Class ActivityTests
         Row(f, id).Selected = True
         Assert.NotNull(FormDriver.Printed(Sub() f.cmdPrintStudentList.PerformClick(), "Σχολείο"))
         Assert.NotNull(FormDriver.Printed(Sub() f.cmdPrintEntypoDrasis.PerformClick(), "Σχολείο"))
+        ' Previewed: the date and the periods stand 150 right of the margin, past their labels.
+        Dim page = CType(Absences.PreviewPages(Sub() f.cmdPrintStudentList.PerformClick()).First(), Drawing.Bitmap)
+        Dim values = page.Clone(New Drawing.Rectangle(200, 0, page.Width - 200, page.Height), page.PixelFormat)
+        Dim font As New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold Or Drawing.FontStyle.Underline)
+        Assert.True(Absences.Shows(values, CDate(today).ToString("dddd, dd MMMM yyyy"), font))
+        Assert.True(Absences.Shows(values, "99 - 99", font))
         f.Close()
         f.Dispose()
         FormDriver.NoErrors()
