@@ -75,7 +75,7 @@ Partial Public Class frmDeclareTest
                 Dim studentsQuery = From Students In Students_
                                     Group Join StudentChoices In StudentChoices_ On Students!StudentID Equals StudentChoices!StudentID Into Group
                                     From StudentChoices In Group.DefaultIfEmpty
-                                    Where Equals(lclTmOrSyndForTestSere, Students!Class)
+                                    Where Equals(lclTmOrSyndForTestSere, Students!Class) OrElse (StudentChoices IsNot Nothing AndAlso Equals(lclTmOrSyndForTestSere, StudentChoices!Choice))
                                     Order By Students!LastName, Students!FirstName
                                     Select Microsoft.VisualBasic.Right(CStr(Students!AM), AM_Length)
 

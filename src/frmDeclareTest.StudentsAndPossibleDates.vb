@@ -13,7 +13,7 @@ Partial Public Class frmDeclareTest
                                  Group Join StudentChoices In StudentChoices_
                                  On Students("StudentID") Equals StudentChoices("StudentID") Into Grouping = Group
                                  From x In Grouping.DefaultIfEmpty
-                                 Where Students("Class") = class_
+                                 Where Students("Class") = class_ OrElse (x IsNot Nothing AndAlso x("Choice") = class_)
                                  Order By Students("LastName"), Students("FirstName")
                                  Select AM = Students("AM"), LastName = Students("LastName"), FirstName = Students("FirstName"), [Class] = Students("Class")).Distinct
 

@@ -247,9 +247,9 @@ Public Class DeclareTestTests
     End Sub
 
     ''' <summary>
-    ''' The teacher also teaches the French group on Tuesdays: switching to it in the week view
-    ''' keeps the form working, and the day a test of class Α6 (pupil 6302's class) is returned
-    ''' is olive for the group.
+    ''' The teacher also teaches the French group on Tuesdays: switched to in the week view, the
+    ''' group lists the pupil who chose it with the group's test on Monday, and the Tuesday a test
+    ''' of the pupil's class is returned is olive; a group nobody chose yet opens without pupils.
     ''' </summary>
     <Fact>
     Public Sub WeekView_SwitchToTheGroup_MarksTheReturnDayOlive()
@@ -259,9 +259,9 @@ Public Class DeclareTestTests
         TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=@p0", Group)
         TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τρίτη', 1, N'Γαλλικά', @p1, N'Α6')", DeclareTestFixture.Maths, Group)
         Global.Melvirel.mdCopyTablesToPublicVar.CopyTableTimeTable_()
-        AddTest(DeclareTestFixture.ClassName, "Φυσική", DeclareTestFixture.Physics, tuesday.AddDays(-8), 3)
+        AddTest(DeclareTestFixture.ClassName, "Φυσική", DeclareTestFixture.Physics, tuesday.AddDays(-1), 3)
         TestHost.Sql("UPDATE tblDeclareTest SET tstRetDate=@p0 WHERE tstTmSynd=@p1", tuesday, DeclareTestFixture.ClassName)
-        Global.Melvirel.mdCopyTablesToPublicVar.CopytblDeclareTestTable_()
+        AddTest(Group, "Γαλλικά", DeclareTestFixture.Physics, tuesday.AddDays(-1), 4)
         Dim f As New Global.Melvirel.frmDeclareTest
         Try
             f.Show()
@@ -269,8 +269,17 @@ Public Class DeclareTestTests
             f.cmdShowWeek.PerformClick()
             f.dgvClassesITeach.CurrentCell = RowOf(f.dgvClassesITeach, "Τμήμα/Συνδιδασκαλία", Group).Cells(0)
             Pump()
+            Dim week = CType(f.dgvStudents.DataSource, DataTable)
+            Assert.Equal({"6302"}, week.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("AM"))).ToArray())
+            Assert.Equal("Γαλλικά", week.Rows(0)(tuesday.AddDays(-1).ToString("dddd, dd/MM")).ToString())
             Dim day = f.dgvAllOrAvailableDates.Rows.Cast(Of DataGridViewRow).First(Function(r) CDate(r.Cells("Ημερομηνία").Value) = tuesday)
             Assert.Equal("Olive", day.Cells(0).Style.BackColor.Name)
+            TestHost.Sql("DELETE FROM StudentChoices WHERE Choice=@p0", Group)
+            Global.Melvirel.mdCopyTablesToPublicVar.CopyTableStudentChoices_()
+            f.dgvClassesITeach.CurrentCell = f.dgvClassesITeach.Rows(0).Cells(0)
+            f.dgvClassesITeach.CurrentCell = RowOf(f.dgvClassesITeach, "Τμήμα/Συνδιδασκαλία", Group).Cells(0)
+            Pump()
+            Assert.Equal(0, f.dgvStudents.RowCount)
             Assert.Equal(Cursors.Default, f.Cursor)
             FormDriver.NoErrors()
         Finally
