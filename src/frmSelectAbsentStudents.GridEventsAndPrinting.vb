@@ -164,12 +164,8 @@ Partial Public Class frmSelectAbsentStudents
 
     Private Sub BwDeleteAbsents_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwDeleteAbsents.DoWork
 
-        ' Waits until the save worker is idle, so the delete statement does not run alongside the
-        ' save.
-        While bwSaveAbsents.IsBusy
-            System.Windows.Forms.Application.DoEvents()
-        End While
-
+        ' The save worker waits for this one, so this one does not wait for the save: each waiting
+        ' on the other would never end. The delete runs first.
         Dim MyString As String = CType(e.Argument, String)
         Dim iRowsAffected As Integer = -10
         Call RunSqlAccessR(MyString, iRowsAffected, TblType.noDataTable)

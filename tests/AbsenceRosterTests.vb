@@ -8,7 +8,7 @@ Namespace Absences
 
     ''' <summary>
     ''' frmSelectAbsentStudents' roster beyond the save: the week tooltip of a student's row and the
-    ''' COVID tests (the expired ones marked, the link to frmCovid_Test).
+    ''' COVID tests (the expired ones marked, the link to frmCovid_Test), the delete and save workers.
     ''' </summary>
     Public Class AbsenceRosterTests
         Private Shared ReadOnly Monday As New Date(2026, 3, 9)
@@ -131,6 +131,32 @@ Namespace Absences
                 f.Dispose()
             End Try
             Assert.Equal({8721}, marked)
+        End Sub
+
+        ''' <summary>
+        ''' The roster's two workers started together, the delete and then the save of a period: both
+        ''' finish within a minute (the watchdog), the old absence deleted and the new one saved.
+        ''' </summary>
+        <Fact>
+        Public Sub FrmSelectAbsentStudents_DeleteAndSaveWorkersBothFinish()
+            Const Teacher As String = "Κατάλογος Εργάτες"
+            Login(Teacher)
+            ClearTeacher(Teacher)
+            Dim id = AddStudent(8731, "Θεοδώρου", "Θάλεια", "Τ7Δ")
+            AddAbsence(8731, Monday, 1, "Τ7Δ", "Φυσική", Teacher)
+            Using d As New frmSelectAbsentStudents
+                d.bwDeleteAbsents.RunWorkerAsync("DELETE FROM Absence WHERE StudentID=" & id & " AND Period=1")
+                d.bwSaveAbsents.RunWorkerAsync("INSERT INTO Absence (StudentID, AbDate, TmSynd, Subject, Period, Teacher) VALUES (" & id & ", '" & Monday.ToString("yyyy/MM/dd") & "', N'Τ7Δ', N'Φυσική', 2, N'" & Teacher & "')")
+                Dim until = DateTime.Now.AddMinutes(1)
+                While (d.bwDeleteAbsents.IsBusy OrElse d.bwSaveAbsents.IsBusy) AndAlso DateTime.Now < until
+                    Application.DoEvents()
+                End While
+                Dim hung = d.bwDeleteAbsents.IsBusy OrElse d.bwSaveAbsents.IsBusy
+                ' Idle workers in their place end the loops of workers that wait on each other.
+                If hung Then d.bwDeleteAbsents = New ComponentModel.BackgroundWorker : d.bwSaveAbsents = New ComponentModel.BackgroundWorker
+                Assert.False(hung, "The workers were still running after a minute.")
+            End Using
+            Assert.Equal({2}, Sql("SELECT Period FROM Absence WHERE StudentID=@p0", id).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("Period"))).ToArray())
         End Sub
 
         ''' <summary>
