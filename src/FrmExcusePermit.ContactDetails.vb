@@ -205,7 +205,7 @@ Partial Public Class FrmExcusePermit
                     rtbContactDetails_In_Out.AppendText(dtEssentialContactInfo.Rows(0).Item("F_MobPhone"))
                     ' DefaultTel 2 or 5 marks the father's mobile for SMS. Value 5 is shared with
                     ' the mother's check, so it marks both parents.
-                    If dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 2 Or dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 5 Then rtbContactDetails_In_Out.AppendText(" (SMS)")
+                    If Not IsDBNull(dtEssentialContactInfo.Rows(0).Item("DefaultTel")) AndAlso (dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 2 Or dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 5) Then rtbContactDetails_In_Out.AppendText(" (SMS)")
                 Else : rtbContactDetails_In_Out.AppendText(" - ")
                 End If
 
@@ -292,7 +292,7 @@ Partial Public Class FrmExcusePermit
                 If dtEssentialContactInfo.Rows(0).Item("M_MobPhone").ToString <> "" Then
                     rtbContactDetails_In_Out.AppendText(dtEssentialContactInfo.Rows(0).Item("M_MobPhone"))
                     ' DefaultTel 3 or 5 marks the mother's mobile for SMS.
-                    If dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 3 Or dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 5 Then rtbContactDetails_In_Out.AppendText(" (SMS)")
+                    If Not IsDBNull(dtEssentialContactInfo.Rows(0).Item("DefaultTel")) AndAlso (dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 3 Or dtEssentialContactInfo.Rows(0).Item("DefaultTel") = 5) Then rtbContactDetails_In_Out.AppendText(" (SMS)")
                 Else : rtbContactDetails_In_Out.AppendText(" - ")
                 End If
 
