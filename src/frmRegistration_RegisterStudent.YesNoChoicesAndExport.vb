@@ -315,7 +315,7 @@ Partial Public Class frmRegistration_RegisterStudent
 				  WHEN DefaultTel=2 THEN F_MobPhone
 				  WHEN DefaultTel=3 THEN M_MobPhone
                     WHEN DefaultTel=5 THEN M_MobPhone
-				  ELSE 0 
+				  ELSE '0' 
 				  END AS [Κινητό SMS]
       ,[stEmail] AS [e-Mail (1) - Μαθητή]
       ,[F_Email] AS [e-Mail (2) - Πατέρα]

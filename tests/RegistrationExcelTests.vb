@@ -44,6 +44,7 @@ Public Class RegistrationExcelTests
     Public Sub ExportToExcel_ThisYearsRegistrations()
         RegistrationHost.Seed()
         SeedStudent(8201, "Ζαχαρίου", "Ελένη")
+        TestHost.Sql("UPDATE tblRegistration_Students SET M_MobPhone=N'+357 9982012' WHERE AM=8201")
         Dim f As New frmRegistration_RegisterStudent
         f.Show()
         Application.DoEvents()
@@ -59,7 +60,7 @@ Public Class RegistrationExcelTests
             Assert.Equal("Β3", Cell(r, "8201", "Τμήμα"))
             Assert.Equal(RegistrationHost.SchoolYear(), Cell(r, "8201", "Σχ. Έτος Εγγραφής"))
             Assert.Equal("TRUE", Cell(r, "8201", "Πολύτεκνη Οικ."))
-            Assert.Equal("9982012", Cell(r, "8201", "Κινητό SMS"))
+            Assert.Equal("+357 9982012", Cell(r, "8201", "Κινητό SMS"))
             Assert.Equal("2011/03/04", Cell(r, "8201", "Ημ/νία Γέννησης"))
             Assert.Equal("", Cell(r, "8201", "Ημ/νία Εγγραφής - (Επανεγγραφή)"))
         End Using
