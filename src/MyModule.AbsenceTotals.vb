@@ -89,8 +89,8 @@ Partial Module MyModule
                   Group By Absence_DelayID = Absence_Delay("Absence_DelayID") Into Group, Count()
                   Select Group.Count()).Count
 
-        ' These are late arrivals on the same student, date and period as an absence. Subtracting
-        ' them keeps such a period from counting twice.
+        ' These are late arrivals on the same student, date and period as an absence, each counted
+        ' above (the same filters). Subtracting them keeps such a period from counting twice.
         count3 = (From Absence_Delay In aDelayTable
                       Join Absence In Absence_
                       On Absence_Delay("AbDate") Equals Absence("AbDate") _
@@ -100,7 +100,12 @@ Partial Module MyModule
                      AndAlso If(Subject IsNot Nothing, Absence_Delay("Subject") = Subject, 1 = 1) _
                     AndAlso If(FromDateSpecified, Absence_Delay("AbDate") >= FromDate, 1 = 1) _
                     AndAlso If(ToDateSpecified, Absence_Delay("AbDate") <= ToDate, 1 = 1) _
-                    AndAlso Absence_Delay("Period") <> 0
+                    AndAlso Absence_Delay("Period") <> 0 _
+                    AndAlso Absence_Delay("AbJustification") <> "Απόβαση" _
+                    AndAlso Absence_Delay("AbJustification") <> "Αποβολή" _
+                    AndAlso Absence_Delay("AbJustification") <> "Δικαιολογημένη Ιατρού" _
+                    AndAlso Absence_Delay("AbJustification") <> "Δικαιολογημένη Γονέα/Κηδεμόνα" _
+                    AndAlso If(WritingEntry = "2ο Τετράμηνο", Absence_Delay.Field(Of Date)("AbDate").Year = Year(ToDate), 1 = 1)
                      Group By Absence_DelayID = Absence_Delay("Absence_DelayID") Into Group, Count()
                      Select Group.Count()).Count
 

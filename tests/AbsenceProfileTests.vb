@@ -166,7 +166,8 @@ Namespace Absences
             ' a period with one it does not.
             Sql("INSERT INTO Absence_Delay (StudentID, AbDate, TmSynd, Subject, Period, Teacher, Delay) VALUES (@p0, @p1, N'Τ96', N'Φυσική', 5, @p2, 0)", id, Monday, Teacher)
             Sql("INSERT INTO Absence_Delay (StudentID, AbDate, TmSynd, Subject, Period, Teacher, Delay) VALUES (@p0, @p1, N'Τ96', N'Φυσική', 1, @p2, 0)", id, Monday, Teacher)
-            ' A period justified by a doctor or a parent does not count as an absence.
+            Sql("INSERT INTO Absence_Delay (StudentID, AbDate, TmSynd, Subject, Period, Teacher, Delay) VALUES (@p0, @p1, N'Τ96', N'Φυσική', 2, @p2, 0)", id, Monday, Teacher)
+            ' A period justified by a doctor or a parent does not count as an absence, nor as lateness.
             Sql("INSERT INTO tblJustifyAbsence (StudentID, Period, AbDate, AbJustification) VALUES (@p0, 1, @p1, N'Αδικαιολόγητη')", id, Monday)
             Sql("INSERT INTO tblJustifyAbsence (StudentID, Period, AbDate, AbJustification) VALUES (@p0, 2, @p1, N'Δικαιολογημένη Ιατρού')", id, Monday)
             LoadTables()
