@@ -1,6 +1,6 @@
 Module CreateStoredProcedures
     Private ReadOnly dbUserName As String = "DatabaseLogin"
-    Private ReadOnly ProcedureVersion As Integer = 10
+    Private ReadOnly ProcedureVersion As Integer = 11
     Public Function CreateStoredProcedure()
         Try
             Dim CreateSPs As Boolean = True
@@ -105,7 +105,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " AS " &
                                  " SET NOCOUNT ON; " &
                                  " SELECT SchoolName, SchoolYear FROM Settings; " &
-                                 " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -116,7 +116,7 @@ Module CreateStoredProcedures
                                   " exec(' ALTER PROCEDURE " & ProcedureName & " AS " &
                                   " SET NOCOUNT ON; " &
                                   " SELECT GETDATE() AS CurrentDateTime; " &
-                                  " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                  " ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -127,7 +127,7 @@ Module CreateStoredProcedures
                                  "exec(' ALTER PROCEDURE " & ProcedureName & " AS " &
                                  " SET NOCOUNT ON; " &
                                  " SELECT SchoolType, per7, per8, days8 FROM Settings " &
-                                 " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -138,7 +138,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " AS " &
                                  " SET NOCOUNT ON; " &
-                                 " Select UserName, userPMP FROM tblUsers WHERE UserName<>''Admin'' ORDER BY UserName ASC; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
+                                 " Select UserName, userPMP FROM tblUsers WHERE UserName<>''Admin'' ORDER BY UserName ASC; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -149,7 +149,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PID nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT PID, CurrentRoom, CurrentRoomCount, CurrentTeacher, CurrentTeacherCount FROM tblComputerUsers Where PID=@PID  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " SELECT PID, CurrentRoom, CurrentRoomCount, CurrentTeacher, CurrentTeacherCount FROM tblComputerUsers Where PID=@PID  ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -160,7 +160,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @FullName nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName=@FullName)  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName=@FullName)  ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -171,7 +171,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @Day nvarchar(255), @Period int, @Room nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName IN (SELECT TeacherName FROM TimeTable WHERE Day=@Day AND Period=@Period AND Room=@Room))  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
+                                 " SELECT UserName FROM tblUsers WHERE userPMP IN (SELECT PMP FROM Teachers WHERE FullName IN (SELECT TeacherName FROM TimeTable WHERE Day=@Day AND Period=@Period AND Room=@Room))  ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -182,7 +182,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @UserName nvarchar(255), @userPassword nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT * FROM tblUsers WHERE ((UserName=@UserName) AND (userPassword=@userPassword) AND (userApproved=1));  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
+                                 " SELECT * FROM tblUsers WHERE ((UserName=@UserName) AND (userPassword=@userPassword) AND (userApproved=1));  ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -193,7 +193,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @UserName nvarchar(255), @userPassword nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE ((UserName= @UserName) AND (userPassword=@userPassword) AND (userApproved=1))  ) SELECT enc_key, sqllogin, sqlpassword FROM tblCredentials  GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE ((UserName= @UserName) AND (userPassword=@userPassword) AND (userApproved=1))  ) SELECT enc_key, sqllogin, sqlpassword FROM tblCredentials  ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -207,7 +207,7 @@ Module CreateStoredProcedures
                                  " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) " &
                                  "BEGIN " &
                                  "SET @ActDate= ''%'' + @ActDate + ''%'' ; " &
-                                 "Select Activities_ActAM.ActivityID, Activities_ActAM.ActAM FROM Activities_ActAM Join Activities on Activities.ActivityID=Activities_ActAM.ActivityID WHERE(ActDate Like @ActDate) AND Activities_ActAM.ActAM IN (@ActAM) GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 "Select Activities_ActAM.ActivityID, Activities_ActAM.ActAM FROM Activities_ActAM Join Activities on Activities.ActivityID=Activities_ActAM.ActivityID WHERE(ActDate Like @ActDate) AND Activities_ActAM.ActAM IN (@ActAM) END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -220,7 +220,7 @@ Module CreateStoredProcedures
                                  " @xGUID nvarchar(255), @ReportingTeacherName varchar(255), @ReportingTeacherSpecialty varchar(255), @RoomFullName varchar(255), @RoomCodeName varchar(255), @DeviceType int, @DeviceNameAsReported varchar(255), @ReportDate datetime, @SeenDate datetime, @ReportedProblem int, @ReportedProblemDescription varchar(MAX), @ResponsibleTeacherName varchar(255), @SeenByTeacher bit, @SeenByTeacherTeacherName varchar(255), @MarkedAsFinished bit, @MarkedAsFinishedTeacherName varchar(255), @MarkedAsFinishedComments varchar(MAX), @MarkedAsFinishedDate datetime " &
                                  " AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -237,7 +237,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblemsID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -256,7 +256,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblems_SolutionID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -269,7 +269,7 @@ Module CreateStoredProcedures
                                  " @xGUID nvarchar(255), @tblPCProblems_ReportedProblemID int, @DeviceTypeAsSolved int, @DeviceNameAsSolved varchar(255), @DeviceSerialNumber varchar(255), @ReportedProblemAsSolved int, @RespondedTeacherName varchar(255), @DiagnosedProblem varchar(max), @Solution varchar(max), @SolvedDate date, @TimeSpent datetimeoffset(7) " &
                                  " AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_LoadPCProblemPending()
@@ -284,7 +284,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @xGUID nvarchar(255), @PCProblemsID int AS" &
                                  " SET NOCOUNT ON; " &
-                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; END')"
+                                 " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) BEGIN " & SQLString & " END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_FilltblUserSpecialty()
@@ -361,7 +361,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & "  " &
                                  "  " & "AS" &
                                  " SET NOCOUNT ON; " &
-                                 "  " & InnerSQLstring & " GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 "  " & InnerSQLstring & " ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)
@@ -373,7 +373,7 @@ Module CreateStoredProcedures
                                  " @CurrentUserPMP nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
                                  " SELECT * FROM Teachers WHERE (PMP IS Null) OR (PMP='''') OR (PMP=@CurrentUserPMP) " &
-                                 " OR (PMP NOT IN (SELECT userPMP FROM tblUsers)) ORDER BY FullName; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " OR (PMP NOT IN (SELECT userPMP FROM tblUsers)) ORDER BY FullName; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectTeacherByPMP()
@@ -382,7 +382,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PMP nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT * FROM Teachers WHERE PMP=@PMP; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " SELECT * FROM Teachers WHERE PMP=@PMP; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectTeacherTimeTable()
@@ -391,7 +391,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @TeacherName nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT * FROM TimeTable WHERE TeacherName = @TeacherName; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " SELECT * FROM TimeTable WHERE TeacherName = @TeacherName; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_DeletePMP()
@@ -400,7 +400,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PMP nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " UPDATE Teachers SET PMP = '''' WHERE PMP= @PMP; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " UPDATE Teachers SET PMP = '''' WHERE PMP= @PMP; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_UpdatePMP()
@@ -409,7 +409,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @PMP nvarchar(255), @TeacherID nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " UPDATE Teachers SET PMP = @PMP WHERE TeacherID= @TeacherID; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " UPDATE Teachers SET PMP = @PMP WHERE TeacherID= @TeacherID; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectPMPByID()
@@ -418,7 +418,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " @TeacherID nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
-                                 " SELECT PMP FROM Teachers WHERE TeacherID= @TeacherID; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " SELECT PMP FROM Teachers WHERE TeacherID= @TeacherID; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_RegUser()
@@ -428,7 +428,7 @@ Module CreateStoredProcedures
                                  " @UserName nvarchar(255), @userFirstName nvarchar(255), @userLastName nvarchar(255), @userPMP nvarchar(255), @userSpecialty nvarchar(255), @userPassword nvarchar(255), @userPrivilages nvarchar(255), @Ver int, @TeMobile varchar(25), @userEmail nvarchar(255), @YPPANemail nvarchar(255) AS " &
                                  " SET NOCOUNT ON; " &
                                  " INSERT INTO tblUsers ( UserName, userFirstName, userLastName, userPMP, userSpecialty, userPassword, userPrivilages, xGUID, Ver, TeMobile, userEmail, YPPANemail) SELECT @UserName, " &
-                                 " @userFirstName, @userLastName, @userPMP, @userSpecialty, @userPassword, @userPrivilages, '''', @Ver, @TeMobile, @userEmail, @YPPANemail; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ')"
+                                 " @userFirstName, @userLastName, @userPMP, @userSpecialty, @userPassword, @userPrivilages, '''', @Ver, @TeMobile, @userEmail, @YPPANemail; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
     End Sub
     Private Sub CreateProcedure_SelectAllStudentUsers()
@@ -437,7 +437,7 @@ Module CreateStoredProcedures
                                  " exec(' ALTER PROCEDURE " & ProcedureName & " " &
                                  " AS " &
                                  " SET NOCOUNT ON; " &
-                                 " Select StudentUserName FROM tblStudentUsers ORDER BY StudentUserName ASC; GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; ') "
+                                 " Select StudentUserName FROM tblStudentUsers ORDER BY StudentUserName ASC; ') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & "; "
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)

@@ -750,6 +750,10 @@ Partial Public Class SqlEngine
     Private Sub RecordPermission(s As SecurityStatement, f As Frame)
         Dim cat = CatalogOf(f)
         Dim state = If(TypeOf s Is GrantStatement, "GRANT", If(TypeOf s Is DenyStatement, "DENY", "REVOKE"))
+        ' As on SQL Server, only the administrator or a user in db_owner or db_securityadmin may grant.
+        If Not String.Equals(f.Session.Login, _adminLogin, StringComparison.OrdinalIgnoreCase) AndAlso IsNull(cat.Scalar("SELECT m.member FROM __rolemembers m JOIN __principals p ON p.name=m.member WHERE p.kind='U' AND p.login_name=@a0 AND m.role IN ('db_owner','db_securityadmin')", f.Session.Login)) Then
+            Throw New SqlServerError(4613, "Grantor does not have GRANT permission.")
+        End If
         Dim obj = If(s.SecurityTargetObject IsNot Nothing AndAlso s.SecurityTargetObject.ObjectName IsNot Nothing, String.Join(".", s.SecurityTargetObject.ObjectName.MultiPartIdentifier.Identifiers.Select(Function(x) x.Value)), Nothing)
         For Each p In s.Permissions
             Dim perm = String.Join(" ", p.Identifiers.Select(Function(x) x.Value.ToUpperInvariant()))
