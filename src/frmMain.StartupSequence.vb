@@ -367,9 +367,9 @@ Partial Public Class frmMain
                 ' The period must lie strictly between 0 and dailyPeriods.
                 If Not showingOwner And Location <> "" And hr > 0 And hr < dailyPeriods Then
                     Dim DayName As String = GetDayNameByDate(GetDateTimeFromSQLServer())
-                    ' Rows are filtered only by today's day name. The message shows when there are
-                    ' none.
-                    Dim RemainingPeriods = From TimeTable In TimeTable_ Where TimeTable("Day") = DayName Select Period = TimeTable("Period"), TeacherName = TimeTable("TeacherName"), Subject = TimeTable("Subject"), TmSynd = TimeTable("TmSynd")
+                    ' Today's lessons in this room after the current period. The message shows when
+                    ' there are none.
+                    Dim RemainingPeriods = From TimeTable In TimeTable_ Where TimeTable("Day") = DayName AndAlso TimeTable("Room") = Location AndAlso TimeTable("Period") > hr Select Period = TimeTable("Period"), TeacherName = TimeTable("TeacherName"), Subject = TimeTable("Subject"), TmSynd = TimeTable("TmSynd")
                     If RemainingPeriods.Count = 0 Then
                         MsgBox("Σύμφωνα με το ωρολόγιο πρόγραμμα του σχολείου, η συγκεκριμένη αίθουσα δεν θα χρησιμοποιηθεί ξανά για σήμερα." + vbNewLine + vbNewLine + "Σας παρακαλώ όπως με την αποχώρησή σας κλείσετε όλες τις ηλεκτρονικές συσκευές που υπάρχουν στην αίθουσα (Η/Υ, Βιντεοπροβολέα, Κλιματιστικό κ.λπ.)", MsgBoxStyle.Information, "Κλείσιμο ηλεκτρονικών συσκευών")
                     End If
