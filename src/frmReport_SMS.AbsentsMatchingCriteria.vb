@@ -16,7 +16,8 @@ Partial Public Class frmReport_SMS
     End Function
 
     ''' <summary>
-    ''' Builds the report of students absent in AbPeriods, which must hold at least one element.
+    ''' Builds the report of students absent in AbPeriods. With AtLeastOneAb, a Nothing AbPeriods
+    ''' means every period.
     ''' An empty AbDate means every date in Absence_. The result is a DataTable whose rows are
     ''' sorted only through its DefaultView.
     ''' </summary>
@@ -31,8 +32,8 @@ Partial Public Class frmReport_SMS
         '----------------------------------------------------------------------------
         Dim GetAbsents_ = From Absence In Absence_ Join Students In Students_
                           On Absence("StudentID") Equals Students("StudentID")
-                          Where If(Not IsNothing(AbPeriods) AndAlso AbPeriods.Length > 1,
-                          AbPeriods.Contains(CInt(Absence("Period"))),
+                          Where If(IsNothing(AbPeriods) OrElse AbPeriods.Length > 1,
+                          IsNothing(AbPeriods) OrElse AbPeriods.Contains(CInt(Absence("Period"))),
                           CInt(Absence("Period")) = AbPeriods(0)) AndAlso If(AbDate <> "",
                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit,
                           ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
@@ -54,8 +55,8 @@ Partial Public Class frmReport_SMS
                           ).Distinct.ToList
 
         ' With AtLeastOneAb set, the any-period list above is returned as it is, and PrPeriods
-        ' and AtLeastOnePr have no effect. Here the list is rebuilt with a fixed excuse
-        ' filter: without a date, NoExcuse rows are dropped whatever ShowExcusePermit says.
+        ' and AtLeastOnePr have no effect. Here the list is rebuilt with the same excuse
+        ' filter as above.
         If Not AtLeastOneAb Then
 
             '----------------------------------------------------------------------------
@@ -66,7 +67,7 @@ Partial Public Class frmReport_SMS
                           Where If(Not IsNothing(AbPeriods) AndAlso AbPeriods.Length > 1,
                           AbPeriods.Contains(CInt(Absence("Period"))),
                           CInt(Absence("Period")) = AbPeriods(0)) AndAlso If(AbDate <> "",
-                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                          CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
             GetAbsents = (From a In GetAbsents_
                           Select StudentID = a.Students("StudentID"),
@@ -88,7 +89,7 @@ Partial Public Class frmReport_SMS
                     GetAbsents_ = From Absence In Absence_ Join Students In Students_
                                   On Absence("StudentID") Equals Students("StudentID")
                                   Where CInt(Absence("Period")) = AbPeriods(0) AndAlso If(AbDate <> "",
-                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
                     Dim GetAbsentsStudents = (From a In GetAbsents_
                                               Select StudentID = a.Students("StudentID"),
@@ -110,7 +111,7 @@ Partial Public Class frmReport_SMS
                                            On Absence("StudentID") Equals Students("StudentID")
                                            Where CInt(Absence("Period")) = AbPeriods(p) AndAlso
                                            GetAbsentsNewPeriod.Contains(Absence("StudentID")) AndAlso If(AbDate <> "",
-                                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                                           CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
                         GetAbsentsStudents = (From a In GetAbsents__
                                               Select StudentID = a.Students("StudentID"),
@@ -128,7 +129,7 @@ Partial Public Class frmReport_SMS
                                   On Absence("StudentID") Equals Students("StudentID")
                                   Where AbPeriods.Contains(CInt(Absence("Period"))) AndAlso
                                   GetAbsentsNewPeriod.Contains(Absence("StudentID")) AndAlso If(AbDate <> "",
-                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> ExcusePermitDateEnum.NoExcuse)
+                                  CDate(Absence("AbDate")) = CDate(AbDate), ExcusePermit(Absence, ExcusePermitColumn) <> If(ShowExcusePermit, ExcusePermitDateEnum.NoExcuse, ExcusePermitDateEnum.ExcusePermit))
 
                     GetAbsents = (From a In GetAbsents_
                                   Select StudentID = a.Students("StudentID"),
@@ -209,9 +210,9 @@ Partial Public Class frmReport_SMS
 
             End If
 
-            ' This filter runs whether or not AtLeastOnePr is set. It keeps only students
-            ' present in every period of PrPeriods.
-            If Not IsNothing(PrPeriods) Then
+            ' Without AtLeastOnePr, this filter keeps only students present in every period
+            ' of PrPeriods.
+            If Not AtLeastOnePr AndAlso Not IsNothing(PrPeriods) Then
 
                 Dim AbsentsIDs = (From q In GetAbsents Select q.StudentID Distinct).ToList
 

@@ -420,9 +420,12 @@ Public Class SmsTests
             Assert.Equal("2", f.lblSMSperMessage.Text)
             Assert.Equal("2", f.lblTotalSMS.Text)
             Assert.Equal(0.1, CDbl(f.lblCost.Text), 6)
-            ' Past the WebSMS limit of 459 the text is cut back to it.
+            ' Past the WebSMS limit of 459 the text is cut back to it. The father's number typed again
+            ' is one more recipient but the same phone: 3 parts to 1 phone.
+            f.txtExtraNumbers.Text = FatherPhone
             f.txtSMS.Text = New String("β"c, 470)
             Assert.Equal(459, f.txtSMS.Text.Length)
+            Assert.Equal("3", f.lblTotalSMS.Text)
             Assert.Contains(Messages, Function(m) m.Contains("Έχετε φτάσει στο μέγιστο αριθμό χαρακτήρων"))
             f.Close()
             f.Dispose()
@@ -726,6 +729,21 @@ Public Class SmsTests
                 Assert.Equal("1", f.lblTotStudents.Text)
                 ' The day's absence SMS, as frmMain's BwAutoSMS sends it (the form's own button is hidden).
                 f.SendSMSDayAbsence(now)
+                ' With no date (no caller gives none yet) and permits not shown, the unexcused absence stays.
+                Assert.Equal(1, CType(CallPrivate(f, "GetAbsentsMatchingCriteria", New Integer() {1}, Nothing, False, False, "", False), DataTable).Rows.Count)
+                ' «Absent 1 or more periods» with the period box left empty, as the SMS preview asks it.
+                Assert.Equal(1, CType(CallPrivate(f, "GetAbsentsMatchingCriteria", Nothing, Nothing, False, True, f.dtpTotals.Value.ToString("yyyy/MM/dd"), True), DataTable).Rows.Count)
+                ' Also absent in period 3, present in period 2 (when a classmate's absence shows Β3 met):
+                ' dropped for «present in 2,3», kept once «at least one presence» is ticked.
+                Dim abs = Global.Melvirel.mdCopyTablesToPublicVar.Absence_
+                abs.Rows.Add(abs.Rows(0).ItemArray)("Period") = 3
+                Dim mate = abs.Rows.Add(abs.Rows(0).ItemArray)
+                mate("Period") = 2
+                mate("StudentID") = -1
+                f.txtPrForPeriod.Text = "2,3"
+                Assert.Equal("0", f.lblTotStudents.Text)
+                f.chkAtleastOnePr.Checked = True
+                Assert.Equal("1", f.lblTotStudents.Text)
                 f.Close()
                 f.Dispose()
             Finally
