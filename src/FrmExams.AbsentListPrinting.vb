@@ -282,9 +282,7 @@ Partial Public Class FrmExams
         AddHandler PrintDocument1.PrintPage, AddressOf PrintAbsentsOverview_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler PrintDocument1.BeginPrint, Sub(s, ev)
-                                                  PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                              End Sub
+        AddHandler PrintDocument1.BeginPrint, AddressOf ResetReportCounters
 
         Dim PDialog As New PrintDialog
         PrintDocument1.DefaultPageSettings.Landscape = False

@@ -553,9 +553,7 @@ Partial Public Class FrmExams
         AddHandler printDoc.PrintPage, AddressOf PrintAbsentsPerSubjectPerSelectedDate_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler printDoc.BeginPrint, Sub(s, ev)
-                                            PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                        End Sub
+        AddHandler printDoc.BeginPrint, AddressOf ResetReportCounters
 
         ' Create a new PrintDialog object
         Dim printDialog1 As New PrintDialog()

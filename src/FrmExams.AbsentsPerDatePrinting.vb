@@ -270,9 +270,7 @@ Partial Public Class FrmExams
         AddHandler prtdoc.PrintPage, AddressOf Me.PrintAbsentsPerSelectedSubject_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler prtdoc.BeginPrint, Sub(s, ev)
-                                          PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                      End Sub
+        AddHandler prtdoc.BeginPrint, AddressOf ResetReportCounters
 
         Dim dlgSettings As New PrintDialog
 

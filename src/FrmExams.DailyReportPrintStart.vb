@@ -17,9 +17,7 @@ Partial Public Class FrmExams
         AddHandler docToPrint.PrintPage, AddressOf PrintDocumentDailyReport3_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler docToPrint.BeginPrint, Sub(s, ev)
-                                              PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                          End Sub
+        AddHandler docToPrint.BeginPrint, AddressOf ResetReportCounters
 
         'Find the default A4 paper in printer paper sizes.
         For i As Integer = 0 To docToPrint.DefaultPageSettings.PrinterSettings.PaperSizes.Count - 1
@@ -49,6 +47,14 @@ Partial Public Class FrmExams
         End If
         dlgSettings.Dispose()
         docToPrint.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' BeginPrint handler of the reports that page through LastRec to LastRec4, AA2_Count and
+    ''' LastRoomRec: each rendering, the preview's or a print from it, starts at the first page.
+    ''' </summary>
+    Private Sub ResetReportCounters(sender As Object, e As System.Drawing.Printing.PrintEventArgs)
+        PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
     End Sub
 
 End Class

@@ -273,9 +273,7 @@ Partial Public Class FrmExams
         AddHandler pd.PrintPage, AddressOf Me.PrintReceiveReturn_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler pd.BeginPrint, Sub(s, ev)
-                                      PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                  End Sub
+        AddHandler pd.BeginPrint, AddressOf ResetReportCounters
         Dim dlg As New System.Windows.Forms.PrintDialog
         pd.DefaultPageSettings.Landscape = True
         Dim dr As DialogResult

@@ -283,9 +283,7 @@ Partial Public Class FrmExams
         AddHandler PrintDoc.PrintPage, AddressOf Me.PrintReturned_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler PrintDoc.BeginPrint, Sub(s, ev)
-                                            PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                        End Sub
+        AddHandler PrintDoc.BeginPrint, AddressOf ResetReportCounters
         'Δημιουργείται το παράθυρο διαλόγου εκτύπωσης, ώστε ο χρήστης να μπορεί
         'να αλλάξει τις ρυθμίσεις της εκτύπωσης όπως Χ αντίγραφα,
         'συγκεκριμένη σελίδα κ.α.

@@ -104,9 +104,7 @@ Partial Public Class FrmExams
         AddHandler PrDoc.PrintPage, AddressOf PrintDocumentDailyBlackBoardReport_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler PrDoc.BeginPrint, Sub(s, ev)
-                                         PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                     End Sub
+        AddHandler PrDoc.BeginPrint, AddressOf ResetReportCounters
         Dim PrDl As New PrintDialog
 
         Dim I As Integer

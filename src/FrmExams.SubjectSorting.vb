@@ -365,9 +365,7 @@ Partial Public Class FrmExams
         AddHandler doc.PrintPage, AddressOf PrintParalaviParadosi_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler doc.BeginPrint, Sub(s, ev)
-                                       PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
-                                   End Sub
+        AddHandler doc.BeginPrint, AddressOf ResetReportCounters
 
         'Default page: A4
         Dim pd As New PrintDialog()
