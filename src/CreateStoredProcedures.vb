@@ -1,6 +1,6 @@
 Module CreateStoredProcedures
     Private ReadOnly dbUserName As String = "DatabaseLogin"
-    Private ReadOnly ProcedureVersion As Integer = 11
+    Private ReadOnly ProcedureVersion As Integer = 12
     Public Function CreateStoredProcedure()
         Try
             Dim CreateSPs As Boolean = True
@@ -207,7 +207,7 @@ Module CreateStoredProcedures
                                  " If EXISTS(SELECT * FROM tblUsers WHERE (xGUID= @xGUID) AND (@xGUID<>'''')) " &
                                  "BEGIN " &
                                  "SET @ActDate= ''%'' + @ActDate + ''%'' ; " &
-                                 "Select Activities_ActAM.ActivityID, Activities_ActAM.ActAM FROM Activities_ActAM Join Activities on Activities.ActivityID=Activities_ActAM.ActivityID WHERE(ActDate Like @ActDate) AND Activities_ActAM.ActAM IN (@ActAM) END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
+                                 "Select Activities_ActAM.ActivityID, Activities_ActAM.ActAM FROM Activities_ActAM Join Activities on Activities.ActivityID=Activities_ActAM.ActivityID WHERE(ActDate Like @ActDate) AND Activities_ActAM.ActAM IN (SELECT value FROM STRING_SPLIT(@ActAM, '','')) END') GRANT EXECUTE ON " & ProcedureName & " TO " & dbUserName & ";"
         RunSqlAccessR(cnstring, -10, 0)
         cnstring = "GRANT EXECUTE ON " & ProcedureName & " TO [DatabaseLogin]"
         RunSqlAccessR(cnstring, -10, 0)

@@ -1234,6 +1234,18 @@ Friend Class Translator
                 Dim v = Frame.GetVar(vt.Variable.Name)
                 If Not v.IsTable Then Throw New SqlServerError(1087, "Must declare the table variable """ & vt.Variable.Name & """.")
                 Return AddTableSource(v.Table, If(vt.Alias IsNot Nothing, vt.Alias.Value, vt.Variable.Name), sc)
+            Case TypeOf tr Is GlobalFunctionTableReference AndAlso DirectCast(tr, GlobalFunctionTableReference).Name.Value.Equals("STRING_SPLIT", StringComparison.OrdinalIgnoreCase)
+                ' STRING_SPLIT(text, separator): one row per piece of the text, in a column named value.
+                Dim g = DirectCast(tr, GlobalFunctionTableReference)
+                If g.Parameters.Count <> 2 Then Throw New SqlServerError(174, "The STRING_SPLIT function requires 2 argument(s).")
+                Dim txt = Expr(g.Parameters(0), sc), sep = AsText(Expr(g.Parameters(1), sc))
+                Dim cte = NewAlias(), exposed = If(g.Alias IsNot Nothing, g.Alias.Value, "STRING_SPLIT")
+                Dim src As New QSource With {.ExposedName = exposed, .SqlAlias = exposed}
+                src.Columns.Add(New OutCol With {.Name = "value", .Type = If(txt.Type.IsText, txt.Type, TType.NVarChar()), .SqlName = "value"})
+                sc.Sources.Add(src)
+                Return "(WITH RECURSIVE " & QI(cte) & "(value, rest) AS (SELECT NULL, " & AsText(txt) & " || " & sep &
+                    " UNION ALL SELECT substr(rest, 1, instr(rest, " & sep & ") - 1), substr(rest, instr(rest, " & sep & ") + length(" & sep & ")) FROM " & QI(cte) & " WHERE rest <> '')" &
+                    " SELECT value FROM " & QI(cte) & " WHERE value IS NOT NULL) AS " & QI(exposed)
         End Select
         Throw Unsupported(tr.GetType().Name.Replace("TableReference", ""))
     End Function
