@@ -1,6 +1,7 @@
 Public Class frmFaultReport__ReportedProblem
     ''' <summary>
     ''' The bound table is kept here so Save can read which rows were added, edited or deleted.
+    ''' It is Nothing while no device type is chosen, and Save then has nothing to save.
     ''' </summary>
     Dim dgvReportedProblem_DataSource As DataTable
 
@@ -66,6 +67,7 @@ Public Class frmFaultReport__ReportedProblem
                 RunSqlAccessR(strSQL)
             End If
         Else
+            dgvReportedProblem_DataSource = Nothing
             dgvReportedProblem.DataSource = Nothing
         End If
     End Sub
@@ -75,6 +77,7 @@ Public Class frmFaultReport__ReportedProblem
         Dim strSQL As String
         Dim RaAf As Integer
         Dim tmpTable As DataTable
+        If IsNothing(dgvReportedProblem_DataSource) Then Exit Sub
 
         'DELETED rows
         'Θα διαγραφούν και όλες οι εμφανήσεις.
@@ -149,7 +152,9 @@ Public Class frmFaultReport__ReportedProblem
                 ' Save is pressed, which also deletes the linked reports and solutions. The new row
                 ' is taken away meanwhile, so that the current cell of a deleted last row goes to the
                 ' row before: Mono's grid would move it onto the new row, which adds a blank row and
-                ' fails the reload on Save.
+                ' fails the reload on Save. With no problem current (no device type chosen, or the
+                ' empty new row) there is nothing to delete.
+                If dgvReportedProblem.CurrentRow Is Nothing OrElse dgvReportedProblem.CurrentRow.IsNewRow Then Exit Sub
                 dgvReportedProblem.AllowUserToAddRows = False
                 CType(dgvReportedProblem.CurrentRow.DataBoundItem, DataRowView).Delete()
                 dgvReportedProblem.AllowUserToAddRows = True

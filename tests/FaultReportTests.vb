@@ -402,12 +402,15 @@ Public Class FaultReportTests
                         t.Rows.Add(DBNull.Value, "Δεν ακούγεται")
                         t.Rows.Add(DBNull.Value, "Βουίζει")
                         d.btnSave.PerformClick()
+                        ' Save again, with the device type cleared by the reload, saves nothing twice.
+                        d.btnSave.PerformClick()
                         d.Close()
                     End Sub)
                 CallPrivate(f, "MainMenu_Settings_ReportedProblem_Click", Nothing, EventArgs.Empty)
             End Sub)
         Dim speakersId = Id("tblPCProblems_DeviceType", "tblPCProblems_DeviceTypeID", "DeviceType", "Ηχεία Τάξης")
         Assert.Equal({"Βουίζει", "Δεν ακούγεται"}, Sql("SELECT ReportedProblem FROM tblPCProblems_ReportedProblem WHERE DeviceType=@p0 ORDER BY ReportedProblem", speakersId).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+        Assert.Equal(2, Sql("SELECT * FROM tblPCProblems_ReportedProblem WHERE ReportedProblem IN (N'Βουίζει', N'Δεν ακούγεται')").Rows.Count)
 
         ' A report on the new device; deleting one problem deletes its reports, deleting the type deletes the rest.
         Report("Ηχεία Τάξης", "Βουίζει")
@@ -489,9 +492,12 @@ Public Class FaultReportTests
                 ModalScripts.ExpectForm(Of Global.Melvirel.frmFaultReport__ReportedProblem)(
                     Sub(d)
                         Const Column As String = "Περιγραφή Προβλήματος"
-                        ' Before a device type is chosen the list is empty, and a key pressed on it does nothing.
+                        ' Before a device type is chosen the list is empty, and a key pressed on it, Save or deleting one does nothing.
                         Press(d.dgvReportedProblem, Keys.Delete)
                         Press(d.dgvReportedProblem, Keys.A, "a")
+                        d.btnSave.PerformClick()
+                        TestHost.Answers.Enqueue(DialogResult.Yes)
+                        d.btnDeleteOne.PerformClick()
                         d.cbDeviceType.SelectedValue = speakers
                         SelectRow(d.dgvReportedProblem, Column, "Βουίζει")
                         Press(d.dgvReportedProblem, Keys.Back, ChrW(8))
