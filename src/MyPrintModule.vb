@@ -1361,6 +1361,10 @@ SELECT
             topY = topY + myRectangle.Height
             Dim counter As Integer = 0
             For Each ROW As DataRow In dt.Rows
+                ' Rows printed on the class's earlier pages are passed over; a row that would pass
+                ' the bottom margin goes on the next page, under the class's title and headers again.
+                If dt.Rows.IndexOf(ROW) < LastRec2 Then Continue For
+                If topY + RowsNeeded * 30 > e.MarginBounds.Bottom Then LastRec2 = dt.Rows.IndexOf(ROW) : e.HasMorePages = True : Exit Sub
                 If ROW("ΑΜ") <> AM_Kanenas Then
                     counter = counter + 1
                     'AA
@@ -1411,6 +1415,7 @@ SELECT
                 End If
                 topY = topY + myRectangle.Height
             Next
+            LastRec2 = 0
             LastRec1 = iPrint + 1
             If LastRec1 < stPrintList.Count Then e.HasMorePages = True : Exit Sub
 

@@ -223,6 +223,7 @@ Namespace Absences
 
         ''' <summary>
         ''' A roster longer than a page (35 students) prints on two pages, each headed by the school's name.
+        ''' The class's catalogue (MyPrintModule.PrintStudentCatalogue) runs on to a second page too.
         ''' </summary>
         <Fact>
         Public Sub FrmSelectAbsentStudents_PrintsALongRosterOnTwoPages()
@@ -248,6 +249,9 @@ Namespace Absences
             f.Close()
             f.Dispose()
             Assert.Equal(2, Split(text, "ABS2LONGROSTER").Length - 1)
+            Dim catalogue = PreviewPages(Sub() MyPrintModule.PrintStudentCatalogue(New List(Of String) From {"Τ5Η"}))
+            Assert.Equal(2, catalogue.Count)
+            Assert.True(Shows(catalogue(1), "Μαθητής8595", New Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)))
         End Sub
 
         ''' <summary>
