@@ -1613,7 +1613,13 @@ SELECT
 
             'EDW THA TYPWSW TA PEDIA STI SEIRA
 
+            ' Rows printed on the earlier pages of this set of columns are passed over; a row that
+            ' would reach the page number goes on the next page, under the title and headers again.
+            Dim FirstRow As Integer = LastRec3
+            LastRec3 = 0
             For Each row As DataRow In dt.Rows
+                If dt.Rows.IndexOf(row) < FirstRow Then Continue For
+                If topY + HeightForLine > e.MarginBounds.Height Then LastRec3 = dt.Rows.IndexOf(row) : Exit For
                 leftX = e.MarginBounds.Left
 
                 For i = 0 To lMidToColumn
@@ -1696,7 +1702,7 @@ SELECT
                 topY = topY + myRectangle.Height
             Next
             Dim sContinueMess As String = ""
-            If lMidToColumn < mColsSize.Count - 1 Then
+            If LastRec3 > 0 Or lMidToColumn < mColsSize.Count - 1 Then
                 If PageNo = 1 Then
                     sContinueMess = CStr(PageNo) & "/..."
                 Else
@@ -1708,7 +1714,7 @@ SELECT
                 myRectangle = New RectangleF(leftX, topY, e.MarginBounds.Width, 22)
                 e.Graphics.DrawString(sContinueMess, myFontBoldSmall, Brushes.Black, myRectangle, myFormat)
                 PageNo = PageNo + 1
-                LastRec2 = lMidToColumn + 1
+                If LastRec3 = 0 Then LastRec2 = lMidToColumn + 1
                 e.HasMorePages = True
                 Exit Sub
             Else

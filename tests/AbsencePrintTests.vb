@@ -259,7 +259,7 @@ Namespace Absences
         ''' a box for AM, surname and name and one for each late arrival, in the header and in each
         ''' student's row (a student without lateness gets empty ones). Printed after a class whose 25
         ''' late arrivals run to a second page, the class again starts at its first late arrival, on one page,
-        ''' also when printed again from the preview.
+        ''' also when printed again from the preview. A class of 24 students goes on to a second page.
         ''' </summary>
         <Fact>
         Public Sub FrmAbsence_Delay_PrintsTheClassOverview()
@@ -276,13 +276,20 @@ Namespace Absences
             For i = 0 To 24
                 AddAbsence(8691, Monday.AddDays(i), 1, "Τ5Φ", "Φυσική", Teacher)
             Next
-            Sql("UPDATE Absence SET Delay=5 WHERE Teacher=@p0 AND TmSynd=N'Τ5Φ'", Teacher)
+            For am = 8741 To 8764
+                AddStudent(am, "Μαθητής" & am, "Όνομα", "Τ5Ψ")
+            Next
+            AddAbsence(8741, Monday, 1, "Τ5Ψ", "Φυσική", Teacher)
+            Sql("UPDATE Absence SET Delay=5 WHERE Teacher=@p0 AND TmSynd IN (N'Τ5Φ', N'Τ5Ψ')", Teacher)
             LoadTables()
             Using dlg As New WhenShown(Of FrmAbsence_Delay)(
                 Sub(d)
                     d.dgvClasses.CurrentCell = RowOf(d.dgvClasses, "Τμήμα", "Τ5Κ").Cells(0)
                     RegistrationHost.PrintedPage(Sub() d.mnuPrint_ClassOverview.PerformClick(), "841 x 595", (3 + 2) * 3)
                     Assert.Equal({3, 3}, PreviewRenderedTwice(Sub() MyPrintModule.PrintAbsenceDelaySummary(New List(Of String) From {"Τ5Φ", "Τ5Κ"}, False)).Select(Function(r) r.Length).ToArray())
+                    Dim pages = PreviewPages(Sub() MyPrintModule.PrintAbsenceDelaySummary(New List(Of String) From {"Τ5Ψ"}, False))
+                    Assert.Equal(2, pages.Count)
+                    Assert.True(Shows(pages(1), "Μαθητής8764", New Drawing.Font("Arial", 8, Drawing.FontStyle.Bold)))
                     d.Close()
                 End Sub)
                 MainMenu("MsMainMenu_YT_Delay_Click")
