@@ -108,9 +108,9 @@ Partial Public Class FrmAbsence
             'Υφος 10
             Dim celinfo As New System.Globalization.CultureInfo("el-Gr", True)
             Dim DateSelected As String = DateTimePicker1.Value.ToShortDateString
-            ' ParseExact throws unless the short date string has the d/M/yyyy form.
-            Dim parsedDate As Date = Date.ParseExact(DateSelected, "d/M/yyyy", celinfo)
-            Dim weekdayNo As Integer = Weekday(DateSelected)
+            ' The date is taken from the picker itself, whatever form the culture gives its short date string.
+            Dim parsedDate As Date = DateTimePicker1.Value.Date
+            Dim weekdayNo As Integer = Weekday(parsedDate)
             ' Weekday returns 1 for Sunday, and DayNames starts at Sunday with index 0, so
             ' subtracting 1 selects the Greek name of the same day.
             Dim dayName As String = celinfo.DateTimeFormat.DayNames(weekdayNo - 1)

@@ -298,7 +298,8 @@ Namespace Absences
 
         ''' <summary>
         ''' A period whose absent students are none of its class's roster (Τ5Ο's pupil absent from a Τ5Ξ
-        ''' lesson), though enough of them to list the class as all absent, still prints the teacher's day.
+        ''' lesson), though enough of them to list the class as all absent, still prints the teacher's day,
+        ''' also where the short date is not day/month/year with slashes.
         ''' </summary>
         <Fact>
         Public Sub FrmAbsence_PrintsAPeriodWhoseAbsentStudentsAreNotInItsClass()
@@ -314,9 +315,18 @@ Namespace Absences
             f.Show()
             f.DateTimePicker1.Value = Monday
             Dim pages = PreviewPages(Sub() f.cmdPrint.PerformClick())
+            Dim before = Threading.Thread.CurrentThread.CurrentCulture
+            Dim dotted = CType(before.Clone(), Globalization.CultureInfo)
+            dotted.DateTimeFormat.ShortDatePattern = "dd.MM.yyyy"
+            Threading.Thread.CurrentThread.CurrentCulture = dotted
+            Try
+                pages.AddRange(PreviewPages(Sub() f.cmdPrint.PerformClick()))
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = before
+            End Try
             f.Close()
             f.Dispose()
-            Assert.Single(pages)
+            Assert.Equal(2, pages.Count)
         End Sub
 
         ''' <summary>
