@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Grade overview for the current teacher: the classes and subjects from the timetable, and for the
 ''' selected one a student-by-test grid with means and standard deviations. It also prints one page
-''' per selected class.
+''' per selected class, and more for a class whose rows do not fit on one.
 ''' </summary>
 Public Class frmEditTests_AddGrades_Overview
     Private PageNo As Integer = 1
@@ -9,6 +9,11 @@ Public Class frmEditTests_AddGrades_Overview
     ''' Position of the next selected class to print, kept between PrintPage calls.
     ''' </summary>
     Private LastRec As Integer = 0
+    ''' <summary>
+    ''' Rows of the current class's grade table that earlier pages already printed, kept while the
+    ''' table goes on to the next page.
+    ''' </summary>
+    Private LastRow As Integer = 0
 
     Private Sub frmEditTests_AddGrades_Overview_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Days are compared as yyyy/MM/dd text so the time of day is ignored. The handler is
@@ -273,6 +278,7 @@ Public Class frmEditTests_AddGrades_Overview
 
         PageNo = 1
         LastRec = 0
+        LastRow = 0
         ' Το PrintDocument που θα εκτυπωθεί
         Dim doctoprint As New System.Drawing.Printing.PrintDocument()
         AddHandler doctoprint.PrintPage, AddressOf PrintDocument2_PrintPage
@@ -281,6 +287,7 @@ Public Class frmEditTests_AddGrades_Overview
         AddHandler doctoprint.BeginPrint, Sub(s, ev)
                                               PageNo = 1
                                               LastRec = 0
+                                              LastRow = 0
                                           End Sub
         ' Εντοπίζω τους εκτυπωτές
         Dim printDlg As New PrintDialog()
@@ -313,7 +320,8 @@ Public Class frmEditTests_AddGrades_Overview
     End Sub
     ''' <summary>
     ''' Draws one selected class per page: a school header, the period, the class and subject, then
-    ''' the grade table with summaries shaded.
+    ''' the grade table with summaries shaded. A table that reaches the bottom margin goes on, under
+    ''' the same header, on the next page.
     ''' </summary>
     Public Sub PrintDocument2_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim XPos As Single = e.MarginBounds.Left
@@ -341,8 +349,9 @@ Public Class frmEditTests_AddGrades_Overview
         End If
         Dim dgvClassesITeachStudents As List(Of KeyValuePair(Of String, String)) = GetSelectedClassesITeach()
         ' Each PrintPage call prints exactly one selected class: LastRec moves one past x, so the
-        ' loop body runs at most once. PrintStudentProgram and the start of each rendering reset
-        ' LastRec to 0.
+        ' loop body runs at most once; a class whose rows do not fit sets LastRec back to x and
+        ' LastRow to the rows printed. PrintStudentProgram and the start of each rendering reset
+        ' LastRec and LastRow to 0.
         Dim x As Integer = LastRec
         LastRec += 1
         While x < dgvClassesITeachStudents.Count And x < LastRec
@@ -434,6 +443,8 @@ Public Class frmEditTests_AddGrades_Overview
                 Dim runningNumber As Integer = 0
                 For Each row As DataRow In dt.Rows
                     runningNumber += 1
+                    ' Rows printed on an earlier page are skipped; runningNumber still counts them.
+                    If runningNumber <= LastRow Then Continue For
                     XPos = e.MarginBounds.Left
                     centerStringFormat.Alignment = StringAlignment.Center
                     RectangleF = New RectangleF(XPos, YPos, colAATwidth, 20)
@@ -465,8 +476,17 @@ Public Class frmEditTests_AddGrades_Overview
                         End If
                     Next
                     YPos += RectangleF.Height
+                    ' Another 20-unit row would pass the bottom margin: the rest of this class
+                    ' goes on the next page.
+                    If YPos > e.MarginBounds.Bottom - 20 AndAlso runningNumber < dt.Rows.Count Then
+                        LastRow = runningNumber
+                        LastRec = x
+                        e.HasMorePages = True
+                        Exit Sub
+                    End If
                 Next
             End If
+            LastRow = 0
             x += 1
         End While
         ' Requests another page while selected classes remain.

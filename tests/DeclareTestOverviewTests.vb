@@ -44,14 +44,15 @@ Public Class DeclareTestOverviewTests
 
     ''' <summary>
     ''' The teacher's two classes are listed; the chosen class gives its pupils' grades per test with
-    ''' their means and standard deviations; the dates narrow the tests; both classes print, a page each.
+    ''' their means and standard deviations; the dates narrow the tests; both classes print, a page each,
+    ''' and a class of 31 graded pupils goes on to a second page.
     ''' </summary>
     <Fact>
     Public Sub Overview_FiltersByClassAndDate_AndPrints()
         DeclareTestFixture.Seed()
         Dim today = Global.Melvirel.MyModule.GetDateTimeFromSQLServer().Date
         TestHost.Sql("DELETE FROM TimeTable WHERE TmSynd=N'Α7'")
-        TestHost.Sql("DELETE FROM Students WHERE AM=6311")
+        TestHost.Sql("DELETE FROM Students WHERE AM BETWEEN 6311 AND 6341")
         TestHost.Sql("DELETE FROM tblDeclareTest WHERE tstTmSynd=N'Α7'")
         TestHost.Sql("INSERT INTO TimeTable (TeacherName, Day, Period, Subject, TmSynd, Room) VALUES (@p0, N'Τρίτη', 1, N'Μαθηματικά', N'Α7', N'Α7')", DeclareTestFixture.Maths)
         TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (6311, N'Καραγιάννη', N'Λήδα', N'Α7')")
@@ -103,6 +104,11 @@ Public Class DeclareTestOverviewTests
             Assert.Equal(2, f.dgvClassesITeach.SelectedRows.Count)
             ' Mono's printing keeps little more than the school's name, so the page count tells the classes apart.
             Assert.Equal(2, PrintedPages(f, "Γυμνάσιο Επισκόπησης "))
+            For am = 6312 To 6341
+                TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (@p0, N'Μαθητής', @p1, N'Α7')", am, CStr(am))
+                Grade(other, am, 15)
+            Next
+            Assert.Equal(3, PrintedPages(f, "Γυμνάσιο Επισκόπησης "))
             f.Close()
         Finally
             f.Dispose()
