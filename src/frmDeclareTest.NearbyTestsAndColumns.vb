@@ -112,7 +112,7 @@ Partial Public Class frmDeclareTest
                                       Select Student!Class
                         Dim classesDistinctList = classes.Distinct.ToList
 
-                        If Not classesDistinctList.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then
+                        If Not classesDistinctList.Contains(lclTmOrSyndForTestSere) Then
                             StudentClassesDistinct = (From Students In Students_
                                                       Group By AM = Students!AM, [Class] = Students!Class Into Group
                                                       From Student In Group

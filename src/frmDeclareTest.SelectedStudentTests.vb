@@ -43,7 +43,7 @@ Partial Public Class frmDeclareTest
                 Dim Tmsyndlessons = (From Students In Students_.AsEnumerable() Group By AM = Students("AM"), [Class] = Students("Class") Into Group From g In Group Where g("AM") = dSelStudentAM Select g("Class")).ToList
 
                 Dim DeclaredClasses = (From Student In Students_.AsEnumerable() Join tblDeclareTest In tblDeclareTest_.AsEnumerable() On Student("Class") Equals tblDeclareTest("tstTmSynd") Where Student("AM") = dSelStudentAM Select Student("Class")).Distinct.ToList
-                If Not DeclaredClasses.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then
+                If Not DeclaredClasses.Contains(dSelTmSynd) Then
                     Tmsyndlessons = (From Students In Students_.AsEnumerable() Group By AM = Students("AM"), [Class] = Students("Class") Into Group From g In Group Where g("AM") = dSelStudentAM Select g("Class")).ToList
                 End If
 

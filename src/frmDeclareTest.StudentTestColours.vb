@@ -49,7 +49,7 @@ Partial Public Class frmDeclareTest
                                                                            Where AllTmSynd.Contains(Student("Class"))
                                                                            Select Student("Class")).Distinct.ToList
 
-                If Not DistinctClassesOfAllTestsTmSynd_.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then
+                If Not DistinctClassesOfAllTestsTmSynd_.Contains(DeclClass) Then
                     ' The test is for a co-teaching group: its pupils are those who chose it.
                     StudentsID = StudentsID.Union(From StudentChoices In StudentChoices_
                                                   Where AllTmSynd.Contains(StudentChoices("Choice"))

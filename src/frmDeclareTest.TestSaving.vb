@@ -115,10 +115,10 @@ Partial Public Class frmDeclareTest
         Dim tblDeclareTestBeforeWarnings_DeclaredTmSynds As List(Of Object) = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstTestDate") = tblDeclareTestBeforeWarnings_tstTestDate And tblDeclareTest("tstPeriod") = tblDeclareTestBeforeWarnings_tstPeriod Select tblDeclareTest("tstTmSynd")).ToList
         Dim tblDeclareTestBeforeWarnings_CoveredStudents As List(Of Object) = (From Students In Students_ Where Students("Class") = tblDeclareTestBeforeWarnings_tstTmSynd Select Students("StudentID")).ToList
         Dim tblDeclareTestBeforeWarnings_CoveredClasses As List(Of Object) = (From Student In Students_ Join tblDeclareTest In tblDeclareTest_ On Student("Class") Equals tblDeclareTest("tstTmSynd") Where Student("Class") = tblDeclareTest("tstTmSynd") Select Student("Class") Distinct).ToList
-        ' This reads the class from the grid even when the custom declaration fields supplied
-        ' tstTmSynd.
-        If Not tblDeclareTestBeforeWarnings_CoveredClasses.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then
-            tblDeclareTestBeforeWarnings_CoveredStudents = (From Students In Students_ Where Students("Class") = dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value Select Students("StudentID")).ToList
+        ' The declared class is the one checked, so a custom declaration checks the class of its
+        ' own fields, not the grid's.
+        If Not tblDeclareTestBeforeWarnings_CoveredClasses.Contains(tblDeclareTestBeforeWarnings_tstTmSynd) Then
+            tblDeclareTestBeforeWarnings_CoveredStudents = (From Students In Students_ Where Students("Class") = tblDeclareTestBeforeWarnings_tstTmSynd Select Students("StudentID")).ToList
         End If
 
         ' Student AM values are cut to their last AM_Length characters so they match the entries
@@ -250,8 +250,8 @@ Partial Public Class frmDeclareTest
         tblDeclareTestBeforeWarnings_DeclaredTmSynds = (From tblDeclareTest In tblDeclareTest_ Where tblDeclareTest("tstTestDate") = tblDeclareTestBeforeWarnings_tstTestDate And tblDeclareTest("tstPeriod") = tblDeclareTestBeforeWarnings_tstPeriod Select tblDeclareTest("tstTmSynd")).ToList
         tblDeclareTestBeforeWarnings_CoveredStudents = (From Students In Students_ Where Students("Class") = tblDeclareTestBeforeWarnings_tstTmSynd Select Students("StudentID")).ToList
         tblDeclareTestBeforeWarnings_CoveredClasses = (From Student In Students_ Where Student("AM").ToString.Length > AM_Length Select Student("Class") Distinct).ToList
-        If Not tblDeclareTestBeforeWarnings_CoveredClasses.Contains(dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value) Then
-            tblDeclareTestBeforeWarnings_CoveredStudents = (From Students In Students_ Where Students("Class") = dgvClassesITeach.CurrentRow.Cells("Τμήμα/Συνδιδασκαλία").Value Select Students("StudentID")).ToList
+        If Not tblDeclareTestBeforeWarnings_CoveredClasses.Contains(tblDeclareTestBeforeWarnings_tstTmSynd) Then
+            tblDeclareTestBeforeWarnings_CoveredStudents = (From Students In Students_ Where Students("Class") = tblDeclareTestBeforeWarnings_tstTmSynd Select Students("StudentID")).ToList
         End If
         tblDeclareTestBeforeWarnings_AvailableLessons = (From Students In Students_ Group Join StudentChoices In StudentChoices_ On Students("StudentID") Equals StudentChoices("StudentID") Into Group From StudentChoice In Group.DefaultIfEmpty Where Group.ToList.Count > 0 Or Students("Class") <> AvailableLesson Or blnStudentChoicesInAreaChart = False Order By Students("LastName"), Students("FirstName") Select Microsoft.VisualBasic.Right(Students("AM"), AM_Length) Distinct).ToList
         tblDeclareTestBeforeWarnings_OccupiedStudents = (From StudentChoices In StudentChoices_ Where StudentChoices("Choice") = tstSubject Select StudentChoices("StudentID")).ToList
