@@ -258,8 +258,8 @@ Partial Public Class frmClubs
         ClassesTable = RunSqlAccessR(sqlQ, -10, 0)
 
         n = 0
-        ' Each pass removes the rows of the classes it places, so the loop ends only when every
-        ' remaining class, the first row included, passes the Len = 2 test below.
+        ' Each pass places and removes every class of the first row's grade, the first row's own
+        ' class included, so the loop ends.
         Do Until ClassesTable.Rows.Count = 0
 
             If n = 0 Then
@@ -273,7 +273,7 @@ Partial Public Class frmClubs
             'Add them
             Dim dtClasses As DataTable = ClassesTable.Copy
             Dim qClasses = (From classes In dtClasses
-                           Where Len(classes("Class")) = 2 AndAlso Strings.Left(classes("Class"), 1) = [Class]
+                           Where Strings.Left(classes("Class"), 1) = [Class]
                            Select classes("Class"))
 
             Dim cn As Integer = 0

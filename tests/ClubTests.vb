@@ -57,12 +57,14 @@ Public Class ClubTests
     ''' <summary>
     ''' Pupils' club choices: the class is ticked in the tree, a first choice is picked from the menu
     ''' (and becomes the pupil's club), a second typed as the club's code; the choices are saved and shown
-    ''' by name when the pupils are listed again.
+    ''' by name when the pupils are listed again. A class of three characters is listed under its grade.
     ''' </summary>
     <Fact>
     Public Sub StudentChoices_ArePickedTypedAndShownAgain()
         Seed()
         AddPupils()
+        TestHost.Sql("DELETE FROM Students WHERE AM=6403")
+        TestHost.Sql("INSERT INTO Students (AM, LastName, FirstName, Class) VALUES (6403, N'Μαυρίδη', N'Νεφέλη', N'Δ10')")
         Dim chess = AddClub("Όμιλος Δοκιμής Σκακιού")
         Dim drama = AddClub("Όμιλος Δοκιμής Θεάτρου")
         Dim f As New Global.Melvirel.frmClubs
@@ -72,6 +74,7 @@ Public Class ClubTests
             f.TabControl1.SelectedTab = f.TabPage2
             Pump()
             Dim cls = f.tvStudents.Nodes(0).Nodes.Cast(Of TreeNode).SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)).Single(Function(n) n.Text = Pupils)
+            Assert.Contains("Δ10", cls.Parent.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
             cls.Checked = True
             Pump()
             Dim grid = f.dgvStudentClubChoices
@@ -96,6 +99,7 @@ Public Class ClubTests
                          {"Επιλογή 1", "Επιλογή 2", "Επιλογή 3", "Όμιλος"}.Select(Function(n) CStr(grid.Rows(0).Cells(n).Value)).ToArray())
             FormDriver.NoErrors()
         Finally
+            TestHost.Sql("DELETE FROM Students WHERE AM=6403")
             f.Close()
             f.Dispose()
         End Try
