@@ -307,10 +307,11 @@ Partial Public Class FrmSubstitutes
 
     ''' <summary>
     ''' The cell holds a teacher's full name or a class name, depending on which fill last set the
-    ''' grid.
+    ''' grid. Row -1 is the header, which names no one.
     ''' </summary>
     Private Sub DgvTeachers_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvTeachers.CellDoubleClick
 
+        If e.RowIndex = -1 Then Exit Sub
         Dim stFullName As String = dgvTeachers.CurrentCell.Value
 
         AddTeacherClassToAbscents(stFullName, DateTimePicker1.Value)

@@ -170,6 +170,13 @@ Public Class SubstitutesTests
 
         Dim f = OpenForm(day)
         Try
+            ' A double-click on the column header (row -1, which Windows passes on and Mono's grid
+            ' does not) declares no one, whichever cell is current.
+            f.dgvTeachers.CurrentCell = f.dgvTeachers.Rows(GridRow(f.dgvTeachers, 0, less)).Cells(0)
+            CallPrivate(f, "DgvTeachers_CellDoubleClick", f.dgvTeachers, New DataGridViewCellEventArgs(0, -1))
+            Application.DoEvents()
+            Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM AbscentTeachers WHERE FullName=@p0", less).Rows(0)(0)))
+
             Dim row = GridRow(f.dgvTeachers, 0, absent)
             Assert.NotEqual(-1, row)
             f.dgvTeachers.CurrentCell = f.dgvTeachers.Rows(row).Cells(0)
