@@ -239,6 +239,7 @@ Public Class FrmAddActivity
     ''' The category is found by ActCategoryID first. Without a match, the stored ActCategory text
     ''' is looked up as a main or secondary name, with a leading " -" stripped: " -Παρέλαση" is
     ''' searched as "Παρέλαση". Failing that, the text is shown as both main and secondary name.
+    ''' Without a match by ID, the name is the record's ActName.
     ''' </summary>
     Private Sub LoadActivity()
 
@@ -258,6 +259,7 @@ Public Class FrmAddActivity
             Activity_SecondaryName = dt.Rows(0).Item("Activity_SecondaryName")
             Activity_ThirdName = dt.Rows(0).Item("Activity_ThirdName")
         Else
+            Activity_ThirdName = qActivity(0).Item("ActName")
             Dim ActCat As String = qActivity(0).Item("ActCategory")
             If Strings.Left(ActCat, 2) = " -" Then ActCat = Strings.Right(ActCat, ActCat.Length - 2)
             sqlString = "SELECT Activity_MainName, Activity_SecondaryName FROM Activities_Categories WHERE Activity_MainName='" & SqlText(ActCat) & "' OR Activity_SecondaryName ='" & SqlText(ActCat) & "'"

@@ -279,6 +279,20 @@ Public Class ActivityTests
         Assert.Empty(ActivityFixture.Participants(copy))
         Assert.Null(Row(f, copy))
         Assert.NotNull(Row(f, id))
+
+        ' A record whose category ID matches no category row (its category kept as " -subcategory")
+        ' opens with its own name, not the subcategory's first.
+        TestHost.Sql("UPDATE Activities SET ActName=N'Σκηνογράφος', ActCategory=N' -4. Θέατρο', ActCategoryID=0 WHERE ActivityID=@p0", id)
+        Global.Melvirel.mdCopyTablesToPublicVar.CopyTableActivities_()
+        f.dgvActivities.CurrentCell = Row(f, id).Cells("Όνομα")
+        FormDriver.OnDialog(Of Global.Melvirel.FrmAddActivity)(
+            Sub(a)
+                loaded = a.cbSubCategory.Text & " | " & a.cbActName.Text
+                a.Close()
+            End Sub)
+        f.cmdEditActivity.PerformClick()
+        Pump()
+        Assert.Equal("4. Θέατρο | Σκηνογράφος", loaded)
         f.Close()
         f.Dispose()
         FormDriver.NoErrors()
