@@ -19,6 +19,8 @@ Public Class frmSelectTeacher
 
             SQLstring = "EXECUTE SelectPMPByID N'" & TeacherID & "'"
             Dim DataT_ As DataTable = RunSqlAccessR(SQLstring, -10, 0)
+            ' With no number typed, the chosen teacher keeps its own.
+            If txtUserPMP.Text = "" Then txtUserPMP.Text = DataT_.Rows(0).Item("PMP").ToString()
 
             'MS ACCESS
             SQLstring = "UPDATE Teachers SET PMP = '' " &
