@@ -338,7 +338,7 @@ Partial Public Class FrmExcusePermit
                 rtbContactDetails_In_Out.AppendText("Ονοματεπώνυμο: ")
                 rtbContactDetails_In_Out.AppendText(dtEssentialContactInfo.Rows(0).Item("GuardianName"))
                 rtbContactDetails_In_Out.AppendText(" ")
-                rtbContactDetails_In_Out.AppendText(dtEssentialContactInfo.Rows(0).Item("GuardianLastName"))
+                rtbContactDetails_In_Out.AppendText(dtEssentialContactInfo.Rows(0).Item("GuardianLastName").ToString)
 
                 rtbContactDetails_In_Out.AppendText(ControlChars.NewLine)
                 rtbContactDetails_In_Out.AppendText(ControlChars.Tab)

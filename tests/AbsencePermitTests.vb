@@ -213,7 +213,8 @@ Namespace Absences
             AddStudent(8312, "Ευθυμίου", "Έλλη", "Τ9Α")
             Sql("DELETE FROM tblExcusePermit WHERE AM=N'8311'")
             Sql("DELETE FROM tblRegistration_Students WHERE AM=8311")
-            Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, FatherName, FatherLastName, F_MobPhone, M_MobPhone, StMobNo, HomeAddress, DefaultTel) VALUES (8311, N'Δελή', N'Δέσποινα', N'Δημήτρης', N'Δελής', N'99831101', N'', N'', N'Οδός Αθηνάς 1', NULL)")
+            ' A guardian's first name without a last name (NULL), as the MySchool import leaves a row made in «Μαθητές».
+            Sql("INSERT INTO tblRegistration_Students (AM, LastName, FirstName, FatherName, FatherLastName, F_MobPhone, M_MobPhone, StMobNo, HomeAddress, DefaultTel, GuardianName, GuardianProperty) VALUES (8311, N'Δελή', N'Δέσποινα', N'Δημήτρης', N'Δελής', N'99831101', N'', N'', N'Οδός Αθηνάς 1', NULL, N'Γεώργιος', N'Θείος')")
             Dim today = MyModule.GetDateTimeFromSQLServer().Date
             Dim day = today.AddDays(7)
             ' A test of the class in a period of the leave and a two-day activity of a classmate: the
@@ -232,6 +233,7 @@ Namespace Absences
                         Assert.Contains("Δημήτρης", d.rtbContactDetails.Text)
                         Assert.Contains("99831101", d.rtbContactDetails.Text)
                         Assert.Contains("Στοιχεία Μητέρας", d.rtbContactDetails.Text)
+                        Assert.Contains("Ιδιότητα: Θείος", d.rtbContactDetails.Text)
                         d.txtReason.Text = "Ιατρικό ραντεβού"
                         d.dtpLeaveDateTime_Date.Value = day
                         d.dtpLeaveDateTime_Time.Value = today.AddHours(10)
