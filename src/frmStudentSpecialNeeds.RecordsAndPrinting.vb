@@ -467,6 +467,8 @@ Partial Public Class frmStudentSpecialNeeds
 
         Dim pd = New PrintDocument()
         AddHandler pd.PrintPage, AddressOf PrintDocument2_PrintPage
+        ' Each rendering, the preview's or a print from it, starts again at the first page.
+        AddHandler pd.BeginPrint, AddressOf ResetCatalogueCounters
 
         'FORMAT THE PAGE LAYOUT
         Dim prndlg = New PrintDialog
@@ -505,6 +507,7 @@ Partial Public Class frmStudentSpecialNeeds
 
         Dim pd = New PrintDocument()
         AddHandler pd.PrintPage, AddressOf PrintDocument2_PrintPage_perTeacher
+        AddHandler pd.BeginPrint, AddressOf ResetCatalogueCounters
 
         'FORMAT THE PAGE LAYOUT
         Dim prndlg = New PrintDialog
@@ -533,6 +536,14 @@ Partial Public Class frmStudentSpecialNeeds
             PrintPrev.ShowDialog()
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' BeginPrint handler of both catalogues: zeroes the page counters the page handlers keep
+    ''' between calls, so a print from the preview starts at the first teacher and record.
+    ''' </summary>
+    Private Sub ResetCatalogueCounters(sender As Object, e As PrintEventArgs)
+        NextPage = False : CurrRecord = 0 : CurrRecord_Teacher = 0 : LastRec = 0 : LastRec_Teacher = 0 : CurrPage = 1
     End Sub
 
     Public Sub PrintDocument2_PrintPage_perTeacher(ByVal sender As Object, ByVal e As PrintPageEventArgs)

@@ -129,6 +129,9 @@ Public Class SpecialNeedsTests
                 Application.DoEvents()
                 Assert.Equal(Admin, f.lblTeacherName.Text)
                 Assert.Equal({Pupil}, Ams(f.dgvSpecialNeedsStudents_perTeacher).ToArray())
+                ' The catalogue of two teachers, a page each, printed again from its preview.
+                Rows(f.dgvTeachers).Single(Function(r) CStr(r.Cells("Καθηγητής").Value) = Teacher).Selected = True
+                Assert.Equal({2, 2}, Absences.PreviewRenderedTwice(AddressOf f.PrintStudentCatalogue_perTeacher).Select(Function(r) r.Length).ToArray())
                 ShowTab(f, f.tpMyStudents)
                 Assert.Equal({Pupil}, Ams(f.dgvMyStudents).ToArray())
                 Assert.Equal("1", f.lblMyClassesCount.Text)
