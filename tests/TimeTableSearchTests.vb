@@ -145,7 +145,8 @@ Public Class TimeTableSearchTests
 
     ''' <summary>
     ''' frmSelectTeacher links the user's PMP to a teacher name: typing a known PMP picks its teacher,
-    ''' a picked name shows that teacher's week, and closing saves the PMP on the teacher.
+    ''' a picked name shows that teacher's week, and closing saves the PMP on the teacher (a teacher
+    ''' picked with no PMP typed keeps its own).
     ''' </summary>
     <Fact>
     Public Sub SelectTeacher_LinksThePmpToTheChosenTeacher()
@@ -172,6 +173,15 @@ Public Class TimeTableSearchTests
             Assert.Equal("SELT-NEW", Sql("SELECT PMP FROM Teachers WHERE FullName=@p0", chosen).Rows(0)(0))
             Assert.Equal("SELT-K", Sql("SELECT PMP FROM Teachers WHERE FullName=@p0", known).Rows(0)(0))
             Assert.Equal("SELT-NEW", Global.Melvirel.mdCopyTablesToPublicVar.Teachers_.Select("FullName='" & chosen & "'")(0)("PMP"))
+
+            ' A teacher picked with no number typed keeps its own.
+            Dim f2 As New Global.Melvirel.frmSelectTeacher
+            f2.LoadcmbSelectTeacher()
+            f2.Show()
+            f2.cmbSelectTeacher.SelectedIndex = f2.cmbSelectTeacher.FindStringExact(known)
+            Application.DoEvents()
+            f2.cmdSave.PerformClick()
+            Assert.Equal("SELT-K", Sql("SELECT PMP FROM Teachers WHERE FullName=@p0", known).Rows(0)(0))
         Finally
             f.Dispose()
         End Try
