@@ -1361,6 +1361,10 @@ SELECT
             topY = topY + myRectangle.Height
             Dim counter As Integer = 0
             For Each ROW As DataRow In dt.Rows
+                ' Rows printed on the class's earlier pages are passed over; a row that would pass
+                ' the bottom margin goes on the next page, under the class's title and headers again.
+                If dt.Rows.IndexOf(ROW) < LastRec2 Then Continue For
+                If topY + RowsNeeded * 30 > e.MarginBounds.Bottom Then LastRec2 = dt.Rows.IndexOf(ROW) : e.HasMorePages = True : Exit Sub
                 If ROW("ΑΜ") <> AM_Kanenas Then
                     counter = counter + 1
                     'AA
@@ -1411,6 +1415,7 @@ SELECT
                 End If
                 topY = topY + myRectangle.Height
             Next
+            LastRec2 = 0
             LastRec1 = iPrint + 1
             If LastRec1 < stPrintList.Count Then e.HasMorePages = True : Exit Sub
 
@@ -1608,7 +1613,13 @@ SELECT
 
             'EDW THA TYPWSW TA PEDIA STI SEIRA
 
+            ' Rows printed on the earlier pages of this set of columns are passed over; a row that
+            ' would reach the page number goes on the next page, under the title and headers again.
+            Dim FirstRow As Integer = LastRec3
+            LastRec3 = 0
             For Each row As DataRow In dt.Rows
+                If dt.Rows.IndexOf(row) < FirstRow Then Continue For
+                If topY + HeightForLine > e.MarginBounds.Height Then LastRec3 = dt.Rows.IndexOf(row) : Exit For
                 leftX = e.MarginBounds.Left
 
                 For i = 0 To lMidToColumn
@@ -1691,7 +1702,7 @@ SELECT
                 topY = topY + myRectangle.Height
             Next
             Dim sContinueMess As String = ""
-            If lMidToColumn < mColsSize.Count - 1 Then
+            If LastRec3 > 0 Or lMidToColumn < mColsSize.Count - 1 Then
                 If PageNo = 1 Then
                     sContinueMess = CStr(PageNo) & "/..."
                 Else
@@ -1703,7 +1714,7 @@ SELECT
                 myRectangle = New RectangleF(leftX, topY, e.MarginBounds.Width, 22)
                 e.Graphics.DrawString(sContinueMess, myFontBoldSmall, Brushes.Black, myRectangle, myFormat)
                 PageNo = PageNo + 1
-                LastRec2 = lMidToColumn + 1
+                If LastRec3 = 0 Then LastRec2 = lMidToColumn + 1
                 e.HasMorePages = True
                 Exit Sub
             Else
