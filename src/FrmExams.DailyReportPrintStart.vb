@@ -50,11 +50,14 @@ Partial Public Class FrmExams
     End Sub
 
     ''' <summary>
-    ''' BeginPrint handler of the reports that page through LastRec to LastRec4, AA2_Count and
-    ''' LastRoomRec: each rendering, the preview's or a print from it, starts at the first page.
+    ''' BeginPrint handler of the print jobs of this form: it zeroes the paging state they keep
+    ''' between PrintPage calls (PageNo, LastRec to LastRec4, AA2_Count, LastRoomRec and the room
+    ''' lists' stTeaching_All), so each rendering, the preview's or a print from it, starts at the
+    ''' first page.
     ''' </summary>
     Private Sub ResetReportCounters(sender As Object, e As System.Drawing.Printing.PrintEventArgs)
         PageNo = 1 : LastRec = 0 : LastRec2 = 0 : LastRec3 = 0 : LastRec4 = 0 : AA2_Count = 0 : LastRoomRec = 0
+        stTeaching_All = ""
     End Sub
 
 End Class

@@ -429,9 +429,7 @@ Partial Public Class FrmExams
             PrintPageEventHandler(AddressOf PrintDocumentExamTimeTable_PrintPage2)
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler Print.BeginPrint, Sub(s, ev)
-                                         PageNo = 1 : LastRec = 0
-                                     End Sub
+        AddHandler Print.BeginPrint, AddressOf ResetReportCounters
         Dim PrintDlg As New PrintDialog
         Dim DlgResult As DialogResult
 

@@ -369,10 +369,7 @@ FROM [tblExams_Students]
         AddHandler pd.PrintPage, AddressOf Me.PrintDocumentRoomDate_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler pd.BeginPrint, Sub(s, ev)
-                                      PageNo = 1 : LastRec = 0 : LastRec2 = 0
-                                      stTeaching_All = ""
-                                  End Sub
+        AddHandler pd.BeginPrint, AddressOf ResetReportCounters
         ' Display a print dialog.
         Dim print_dialog As New PrintDialog
         pd.DefaultPageSettings.Landscape = False

@@ -28,10 +28,7 @@ Partial Public Class FrmExams
         AddHandler objPrintDocument.PrintPage, AddressOf PrintDocumentRoomDateMikraDialeimmata_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler objPrintDocument.BeginPrint, Sub(s, ev)
-                                                    PageNo = 1 : LastRec = 0 : LastRec2 = 0
-                                                    stTeaching_All = ""
-                                                End Sub
+        AddHandler objPrintDocument.BeginPrint, AddressOf ResetReportCounters
         Dim objPrintDialog As New PrintDialog()
         Dim result As DialogResult
         'Set the printer's settings.

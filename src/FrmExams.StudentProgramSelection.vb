@@ -312,9 +312,7 @@ ORDER BY Class, LastName, FirstName, AM"
         AddHandler pd.PrintPage, AddressOf PrintDocument2_PrintPage
         ' Also reset at the start of each rendering, so printing from the preview starts again
         ' at the first page and record.
-        AddHandler pd.BeginPrint, Sub(s, ev)
-                                      PageNo = 1 : LastRec = 0
-                                  End Sub
+        AddHandler pd.BeginPrint, AddressOf ResetReportCounters
 
         Dim ppd As New PrintDialog
 
