@@ -10,13 +10,37 @@ export LD_LIBRARY_PATH="$ROOT/.run/windows${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 # that runs of two checkouts on one machine do not read each other's files.
 export TMPDIR="$ROOT/.run/tmp"
 mkdir -p "$TMPDIR"
-# Mono's file dialog opens in the last folder it kept in ~/.mono/mwf_config; a folder of a removed
-# checkout makes it hang, so each run starts without it.
-rm -f "$HOME/.mono/mwf_config"
-xvfb-run -a dotnet test tests/Melvirel.Tests.vbproj --no-build --blame-hang-timeout 5m ${MELVIREL_TEST_FILTER:+--filter "$MELVIREL_TEST_FILTER"} 2>&1 | tee .run/test.log
-RC=${PIPESTATUS[0]}
-LINE=$(grep -E "Failed:[[:space:]]*[0-9]+, Passed:[[:space:]]*[0-9]+" .run/test.log | tail -1)
-FAILED=$(echo "$LINE" | sed -E 's/.*Failed:[[:space:]]*([0-9]+).*/\1/')
-PASSED=$(echo "$LINE" | sed -E 's/.*Passed:[[:space:]]*([0-9]+).*/\1/')
-echo "${PASSED:-0} passed, ${FAILED:-0} failed"
+# A native crash in Mono (libgdiplus) prints its stack traces and ends the test process at once;
+# without this Mono hands the crash to gdb, which hangs the run until the blame timeout.
+export MONO_DEBUG=no-gdb-backtrace
+RESULTS="$ROOT/.run/results"
+rm -rf "$RESULTS"
+: > .run/test.log
+: > .run/done.txt
+FILTER="$MELVIREL_TEST_FILTER"
+PASSED=0
+FAILED=0
+for ATTEMPT in 1 2 3; do
+    # Mono's file dialog opens in the last folder it kept in ~/.mono/mwf_config; a folder of a
+    # removed checkout makes it hang, so each run starts without it.
+    rm -f "$HOME/.mono/mwf_config"
+    xvfb-run -a dotnet test tests/Melvirel.Tests.vbproj --no-build --blame-hang-timeout 2m --results-directory "$RESULTS/$ATTEMPT" --logger "console;verbosity=normal" ${FILTER:+--filter "$FILTER"} 2>&1 | tee .run/attempt.log
+    RC=${PIPESTATUS[0]}
+    cat .run/attempt.log >> .run/test.log
+    PASSED=$((PASSED + $(grep -cE '^  Passed Melvirel\.' .run/attempt.log)))
+    FAILED=$((FAILED + $(grep -cE '^  Failed Melvirel\.' .run/attempt.log)))
+    # Mono's test process now and then crashes in libgdiplus or stops answering (the blame
+    # collector ends it after two minutes without a result). Only then is the run made again, of
+    # the tests whose results did not come back (a theory when any of its cases was running).
+    grep -q "Test Run Aborted" .run/attempt.log || break
+    SEQUENCE=$(ls "$RESULTS/$ATTEMPT"/*/Sequence_*.xml 2>/dev/null | head -1)
+    RUNNING=$([ -n "$SEQUENCE" ] && grep -o 'Name="[^"]*" DisplayName="[^"]*" Source="[^"]*" Completed="False"' "$SEQUENCE" | sed -E 's/^Name="([^"(]*).*/\1/')
+    grep -E '^  (Passed|Failed|Skipped) Melvirel\.' .run/attempt.log | sed -E 's/^  [A-Za-z]+ ([^ (]*).*/\1/' |
+        grep -vxF "${RUNNING:-none}" >> .run/done.txt
+    DONE=$(sort -u .run/done.txt | sed 's/^/FullyQualifiedName!=/' | paste -sd '&')
+    FILTER="${MELVIREL_TEST_FILTER:+($MELVIREL_TEST_FILTER)${DONE:+&}}$DONE"
+    echo "The test process crashed; running the tests it had not finished again."
+done
+[ "$FAILED" -gt 0 ] && RC=1
+echo "$PASSED passed, $FAILED failed"
 exit $RC
