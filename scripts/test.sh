@@ -10,6 +10,12 @@ export LD_LIBRARY_PATH="$ROOT/.run/windows${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 # that runs of two checkouts on one machine do not read each other's files.
 export TMPDIR="$ROOT/.run/tmp"
 mkdir -p "$TMPDIR"
+# Mono plays a system sound for each message box with an icon. With no sound card ALSA has no
+# default device, and each sound keeps a thread-pool thread busy for good, until the timer that
+# answers the message boxes (TestHost.Watch) no longer gets a thread and a run hangs. A null
+# default device takes the sounds.
+printf 'pcm.!default { type null }\n' > "$ROOT/.run/asound.conf"
+export ALSA_CONFIG_PATH="$ROOT/.run/asound.conf"
 # A native crash in Mono (libgdiplus) prints its stack traces and ends the test process at once;
 # without this Mono hands the crash to gdb, which hangs the run until the blame timeout.
 export MONO_DEBUG=no-gdb-backtrace
