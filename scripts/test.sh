@@ -38,14 +38,14 @@ for ATTEMPT in 1 2 3; do
     # Mono's test process now and then crashes in libgdiplus or stops answering (the blame
     # collector ends it after two minutes without a result). Only then is the run made again, of
     # the tests whose results did not come back (a theory when any of its cases was running).
-    grep -q "Test Run Aborted" .run/attempt.log || break
+    grep -q "Test Run Aborted" .run/attempt.log && [ "$ATTEMPT" -lt 3 ] || break
     SEQUENCE=$(ls "$RESULTS/$ATTEMPT"/*/Sequence_*.xml 2>/dev/null | head -1)
     RUNNING=$([ -n "$SEQUENCE" ] && grep -o 'Name="[^"]*" DisplayName="[^"]*" Source="[^"]*" Completed="False"' "$SEQUENCE" | sed -E 's/^Name="([^"(]*).*/\1/')
     grep -E '^  (Passed|Failed|Skipped) Melvirel\.' .run/attempt.log | sed -E 's/^  [A-Za-z]+ ([^ (]*).*/\1/' |
         grep -vxF "${RUNNING:-none}" >> .run/done.txt
     DONE=$(sort -u .run/done.txt | sed 's/^/FullyQualifiedName!=/' | paste -sd '&')
     FILTER="${MELVIREL_TEST_FILTER:+($MELVIREL_TEST_FILTER)${DONE:+&}}$DONE"
-    echo "The test process crashed; running the tests it had not finished again."
+    echo "The test process crashed or hung; running the tests it had not finished again."
 done
 [ "$FAILED" -gt 0 ] && RC=1
 echo "$PASSED passed, $FAILED failed"
